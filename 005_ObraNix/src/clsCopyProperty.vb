@@ -1,0 +1,5 @@
+Public Class clsCopyProperty
+
+    Public Shared frmProp As New frmProperty
+
+End Class

@@ -1,0 +1,4 @@
+Public Class clsKassenverzeichnis
+    Public Shared aktKassenverzeichnis As String
+
+End Class

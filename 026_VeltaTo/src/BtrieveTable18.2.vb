@@ -1,0 +1,5 @@
+Partial Public Class BtrieveTable18
+
+
+
+End Class	'BtrieveTable18

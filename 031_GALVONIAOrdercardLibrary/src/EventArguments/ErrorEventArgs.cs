@@ -1,0 +1,30 @@
+using System;
+
+namespace GALVONIA.OrdercardLibrary.EventArguments
+{
+	/// <summary>
+	/// Carries an exception and its message to Error listeners; the driver always passes ex.Message
+	/// as the message.
+	/// </summary>
+	public class ErrorEventArgs : EventArgs
+	{
+		private Exception _ex;
+		private string _errorMessage;
+
+        public ErrorEventArgs(Exception ex, string Message)
+        {
+            _ex = ex;
+            _errorMessage = Message;
+        }
+
+        public Exception Exception
+        {
+            get { return _ex; }
+        }
+
+        public string ErrorMessage
+        {
+            get { return _errorMessage; }
+        }
+	}
+}
