@@ -29,4 +29,44 @@ namespace Telvevex.WebIncertRef {
     
     [System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.0.30319.18408")]
     public delegate void voucher_statusCompletedEventHandler(object sender, voucher_statusCompletedEventArgs e);
+    
+    [System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.0.30319.18408")]
+    public partial class cancel_redemptionCompletedEventArgs : System.ComponentModel.AsyncCompletedEventArgs {
+        
+        internal cancel_redemptionCompletedEventArgs(System.Exception exception, bool cancelled, object userState) : 
+                base(exception, cancelled, userState) {
+        }
+    }
+    
+    [System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.0.30319.18408")]
+    public partial class charge_giftcardCompletedEventArgs : System.ComponentModel.AsyncCompletedEventArgs {
+        
+        internal charge_giftcardCompletedEventArgs(System.Exception exception, bool cancelled, object userState) : 
+                base(exception, cancelled, userState) {
+        }
+    }
+    
+    [System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.0.30319.18408")]
+    public partial class get_config_valuesCompletedEventArgs : System.ComponentModel.AsyncCompletedEventArgs {
+        
+        internal get_config_valuesCompletedEventArgs(System.Exception exception, bool cancelled, object userState) : 
+                base(exception, cancelled, userState) {
+        }
+    }
+    
+    [System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.0.30319.18408")]
+    public partial class redeem_voucherCompletedEventArgs : System.ComponentModel.AsyncCompletedEventArgs {
+        
+        internal redeem_voucherCompletedEventArgs(System.Exception exception, bool cancelled, object userState) : 
+                base(exception, cancelled, userState) {
+        }
+    }
+    
+    [System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.0.30319.18408")]
+    public partial class voucher_statusCompletedEventArgs : System.ComponentModel.AsyncCompletedEventArgs {
+        
+        internal voucher_statusCompletedEventArgs(System.Exception exception, bool cancelled, object userState) : 
+                base(exception, cancelled, userState) {
+        }
+    }
 }
