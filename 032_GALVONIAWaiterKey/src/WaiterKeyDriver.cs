@@ -211,7 +211,8 @@ namespace GALVONIA.WaiterKey
             if (String.IsNullOrEmpty(comPort) || comPort.Trim().Length == 0)
                 throw new ArgumentException("Passed com port name is null or empty.", "comPort");
 
-            if (!comPort.ToUpper().StartsWith("COM"))
+            // Unter Mono/Linux heissen die seriellen Ports /dev/tty..., nicht COMn.
+            if (!comPort.ToUpper().StartsWith("COM") && !comPort.StartsWith("/dev/"))
                  throw new ArgumentOutOfRangeException("Passed com port name must start with the text 'COM'", "comPort");
                 
             String[] ports = SerialPort.GetPortNames();

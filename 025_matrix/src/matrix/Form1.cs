@@ -329,7 +329,7 @@ namespace matrix
 			if (_Option1_1.Checked == true)
 			{
 				myMatrixAPI.SetActivePort(Combo1.Text);
-				myMatrixAPI.Number_of_Dongles();
+				MessageBox.Show("Die Anzahl der Dongles ist: " + myMatrixAPI.Number_of_Dongles().ToString());
 			}
 			if (_Option1_2.Checked == true)
 			{
@@ -344,7 +344,9 @@ namespace matrix
 			if (_Option1_4.Checked == true)
 			{
 				myMatrixAPI.SetActivePort(Combo1.Text);
-				myMatrixAPI.Read_Dongle_SerNr();
+				// Read_Dongle_SerNr gibt bei einem Fehler 0 zurueck.
+				int nSerNr = myMatrixAPI.Read_Dongle_SerNr();
+				MessageBox.Show(nSerNr == 0 ? "Fehler beim Lesen der Dongle-Seriennummer!" : "Die Seriennummer des Dongles ist: " + nSerNr.ToString());
 			}
 			if (_Option1_5.Checked == true)
 			{

@@ -61,7 +61,7 @@ namespace matrix
             switch (Port)
             {
                 case "LPT1":
-                    DNG_Port = 85;
+                    DNG_Port = 1;
                     break;
                 case "LPT2":
                     DNG_Port = 2;
