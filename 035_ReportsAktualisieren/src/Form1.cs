@@ -51,7 +51,7 @@ namespace ReportsAktualisieren
 
                     foreach (string sDir in Directory.GetDirectories(sCurrentDir))
                     {
-                        string sAktDir = sDir.ToUpper().Substring(sDir.LastIndexOf("\\") + 1);
+                        string sAktDir = sDir.ToUpper().Substring(sDir.LastIndexOf(Path.DirectorySeparatorChar) + 1);
                         // Only "WS" plus three characters that Int32.Parse accepts qualify. For
                         // example, "ws001" is kept as "WS001", and "WSABC" is dropped by the empty
                         // catch.
@@ -109,7 +109,7 @@ namespace ReportsAktualisieren
                                         iFileTotalCount++;
                                         bFileUpdated = true;
                                     }
-                                    else if (sFile.Substring(sFile.LastIndexOf("\\")+1).ToLower() == "bedabr.mrt")
+                                    else if (sFile.Substring(sFile.LastIndexOf(Path.DirectorySeparatorChar)+1).ToLower() == "bedabr.mrt")
                                     {
                                         report.Dictionary.Load(sPathDCT + "BedAbr.dct");
                                         report.Save(sFile);
