@@ -13,7 +13,15 @@ namespace XTextBox
             Alphabets,
             Alphanumeric,
             Numeric,
-            NoValidation
+            NoValidation,
+
+            // Modi der Aufrufer: ganze Zahlen (Chip-, Tischnummern, Maße, Winkel, Positionen)
+            // werden wie Numeric erfasst, die Postleitzahl wie Alphanumeric.
+            FIX = Numeric,
+            Overwrite = Numeric,
+            Decimal = Numeric,
+            ZahlEinfügen = Numeric,
+            PreInsert = Alphanumeric
         }
 
         #endregion

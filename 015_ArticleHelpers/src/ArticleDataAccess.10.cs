@@ -7,9 +7,9 @@ using System.Windows.Forms;
 
 //retval können Btrieve Stati enthalten, wenn alles korrekt durchläuft = 0
 
-namespace ArticleHelpers
+namespace kahelp
 {
-    public partial class ArticleDataAccess
+    public partial class clsKahelp
     {
         //------------------------------Rechnungskompatibilität UND
         private List<object> Refresh_BedAbrechnungParameter()

@@ -7,9 +7,9 @@ using Stimulsoft.Report.Export;
 using System.Drawing.Printing;
 using System.Data.SqlClient;
 
-namespace ArticleHelpers
+namespace kahelp
 {
-    public partial class ArticleDataAccess
+    public partial class clsKahelp
     {
 
         //********************************************************

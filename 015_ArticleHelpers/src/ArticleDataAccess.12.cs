@@ -8,9 +8,9 @@ using System.IO;
 using System.Data;
 using Exception = System.Exception;
 
-namespace ArticleHelpers
+namespace kahelp
 {
-    public partial class ArticleDataAccess
+    public partial class clsKahelp
     {
         //Vergabe neuer Positionsnummern
         public Boolean Prlfnr_neu_nummerieren(int DatumVonYYMMDD)

@@ -10,11 +10,12 @@ using System.Text.RegularExpressions;
 using System.Drawing;
 
 // ReSharper disable once CheckNamespace
-namespace ArticleHelpers
+namespace kahelp
 {
-    public partial class ArticleDataAccess
+    public partial class clsKahelp
     {
-        public enum CheckfileModus { Artikel, ArtikelSchankzuordnungen, ArtikelMixAndMatch, ArtikelRezepturen, ArtikelStornoGruende, Warengruppen, Warenhauptgruppen, Karten, Bediener, Gaestekartei, Lieferanten, ChipGruppen, ChipDetails }
+        public enum CheckfileModus { Artikel, ArtikelSchankzuordnungen, ArtikelMixAndMatch, ArtikelRezepturen, ArtikelStornoGruende, Warengruppen, Warenhauptgruppen, Karten, Bediener, Gaestekartei, Lieferanten, ChipGruppen, ChipDetails,
+            Original = Bediener }   // Name in der Bedienermaske (011)
 
         public enum Table
         {
@@ -29,8 +30,27 @@ namespace ArticleHelpers
             Kacd, KacdAr, Kacg, Kala, Kali,
             Katg, KatgTi, Kawp, Kawz, KatpRaum, KatpIxvaza, KatpBitm,
             Kazi, Kazi2, Kaze, Kati, Kaketi, Kalock, KalockEX,
-            Kakb, KakbKo, KakbBu
+            Kakb, KakbKo, KakbBu,
+
+            // Namen der Aufrufer für dieselben Tabellen
+            kafa = Kafa, IK = Kafa, famodullizenzen = Kafa, famodulsc_AppSQL = Kafa,
+            kafax = KafaX, kafast = KafaSt, kafanr = KafaNr, kafalw = KafaLw, kafawae = KafaWae,
+            kafkp = KafaP, fapreise = KafaP, fapwsn = KafaP,
+            kafkpx = KafaPx, fapreisex = KafaPx, fapwsx = KafaPx,
+            kafkpbs = KafaPbs, kafkpcom = KafaPcom, kafkppr = KafaPpr,
+            kabdsql = Kabd, BDSQL = Kabd, KABD = Kabd, kassenbedsql_ = Kabd,
+            kabdtisql = KabdTi, KABDTI = KabdTi, kabdrasql = KabdRa, KABDRA = KabdRa,
+            Chipdetail = Kacd, Chipdetailar = KacdAr,
+            kagasql = Kaga, KAGASQL = Kaga, GASQL = Kaga, sql_eg = Kaga,
+            GAMOSQL = KagaMo, KAGAMOSQL = KagaMo, GARASQL = KagaRa, kagarasql = KagaRa, GABEMSQL = KagaBem,
+            kagasqlorte = KagaOrte,
+            kakasql = Kaka, kakakusql = KakaKu, kakabssql = KakaBs,
+            lasql = Kala,
+            TISCHBILDER = KatpBitm
         }
+
+        // Btrieve-Status, den die Aufrufer vergleichen (0 = kein Fehler)
+        public enum BtrErrors { NoErrors = 0 }
 
 
         public void Write_Checkfile(CheckfileModus Modus)

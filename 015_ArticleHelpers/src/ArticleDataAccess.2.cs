@@ -6,9 +6,9 @@ using BtLib;
 using Pervasive.Data.SqlClient;
 using kalog;
 
-namespace ArticleHelpers
+namespace kahelp
 {
-	public partial class ArticleDataAccess
+	public partial class clsKahelp
 		{
 			/// <summary>
 			/// Opens every table record once and caches it. On later calls it only re-opens the

@@ -15,9 +15,9 @@ using Pervasive.Data.SqlClient;
 using BtException = BtLib.Exception;
 using Operation = BtLib.Operation;
 
-namespace ArticleHelpers
+namespace kahelp
 {
-    public partial class ArticleDataAccess
+    public partial class clsKahelp
     {
         #region Dezentralisierung
 

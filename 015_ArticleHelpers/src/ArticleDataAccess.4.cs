@@ -6,9 +6,9 @@ using Pervasive.Data.SqlClient;
 using BtLib;
 using kalog;
 
-namespace ArticleHelpers
+namespace kahelp
 {
-    public partial class ArticleDataAccess
+    public partial class clsKahelp
     {
         /// <summary>
         /// obtains the permissions associated with the article master for the current role (list of bool)

@@ -7,9 +7,9 @@ using BtLib;
 using kalock;
 using kalog;
 
-namespace ArticleHelpers
+namespace kahelp
 {
-    public partial class ArticleDataAccess
+    public partial class clsKahelp
     {
         /// <summary>
         /// Create Or Copy article

@@ -7,9 +7,9 @@ using System.Collections;
 using Pervasive.Data.SqlClient;
 using System.Threading;
 
-namespace ArticleHelpers
+namespace kahelp
 {
-    public partial class ArticleDataAccess
+    public partial class clsKahelp
     {
         /// <summary>
         /// Checks the product group VAT setup: no row may have main group 0, and all product groups
@@ -410,6 +410,10 @@ namespace ArticleHelpers
                 return false;
             }
         }
+
+        // Aufrufer mit der Bediener-Kurzbezeichnung als Text
+        public bool BedienerIsteingabeErfolgt(string BedKurz) { return BedienerIsteingabeErfolgt(Convert.ToInt32(BedKurz)); }
+        public bool BedienerIsteingabeSetToTrue(string BedKurz) { return BedienerSetIsteingabe(Convert.ToInt32(BedKurz), true); }
 
         /// <summary>
         /// Clears the stock-count flag for every operator in one statement.

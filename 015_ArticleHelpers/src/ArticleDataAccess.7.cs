@@ -9,9 +9,9 @@ using kalog;
 using kalock;
 using Stimulsoft;
 
-namespace ArticleHelpers
+namespace kahelp
 {
-    public partial class ArticleDataAccess
+    public partial class clsKahelp
     {
         /// <summary>
         /// True when kaarxsql holds at least one row for the article with this branch in

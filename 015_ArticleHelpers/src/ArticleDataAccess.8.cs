@@ -7,16 +7,15 @@ using Stimulsoft.Report;
 using Stimulsoft.Report.Components;
 using Stimulsoft.Report.Export;
 using Stimulsoft.Report.Dictionary;
-using Stimulsoft.Report.Components.CrossTab;
 using System.Windows.Forms;
 
-namespace ArticleHelpers
+namespace kahelp
 {
 	/// <summary>
 	/// Zusammenlegung von ähnlichen Prozeduren
 	/// Ausgliedern von immer wiederkehrenden Prozeduren in eine Hilfeklasse
 	/// </summary>
-    public partial class ArticleDataAccess
+    public partial class clsKahelp
     {
         /// <param name="DatumVonYYMMDD">Untergrenze</param>
         /// <param name="DatumBisYYMMDD">Obergrenze</param>

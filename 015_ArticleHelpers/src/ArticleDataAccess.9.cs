@@ -9,9 +9,9 @@ using System.Text;
 using System.Windows.Forms;
 using BtLib;
 
-namespace ArticleHelpers
+namespace kahelp
 {
-    public partial class ArticleDataAccess
+    public partial class clsKahelp
     {
         #region Zugriffe auf KAFA
 

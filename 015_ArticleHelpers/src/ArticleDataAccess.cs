@@ -7,9 +7,9 @@ using System.Windows.Forms;
 using kalock;
 using kalog;
 
-namespace ArticleHelpers
+namespace kahelp
 {
-    public partial class ArticleDataAccess
+    public partial class clsKahelp
     {
         private Pervasive.Data.SqlClient.PsqlConnection connection;
         private Pervasive.Data.SqlClient.PsqlConnection externalConnection;
@@ -203,6 +203,7 @@ namespace ArticleHelpers
         public bool FilialverwaltungZentrale { get { return Refresh_FilialverwaltungZentrale(); } }
         public List<object> ParameterArtikelstammKAFA { get { return Refresh_ParameterArtikelstammKAFA(); } }
         public int BusinessUnit { get { return Refresh_Betriebszuordnung(); } }
+        public int Betriebszuordnung { get { return Refresh_Betriebszuordnung(); } }
         private double dblPreisrundung;
         /// <summary>
         /// Refresh_Preisrundung fills dblPreisrundung, so the field is only current right after
@@ -215,6 +216,8 @@ namespace ArticleHelpers
 
         public int SammeltischAb { get { return Refresh_SammeltischAb(); } }
         public bool Warenwirtschaft_Necta { get { return Refresh_WawiNecta(); } }
+        // alter Name: famodulpck/fapck heißen seit Version 11.1.1 famodulwawinecta/fawawi
+        public bool PC_Kueche { get { return Refresh_WawiNecta(); } }
         private bool bEtikettenDruck;
         public bool EtikettenDruck { get { Refresh_EtikettenDruck(); return bEtikettenDruck; } }
 
@@ -436,7 +439,7 @@ namespace ArticleHelpers
         /// conEX must be non-null whenever any DB_extern_* flag is true, or this constructor
         /// throws.
         /// </summary>
-        public ArticleDataAccess(
+        public clsKahelp(
             Pervasive.Data.SqlClient.PsqlConnection con,
             Pervasive.Data.SqlClient.PsqlConnection conEX,
             string DataPath,

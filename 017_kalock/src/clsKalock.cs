@@ -104,6 +104,17 @@ namespace kalock
             Tischplan,
             Tisch,
             Protokoll,
+
+            // Schreibweisen der Aufrufer: gleicher Wert, also gleicher Sperrschlüssel wie der vorhandene Bereich
+            Kaar = Artikel,
+            KABDSQL = Bediener, bdsqlkurz = Bediener, kassenbedsql = Bediener,
+            Chipdetail = Chipdetails, mascsql = Chipdetails,
+            FA = Firmenstamm,
+            GASQL = Gaestekartei, KAGASQL = Gaestekartei, kagasql = Gaestekartei, _gasql = Gaestekartei,
+            location = GaestekarteiOrte,
+            kakasql = Karten,
+            BKAPR = Protokoll, Kapr = Protokoll, _kapr = Protokoll,
+            tischplan = Tischplan, When = Tischplan, Zuordnung = Tischplan, katpsqlbitm = Tischplan,
         }
         #endregion
 
@@ -126,6 +137,11 @@ namespace kalock
             NoMessage,
             Lock,
             Delete,
+
+            // Schreibweisen der Aufrufer
+            MessageBoxPopup = Delete,
+            YES = Lock,
+            Ja = Lock,
         }
 
         enumLock _lock;
@@ -140,6 +156,8 @@ namespace kalock
             // later code append "PRSTART" + workstation number + ".BEW" directly.
             sPRSTART = String.IsNullOrEmpty(PRSTART) ? WorkingDir : PRSTART;
             if (!sPRSTART.EndsWith("\\")) sPRSTART += "\\";
+            // Unter Mono sehen File.Exists/File.Delete keine Backslash-Pfade (MONO_IOMAP wirkt nur beim Öffnen).
+            sPRSTART = sPRSTART.Replace('\\', System.IO.Path.DirectorySeparatorChar);
             sWorkingDir = WorkingDir;
             // Stored in upper case so the value written into new locks is uniform across
             // workstations.
@@ -694,6 +712,11 @@ namespace kalock
         /// Returns true only if this call wrote a new lock entry. Overloads differ in dialog
         /// buttons, default button and timeout.
         /// </summary>
+        public bool Try_insert_lock(string LockIndex, enumTabellen LockTab)
+        {
+            return _Try_insert_lock(LockIndex, LockTab, false, 0, true, 0, true);
+        }
+
         public bool Try_insert_lock(string LockIndex, enumTabellen LockTab, bool ShowMessage)
         {
             return _Try_insert_lock(LockIndex, LockTab, ShowMessage, 0, true, 0, true);
@@ -809,6 +832,11 @@ namespace kalock
         /// <para>Delete - bei gefundener Sperre wird Rahmen und Fehlermeldung eingeblendet, dass Eintrag nicht gelöscht werden kann.</para>
         /// </param>
         /// <returns>wenn Datensatz gesperrt, Rückgabe true</returns>
+        public bool Check_lock_exists(string LockIndex, enumTabellen LockTab)
+        {
+            return _Check_lock_exists(LockIndex, LockTab, enumShowMessage.NoMessage, true);
+        }
+
         public bool Check_lock_exists(string LockIndex, enumTabellen LockTab, enumShowMessage ShowMessage)
         {
             return _Check_lock_exists(LockIndex, LockTab, ShowMessage, true);
@@ -888,7 +916,10 @@ namespace kalock
                                 try
                                 {
                                     // A successful delete means the lock counts as stale. If the
-                                    // delete throws, the lock stays valid.
+                                    // delete throws, the lock stays valid. Unter Mono lässt sich auch
+                                    // eine offene Datei löschen: erst exklusiv öffnen, das scheitert,
+                                    // solange der Arbeitsplatz seine Startdatei offen hält.
+                                    using (new System.IO.FileStream(sPRSTART + "PRSTART" + sWSNR + ".BEW", System.IO.FileMode.Open, System.IO.FileAccess.ReadWrite, System.IO.FileShare.None)) { }
                                     System.IO.File.Delete(sPRSTART + "PRSTART" + sWSNR + ".BEW");
                                     Check_lock_OK = false; // nicht gesperrt
                                     _lock = enumLock.DeleteLocksWSNR;
@@ -979,8 +1010,9 @@ namespace kalock
                 _recKalockExec["locksqlwsname"] = sMyWSName;
                 _recKalockExec["locksqlhostname"] = sMyHostName;
                 // Uses the filler column name of the chosen lock file, since the two files may
-                // name it differently.
-                _recKalockExec[sFillerKalockExec] = string.Empty;
+                // name it differently. Eine Sperrtabelle ohne filler/filler1 (ältere Anlage, z.B.
+                // locksqlFiller) hat keinen Namen dafür: dann bleibt der Filler unberührt.
+                if (sFillerKalockExec != null) _recKalockExec[sFillerKalockExec] = string.Empty;
                 retval = _recKalockExec.Write(Operation.Insert);
                 if (retval == 0) bInsertOK = true;
                 // Btrieve status 5 is a duplicate key: another workstation inserted the same key

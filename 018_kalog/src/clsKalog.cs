@@ -12,7 +12,11 @@ namespace kalog
 {
     public class clsKalog
     {
-        public enum enumLogModus { Standard = 0, Messagebox = 1, MessageboxAntwort = 2 };
+        // Die weiteren Namen der Aufrufer schreiben alle eine normale Zeile in die Logdateien.
+        public enum enumLogModus { Standard = 0, Messagebox = 1, MessageboxAntwort = 2,
+            All_files = Standard, Both = Standard, file = Standard, Internal = Standard, Nachricht = Standard,
+            NichtOefnenErstellen = Standard, no_echo = Standard, norm = Standard, Normal = Standard,
+            nurTextdatei = Standard, ProgrammFELog = Standard, Protimess = Standard, Protokoll = Standard, TO_FILE = Standard };
 
         public enum enumTabellen
         {
@@ -67,7 +71,59 @@ namespace kalog
             Bestellvorschlag = 48,
             KARZ = 49,
             Protokoll = 50,
-            Moduleinstellungen = 51
+            Moduleinstellungen = 51,
+
+            // Schreibweisen der Aufrufer für vorhandene Bereiche: gleicher Wert, gleiches Kürzel im Log
+            AuswTagesabschluss = Tagesabschluss,
+            BAS_QL = Bedienerabrechnung, Prg_Bedienerabrechnung_gv_kahelp = Bedienerabrechnung,
+            BDESQL = Bediener, BDSQL = Bediener, KABD = Bediener, tabKABDSQL = Bediener, kassenbedsql_ = Bediener,
+            FA = Firmenstamm, kafa = Firmenstamm,
+            fapreise = EinstellungenArbeitsplatz,
+            kaarsql = Artikel,
+            besql = Betriebe,
+            kacdsql = Chipdetails,
+            GASQL = Gaestekartei, KAGASQL = Gaestekartei, _KAGASQL = Gaestekartei, Kagasql = Gaestekartei,
+            kagasql = Gaestekartei, Tablekagasql = Gaestekartei, location = Gaestekartei,
+            kakasql = Karten, KAKASQLfarben = Karten,
+            kalasql = Lager, lasql = Lager,
+            kapr = AuswProtokoll, zenlaviofilter = AuswProtokoll,
+            _kahelp = kahelp,
+            MRT = ReportMRT,
+            tischplan = Tischplan, Tischplanänderungen = Tischplan,
+
+            // weitere Bereiche der Aufrufer (ohne eigenes Kürzel im Log)
+            Keiner = 52,
+            Start = 53,
+            DEB = 54,
+            Error_log = 55,
+            KaSQL = 56,
+            kasql = 57,
+            kasqlnet = 58,
+            katgsql = 59,
+            kalog = 60,
+            kamanagerErr = 61,
+            etSQLErrorlog = 62,
+            Prog = 63,
+            alle = 64,
+            PSQLStrukturanpassung = 65,
+            IXVAZA = 66,
+            GaxTelvevex_ID = 67,
+            Monatsstatistik = 68,
+            EXTRA = 69,
+            NULL = 70,
+            fehler = 71,
+            Sonstiges = 72,
+            WriteCheckfile = 73,
+            StammdatenAend_Ins_Del = 74,
+            AutoMrp = 75,
+            Messages_New = 76,
+            Kassendaten = 77,
+            Kellner = 78,
+            When = 79,
+            Zuordnung = 80,
+            unused = 81,
+            EXCEPTION = 82,
+            Tische_gruppieren_4 = 83
         };
 
         private BtLib.Record _recKafa;
@@ -342,6 +398,11 @@ namespace kalog
             }
         }
 
+        public void Logfiles_write(enumTabellen LogTab, string Logtext)
+        {
+            this._Logfiles_write(LogTab, true, Logtext, enumLogModus.Standard, 0, string.Empty);
+        }
+
         public void Logfiles_write(enumTabellen LogTab, string Logtext, enumLogModus modus)
         {
             this._Logfiles_write(LogTab, true, Logtext, modus, 0, string.Empty);
@@ -448,6 +509,11 @@ namespace kalog
             }
         }
 
+        public DialogResult Show_MessageBox(enumTabellen LogTab, string MessageText)
+        {
+            return this._Show_MessageBox(LogTab, MessageText, MessageBoxButtons.OK, 0, 0, false);
+        }
+
         public DialogResult Show_MessageBox(enumTabellen LogTab, string MessageText, MessageBoxButtons buttons)
         {
             return this._Show_MessageBox(LogTab, MessageText, buttons, 0, 0, false);
@@ -504,6 +570,11 @@ namespace kalog
             return result;
         }
 
+        public DialogResult Show_MessageBox_Exception(enumTabellen LogTab, System.Exception ex)
+        {
+            return this._Show_MessageBox_Exception(LogTab, ex, MessageBoxButtons.OK, 0);
+        }
+
         public DialogResult Show_MessageBox_Exception(enumTabellen LogTab, System.Exception ex, MessageBoxButtons buttons)
         {
             return this._Show_MessageBox_Exception(LogTab, ex, buttons, 0);
@@ -530,6 +601,17 @@ namespace kalog
             return result;
         }
 
+        public DialogResult Show_MessageBox_PSQLException(enumTabellen LogTab, PsqlException pex)
+        {
+            return this._Show_MessageBox_PSQLException(LogTab, pex, MessageBoxButtons.OK, 0);
+        }
+
+        // Aufrufer, die die PsqlException als Exception übergeben
+        public DialogResult Show_MessageBox_PSQLException(enumTabellen LogTab, System.Exception pex, MessageBoxButtons buttons)
+        {
+            return this._Show_MessageBox_PSQLException(LogTab, (PsqlException)pex, buttons, 0);
+        }
+
         public DialogResult Show_MessageBox_PSQLException(enumTabellen LogTab, PsqlException pex, MessageBoxButtons buttons)
         {
             return this._Show_MessageBox_PSQLException(LogTab, pex, buttons, 0);
@@ -554,6 +636,11 @@ namespace kalog
 
             this._Logfiles_write(LogTab, false, result.ToString(), enumLogModus.MessageboxAntwort, Timeout, string.Empty);
             return result;
+        }
+
+        public DialogResult Show_MessageBox_BtrieveException(enumTabellen LogTab, BtLib.Exception bex)
+        {
+            return this._Show_MessageBox_BtrieveException(LogTab, bex, MessageBoxButtons.OK, 0);
         }
 
         public DialogResult Show_MessageBox_BtrieveException(enumTabellen LogTab, BtLib.Exception bex, MessageBoxButtons buttons)

@@ -1,0 +1,62 @@
+using System;
+using System.Drawing;
+using System.Windows.Forms;
+
+namespace kahelp
+{
+    /// <summary>
+    /// "Bitte warten"-Fenster, das auf einem eigenen Thread läuft: ShowSplashScreen blockiert diesen
+    /// Thread bis CloseSplashScreen (von einem anderen Thread) das Fenster schließt.
+    /// </summary>
+    public partial class formSplashScreen : Form
+    {
+        private volatile bool bSchliessen;
+
+        /// <summary>
+        /// Mittig am Bildschirm mit einem Statustext (clsSqlHandler).
+        /// </summary>
+        public formSplashScreen(string StatusText)
+        {
+            InitializeComponent();
+            lblText.Text = StatusText;
+        }
+
+        /// <summary>
+        /// Über dem Fenster des Aufrufers, an dessen Position und in dessen Größe.
+        /// </summary>
+        public formSplashScreen(Point location, Size size)
+        {
+            InitializeComponent();
+            StartPosition = FormStartPosition.Manual;
+            Location = location;
+            if (!size.IsEmpty)
+                Size = size;
+        }
+
+        public void ShowSplashScreen()
+        {
+            if (!bSchliessen)
+                Application.Run(this);
+        }
+
+        public void CloseSplashScreen()
+        {
+            bSchliessen = true;
+            try
+            {
+                if (IsHandleCreated)
+                    BeginInvoke(new MethodInvoker(Close));
+            }
+            catch (InvalidOperationException)
+            {
+            }
+        }
+
+        private void formSplashScreen_Shown(object sender, EventArgs e)
+        {
+            // Schließen wurde verlangt, bevor das Fenster sichtbar war
+            if (bSchliessen)
+                Close();
+        }
+    }
+}
