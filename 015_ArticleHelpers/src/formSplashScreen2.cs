@@ -1,6 +1,4 @@
-using System;
 using System.Drawing;
-using System.Windows.Forms;
 
 namespace kahelp
 {
@@ -8,41 +6,12 @@ namespace kahelp
     /// Kleines "Bitte warten"-Fenster an einer Bildschirmposition (ShowSplashScreen2), auf einem
     /// eigenen Thread wie formSplashScreen.
     /// </summary>
-    public partial class formSplashScreen2 : Form
+    public class formSplashScreen2 : formSplashScreen
     {
-        private volatile bool bSchliessen;
-
         public formSplashScreen2(Point location)
+            : base(location, new Size(240, 60))
         {
-            InitializeComponent();
-            StartPosition = FormStartPosition.Manual;
-            Location = location;
-        }
-
-        public void ShowSplashScreen()
-        {
-            if (!bSchliessen)
-                Application.Run(this);
-        }
-
-        public void CloseSplashScreen()
-        {
-            bSchliessen = true;
-            try
-            {
-                if (IsHandleCreated)
-                    BeginInvoke(new MethodInvoker(Close));
-            }
-            catch (InvalidOperationException)
-            {
-            }
-        }
-
-        private void formSplashScreen2_Shown(object sender, EventArgs e)
-        {
-            // Schließen wurde verlangt, bevor das Fenster sichtbar war
-            if (bSchliessen)
-                Close();
+            Name = "formSplashScreen2";
         }
     }
 }

@@ -92,5 +92,29 @@ namespace BackEnd.Tests.Foundation
             zahl.FormateXTextBox();
             Assert.Equal("", zahl.Text);
         }
+
+        [Fact]
+        public void Modi_der_Masken_erfassen_Zahlen_oder_Text()
+        {
+            // FIX, Overwrite, Decimal und ZahlEinfügen: ganze Zahlen wie Numeric.
+            foreach (var modus in new[] { XTextBox.XTextBox.enumInsertMode.FIX, XTextBox.XTextBox.enumInsertMode.Overwrite,
+                XTextBox.XTextBox.enumInsertMode.Decimal, XTextBox.XTextBox.enumInsertMode.ZahlEinfügen })
+            {
+                var zahl = Neu(modus);
+                zahl.DigitsPredecimal = 3;
+                Assert.Equal(HorizontalAlignment.Right, zahl.TextAlign);
+                Assert.True(zahl.Tippe('7'));
+                Assert.False(zahl.Tippe('a'));
+                Assert.False(zahl.Tippe(','));
+            }
+
+            // PreInsert (Postleitzahl): Text, keine Zahlformatierung.
+            var plz = Neu(XTextBox.XTextBox.enumInsertMode.PreInsert);
+            Assert.True(plz.Tippe('A'));
+            Assert.False(plz.Tippe('#'));
+            plz.Text = "12345";
+            plz.FormateXTextBox();
+            Assert.Equal("12345", plz.Text);
+        }
     }
 }
