@@ -41,7 +41,8 @@ namespace BackEnd.Tests.Devices
                 PortAdapter.RemoveKey(port);
                 Assert.True(signal.WaitOne(5000), "kein Remove");
                 Assert.Equal(WaiterKeyActionType.Remove, ereignisse[1].Type);
-                Assert.Null(treiber.CurrentKey);
+                // Der Treiber vergisst den Schlüssel erst nach dem Remove-Ereignis.
+                Assert.True(SpinWait.SpinUntil(() => treiber.CurrentKey == null, 5000));
                 Assert.Equal(2, ereignisse.Count);
             }
         }
