@@ -18,18 +18,12 @@ namespace SolroNex
 
         public Booking(string[] guestdata)
         {
-            try
+            // Eine Zeile ohne Zimmer wirft; HogaBookFile fängt und protokolliert (hogatex.log).
+            bookingnumber = Feld(guestdata[0]);
+            room = Feld(guestdata[1]);
+            for (int i = 2; i < guestdata.Length; i++)
             {
-                bookingnumber = Feld(guestdata[0]);
-                room = Feld(guestdata[1]);
-                for (int i = 2; i < guestdata.Length; i++)
-                {
-                    if (Feld(guestdata[i]) != string.Empty) guestname.Add(Feld(guestdata[i]));
-                }
-            }
-            catch (Exception ex)
-            {
-                WriteLogFile.WriteLog(ex);
+                if (Feld(guestdata[i]) != string.Empty) guestname.Add(Feld(guestdata[i]));
             }
         }
 

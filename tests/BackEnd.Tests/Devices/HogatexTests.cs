@@ -1,3 +1,4 @@
+using System;
 using System.IO;
 using System.Linq;
 using SolroNex;
@@ -118,6 +119,14 @@ namespace BackEnd.Tests.Devices
             Assert.Single(hoga.BookingList);
             hoga.HogaBookFile();
             Assert.Empty(hoga.BookingList);
+
+            // Eine Zeile ohne Zimmer: keine Buchung (auch kein Zimmer 0000), der Fehler steht im Protokoll.
+            File.WriteAllLines(hotel + "gaeste.csv", new[] { "4713" });
+            File.SetLastWriteTime(hotel + "gaeste.csv", DateTime.Now.AddMinutes(1));
+            hoga.HogaBookFile();
+            Assert.Empty(hoga.BookingList);
+            Assert.True(File.Exists("hogatex.log"));
+            File.Delete("hogatex.log");
 
             // Eine zu kurze Zeile in der hole.lim: keine Belastung, der Fehler steht im Protokoll.
             File.WriteAllLines(kasse + "hole.lim", new[] { Buchung("815", "0400", "+", "1250", "102").Substring(0, 60) });
