@@ -490,7 +490,7 @@ namespace Tischplan
                 }
 
             }
-            catch (Exception ex)
+            catch (System.Exception ex)
             {
                 help.log.Show_MessageBox(kalog.clsKalog.enumTabellen.Tische_gruppieren_4, ex.Message + " \n" + ex.StackTrace, MessageBoxButtons.OK);
                 xtbTischNr.Text = string.Empty;

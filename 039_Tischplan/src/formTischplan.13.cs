@@ -1,6 +1,5 @@
 using System.Drawing.Drawing2D;
 using System.Windows.Forms;
-using ka;
 using Infragistics.Win;
 using Infragistics.Win.UltraWinEditors;
 using Infragistics.Win.Misc;
@@ -72,7 +71,8 @@ namespace Tischplan
             Reservierung_S,
             TischUmbuchen,
             Lock,
-            Ordercard
+            Ordercard,
+            Tischoffen = TischOeffnen // Name, unter dem DorraVo (clsSqlHandler.ShowTischplan) den Wert liest
         }
     }
 }

@@ -128,15 +128,15 @@ namespace Tischplan
                 // Layout is designed for a 1024 x 768 base and scaled by these factors. For
                 // example, 1920 x 1080 gives 1920 / 1024 = 1.875 and 1080 / 768 = 1.40625, which
                 // rounds to 1.4063 at four places.
-                this.dblWidthFaktor = Math.Round(rec.Width / 1024.0, 4);
-                this.dblHeightFaktor = Math.Round(rec.Height / 768.0, 4);
+                dblWidthFaktor = Math.Round(rec.Width / 1024.0, 4);
+                dblHeightFaktor = Math.Round(rec.Height / 768.0, 4);
             }
             else
             {
                 sizeThis.Width = this.Width;
                 sizeThis.Height = this.Height;
-                this.dblWidthFaktor = Math.Round(this.Width / 1024.0, 4);
-                this.dblHeightFaktor = Math.Round(this.Height / 768.0, 4);
+                dblWidthFaktor = Math.Round(this.Width / 1024.0, 4);
+                dblHeightFaktor = Math.Round(this.Height / 768.0, 4);
             }
 
             // This is always false at this point, so the condition below depends only on

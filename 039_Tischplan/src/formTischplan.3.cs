@@ -520,7 +520,7 @@ namespace Tischplan
                     // Tischstatus
                     foreach (clsTischButton oneTischButton in ListTische)
                     {
-                        if (oneTischButton.Raum.Raumart == clsRaum.RaumArt.Tische || oneTischButton.Raum.Raumart == clsRaum.RaumArt.Gaeste)
+                        if (oneTischButton.Raum.Raumart == clsRaum.RaumArt.Raum || oneTischButton.Raum.Raumart == clsRaum.RaumArt.Gaeste)
                         {
                             // Matching compares the integer parts of the numbers. An open table
                             // 12.3 therefore marks the plain or guest button 12, and the room and

@@ -15,29 +15,6 @@ namespace Tischplan
 {
     public partial class formTischplan : Form
     {
-        #region ** Menü-Status
-
-        private enum enumRaumMenuStatus             //·Menü-Status Raum
-        {
-            Kein,
-            RaumBearbeiten,
-            RaumLoeschen,
-        }
-
-        private enum enumTischMenuStatus            //·Menü-Status Tisch
-        {
-            Kein,
-            TischAnlegen,
-        }
-
-        private enum enumGrafikMenuStatus           //·Menü-Status Grafik
-        {
-            Kein,
-            GrafikBearbeiten,
-        }
-
-        #endregion
-
         #region RefreshReservierungen()
 
         void RefreshReservierungen()                //·Reservierungen auffrischen

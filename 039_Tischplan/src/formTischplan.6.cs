@@ -6,7 +6,6 @@ using kalog;
 using kalock;
 using Pervasive.Data.SqlClient;
 using kahelp;
-using INI;
 using System.IO.Ports;
 using Infragistics.Win.Misc;
 using XTextBox;
@@ -23,8 +22,8 @@ namespace Tischplan
             // early.
             dtInput = DateTime.Now;  // Zeiterfassung starten
 
-            // Tables and labels can only be edited in a room of type Bel_Tische.
-            if (RaumAktuell.Raumart != clsRaum.enumRaumart.Bel_Tische)
+            // Tables and labels can only be edited in a plain room (RaumArt.Raum).
+            if (RaumAktuell.Raumart != clsRaum.RaumArt.Raum)
             {
                 help.log.Show_MessageBox(clsKalog.enumTabellen.Zuordnung, "Bitte Raum auswählen", MessageBoxButtons.OK);
                 return;

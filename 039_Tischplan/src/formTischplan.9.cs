@@ -10,8 +10,6 @@ using Infragistics.Win.UltraWinGrid;
 using Infragistics.Win.Misc;
 using kalog;
 using kalock;
-using clsButtontext;
-using TSEncoding;
 using Infragistics.Win.UltraWinTabControl;
 #endregion NameSpaces
 

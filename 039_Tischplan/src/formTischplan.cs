@@ -383,56 +383,7 @@ namespace Tischplan
         {
             get { if (ListBelTischeRaeume != null && ListBelTischeRaeume.Count > 0) return ListBelTischeRaeume[0].RaumButton.Width; else return 0; }
         }
-        #region *** RAUMMENU STATUS ***
-        /// <summary>
-        /// The create and edit flows move from the base step through the _position step to the
-        /// _abschluss step, then return to normal. The table menu adds the same three-step sequence
-        /// for labels.
-        /// </summary>
-        public enum enumRaumMenuStatus
-        {
-            normal,
-            anlegen,
-            anlegen_position,
-            anlegen_abschluss,
-            bearbeiten,
-            bearbeiten_position,
-            bearbeiten_abschluss
-        }
-        #endregion
-
-        #region *** TISCHMENU STATUS ***
-        public enum enumTischMenuStatus
-        {
-            normal,
-            anlegen,
-            anlegen_position,
-            anlegen_abschluss,
-            bearbeiten,
-            bearbeiten_position,
-            bearbeiten_abschluss,
-            labelAnlegen,
-            labelAnlegen_position,
-            labelAnlegen_abschluss,
-            labelBearbeiten,
-            labelBearbeiten_position,
-            labelBearbeiten_abschluss
-        }
-        #endregion
-
-        #region *** GRAFIKMENU STATUS ***
-        public enum enumGrafikMenuStatus
-        {
-            normal,
-            anlegen,
-            anlegen_position,
-            anlegen_abschluss,
-            bearbeiten,
-            bearbeiten_position,
-            bearbeiten_abschluss
-        }
-        #endregion
-
+        // Menü-Status-Enums: einmal, in formTischplan.13.cs
         // Aktueller Menustatus
         private enumRaumMenuStatus RaumMenuStatus;
         private enumTischMenuStatus TischMenuStatus;
