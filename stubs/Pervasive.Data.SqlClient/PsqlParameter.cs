@@ -83,6 +83,9 @@ namespace Pervasive.Data.SqlClient
                 case PsqlDbType.PsqlTime:
                     return PsqlStore.Speicherwert(_value, typeof(DateTime), "HH:mm:ss");
                 case PsqlDbType.Timestamp:
+                    // Mitternacht ist der Tag selbst: wie in Pervasive gleich dem DATE-Wert dieses Tages
+                    if (_value is DateTime && ((DateTime)_value).TimeOfDay == TimeSpan.Zero)
+                        return PsqlStore.Speicherwert(_value, typeof(DateTime), "yyyy-MM-dd");
                     return PsqlStore.Speicherwert(_value, typeof(DateTime), null);
                 case PsqlDbType.Integer: case PsqlDbType.PsqlInteger: case PsqlDbType.PsqlInt:
                 case PsqlDbType.SmallInt: case PsqlDbType.PsqlSmallInt: case PsqlDbType.TinyInt:
