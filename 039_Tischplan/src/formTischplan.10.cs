@@ -538,11 +538,11 @@ namespace Tischplan
                     lblTischZeichnenVerschieben.Visible = false;
                     if (sender is clsTischButton)
                     {
-                        // Only a table that does not overlap another table gets a new UPDATE. If
-                        // it overlaps, sSQL still holds the previous statement and is executed
-                        // again below. The position is read from ctrlAktuell, not from sender.
-                        if (!Tischueberlappung((clsTischButton)sender))
-                            sSQL = "UPDATE katpsqltipl SET buttonx = " + (int)(ctrlAktuell.Location.X / dblWidthFaktor) + ", buttony = " + (int)(ctrlAktuell.Location.Y / dblHeightFaktor) + " WHERE id = " + ((clsTischButton)ctrlAktuell).ID;
+                        // Only a table that does not overlap another table gets a new UPDATE. An
+                        // overlap has been joined or refused in Tischueberlappung, so nothing is
+                        // saved here. The position is read from ctrlAktuell, not from sender.
+                        if (Tischueberlappung((clsTischButton)sender)) return;
+                        sSQL = "UPDATE katpsqltipl SET buttonx = " + (int)(ctrlAktuell.Location.X / dblWidthFaktor) + ", buttony = " + (int)(ctrlAktuell.Location.Y / dblHeightFaktor) + " WHERE id = " + ((clsTischButton)ctrlAktuell).ID;
                     }
                         if (sender is clsLabel)
                         sSQL = "UPDATE katpsqllabel SET buttonx = " + (int)(((Control)sender).Location.X / dblWidthFaktor) + ", buttony = " + (int)(((Control)sender).Location.Y / dblHeightFaktor) + " WHERE id = " + ((clsLabel)sender).ID;
