@@ -500,6 +500,8 @@ namespace Masken.Gemeinsam
                 {
                     unter.bElternAusblenden = false;
                     unter.ShowDialog(this);
+                    // Änderungen in der Untermaske zählen wie Änderungen dieser Maske.
+                    if (unter.bGeaendert) bGeaendert = true;
                 }
                 ultraGrid1_refresh();
             });
