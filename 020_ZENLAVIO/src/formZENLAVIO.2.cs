@@ -13,6 +13,8 @@ namespace ZENLAVIO
 {
     public partial class formZENLAVIO : Form
     {
+        // Diese Felder stehen schon (vollständiger) in formZENLAVIO.cs; gebaut wird nur jene Kopie.
+#if DOPPELTE_DEKLARATIONEN
         private bool bAusgabeAlsProtKette = false;
         public  static clsKahelp                         help;
 
@@ -136,6 +138,7 @@ namespace ZENLAVIO
         private UltraCheckEditor ucb5kompWGgrupp;
         private UltraCheckEditor ucb2Stornogrund;
         private UltraCheckEditor ucb2PLZ_gruppSummen;
+#endif
 
         private void filtereinstellungenToolStripMenuItem_Click(object sender, EventArgs e)
         {

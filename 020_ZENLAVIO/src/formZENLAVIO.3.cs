@@ -8,7 +8,6 @@ using Stimulsoft.Report.Export;
 using Infragistics.Win.UltraWinGrid;
 using Infragistics.Win.UltraWinEditors;
 using Pervasive.Data.SqlClient;
-using Eltezo.Kapps;
 using Infragistics.Win;
 
 namespace ZENLAVIO

@@ -20,6 +20,7 @@ using Stimulsoft.Report;
 using Stimulsoft.Report.Export;
 using System.Diagnostics.Eventing.Reader;
 using PopupControlContainer = Infragistics.Win.Misc.UltraPopupControlContainer;
+using Exception = System.Exception;
 
 
 namespace ZENLAVIO {

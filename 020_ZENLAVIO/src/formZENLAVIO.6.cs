@@ -2,8 +2,6 @@ using System.Windows.Forms;
 using System.Threading;
 
 using BtLib;
-using KaHelp;
-using KaLog;
 
 namespace ZENLAVIO {
     public partial class formZENLAVIO : Form {

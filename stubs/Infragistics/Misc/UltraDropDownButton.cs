@@ -37,6 +37,9 @@ namespace Infragistics.Win.Misc
         {
             UltraPopupControlContainer container = Container;
             if (container == null || container.PopupControl == null) return;
+            CancelEventArgs abbruch = new CancelEventArgs();
+            DroppingDown?.Invoke(this, abbruch);
+            if (abbruch.Cancel) return;
             container.Zeigen(this, () => ClosedUp?.Invoke(this, EventArgs.Empty));
         }
 
@@ -52,6 +55,9 @@ namespace Infragistics.Win.Misc
             base.OnClick(e);
             DropDown();
         }
+
+        /// <summary>Vor dem Aufklappen; Cancel verhindert es.</summary>
+        public event CancelEventHandler DroppingDown;
     }
 
     /// <summary>Hält das Steuerelement, das ein Aufklapp-Knopf als Popup zeigt.</summary>
