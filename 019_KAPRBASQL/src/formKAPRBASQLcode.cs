@@ -127,7 +127,7 @@ namespace KAPRBASQL
                         if (formKAPRBASQL.bBA_Istbestand)
                         {
                             //----- Abfrage des Istbestands beim Tagesabchluss (oder mit anderer Taste)
-                            formKAPRBASQListeingabe frmB = new formKAPRBASQListeingabe(sBedKurz);
+                            formKAPRBASQListeingabe frmB = new formKAPRBASQListeingabe(Convert.ToInt32(sBedKurz));
                             frmB.ShowDialog();
 
                             if (frmB.bOK)
