@@ -5,7 +5,6 @@ using System.Drawing;
 using System.IO;
 using System.Threading;
 using System.Windows.Forms;
-using Infragistics.Documents.Excel;
 using Infragistics.Shared;
 using Infragistics.Win;
 using Infragistics.Win.SupportDialogs.FilterUIProvider;
@@ -61,7 +60,14 @@ namespace KABDSQL
         public Form _formParent;
         public bool bAuswertungenNeu = false;
         public bool bLagerNeu = false;
+        private string sCode = string.Empty;
 
+        // Aufruf aus clsSqlHandler.ShowBediener: DorraVo legt die Filter der neuen Auswertungen an
+        // (zenlaviofilter, kaweivsqlfilter), aus denen die Protokoll- und Inventurkette gewählt wird.
+        public formKABDSQL(PsqlConnection con, string DataPath, string PRSTART, kahelp.clsKahelp kahelp, string WSNR, Form formParent)
+            : this(con, DataPath, PRSTART, kahelp, WSNR, formParent, true, true)
+        {
+        }
 
         public formKABDSQL(PsqlConnection con, string DataPath, string PRSTART, kahelp.clsKahelp kahelp, string WSNR, Form formParent, bool AuswertungenNeu, bool LagerNeu)
         {
@@ -93,6 +99,16 @@ namespace KABDSQL
             menuStrip1.BackColor = Color.FromArgb(231, 235, 239);
             tooltipKopieren.SetToolTip(btnKopieren, "Bediener kopieren");
         }
+
+        /// <summary>
+        /// Aufruf aus clsSqlHandler.ShowBediener. Code ist ein Bediener-Code (Code1 oder Code2, die
+        /// das Speichern der Details eindeutig hält): die Liste steht nach dem Laden auf diesem Bediener.
+        /// </summary>
+        public DialogResult form_show(string Code)
+        {
+            sCode = Code;
+            return ShowDialog();
+        }
         
         private void formKABDSQL_Load(object sender, EventArgs e)
         {
@@ -114,6 +130,10 @@ namespace KABDSQL
                 
                 ultraGrid1_refresh();
                 ulvAusgabe.Items[0].Activate();
+
+                // Bediener des Codes aus form_show aktivieren
+                foreach (UltraGridRow row in ultraGrid1.Rows)
+                    if (!string.IsNullOrEmpty(sCode) && (row.Cells["Code1"].Value.ToString() == sCode || row.Cells["Code2"].Value.ToString() == sCode)) { row.Activate(); break; }
 
                 // Filter laden
                 try
@@ -410,7 +430,7 @@ namespace KABDSQL
             {
                 // When no column is sorted, SortedColumns[0] throws and the sort stays empty, so
                 // the filter is saved without a sort.
-                sSorted = ultraGrid1.DisplayLayout.Bands[0].SortedColumns[0].Key + Environment.NewLine + ultraGrid1.DisplayLayout.Bands[0].SortedColumns[0].SortIndicator.ToString();
+                sSorted = ultraGrid1.DisplayLayout.Bands[0].SortedColumns[0].Key + "\r\n" + ultraGrid1.DisplayLayout.Bands[0].SortedColumns[0].SortIndicator.ToString();
             }
             catch { }
             
@@ -436,20 +456,20 @@ namespace KABDSQL
                     foreach (FilterCondition condition in ultraGrid1.DisplayLayout.Bands[0].ColumnFilters[col.Index].FilterConditions)
                     {
                         // Several conditions of one column are joined with newlines. Filter_laden
-                        // splits them on "\r\n", which is what Environment.NewLine is on Windows.
-                        sColOperators = sColOperators + condition.ComparisionOperator.ToString() + Environment.NewLine;
-                        sCompareValues = sCompareValues + condition.CompareValue.ToString() + Environment.NewLine;
+                        // splits them on "\r\n", so they are joined with "\r\n" on every system.
+                        sColOperators = sColOperators + condition.ComparisionOperator.ToString() + "\r\n";
+                        sCompareValues = sCompareValues + condition.CompareValue.ToString() + "\r\n";
                     }
                     // The trailing newline is cut so that operators and values split back into
                     // equal-length lists.
-                    pFilter[col.Index, 1] = sColOperators.Remove(sColOperators.LastIndexOf(Environment.NewLine));
+                    pFilter[col.Index, 1] = sColOperators.Remove(sColOperators.LastIndexOf("\r\n"));
                     pFilter[col.Index, 2] = ultraGrid1.Rows.ColumnFilters[col.Index].LogicalOperator.ToString();
-                    pFilter[col.Index, 3] = sCompareValues.Remove(sCompareValues.LastIndexOf(Environment.NewLine));
+                    pFilter[col.Index, 3] = sCompareValues.Remove(sCompareValues.LastIndexOf("\r\n"));
 
                     // Longer values are refused so that the saved filter does not exceed 500
                     // characters per field. The check runs before the buffers are reset, so
                     // returning here abandons the dialog entirely.
-                    if (pFilter[col.Index, 0].ToString().Length > 500 || pFilter[col.Index, 2].ToString().Length > 500)
+                    if (pFilter[col.Index, 1].ToString().Length > 500 || pFilter[col.Index, 3].ToString().Length > 500)
                     {
                         help.log.Show_MessageBox(kalog.clsKalog.enumTabellen.Bediener, "Spalte '" + col.Key + "':\nZu viele oder zu lange Filterkriterien!", MessageBoxButtons.OK);
                         return;
@@ -498,7 +518,7 @@ namespace KABDSQL
             {
                 // The count of rows for this filterID sizes the array read next, one row per saved
                 // column.
-                sSQL = "SELECT filterName, colSort, COUNT (filterID) FROM kabdsqlfilter WHERE filterID = " + filterID + "GROUP BY filterName, colSort";
+                sSQL = "SELECT filterName, colSort, COUNT (filterID) FROM kabdsqlfilter WHERE filterID = " + filterID + " GROUP BY filterName, colSort";
                 cmd.CommandText = sSQL;
                 cmd.Parameters.Clear();
                 _dr = cmd.ExecuteReader();

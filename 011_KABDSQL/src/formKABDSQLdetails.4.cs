@@ -405,5 +405,69 @@ namespace KABDSQL
             this.SetToStatusNeu(false);
         }
 
+        /// <summary>
+        /// Leert die Felder für eine Neuanlage: Text- und Kontrollkästchen auf den Registerseiten,
+        /// direkt oder in einer Gruppe, die Auswahllisten auf ihren ersten Eintrag, die Optionen auf
+        /// die Vorgaben der Neuanlage (wie form_show) und die Werte des zuletzt geladenen Bedieners.
+        /// </summary>
+        private void Felder_leeren()
+        {
+            foreach (System.Windows.Forms.Control ControlTabPage in this.ultraTabControl1.Controls)
+            {
+                foreach (System.Windows.Forms.Control ContOnPage in ControlTabPage.Controls)
+                {
+                    if (ContOnPage is Infragistics.Win.Misc.UltraGroupBox)
+                    {
+                        foreach (System.Windows.Forms.Control ContInGrp in ContOnPage.Controls)
+                        {
+                            if (ContInGrp is TextBox) ((TextBox)ContInGrp).Text = string.Empty;
+                            if (ContInGrp is UltraCheckEditor) ((UltraCheckEditor)ContInGrp).Checked = false;
+                        }
+                    }
+                    else
+                    {
+                        if (ContOnPage is TextBox) ((TextBox)ContOnPage).Text = string.Empty;
+                        if (ContOnPage is UltraCheckEditor) ((UltraCheckEditor)ContOnPage).Checked = false;
+                    }
+                }
+            }
+
+            uComboEditorLager.SelectedIndex = 0;
+            uceKarte.SelectedIndex = 0;
+            uceRaeume.SelectedIndex = 0;
+            uOptionSetBedienerFuer.CheckedIndex = 0;
+            uOptionSetMinusmenge.CheckedIndex = 1;
+            uOptionSetRabatte.CheckedIndex = 0;
+
+            sCommis = string.Empty;
+            sBedienerFuer = string.Empty;
+            this.lblBediener.Text = string.Empty;
+        }
+
+        private void xtbKurzbez_Leave(object sender, EventArgs e)
+        {
+            KurzBez_pruefen();
+        }
+
+        private void uBtnSchliessen_Click(object sender, EventArgs e)
+        {
+            this.Close();
+        }
+
+        private void formKABDSQLdetails_FormClosing(object sender, FormClosingEventArgs e)
+        {
+            // Sperre wieder freigeben (eine Neuanlage ohne Speichern hält keine)
+            if (sKurzbez != string.Empty) formKABDSQL.help.kalock.Delete_lock(sKurzbez, kalock.clsKalock.enumTabellen.kassenbedsql);
+
+            // Felder leeren; die Auswahllisten legt Auswahllisten_fuellen beim nächsten Öffnen neu an
+            Felder_leeren();
+            uceKarte.Items.Clear();
+            uComboEditorLager.Items.Clear();
+            uceRaeume.Items.Clear();
+
+            // Fenstergroesse wiederherstellen, Bedienerliste wieder zeigen
+            formKABDSQL.help.SetWindowStateLocationSize(false, _form, this);
+        }
+
     }
 }
