@@ -1,3 +1,4 @@
+using Pervasive.Data.SqlClient;
 namespace KACDSQL
 {
     partial class formKACDSQLcdloeschen

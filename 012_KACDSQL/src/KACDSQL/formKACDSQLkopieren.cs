@@ -164,7 +164,7 @@ namespace KACDSQL
                 {
                     formKACDSQL.help.log.Show_MessageBox_BtrieveException(kalog.clsKalog.enumTabellen.Kassendaten, btEx, MessageBoxButtons.OK);
                 }
-                catch (Exception ex)
+                catch (System.Exception ex)
                 {
                     formKACDSQL.help.log.Show_MessageBox_Exception(kalog.clsKalog.enumTabellen.Kassendaten, ex, MessageBoxButtons.OK);
                 }

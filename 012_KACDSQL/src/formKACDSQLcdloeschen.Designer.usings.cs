@@ -1,1 +1,0 @@
-using Pervasive.Data.SqlClient;
