@@ -92,6 +92,11 @@ namespace Masken.Gemeinsam
             return tbl;
         }
 
+        /// <summary>Was nach einer Ausgabe der Zeilen noch folgt (Protokollketten).</summary>
+        protected virtual void Nach_Ausgabe(bool AusgabeDrucker)
+        {
+        }
+
         /// <summary>Weitere Einstellungen des Rasters nach den gemeinsamen.</summary>
         protected virtual void Spalten_einrichten(UltraGridLayout layout)
         {
@@ -248,6 +253,7 @@ namespace Masken.Gemeinsam
             }
             else
                 rpt.Show();
+            Nach_Ausgabe(AusgabeDrucker);
             return true;
         }
 
@@ -306,6 +312,7 @@ namespace Masken.Gemeinsam
                 }
                 else
                     rpt.Show(this);
+                Nach_Ausgabe(rbAusgabeDrucker.Checked);
             }
             catch (Exception ex)
             {
