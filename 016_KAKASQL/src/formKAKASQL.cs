@@ -10,6 +10,7 @@ using kahelp;
 using XTextBox;
 using BtLib;
 using Pervasive.Data.SqlClient;
+using Exception = System.Exception;
 
 namespace KAKASQL
 {
@@ -94,7 +95,7 @@ namespace KAKASQL
                     sSQL += "kazeile2, ";
                 // help.BtrvFiller supplies the filler column name for this table. It is filled
                 // with an empty string.
-                sSQL += "kalagerkarte, kaekarte, katigr, kagesperrt, " + help.BtrvFiller[(int)clsKahelp.Table.kakasql] + ") " +
+                sSQL += "kalagerkarte, kaekarte, katigr, kagesperrt, " + help.BtrvFiller[clsKahelp.Table.kakasql] + ") " +
                         "SELECT ?, ?, ";
                 if (sZeile2 != string.Empty)
                     sSQL += "?, ";
@@ -176,7 +177,7 @@ namespace KAKASQL
                     // with the filler last.
                     sSQL = "INSERT INTO " + help.DB_NameEX_AR + "kakakusql (" +
                            "kakukurz, kakuindex, kakuindexug, kakukurzbez, kakubez, kakubeil, kakupreisanzeigenppc" +
-                           ", kakuzeile2, kakugesperrt, " + help.BtrvFiller[(int)clsKahelp.Table.kakakusql] + ") VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?)";
+                           ", kakuzeile2, kakugesperrt, " + help.BtrvFiller[clsKahelp.Table.kakakusql] + ") VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?)";
 
                     cmd.CommandText = sSQL;
                     this.cmd.Parameters.Clear();
@@ -217,7 +218,7 @@ namespace KAKASQL
 
                 for (int i = 0; i < sWert.GetLength(0); i++)
                 {
-                    sSQL = "INSERT INTO " + help.DB_NameEX_AR + "kakabssql (kabskurz, kabswsnr, kabsnr, " + help.BtrvFiller[(int)clsKahelp.Table.kakabssql] + ") " +
+                    sSQL = "INSERT INTO " + help.DB_NameEX_AR + "kakabssql (kabskurz, kabswsnr, kabsnr, " + help.BtrvFiller[clsKahelp.Table.kakabssql] + ") " +
                            "VALUES (?, ?, ?, ?)";
 
                     cmd.CommandText = sSQL;

@@ -764,5 +764,27 @@ namespace Infragistics.Win.UltraWinGrid
         }
 
         #endregion
+
+        private EventHandler _afterRowActivate;
+        private UltraGridRow _zuletztAktiv;
+
+        /// <summary>Eine andere Zeile ist aktiv geworden (durch Klick, Tastatur, Activate oder das Binden einer Datenquelle).</summary>
+        public event EventHandler AfterRowActivate
+        {
+            add
+            {
+                if (_afterRowActivate == null) CurrentCellChanged += AktiveZeileGewechselt;
+                _afterRowActivate += value;
+            }
+            remove { _afterRowActivate -= value; }
+        }
+
+        private void AktiveZeileGewechselt(object sender, EventArgs e)
+        {
+            UltraGridRow row = _filterAktiv ? null : ActiveRow;
+            if (row == null || row == _zuletztAktiv) return;
+            _zuletztAktiv = row;
+            _afterRowActivate?.Invoke(this, EventArgs.Empty);
+        }
     }
 }
