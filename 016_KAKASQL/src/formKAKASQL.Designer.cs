@@ -180,6 +180,7 @@ namespace KAKASQL
             // 
             // groupBoxKarte
             // 
+            this.groupBoxKarte.Anchor = ((System.Windows.Forms.AnchorStyles)((((System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Bottom) | System.Windows.Forms.AnchorStyles.Left) | System.Windows.Forms.AnchorStyles.Right)));
             this.groupBoxKarte.Controls.Add(this.lblZeile2);
             this.groupBoxKarte.Controls.Add(this.xtbZeile2);
             this.groupBoxKarte.Controls.Add(this.ucbLager);
