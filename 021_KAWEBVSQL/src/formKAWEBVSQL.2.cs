@@ -191,7 +191,7 @@ namespace KAWEBVSQL
             dv.Sort = (bLiefGrupp ? "LieferantNr, " : string.Empty) + (uceSort.SelectedIndex == 1 ? "ArtikelBez, ArtikelNr" : "ArtikelNr");
             tblBv = dv.ToTable("Bestellvorschlag");
 
-            string sProtokollArt = "Bestellvorschlag" + Environment.NewLine + uDropDownBtnLager.Text + Environment.NewLine + uDropDownBtnLief.Text
+            string sProtokollArt = "Bestellvorschlag" + Environment.NewLine + uDropDownBtnLager.Text + Environment.NewLine + (rbLiefAlle.Checked ? rbLiefAlle.Text : uDropDownBtnLief.Text)
                 + (cbGebindeAufrunden.Checked ? Environment.NewLine + cbGebindeAufrunden.Text : string.Empty)
                 + (cbVKPreis.Checked ? Environment.NewLine + cbVKPreis.Text : string.Empty);
 

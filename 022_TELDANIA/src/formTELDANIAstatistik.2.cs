@@ -6,7 +6,6 @@ using Infragistics.Win.UltraWinGrid;
 using kalog;
 using Stimulsoft.Report;
 using Stimulsoft.Report.Components;
-using Stimulsoft.Report.Dialogs;
 using System.Drawing.Printing;
 using System.IO;
 using XTextBox;
@@ -1159,7 +1158,7 @@ namespace TELDANIA
                                 // adds one value, a range adds two (from and to), in the order
                                 // they were written.
                                 for (int i = 0; i < sListKZWerte.Count; i++)
-                                    cmd.Parameters.Add("ArtikelKZ" + i, PsqlDbType.Varchar).Value = sListKZWerte[i];
+                                    cmd.Parameters.Add("ArtikelKZ" + i, PsqlDbType.VarChar).Value = sListKZWerte[i];
                             }
 
                             //In Abhängigkeit der Karten-Daten das Select-Statements
@@ -1170,20 +1169,20 @@ namespace TELDANIA
                                 // value.
                                 for (int i = 0; i < sListKarten2.Count; i++)
                                 {
-                                    cmd.Parameters.Add("Karte_A" + i, PsqlDbType.Varchar).Value = sListKarten2[i];
-                                    cmd.Parameters.Add("Karte_B" + i, PsqlDbType.Varchar).Value = sListKarten2[i];
-                                    cmd.Parameters.Add("Karte_C" + i, PsqlDbType.Varchar).Value = sListKarten2[i];
-                                    cmd.Parameters.Add("Karte_D" + i, PsqlDbType.Varchar).Value = sListKarten2[i];
-                                    cmd.Parameters.Add("Karte_E" + i, PsqlDbType.Varchar).Value = sListKarten2[i];
-                                    cmd.Parameters.Add("Karte_F" + i, PsqlDbType.Varchar).Value = sListKarten2[i];
-                                    cmd.Parameters.Add("Karte_G" + i, PsqlDbType.Varchar).Value = sListKarten2[i];
-                                    cmd.Parameters.Add("Karte_H" + i, PsqlDbType.Varchar).Value = sListKarten2[i];
-                                    cmd.Parameters.Add("Karte_I" + i, PsqlDbType.Varchar).Value = sListKarten2[i];
-                                    cmd.Parameters.Add("Karte_J" + i, PsqlDbType.Varchar).Value = sListKarten2[i];
-                                    cmd.Parameters.Add("Karte_K" + i, PsqlDbType.Varchar).Value = sListKarten2[i];
-                                    cmd.Parameters.Add("Karte_L" + i, PsqlDbType.Varchar).Value = sListKarten2[i];
-                                    cmd.Parameters.Add("Karte_M" + i, PsqlDbType.Varchar).Value = sListKarten2[i];
-                                    cmd.Parameters.Add("Karte_N" + i, PsqlDbType.Varchar).Value = sListKarten2[i];
+                                    cmd.Parameters.Add("Karte_A" + i, PsqlDbType.VarChar).Value = sListKarten2[i];
+                                    cmd.Parameters.Add("Karte_B" + i, PsqlDbType.VarChar).Value = sListKarten2[i];
+                                    cmd.Parameters.Add("Karte_C" + i, PsqlDbType.VarChar).Value = sListKarten2[i];
+                                    cmd.Parameters.Add("Karte_D" + i, PsqlDbType.VarChar).Value = sListKarten2[i];
+                                    cmd.Parameters.Add("Karte_E" + i, PsqlDbType.VarChar).Value = sListKarten2[i];
+                                    cmd.Parameters.Add("Karte_F" + i, PsqlDbType.VarChar).Value = sListKarten2[i];
+                                    cmd.Parameters.Add("Karte_G" + i, PsqlDbType.VarChar).Value = sListKarten2[i];
+                                    cmd.Parameters.Add("Karte_H" + i, PsqlDbType.VarChar).Value = sListKarten2[i];
+                                    cmd.Parameters.Add("Karte_I" + i, PsqlDbType.VarChar).Value = sListKarten2[i];
+                                    cmd.Parameters.Add("Karte_J" + i, PsqlDbType.VarChar).Value = sListKarten2[i];
+                                    cmd.Parameters.Add("Karte_K" + i, PsqlDbType.VarChar).Value = sListKarten2[i];
+                                    cmd.Parameters.Add("Karte_L" + i, PsqlDbType.VarChar).Value = sListKarten2[i];
+                                    cmd.Parameters.Add("Karte_M" + i, PsqlDbType.VarChar).Value = sListKarten2[i];
+                                    cmd.Parameters.Add("Karte_N" + i, PsqlDbType.VarChar).Value = sListKarten2[i];
                                 }
                             }
 

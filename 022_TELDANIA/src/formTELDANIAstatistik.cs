@@ -10,8 +10,6 @@ using Infragistics.Win.UltraWinEditors;
 using Infragistics.Win.Misc;
 using Infragistics.Win;
 using Pervasive.Data.SqlClient;
-using Stimulsoft.Report.Dialogs;
-using Stimulsoft.Base.Localization;
 using Stimulsoft.Report;
 using System.Threading;
 using kalog;
