@@ -5,10 +5,9 @@ using Pervasive.Data.SqlClient;
 using XTextBox;
 using kalog;
 using kalock;
-using kacdsql;
 using BtLib;
+using Exception = System.Exception;
 using kahelp;
-using kahelp.App;
 
 namespace KAGASQL
 {

@@ -135,22 +135,26 @@ namespace KACDSQL
             long i64Chip = AktiveChipNr();
             if (i64Chip == 0) return;
 
-            formKACDSQLkopieren fKopieren = new formKACDSQLkopieren(this, i64Chip);
-            fKopieren.ShowDialog();
-
-            if (fKopieren.bRefresh)
+            using (formKACDSQLkopieren fKopieren = new formKACDSQLkopieren(this, i64Chip))
             {
-                ultraGrid1_refresh();
-                Zeile_aktivieren(i64Chip);
+                fKopieren.ShowDialog();
+
+                if (fKopieren.bRefresh)
+                {
+                    ultraGrid1_refresh();
+                    Zeile_aktivieren(i64Chip);
+                }
             }
         }
 
         private void ubtnLoeschen_Click(object sender, EventArgs e)
         {
-            formKACDSQLcdloeschen fLoeschen = new formKACDSQLcdloeschen(this);
-            fLoeschen.ShowDialog();
+            using (formKACDSQLcdloeschen fLoeschen = new formKACDSQLcdloeschen(this))
+            {
+                fLoeschen.ShowDialog();
 
-            if (fLoeschen.bRefresh) ultraGrid1_refresh();
+                if (fLoeschen.bRefresh) ultraGrid1_refresh();
+            }
         }
 
         private void ubtnUebernehmen_Click(object sender, EventArgs e)
