@@ -152,8 +152,6 @@ namespace KAGASQL
             // 
             // ultraLabel19
             // 
-            this.ultraLabel19.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ultraLabel19.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.ultraLabel19.Location = new System.Drawing.Point(10, 12);
             this.ultraLabel19.Name = "ultraLabel19";
             this.ultraLabel19.Size = new System.Drawing.Size(120, 20);
@@ -162,14 +160,9 @@ namespace KAGASQL
             // 
             // xtbKurzbez
             // 
-            this.xtbKurzbez.AcceptMinus = false;
-            this.xtbKurzbez.AcceptSpaces = false;
-            this.xtbKurzbez.DigitsDecimal = 0;
             this.xtbKurzbez.DigitsPredecimal = 1;
-            this.xtbKurzbez.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.xtbKurzbez.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.xtbKurzbez.InsertMode = XTextBox.XTextBox.enumInsertMode.Alphanumeric;
-            this.xtbKurzbez.Location = new System.Drawing.Point(130, 10);
+            this.xtbKurzbez.Location = new System.Drawing.Point(105, 10);
             this.xtbKurzbez.Name = "xtbKurzbez";
             this.xtbKurzbez.Size = new System.Drawing.Size(100, 22);
             this.xtbKurzbez.TabIndex = 2;
@@ -183,8 +176,6 @@ namespace KAGASQL
             // 
             // ultraLabel4
             // 
-            this.ultraLabel4.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ultraLabel4.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.ultraLabel4.Location = new System.Drawing.Point(10, 42);
             this.ultraLabel4.Name = "ultraLabel4";
             this.ultraLabel4.Size = new System.Drawing.Size(120, 20);
@@ -194,17 +185,13 @@ namespace KAGASQL
             // uComboEditorAnrede
             // 
             this.uComboEditorAnrede.DropDownStyle = Infragistics.Win.DropDownStyle.DropDownList;
-            this.uComboEditorAnrede.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.uComboEditorAnrede.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
-            this.uComboEditorAnrede.Location = new System.Drawing.Point(130, 40);
+            this.uComboEditorAnrede.Location = new System.Drawing.Point(105, 40);
             this.uComboEditorAnrede.Name = "uComboEditorAnrede";
-            this.uComboEditorAnrede.Size = new System.Drawing.Size(250, 24);
+            this.uComboEditorAnrede.Size = new System.Drawing.Size(220, 24);
             this.uComboEditorAnrede.TabIndex = 4;
             // 
             // ultraLabel5
             // 
-            this.ultraLabel5.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ultraLabel5.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.ultraLabel5.Location = new System.Drawing.Point(10, 72);
             this.ultraLabel5.Name = "ultraLabel5";
             this.ultraLabel5.Size = new System.Drawing.Size(120, 20);
@@ -214,17 +201,13 @@ namespace KAGASQL
             // uComboEditorTitel
             // 
             this.uComboEditorTitel.DropDownStyle = Infragistics.Win.DropDownStyle.DropDownList;
-            this.uComboEditorTitel.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.uComboEditorTitel.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
-            this.uComboEditorTitel.Location = new System.Drawing.Point(130, 70);
+            this.uComboEditorTitel.Location = new System.Drawing.Point(105, 70);
             this.uComboEditorTitel.Name = "uComboEditorTitel";
-            this.uComboEditorTitel.Size = new System.Drawing.Size(250, 24);
+            this.uComboEditorTitel.Size = new System.Drawing.Size(220, 24);
             this.uComboEditorTitel.TabIndex = 6;
             // 
             // ultraLabel1
             // 
-            this.ultraLabel1.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ultraLabel1.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.ultraLabel1.Location = new System.Drawing.Point(10, 102);
             this.ultraLabel1.Name = "ultraLabel1";
             this.ultraLabel1.Size = new System.Drawing.Size(120, 20);
@@ -233,11 +216,9 @@ namespace KAGASQL
             // 
             // tbNachname
             // 
-            this.tbNachname.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.tbNachname.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
-            this.tbNachname.Location = new System.Drawing.Point(130, 100);
+            this.tbNachname.Location = new System.Drawing.Point(105, 100);
             this.tbNachname.Name = "tbNachname";
-            this.tbNachname.Size = new System.Drawing.Size(250, 22);
+            this.tbNachname.Size = new System.Drawing.Size(220, 22);
             this.tbNachname.TabIndex = 8;
             this.tbNachname.MaxLength = 60;
             this.tbNachname.Enter += new System.EventHandler(this.textBox_Enter);
@@ -247,8 +228,6 @@ namespace KAGASQL
             // 
             // ultraLabel2
             // 
-            this.ultraLabel2.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ultraLabel2.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.ultraLabel2.Location = new System.Drawing.Point(10, 132);
             this.ultraLabel2.Name = "ultraLabel2";
             this.ultraLabel2.Size = new System.Drawing.Size(120, 20);
@@ -257,11 +236,9 @@ namespace KAGASQL
             // 
             // tbVorname
             // 
-            this.tbVorname.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.tbVorname.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
-            this.tbVorname.Location = new System.Drawing.Point(130, 130);
+            this.tbVorname.Location = new System.Drawing.Point(105, 130);
             this.tbVorname.Name = "tbVorname";
-            this.tbVorname.Size = new System.Drawing.Size(250, 22);
+            this.tbVorname.Size = new System.Drawing.Size(220, 22);
             this.tbVorname.TabIndex = 10;
             this.tbVorname.MaxLength = 60;
             this.tbVorname.Enter += new System.EventHandler(this.textBox_Enter);
@@ -271,8 +248,6 @@ namespace KAGASQL
             // 
             // ultraLabel7
             // 
-            this.ultraLabel7.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ultraLabel7.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.ultraLabel7.Location = new System.Drawing.Point(10, 162);
             this.ultraLabel7.Name = "ultraLabel7";
             this.ultraLabel7.Size = new System.Drawing.Size(120, 20);
@@ -281,11 +256,9 @@ namespace KAGASQL
             // 
             // tbName2
             // 
-            this.tbName2.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.tbName2.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
-            this.tbName2.Location = new System.Drawing.Point(130, 160);
+            this.tbName2.Location = new System.Drawing.Point(105, 160);
             this.tbName2.Name = "tbName2";
-            this.tbName2.Size = new System.Drawing.Size(250, 22);
+            this.tbName2.Size = new System.Drawing.Size(220, 22);
             this.tbName2.TabIndex = 12;
             this.tbName2.MaxLength = 60;
             this.tbName2.Enter += new System.EventHandler(this.textBox_Enter);
@@ -295,8 +268,6 @@ namespace KAGASQL
             // 
             // ultraLabel9
             // 
-            this.ultraLabel9.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ultraLabel9.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.ultraLabel9.Location = new System.Drawing.Point(10, 192);
             this.ultraLabel9.Name = "ultraLabel9";
             this.ultraLabel9.Size = new System.Drawing.Size(120, 20);
@@ -305,11 +276,9 @@ namespace KAGASQL
             // 
             // tbAdresse
             // 
-            this.tbAdresse.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.tbAdresse.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
-            this.tbAdresse.Location = new System.Drawing.Point(130, 190);
+            this.tbAdresse.Location = new System.Drawing.Point(105, 190);
             this.tbAdresse.Name = "tbAdresse";
-            this.tbAdresse.Size = new System.Drawing.Size(250, 22);
+            this.tbAdresse.Size = new System.Drawing.Size(220, 22);
             this.tbAdresse.TabIndex = 14;
             this.tbAdresse.MaxLength = 60;
             this.tbAdresse.Enter += new System.EventHandler(this.textBox_Enter);
@@ -319,8 +288,6 @@ namespace KAGASQL
             // 
             // ultraLabel11
             // 
-            this.ultraLabel11.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ultraLabel11.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.ultraLabel11.Location = new System.Drawing.Point(10, 222);
             this.ultraLabel11.Name = "ultraLabel11";
             this.ultraLabel11.Size = new System.Drawing.Size(120, 20);
@@ -329,11 +296,9 @@ namespace KAGASQL
             // 
             // tbPostfach
             // 
-            this.tbPostfach.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.tbPostfach.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
-            this.tbPostfach.Location = new System.Drawing.Point(130, 220);
+            this.tbPostfach.Location = new System.Drawing.Point(105, 220);
             this.tbPostfach.Name = "tbPostfach";
-            this.tbPostfach.Size = new System.Drawing.Size(250, 22);
+            this.tbPostfach.Size = new System.Drawing.Size(220, 22);
             this.tbPostfach.TabIndex = 16;
             this.tbPostfach.MaxLength = 60;
             this.tbPostfach.Enter += new System.EventHandler(this.textBox_Enter);
@@ -343,8 +308,6 @@ namespace KAGASQL
             // 
             // ultraLabel12
             // 
-            this.ultraLabel12.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ultraLabel12.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.ultraLabel12.Location = new System.Drawing.Point(10, 252);
             this.ultraLabel12.Name = "ultraLabel12";
             this.ultraLabel12.Size = new System.Drawing.Size(120, 20);
@@ -354,17 +317,13 @@ namespace KAGASQL
             // uComboEditorStaat
             // 
             this.uComboEditorStaat.DropDownStyle = Infragistics.Win.DropDownStyle.DropDownList;
-            this.uComboEditorStaat.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.uComboEditorStaat.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
-            this.uComboEditorStaat.Location = new System.Drawing.Point(130, 250);
+            this.uComboEditorStaat.Location = new System.Drawing.Point(105, 250);
             this.uComboEditorStaat.Name = "uComboEditorStaat";
             this.uComboEditorStaat.Size = new System.Drawing.Size(80, 24);
             this.uComboEditorStaat.TabIndex = 18;
             // 
             // ultraLabel15
             // 
-            this.ultraLabel15.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ultraLabel15.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.ultraLabel15.Location = new System.Drawing.Point(10, 282);
             this.ultraLabel15.Name = "ultraLabel15";
             this.ultraLabel15.Size = new System.Drawing.Size(120, 20);
@@ -373,16 +332,11 @@ namespace KAGASQL
             // 
             // xtbPLZ
             // 
-            this.xtbPLZ.AcceptMinus = false;
-            this.xtbPLZ.AcceptSpaces = false;
-            this.xtbPLZ.DigitsDecimal = 0;
             this.xtbPLZ.DigitsPredecimal = 1;
-            this.xtbPLZ.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.xtbPLZ.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.xtbPLZ.InsertMode = XTextBox.XTextBox.enumInsertMode.PreInsert;
-            this.xtbPLZ.Location = new System.Drawing.Point(130, 280);
+            this.xtbPLZ.Location = new System.Drawing.Point(105, 280);
             this.xtbPLZ.Name = "xtbPLZ";
-            this.xtbPLZ.Size = new System.Drawing.Size(70, 22);
+            this.xtbPLZ.Size = new System.Drawing.Size(60, 22);
             this.xtbPLZ.TabIndex = 20;
             this.xtbPLZ.MaxLength = 6;
             this.xtbPLZ.ShowGroupSeparator = false;
@@ -394,11 +348,9 @@ namespace KAGASQL
             // 
             // tbOrt
             // 
-            this.tbOrt.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.tbOrt.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
-            this.tbOrt.Location = new System.Drawing.Point(205, 280);
+            this.tbOrt.Location = new System.Drawing.Point(170, 280);
             this.tbOrt.Name = "tbOrt";
-            this.tbOrt.Size = new System.Drawing.Size(145, 22);
+            this.tbOrt.Size = new System.Drawing.Size(125, 22);
             this.tbOrt.TabIndex = 21;
             this.tbOrt.MaxLength = 30;
             this.tbOrt.DoubleClick += new System.EventHandler(this.btnOrt_Click);
@@ -410,7 +362,7 @@ namespace KAGASQL
             // btnOrt
             // 
             this.btnOrt.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.btnOrt.Location = new System.Drawing.Point(355, 279);
+            this.btnOrt.Location = new System.Drawing.Point(300, 279);
             this.btnOrt.Name = "btnOrt";
             this.btnOrt.Size = new System.Drawing.Size(25, 24);
             this.btnOrt.TabIndex = 22;
@@ -419,8 +371,6 @@ namespace KAGASQL
             // 
             // ultraLabel8
             // 
-            this.ultraLabel8.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ultraLabel8.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.ultraLabel8.Location = new System.Drawing.Point(10, 312);
             this.ultraLabel8.Name = "ultraLabel8";
             this.ultraLabel8.Size = new System.Drawing.Size(120, 20);
@@ -429,9 +379,7 @@ namespace KAGASQL
             // 
             // tbTelefon
             // 
-            this.tbTelefon.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.tbTelefon.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
-            this.tbTelefon.Location = new System.Drawing.Point(130, 310);
+            this.tbTelefon.Location = new System.Drawing.Point(105, 310);
             this.tbTelefon.Name = "tbTelefon";
             this.tbTelefon.Size = new System.Drawing.Size(160, 22);
             this.tbTelefon.TabIndex = 24;
@@ -443,8 +391,6 @@ namespace KAGASQL
             // 
             // ultraLabel14
             // 
-            this.ultraLabel14.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ultraLabel14.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.ultraLabel14.Location = new System.Drawing.Point(10, 342);
             this.ultraLabel14.Name = "ultraLabel14";
             this.ultraLabel14.Size = new System.Drawing.Size(120, 20);
@@ -453,9 +399,7 @@ namespace KAGASQL
             // 
             // tbFax
             // 
-            this.tbFax.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.tbFax.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
-            this.tbFax.Location = new System.Drawing.Point(130, 340);
+            this.tbFax.Location = new System.Drawing.Point(105, 340);
             this.tbFax.Name = "tbFax";
             this.tbFax.Size = new System.Drawing.Size(160, 22);
             this.tbFax.TabIndex = 26;
@@ -467,8 +411,6 @@ namespace KAGASQL
             // 
             // ultraLabel10
             // 
-            this.ultraLabel10.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ultraLabel10.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.ultraLabel10.Location = new System.Drawing.Point(10, 372);
             this.ultraLabel10.Name = "ultraLabel10";
             this.ultraLabel10.Size = new System.Drawing.Size(120, 20);
@@ -477,11 +419,9 @@ namespace KAGASQL
             // 
             // tbEmail
             // 
-            this.tbEmail.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.tbEmail.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
-            this.tbEmail.Location = new System.Drawing.Point(130, 370);
+            this.tbEmail.Location = new System.Drawing.Point(105, 370);
             this.tbEmail.Name = "tbEmail";
-            this.tbEmail.Size = new System.Drawing.Size(250, 22);
+            this.tbEmail.Size = new System.Drawing.Size(220, 22);
             this.tbEmail.TabIndex = 28;
             this.tbEmail.MaxLength = 50;
             this.tbEmail.Enter += new System.EventHandler(this.textBox_Enter);
@@ -491,8 +431,6 @@ namespace KAGASQL
             // 
             // ultraLabel3
             // 
-            this.ultraLabel3.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ultraLabel3.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.ultraLabel3.Location = new System.Drawing.Point(10, 402);
             this.ultraLabel3.Name = "ultraLabel3";
             this.ultraLabel3.Size = new System.Drawing.Size(120, 20);
@@ -501,9 +439,7 @@ namespace KAGASQL
             // 
             // tbKundenNr
             // 
-            this.tbKundenNr.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.tbKundenNr.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
-            this.tbKundenNr.Location = new System.Drawing.Point(130, 400);
+            this.tbKundenNr.Location = new System.Drawing.Point(105, 400);
             this.tbKundenNr.Name = "tbKundenNr";
             this.tbKundenNr.Size = new System.Drawing.Size(160, 22);
             this.tbKundenNr.TabIndex = 30;
@@ -515,8 +451,6 @@ namespace KAGASQL
             // 
             // ultraLabel16
             // 
-            this.ultraLabel16.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ultraLabel16.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.ultraLabel16.Location = new System.Drawing.Point(10, 432);
             this.ultraLabel16.Name = "ultraLabel16";
             this.ultraLabel16.Size = new System.Drawing.Size(120, 20);
@@ -525,9 +459,7 @@ namespace KAGASQL
             // 
             // tbUID
             // 
-            this.tbUID.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.tbUID.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
-            this.tbUID.Location = new System.Drawing.Point(130, 430);
+            this.tbUID.Location = new System.Drawing.Point(105, 430);
             this.tbUID.Name = "tbUID";
             this.tbUID.Size = new System.Drawing.Size(160, 22);
             this.tbUID.TabIndex = 32;
@@ -539,8 +471,6 @@ namespace KAGASQL
             // 
             // ultraLabel17
             // 
-            this.ultraLabel17.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ultraLabel17.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.ultraLabel17.Location = new System.Drawing.Point(10, 462);
             this.ultraLabel17.Name = "ultraLabel17";
             this.ultraLabel17.Size = new System.Drawing.Size(120, 20);
@@ -549,11 +479,9 @@ namespace KAGASQL
             // 
             // tbBemerkung
             // 
-            this.tbBemerkung.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.tbBemerkung.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
-            this.tbBemerkung.Location = new System.Drawing.Point(130, 460);
+            this.tbBemerkung.Location = new System.Drawing.Point(105, 460);
             this.tbBemerkung.Name = "tbBemerkung";
-            this.tbBemerkung.Size = new System.Drawing.Size(250, 22);
+            this.tbBemerkung.Size = new System.Drawing.Size(220, 22);
             this.tbBemerkung.TabIndex = 34;
             this.tbBemerkung.MaxLength = 120;
             this.tbBemerkung.Enter += new System.EventHandler(this.textBox_Enter);
@@ -563,8 +491,6 @@ namespace KAGASQL
             // 
             // ultraLabel20
             // 
-            this.ultraLabel20.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ultraLabel20.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.ultraLabel20.Location = new System.Drawing.Point(10, 492);
             this.ultraLabel20.Name = "ultraLabel20";
             this.ultraLabel20.Size = new System.Drawing.Size(120, 20);
@@ -573,8 +499,7 @@ namespace KAGASQL
             // 
             // udtGebDatum
             // 
-            this.udtGebDatum.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.udtGebDatum.Location = new System.Drawing.Point(130, 490);
+            this.udtGebDatum.Location = new System.Drawing.Point(105, 490);
             this.udtGebDatum.Name = "udtGebDatum";
             this.udtGebDatum.Size = new System.Drawing.Size(160, 22);
             this.udtGebDatum.TabIndex = 36;
@@ -585,9 +510,7 @@ namespace KAGASQL
             // 
             // ucbStammgast
             // 
-            this.ucbStammgast.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ucbStammgast.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
-            this.ucbStammgast.Location = new System.Drawing.Point(130, 522);
+            this.ucbStammgast.Location = new System.Drawing.Point(105, 522);
             this.ucbStammgast.Name = "ucbStammgast";
             this.ucbStammgast.Size = new System.Drawing.Size(120, 22);
             this.ucbStammgast.TabIndex = 37;
@@ -595,38 +518,28 @@ namespace KAGASQL
             // 
             // ucbGesperrt
             // 
-            this.ucbGesperrt.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ucbGesperrt.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
-            this.ucbGesperrt.Location = new System.Drawing.Point(260, 522);
+            this.ucbGesperrt.Location = new System.Drawing.Point(225, 522);
             this.ucbGesperrt.Name = "ucbGesperrt";
-            this.ucbGesperrt.Size = new System.Drawing.Size(120, 22);
+            this.ucbGesperrt.Size = new System.Drawing.Size(100, 22);
             this.ucbGesperrt.TabIndex = 38;
             this.ucbGesperrt.Text = "Gesperrt";
             // 
             // ultraLabel27
             // 
-            this.ultraLabel27.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ultraLabel27.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.ultraLabel27.Location = new System.Drawing.Point(10, 27);
             this.ultraLabel27.Name = "ultraLabel27";
-            this.ultraLabel27.Size = new System.Drawing.Size(110, 20);
+            this.ultraLabel27.Size = new System.Drawing.Size(120, 20);
             this.ultraLabel27.TabIndex = 39;
             this.ultraLabel27.Text = "Konto";
             // 
             // xtbKonto
             // 
-            this.xtbKonto.AcceptMinus = false;
-            this.xtbKonto.AcceptSpaces = false;
-            this.xtbKonto.DigitsDecimal = 0;
             this.xtbKonto.DigitsPredecimal = 9;
-            this.xtbKonto.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.xtbKonto.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.xtbKonto.InsertMode = XTextBox.XTextBox.enumInsertMode.Numeric;
-            this.xtbKonto.Location = new System.Drawing.Point(120, 25);
+            this.xtbKonto.Location = new System.Drawing.Point(130, 25);
             this.xtbKonto.Name = "xtbKonto";
             this.xtbKonto.Size = new System.Drawing.Size(100, 22);
             this.xtbKonto.TabIndex = 40;
-            this.xtbKonto.MaxLength = 0;
             this.xtbKonto.ShowGroupSeparator = true;
             this.xtbKonto.Enter += new System.EventHandler(this.textBox_Enter);
             this.xtbKonto.KeyUp += new System.Windows.Forms.KeyEventHandler(this.textBox_KeyUp);
@@ -635,28 +548,20 @@ namespace KAGASQL
             // 
             // ultraLabel28
             // 
-            this.ultraLabel28.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ultraLabel28.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
-            this.ultraLabel28.Location = new System.Drawing.Point(290, 27);
+            this.ultraLabel28.Location = new System.Drawing.Point(245, 27);
             this.ultraLabel28.Name = "ultraLabel28";
-            this.ultraLabel28.Size = new System.Drawing.Size(110, 20);
+            this.ultraLabel28.Size = new System.Drawing.Size(130, 20);
             this.ultraLabel28.TabIndex = 41;
             this.ultraLabel28.Text = "Sammeltisch";
             // 
             // xtbSammeltisch
             // 
-            this.xtbSammeltisch.AcceptMinus = false;
-            this.xtbSammeltisch.AcceptSpaces = false;
-            this.xtbSammeltisch.DigitsDecimal = 0;
             this.xtbSammeltisch.DigitsPredecimal = 4;
-            this.xtbSammeltisch.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.xtbSammeltisch.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.xtbSammeltisch.InsertMode = XTextBox.XTextBox.enumInsertMode.Numeric;
-            this.xtbSammeltisch.Location = new System.Drawing.Point(400, 25);
+            this.xtbSammeltisch.Location = new System.Drawing.Point(375, 25);
             this.xtbSammeltisch.Name = "xtbSammeltisch";
-            this.xtbSammeltisch.Size = new System.Drawing.Size(100, 22);
+            this.xtbSammeltisch.Size = new System.Drawing.Size(60, 22);
             this.xtbSammeltisch.TabIndex = 42;
-            this.xtbSammeltisch.MaxLength = 0;
             this.xtbSammeltisch.ShowGroupSeparator = true;
             this.xtbSammeltisch.Enter += new System.EventHandler(this.textBox_Enter);
             this.xtbSammeltisch.KeyUp += new System.Windows.Forms.KeyEventHandler(this.textBox_KeyUp);
@@ -665,81 +570,68 @@ namespace KAGASQL
             // 
             // ultraLabel29
             // 
-            this.ultraLabel29.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ultraLabel29.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.ultraLabel29.Location = new System.Drawing.Point(10, 57);
             this.ultraLabel29.Name = "ultraLabel29";
-            this.ultraLabel29.Size = new System.Drawing.Size(140, 20);
+            this.ultraLabel29.Size = new System.Drawing.Size(120, 20);
             this.ultraLabel29.TabIndex = 43;
             this.ultraLabel29.Text = "Bisher verrechnet";
             // 
             // ulblBisherVerrechnet
             // 
             this.ulblBisherVerrechnet.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ulblBisherVerrechnet.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.ulblBisherVerrechnet.TextAlign = System.Drawing.ContentAlignment.MiddleRight;
-            this.ulblBisherVerrechnet.Location = new System.Drawing.Point(150, 55);
+            this.ulblBisherVerrechnet.Location = new System.Drawing.Point(130, 55);
             this.ulblBisherVerrechnet.Name = "ulblBisherVerrechnet";
-            this.ulblBisherVerrechnet.Size = new System.Drawing.Size(120, 22);
+            this.ulblBisherVerrechnet.Size = new System.Drawing.Size(100, 22);
             this.ulblBisherVerrechnet.TabIndex = 44;
             // 
             // ultraLabel30
             // 
-            this.ultraLabel30.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ultraLabel30.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.ultraLabel30.Location = new System.Drawing.Point(10, 87);
             this.ultraLabel30.Name = "ultraLabel30";
-            this.ultraLabel30.Size = new System.Drawing.Size(140, 20);
+            this.ultraLabel30.Size = new System.Drawing.Size(120, 20);
             this.ultraLabel30.TabIndex = 45;
             this.ultraLabel30.Text = "Saldo Tisch";
             // 
             // ulblSaldoTisch
             // 
             this.ulblSaldoTisch.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ulblSaldoTisch.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.ulblSaldoTisch.TextAlign = System.Drawing.ContentAlignment.MiddleRight;
-            this.ulblSaldoTisch.Location = new System.Drawing.Point(150, 85);
+            this.ulblSaldoTisch.Location = new System.Drawing.Point(130, 85);
             this.ulblSaldoTisch.Name = "ulblSaldoTisch";
-            this.ulblSaldoTisch.Size = new System.Drawing.Size(120, 22);
+            this.ulblSaldoTisch.Size = new System.Drawing.Size(100, 22);
             this.ulblSaldoTisch.TabIndex = 46;
             // 
             // ultraLabel31
             // 
-            this.ultraLabel31.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ultraLabel31.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
-            this.ultraLabel31.Location = new System.Drawing.Point(290, 87);
+            this.ultraLabel31.Location = new System.Drawing.Point(245, 87);
             this.ultraLabel31.Name = "ultraLabel31";
-            this.ultraLabel31.Size = new System.Drawing.Size(140, 20);
+            this.ultraLabel31.Size = new System.Drawing.Size(130, 20);
             this.ultraLabel31.TabIndex = 47;
             this.ultraLabel31.Text = "Saldo Sammeltisch";
             // 
             // ulblSaldoSammeltisch
             // 
             this.ulblSaldoSammeltisch.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ulblSaldoSammeltisch.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.ulblSaldoSammeltisch.TextAlign = System.Drawing.ContentAlignment.MiddleRight;
-            this.ulblSaldoSammeltisch.Location = new System.Drawing.Point(430, 85);
+            this.ulblSaldoSammeltisch.Location = new System.Drawing.Point(375, 85);
             this.ulblSaldoSammeltisch.Name = "ulblSaldoSammeltisch";
             this.ulblSaldoSammeltisch.Size = new System.Drawing.Size(100, 22);
             this.ulblSaldoSammeltisch.TabIndex = 48;
             // 
             // ultraLabel32
             // 
-            this.ultraLabel32.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ultraLabel32.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.ultraLabel32.Location = new System.Drawing.Point(10, 117);
             this.ultraLabel32.Name = "ultraLabel32";
-            this.ultraLabel32.Size = new System.Drawing.Size(110, 20);
+            this.ultraLabel32.Size = new System.Drawing.Size(120, 20);
             this.ultraLabel32.TabIndex = 49;
             this.ultraLabel32.Text = "Chip-Nr.";
             // 
             // tbChipNr
             // 
-            this.tbChipNr.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.tbChipNr.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
-            this.tbChipNr.Location = new System.Drawing.Point(120, 115);
+            this.tbChipNr.Location = new System.Drawing.Point(130, 115);
             this.tbChipNr.Name = "tbChipNr";
-            this.tbChipNr.Size = new System.Drawing.Size(150, 22);
+            this.tbChipNr.Size = new System.Drawing.Size(130, 22);
             this.tbChipNr.TabIndex = 50;
             this.tbChipNr.MaxLength = 15;
             this.tbChipNr.Enter += new System.EventHandler(this.textBox_Enter);
@@ -750,9 +642,9 @@ namespace KAGASQL
             // btnOrdercard
             // 
             this.btnOrdercard.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.btnOrdercard.Location = new System.Drawing.Point(280, 114);
+            this.btnOrdercard.Location = new System.Drawing.Point(270, 114);
             this.btnOrdercard.Name = "btnOrdercard";
-            this.btnOrdercard.Size = new System.Drawing.Size(110, 24);
+            this.btnOrdercard.Size = new System.Drawing.Size(100, 24);
             this.btnOrdercard.TabIndex = 51;
             this.btnOrdercard.Text = "Ordercard";
             this.btnOrdercard.Click += new System.EventHandler(this.btnOrdercard_Click);
@@ -760,37 +652,30 @@ namespace KAGASQL
             // btnChipdetails
             // 
             this.btnChipdetails.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.btnChipdetails.Location = new System.Drawing.Point(400, 114);
+            this.btnChipdetails.Location = new System.Drawing.Point(375, 114);
             this.btnChipdetails.Name = "btnChipdetails";
-            this.btnChipdetails.Size = new System.Drawing.Size(110, 24);
+            this.btnChipdetails.Size = new System.Drawing.Size(100, 24);
             this.btnChipdetails.TabIndex = 52;
             this.btnChipdetails.Text = "Chipdetails";
             this.btnChipdetails.Click += new System.EventHandler(this.btnChipdetails_Click);
             // 
             // ultraLabel33
             // 
-            this.ultraLabel33.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ultraLabel33.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.ultraLabel33.Location = new System.Drawing.Point(10, 147);
             this.ultraLabel33.Name = "ultraLabel33";
-            this.ultraLabel33.Size = new System.Drawing.Size(110, 20);
+            this.ultraLabel33.Size = new System.Drawing.Size(120, 20);
             this.ultraLabel33.TabIndex = 53;
             this.ultraLabel33.Text = "Chip auf";
             // 
             // xtbChipAuf
             // 
-            this.xtbChipAuf.AcceptMinus = false;
-            this.xtbChipAuf.AcceptSpaces = false;
             this.xtbChipAuf.DigitsDecimal = 2;
             this.xtbChipAuf.DigitsPredecimal = 7;
-            this.xtbChipAuf.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.xtbChipAuf.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.xtbChipAuf.InsertMode = XTextBox.XTextBox.enumInsertMode.Numeric;
-            this.xtbChipAuf.Location = new System.Drawing.Point(120, 145);
+            this.xtbChipAuf.Location = new System.Drawing.Point(130, 145);
             this.xtbChipAuf.Name = "xtbChipAuf";
             this.xtbChipAuf.Size = new System.Drawing.Size(100, 22);
             this.xtbChipAuf.TabIndex = 54;
-            this.xtbChipAuf.MaxLength = 0;
             this.xtbChipAuf.ShowGroupSeparator = true;
             this.xtbChipAuf.Enter += new System.EventHandler(this.textBox_Enter);
             this.xtbChipAuf.KeyUp += new System.Windows.Forms.KeyEventHandler(this.textBox_KeyUp);
@@ -799,28 +684,21 @@ namespace KAGASQL
             // 
             // ultraLabel34
             // 
-            this.ultraLabel34.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ultraLabel34.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
-            this.ultraLabel34.Location = new System.Drawing.Point(290, 147);
+            this.ultraLabel34.Location = new System.Drawing.Point(245, 147);
             this.ultraLabel34.Name = "ultraLabel34";
-            this.ultraLabel34.Size = new System.Drawing.Size(110, 20);
+            this.ultraLabel34.Size = new System.Drawing.Size(130, 20);
             this.ultraLabel34.TabIndex = 55;
             this.ultraLabel34.Text = "Chip ab";
             // 
             // xtbChipAb
             // 
-            this.xtbChipAb.AcceptMinus = false;
-            this.xtbChipAb.AcceptSpaces = false;
             this.xtbChipAb.DigitsDecimal = 2;
             this.xtbChipAb.DigitsPredecimal = 7;
-            this.xtbChipAb.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.xtbChipAb.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.xtbChipAb.InsertMode = XTextBox.XTextBox.enumInsertMode.Numeric;
-            this.xtbChipAb.Location = new System.Drawing.Point(400, 145);
+            this.xtbChipAb.Location = new System.Drawing.Point(375, 145);
             this.xtbChipAb.Name = "xtbChipAb";
             this.xtbChipAb.Size = new System.Drawing.Size(100, 22);
             this.xtbChipAb.TabIndex = 56;
-            this.xtbChipAb.MaxLength = 0;
             this.xtbChipAb.ShowGroupSeparator = true;
             this.xtbChipAb.Enter += new System.EventHandler(this.textBox_Enter);
             this.xtbChipAb.KeyUp += new System.Windows.Forms.KeyEventHandler(this.textBox_KeyUp);
@@ -829,22 +707,19 @@ namespace KAGASQL
             // 
             // ultraLabel35
             // 
-            this.ultraLabel35.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ultraLabel35.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.ultraLabel35.Location = new System.Drawing.Point(10, 177);
             this.ultraLabel35.Name = "ultraLabel35";
-            this.ultraLabel35.Size = new System.Drawing.Size(110, 20);
+            this.ultraLabel35.Size = new System.Drawing.Size(120, 20);
             this.ultraLabel35.TabIndex = 57;
             this.ultraLabel35.Text = "Chip-Saldo";
             // 
             // ulblChipSaldo
             // 
             this.ulblChipSaldo.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ulblChipSaldo.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.ulblChipSaldo.TextAlign = System.Drawing.ContentAlignment.MiddleRight;
-            this.ulblChipSaldo.Location = new System.Drawing.Point(150, 175);
+            this.ulblChipSaldo.Location = new System.Drawing.Point(130, 175);
             this.ulblChipSaldo.Name = "ulblChipSaldo";
-            this.ulblChipSaldo.Size = new System.Drawing.Size(120, 22);
+            this.ulblChipSaldo.Size = new System.Drawing.Size(100, 22);
             this.ulblChipSaldo.TabIndex = 58;
             // 
             // uGroupBoxVerrechnungsdaten
@@ -869,18 +744,14 @@ namespace KAGASQL
             this.uGroupBoxVerrechnungsdaten.Controls.Add(this.xtbChipAb);
             this.uGroupBoxVerrechnungsdaten.Controls.Add(this.ultraLabel35);
             this.uGroupBoxVerrechnungsdaten.Controls.Add(this.ulblChipSaldo);
-            this.uGroupBoxVerrechnungsdaten.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.uGroupBoxVerrechnungsdaten.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
-            this.uGroupBoxVerrechnungsdaten.Location = new System.Drawing.Point(400, 5);
+            this.uGroupBoxVerrechnungsdaten.Location = new System.Drawing.Point(340, 5);
             this.uGroupBoxVerrechnungsdaten.Name = "uGroupBoxVerrechnungsdaten";
-            this.uGroupBoxVerrechnungsdaten.Size = new System.Drawing.Size(560, 205);
+            this.uGroupBoxVerrechnungsdaten.Size = new System.Drawing.Size(490, 205);
             this.uGroupBoxVerrechnungsdaten.TabIndex = 59;
             this.uGroupBoxVerrechnungsdaten.Text = "Verrechnungsdaten";
             // 
             // ultraLabel13
             // 
-            this.ultraLabel13.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ultraLabel13.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.ultraLabel13.Location = new System.Drawing.Point(10, 27);
             this.ultraLabel13.Name = "ultraLabel13";
             this.ultraLabel13.Size = new System.Drawing.Size(110, 20);
@@ -889,18 +760,12 @@ namespace KAGASQL
             // 
             // xtbPreisebene
             // 
-            this.xtbPreisebene.AcceptMinus = false;
-            this.xtbPreisebene.AcceptSpaces = false;
-            this.xtbPreisebene.DigitsDecimal = 0;
             this.xtbPreisebene.DigitsPredecimal = 1;
-            this.xtbPreisebene.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.xtbPreisebene.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.xtbPreisebene.InsertMode = XTextBox.XTextBox.enumInsertMode.Numeric;
-            this.xtbPreisebene.Location = new System.Drawing.Point(150, 25);
+            this.xtbPreisebene.Location = new System.Drawing.Point(130, 25);
             this.xtbPreisebene.Name = "xtbPreisebene";
-            this.xtbPreisebene.Size = new System.Drawing.Size(60, 22);
+            this.xtbPreisebene.Size = new System.Drawing.Size(40, 22);
             this.xtbPreisebene.TabIndex = 61;
-            this.xtbPreisebene.MaxLength = 0;
             this.xtbPreisebene.ShowGroupSeparator = true;
             this.xtbPreisebene.Enter += new System.EventHandler(this.textBox_Enter);
             this.xtbPreisebene.KeyUp += new System.Windows.Forms.KeyEventHandler(this.textBox_KeyUp);
@@ -909,8 +774,6 @@ namespace KAGASQL
             // 
             // ultraLabel6
             // 
-            this.ultraLabel6.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ultraLabel6.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.ultraLabel6.Location = new System.Drawing.Point(10, 57);
             this.ultraLabel6.Name = "ultraLabel6";
             this.ultraLabel6.Size = new System.Drawing.Size(110, 20);
@@ -919,18 +782,12 @@ namespace KAGASQL
             // 
             // xtbMwStEbene
             // 
-            this.xtbMwStEbene.AcceptMinus = false;
-            this.xtbMwStEbene.AcceptSpaces = false;
-            this.xtbMwStEbene.DigitsDecimal = 0;
             this.xtbMwStEbene.DigitsPredecimal = 1;
-            this.xtbMwStEbene.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.xtbMwStEbene.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.xtbMwStEbene.InsertMode = XTextBox.XTextBox.enumInsertMode.Numeric;
-            this.xtbMwStEbene.Location = new System.Drawing.Point(150, 55);
+            this.xtbMwStEbene.Location = new System.Drawing.Point(130, 55);
             this.xtbMwStEbene.Name = "xtbMwStEbene";
-            this.xtbMwStEbene.Size = new System.Drawing.Size(60, 22);
+            this.xtbMwStEbene.Size = new System.Drawing.Size(40, 22);
             this.xtbMwStEbene.TabIndex = 63;
-            this.xtbMwStEbene.MaxLength = 0;
             this.xtbMwStEbene.ShowGroupSeparator = true;
             this.xtbMwStEbene.Enter += new System.EventHandler(this.textBox_Enter);
             this.xtbMwStEbene.KeyUp += new System.Windows.Forms.KeyEventHandler(this.textBox_KeyUp);
@@ -943,38 +800,29 @@ namespace KAGASQL
             this.uGroupBoxPreisebene.Controls.Add(this.xtbPreisebene);
             this.uGroupBoxPreisebene.Controls.Add(this.ultraLabel6);
             this.uGroupBoxPreisebene.Controls.Add(this.xtbMwStEbene);
-            this.uGroupBoxPreisebene.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.uGroupBoxPreisebene.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
-            this.uGroupBoxPreisebene.Location = new System.Drawing.Point(400, 215);
+            this.uGroupBoxPreisebene.Location = new System.Drawing.Point(340, 215);
             this.uGroupBoxPreisebene.Name = "uGroupBoxPreisebene";
-            this.uGroupBoxPreisebene.Size = new System.Drawing.Size(270, 90);
+            this.uGroupBoxPreisebene.Size = new System.Drawing.Size(240, 90);
             this.uGroupBoxPreisebene.TabIndex = 64;
             this.uGroupBoxPreisebene.Text = "Preisebene";
             // 
             // ultraLabel36
             // 
-            this.ultraLabel36.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ultraLabel36.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.ultraLabel36.Location = new System.Drawing.Point(10, 27);
             this.ultraLabel36.Name = "ultraLabel36";
-            this.ultraLabel36.Size = new System.Drawing.Size(110, 20);
+            this.ultraLabel36.Size = new System.Drawing.Size(90, 20);
             this.ultraLabel36.TabIndex = 65;
             this.ultraLabel36.Text = "Akonto ab";
             // 
             // xtbAkontoAb
             // 
-            this.xtbAkontoAb.AcceptMinus = false;
-            this.xtbAkontoAb.AcceptSpaces = false;
             this.xtbAkontoAb.DigitsDecimal = 2;
             this.xtbAkontoAb.DigitsPredecimal = 7;
-            this.xtbAkontoAb.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.xtbAkontoAb.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.xtbAkontoAb.InsertMode = XTextBox.XTextBox.enumInsertMode.Numeric;
-            this.xtbAkontoAb.Location = new System.Drawing.Point(150, 25);
+            this.xtbAkontoAb.Location = new System.Drawing.Point(100, 25);
             this.xtbAkontoAb.Name = "xtbAkontoAb";
-            this.xtbAkontoAb.Size = new System.Drawing.Size(100, 22);
+            this.xtbAkontoAb.Size = new System.Drawing.Size(90, 22);
             this.xtbAkontoAb.TabIndex = 66;
-            this.xtbAkontoAb.MaxLength = 0;
             this.xtbAkontoAb.ShowGroupSeparator = true;
             this.xtbAkontoAb.Enter += new System.EventHandler(this.textBox_Enter);
             this.xtbAkontoAb.KeyUp += new System.Windows.Forms.KeyEventHandler(this.textBox_KeyUp);
@@ -983,28 +831,21 @@ namespace KAGASQL
             // 
             // ultraLabel37
             // 
-            this.ultraLabel37.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ultraLabel37.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.ultraLabel37.Location = new System.Drawing.Point(10, 57);
             this.ultraLabel37.Name = "ultraLabel37";
-            this.ultraLabel37.Size = new System.Drawing.Size(110, 20);
+            this.ultraLabel37.Size = new System.Drawing.Size(90, 20);
             this.ultraLabel37.TabIndex = 67;
             this.ultraLabel37.Text = "Rahmen";
             // 
             // xtbAkontoRahmen
             // 
-            this.xtbAkontoRahmen.AcceptMinus = false;
-            this.xtbAkontoRahmen.AcceptSpaces = false;
             this.xtbAkontoRahmen.DigitsDecimal = 2;
             this.xtbAkontoRahmen.DigitsPredecimal = 7;
-            this.xtbAkontoRahmen.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.xtbAkontoRahmen.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.xtbAkontoRahmen.InsertMode = XTextBox.XTextBox.enumInsertMode.Numeric;
-            this.xtbAkontoRahmen.Location = new System.Drawing.Point(150, 55);
+            this.xtbAkontoRahmen.Location = new System.Drawing.Point(100, 55);
             this.xtbAkontoRahmen.Name = "xtbAkontoRahmen";
-            this.xtbAkontoRahmen.Size = new System.Drawing.Size(100, 22);
+            this.xtbAkontoRahmen.Size = new System.Drawing.Size(90, 22);
             this.xtbAkontoRahmen.TabIndex = 68;
-            this.xtbAkontoRahmen.MaxLength = 0;
             this.xtbAkontoRahmen.ShowGroupSeparator = true;
             this.xtbAkontoRahmen.Enter += new System.EventHandler(this.textBox_Enter);
             this.xtbAkontoRahmen.KeyUp += new System.Windows.Forms.KeyEventHandler(this.textBox_KeyUp);
@@ -1017,38 +858,29 @@ namespace KAGASQL
             this.uGroupBoxAkontierung.Controls.Add(this.xtbAkontoAb);
             this.uGroupBoxAkontierung.Controls.Add(this.ultraLabel37);
             this.uGroupBoxAkontierung.Controls.Add(this.xtbAkontoRahmen);
-            this.uGroupBoxAkontierung.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.uGroupBoxAkontierung.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
-            this.uGroupBoxAkontierung.Location = new System.Drawing.Point(690, 215);
+            this.uGroupBoxAkontierung.Location = new System.Drawing.Point(590, 215);
             this.uGroupBoxAkontierung.Name = "uGroupBoxAkontierung";
-            this.uGroupBoxAkontierung.Size = new System.Drawing.Size(270, 90);
+            this.uGroupBoxAkontierung.Size = new System.Drawing.Size(240, 90);
             this.uGroupBoxAkontierung.TabIndex = 69;
             this.uGroupBoxAkontierung.Text = "Akontierung";
             // 
             // ultraLabel18
             // 
-            this.ultraLabel18.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ultraLabel18.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.ultraLabel18.Location = new System.Drawing.Point(10, 27);
             this.ultraLabel18.Name = "ultraLabel18";
-            this.ultraLabel18.Size = new System.Drawing.Size(140, 20);
+            this.ultraLabel18.Size = new System.Drawing.Size(130, 20);
             this.ultraLabel18.TabIndex = 70;
             this.ultraLabel18.Text = "Rabatt-Betrag";
             // 
             // xtbRabBetrag
             // 
-            this.xtbRabBetrag.AcceptMinus = false;
-            this.xtbRabBetrag.AcceptSpaces = false;
             this.xtbRabBetrag.DigitsDecimal = 2;
             this.xtbRabBetrag.DigitsPredecimal = 7;
-            this.xtbRabBetrag.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.xtbRabBetrag.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.xtbRabBetrag.InsertMode = XTextBox.XTextBox.enumInsertMode.Numeric;
-            this.xtbRabBetrag.Location = new System.Drawing.Point(160, 25);
+            this.xtbRabBetrag.Location = new System.Drawing.Point(140, 25);
             this.xtbRabBetrag.Name = "xtbRabBetrag";
-            this.xtbRabBetrag.Size = new System.Drawing.Size(100, 22);
+            this.xtbRabBetrag.Size = new System.Drawing.Size(90, 22);
             this.xtbRabBetrag.TabIndex = 71;
-            this.xtbRabBetrag.MaxLength = 0;
             this.xtbRabBetrag.ShowGroupSeparator = true;
             this.xtbRabBetrag.Enter += new System.EventHandler(this.textBox_Enter);
             this.xtbRabBetrag.KeyUp += new System.Windows.Forms.KeyEventHandler(this.textBox_KeyUp);
@@ -1057,28 +889,20 @@ namespace KAGASQL
             // 
             // ultraLabel21
             // 
-            this.ultraLabel21.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ultraLabel21.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.ultraLabel21.Location = new System.Drawing.Point(10, 57);
             this.ultraLabel21.Name = "ultraLabel21";
-            this.ultraLabel21.Size = new System.Drawing.Size(140, 20);
+            this.ultraLabel21.Size = new System.Drawing.Size(130, 20);
             this.ultraLabel21.TabIndex = 72;
             this.ultraLabel21.Text = "Standard-Rabatt %";
             // 
             // xtbRabStandard
             // 
-            this.xtbRabStandard.AcceptMinus = false;
-            this.xtbRabStandard.AcceptSpaces = false;
-            this.xtbRabStandard.DigitsDecimal = 0;
             this.xtbRabStandard.DigitsPredecimal = 2;
-            this.xtbRabStandard.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.xtbRabStandard.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.xtbRabStandard.InsertMode = XTextBox.XTextBox.enumInsertMode.Numeric;
-            this.xtbRabStandard.Location = new System.Drawing.Point(160, 55);
+            this.xtbRabStandard.Location = new System.Drawing.Point(140, 55);
             this.xtbRabStandard.Name = "xtbRabStandard";
-            this.xtbRabStandard.Size = new System.Drawing.Size(50, 22);
+            this.xtbRabStandard.Size = new System.Drawing.Size(40, 22);
             this.xtbRabStandard.TabIndex = 73;
-            this.xtbRabStandard.MaxLength = 0;
             this.xtbRabStandard.ShowGroupSeparator = true;
             this.xtbRabStandard.Enter += new System.EventHandler(this.textBox_Enter);
             this.xtbRabStandard.KeyUp += new System.Windows.Forms.KeyEventHandler(this.textBox_KeyUp);
@@ -1087,38 +911,28 @@ namespace KAGASQL
             // 
             // ultraLabel22
             // 
-            this.ultraLabel22.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ultraLabel22.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.ultraLabel22.Location = new System.Drawing.Point(10, 87);
             this.ultraLabel22.Name = "ultraLabel22";
-            this.ultraLabel22.Size = new System.Drawing.Size(200, 20);
+            this.ultraLabel22.Size = new System.Drawing.Size(220, 20);
             this.ultraLabel22.TabIndex = 74;
             this.ultraLabel22.Text = "Warengruppe / Rabatt %";
             // 
             // uComboEditorWG1
             // 
             this.uComboEditorWG1.DropDownStyle = Infragistics.Win.DropDownStyle.DropDownList;
-            this.uComboEditorWG1.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.uComboEditorWG1.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.uComboEditorWG1.Location = new System.Drawing.Point(10, 113);
             this.uComboEditorWG1.Name = "uComboEditorWG1";
-            this.uComboEditorWG1.Size = new System.Drawing.Size(190, 24);
+            this.uComboEditorWG1.Size = new System.Drawing.Size(170, 24);
             this.uComboEditorWG1.TabIndex = 75;
             // 
             // xtbRab1
             // 
-            this.xtbRab1.AcceptMinus = false;
-            this.xtbRab1.AcceptSpaces = false;
-            this.xtbRab1.DigitsDecimal = 0;
             this.xtbRab1.DigitsPredecimal = 2;
-            this.xtbRab1.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.xtbRab1.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.xtbRab1.InsertMode = XTextBox.XTextBox.enumInsertMode.Numeric;
-            this.xtbRab1.Location = new System.Drawing.Point(210, 113);
+            this.xtbRab1.Location = new System.Drawing.Point(185, 113);
             this.xtbRab1.Name = "xtbRab1";
-            this.xtbRab1.Size = new System.Drawing.Size(50, 22);
+            this.xtbRab1.Size = new System.Drawing.Size(40, 22);
             this.xtbRab1.TabIndex = 76;
-            this.xtbRab1.MaxLength = 0;
             this.xtbRab1.ShowGroupSeparator = true;
             this.xtbRab1.Enter += new System.EventHandler(this.textBox_Enter);
             this.xtbRab1.KeyUp += new System.Windows.Forms.KeyEventHandler(this.textBox_KeyUp);
@@ -1128,27 +942,19 @@ namespace KAGASQL
             // uComboEditorWG2
             // 
             this.uComboEditorWG2.DropDownStyle = Infragistics.Win.DropDownStyle.DropDownList;
-            this.uComboEditorWG2.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.uComboEditorWG2.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.uComboEditorWG2.Location = new System.Drawing.Point(10, 141);
             this.uComboEditorWG2.Name = "uComboEditorWG2";
-            this.uComboEditorWG2.Size = new System.Drawing.Size(190, 24);
+            this.uComboEditorWG2.Size = new System.Drawing.Size(170, 24);
             this.uComboEditorWG2.TabIndex = 77;
             // 
             // xtbRab2
             // 
-            this.xtbRab2.AcceptMinus = false;
-            this.xtbRab2.AcceptSpaces = false;
-            this.xtbRab2.DigitsDecimal = 0;
             this.xtbRab2.DigitsPredecimal = 2;
-            this.xtbRab2.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.xtbRab2.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.xtbRab2.InsertMode = XTextBox.XTextBox.enumInsertMode.Numeric;
-            this.xtbRab2.Location = new System.Drawing.Point(210, 141);
+            this.xtbRab2.Location = new System.Drawing.Point(185, 141);
             this.xtbRab2.Name = "xtbRab2";
-            this.xtbRab2.Size = new System.Drawing.Size(50, 22);
+            this.xtbRab2.Size = new System.Drawing.Size(40, 22);
             this.xtbRab2.TabIndex = 78;
-            this.xtbRab2.MaxLength = 0;
             this.xtbRab2.ShowGroupSeparator = true;
             this.xtbRab2.Enter += new System.EventHandler(this.textBox_Enter);
             this.xtbRab2.KeyUp += new System.Windows.Forms.KeyEventHandler(this.textBox_KeyUp);
@@ -1158,27 +964,19 @@ namespace KAGASQL
             // uComboEditorWG3
             // 
             this.uComboEditorWG3.DropDownStyle = Infragistics.Win.DropDownStyle.DropDownList;
-            this.uComboEditorWG3.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.uComboEditorWG3.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.uComboEditorWG3.Location = new System.Drawing.Point(10, 169);
             this.uComboEditorWG3.Name = "uComboEditorWG3";
-            this.uComboEditorWG3.Size = new System.Drawing.Size(190, 24);
+            this.uComboEditorWG3.Size = new System.Drawing.Size(170, 24);
             this.uComboEditorWG3.TabIndex = 79;
             // 
             // xtbRab3
             // 
-            this.xtbRab3.AcceptMinus = false;
-            this.xtbRab3.AcceptSpaces = false;
-            this.xtbRab3.DigitsDecimal = 0;
             this.xtbRab3.DigitsPredecimal = 2;
-            this.xtbRab3.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.xtbRab3.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.xtbRab3.InsertMode = XTextBox.XTextBox.enumInsertMode.Numeric;
-            this.xtbRab3.Location = new System.Drawing.Point(210, 169);
+            this.xtbRab3.Location = new System.Drawing.Point(185, 169);
             this.xtbRab3.Name = "xtbRab3";
-            this.xtbRab3.Size = new System.Drawing.Size(50, 22);
+            this.xtbRab3.Size = new System.Drawing.Size(40, 22);
             this.xtbRab3.TabIndex = 80;
-            this.xtbRab3.MaxLength = 0;
             this.xtbRab3.ShowGroupSeparator = true;
             this.xtbRab3.Enter += new System.EventHandler(this.textBox_Enter);
             this.xtbRab3.KeyUp += new System.Windows.Forms.KeyEventHandler(this.textBox_KeyUp);
@@ -1188,27 +986,19 @@ namespace KAGASQL
             // uComboEditorWG4
             // 
             this.uComboEditorWG4.DropDownStyle = Infragistics.Win.DropDownStyle.DropDownList;
-            this.uComboEditorWG4.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.uComboEditorWG4.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.uComboEditorWG4.Location = new System.Drawing.Point(10, 197);
             this.uComboEditorWG4.Name = "uComboEditorWG4";
-            this.uComboEditorWG4.Size = new System.Drawing.Size(190, 24);
+            this.uComboEditorWG4.Size = new System.Drawing.Size(170, 24);
             this.uComboEditorWG4.TabIndex = 81;
             // 
             // xtbRab4
             // 
-            this.xtbRab4.AcceptMinus = false;
-            this.xtbRab4.AcceptSpaces = false;
-            this.xtbRab4.DigitsDecimal = 0;
             this.xtbRab4.DigitsPredecimal = 2;
-            this.xtbRab4.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.xtbRab4.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.xtbRab4.InsertMode = XTextBox.XTextBox.enumInsertMode.Numeric;
-            this.xtbRab4.Location = new System.Drawing.Point(210, 197);
+            this.xtbRab4.Location = new System.Drawing.Point(185, 197);
             this.xtbRab4.Name = "xtbRab4";
-            this.xtbRab4.Size = new System.Drawing.Size(50, 22);
+            this.xtbRab4.Size = new System.Drawing.Size(40, 22);
             this.xtbRab4.TabIndex = 82;
-            this.xtbRab4.MaxLength = 0;
             this.xtbRab4.ShowGroupSeparator = true;
             this.xtbRab4.Enter += new System.EventHandler(this.textBox_Enter);
             this.xtbRab4.KeyUp += new System.Windows.Forms.KeyEventHandler(this.textBox_KeyUp);
@@ -1218,27 +1008,19 @@ namespace KAGASQL
             // uComboEditorWG5
             // 
             this.uComboEditorWG5.DropDownStyle = Infragistics.Win.DropDownStyle.DropDownList;
-            this.uComboEditorWG5.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.uComboEditorWG5.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.uComboEditorWG5.Location = new System.Drawing.Point(10, 225);
             this.uComboEditorWG5.Name = "uComboEditorWG5";
-            this.uComboEditorWG5.Size = new System.Drawing.Size(190, 24);
+            this.uComboEditorWG5.Size = new System.Drawing.Size(170, 24);
             this.uComboEditorWG5.TabIndex = 83;
             // 
             // xtbRab5
             // 
-            this.xtbRab5.AcceptMinus = false;
-            this.xtbRab5.AcceptSpaces = false;
-            this.xtbRab5.DigitsDecimal = 0;
             this.xtbRab5.DigitsPredecimal = 2;
-            this.xtbRab5.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.xtbRab5.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.xtbRab5.InsertMode = XTextBox.XTextBox.enumInsertMode.Numeric;
-            this.xtbRab5.Location = new System.Drawing.Point(210, 225);
+            this.xtbRab5.Location = new System.Drawing.Point(185, 225);
             this.xtbRab5.Name = "xtbRab5";
-            this.xtbRab5.Size = new System.Drawing.Size(50, 22);
+            this.xtbRab5.Size = new System.Drawing.Size(40, 22);
             this.xtbRab5.TabIndex = 84;
-            this.xtbRab5.MaxLength = 0;
             this.xtbRab5.ShowGroupSeparator = true;
             this.xtbRab5.Enter += new System.EventHandler(this.textBox_Enter);
             this.xtbRab5.KeyUp += new System.Windows.Forms.KeyEventHandler(this.textBox_KeyUp);
@@ -1262,11 +1044,9 @@ namespace KAGASQL
             this.uGroupBoxRabatt.Controls.Add(this.xtbRab4);
             this.uGroupBoxRabatt.Controls.Add(this.uComboEditorWG5);
             this.uGroupBoxRabatt.Controls.Add(this.xtbRab5);
-            this.uGroupBoxRabatt.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.uGroupBoxRabatt.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
-            this.uGroupBoxRabatt.Location = new System.Drawing.Point(400, 310);
+            this.uGroupBoxRabatt.Location = new System.Drawing.Point(340, 310);
             this.uGroupBoxRabatt.Name = "uGroupBoxRabatt";
-            this.uGroupBoxRabatt.Size = new System.Drawing.Size(270, 255);
+            this.uGroupBoxRabatt.Size = new System.Drawing.Size(240, 255);
             this.uGroupBoxRabatt.TabIndex = 85;
             this.uGroupBoxRabatt.Text = "Rabatt";
             // 
@@ -1275,7 +1055,7 @@ namespace KAGASQL
             this.ulvMotive.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
             this.ulvMotive.Location = new System.Drawing.Point(10, 22);
             this.ulvMotive.Name = "ulvMotive";
-            this.ulvMotive.Size = new System.Drawing.Size(250, 220);
+            this.ulvMotive.Size = new System.Drawing.Size(220, 220);
             this.ulvMotive.TabIndex = 86;
             this.ulvMotive.ViewSettingsList.CheckBoxStyle = Infragistics.Win.UltraWinListView.CheckBoxStyle.CheckBox;
             this.ulvMotive.ViewSettingsList.MultiColumn = false;
@@ -1285,18 +1065,14 @@ namespace KAGASQL
             // uGroupBoxMotive
             // 
             this.uGroupBoxMotive.Controls.Add(this.ulvMotive);
-            this.uGroupBoxMotive.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.uGroupBoxMotive.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
-            this.uGroupBoxMotive.Location = new System.Drawing.Point(690, 310);
+            this.uGroupBoxMotive.Location = new System.Drawing.Point(590, 310);
             this.uGroupBoxMotive.Name = "uGroupBoxMotive";
-            this.uGroupBoxMotive.Size = new System.Drawing.Size(270, 255);
+            this.uGroupBoxMotive.Size = new System.Drawing.Size(240, 255);
             this.uGroupBoxMotive.TabIndex = 87;
             this.uGroupBoxMotive.Text = "Motive";
             // 
             // ultraLabel38
             // 
-            this.ultraLabel38.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ultraLabel38.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.ultraLabel38.Location = new System.Drawing.Point(10, 12);
             this.ultraLabel38.Name = "ultraLabel38";
             this.ultraLabel38.Size = new System.Drawing.Size(200, 20);
@@ -1311,7 +1087,7 @@ namespace KAGASQL
             this.ultraTextEditor1.ScrollBars = System.Windows.Forms.ScrollBars.Vertical;
             this.ultraTextEditor1.Location = new System.Drawing.Point(10, 40);
             this.ultraTextEditor1.Name = "ultraTextEditor1";
-            this.ultraTextEditor1.Size = new System.Drawing.Size(945, 520);
+            this.ultraTextEditor1.Size = new System.Drawing.Size(820, 520);
             this.ultraTextEditor1.TabIndex = 89;
             // 
             // ultraTabPageControl1
@@ -1381,9 +1157,10 @@ namespace KAGASQL
             this.ultraTabControl1.Controls.Add(this.ultraTabPageControl1);
             this.ultraTabControl1.Controls.Add(this.ultraTabPageControl2);
             this.ultraTabControl1.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
+            this.ultraTabControl1.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.ultraTabControl1.Location = new System.Drawing.Point(12, 12);
             this.ultraTabControl1.Name = "ultraTabControl1";
-            this.ultraTabControl1.Size = new System.Drawing.Size(976, 600);
+            this.ultraTabControl1.Size = new System.Drawing.Size(850, 600);
             this.ultraTabControl1.TabIndex = 90;
             this.ultraTabControl1.SelectedTabChanged += new Infragistics.Win.UltraWinTabControl.SelectedTabChangedEventHandler(this.ultraTabControl1_SelectedTabChanged);
             // 
@@ -1394,7 +1171,7 @@ namespace KAGASQL
             this.lblGast.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.lblGast.Location = new System.Drawing.Point(12, 620);
             this.lblGast.Name = "lblGast";
-            this.lblGast.Size = new System.Drawing.Size(330, 22);
+            this.lblGast.Size = new System.Drawing.Size(300, 22);
             this.lblGast.TabIndex = 91;
             // 
             // ubtnZurueck
@@ -1460,10 +1237,8 @@ namespace KAGASQL
             // 
             this.uGroupBoxAusgabe.Controls.Add(this.rbAusgabeBildschirm);
             this.uGroupBoxAusgabe.Controls.Add(this.rbAusgabeDrucker);
-            this.uGroupBoxAusgabe.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.uGroupBoxAusgabe.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.uGroupBoxAusgabe.Anchor = ((System.Windows.Forms.AnchorStyles)(System.Windows.Forms.AnchorStyles.Bottom | System.Windows.Forms.AnchorStyles.Left));
-            this.uGroupBoxAusgabe.Location = new System.Drawing.Point(360, 640);
+            this.uGroupBoxAusgabe.Location = new System.Drawing.Point(240, 640);
             this.uGroupBoxAusgabe.Name = "uGroupBoxAusgabe";
             this.uGroupBoxAusgabe.Size = new System.Drawing.Size(210, 50);
             this.uGroupBoxAusgabe.TabIndex = 97;
@@ -1475,7 +1250,7 @@ namespace KAGASQL
             this.ubtnAusgabe.Appearance = appearanceButton;
             this.ubtnAusgabe.ButtonStyle = Infragistics.Win.UIElementButtonStyle.WindowsXPCommandButton;
             this.ubtnAusgabe.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.ubtnAusgabe.Location = new System.Drawing.Point(576, 650);
+            this.ubtnAusgabe.Location = new System.Drawing.Point(456, 650);
             this.ubtnAusgabe.Name = "ubtnAusgabe";
             this.ubtnAusgabe.Size = new System.Drawing.Size(100, 40);
             this.ubtnAusgabe.TabIndex = 98;
@@ -1489,7 +1264,7 @@ namespace KAGASQL
             this.uBtnSpeichern.Appearance = appearanceButton;
             this.uBtnSpeichern.ButtonStyle = Infragistics.Win.UIElementButtonStyle.WindowsXPCommandButton;
             this.uBtnSpeichern.Font = new System.Drawing.Font("Microsoft Sans Serif", 14.25F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.uBtnSpeichern.Location = new System.Drawing.Point(690, 644);
+            this.uBtnSpeichern.Location = new System.Drawing.Point(564, 644);
             this.uBtnSpeichern.Name = "uBtnSpeichern";
             this.uBtnSpeichern.Size = new System.Drawing.Size(146, 53);
             this.uBtnSpeichern.TabIndex = 99;
@@ -1503,7 +1278,7 @@ namespace KAGASQL
             this.uBtnSchliessen.Appearance = appearanceButton;
             this.uBtnSchliessen.ButtonStyle = Infragistics.Win.UIElementButtonStyle.WindowsXPCommandButton;
             this.uBtnSchliessen.Font = new System.Drawing.Font("Microsoft Sans Serif", 14.25F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
-            this.uBtnSchliessen.Location = new System.Drawing.Point(842, 644);
+            this.uBtnSchliessen.Location = new System.Drawing.Point(716, 644);
             this.uBtnSchliessen.Name = "uBtnSchliessen";
             this.uBtnSchliessen.Size = new System.Drawing.Size(146, 53);
             this.uBtnSchliessen.TabIndex = 100;
@@ -1516,7 +1291,7 @@ namespace KAGASQL
             this.AutoScaleDimensions = new System.Drawing.SizeF(6F, 13F);
             this.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font;
             this.BackColor = System.Drawing.Color.FromArgb(((int)(((byte)(231)))), ((int)(((byte)(235)))), ((int)(((byte)(239)))));
-            this.ClientSize = new System.Drawing.Size(1000, 705);
+            this.ClientSize = new System.Drawing.Size(874, 705);
             this.Controls.Add(this.ultraTabControl1);
             this.Controls.Add(this.lblGast);
             this.Controls.Add(this.ubtnZurueck);
@@ -1527,7 +1302,7 @@ namespace KAGASQL
             this.Controls.Add(this.uBtnSpeichern);
             this.Controls.Add(this.uBtnSchliessen);
             this.KeyPreview = true;
-            this.MinimumSize = new System.Drawing.Size(1016, 744);
+            this.MinimumSize = new System.Drawing.Size(890, 744);
             this.Name = "formKAGASQLdetails";
             this.ShowIcon = false;
             this.StartPosition = System.Windows.Forms.FormStartPosition.Manual;
