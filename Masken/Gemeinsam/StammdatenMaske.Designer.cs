@@ -20,18 +20,6 @@ namespace Masken.Gemeinsam
             base.Dispose(disposing);
         }
 
-        /// <summary>Darstellung der Knöpfe (wie in den anderen Masken).</summary>
-        private static Infragistics.Win.Appearance KnopfAppearance()
-        {
-            Infragistics.Win.Appearance appearance = new Infragistics.Win.Appearance();
-            appearance.BackColor = System.Drawing.Color.FromArgb(((int)(((byte)(89)))), ((int)(((byte)(135)))), ((int)(((byte)(214)))));
-            appearance.BackColor2 = System.Drawing.Color.FromArgb(((int)(((byte)(7)))), ((int)(((byte)(59)))), ((int)(((byte)(150)))));
-            appearance.BackGradientStyle = Infragistics.Win.GradientStyle.Vertical;
-            appearance.BorderColor = System.Drawing.Color.White;
-            appearance.ForeColor = System.Drawing.Color.White;
-            return appearance;
-        }
-
         #region Vom Windows Form-Designer generierter Code
 
         /// <summary>

@@ -482,6 +482,18 @@ namespace Masken.Gemeinsam
             return knopf;
         }
 
+        /// <summary>Darstellung der Knöpfe (wie in den anderen Masken).</summary>
+        internal static Infragistics.Win.Appearance KnopfAppearance()
+        {
+            Infragistics.Win.Appearance appearance = new Infragistics.Win.Appearance();
+            appearance.BackColor = System.Drawing.Color.FromArgb(((int)(((byte)(89)))), ((int)(((byte)(135)))), ((int)(((byte)(214)))));
+            appearance.BackColor2 = System.Drawing.Color.FromArgb(((int)(((byte)(7)))), ((int)(((byte)(59)))), ((int)(((byte)(150)))));
+            appearance.BackGradientStyle = Infragistics.Win.GradientStyle.Vertical;
+            appearance.BorderColor = System.Drawing.Color.White;
+            appearance.ForeColor = System.Drawing.Color.White;
+            return appearance;
+        }
+
         /// <summary>
         /// Knopf, der eine Untermaske öffnet (z. B. die Tischbereiche einer Tischgruppe). erzeugen
         /// bekommt die Werte der aktiven Zeile; mit bZeileNoetig muss eine Zeile gewählt sein.

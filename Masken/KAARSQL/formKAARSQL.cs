@@ -76,6 +76,7 @@ namespace KAARSQL
                 return unter;
             });
             uBtnUebernehmen = KnopfHinzufuegen("Übernehmen", delegate (object sender, EventArgs e) { Uebernehmen(ultraGrid1.ActiveRow); });
+            uBtnUebernehmen.Visible = false;
         }
 
         /// <summary>
