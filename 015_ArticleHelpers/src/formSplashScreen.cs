@@ -33,23 +33,23 @@ namespace kahelp
                 Size = size;
         }
 
+        // Eigene Nachrichtenschleife statt Application.Run: unter Mono erreicht ein BeginInvoke
+        // diesen Thread nicht, solange der Hauptthread in ShowDialog steht.
         public void ShowSplashScreen()
         {
-            if (!bSchliessen)
-                Application.Run(this);
+            if (bSchliessen) return;
+            Show();
+            while (!bSchliessen)
+            {
+                Application.DoEvents();
+                System.Threading.Thread.Sleep(20);
+            }
+            Close();
         }
 
         public void CloseSplashScreen()
         {
             bSchliessen = true;
-            try
-            {
-                if (IsHandleCreated)
-                    BeginInvoke(new MethodInvoker(Close));
-            }
-            catch (InvalidOperationException)
-            {
-            }
         }
 
         private void formSplashScreen_Shown(object sender, EventArgs e)
