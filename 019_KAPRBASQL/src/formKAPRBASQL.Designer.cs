@@ -31,8 +31,6 @@ namespace KAPRBASQL
             this.btnAusgabe = new System.Windows.Forms.Button();
             ((System.ComponentModel.ISupportInitialize)(this.uGroupBox1)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.uceBediener)).BeginInit();
-            ((System.ComponentModel.ISupportInitialize)(this.udtDatumVon)).BeginInit();
-            ((System.ComponentModel.ISupportInitialize)(this.udtDatumBis)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.ucbArtikeldetails)).BeginInit();
             this.uGroupBox1.SuspendLayout();
             this.SuspendLayout();
@@ -162,8 +160,6 @@ namespace KAPRBASQL
             this.AcceptButton = this.btnAusgabe;
             ((System.ComponentModel.ISupportInitialize)(this.uGroupBox1)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.uceBediener)).EndInit();
-            ((System.ComponentModel.ISupportInitialize)(this.udtDatumVon)).EndInit();
-            ((System.ComponentModel.ISupportInitialize)(this.udtDatumBis)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.ucbArtikeldetails)).EndInit();
             this.uGroupBox1.ResumeLayout(false);
             this.uGroupBox1.PerformLayout();

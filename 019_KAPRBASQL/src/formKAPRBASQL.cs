@@ -214,16 +214,16 @@ namespace KAPRBASQL
             try
             {
                 // Umsatz aus den Artikelzeilen: Anzahl Bons, Menge, Brutto = Menge * Preis
-                DataTable tblUmsatz = Lesen(ds, "Umsatz", "SELECT COUNT(DISTINCT prguid) AS Bons, SUM(prbomenge) AS Menge, SUM(prbomenge * prbopreis) AS Brutto " +
+                DataTable tblUmsatz = Lesen(ds, "Umsatz", "SELECT COUNT(DISTINCT prguid) AS Bons, CAST(SUM(prbomenge) AS DECIMAL(15,3)) AS Menge, CAST(SUM(prbomenge * prbopreis) AS DECIMAL(15,3)) AS Brutto " +
                                             "FROM zenlavio INNER JOIN kaprbosql ON prguid = prboguid" + sBedingung, BedNr, iDatumVon, iDatumBis);
                 decimal decBrutto = tblUmsatz.Rows[0]["Brutto"] is DBNull ? 0 : Convert.ToDecimal(tblUmsatz.Rows[0]["Brutto"]);
 
                 if (bBA_Artikeldetails)
-                    Lesen(ds, "Artikel", "SELECT prboarnr AS ArtikelNr, prbobez AS Bezeichnung, SUM(prbomenge) AS Menge, SUM(prbomenge * prbopreis) AS Brutto " +
+                    Lesen(ds, "Artikel", "SELECT prboarnr AS ArtikelNr, prbobez AS Bezeichnung, CAST(SUM(prbomenge) AS DECIMAL(15,3)) AS Menge, CAST(SUM(prbomenge * prbopreis) AS DECIMAL(15,3)) AS Brutto " +
                           "FROM zenlavio INNER JOIN kaprbosql ON prguid = prboguid" + sBedingung + " GROUP BY prboarnr, prbobez ORDER BY prboarnr", BedNr, iDatumVon, iDatumBis);
 
                 // Zahlungen je Zahlungsart und Währung; die Isteingaben (Satzart 5) stehen gesondert
-                DataTable tblZahlungen = Lesen(ds, "Zahlungen", "SELECT przlquart AS Zahlungsart, przlqufw AS Waehrung, SUM(przlqubetr) AS Betrag " +
+                DataTable tblZahlungen = Lesen(ds, "Zahlungen", "SELECT przlquart AS Zahlungsart, przlqufw AS Waehrung, CAST(SUM(przlqubetr) AS DECIMAL(15,2)) AS Betrag " +
                                                "FROM zenlavio INNER JOIN kaprzlqusql ON prguid = przlquguid" + sBedingung + " AND prsatzart <> 5 " +
                                                "GROUP BY przlquart, przlqufw ORDER BY przlquart, przlqufw", BedNr, iDatumVon, iDatumBis);
                 tblZahlungen.Columns.Add("Bezeichnung", typeof(string)).SetOrdinal(1);
@@ -231,7 +231,7 @@ namespace KAPRBASQL
                     row["Bezeichnung"] = help.ZahlungsartBezeichnung(row["Zahlungsart"].ToString().Trim()).Trim();
 
                 // Kassen-Istbestand: nur die Summenzeilen der Isteingabe (Anzahl 0), nicht die einzelnen Stückelungen
-                Lesen(ds, "Istbestand", "SELECT przlqufw AS Waehrung, SUM(przlqubetr) AS Betrag " +
+                Lesen(ds, "Istbestand", "SELECT przlqufw AS Waehrung, CAST(SUM(przlqubetr) AS DECIMAL(15,2)) AS Betrag " +
                       "FROM zenlavio INNER JOIN kaprzlqusql ON prguid = przlquguid" + sBedingung + " AND prsatzart = 5 AND przlquisteingabeanz = 0 " +
                       "GROUP BY przlqufw ORDER BY przlqufw", BedNr, iDatumVon, iDatumBis);
 

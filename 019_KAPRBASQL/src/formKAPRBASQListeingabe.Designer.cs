@@ -246,19 +246,19 @@ namespace KAPRBASQL
             // 
             // ultraLabel1
             // 
-            this.ultraLabel1.Location = new System.Drawing.Point(130, 15);
+            this.ultraLabel1.Location = new System.Drawing.Point(45, 15);
             this.ultraLabel1.Name = "ultraLabel1";
-            this.ultraLabel1.Size = new System.Drawing.Size(90, 18);
+            this.ultraLabel1.Size = new System.Drawing.Size(80, 18);
             this.ultraLabel1.TabIndex = 0;
-            this.ultraLabel1.Text = "Anzahl";
+            this.ultraLabel1.Text = "Stückelung";
             // 
             // ultraLabel17
             // 
-            this.ultraLabel17.Location = new System.Drawing.Point(225, 15);
+            this.ultraLabel17.Location = new System.Drawing.Point(130, 15);
             this.ultraLabel17.Name = "ultraLabel17";
-            this.ultraLabel17.Size = new System.Drawing.Size(95, 18);
+            this.ultraLabel17.Size = new System.Drawing.Size(80, 18);
             this.ultraLabel17.TabIndex = 1;
-            this.ultraLabel17.Text = "Stückelung";
+            this.ultraLabel17.Text = "Anzahl";
             // 
             // pictureBoxEuro_500
             // 
@@ -802,19 +802,19 @@ namespace KAPRBASQL
             // 
             // ultraLabel18
             // 
-            this.ultraLabel18.Location = new System.Drawing.Point(130, 15);
+            this.ultraLabel18.Location = new System.Drawing.Point(45, 15);
             this.ultraLabel18.Name = "ultraLabel18";
-            this.ultraLabel18.Size = new System.Drawing.Size(90, 18);
+            this.ultraLabel18.Size = new System.Drawing.Size(80, 18);
             this.ultraLabel18.TabIndex = 0;
-            this.ultraLabel18.Text = "Anzahl";
+            this.ultraLabel18.Text = "Stückelung";
             // 
             // ultraLabel34
             // 
-            this.ultraLabel34.Location = new System.Drawing.Point(225, 15);
+            this.ultraLabel34.Location = new System.Drawing.Point(130, 15);
             this.ultraLabel34.Name = "ultraLabel34";
-            this.ultraLabel34.Size = new System.Drawing.Size(95, 18);
+            this.ultraLabel34.Size = new System.Drawing.Size(80, 18);
             this.ultraLabel34.TabIndex = 1;
-            this.ultraLabel34.Text = "Stückelung";
+            this.ultraLabel34.Text = "Anzahl";
             // 
             // pictureBoxCHF_1000
             // 

@@ -126,10 +126,13 @@ namespace ZENLAVIO
             uceLagerVon.SelectedIndex = 0;
             uceLagerAuf.SelectedIndex = 0;
 
-            // Listen mit Eintrag 0 "Alle" (setzt alle übrigen)
+            // Listen mit Eintrag 0 "Alle" (setzt alle übrigen); Lager, Zahlungsarten und Motive anfangs alle gewählt
             ListeFuellen(ulvLager, "SELECT lasqlnr, RTRIM(lasqlbez) FROM " + help.DB_NameEX_AR + "kalasql ORDER BY lasqlnr");
             ListeFuellen(ulvZA, "SELECT RTRIM(zakurz), RTRIM(zabez) FROM kazasql ORDER BY zakurz");
             ListeFuellen(ulvMotive, null);
+            ulvLager.Items.SetCheckState(CheckState.Checked);
+            ulvZA.Items.SetCheckState(CheckState.Checked);
+            ulvMotive.Items.SetCheckState(CheckState.Checked);
             ListeFuellen(ulvIK, null);
             // Interne Konten sind die Sondertische
             for (int i = 0; i < oArraySondertischeMwSt.GetLength(0); i++)
@@ -504,7 +507,18 @@ namespace ZENLAVIO
                 sSQL += Eingabefilter(tbBonRgNr.Text, "prbobonr");
                 sSQL += Eingabefilter(tbKasse.Text, "prwsnr");
                 sSQL += Eingabefilter(tbZimmer.Text, "przinr");
-                sSQL += " ORDER BY prdatum, prsort";
+                // Gruppierung: Kriterien mit eigener Spalte ordnen vor der zeitlichen Reihenfolge
+                sSQL += " ORDER BY ";
+                foreach (formZENLAVIOgroup.GroupItems gi in frmGroup.GroupCriteria)
+                {
+                    if (gi == formZENLAVIOgroup.GroupItems.Datum) sSQL += "prdatum, ";
+                    if (gi == formZENLAVIOgroup.GroupItems.Arbeitsstation) sSQL += "prwsnr, ";
+                    if (gi == formZENLAVIOgroup.GroupItems.Bediener) sSQL += "prke, ";
+                    if (gi == formZENLAVIOgroup.GroupItems.Bon_Nr) sSQL += "prbobonr, ";
+                    if (gi == formZENLAVIOgroup.GroupItems.Zimmer) sSQL += "przinr, ";
+                    if (gi == formZENLAVIOgroup.GroupItems.Internes_Konto) sSQL += "prbokontointern, ";
+                }
+                sSQL += "prdatum, prsort";
 
                 DataSet dsProtokoll = new DataSet("Protokoll");
                 DataTable tbl = dsProtokoll.Tables.Add("zenlavio");

@@ -185,10 +185,6 @@ namespace ZENLAVIO
             ((System.ComponentModel.ISupportInitialize)(this.uGroupBoxAuswahl4)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.uGroupBoxAuswahl5)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.uGroupBoxAusgabe)).BeginInit();
-            ((System.ComponentModel.ISupportInitialize)(this.udtDatumVon)).BeginInit();
-            ((System.ComponentModel.ISupportInitialize)(this.udtDatumBis)).BeginInit();
-            ((System.ComponentModel.ISupportInitialize)(this.udtZeitVon)).BeginInit();
-            ((System.ComponentModel.ISupportInitialize)(this.udtZeitBis)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.ucbUhrzeitAnfangEndeDatum)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.uceWochentag)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.uceBediener)).BeginInit();
@@ -1542,10 +1538,6 @@ namespace ZENLAVIO
             ((System.ComponentModel.ISupportInitialize)(this.uGroupBoxAuswahl4)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.uGroupBoxAuswahl5)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.uGroupBoxAusgabe)).EndInit();
-            ((System.ComponentModel.ISupportInitialize)(this.udtDatumVon)).EndInit();
-            ((System.ComponentModel.ISupportInitialize)(this.udtDatumBis)).EndInit();
-            ((System.ComponentModel.ISupportInitialize)(this.udtZeitVon)).EndInit();
-            ((System.ComponentModel.ISupportInitialize)(this.udtZeitBis)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.ucbUhrzeitAnfangEndeDatum)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.uceWochentag)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.uceBediener)).EndInit();

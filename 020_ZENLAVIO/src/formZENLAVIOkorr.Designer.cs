@@ -23,8 +23,6 @@ namespace ZENLAVIO
             this.udtDatumBis = new Infragistics.Win.UltraWinEditors.UltraDateTimeEditor();
             this.btnOK = new System.Windows.Forms.Button();
             this.btnAbbrechen = new System.Windows.Forms.Button();
-            ((System.ComponentModel.ISupportInitialize)(this.udtDatumVon)).BeginInit();
-            ((System.ComponentModel.ISupportInitialize)(this.udtDatumBis)).BeginInit();
             this.SuspendLayout();
             // 
             // ultraLabel1
@@ -98,8 +96,6 @@ namespace ZENLAVIO
             this.Text = "Korrektur Tagesabschluss";
             this.AcceptButton = this.btnOK;
             this.CancelButton = this.btnAbbrechen;
-            ((System.ComponentModel.ISupportInitialize)(this.udtDatumVon)).EndInit();
-            ((System.ComponentModel.ISupportInitialize)(this.udtDatumBis)).EndInit();
             this.ResumeLayout(false);
             this.PerformLayout();
         }

@@ -5,7 +5,7 @@ using System.Windows.Forms;
 
 namespace Infragistics.Win.UltraWinEditors
 {
-    public class UltraCheckEditor : CheckBox
+    public class UltraCheckEditor : CheckBox, System.ComponentModel.ISupportInitialize
     {
         private readonly AppearanceHalter _appearance;
 
@@ -32,5 +32,9 @@ namespace Infragistics.Win.UltraWinEditors
             get { return Checked; }
             set { Checked = value != null && value != DBNull.Value && Convert.ToBoolean(value); }
         }
+
+        void System.ComponentModel.ISupportInitialize.BeginInit() { }
+
+        void System.ComponentModel.ISupportInitialize.EndInit() { }
     }
 }
