@@ -56,6 +56,8 @@ namespace Pervasive.Data.SqlClient
                     // Ausdruck ohne Spaltentyp: Typ nach den Werten (ganze Zahlen als Int32, wenn sie passen)
                     foreach (object[] z in _zeilen)
                         if (!(z[i] is DBNull) && z[i] != null) { _typen[i] = z[i].GetType(); break; }
+                    // eine Zeile mit Nachkommastellen (SUM über DECIMAL) macht die ganze Spalte zur Kommazahl
+                    if (_typen[i] == typeof(long) && _zeilen.Exists(z => z[i] is double)) _typen[i] = typeof(double);
                     if (_typen[i] == typeof(long))
                     {
                         bool passt = true;
