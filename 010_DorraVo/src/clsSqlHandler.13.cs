@@ -1,7 +1,6 @@
 using System;
 using System.Windows.Forms;
 using Pervasive.Data.SqlClient;
-using BtLib;
 using kalog;
 using KAFAEAGSQL;
 using KAFAEAPSQL;

@@ -3,7 +3,6 @@ using System.Linq;
 using System.Threading;
 using System.Collections.Generic;
 using System.Windows.Forms;
-using BtrLib;
 using Pervasive.Data.SqlClient;
 
 using KAFAEAGSQL;

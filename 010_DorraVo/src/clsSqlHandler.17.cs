@@ -362,7 +362,7 @@ namespace DorraVo
                 case formTischplan.enumReturnValue.Reservierung_S:
                     telvevexReturnValue = enumTelvevexReturnValue.Reservierung_S;
                     break;
-                case formTischplan.enumReturnValue.Tischoffen:
+                case formTischplan.enumReturnValue.TischOeffnen:
                     telvevexReturnValue = enumTelvevexReturnValue.TischOeffnen;
                     break;
                 case formTischplan.enumReturnValue.Zimmer:

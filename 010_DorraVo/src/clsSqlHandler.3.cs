@@ -8,7 +8,6 @@ using Pervasive.Data.SqlClient;
 using System.Threading;
 using Infragistics.Win;
 using Infragistics.Win.UltraWinListView;
-using BtLib;
 using kalog;
 using kahelp;
 

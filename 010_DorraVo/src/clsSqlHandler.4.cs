@@ -2,7 +2,6 @@ using System;
 using System.Windows.Forms;
 using System.Linq;
 using System.IO;
-using Btrieve;
 using Pervasive.Data.SqlClient;
 
 

@@ -1,7 +1,5 @@
 using System;
 using System.Data.Odbc;
-using Torsaria.ReadParam;
-using ifsqlspr;
 
 using Pervasive.Data.SqlClient;
 using kalog;

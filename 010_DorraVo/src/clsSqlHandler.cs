@@ -9,7 +9,6 @@ using Pervasive.Data.SqlClient;
 using readParam;
 using kalog;
 using kahelp;
-using BtLib;
 
 namespace DorraVo
 {

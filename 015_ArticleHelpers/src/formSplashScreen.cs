@@ -58,5 +58,22 @@ namespace kahelp
             if (bSchliessen)
                 Close();
         }
+
+        /// <summary>
+        /// Neuer Statustext (clsSqlHandler); läuft das Fenster schon auf seinem Thread, wird der Text dort gesetzt.
+        /// </summary>
+        public void UdpateStatusText(string StatusText)
+        {
+            try
+            {
+                if (IsHandleCreated)
+                    BeginInvoke(new MethodInvoker(delegate { lblText.Text = StatusText; }));
+                else
+                    lblText.Text = StatusText;
+            }
+            catch (InvalidOperationException)
+            {
+            }
+        }
     }
 }

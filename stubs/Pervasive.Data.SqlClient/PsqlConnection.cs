@@ -166,7 +166,7 @@ namespace Pervasive.Data.SqlClient
                     foreach (string t in tabellen)
                         foreach (PsqlSpalte s in PsqlSpalte.Lesen(Sqlite, "main", t))
                             dt.Rows.Add(_datenbank, t, s.Name, s.Position + 1, s.Typname, s.Praezision.HasValue ? (object)s.Praezision.Value : DBNull.Value,
-                                s.Skala, !s.NotNull, s.Vorgabe != null, s.Vorgabe);
+                                s.Decl.Contains(",") ? (object)s.Skala : DBNull.Value, !s.NotNull, s.Vorgabe != null, s.Vorgabe);
                     return dt;
                 case "indexes":
                     dt.Columns.Add("TABLE_CATALOG"); dt.Columns.Add("TABLE_NAME"); dt.Columns.Add("INDEX_NAME");
