@@ -33,23 +33,23 @@ namespace kahelp
                 Size = size;
         }
 
+        // Eigene Nachrichtenschleife statt Application.Run: unter Mono erreicht ein BeginInvoke
+        // diesen Thread nicht, solange der Hauptthread in ShowDialog steht.
         public void ShowSplashScreen()
         {
-            if (!bSchliessen)
-                Application.Run(this);
+            if (bSchliessen) return;
+            Show();
+            while (!bSchliessen)
+            {
+                Application.DoEvents();
+                System.Threading.Thread.Sleep(20);
+            }
+            Close();
         }
 
         public void CloseSplashScreen()
         {
             bSchliessen = true;
-            try
-            {
-                if (IsHandleCreated)
-                    BeginInvoke(new MethodInvoker(Close));
-            }
-            catch (InvalidOperationException)
-            {
-            }
         }
 
         private void formSplashScreen_Shown(object sender, EventArgs e)
@@ -57,6 +57,23 @@ namespace kahelp
             // Schließen wurde verlangt, bevor das Fenster sichtbar war
             if (bSchliessen)
                 Close();
+        }
+
+        /// <summary>
+        /// Neuer Statustext (clsSqlHandler); läuft das Fenster schon auf seinem Thread, wird der Text dort gesetzt.
+        /// </summary>
+        public void UdpateStatusText(string StatusText)
+        {
+            try
+            {
+                if (IsHandleCreated)
+                    BeginInvoke(new MethodInvoker(delegate { lblText.Text = StatusText; }));
+                else
+                    lblText.Text = StatusText;
+            }
+            catch (InvalidOperationException)
+            {
+            }
         }
     }
 }
