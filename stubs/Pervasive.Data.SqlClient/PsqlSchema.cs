@@ -107,6 +107,16 @@ namespace Pervasive.Data.SqlClient
                 }
                 ix.Eindeutig = ix.Sql == null || ix.Sql.TrimStart().StartsWith("CREATE UNIQUE", StringComparison.OrdinalIgnoreCase);
             }
+            // Ein Primärschlüssel auf einer INTEGER-Spalte ist in SQLite die rowid und hat keinen
+            // eigenen Index; er steht trotzdem als erster Index (key0) in der Liste.
+            if (!l.Exists(ix => ix.Sql == null))
+            {
+                PsqlIndex pk = new PsqlIndex { Name = "sqlite_autoindex_" + tabelle + "_1", Eindeutig = true };
+                List<PsqlSpalte> spalten = PsqlSpalte.Lesen(con, schema, tabelle).FindAll(sp => sp.Pk > 0);
+                spalten.Sort((a, b) => a.Pk.CompareTo(b.Pk));
+                foreach (PsqlSpalte sp in spalten) pk.Spalten.Add(sp.Name);
+                if (pk.Spalten.Count > 0) l.Insert(0, pk);
+            }
             return l;
         }
 
