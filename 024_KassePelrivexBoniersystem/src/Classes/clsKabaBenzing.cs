@@ -1,6 +1,7 @@
 using System;
 using System.IO.Ports;
 using System.Text;
+using LogException;
 
 namespace KassePelrivexBoniersystem.Classes
 {

@@ -6,7 +6,7 @@ namespace KassePelrivexBoniersystem.Schloesser
     /// <summary>
     /// Schließanlage Austromat
     /// </summary>
-    internal class ClsSchlossAustromat : INterfaceSchloss
+    internal class ClsSchlossAustromat : InterfaceSchloss
     {
         private SerialPort _serialPort;
 

@@ -6,7 +6,7 @@ namespace KassePelrivexBoniersystem.Schloesser
     /// <summary>
     /// Tag key lock: it is polled with "I\r\n" and answers with "g", two code characters and CR LF.
     /// </summary>
-    internal class ClsSchlossTagKey : INterfaceSchloss
+    internal class ClsSchlossTagKey : InterfaceSchloss
     {
         private SerialPort _serialPort;
         public ClsSchlossTagKey(SerialPort port)

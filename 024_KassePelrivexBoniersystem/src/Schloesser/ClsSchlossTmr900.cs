@@ -9,7 +9,7 @@ namespace KassePelrivexBoniersystem.Schloesser
     /// Driver for the TMR900 lock. With bNoPollingKey set, each read is stored and answered with
     /// "KE0", and the stored code is returned on the next call instead of reading the port.
     /// </summary>
-    internal class ClsSchlossTmr900 : INterfaceSchloss
+    internal class ClsSchlossTmr900 : InterfaceSchloss
     {
         private SerialPort _serialPort;
         string _vglSendCode = string.Empty;

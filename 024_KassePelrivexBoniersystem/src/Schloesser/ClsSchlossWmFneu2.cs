@@ -7,7 +7,7 @@ namespace KassePelrivexBoniersystem.Schloesser
     /// <summary>
     /// neue Schließanlage WMF
     /// </summary>
-    internal class ClsSchlossWmFneu2 : INterfaceSchloss
+    internal class ClsSchlossWmFneu2 : InterfaceSchloss
     {
         private const byte Stx = 0x02; // definiertes Anfangszeichen
         private const byte Eot = 0x04; // definiertes Endzeichen

@@ -6,7 +6,7 @@ namespace KassePelrivexBoniersystem.Schloesser
     /// <summary>
     /// alte Schließanlage WMF
     /// </summary>
-    internal class ClsSchlossWmfalt : INterfaceSchloss
+    internal class ClsSchlossWmfalt : InterfaceSchloss
     {
         /// <summary>
         /// The WMF lock is only polled here; HandleIncomingData never reads the port.
