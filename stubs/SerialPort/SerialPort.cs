@@ -154,5 +154,56 @@ namespace GALVONIA.OrdercardLibrary
         private static extern int close(int fd);
         [DllImport("libc", SetLastError = true)]
         private static extern int tcflush(int fd, int queue);
+
+        // Für die Schlosstreiber von 024 (KassePelrivexBoniersystem.SerialPort, SerialPort.024.cs):
+        public new int BytesToRead
+        {
+            get
+            {
+                if (!istMono) return base.BytesToRead;
+                if (_fd < 0) throw new InvalidOperationException("Port ist nicht offen.");
+                lock (_eingang) return _eingang.Count;
+            }
+        }
+
+        public new int Read(byte[] puffer, int offset, int anzahl)
+        {
+            if (!istMono) return base.Read(puffer, offset, anzahl);
+            if (_fd < 0) throw new InvalidOperationException("Port ist nicht offen.");
+            // Wie der echte Port: warten, bis Daten da sind, höchstens ReadTimeout Millisekunden.
+            DateTime ende = ReadTimeout == InfiniteTimeout ? DateTime.MaxValue : DateTime.Now.AddMilliseconds(ReadTimeout);
+            while (true)
+            {
+                lock (_eingang)
+                {
+                    int n = Math.Min(anzahl, _eingang.Count);
+                    if (n > 0)
+                    {
+                        _eingang.CopyTo(0, puffer, offset, n);
+                        _eingang.RemoveRange(0, n);
+                        return n;
+                    }
+                }
+                if (DateTime.Now >= ende) throw new TimeoutException("Keine Daten an " + PortName + ".");
+                Thread.Sleep(10);
+            }
+        }
+
+        public new void Write(string text)
+        {
+            if (!istMono) { base.Write(text); return; }
+            if (_fd < 0) throw new InvalidOperationException("Port ist nicht offen.");
+
+            byte[] daten = Encoding.GetBytes(text);
+            int gesendet = 0;
+            while (gesendet < daten.Length)
+            {
+                byte[] rest = new byte[daten.Length - gesendet];
+                Array.Copy(daten, gesendet, rest, 0, rest.Length);
+                int n = write(_fd, rest, rest.Length);
+                if (n < 0) throw new IOException("Schreiben auf " + PortName + " fehlgeschlagen (errno " + Marshal.GetLastWin32Error() + ").");
+                gesendet += n;
+            }
+        }
     }
 }

@@ -1,0 +1,14 @@
+// Stand-in für System.IO.Ports.SerialPort, soweit 024 (die Schlosstreiber und clsKabaBenzing) ihn
+// benutzt: derselbe Port wie für 031 (SerialPort.cs), hier im Namensraum von 024, damit dessen
+// "SerialPort" ohne geänderte Zeile auf ihn zeigt (auch aus den Unter-Namensräumen .Schloesser und
+// .Classes).
+namespace KassePelrivexBoniersystem
+{
+    public class SerialPort : GALVONIA.OrdercardLibrary.SerialPort
+    {
+        public SerialPort(string portName, int baudRate) : base(portName)
+        {
+            BaudRate = baudRate;
+        }
+    }
+}
