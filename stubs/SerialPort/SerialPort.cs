@@ -205,5 +205,18 @@ namespace GALVONIA.OrdercardLibrary
                 gesendet += n;
             }
         }
+
+        // Mono kennt die Schwelle nicht (NotImplementedException); sie bleibt nur gespeichert.
+        private int _schwelle = 1;
+        public new int ReceivedBytesThreshold
+        {
+            get { return istMono ? _schwelle : base.ReceivedBytesThreshold; }
+            set
+            {
+                if (!istMono) base.ReceivedBytesThreshold = value;
+                else if (value <= 0) throw new ArgumentOutOfRangeException("value");
+                else _schwelle = value;
+            }
+        }
     }
 }
