@@ -1,6 +1,7 @@
 using System;
 using System.Data;
 using BtLib;
+using Exception = System.Exception;
 
 namespace BtrvAccessIxvaza
 {

@@ -1,5 +1,6 @@
 using System;
 using BtLib;
+using Exception = System.Exception;
 
 namespace BtrvAccessIxvaza
 {

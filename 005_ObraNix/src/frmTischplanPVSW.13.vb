@@ -107,7 +107,7 @@ Partial Public Class frmTischplanPVSW
                 Button.ForeColor = Color.Yellow
                 ' The font scales with the resolution factor: 9.75 pt at 1.25 gives about 12.19
                 ' pt.
-                Button.Font = New Font("Arial", 9.75 * FaktorAufloesungX, FontStyle.Regular)
+                Button.Font = New Font("Arial", CSng(9.75 * FaktorAufloesungX), FontStyle.Regular)
                 ButtonName = "Button " & Zuord_ID & ""
                 ' Colours are stored as signed 32-bit ARGB values. Opaque red is -65536 and opaque
                 ' blue is -16776961.
@@ -129,7 +129,7 @@ Partial Public Class frmTischplanPVSW
                 Zusatzelement.Tag = "Zusatzelement " & Zuord_ID & ""
                 Zusatzelement.Name = "Zusatzelement " & Zuord_ID & ""
                 Zusatzelement.ForeColor = Color.Yellow
-                Zusatzelement.Font = New Font("Arial", 9.75 * FaktorAufloesungX, FontStyle.Regular)
+                Zusatzelement.Font = New Font("Arial", CSng(9.75 * FaktorAufloesungX), FontStyle.Regular)
                 ButtonName = "Zusatzelement " & Zuord_ID & ""
                 Button_TextColor = Color.FromArgb(Color.Blue.ToArgb).ToArgb
                 Button_BackColor = Color.FromArgb(Color.Blue.ToArgb).ToArgb
@@ -156,7 +156,7 @@ Partial Public Class frmTischplanPVSW
                 Button.Name = "Button " & Zuord_ID & ""
                 ButtonName = "Button " & Zuord_ID & ""
                 Button.ForeColor = Color.Yellow
-                Button.Font = New Font("Arial", 9.75 * FaktorAufloesungX, FontStyle.Regular)
+                Button.Font = New Font("Arial", CSng(9.75 * FaktorAufloesungX), FontStyle.Regular)
                 Button_TextColor = Color.FromArgb(Color.Red.ToArgb).ToArgb
                 Button_BackColor = Color.FromArgb(Color.Blue.ToArgb).ToArgb
                 Pan.Controls.Add(Button)
@@ -176,7 +176,7 @@ Partial Public Class frmTischplanPVSW
                 Zusatzelement.Tag = "Zusatzelement " & Zuord_ID & ""
                 Zusatzelement.Name = "Zusatzelement " & Zuord_ID & ""
                 Zusatzelement.ForeColor = Color.Yellow
-                Zusatzelement.Font = New Font("Arial", 9.75 * FaktorAufloesungX, FontStyle.Regular)
+                Zusatzelement.Font = New Font("Arial", CSng(9.75 * FaktorAufloesungX), FontStyle.Regular)
                 ButtonName = "Zusatzelement " & Zuord_ID & ""
                 Button_TextColor = Color.FromArgb(Color.Blue.ToArgb).ToArgb
                 Button_BackColor = Color.FromArgb(Color.Blue.ToArgb).ToArgb
@@ -271,22 +271,22 @@ Partial Public Class frmTischplanPVSW
             'Es wird festgelegt, welches Aussehen der Text haben soll
             If chkFett.Checked = True Then
                 If chkKursiv.Checked = True Then
-                    lbl_neu.Font = New Font("Arial", 12 * FaktorAufloesungX,
+                    lbl_neu.Font = New Font("Arial", CSng(12 * FaktorAufloesungX),
                                             FontStyle.Italic Or FontStyle.Bold)
                     Fett = 1
                     Kursiv = 1
                 Else
-                    lbl_neu.Font = New Font("Arial", 12 * FaktorAufloesungX, FontStyle.Bold)
+                    lbl_neu.Font = New Font("Arial", CSng(12 * FaktorAufloesungX), FontStyle.Bold)
                     Fett = 1
                     Kursiv = 0
                 End If
             Else
                 If chkKursiv.Checked = True Then
-                    lbl_neu.Font = New Font("Arial", 12 * FaktorAufloesungX, FontStyle.Italic)
+                    lbl_neu.Font = New Font("Arial", CSng(12 * FaktorAufloesungX), FontStyle.Italic)
                     Kursiv = 1
                     Fett = 0
                 Else
-                    lbl_neu.Font = New Font("Arial", 12 * FaktorAufloesungX, FontStyle.Regular)
+                    lbl_neu.Font = New Font("Arial", CSng(12 * FaktorAufloesungX), FontStyle.Regular)
                     Fett = 0
                     Kursiv = 0
                 End If

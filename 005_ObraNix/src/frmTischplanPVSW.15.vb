@@ -5,10 +5,6 @@ Partial Public Class frmTischplanPVSW
 
     ' Vergleichsvariable um zu sehen ob last-modified der db_Belegetische geändert wurde und 
     ' man die Tischbuttons neu einlesen muss 
-    Public Property Tischzusammenaufheben As Boolean
-    Public Property Zimmerzuordnungaufheben As Boolean
-    Public Property Loeschen As Boolean
-    Public Property Raum_Loeschen As Boolean
 
     Private Sub btnBitmapveraendern_Click(ByVal sender As System.Object, _
                                           ByVal e As System.EventArgs)

@@ -20,11 +20,6 @@ Partial Public Class frmTischplanPVSW
 
     'Ereignisse (Start-Signal)
 
-    ''' <summary>
-    ''' Same value as the Win32 SetWindowPos flag SWP_HIDEWINDOW (0x0080).
-    ''' </summary>
-    Private Const SWP_HIDEWINDOW As Integer = 128
-
     Public Datenbank_nichtgefunden As Boolean = False
 
     Public Tisch_nicht_oeffnen As Boolean = False
@@ -172,7 +167,7 @@ Partial Public Class frmTischplanPVSW
     Private buttonMindestHeight As Integer = 25
     Private TischTeilungWidth As Integer = 50
     Private TischzusammenlegenVerlängerung As Integer = 25
-    Private c(6, 0) As String
+    Private CtlInfo(6, 0) As String
 
     Private bnDatenbankgesichert As Boolean = False
     ''' <summary>
@@ -200,12 +195,6 @@ Partial Public Class frmTischplanPVSW
     Private rButtonWidth As Integer = 45
     Private ButtonWidth As Integer = 75
     Private ButtonHeight As Integer = 25
-
-    ''' <summary>
-    ''' When hotel-room mode is off, this holds the room index returned by
-    ''' Raumindex_Nummerausgeben, not the room number. At start in hotel-room mode it is 0.
-    ''' </summary>
-    Public Property Aktueller_Raum As Integer
 
     ''' <summary>
     ''' Exceptions are caught and shown in a message box, never rethrown, so the form is still

@@ -123,7 +123,7 @@ Partial Public Class frmTischplanPVSW
                                 ' from an earlier row is never used.
                                 ausgegrauterButton = Tischrot_violett(BelegtsteTischNr, TischIstVorgemerkt)
                             Else
-                                ausgegrauterButton = Tischrot_violett(BelegtsteTischNr)
+                                ausgegrauterButton = Tischrot_violett(CInt(BelegtsteTischNr))
                             End If
                             TischIstVorgemerkt = False
                             ' The Exit For must stay directly after the Remove: the list is being

@@ -26,12 +26,6 @@ Partial Public Class frmTischplanPVSW
 #End Region
 #Region "Datenbank Überarbeitungen"
     'Deklaration der Variablen
-    Private buttonDa As PsqlDataAdapter
-    Private raumDa As PsqlDataAdapter
-    Private TischzusammenDA As PsqlDataAdapter
-    Private LabelDA As PsqlDataAdapter
-    Private bmpDA As PsqlDataAdapter
-    Private belegteTischeTeilDA As PsqlDataAdapter
 
     Public WithEvents dtpRes As DateTimePicker
 #End Region
@@ -54,12 +48,12 @@ Partial Public Class frmTischplanPVSW
         Dim RowCount As Integer
 
         '13.04.2011: Die Connection für andere Methoden verwendbar machen...
-        sqlConnTP.CreateConnection(sqlHandler.con)
-        ' connButtonTP is Shared, so the connection taken here by the first call is kept by every
+        ' connButtonTP is Shared, so the connection made here by the first call is kept by every
         ' instance of this form. Later calls still run CreateConnection but do not replace it.
         If connButtonTP Is Nothing Then
-            connButtonTP = sqlHandler.con
+            connButtonTP = New PsqlConnection("ServerDSN=" & PsqlConnectionInfo.psql_Database & ";Server=" & PsqlConnectionInfo.psql_Server)
         End If
+        sqlConnTP.CreateConnection(connButtonTP)
 
         ' stammGaestetabelle
 

@@ -8,10 +8,6 @@ Partial Public Class frmTischplanPVSW
 	Inherits System.Windows.Forms.Form
 
 
-    Private Declare Function BitBlt _
-        Lib "gdi32.dll" (ByVal hdcDest As IntPtr, ByVal x As Integer, ByVal y As Integer, _
-        ByVal Width As Integer, ByVal Height As Integer, ByVal hdcSrc As IntPtr, _
-        ByVal xSrc As Integer, ByVal ySrc As Integer, ByVal dwRop As Integer) As Boolean
 
 
     ''' <summary>

@@ -625,6 +625,8 @@ Partial Public Class frmTischplanPVSW
 #Region "aktueller_Raum"
     ''' <summary>
     ''' Setting it only stores the number. Nothing is redrawn or switched.
+    ''' When hotel-room mode is off, this holds the room index returned by
+    ''' Raumindex_Nummerausgeben, not the room number. At start in hotel-room mode it is 0.
     ''' </summary>
     Public Property Aktueller_Raum() As Integer
         Get

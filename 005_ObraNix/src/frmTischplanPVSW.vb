@@ -31,8 +31,6 @@ Partial Public Class frmTischplanPVSW
     ''' </summary>
     Private WithEvents btnLock As System.Windows.Forms.Button
 
-    Private sqlHandler As clsSqlHandler
-
 
     ''' <summary>
     ''' RaiseEvent on these events does nothing when no handler is attached, so callers need no null

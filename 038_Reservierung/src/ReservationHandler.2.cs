@@ -13,7 +13,7 @@ namespace Reservierung
     /// Runs all booking, table, room and guest card queries over a single connection opened in the
     /// constructor. Results are returned directly or passed on through the events.
     /// </summary>
-    public class ReservationHandler
+    public partial class ReservationHandler
     {
         /// <summary>
         /// Raised after InsertReservation and also after UpdateReservation.

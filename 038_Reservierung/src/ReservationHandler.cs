@@ -9,7 +9,7 @@ namespace Reservierung
     /// <summary>
     /// Datenblatt einer Reservierung
     /// </summary>
-    public class ReservationData
+    public partial class ReservationData
     {
         private Guid _ID;
         private String _art;
