@@ -231,12 +231,20 @@ namespace BtrvAccessIxvaza
             dt.Columns.Add("prboMenge", typeof(decimal));
             dt.Columns.Add("prbobez", typeof(string));
             dt.Columns.Add("prboPREIS1", typeof(decimal));
-            DataTable kopf = Lesen("kaprsql", "prdatum = " + Convert.ToInt64(datum) + " AND prke = " + Convert.ToInt64(bediener) + " AND prsatzart = " + satzart, "prsort");
-            DataTable zeilen = Lesen("kaprbosql", string.Empty, string.Empty);
-            foreach (DataRow k in kopf.Rows)
-                foreach (DataRow z in zeilen.Select("prboguid = '" + Convert.ToString(k["prguid"]).Replace("'", "''") + "'"))
-                    dt.Rows.Add(z["prbobonr"], z["prbomenge"], z["prbobez"], z["prbopreis1"]);
-            while (dt.Rows.Count > 10) dt.Rows.RemoveAt(0);
+            try
+            {
+                DataTable kopf = Lesen("kaprsql", "prdatum = " + Convert.ToInt64(datum) + " AND prke = " + Convert.ToInt64(bediener) + " AND prsatzart = " + satzart, "prsort");
+                DataTable zeilen = Lesen("kaprbosql", string.Empty, string.Empty);
+                foreach (DataRow k in kopf.Rows)
+                    foreach (DataRow z in zeilen.Select("prboguid = '" + Convert.ToString(k["prguid"]).Replace("'", "''") + "'"))
+                        dt.Rows.Add(z["prbobonr"], z["prbomenge"], z["prbobez"], z["prbopreis1"]);
+                while (dt.Rows.Count > 10) dt.Rows.RemoveAt(0);
+            }
+            catch (Exception)
+            {
+                // wie cKaarsql: ein Fehler (kein Bediener, keine Tabelle) gibt eine leere Tabelle
+                dt.Rows.Clear();
+            }
             return dt;
         }
 

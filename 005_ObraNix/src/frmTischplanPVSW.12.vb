@@ -594,7 +594,7 @@ Partial Public Class frmTischplanPVSW
 
     End Sub
 
-    Private Sub frmTischplan_Activated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmTischplan_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
 
         ' The timer keeps running only with a waiter lock, no table panel shown, no database
         ' save done and an unchanged plan; any other state stops it.
@@ -614,7 +614,7 @@ Partial Public Class frmTischplanPVSW
             txtTischeingabe.Focus()
         End If
     End Sub
-    Private Sub frmTischplan_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub frmTischplan_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' The panel's starting position is kept before anything can move it.
         pnlRaumL = pnlRaum.Left
@@ -629,7 +629,7 @@ Partial Public Class frmTischplanPVSW
 
         txtTischeingabe.Focus()
     End Sub
-    Private Sub frmTischplan_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub frmTischplan_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
         ' While buttons are being created, the form repaints and shows a message on mouse
         ' release.
         If Runden_Button_erzeugen Or Buttons_erzeugen Then

@@ -544,7 +544,7 @@ Partial Public Class frmTischplanPVSW
 
     End Sub
 
-    Private Sub btnBeenden_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnBeenden_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnBeenden.Click
 
         btnAufheben.ForeColor = Color.Aqua
         Zuordnungsbuttons_zurueckstellen()
@@ -571,7 +571,7 @@ Partial Public Class frmTischplanPVSW
 
 
     End Sub
-    Private Sub btnAbbrechen_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnAbbrechen_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAbbrechen.Click
         Try
             Dim neueTischnummer As Long
 
@@ -607,7 +607,7 @@ Partial Public Class frmTischplanPVSW
 
     End Sub
 
-    Private Sub btnVerschieben_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnVerschieben_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnVerschieben.Click
         Try
             Dim neueTischnummer As Long
             Zuordnungsbuttons_zurueckstellen()
@@ -667,7 +667,7 @@ Partial Public Class frmTischplanPVSW
         End Try
     End Sub
 
-    Private Sub btnErzeugen_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnErzeugen_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnErzeugen.Click
 
         Einstellungen_zurueckstellen()
 
@@ -695,7 +695,7 @@ Partial Public Class frmTischplanPVSW
 
 
     End Sub
-    Private Sub btnRunderButton_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnRunderButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnRunderButton.Click
 
         Einstellungen_zurueckstellen()
 
@@ -722,7 +722,7 @@ Partial Public Class frmTischplanPVSW
 
 
     End Sub
-    Private Sub btnVeraendern_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnVeraendern_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnVeraendern.Click
 
         Dim einstellungen_nichtsetzen As Boolean
 
@@ -755,7 +755,7 @@ Partial Public Class frmTischplanPVSW
     ''' Resets every editing mode and input field to the idle state. Other handlers call it first
     ''' and then set their own mode.
     ''' </summary>
-    Private Sub cmdAbbrechen_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cmdAbbrechen_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdAbbrechen.Click
 
         If pnlTisch.Visible = True Then
             btnAufheben.ForeColor = Color.Aqua
@@ -902,17 +902,17 @@ Partial Public Class frmTischplanPVSW
 
     End Sub
 
-    Private Sub rbNormal_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub rbNormal_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles rbNormal.Click
         ButtonAussehen = False
     End Sub
 
-    Private Sub rbFlach_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub rbFlach_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles rbFlach.Click
 
         ButtonAussehen = True
 
     End Sub
 
-    Private Sub chkBezeichnung_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub chkBezeichnung_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkBezeichnung.CheckedChanged
 
         If chkBezeichnung.Checked = True Then
             Zusatzelement = True
@@ -929,7 +929,7 @@ Partial Public Class frmTischplanPVSW
 
     End Sub
 
-    Private Sub cmdLoeschen_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cmdLoeschen_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdLoeschen.Click
         Dim Einstellungen_nichtsetzen As Boolean
         Einstellungen_nichtsetzen = True
         Einstellungen_zurueckstellen(Einstellungen_nichtsetzen)
@@ -939,7 +939,7 @@ Partial Public Class frmTischplanPVSW
 
     End Sub
 
-    Private Sub btnFarbauswahl_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnFarbauswahl_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnFarbauswahl.Click
 
         Dim Einstellungen_nichtsetzen As Boolean
         Einstellungen_nichtsetzen = True
@@ -961,7 +961,7 @@ Partial Public Class frmTischplanPVSW
     End Sub
 
 
-    Private Sub lblZweiteFarbe_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub lblZweiteFarbe_Click(ByVal sender As Object, ByVal e As EventArgs) Handles lblZweiteFarbe.Click
 
 
         Dim frmFarbeffnen As New frmProperty

@@ -11,7 +11,7 @@ Imports clsTransTischplan
 Partial Public Class frmTischplanPVSW
     Inherits System.Windows.Forms.Form
 
-    Private Sub lblAktuelleFarbe_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub lblAktuelleFarbe_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblAktuelleFarbe.Click
         Dim currentcolor As Integer
         Dim frmP As New frmProperty
         Dim clPicker As New Color
@@ -31,7 +31,7 @@ Partial Public Class frmTischplanPVSW
         frmP.Show_TischplanFarbzuordnung(currentcolor)
     End Sub
 
-    Private Sub btnTischnummer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnTischnummer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTischnummer.Click
         'Funktionen aus- bzw. anschalten
         Einstellungen_zurueckstellen()
         Zusatzelemente_disablen()
@@ -47,7 +47,7 @@ Partial Public Class frmTischplanPVSW
         btnCopyTisch.BackColor = Color.AntiqueWhite
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCopyTisch.Click
         ' Toggles copy mode. The button stays red while copying is active, and switching off also
         ' clears TischKopieren.
         If TischEinstellungenKopieren = False Then
@@ -71,7 +71,7 @@ Partial Public Class frmTischplanPVSW
         End If
     End Sub
 
-    Private Sub btnRaumanlegen_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnRaumanlegen_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnRaumanlegen.Click
         'Funktionen aus- bzw. anschalten
         Dim DynamischerRaum As Button
         Dim foreClr, backClr As Integer
@@ -228,7 +228,7 @@ WeiterMitFelder:
         End Try
     End Sub
 
-    Private Sub btnRaumloeschen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnRaumloeschen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRaumloeschen.Click
         'Funktionen aus- bzw. anschalten
         Einstellungen_zurueckstellen()
         pnlRaum.Left = pnlRaumL
@@ -260,7 +260,7 @@ WeiterMitFelder:
         btnAufheben_Click(Nothing, Nothing)
     End Sub
 
-    Private Sub btnAufheben_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnAufheben_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAufheben.Click
         Try
             Dim arlZimmerzuordnungen As ArrayList
             'Funktionen aus- bzw. anschalten
@@ -325,7 +325,7 @@ WeiterMitFelder:
         End Try
     End Sub
 
-    Private Sub btnKommatische_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnKommatische_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnKommatische.Click
         'Kommatische können in jeder Stammraumliste hinzugefügt werden (Tischparameter Mauskomma)
         'Funktionen aus- bzw. anschalten
         Einstellungen_zurueckstellen()
@@ -345,7 +345,7 @@ WeiterMitFelder:
         End If
     End Sub
 
-    Private Sub btnTischgestaltung_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnTischgestaltung_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTischgestaltung.Click
         Dim vAnzahlElemente As Integer
         Dim vAnzahlElemente1 As Integer
         Zuordnungsbuttons_zurueckstellen()
@@ -386,7 +386,7 @@ WeiterMitFelder:
         End If
     End Sub
 
-    Private Sub btnRaumgestaltung_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnRaumgestaltung_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRaumgestaltung.Click
         Dim vAnzahlElemente As Integer
         Dim vAnzahlElemente1 As Integer
         Zuordnungsbuttons_zurueckstellen()
@@ -427,12 +427,12 @@ WeiterMitFelder:
         End If
     End Sub
 
-    Private Sub btnRaumbeenden_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnRaumbeenden_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRaumbeenden.Click
         ButtonDataset_erstellen(AktuelleRaumnummer, 99)
         cmdAbbrechen_Click(sender, e)
     End Sub
 
-    Private Sub txtLaenge_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtLaenge_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtLaenge.KeyPress
         e.Handled = True
         ' Accepts only backspace (Chr(8)) and characters IsNumeric accepts. No minus sign can be
         ' typed, so the LostFocus handlers see values of zero or more unless text arrives some
@@ -442,14 +442,14 @@ WeiterMitFelder:
         End If
     End Sub
 
-    Private Sub txtHoehe_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtHoehe_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtHoehe.KeyPress
         e.Handled = True
         If e.KeyChar = Chr(8) Or IsNumeric(e.KeyChar) = True Then
             e.Handled = False
         End If
     End Sub
 
-    Private Sub txtLaenge_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtLaenge_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtLaenge.LostFocus
         ' An empty box becomes 25. With chkBezeichnung checked the minimum is 3, otherwise 25.
         ' Values at or above the panel width become the width minus 10 scaled pixels: width 800
         ' with factor 1.5 gives 785. Only values kept above the minimum are stored in
@@ -476,7 +476,7 @@ WeiterMitFelder:
         End If
     End Sub
 
-    Private Sub txtHoehe_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtHoehe_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtHoehe.LostFocus
 
         ' The same rules as for the length, applied to pnl1.Height and FaktorAufloesungY.
         If txtHoehe.Text = "" Then txtHoehe.Text = 25
@@ -501,7 +501,7 @@ WeiterMitFelder:
         End If
     End Sub
 
-    Private Sub btnWinkel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnWinkel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnWinkel.Click
         'Funktionen aus- bzw. anschalten
         Einstellungen_zurueckstellen(True)
         txtWinkel.Enabled = True
@@ -513,38 +513,38 @@ WeiterMitFelder:
         Loeschen = False
     End Sub
 
-    Private Sub txtLaenge_Enter(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtLaenge_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtLaenge.Enter
         txtLaenge.SelectAll()
     End Sub
 
-    Private Sub txtHoehe_Enter(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtHoehe_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtHoehe.Enter
         txtHoehe.SelectAll()
     End Sub
 
-    Private Sub txtHoehe_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub txtHoehe_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles txtHoehe.MouseDown
         txtHoehe.SelectAll()
     End Sub
 
-    Private Sub txtLaenge_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub txtLaenge_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles txtLaenge.MouseDown
         txtLaenge.SelectAll()
     End Sub
 
-    Private Sub txtText_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub txtText_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles txtText.MouseDown
         txtText.SelectAll()
     End Sub
 
-    Private Sub txtWinkel_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtWinkel_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtWinkel.KeyPress
         e.Handled = True
         If e.KeyChar = Chr(8) Or IsNumeric(e.KeyChar) = True Then
             e.Handled = False
         End If
     End Sub
 
-    Private Sub txtWinkel_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub txtWinkel_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles txtWinkel.MouseDown
         txtWinkel.SelectAll()
     End Sub
 
-    Private Sub txtWinkel_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtWinkel_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtWinkel.LostFocus
         ' An empty box counts as 0. Any angle above 90 falls back to 45 and rotate mode is
         ' switched on again, so both rotation angles stay between 0 and 90.
         If txtWinkel.Text = "" Then txtWinkel.Text = 0
@@ -560,7 +560,7 @@ WeiterMitFelder:
         End If
     End Sub
 
-    Private Sub btnTextanlegen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnTextanlegen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTextanlegen.Click
         'Funktionen aus- bzw. anschalten
         Einstellungen_zurueckstellen()
         pnlRaum.Left = pnlTisch.Left
@@ -575,7 +575,7 @@ WeiterMitFelder:
         txtText.Focus()
     End Sub
 
-    Private Sub btnTextverschieben_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnTextverschieben_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTextverschieben.Click
         'Funktionen aus- bzw. anschalten
         Einstellungen_zurueckstellen()
         Zusatzelemente_disablen()
@@ -592,7 +592,7 @@ WeiterMitFelder:
         Raum_Loeschen = False
     End Sub
 
-    Private Sub btnTextloeschen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnTextloeschen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTextloeschen.Click
         'Funktionen aus- bzw. anschalten
         Einstellungen_zurueckstellen(True)
         Zusatzelemente_disablen()
@@ -602,7 +602,7 @@ WeiterMitFelder:
         Groupbox2_bearbeiten(True)
     End Sub
 
-    Private Sub btnBitmapanlegen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnBitmapanlegen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBitmapanlegen.Click
         Try
             Dim strResult As String
             Dim BMPZaehler As Integer = 1
@@ -716,7 +716,7 @@ WeiterMitFelder:
         End Try
     End Sub
 
-    Private Sub btnBitmapverschieben_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnBitmapverschieben_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBitmapverschieben.Click
         'Funktionen aus- bzw. anschalten
         Einstellungen_zurueckstellen()
         pbVerschieben = True
@@ -730,7 +730,7 @@ WeiterMitFelder:
         Raum_Loeschen = False
     End Sub
 
-    Private Sub btnBitmaploeschen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnBitmaploeschen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBitmaploeschen.Click
         'Funktionen aus- bzw. anschalten
         Einstellungen_zurueckstellen()
         pbLoeschen = True

@@ -7,7 +7,7 @@ Partial Public Class frmTischplanPVSW
     ' man die Tischbuttons neu einlesen muss 
 
     Private Sub btnBitmapveraendern_Click(ByVal sender As System.Object, _
-                                          ByVal e As System.EventArgs)
+                                          ByVal e As System.EventArgs) Handles btnBitmapveraendern.Click
         ' Picture change mode starts from a table and minimum button size of 50.
         clsMaximieren.Tischlaenge = 50
         clsMaximieren.Tischhoehe = 50
@@ -25,14 +25,14 @@ Partial Public Class frmTischplanPVSW
     End Sub
 
     Private Sub btnChip_Click(ByVal sender As System.Object, _
-                              ByVal e As System.EventArgs)
+                              ByVal e As System.EventArgs) Handles btnChip.Click
 
         TischRetour()
 
     End Sub
 
     Private Sub btnZimmer_Click(ByVal sender As System.Object, _
-                                ByVal e As System.EventArgs)
+                                ByVal e As System.EventArgs) Handles btnZimmer.Click
 
         btnAufheben.ForeColor = Color.Aqua
         Zuordnungsbuttons_zurueckstellen()
@@ -58,7 +58,7 @@ Partial Public Class frmTischplanPVSW
 
 
     Private Sub btnFunktionen_Click(ByVal sender As System.Object, _
-                                    ByVal e As System.EventArgs)
+                                    ByVal e As System.EventArgs) Handles btnFunktionen.Click
 
         btnAufheben.ForeColor = Color.Aqua
         Tischnummer_ermitteln()
@@ -92,7 +92,7 @@ Partial Public Class frmTischplanPVSW
 
 
     Private Sub btnKartei_Click(ByVal sender As System.Object, _
-                                ByVal e As System.EventArgs)
+                                ByVal e As System.EventArgs) Handles btnKartei.Click
 
         btnAufheben.ForeColor = Color.Aqua
         Zuordnungsbuttons_zurueckstellen()
@@ -120,7 +120,7 @@ Partial Public Class frmTischplanPVSW
     End Sub
 
     Private Sub btnRAUMbenennen_Click(ByVal sender As System.Object, _
-                                      ByVal e As System.EventArgs)
+                                      ByVal e As System.EventArgs) Handles btnRAUMbenennen.Click
 
         Dim btn As Windows.Forms.Control
 
@@ -163,7 +163,7 @@ Partial Public Class frmTischplanPVSW
     End Sub
 
     Private Sub btnTE0_Click(ByVal sender As System.Object, _
-                             ByVal e As System.EventArgs)
+                             ByVal e As System.EventArgs) Handles btnTE0.Click
 
         Ziffern_eingeben(0)
 
@@ -171,7 +171,7 @@ Partial Public Class frmTischplanPVSW
 
 
     Private Sub btnTEKomma_Click(ByVal sender As System.Object, _
-                                 ByVal e As System.EventArgs)
+                                 ByVal e As System.EventArgs) Handles btnTEKomma.Click
 
         ' The decimal key must insert the same separator that the zero text and the checks in
         ' btnTEok use.
@@ -186,7 +186,7 @@ Partial Public Class frmTischplanPVSW
 
 
     Private Sub btnTE1_Click(ByVal sender As System.Object, _
-                             ByVal e As System.EventArgs)
+                             ByVal e As System.EventArgs) Handles btnTE1.Click
 
         Ziffern_eingeben(1)
 
@@ -194,7 +194,7 @@ Partial Public Class frmTischplanPVSW
 
 
     Private Sub btnTE2_Click(ByVal sender As System.Object, _
-                             ByVal e As System.EventArgs)
+                             ByVal e As System.EventArgs) Handles btnTE2.Click
 
         Ziffern_eingeben(2)
 
@@ -202,7 +202,7 @@ Partial Public Class frmTischplanPVSW
 
 
     Private Sub btnTE3_Click(ByVal sender As System.Object, _
-                             ByVal e As System.EventArgs)
+                             ByVal e As System.EventArgs) Handles btnTE3.Click
 
         Ziffern_eingeben(3)
 
@@ -210,7 +210,7 @@ Partial Public Class frmTischplanPVSW
 
 
     Private Sub btnTE4_Click(ByVal sender As System.Object, _
-                             ByVal e As System.EventArgs)
+                             ByVal e As System.EventArgs) Handles btnTE4.Click
 
         Ziffern_eingeben(4)
 
@@ -218,7 +218,7 @@ Partial Public Class frmTischplanPVSW
 
 
     Private Sub btnTE5_Click(ByVal sender As System.Object, _
-                             ByVal e As System.EventArgs)
+                             ByVal e As System.EventArgs) Handles btnTE5.Click
 
         Ziffern_eingeben(5)
 
@@ -226,7 +226,7 @@ Partial Public Class frmTischplanPVSW
 
 
     Private Sub btnTE6_Click(ByVal sender As System.Object, _
-                             ByVal e As System.EventArgs)
+                             ByVal e As System.EventArgs) Handles btnTE6.Click
 
         Ziffern_eingeben(6)
 
@@ -242,7 +242,7 @@ Partial Public Class frmTischplanPVSW
 
 
     Private Sub btnTE8_Click(ByVal sender As System.Object, _
-                             ByVal e As System.EventArgs)
+                             ByVal e As System.EventArgs) Handles btnTE8.Click
 
         Ziffern_eingeben(8)
 
@@ -250,7 +250,7 @@ Partial Public Class frmTischplanPVSW
 
 
     Private Sub btnTE9_Click(ByVal sender As System.Object, _
-                             ByVal e As System.EventArgs)
+                             ByVal e As System.EventArgs) Handles btnTE9.Click
 
         Ziffern_eingeben(9)
 
@@ -258,7 +258,7 @@ Partial Public Class frmTischplanPVSW
 
 
     Private Sub btnTEloeschen_Click(ByVal sender As System.Object, _
-                                    ByVal e As System.EventArgs)
+                                    ByVal e As System.EventArgs) Handles btnTEloeschen.Click
 
         ' Clearing resets the decimal-entry state and enables the decimal key again. The text
         ' returns to the culture's zero, which btnTEok treats as no entry.
@@ -462,7 +462,7 @@ Partial Public Class frmTischplanPVSW
     End Sub
 
     Private Sub btnPseudotische_Click(ByVal sender As System.Object, _
-                                      ByVal e As System.EventArgs)
+                                      ByVal e As System.EventArgs) Handles btnPseudotische.Click
         Zuordnungsbuttons_zurueckstellen()
         ' The extra-table list toggles. Opening it hides the number pad, and any selection is
         ' cleared so the first click counts.

@@ -668,7 +668,7 @@ Partial Public Class frmTischplanPVSW
 
     End Sub
 
-    Private Sub btnInfo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnInfo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnInfo.Click
 
         ' Toggles Stammgast_info. OrangeRed marks it on and SteelBlue marks it off.
         If Stammgast_info = False Then

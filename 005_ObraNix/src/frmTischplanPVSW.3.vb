@@ -198,6 +198,7 @@ Partial Public Class frmTischplanPVSW
                 ZimmerzuordnungDT = New DataTable
             Case 16
                 eingecheckteZimmerDT = telvevexAccess.GetTischplanKazi(RaumNummer, True)            'Kazitabelle
+                sqlConnTP.CreateDataSet(connButtonTP, ZimmerzuordnungDA, ZimmerzuordnungDS, ZimmerzuordnungDT, "SELECT * FROM katpsqlzizu", "katpsqlzizu", Datenbank_nichtgefunden)
             Case 17 'für Querverkehr, Gruppenbemerkungstransfer
 
                 'Begrenzung des Datasets auf die gewünschten Tische abhängig von Raum selber...

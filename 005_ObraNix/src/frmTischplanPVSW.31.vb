@@ -235,7 +235,7 @@ Partial Public Class frmTischplanPVSW
 #End Region
 
 #Region "Schliessen"
-    Private Sub frmTischplan_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs)
+    Private Sub frmTischplan_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
         ' If buttons are still being moved with the operator lock on, btnAufheben_Click runs first
         ' to end the move before the form goes.
         If (buttonVerschieben = True) And Buttons_verschieben And (mitKellnerschloss = True) Then
@@ -494,7 +494,7 @@ Partial Public Class frmTischplanPVSW
 
 #Region "Timer: Clock + Reservierungen checken"
 
-    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         Dim isToRefreshResInt As Boolean = False
         Dim actdateRes As DateTime
         lblUhrz.Text = DateTime.Now.ToShortTimeString()
@@ -520,7 +520,7 @@ Partial Public Class frmTischplanPVSW
 #End Region
 
 #Region "frmTischplan_Shown-Event"
-    Private Sub frmTischplan_Shown(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub frmTischplan_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
         If isTischvorgabe = True Then
             txtTischeingabe.Text = strTischvorgabe
             txtTischeingabe.Focus()
@@ -536,7 +536,7 @@ Partial Public Class frmTischplanPVSW
     End Sub
 
 
-    Private Sub pnlTisch_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub pnlTisch_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles pnlTisch.Paint
 
     End Sub
 
@@ -621,7 +621,7 @@ Partial Public Class frmTischplanPVSW
     Private Sub ListBox1_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
     End Sub
 
-    Private Sub ListViewBons_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub ListViewBons_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ListViewBons.MouseClick
         ' "H" shows the tall list at the top of the form and queries with 30. "N" shows the
         ' 48-pixel strip at bonsPoint and queries with 0. The header text names what the next
         ' click switches to.
@@ -647,7 +647,7 @@ Partial Public Class frmTischplanPVSW
     ''' This is the same toggle as ListViewBons_MouseClick, so clicking the header and clicking the
     ''' rows behave alike. Keep both in step.
     ''' </summary>
-    Private Sub ListViewBons_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs)
+    Private Sub ListViewBons_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles ListViewBons.ColumnClick
         If ListViewBons.Tag.ToString = "H" Then
             ListViewBons.Height = 48
             pnListView.Height = 48
@@ -666,7 +666,7 @@ Partial Public Class frmTischplanPVSW
 
     End Sub
 
-    Private Sub btnRInfo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnRInfo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRInfo.Click
         ' The red colour is the on state, and the toggle is read from BackColor. Setting this
         ' colour elsewhere flips the meaning of the next click.
         If btnRInfo.BackColor = Color.Red Then
@@ -678,13 +678,13 @@ Partial Public Class frmTischplanPVSW
         End If
     End Sub
 
-    Private Sub dtpRes_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub dtpRes_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dtpRes.ValueChanged
         If dtpRes.Value <> DateTime.Now Then
             Buttons_refresh(False, New Panel)
         End If
     End Sub
 
-    Private Sub btnSofortRes_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnSofortRes_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSofortRes.Click
         ' As with btnRInfo, red means on. Switching off hides the picker and resets it to the
         ' current time.
         If btnSofortRes.BackColor = Color.Red Then
@@ -716,7 +716,7 @@ Partial Public Class frmTischplanPVSW
         Me.BringToFront()
     End Sub
 
-    Private Sub btnReservierung_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnReservierung_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnReservierung.Click
         Try
             Dim commandLIne As String = "0", reserierungExe As Process
             reserierungExe = New Process
@@ -740,7 +740,7 @@ Partial Public Class frmTischplanPVSW
 
     End Sub
 
-    Private Sub btnOrdercard_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnOrdercard_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOrdercard.Click
         If isOrdercardButton = True Then
             If OrdercardForm IsNot Nothing Then
                 ' ReserierungLoaded is raised before the modal card dialog, and ReserierungClosed
@@ -772,18 +772,18 @@ Partial Public Class frmTischplanPVSW
         End If
     End Sub
 
-    Private Sub dtpRes_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub dtpRes_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles dtpRes.MouseUp
         ' Alt+Down opens the calendar drop-down as soon as the picker is released.
         SendKeys.Send("%{DOWN}")
     End Sub
 
-    Private Sub BackgroundWorker1_RunWorkerCompleted(ByVal sender As System.Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
+    Private Sub BackgroundWorker1_RunWorkerCompleted(ByVal sender As System.Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
         Dim pDt As DataTable = Nothing
         pDt = e.Result
         ShowLastBonsOnListbox(bonDatum, bediener_bons, pDt)
     End Sub
 
-    Private Sub BackgroundWorker1_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
+    Private Sub BackgroundWorker1_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
         ' If Tag is neither value, Result stays Nothing, and ShowLastBonsOnListbox then runs its
         ' own query based on Tag.
         If ListViewBons.Tag.ToString = "H" Then

@@ -307,14 +307,14 @@ Partial Public Class frmTischplanPVSW
     ''' Public Hashtable, so code outside this form can add or remove entries. The same
     ''' Nothing-on-missing-key and duplicate-key rules apply.
     ''' </summary>
-    Public hashButtons As Hashtable
+    Public hashButtons As New Hashtable
     Private bonsPoint As Point
     Private bonDatum As String
     ''' <summary>
     ''' Icon holds an unmanaged handle that is released by Dispose.
     ''' </summary>
     Private icoList As List(Of Icon)
-    Private hashIcos As Hashtable
+    Private hashIcos As New Hashtable
 
     Private OrdercardForm As frmOrdercard
 
@@ -322,7 +322,7 @@ Partial Public Class frmTischplanPVSW
     ''' <summary>
     ''' Same Hashtable rules: a missing key reads as Nothing, and Add throws on a duplicate key.
     ''' </summary>
-    Private hashErlaubteRaueme As Hashtable
+    Private hashErlaubteRaueme As New Hashtable
 
     Private NeuerRunderButton As OvalButton
     Private MoveMouseDown As Boolean
