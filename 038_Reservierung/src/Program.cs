@@ -1,16 +1,15 @@
 using System;
-using System.Data;
-using System.IO;
+using System.Drawing;
 using System.Windows.Forms;
+using DorraVo;
 
 namespace Reservierung
 {
     static class Program
     {
         /// <summary>
-        /// Start als Reservierung.exe (aus dem Tischplan mit "0" bzw. "1" für Zimmer). Die Hauptmaske der
-        /// Reservierung (frmMain) gibt es im Repository nicht; bis dahin zeigt der Start die Reservierungen
-        /// des Tages aus der Datenbank der PARAM.INI im Arbeitsverzeichnis.
+        /// Start als Reservierung.exe (aus dem Tischplan mit "0" bzw. "1 " für Zimmer): öffnet die Datenbank
+        /// der PARAM.INI im Arbeitsverzeichnis über den clsSqlHandler des Back office und zeigt frmMain.
         /// </summary>
         [STAThread]
         static void Main(string[] args)
@@ -18,21 +17,16 @@ namespace Reservierung
             Application.EnableVisualStyles();
             Application.SetCompatibleTextRenderingDefault(false);
 
-            TiReservationHandler.frmResInfo frmResInfo = new TiReservationHandler.frmResInfo(0, DateTime.Today);
-            try
+            clsSqlHandler sqlHandler = new clsSqlHandler("001", 1);
+            if (sqlHandler.ErrorNumber == 0)
+                sqlHandler.OpenDatabase(1);
+            if (sqlHandler.ErrorNumber != 0)
             {
-                readParam.clsReadParam param = new readParam.clsReadParam(Path.Combine(Directory.GetCurrentDirectory(), "PARAM.INI"));
-                ReservationHandler resHandler = new ReservationHandler(param.ServerName, param.DatabaseName);
-                foreach (DataRow dr in resHandler.GetExistingReservations(DateTime.Today, true).Rows)
-                    frmResInfo.SetText("Tisch " + dr["Tisch"] + ": " + dr["Status"] + " Beginn: " + Convert.ToDateTime(dr["Beginn"]).ToShortTimeString() +
-                        " Ende: " + Convert.ToDateTime(dr["Ende"]).ToShortTimeString() + " Gast:" + dr["Vorname"] + " " + dr["Name"]);
-            }
-            catch (Exception ex)
-            {
-                MessageBox.Show("Fehler beim Aufruf der Reservierung!\n" + ex.Message);
+                MessageBox.Show("Fehler beim Aufruf der Reservierung! (Datenbank, Fehler " + sqlHandler.ErrorNumber + ")");
                 return;
             }
-            Application.Run(frmResInfo);
+            Application.Run(new frmMain(false, sqlHandler.con, sqlHandler, Point.Empty, Size.Empty, 0, args.Length > 0 && args[0].Trim() == "1", null));
+            sqlHandler.CloseDB_Connection();
         }
     }
 }

@@ -1,7 +1,6 @@
 using System;
 using System.Collections.Generic;
 using System.Data;
-using System.Windows.Forms;
 using Pervasive.Data.SqlClient;
 
 namespace Reservierung
@@ -77,10 +76,5 @@ namespace Reservierung
         {
             return Environment.NewLine + ToString();
         }
-    }
-
-    /// <summary>Hauptmaske der Reservierung (der Tischplan hält nur einen Verweis darauf).</summary>
-    public partial class frmMain : Form
-    {
     }
 }

@@ -208,14 +208,15 @@ namespace Infragistics.Win.UltraWinGrid
         }
 
         /// <summary>Baut die Bänder aus der Datenquelle: Band 0 für die Liste, eins je DataRelation.
-        /// Bleiben die Spalten gleich (neu gefüllte Tabelle), bleiben Layout, Filter und Sortierung.</summary>
+        /// Bleiben Tabelle und Spalten gleich (neu gefüllte Tabelle), bleiben Layout, Filter und Sortierung; eine
+        /// andere Tabelle mit denselben Spalten bekommt neue Spalten (sie lesen die Felder ihrer eigenen Tabelle).</summary>
         private void BaenderAufbauen()
         {
             PropertyDescriptorCollection pds = EigenschaftenDerListe(_liste);
             DataView dv = _liste as DataView;
             DataTable tabelle = dv != null ? dv.Table : null;
             UltraGridBand alt = Band0;
-            if (alt != null && GleicheSpalten(alt, pds)) return;
+            if (alt != null && alt.Tabelle == tabelle && GleicheSpalten(alt, pds)) return;
             _layout.Bands.Leeren();
             _sortSpalte = null;
             _sortRichtung = SortIndicator.None;
@@ -782,6 +783,8 @@ namespace Infragistics.Win.UltraWinGrid
         private void AktiveZeileGewechselt(object sender, EventArgs e)
         {
             UltraGridRow row = _filterAktiv ? null : ActiveRow;
+            // Ohne aktive Zeile wird die nächste wieder aktiviert, auch wenn es dieselbe ist
+            if (row == null) _zuletztAktiv = null;
             if (row == null || row == _zuletztAktiv) return;
             _zuletztAktiv = row;
             _afterRowActivate?.Invoke(this, EventArgs.Empty);
