@@ -27,14 +27,14 @@ namespace BtrvPsqlClasses
         {
             try
             {
-                tblkafasql tbl = new tblkafasql(_sqlhandler.DataPath, true);
+                BtrieveFile3 tbl = new BtrieveFile3(_sqlhandler.DataPath, true);
                 // The open mode is passed as a raw cast of -64 rather than a named OpenModes
                 // member, so the cast must stay if the enum defines no matching name.
-                tbl.btrOpen((VeltaTo.tblkafasql.OpenModes)(-64));
+                tbl.btrOpen((VeltaTo.BtrieveFile3.OpenModes)(-64));
                 short retCode;
                 // Only the first record by key 0 is read. An empty table, or any nonzero status,
                 // yields an empty string instead of an exception.
-                retCode = tbl.btrGetFirst(tblkafasql.KeyName.idx00_key0);
+                retCode = tbl.btrGetFirst(BtrieveFile3.KeyName.key0);
                 if (retCode == 0)
                 {
                     return tbl.fldfadatum.ToString();
@@ -52,21 +52,21 @@ namespace BtrvPsqlClasses
 
         public static void GetTblkaar()
         {
-            VeltaTo.tblkaarsql tbl = new tblkaarsql(_sqlhandler.DataPath, true);
+            VeltaTo.ArticleTable tbl = new ArticleTable(_sqlhandler.DataPath, true);
             DateTime t1 = DateTime.Now;
             try
             {
-                tbl.btrOpen((VeltaTo.tblkaarsql.OpenModes)(-64));
+                tbl.btrOpen((VeltaTo.ArticleTable.OpenModes)(-64));
                 // The read starts at the first key at or above article number 3.
                 tbl.Keys.idx00_key0.sgm00_arnr = 3; 
                 short retCode;
                 // btrGetGreaterThanOrEqual positions on the first match, but the loop calls
                 // btrGetNext before reading the fields. The positioned record is therefore
                 // skipped, and the final pass reads the fields after a failed read.
-                retCode = tbl.btrGetGreaterThanOrEqual(tblkaarsql.KeyName.idx00_key0);
+                retCode = tbl.btrGetGreaterThanOrEqual(ArticleTable.KeyName.key0);
                 while (retCode == 0)
                 {
-                    retCode = tbl.btrGetNext(tblkaarsql.KeyName.idx00_key0);
+                    retCode = tbl.btrGetNext(ArticleTable.KeyName.key0);
                     string arnr = tbl.fldarnr.ToString();
                     string arbez = tbl.fldarbez;
                     string arpreis0erl = tbl.fldarpreis0erl.ToString();

@@ -27,5 +27,13 @@ namespace BtrvPsqlClasses
             else return defaultValue;
         }
 
+        /// <summary>
+        /// Wie GetDouble(value, 0): ein Wert, der sich nicht lesen lässt, gibt 0.
+        /// </summary>
+        static public double GetDouble(string value)
+        {
+            return GetDouble(value, 0d);
+        }
+
     }
 }

@@ -1,7 +1,5 @@
 using System;
 using BtLib;
-using BtrvPsqlCommands;
-using kabtlib;
 
 namespace BtrvPsqlClasses
 {

@@ -2,9 +2,7 @@ using System;
 using System.Collections;
 using BtLib;
 using VeltaTo;
-using kalibSql;
 using System.Data.SqlClient;
-using kalib;
 
 namespace BtrvPsqlClasses {
   /// <summary>

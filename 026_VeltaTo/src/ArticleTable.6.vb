@@ -584,12 +584,6 @@ Partial Public Class ArticleTable
 #End Region
 #Region "Fields Property"
 
-        ''' <summary>
-        ''' Declared to meet INotifyPropertyChanged. Bound views refresh only when this event is
-        ''' raised with the changed property's name, so a setter that does not raise it leaves the
-        ''' view showing the old value.
-        ''' </summary>
-        Public Event PropertyChanged As System.ComponentModel.PropertyChangedEventHandler Implements System.ComponentModel.INotifyPropertyChanged.PropertyChanged
 #End Region
     End Class
 #End Region

@@ -756,13 +756,5 @@ Partial Public Class BtrieveFile3
         ''' </summary>
         Private fldfiller1_priv As String
 
-        ''' <summary>
-        ''' Bound views subscribe to this event. A setter that changes a backing field without
-        ''' raising it, with the matching property name, leaves those views showing the old
-        ''' value. The event has no handlers until something subscribes, and RaiseEvent does
-        ''' nothing in that case.
-        ''' </summary>
-        Public Event PropertyChanged As ComponentModel.PropertyChangedEventHandler Implements ComponentModel.INotifyPropertyChanged.PropertyChanged
-
     End Class
 End Class
