@@ -45,7 +45,6 @@ namespace BtLib
                 throw new Exception(12, "Datei nicht gefunden: " + _tabelle);
             }
             _indizes = PsqlIndex.Lesen(_ddf.Verbindung, "main", _tabelle);
-            Primaerschluessel();
             _offen = true;
             return 0;
         }
@@ -300,16 +299,6 @@ namespace BtLib
             string[] p = new string[k.Count];
             for (int i = 0; i < p.Length; i++) p[i] = "?";
             return "(" + Liste(k) + ") " + op + " (" + string.Join(", ", p) + ")";
-        }
-
-        /// <summary>Ein PRIMARY KEY ist in Btrieve ein Schlüssel; ein ganzzahliger hat in SQLite keinen eigenen
-        /// Index (er ist die rowid) und wird hier als erster Schlüssel nachgetragen.</summary>
-        void Primaerschluessel()
-        {
-            if (_indizes.Exists(x => x.Sql == null)) return;
-            PsqlIndex pk = new PsqlIndex { Name = _tabelle + ".pk", Eindeutig = true };
-            foreach (PsqlSpalte s in _spalten) if (s.Pk > 0) pk.Spalten.Add(s.Name);
-            if (pk.Spalten.Count > 0) _indizes.Insert(0, pk);
         }
     }
 }
