@@ -1,0 +1,129 @@
+using System;
+using System.IO;
+using System.Linq;
+using BtrvPsqlClasses;
+using DorraVo;
+using Pervasive.Data.SqlClient;
+using Xunit;
+
+namespace BackEnd.Tests.BtrvPsqlClasses
+{
+    // Die Leser von BtrvPsqlClass (007) über dem clsSqlHandler des Back office: jede Prüfung auf
+    // einer frischen Datenbank, die clsSqlHandler.OpenDatabase anlegt wie StartProgramm/ (ein neuer
+    // Ordner im aktuellen Verzeichnis mit PARAM.INI, das ihn relativ nennt). Die Werte schreibt der
+    // Test wie die Masken des Back office: per SQL über dessen Verbindung.
+    public class BtrvPsqlClassTests : IDisposable
+    {
+        private readonly string sDatenbank = "BP" + Guid.NewGuid().ToString("N").Substring(0, 10).ToUpperInvariant();
+        private readonly string sOrdner;
+        private readonly clsSqlHandler sqlHandler;
+
+        public BtrvPsqlClassTests()
+        {
+            sOrdner = Path.Combine(Directory.GetCurrentDirectory(), sDatenbank);
+            Directory.CreateDirectory(Path.Combine(sOrdner, "DATA"));
+            Directory.CreateDirectory(Path.Combine("c:", "mfserver"));   // Kopie des Logbuchs (kalog)
+            File.WriteAllText(Path.Combine(sOrdner, "PARAM.INI"),
+                "[SYSTEM]\r\nPRSTART=.\\" + sDatenbank + "\\\r\n" +
+                "[SQL]\r\nSQLSERVER=localhost\r\nSQLDATENBANK=" + sDatenbank + ";.\\" + sDatenbank + "\\DATA\r\n");
+            sqlHandler = new clsSqlHandler("001", 1, sOrdner);
+            sqlHandler.OpenDatabase(1);
+            Assert.Equal(0, sqlHandler.ErrorNumber);
+            BtrvPsqlClass.Initialize(sqlHandler);
+        }
+
+        public void Dispose()
+        {
+            sqlHandler.CloseDB_Connection();
+            try { Directory.Delete(sOrdner, true); } catch (IOException) { } catch (UnauthorizedAccessException) { }
+        }
+
+        private void Schreiben(string tabelle, string spalten, params object[] werte)
+        {
+            PsqlCommand cmd = new PsqlCommand("INSERT INTO " + tabelle + " (" + spalten + ") VALUES (" +
+                string.Join(", ", Enumerable.Repeat("?", werte.Length)) + ")", sqlHandler.con);
+            foreach (object wert in werte)
+                cmd.Parameters.Add(new PsqlParameter("p", wert));
+            cmd.ExecuteNonQuery();
+        }
+
+        [Fact]
+        public void Firma_Arbeitsplatz_und_Waehrungen_aus_dem_Back_office()
+        {
+            Schreiben("kafasql", "fakey, faname, fadatum", "FA", "Gasthof Linde", 260105);
+            Schreiben("kafapsql", "fapwsnr, fapbez", 1, "Schank");
+            Schreiben("kafapsql", "fapwsnr, fapbez", 2, "Terrasse");
+            Schreiben("kafawaesql", "fawaekey, fawaekurz1, fawaebez1, fawaegeldkurs1, fawaekurz2, fawaegeldkurs2", "FAWAE", "EUR", "Euro", 1m, "CHF", 0.95m);
+
+            Assert.Equal("Gasthof Linde", BtrvPsqlClass.GetKafa().faname);
+            Assert.Equal("Terrasse", BtrvPsqlClass.GetKafaP(2).fapbez);
+            clskafawaesql waehrungen = BtrvPsqlClass.GetKafaWae();
+            Assert.Equal("Euro", waehrungen.fawaebez1);
+            Assert.Equal(1d, waehrungen.fawaegeldkurs1);
+            Assert.Equal("CHF", waehrungen.fawaekurz2);
+            Assert.Equal(0.95d, waehrungen.fawaegeldkurs2);
+        }
+
+        [Fact]
+        public void Ohne_Zeile_geben_die_Leser_null()
+        {
+            Assert.Null(BtrvPsqlClass.GetKafa());
+            Assert.Null(BtrvPsqlClass.GetKafaP(1));
+            Assert.Null(BtrvPsqlClass.GetKafaWae());
+            Assert.Null(BtrvPsqlClass.GetKafanr());
+            Assert.Null(BtrvPsqlClass.GetKafalw());
+            Assert.Null(BtrvPsqlClass.GetKafaSt());
+            Assert.Null(BtrvPsqlClass.GetKafaX(1));
+            Assert.Null(BtrvPsqlClass.GetKafaPx(1, 1));
+            Assert.Null(BtrvPsqlClass.GetKafaPbs(1, 1, 1));
+            Assert.Null(BtrvPsqlClass.GetKafaPcom(1, 1));
+            Assert.Null(BtrvPsqlClass.GetKafaPpr(1, 1));
+        }
+
+        [Fact]
+        public void Feste_Schluessel_lesen_nur_ihre_Zeile()
+        {
+            Schreiben("kafasql", "fakey, faname", "FB", "Filiale");
+            Schreiben("kafanrsql", "fanrkey", "FANR");
+            Schreiben("kafalwsql", "falwkey", "FALW");
+            Schreiben("kafastsql", "fastkey", "FAST");
+
+            Assert.Null(BtrvPsqlClass.GetKafa());
+            Assert.Equal("FANR", BtrvPsqlClass.GetKafanr().fanrkey);
+            Assert.Equal("FALW", BtrvPsqlClass.GetKafalw().falwkey);
+            Assert.Equal("FAST", BtrvPsqlClass.GetKafaSt().fastkey);
+        }
+
+        [Fact]
+        public void Zusammengesetzte_Schluessel_brauchen_jeden_Teil()
+        {
+            // je Tabelle die Zeile (Arbeitsplatz 1, Zeile 2) und daneben (2, 1)
+            Schreiben("kafaxsql", "faxzeilennr", 2);
+            foreach (int[] k in new[] { new[] { 1, 2 }, new[] { 2, 1 } })
+            {
+                Schreiben("kafapxsql", "fapxwsnr, fapxzeilennr", k[0], k[1]);
+                Schreiben("kafapbssql", "fapbswsnr, fapbsnr, fapbszeilennr", k[0], 3, k[1]);
+                Schreiben("kafapcomsql", "fapcomwsnr, fapcomzeilennr", k[0], k[1]);
+                Schreiben("kafapprsql", "fapprwsnr, fapprzeilennr", k[0], k[1]);
+            }
+
+            Assert.Equal(2, BtrvPsqlClass.GetKafaX(2).faxzeilennr);
+            Assert.Equal(2, BtrvPsqlClass.GetKafaPx(1, 2).fapxzeilennr);
+            Assert.Equal(2, BtrvPsqlClass.GetKafaPbs(1, 3, 2).fapbszeilennr);
+            Assert.Equal(2, BtrvPsqlClass.GetKafaPcom(1, 2).fapcomzeilennr);
+            Assert.Equal(2, BtrvPsqlClass.GetKafaPpr(1, 2).fapprzeilennr);
+            Assert.Null(BtrvPsqlClass.GetKafaPx(2, 2));
+            Assert.Null(BtrvPsqlClass.GetKafaPbs(1, 4, 2));
+            Assert.Null(BtrvPsqlClass.GetKafaPcom(2, 2));
+            Assert.Null(BtrvPsqlClass.GetKafaPpr(2, 2));
+        }
+
+        [Fact]
+        public void VeltaTo_Tabellen_ohne_Btrieve_Datei()
+        {
+            // Die Engine hinter lybtrcom kennt keine Datei: Öffnen gibt 12, Lesen 3.
+            Assert.Equal(string.Empty, BtrvPsqlClass.GetTblKafa());
+            BtrvPsqlClass.GetTblkaar();
+        }
+    }
+}
