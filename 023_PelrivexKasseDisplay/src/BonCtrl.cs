@@ -1,7 +1,7 @@
 using System.Collections.Generic;
 using System;
 using System.Linq.Expressions;
-using Pelrivex.Kasse.Display.pvswds;
+using Reservierung;
 using System.Windows.Forms;
 using System.Drawing;
 using System.Data.SqlTypes;

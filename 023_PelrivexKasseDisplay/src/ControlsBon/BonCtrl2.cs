@@ -10,7 +10,6 @@ using Infragistics.Win;
 using Infragistics.Win.Misc;
 using Pelrivex.Kasse.Display.Classes;
 using Pelrivex.Kasse.Display.Forms;
-using Pelrivex.Kasse.Display.Helfer;
 using Pelrivex.Kasse.Display.Properties;
 
 

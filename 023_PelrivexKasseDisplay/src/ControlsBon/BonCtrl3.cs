@@ -4,6 +4,7 @@ using System.Drawing;
 using System.Windows.Forms;
 
 using Pelrivex.Kasse.Display.Classes;
+using Reservierung;
 using Pelrivex.Kasse.Display.Forms;
 
 namespace Pelrivex.Kasse.Display.ControlsBon
