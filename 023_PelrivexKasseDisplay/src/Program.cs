@@ -92,6 +92,11 @@ namespace Pelrivex.Kasse.Display
               {
                 return true;
               }
+              // Unter Mono heissen die anderen Kopien wie das Mono-Programm; nur ihre Befehlszeile nennt die exe.
+              foreach (Process p in Process.GetProcesses())
+                if (p.Id != Process.GetCurrentProcess().Id && p.ProcessName.StartsWith("mono") && File.Exists("/proc/" + p.Id + "/cmdline")
+                    && File.ReadAllText("/proc/" + p.Id + "/cmdline").Contains(Path.GetFileName(Application.ExecutablePath)))
+                  return true;
               return false;
             }
             catch
