@@ -12,9 +12,9 @@ namespace Pelrivex.Kasse.Display
     {
         public PsqlConnection conn;
 
-        //Spalten von BONDISPLAY und BONDISPLAYARCHIV ohne nummer (IDENTITY), in der Reihenfolge der Tabelle
-        private const string sSpalten = "id, datumvon, datumbis, artikelnr, artikelbez, preis, kellner, kellnername, tisch, bon, status, beilage, beilageid, menge, beilreihe, bonreihe, fertigzeitmin, knz, " +
-            "filenamebeilage, menge2, bon2, todoliste, sortkz, umbukz, tischumbu, tischgruppenbez, vipsortkz, visible, newbon, combibon, zimmernummer, inbearbeitung";
+        //Spalten von BONDISPLAY und BONDISPLAYARCHIV vor und nach nummer (IDENTITY: 0 gibt die nächste Nummer)
+        private const string sSpaltenVorn = "id, datumvon, datumbis, artikelnr, artikelbez, preis, kellner, kellnername, tisch, bon, status, beilage, beilageid, menge, beilreihe, bonreihe, fertigzeitmin, knz";
+        private const string sSpaltenHinten = "filenamebeilage, menge2, bon2, todoliste, sortkz, umbukz, tischumbu, tischgruppenbez, vipsortkz, visible, newbon, combibon, zimmernummer, inbearbeitung";
 
         public InsertUpdateDisplayBonsPvsw()
         {
@@ -28,7 +28,7 @@ namespace Pelrivex.Kasse.Display
         /// <param name="data"></param>
         public void InsertBon(BonDisplayData data)
         {
-            PsqlCommand cmd = new PsqlCommand("INSERT INTO BONDISPLAY (" + sSpalten + ") VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)", Oeffnen());
+            PsqlCommand cmd = new PsqlCommand("INSERT INTO BONDISPLAY (" + sSpaltenVorn + ", nummer, " + sSpaltenHinten + ") VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, 0, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)", Oeffnen());
             cmd.Parameters.Add(":id", PsqlDbType.PsqlVarChar, 50).Value = data.ID;
             cmd.Parameters.Add(":datumvon", PsqlDbType.Timestamp).Value = data.DatumVon;
             cmd.Parameters.Add(":datumbis", PsqlDbType.Timestamp).Value = data.DatumBis;
@@ -133,7 +133,7 @@ namespace Pelrivex.Kasse.Display
         /// </summary>
         public void DeleteBon(BonDisplayData data)
         {
-            PsqlCommand cmd = new PsqlCommand("INSERT INTO BONDISPLAYARCHIV (" + sSpalten + ") SELECT " + sSpalten + " FROM BONDISPLAY WHERE id = ? and knz = ?", Oeffnen());
+            PsqlCommand cmd = new PsqlCommand("INSERT INTO BONDISPLAYARCHIV (" + sSpaltenVorn + ", nummer, " + sSpaltenHinten + ") SELECT " + sSpaltenVorn + ", 0, " + sSpaltenHinten + " FROM BONDISPLAY WHERE id = ? and knz = ?", Oeffnen());
             cmd.Parameters.Add(":id", PsqlDbType.PsqlVarChar, 50).Value = data.ID;
             cmd.Parameters.Add(":knz", PsqlDbType.PsqlChar, 3).Value = Variablen.Kennzeichen;
             cmd.ExecuteNonQuery();

@@ -17,10 +17,10 @@ namespace BackEnd.Tests.KuechenDisplay
     // laufen die Prüfungen nacheinander (eine Klasse).
     public class KuechenDisplayTests : IDisposable
     {
-        // BONDISPLAY / BONDISPLAYARCHIV, Spalten in der Reihenfolge, in der BonDisplayData sie liest
-        private const string sBonSpalten = "(id VARCHAR(50), datumvon DATETIME, datumbis DATETIME, artikelnr CHAR(10), artikelbez VARCHAR(50), preis DOUBLE, " +
-            "kellner CHAR(10), kellnername VARCHAR(50), tisch BIGINT, bon DECIMAL(10,2), status VARCHAR(1), beilage CHAR(1), beilageid VARCHAR(50), menge BIGINT, " +
-            "beilreihe BIGINT, bonreihe BIGINT, fertigzeitmin BIGINT, knz CHAR(3), nummer IDENTITY, filenamebeilage VARCHAR(255), menge2 BIGINT, bon2 BIGINT, " +
+        // BONDISPLAY / BONDISPLAYARCHIV, wie das Back office (010, CreateColumnArrays) sie anlegt
+        private const string sBonSpalten = "(id VARCHAR(50) NOT NULL, datumvon DATETIME, datumbis DATETIME, artikelnr CHAR(10), artikelbez VARCHAR(50), preis DOUBLE, " +
+            "kellner CHAR(10), kellnername VARCHAR(50), tisch BIGINT, bon BIGINT, status VARCHAR(1), beilage CHAR(1), beilageid VARCHAR(50), menge BIGINT, " +
+            "beilreihe BIGINT, bonreihe BIGINT, fertigzeitmin BIGINT, knz CHAR(1), nummer IDENTITY NOT NULL, filenamebeilage VARCHAR(255), menge2 BIGINT, bon2 BIGINT, " +
             "todoliste BIT NOT NULL, sortkz INTEGER, umbukz CHAR(1), tischumbu BIGINT, tischgruppenbez VARCHAR(50), vipsortkz INTEGER, visible BIT NOT NULL, " +
             "newbon BIT NOT NULL, combibon BIT NOT NULL, zimmernummer CHAR(10), inbearbeitung BIT NOT NULL)";
 
