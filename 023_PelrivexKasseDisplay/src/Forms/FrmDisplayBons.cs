@@ -34,7 +34,8 @@ namespace Pelrivex.Kasse.Display.Forms
                 if (!string.IsNullOrEmpty(param.SqlDatenbank))
                     DisplayConnectionPvsw.sDatabase = param.SqlDatenbank;
 
-                //Die Bondateien der Kassen, Error.log und die Meldungen liegen im Arbeitsverzeichnis
+                //Die Bondateien der Kassen, Error.log und die Meldungen liegen im Arbeitsverzeichnis (relativ:
+                //CheckBonFile setzt den ganzen Pfad der Bondatei beim Umbenennen in Großbuchstaben)
                 Variablen.PfadKdisp = ".";
 
                 //Display ist aktiv, solange die Datei offen ist; Program schliesst und löscht sie am Ende
@@ -49,7 +50,8 @@ namespace Pelrivex.Kasse.Display.Forms
             {
                 ClsWriteLog.WriteLogFile(ex.Message, "FrmDisplayBons_Load");
                 MessageBox.Show("Das Display konnte nicht gestartet werden: " + ex.Message);
-                this.Close();
+                //erst nach dem Laden schliessen
+                this.BeginInvoke(new MethodInvoker(this.Close));
             }
         }
 
