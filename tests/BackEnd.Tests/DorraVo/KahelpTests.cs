@@ -1,0 +1,39 @@
+using System;
+using DorraVo;
+using Pervasive.Data.SqlClient;
+using Xunit;
+
+namespace BackEnd.Tests.DorraVo
+{
+    // Die Aufgaben von kahelp.clsKahelp, so wie clsSqlHandler.OpenDatabase es anlegt (help).
+    public class KahelpTests
+    {
+        [Fact]
+        public void Firmendaten_werden_aus_kafasql_gelesen()
+        {
+            using (BackOfficeDatenbank db = new BackOfficeDatenbank())
+            {
+                new PsqlCommand("INSERT INTO kafasql (fakey, faname, fadatum) VALUES ('FA', 'Gasthof Linde', 260105)", db.SqlHandler.con).ExecuteNonQuery();
+
+                Assert.Equal("Gasthof Linde", db.SqlHandler.help.FaName.Trim());
+                Assert.Equal("260105", db.SqlHandler.help.KassendatumYYMMDD);
+                Assert.Equal(new DateTime(2026, 1, 5), db.SqlHandler.help.KassendatumDateTime);
+            }
+        }
+
+        [Fact]
+        public void Tageswechsel_schreibt_das_neue_Kassendatum()
+        {
+            using (BackOfficeDatenbank db = new BackOfficeDatenbank())
+            {
+                new PsqlCommand("INSERT INTO kafasql (fakey, faname, fadatum) VALUES ('FA', 'Gasthof Linde', 260105)", db.SqlHandler.con).ExecuteNonQuery();
+
+                Assert.True(db.SqlHandler.help.Tageswechsel(new DateTime(2026, 1, 6), 0));
+
+                Assert.Equal(260106, Convert.ToInt32(new PsqlCommand("SELECT fadatum FROM kafasql WHERE fakey = 'FA'", db.SqlHandler.con).ExecuteScalar()));
+                Assert.Equal("Gasthof Linde", db.SqlHandler.help.FaName.Trim());
+                Assert.Equal(new DateTime(2026, 1, 6), db.SqlHandler.help.KassendatumDateTime);
+            }
+        }
+    }
+}
