@@ -1,0 +1,209 @@
+using System;
+using System.Collections.Generic;
+using System.Drawing;
+using System.Windows.Forms;
+using BackEnd.Tests.DorraVo;
+using Infragistics.Win.UltraWinEditors;
+using Infragistics.Win.UltraWinGrid;
+using Pervasive.Data.SqlClient;
+using Reservierung;
+using Xunit;
+
+namespace BackEnd.Tests.Reservierung
+{
+    // Die Reservierungsmaske (frmMain) auf einer frischen Back-office-Datenbank: Raum 1 mit den Tischen 1
+    // und 2, Raum 2 mit Tisch 21. Bedient wird sie wie von Hand: Felder füllen, Knöpfe drücken.
+    public class FrmMainTests
+    {
+        private static readonly DateTime dHeute = DateTime.Today;
+
+        private static void Ausfuehren(PsqlConnection con, string sql)
+        {
+            new PsqlCommand(sql, con).ExecuteNonQuery();
+        }
+
+        private static frmMain Oeffnen(BackOfficeDatenbank db, long raum)
+        {
+            frmMain frm = new frmMain(false, db.SqlHandler.con, db.SqlHandler, Point.Empty, Size.Empty, raum, false, null);
+            frm.Show();
+            Application.DoEvents();
+            return frm;
+        }
+
+        private static BackOfficeDatenbank DatenbankMitTischen()
+        {
+            BackOfficeDatenbank db = new BackOfficeDatenbank();
+            Ausfuehren(db.SqlHandler.con, "INSERT INTO katpsqlraum (raumindex, raumnummer, raumbezeichnung, raucher) VALUES (1, 1, 'Restaurant', 0)");
+            Ausfuehren(db.SqlHandler.con, "INSERT INTO katpsqlraum (raumindex, raumnummer, raumbezeichnung, raucher) VALUES (2, 2, 'Terrasse', 1)");
+            Ausfuehren(db.SqlHandler.con, "INSERT INTO katpsqltipl (id, raum, tischnummer, personen) VALUES (1, 1, 1, 2)");
+            Ausfuehren(db.SqlHandler.con, "INSERT INTO katpsqltipl (id, raum, tischnummer, personen) VALUES (2, 1, 2, 4)");
+            Ausfuehren(db.SqlHandler.con, "INSERT INTO katpsqltipl (id, raum, tischnummer, personen) VALUES (3, 2, 21, 4)");
+            return db;
+        }
+
+        private static T Feld<T>(Form frm, string name) where T : Control
+        {
+            return (T)frm.Controls.Find(name, true)[0];
+        }
+
+        private static void Eingeben(Form frm, string name, long tisch, int von, int bis)
+        {
+            Feld<TextBox>(frm, "tbName").Text = name;
+            Feld<TextBox>(frm, "xtbPersonen").Text = "2";
+            Feld<UltraComboEditor>(frm, "ucmbTisch").Value = tisch;
+            Feld<UltraDateTimeEditor>(frm, "udteVon").DateTime = dHeute.AddHours(von);
+            Feld<UltraDateTimeEditor>(frm, "udteBis").DateTime = dHeute.AddHours(bis);
+        }
+
+        // Drückt einen Knopf; ein Meldungsfenster, das er öffnet, wird mit der Antwort geschlossen.
+        // Gibt die Zahl der Meldungsfenster zurück.
+        private static int Druecken(Form frm, string knopf, DialogResult antwort = DialogResult.OK)
+        {
+            HashSet<Form> meldungen = new HashSet<Form>();
+            Timer timer = new Timer();
+            timer.Interval = 100;
+            timer.Tick += (s, e) =>
+            {
+                foreach (Form f in new List<Form>(System.Linq.Enumerable.Cast<Form>(Application.OpenForms)))
+                {
+                    if (f == frm || !f.Modal) continue;
+                    meldungen.Add(f);
+                    f.DialogResult = antwort;
+                }
+            };
+            timer.Start();
+            Feld<Button>(frm, knopf).PerformClick();
+            timer.Dispose();
+            return meldungen.Count;
+        }
+
+        private static List<string> Namen(PsqlConnection con)
+        {
+            List<string> l = new List<string>();
+            using (PsqlDataReader dr = new PsqlCommand("SELECT name FROM karessql ORDER BY timefrom", con).ExecuteReader())
+                while (dr.Read()) l.Add(dr.GetString(0).Trim());
+            return l;
+        }
+
+        private static List<string> Raster(Form frm)
+        {
+            List<string> l = new List<string>();
+            foreach (UltraGridRow row in Feld<UltraGrid>(frm, "ugReservierungen").Rows)
+                l.Add(row.Cells["Tisch"].Value + " " + row.Cells["Name"].Value.ToString().Trim());
+            return l;
+        }
+
+        [Fact]
+        public void Neue_Reservierungen_werden_gespeichert_und_beim_naechsten_Oeffnen_gezeigt()
+        {
+            using (BackOfficeDatenbank db = DatenbankMitTischen())
+            {
+                using (frmMain frm = Oeffnen(db, 1))
+                {
+                    Eingeben(frm, "Muster", 1, 18, 20);
+                    Assert.Equal(0, Druecken(frm, "ubtnSpeichern"));
+                    Eingeben(frm, "Beispiel", 2, 19, 21);
+                    Assert.Equal(0, Druecken(frm, "ubtnSpeichern"));
+                    Assert.Equal(new List<string> { "1 Muster", "2 Beispiel" }, Raster(frm));
+                }
+                Assert.Equal(new List<string> { "Muster", "Beispiel" }, Namen(db.SqlHandler.con));
+                using (frmMain frm = Oeffnen(db, 1))
+                    Assert.Equal(new List<string> { "1 Muster", "2 Beispiel" }, Raster(frm));
+            }
+        }
+
+        [Fact]
+        public void Gewaehlte_Reservierung_wird_geaendert_und_geloescht()
+        {
+            using (BackOfficeDatenbank db = DatenbankMitTischen())
+            using (frmMain frm = Oeffnen(db, 1))
+            {
+                Eingeben(frm, "Muster", 1, 18, 20);
+                Druecken(frm, "ubtnSpeichern");
+                Eingeben(frm, "Beispiel", 2, 19, 21);
+                Druecken(frm, "ubtnSpeichern");
+                UltraGrid raster = Feld<UltraGrid>(frm, "ugReservierungen");
+
+                raster.Rows[1].Activate();
+                Assert.Equal("Beispiel", Feld<TextBox>(frm, "tbName").Text);
+                Feld<TextBox>(frm, "tbName").Text = "Beispiel-Neu";
+                Druecken(frm, "ubtnSpeichern");
+                Assert.Equal(new List<string> { "Muster", "Beispiel-Neu" }, Namen(db.SqlHandler.con));
+
+                raster.Rows[0].Activate();
+                Assert.Equal(1, Druecken(frm, "ubtnLoeschen", DialogResult.No));
+                Assert.Equal(2, Namen(db.SqlHandler.con).Count);
+                Assert.Equal(1, Druecken(frm, "ubtnLoeschen", DialogResult.Yes));
+                Assert.Equal(new List<string> { "Beispiel-Neu" }, Namen(db.SqlHandler.con));
+                Assert.Equal(new List<string> { "2 Beispiel-Neu" }, Raster(frm));
+            }
+        }
+
+        [Fact]
+        public void Ueberschneidung_am_selben_Tisch_wird_abgelehnt()
+        {
+            using (BackOfficeDatenbank db = DatenbankMitTischen())
+            using (frmMain frm = Oeffnen(db, 1))
+            {
+                Eingeben(frm, "Muster", 1, 18, 20);
+                Druecken(frm, "ubtnSpeichern");
+
+                Eingeben(frm, "Beispiel", 1, 19, 21);
+                Assert.Equal(1, Druecken(frm, "ubtnSpeichern"));
+                Assert.Equal(new List<string> { "Muster" }, Namen(db.SqlHandler.con));
+
+                // direkt danach und ein anderer Tisch sind frei
+                Eingeben(frm, "Beispiel", 1, 20, 22);
+                Assert.Equal(0, Druecken(frm, "ubtnSpeichern"));
+                Eingeben(frm, "Dritte", 2, 18, 20);
+                Assert.Equal(0, Druecken(frm, "ubtnSpeichern"));
+
+                // die eigene Zeit überschneidet sich nicht mit sich selbst
+                Feld<UltraGrid>(frm, "ugReservierungen").Rows[0].Activate();
+                Feld<UltraDateTimeEditor>(frm, "udteBis").DateTime = dHeute.AddHours(19);
+                Assert.Equal(0, Druecken(frm, "ubtnSpeichern"));
+                Assert.Equal(3, Namen(db.SqlHandler.con).Count);
+            }
+        }
+
+        [Fact]
+        public void Raster_zeigt_nur_den_gewaehlten_Tag_und_die_Tische_des_Raumes()
+        {
+            using (BackOfficeDatenbank db = DatenbankMitTischen())
+            using (frmMain frm = Oeffnen(db, 2))
+            {
+                Eingeben(frm, "Terrasse", 21, 18, 20);
+                Druecken(frm, "ubtnSpeichern");
+                Feld<UltraDateTimeEditor>(frm, "udteDatum").DateTime = dHeute.AddDays(1);
+                Eingeben(frm, "Morgen", 21, 18, 20);
+                Druecken(frm, "ubtnSpeichern");
+                Assert.Equal(new List<string> { "21 Morgen" }, Raster(frm));
+
+                Feld<UltraDateTimeEditor>(frm, "udteDatum").DateTime = dHeute;
+                Assert.Equal(new List<string> { "21 Terrasse" }, Raster(frm));
+                Feld<UltraComboEditor>(frm, "ucmbRaum").Value = 1L;
+                Assert.Empty(Raster(frm));
+            }
+        }
+
+        [Fact]
+        public void Gast_wird_ueber_die_Kurzbezeichnung_aus_der_Kartei_geholt()
+        {
+            using (BackOfficeDatenbank db = DatenbankMitTischen())
+            using (frmMain frm = Oeffnen(db, 1))
+            {
+                Ausfuehren(db.SqlHandler.con, "INSERT INTO kagasql (gasqlkurz, gasqlnachname, gasqlvorname, gasqltel, gasqlke, gasqltinrka, gasqlkartennr) VALUES ('MUST', 'Muster', 'Anna', '0123', '', 0, '')");
+
+                Feld<TextBox>(frm, "xtbGastKurz").Text = "XY";
+                Assert.Equal(1, Druecken(frm, "ubtnGast"));
+                Assert.Equal(string.Empty, Feld<TextBox>(frm, "tbName").Text);
+
+                Feld<TextBox>(frm, "xtbGastKurz").Text = "MUST";
+                Assert.Equal(0, Druecken(frm, "ubtnGast"));
+                Assert.Equal("Muster", Feld<TextBox>(frm, "tbName").Text);
+                Assert.Equal("Anna", Feld<TextBox>(frm, "tbVorname").Text);
+                Assert.Equal("0123", Feld<TextBox>(frm, "tbTelefon").Text);
+            }
+        }
+    }
+}
