@@ -205,5 +205,27 @@ namespace BackEnd.Tests.Reservierung
                 Assert.Equal("0123", Feld<TextBox>(frm, "tbTelefon").Text);
             }
         }
+
+        [Fact]
+        public void Hotelgast_fuer_den_Tischplan_kommt_aus_karessql()
+        {
+            using (BackOfficeDatenbank db = DatenbankMitTischen())
+            {
+                using (frmMain frm = Oeffnen(db, 1))
+                {
+                    Eingeben(frm, "Muster", 1, 18, 20);
+                    Druecken(frm, "ubtnSpeichern");
+                    Eingeben(frm, "Huber", 2, 18, 20);
+                    Druecken(frm, "ubtnSpeichern");
+                }
+                Ausfuehren(db.SqlHandler.con, "UPDATE karessql SET hotelgast = 1, hotelganr = 'G1' WHERE tablenr = 2");
+
+                ReservationHandler handler = new ReservationHandler("localhost", db.Datenbank);
+                List<ReservationData> tag = handler.GetExistingReservations(dHeute, new List<string>());
+                Assert.False(tag.Find(r => r.Table == 1).Hotelgast);
+                Assert.True(tag.Find(r => r.Table == 2).Hotelgast);
+                handler.CloseDatabaseObjects();
+            }
+        }
     }
 }
