@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.IO;
 using System.Net;
+using System.Reflection;
 using System.Net.Sockets;
 using System.Text;
 using System.Threading;
@@ -32,6 +33,11 @@ namespace BackEnd.Tests.Reports
         {
             Environment.SetEnvironmentVariable("CUPS_SERVER", _cupsServerVorher);
             _listener.Stop();
+            // Mono merkt sich die Drucker des ersten Abrufs für den ganzen Prozess: die der Attrappe vergessen.
+            Type druckdienst = typeof(System.Drawing.Printing.PrinterSettings).Assembly.GetType("System.Drawing.Printing.PrintingServicesUnix");
+            if (druckdienst == null) return;
+            ((System.Collections.Hashtable)druckdienst.GetField("installed_printers", BindingFlags.NonPublic | BindingFlags.Static).GetValue(null)).Clear();
+            druckdienst.GetField("default_printer", BindingFlags.NonPublic | BindingFlags.Static).SetValue(null, string.Empty);
         }
 
         private void Annehmen()
