@@ -131,10 +131,6 @@ namespace KABDSQL
                 ultraGrid1_refresh();
                 ulvAusgabe.Items[0].Activate();
 
-                // Bediener des Codes aus form_show aktivieren
-                foreach (UltraGridRow row in ultraGrid1.Rows)
-                    if (!string.IsNullOrEmpty(sCode) && (row.Cells["Code1"].Value.ToString() == sCode || row.Cells["Code2"].Value.ToString() == sCode)) { row.Activate(); break; }
-
                 // Filter laden
                 try
                 {
@@ -164,6 +160,10 @@ namespace KABDSQL
                     help.SplashScreenClose();
                     help.log.Show_MessageBox_Exception(kalog.clsKalog.enumTabellen.Bediener, ex, MessageBoxButtons.OK);
                 }
+
+                // Bediener des Codes aus form_show aktivieren
+                foreach (UltraGridRow row in ultraGrid1.Rows)
+                    if (!string.IsNullOrEmpty(sCode) && (row.Cells["Code1"].Value.ToString() == sCode || row.Cells["Code2"].Value.ToString() == sCode)) { row.Activate(); break; }
             }
         }
 

@@ -51,8 +51,8 @@ namespace KABDSQL
             // column shifts every later GetXxx index. The CAST to BIT lets the reader return
             // bools, and the CAST to INTEGER lets it return ints. Table areas 1 to 9 come in as
             // von/bis/price-level triples at indexes 82 to 108, and discount tiers 1 to 4 at
-            // indexes 109 to 112. A missing row in kabdtisql or kabdrasql yields NULL, so the
-            // matching GetString call throws and is reported by the general catch below.
+            // indexes 109 to 112. A missing row in kabdtisql or kabdrasql (the save deletes rows
+            // of 0) yields NULL, which is read as an empty field and formatted to 0.
             sSQL = "SELECT RTRIM(kabdsql." + sSpaltennamen[0, 0] + "), RTRIM(" + sSpaltennamen[1, 0] + "), RTRIM(" + sSpaltennamen[2, 0] + "), RTRIM(" + sSpaltennamen[3, 0] + "), RTRIM(" + sSpaltennamen[4, 0] + "), " + sSpaltennamen[5, 0] + ", RTRIM(" + sSpaltennamen[7, 0] + "), CAST(" + sSpaltennamen[8, 0] + " AS BIT), " + sSpaltennamen[9, 0] + ", CAST(" + sSpaltennamen[10, 0] + " AS BIT), CAST(" + sSpaltennamen[11, 0] + " AS BIT), CAST(" + sSpaltennamen[12, 0] + " AS BIT), " + sSpaltennamen[13, 0] + ", " + sSpaltennamen[14, 0] + ", RTRIM(UPPER(" + sSpaltennamen[15, 0] + ")), CAST(" + sSpaltennamen[16, 0] + " AS BIT), CAST(" + sSpaltennamen[17, 0] + " AS BIT), CAST(" + sSpaltennamen[18, 0] + " AS BIT), CAST(" + sSpaltennamen[19, 0] + " AS BIT), CAST(" + sSpaltennamen[20, 0] + " AS BIT), CAST(" + sSpaltennamen[21, 0] + " AS BIT), CAST(" + sSpaltennamen[22, 0] + " AS BIT), CAST(" + sSpaltennamen[23, 0] + " AS BIT), " + sSpaltennamen[24, 0] +
                 ", " + sSpaltennamen[25, 0] + ", " + sSpaltennamen[26, 0] + ", " + sSpaltennamen[27, 0] + ", CAST(" + sSpaltennamen[28, 0] + " AS INTEGER), CAST(" + sSpaltennamen[29, 0] + " AS INTEGER), RTRIM(" + sSpaltennamen[30, 0] + "), RTRIM(" + sSpaltennamen[31, 0] + "), CAST(" + sSpaltennamen[32, 0] + " AS BIT), CAST(" + sSpaltennamen[33, 0] + " AS BIT), CAST(" + sSpaltennamen[34, 0] + " AS BIT), " + sSpaltennamen[35, 0] + ", CAST(" + sSpaltennamen[36, 0] + " AS BIT), CAST(" + sSpaltennamen[37, 0] + " AS BIT), CAST(" + sSpaltennamen[38, 0] + " AS BIT), CAST(" + sSpaltennamen[39, 0] + " AS BIT), CAST(" + sSpaltennamen[40, 0] + " AS BIT), CAST(" + sSpaltennamen[41, 0] +
                 " AS BIT), CAST(" + sSpaltennamen[42, 0] + " AS BIT), CAST(" + sSpaltennamen[43, 0] + " AS BIT), CAST(" + sSpaltennamen[44, 0] + " AS BIT), CAST(" + sSpaltennamen[45, 0] + " AS BIT), CAST(" + sSpaltennamen[46, 0] + " AS BIT), CAST(" + sSpaltennamen[47, 0] + " AS BIT), CAST(" + sSpaltennamen[48, 0] + " AS BIT), CAST(" + sSpaltennamen[49, 0] + " AS BIT), CAST(" + sSpaltennamen[50, 0] + " AS BIT), CAST(" + sSpaltennamen[51, 0] + " AS BIT), CAST(" + sSpaltennamen[52, 0] + " AS BIT), CAST(" + sSpaltennamen[53, 0] + " AS BIT), CAST(" + sSpaltennamen[54, 0] + " AS BIT), CAST(" + sSpaltennamen[55, 0] +
@@ -250,38 +250,38 @@ namespace KABDSQL
                     xtbBargeldBestand.Text = _dr.GetValue(81).ToString();
                     // The nine table-area triples follow in row order 1 to 9: from table, to
                     // table, price level.
-                    xtbRevierVon1.Text = _dr.GetString(82);
-                    xtbRevierBis1.Text = _dr.GetString(83);
-                    xtbRevierPreis1.Text = _dr.GetString(84);
-                    xtbRevierVon2.Text = _dr.GetString(85);
-                    xtbRevierBis2.Text = _dr.GetString(86);
-                    xtbRevierPreis2.Text = _dr.GetString(87);
-                    xtbRevierVon3.Text = _dr.GetString(88);
-                    xtbRevierBis3.Text = _dr.GetString(89);
-                    xtbRevierPreis3.Text = _dr.GetString(90);
-                    xtbRevierVon4.Text = _dr.GetString(91);
-                    xtbRevierBis4.Text = _dr.GetString(92);
-                    xtbRevierPreis4.Text = _dr.GetString(93);
-                    xtbRevierVon5.Text = _dr.GetString(94);
-                    xtbRevierBis5.Text = _dr.GetString(95);
-                    xtbRevierPreis5.Text = _dr.GetString(96);
-                    xtbRevierVon6.Text = _dr.GetString(97);
-                    xtbRevierBis6.Text = _dr.GetString(98);
-                    xtbRevierPreis6.Text = _dr.GetString(99);
-                    xtbRevierVon7.Text = _dr.GetString(100);
-                    xtbRevierBis7.Text = _dr.GetString(101);
-                    xtbRevierPreis7.Text = _dr.GetString(102);
-                    xtbRevierVon8.Text = _dr.GetString(103);
-                    xtbRevierBis8.Text = _dr.GetString(104);
-                    xtbRevierPreis8.Text = _dr.GetString(105);
-                    xtbRevierVon9.Text = _dr.GetString(106);
-                    xtbRevierBis9.Text = _dr.GetString(107);
-                    xtbRevierPreis9.Text = _dr.GetString(108);
+                    xtbRevierVon1.Text = _dr.GetValue(82).ToString();
+                    xtbRevierBis1.Text = _dr.GetValue(83).ToString();
+                    xtbRevierPreis1.Text = _dr.GetValue(84).ToString();
+                    xtbRevierVon2.Text = _dr.GetValue(85).ToString();
+                    xtbRevierBis2.Text = _dr.GetValue(86).ToString();
+                    xtbRevierPreis2.Text = _dr.GetValue(87).ToString();
+                    xtbRevierVon3.Text = _dr.GetValue(88).ToString();
+                    xtbRevierBis3.Text = _dr.GetValue(89).ToString();
+                    xtbRevierPreis3.Text = _dr.GetValue(90).ToString();
+                    xtbRevierVon4.Text = _dr.GetValue(91).ToString();
+                    xtbRevierBis4.Text = _dr.GetValue(92).ToString();
+                    xtbRevierPreis4.Text = _dr.GetValue(93).ToString();
+                    xtbRevierVon5.Text = _dr.GetValue(94).ToString();
+                    xtbRevierBis5.Text = _dr.GetValue(95).ToString();
+                    xtbRevierPreis5.Text = _dr.GetValue(96).ToString();
+                    xtbRevierVon6.Text = _dr.GetValue(97).ToString();
+                    xtbRevierBis6.Text = _dr.GetValue(98).ToString();
+                    xtbRevierPreis6.Text = _dr.GetValue(99).ToString();
+                    xtbRevierVon7.Text = _dr.GetValue(100).ToString();
+                    xtbRevierBis7.Text = _dr.GetValue(101).ToString();
+                    xtbRevierPreis7.Text = _dr.GetValue(102).ToString();
+                    xtbRevierVon8.Text = _dr.GetValue(103).ToString();
+                    xtbRevierBis8.Text = _dr.GetValue(104).ToString();
+                    xtbRevierPreis8.Text = _dr.GetValue(105).ToString();
+                    xtbRevierVon9.Text = _dr.GetValue(106).ToString();
+                    xtbRevierBis9.Text = _dr.GetValue(107).ToString();
+                    xtbRevierPreis9.Text = _dr.GetValue(108).ToString();
                     // The four discount tiers follow in the order of their row numbers 1 to 4.
-                    xtbRabatt1.Text = _dr.GetString(109);
-                    xtbRabatt2.Text = _dr.GetString(110);
-                    xtbRabatt3.Text = _dr.GetString(111);
-                    xtbRabatt4.Text = _dr.GetString(112);
+                    xtbRabatt1.Text = _dr.GetValue(109).ToString();
+                    xtbRabatt2.Text = _dr.GetValue(110).ToString();
+                    xtbRabatt3.Text = _dr.GetValue(111).ToString();
+                    xtbRabatt4.Text = _dr.GetValue(112).ToString();
                     // These four flags are selected by literal column name at the end of the
                     // query.
                     ucbProtInvKetteBeiUmsatz0.Checked = _dr.GetBoolean(113);

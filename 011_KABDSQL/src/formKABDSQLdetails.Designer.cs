@@ -750,7 +750,6 @@ namespace KABDSQL
             this.xtbRabatt1.Size = new System.Drawing.Size(70, 20);
             this.xtbRabatt1.InsertMode = XTextBox.XTextBox.enumInsertMode.Numeric;
             this.xtbRabatt1.DigitsPredecimal = 3;
-            this.xtbRabatt1.DigitsDecimal = 2;
             this.xtbRabatt1.Enabled = false;
             this.xtbRabatt1.TabIndex = 1;
             // 
@@ -761,7 +760,6 @@ namespace KABDSQL
             this.xtbRabatt2.Size = new System.Drawing.Size(70, 20);
             this.xtbRabatt2.InsertMode = XTextBox.XTextBox.enumInsertMode.Numeric;
             this.xtbRabatt2.DigitsPredecimal = 3;
-            this.xtbRabatt2.DigitsDecimal = 2;
             this.xtbRabatt2.Enabled = false;
             this.xtbRabatt2.TabIndex = 2;
             // 
@@ -772,7 +770,6 @@ namespace KABDSQL
             this.xtbRabatt3.Size = new System.Drawing.Size(70, 20);
             this.xtbRabatt3.InsertMode = XTextBox.XTextBox.enumInsertMode.Numeric;
             this.xtbRabatt3.DigitsPredecimal = 3;
-            this.xtbRabatt3.DigitsDecimal = 2;
             this.xtbRabatt3.Enabled = false;
             this.xtbRabatt3.TabIndex = 3;
             // 
@@ -783,7 +780,6 @@ namespace KABDSQL
             this.xtbRabatt4.Size = new System.Drawing.Size(70, 20);
             this.xtbRabatt4.InsertMode = XTextBox.XTextBox.enumInsertMode.Numeric;
             this.xtbRabatt4.DigitsPredecimal = 3;
-            this.xtbRabatt4.DigitsDecimal = 2;
             this.xtbRabatt4.Enabled = false;
             this.xtbRabatt4.TabIndex = 4;
             // 

@@ -95,7 +95,9 @@ namespace Stimulsoft.Report
         public StiReportUnitType ReportUnit { get; set; }
         public string ReportVersion { get; set; }
         public StiReportLanguageType ScriptLanguage { get; set; }
-        public string ReportSource { get; set; }
+        /// <summary>Eingebettete Vorlage (im Format von StiVorlage, mit Bändern); setzen lädt sie in den Bericht.</summary>
+        public string ReportSource { get { return _reportSource; } set { _reportSource = value; StiVorlage.QuelleLaden(this, value); } }
+        private string _reportSource;
         public bool UseProgressInThread { get; set; }
         public object[] AggregateFunctions { get; set; }
 

@@ -30,6 +30,7 @@ namespace Stimulsoft.Report
         private const double ZeichenJeCm = 5;
         private const string Platzhalter = "#%#";
         private static readonly Regex AusdruckMuster = new Regex(@"\{(\w+)\.(\w+)\}");
+        private static readonly Regex FormatMuster = new Regex(@"\{Format\(""([^""]*)"",\s*(\w+)\.(\w+)\)\}");
 
         private readonly StiReport _report;
         private readonly List<Seite> _seiten = new List<Seite>();
@@ -197,10 +198,18 @@ namespace Stimulsoft.Report
             if (feld.HideZeros && IstNull(zelle.Text)) zelle.Text = string.Empty;
         }
 
-        /// <summary>Ersetzt {Quelle.Spalte} durch den Wert der aktuellen Zeile; anderes bleibt stehen.</summary>
+        /// <summary>Ersetzt {Quelle.Spalte} und {Format("{0:…}", Quelle.Spalte)} durch den Wert der aktuellen
+        /// Zeile, {Today}, {PageNumber} und {TotalPageCount} durch ihren Wert; anderes bleibt stehen.</summary>
         private string Ausdruck(string text)
         {
             if (string.IsNullOrEmpty(text)) return string.Empty;
+            text = text.Replace("{Today}", _report.Today.ToShortDateString()).Replace("{PageNumber}", _report.PageNumber.ToString()).Replace("{TotalPageCount}", _report.TotalPageCount.ToString());
+            text = FormatMuster.Replace(text, m =>
+            {
+                StiDataSource quelle = _report.DataSources[m.Groups[2].Value];
+                if (quelle == null || !quelle.Daten.Columns.Contains(m.Groups[3].Value)) return m.Value;
+                return string.Format(CultureInfo.CurrentCulture, m.Groups[1].Value, quelle[m.Groups[3].Value]);
+            });
             return AusdruckMuster.Replace(text, m =>
             {
                 StiDataSource quelle = _report.DataSources[m.Groups[1].Value];

@@ -11,6 +11,12 @@
 //   </StiReport>
 // Eine .dct-Datei ist ein einzelnes <Dictionary>-Element. Fehlt die Datei, wirft Load eine
 // FileNotFoundException; eine Datei in anderem Format eine FormatException.
+// Eine im Code eingebettete Vorlage (StiReport.ReportSource) hat dasselbe Format; ihre Seiten
+// enthalten Bänder mit Feldern (Maße in Zentimetern, Text mit {Quelle.Spalte}):
+//     <Band Type="ReportTitle|Header|Data|PageFooter" Name="DataBand" Top="2" Height="0.5" DataSourceName="kabdsql">
+//       <Text Name="Titel" Left="0" Top="0" Width="5" Height="0.5" Text="Bediener" HorAlignment="Right" />
+//       <Line Name="Linie1" Left="0" Top="0.6" Width="19" />
+//     </Band>
 using System;
 using System.Globalization;
 using System.IO;
@@ -139,6 +145,63 @@ namespace Stimulsoft.Report
         {
             string wert = (string)e.Attribute(attribut);
             return string.IsNullOrEmpty(wert) ? 0 : double.Parse(wert, CultureInfo.InvariantCulture);
+        }
+
+        /// <summary>Lädt eine eingebettete Vorlage (ReportSource) mit ihren Bändern und Feldern.</summary>
+        internal static void QuelleLaden(StiReport report, string quelle)
+        {
+            if (string.IsNullOrEmpty(quelle)) return;
+            XElement wurzel = XElement.Parse(quelle);
+            report.Pages.Clear();
+            report.DataSources.Clear();
+            report.ReportName = (string)wurzel.Attribute("Name") ?? report.ReportName;
+            XElement woerterbuch = wurzel.Element("Dictionary");
+            if (woerterbuch != null) QuellenLesen(report.Dictionary, woerterbuch);
+            foreach (XElement s in wurzel.Elements("Page"))
+            {
+                StiPage seite = new StiPage
+                {
+                    Name = (string)s.Attribute("Name"),
+                    Margins = new StiMargins(Zahl(s, "MarginLeft"), Zahl(s, "MarginRight"), Zahl(s, "MarginTop"), Zahl(s, "MarginBottom"))
+                };
+                foreach (XElement b in s.Elements("Band"))
+                {
+                    StiBand band;
+                    switch ((string)b.Attribute("Type"))
+                    {
+                        case "ReportTitle": band = new StiReportTitleBand(); break;
+                        case "Header": band = new StiHeaderBand(); break;
+                        case "Data": band = new StiDataBand { DataSourceName = (string)b.Attribute("DataSourceName") }; break;
+                        case "PageFooter": band = new StiPageFooterBand(); break;
+                        default: throw new FormatException("Unbekanntes Band: " + (string)b.Attribute("Type"));
+                    }
+                    band.Name = (string)b.Attribute("Name");
+                    band.Top = Zahl(b, "Top");
+                    band.Height = Zahl(b, "Height");
+                    band.Page = seite;
+                    foreach (XElement k in b.Elements())
+                    {
+                        StiComponent feld;
+                        if (k.Name.LocalName == "Line") feld = new StiHorizontalLinePrimitive();
+                        else
+                        {
+                            StiText text = new StiText { Text = (string)k.Attribute("Text") ?? string.Empty };
+                            string ausrichtung = (string)k.Attribute("HorAlignment");
+                            if (ausrichtung != null) text.HorAlignment = (Stimulsoft.Base.Drawing.StiTextHorAlignment)Enum.Parse(typeof(Stimulsoft.Base.Drawing.StiTextHorAlignment), ausrichtung);
+                            feld = text;
+                        }
+                        feld.Name = (string)k.Attribute("Name");
+                        feld.Left = Zahl(k, "Left");
+                        feld.Top = Zahl(k, "Top");
+                        feld.Width = Zahl(k, "Width");
+                        feld.Height = Zahl(k, "Height");
+                        feld.Page = seite;
+                        band.Components.Add(feld);
+                    }
+                    seite.Components.Add(band);
+                }
+                report.Pages.Add(seite);
+            }
         }
     }
 }

@@ -68,6 +68,15 @@ namespace Infragistics.Win.UltraWinGrid
             }
             return string.Compare(text.TrimEnd(), vergleich.TrimEnd(), StringComparison.CurrentCultureIgnoreCase);
         }
+
+        /// <summary>Schlüssel der Spalte, zu der die Bedingung gehört.</summary>
+        internal string Spalte { get; set; }
+
+        /// <summary>Die Bedingung als Text: [Spalte] Vergleichsart 'Wert'.</summary>
+        public override string ToString()
+        {
+            return "[" + Spalte + "] " + ComparisionOperator + " '" + Convert.ToString(CompareValue, CultureInfo.CurrentCulture) + "'";
+        }
     }
 
     public class FilterConditionsCollection : IEnumerable
@@ -84,6 +93,7 @@ namespace Infragistics.Win.UltraWinGrid
         public FilterCondition Add(FilterComparisionOperator comparisionOperator, object compareValue)
         {
             FilterCondition bedingung = new FilterCondition(comparisionOperator, compareValue);
+            bedingung.Spalte = _filter.Column.Key;
             _liste.Add(bedingung);
             _filter.Geaendert();
             return bedingung;

@@ -86,11 +86,12 @@ namespace Infragistics.Win.UltraWinListView
 
         public UltraListViewItem this[int index] { get { return (UltraListViewItem)Basis[index]; } }
 
-        /// <summary>Eintrag mit dem Schlüssel; null, wenn es keinen gibt.</summary>
+        /// <summary>Eintrag mit dem Schlüssel; null, wenn es keinen gibt (ein Eintrag ohne Schlüssel hat keinen, auch nicht "").</summary>
         public UltraListViewItem this[string key]
         {
             get
             {
+                if (string.IsNullOrEmpty(key)) return null;
                 foreach (UltraListViewItem item in Basis) if (item.Key == key) return item;
                 return null;
             }
