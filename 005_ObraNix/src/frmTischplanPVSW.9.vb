@@ -272,7 +272,7 @@ Partial Public Class frmTischplanPVSW
         ' Holen des Directory's, in dem die Executive abgelegt ist aus
         ' der DLL-Location
         exeDirectoryInfo = New FileInfo(System.Reflection.Assembly.GetExecutingAssembly.Location)
-        Return Kassen_verzeichnis
+        Return exeDirectoryInfo.DirectoryName
     End Function
 
     Private Sub Buttonrotiert_loeschen()
