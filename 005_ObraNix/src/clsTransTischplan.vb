@@ -16,7 +16,7 @@ Namespace Global.clsTransTischplan
         Public Function TransText(ByVal nummer As Integer) As String
             If texte Is Nothing Then
                 Dim neu As New Dictionary(Of Integer, String)
-                Dim datei As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(clsTrans).Assembly.Location), Dateiname)
+                Dim datei As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, Dateiname)
                 For Each zeile As String In IO.File.ReadAllLines(datei, Text.Encoding.UTF8)
                     Dim pos As Integer = zeile.IndexOf("=")
                     If pos > 0 Then neu(CInt(zeile.Substring(0, pos))) = zeile.Substring(pos + 1)

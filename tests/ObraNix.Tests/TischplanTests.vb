@@ -1,0 +1,94 @@
+Imports System.Reflection
+Imports ObraNix
+
+''' <summary>Die Aufgaben des Tischplans (005) auf einer frischen Datenbank je Test.</summary>
+Public Class TischplanTests
+    Implements IDisposable
+
+    Private ReadOnly umgebung As New Tischplanumgebung
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        umgebung.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub Start_zeigt_Raeume_und_Tische_der_Datenbank()
+        ' wie My.MyApplication: Server, Datenbank und Datenpfad aus der PARAM.INI des Arbeitsverzeichnisses
+        ' (readParam schreibt die Werte groß, der Datenpfad ist daher das Arbeitsverzeichnis ".")
+        File.WriteAllText(Path.Combine(umgebung.Ordner, "PARAM.INI"), "[SQL]" & vbCrLf & "SQLSERVER=localhost" & vbCrLf & "SQLDATENBANK=" & umgebung.Datenbank & ";." & vbCrLf)
+        Dim vorher As String = Directory.GetCurrentDirectory()
+        Dim frm As Form
+        Dim register As String = Environment.GetEnvironmentVariable("PSQL_STANDIN_HOME")
+        Try
+            ' das Namensregister des Stand-ins bleibt, wo die Datenbank angelegt wurde
+            Environment.SetEnvironmentVariable("PSQL_STANDIN_HOME", If(register, Path.Combine(vorher, "PSQL")))
+            Directory.SetCurrentDirectory(umgebung.Ordner)
+            Dim start As Object = Activator.CreateInstance(GetType(frmTischplanPVSW).Assembly.GetType("ObraNix.My.MyApplication"), True)
+            start.GetType().GetMethod("OnCreateMainForm", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(start, Nothing)
+            frm = DirectCast(start.GetType().GetProperty("MainForm", BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(start), Form)
+        Finally
+            Directory.SetCurrentDirectory(vorher)
+            Environment.SetEnvironmentVariable("PSQL_STANDIN_HOME", register)
+        End Try
+        frm.Show()
+        Application.DoEvents()
+
+        Assert.NotNull(Tischplanumgebung.Element(Of Button)(frm, "Restaurant"))
+        Assert.NotNull(Tischplanumgebung.Element(Of Button)(frm, "Terrasse"))
+        Assert.NotNull(Tischplanumgebung.Element(Of Button)(frm, "11"))
+        Assert.NotNull(Tischplanumgebung.Element(Of Button)(frm, "12"))
+        ' Texte nach Nummer
+        Assert.Equal("belegte Tische", Tischplanumgebung.Steuerelement(frm, "btnZiffernblock").Text)
+        frm.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub Klick_auf_einen_Tisch_gibt_seine_Nummer_mal_100()
+        Dim frm As frmTischplanPVSW = umgebung.Tischplan()
+
+        Dim tisch As Button = Tischplanumgebung.Element(Of Button)(frm, "11")
+        Tischplanumgebung.Maus(tisch, "OnMouseDown", 5, 5)
+        Tischplanumgebung.Maus(tisch, "OnMouseUp", 5, 5)
+
+        Assert.Equal(1100L, frm.Tischnummer_GALRETOR_uebergeben())
+    End Sub
+
+    <Fact>
+    Public Sub Eingabe_einer_Nummer_gibt_sie_mal_100()
+        Dim frm As frmTischplanPVSW = umgebung.Tischplan()
+
+        For Each taste As String In {"btnTEN1", "btnTEN2", "btnTENOK"}
+            Tischplanumgebung.Klick(Tischplanumgebung.Steuerelement(frm, taste))
+        Next
+
+        Assert.Equal(1200L, frm.Tischnummer_GALRETOR_uebergeben())
+    End Sub
+
+    <Fact>
+    Public Sub Neuer_runder_Tisch_wird_gespeichert_und_beim_naechsten_Start_gezeigt()
+        Dim frm As frmTischplanPVSW = umgebung.Tischplan()
+        Tischplanumgebung.Klick(Tischplanumgebung.Steuerelement(frm, "btnTischgestaltung"))
+        Tischplanumgebung.Klick(Tischplanumgebung.Steuerelement(frm, "btnRunderButton"))
+        Dim raum As Control = Tischplanumgebung.Element(Of Button)(frm, "11").Parent
+        Tischplanumgebung.Maus(raum, "OnMouseDown", 300, 200)
+        Tischplanumgebung.Maus(raum, "OnMouseUp", 300, 200)
+        frm.Close()
+
+        Dim rund As DataTable = umgebung.Abfrage("SELECT ButtonX, ButtonY FROM katpsqltipl WHERE TischRund = 1 AND Raum = 1")
+        Assert.Equal(1, rund.Rows.Count)
+        Dim neu As frmTischplanPVSW = umgebung.Tischplan()
+        Dim oval As OvalButton = Tischplanumgebung.Element(Of Button)(neu, "11").Parent.Controls.OfType(Of OvalButton)().Single()
+        Assert.True(oval.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub Tischname_aus_frmName_bleibt_erhalten()
+        Dim frm As frmTischplanPVSW = umgebung.Tischplan()
+        umgebung.Tischname = "fenster"
+
+        Tischplanumgebung.Klick(Tischplanumgebung.Steuerelement(frm, "btnName"))
+
+        Assert.Equal("FENSTER", frm.TischName)
+        Assert.True(frm.bnTischnameInsert)
+    End Sub
+End Class
