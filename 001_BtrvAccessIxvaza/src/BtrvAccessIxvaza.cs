@@ -18,8 +18,9 @@ namespace BtrvAccessIxvaza
         public const int MaxSaetze = 500;
 
         private Ddf m_BtrvDatabase = null;
-        // einmal geöffnete Tabellen; SettingBackDateTime gibt sie frei, damit sie neu geöffnet werden
         private Dictionary<string, Record> m_Saetze = new Dictionary<string, Record>(StringComparer.OrdinalIgnoreCase);
+        // die zuletzt ausgegebene Tabelle je Abfrage (Tabelle, Filter, Folge); SettingBackDateTime liest sie neu
+        private Dictionary<string, DataTable> m_Ausgegeben = new Dictionary<string, DataTable>();
 
         public BtrvAccessIxvaza(string dataPath)
         {
@@ -40,10 +41,18 @@ namespace BtrvAccessIxvaza
         }
 
         /// <summary>Die Sätze der Tabelle, die filter erfüllen (DataView-Ausdruck, leer = alle), in der Folge sort.</summary>
-        private DataTable Lesen(string tableName, string filter, string sort)
+        private DataTable Abfragen(string tableName, string filter, string sort)
         {
             DataTable dt = Satz(tableName).GetDataSet().Tables[tableName];
             return new DataView(dt, filter, sort, DataViewRowState.CurrentRows).ToTable(tableName);
+        }
+
+        /// <summary>Wie Abfragen; die Tabelle geht an den Tischplan und wird von SettingBackDateTime nachgeführt.</summary>
+        private DataTable Lesen(string tableName, string filter, string sort)
+        {
+            DataTable dt = Abfragen(tableName, filter, sort);
+            m_Ausgegeben[tableName + "\u0001" + filter + "\u0001" + sort] = dt;
+            return dt;
         }
 
         private static string Zahl(double wert)
@@ -63,7 +72,7 @@ namespace BtrvAccessIxvaza
 
         private bool Vorhanden(string tableName, string filter)
         {
-            return Lesen(tableName, filter, string.Empty).Rows.Count > 0;
+            return Abfragen(tableName, filter, string.Empty).Rows.Count > 0;
         }
 
         #region Tischplan (katpsql*)
@@ -125,11 +134,19 @@ namespace BtrvAccessIxvaza
             return Loeschen("katpsqlbitm", "ButtonTag", buttonTag);
         }
 
-        /// <summary>Gibt die geöffneten Tabellen frei; die nächste Abfrage öffnet sie neu.</summary>
+        /// <summary>
+        /// Nach dem Schreiben: die ausgegebenen Tabellen bekommen wieder den Stand der Datenbank (der
+        /// Tischplan liest danach aus denselben Tabellen).
+        /// </summary>
         public void SettingBackDateTime()
         {
-            foreach (Record rec in m_Saetze.Values) rec.Close();
-            m_Saetze.Clear();
+            foreach (KeyValuePair<string, DataTable> e in m_Ausgegeben)
+            {
+                string[] a = e.Key.Split('\u0001');
+                DataTable neu = Abfragen(a[0], a[1], a[2]);
+                e.Value.Rows.Clear();
+                foreach (DataRow r in neu.Rows) e.Value.ImportRow(r);
+            }
         }
 
         #endregion
@@ -170,7 +187,7 @@ namespace BtrvAccessIxvaza
         public bool isTooManyRecors(string bereich)
         {
             string tableName = bereich == "ZI" ? "kazisql" : "kagasql";
-            return Lesen(tableName, string.Empty, string.Empty).Rows.Count > MaxSaetze;
+            return Abfragen(tableName, string.Empty, string.Empty).Rows.Count > MaxSaetze;
         }
 
         /// <summary>
@@ -205,7 +222,7 @@ namespace BtrvAccessIxvaza
                     return -1;
                 if (Vorhanden("kagasql", "TRIM(gasqlkurz) = " + n))
                     return -2;
-                DataTable belegt = Lesen("kaketisql", string.Empty, string.Empty);
+                DataTable belegt = Abfragen("kaketisql", string.Empty, string.Empty);
                 int tinr = nextFreeTableNumber;
                 while (belegt.Select("ketisqltinr >= " + tinr + " AND ketisqltinr < " + (tinr + 1)).Length > 0) tinr++;
                 return tinr;
@@ -233,8 +250,8 @@ namespace BtrvAccessIxvaza
             dt.Columns.Add("prboPREIS1", typeof(decimal));
             try
             {
-                DataTable kopf = Lesen("kaprsql", "prdatum = " + Convert.ToInt64(datum) + " AND prke = " + Convert.ToInt64(bediener) + " AND prsatzart = " + satzart, "prsort");
-                DataTable zeilen = Lesen("kaprbosql", string.Empty, string.Empty);
+                DataTable kopf = Abfragen("kaprsql", "prdatum = " + Convert.ToInt64(datum) + " AND prke = " + Convert.ToInt64(bediener) + " AND prsatzart = " + satzart, "prsort");
+                DataTable zeilen = Abfragen("kaprbosql", string.Empty, string.Empty);
                 foreach (DataRow k in kopf.Rows)
                     foreach (DataRow z in zeilen.Select("prboguid = '" + Convert.ToString(k["prguid"]).Replace("'", "''") + "'"))
                         dt.Rows.Add(z["prbobonr"], z["prbomenge"], z["prbobez"], z["prbopreis1"]);

@@ -69,6 +69,13 @@ Public Class Tischplanumgebung
         Return frm
     End Function
 
+    Public Sub Schreiben(sql As String)
+        Using con As New PsqlConnection("Server Name=localhost;Database Name=" & Datenbank)
+            con.Open()
+            Ausfuehren(con, sql)
+        End Using
+    End Sub
+
     Public Function Abfrage(sql As String) As DataTable
         Using con As New PsqlConnection("Server Name=localhost;Database Name=" & Datenbank)
             con.Open()

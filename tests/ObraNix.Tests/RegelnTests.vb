@@ -1,0 +1,79 @@
+Imports ObraNix
+
+''' <summary>Die Regeln, auf denen die Aufgaben des Tischplans ruhen.</summary>
+Public Class RegelnTests
+    Implements IDisposable
+
+    Private ReadOnly umgebung As New Tischplanumgebung
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        umgebung.Dispose()
+    End Sub
+
+    <Theory>
+    <InlineData("C", -1L)>
+    <InlineData("E", -2L)>
+    <InlineData("F", -3L)>
+    <InlineData("K", -4L)>
+    <InlineData("Z", -5L)>
+    <InlineData("B", -6L)>
+    <InlineData("L", -7L)>
+    <InlineData("Fehler", -99L)>
+    <InlineData("12", 1200L)>
+    Public Sub Buchstaben_werden_negative_Nummern_und_nur_einmal_gelesen(code As String, nummer As Long)
+        Dim frm As frmTischplanPVSW = umgebung.Tischplan()
+
+        frm.Tischnummer_uebergeben(code)
+
+        Assert.Equal(nummer, frm.Tischnummer_GALRETOR_uebergeben())
+        Assert.Equal(0L, frm.Tischnummer_GALRETOR_uebergeben())
+    End Sub
+
+    <Fact>
+    Public Sub Zusammengelegte_Tische_werden_gespeichert_und_wieder_getrennt()
+        Dim frm As frmTischplanPVSW = umgebung.Tischplan()
+        Dim haupttisch As Button = Tischplanumgebung.Element(Of Button)(frm, "11")
+        Dim tisch As Button = Tischplanumgebung.Element(Of Button)(frm, "12")
+
+        ' Tisch 12 auf Tisch 11 gezogen, die Frage mit Ja beantwortet
+        frm.ButtonPosition_pruefen(haupttisch.Left, haupttisch.Top, tisch.Width, tisch.Height, tisch.Name, tisch, False, "12", False)
+
+        Dim zusammen As DataTable = umgebung.Abfrage("SELECT Tischnummer, Zusammengelegt FROM katpsqltizu")
+        Assert.Equal(1, zusammen.Rows.Count)
+        Assert.Equal("Button 1", zusammen.Rows(0)("Tischnummer").ToString().Trim())
+        Assert.Equal("Button 2", zusammen.Rows(0)("Zusammengelegt").ToString().Trim())
+        Assert.Null(Tischplanumgebung.Element(Of Button)(frm, "12"))
+
+        Tischplanumgebung.Klick(Tischplanumgebung.Steuerelement(frm, "btnAufheben"))
+        haupttisch = Tischplanumgebung.Element(Of Button)(frm, "11")
+        Tischplanumgebung.Maus(haupttisch, "OnMouseDown", 5, 5)
+        Tischplanumgebung.Maus(haupttisch, "OnMouseUp", 5, 5)
+
+        Assert.Equal(0, umgebung.Abfrage("SELECT * FROM katpsqltizu").Rows.Count)
+        Assert.NotNull(Tischplanumgebung.Element(Of Button)(frm, "12"))
+        Assert.Equal(0L, frm.Tischnummer_GALRETOR_uebergeben())
+    End Sub
+
+    <Fact>
+    Public Sub Belegter_Tisch_wird_nicht_zusammengelegt()
+        umgebung.Schreiben("INSERT INTO kaketisql (ketisqlke, ketisqltinr, ketisqlname, ketisqldatum, ketisqluhrz, ketisqleroeffvonke, ketisqluebung) VALUES ('01', 12, '', 301231, 1200, '01', 0)")
+        Dim frm As frmTischplanPVSW = umgebung.Tischplan()
+        Dim haupttisch As Button = Tischplanumgebung.Element(Of Button)(frm, "11")
+        Dim tisch As Button = Tischplanumgebung.Element(Of Button)(frm, "12")
+
+        frm.ButtonPosition_pruefen(haupttisch.Left, haupttisch.Top, tisch.Width, tisch.Height, tisch.Name, tisch, False, "12", False)
+
+        Assert.Equal(0, umgebung.Abfrage("SELECT * FROM katpsqltizu").Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub Geteilter_Tisch_bekommt_einen_Kommatisch_mehr()
+        Dim frm As frmTischplanPVSW = umgebung.Tischplan()
+        Tischplanumgebung.Klick(Tischplanumgebung.Steuerelement(frm, "btnKommatische"))
+
+        Tischplanumgebung.Maus(Tischplanumgebung.Element(Of Button)(frm, "11"), "OnMouseDown", 5, 5)
+
+        Assert.Equal(1, CInt(umgebung.Abfrage("SELECT Tischkomma FROM katpsqltipl WHERE ID = 1").Rows(0)(0)))
+        Assert.NotNull(Tischplanumgebung.Element(Of Button)(frm, ",10"))
+    End Sub
+End Class
