@@ -55,26 +55,26 @@ namespace BackEnd.Tests.Reservierung
             Feld<UltraDateTimeEditor>(frm, "udteBis").DateTime = dHeute.AddHours(bis);
         }
 
-        // Drückt einen Knopf; ein Meldungsfenster, das er öffnet, wird mit der Antwort geschlossen.
-        // Gibt die Zahl der Meldungsfenster zurück.
-        private static int Druecken(Form frm, string knopf, DialogResult antwort = DialogResult.OK)
+        // Drückt einen Knopf; jedes Meldungsfenster, das er öffnet, wird mit der Antwort geschlossen.
+        // Gibt die Texte der Meldungen zurück.
+        private static List<string> Druecken(Form frm, string knopf, DialogResult antwort = DialogResult.OK)
         {
-            HashSet<Form> meldungen = new HashSet<Form>();
+            Dictionary<Form, string> meldungen = new Dictionary<Form, string>();
             Timer timer = new Timer();
             timer.Interval = 100;
             timer.Tick += (s, e) =>
             {
-                foreach (Form f in new List<Form>(System.Linq.Enumerable.Cast<Form>(Application.OpenForms)))
+                foreach (Form f in System.Linq.Enumerable.ToList(System.Linq.Enumerable.Cast<Form>(Application.OpenForms)))
                 {
                     if (f == frm || !f.Modal) continue;
-                    meldungen.Add(f);
+                    meldungen[f] = string.Join(" ", Maskenbedienung.Texte(f));
                     f.DialogResult = antwort;
                 }
             };
             timer.Start();
             Feld<Button>(frm, knopf).PerformClick();
             timer.Dispose();
-            return meldungen.Count;
+            return new List<string>(meldungen.Values);
         }
 
         private static List<string> Namen(PsqlConnection con)
@@ -101,9 +101,9 @@ namespace BackEnd.Tests.Reservierung
                 using (frmMain frm = Oeffnen(db, 1))
                 {
                     Eingeben(frm, "Muster", 1, 18, 20);
-                    Assert.Equal(0, Druecken(frm, "ubtnSpeichern"));
+                    Assert.Empty(Druecken(frm, "ubtnSpeichern"));
                     Eingeben(frm, "Beispiel", 2, 19, 21);
-                    Assert.Equal(0, Druecken(frm, "ubtnSpeichern"));
+                    Assert.Empty(Druecken(frm, "ubtnSpeichern"));
                     Assert.Equal(new List<string> { "1 Muster", "2 Beispiel" }, Raster(frm));
                 }
                 Assert.Equal(new List<string> { "Muster", "Beispiel" }, Namen(db.SqlHandler.con));
@@ -131,9 +131,9 @@ namespace BackEnd.Tests.Reservierung
                 Assert.Equal(new List<string> { "Muster", "Beispiel-Neu" }, Namen(db.SqlHandler.con));
 
                 raster.Rows[0].Activate();
-                Assert.Equal(1, Druecken(frm, "ubtnLoeschen", DialogResult.No));
+                Assert.Contains("Muster", Assert.Single(Druecken(frm, "ubtnLoeschen", DialogResult.No)));
                 Assert.Equal(2, Namen(db.SqlHandler.con).Count);
-                Assert.Equal(1, Druecken(frm, "ubtnLoeschen", DialogResult.Yes));
+                Assert.Single(Druecken(frm, "ubtnLoeschen", DialogResult.Yes));
                 Assert.Equal(new List<string> { "Beispiel-Neu" }, Namen(db.SqlHandler.con));
                 Assert.Equal(new List<string> { "2 Beispiel-Neu" }, Raster(frm));
             }
@@ -149,19 +149,19 @@ namespace BackEnd.Tests.Reservierung
                 Druecken(frm, "ubtnSpeichern");
 
                 Eingeben(frm, "Beispiel", 1, 19, 21);
-                Assert.Equal(1, Druecken(frm, "ubtnSpeichern"));
+                Assert.Contains("Tisch 1 ist von", Assert.Single(Druecken(frm, "ubtnSpeichern")));
                 Assert.Equal(new List<string> { "Muster" }, Namen(db.SqlHandler.con));
 
                 // direkt danach und ein anderer Tisch sind frei
                 Eingeben(frm, "Beispiel", 1, 20, 22);
-                Assert.Equal(0, Druecken(frm, "ubtnSpeichern"));
+                Assert.Empty(Druecken(frm, "ubtnSpeichern"));
                 Eingeben(frm, "Dritte", 2, 18, 20);
-                Assert.Equal(0, Druecken(frm, "ubtnSpeichern"));
+                Assert.Empty(Druecken(frm, "ubtnSpeichern"));
 
                 // die eigene Zeit überschneidet sich nicht mit sich selbst
                 Feld<UltraGrid>(frm, "ugReservierungen").Rows[0].Activate();
                 Feld<UltraDateTimeEditor>(frm, "udteBis").DateTime = dHeute.AddHours(19);
-                Assert.Equal(0, Druecken(frm, "ubtnSpeichern"));
+                Assert.Empty(Druecken(frm, "ubtnSpeichern"));
                 Assert.Equal(3, Namen(db.SqlHandler.con).Count);
             }
         }
@@ -195,11 +195,11 @@ namespace BackEnd.Tests.Reservierung
                 Ausfuehren(db.SqlHandler.con, "INSERT INTO kagasql (gasqlkurz, gasqlnachname, gasqlvorname, gasqltel, gasqlke, gasqltinrka, gasqlkartennr) VALUES ('MUST', 'Muster', 'Anna', '0123', '', 0, '')");
 
                 Feld<TextBox>(frm, "xtbGastKurz").Text = "XY";
-                Assert.Equal(1, Druecken(frm, "ubtnGast"));
+                Assert.Contains("XY ist in der Gästekartei nicht vorhanden", Assert.Single(Druecken(frm, "ubtnGast")));
                 Assert.Equal(string.Empty, Feld<TextBox>(frm, "tbName").Text);
 
                 Feld<TextBox>(frm, "xtbGastKurz").Text = "MUST";
-                Assert.Equal(0, Druecken(frm, "ubtnGast"));
+                Assert.Empty(Druecken(frm, "ubtnGast"));
                 Assert.Equal("Muster", Feld<TextBox>(frm, "tbName").Text);
                 Assert.Equal("Anna", Feld<TextBox>(frm, "tbVorname").Text);
                 Assert.Equal("0123", Feld<TextBox>(frm, "tbTelefon").Text);
