@@ -2526,8 +2526,6 @@ namespace DorraVo
             {
                 { "gsnr", "DECIMAL", "9", "0", "false" },
                 { "gssort", "DECIMAL", "5", "0", "false" },
-                { "gsbez", "CHAR", "30", "", "true" },
-                { "gsbetrag", "DECIMAL", "9", "2", "true" },
                 { "filler", "CHAR", "50", "", "true" }
             };
 
@@ -2535,10 +2533,6 @@ namespace DorraVo
             sArrayKakb = new string[,]
             {
                 { "kbnr", "DECIMAL", "3", "0", "false" },
-                { "kbdatum", "DECIMAL", "7", "0", "true" },
-                { "kbkonr", "DECIMAL", "5", "0", "true" },
-                { "kbtext", "CHAR", "60", "", "true" },
-                { "kbbetrag", "DECIMAL", "9", "2", "true" },
                 { "filler", "CHAR", "50", "", "true" }
             };
 
@@ -2562,7 +2556,6 @@ namespace DorraVo
             sArrayKakbKo = new string[,]
             {
                 { "kbkonr", "DECIMAL", "5", "0", "false" },
-                { "kbkobez", "CHAR", "30", "", "true" },
                 { "filler", "CHAR", "50", "", "true" }
             };
 

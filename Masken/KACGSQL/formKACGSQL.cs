@@ -18,7 +18,7 @@ namespace KACGSQL
             sDBPraefix = help.DB_NameEX_CD;
             sSchluessel = new string[] { "cgnr" };
             Spalten.Add(new StammdatenSpalte("cgnr", "Nr"));
-            Spalten.Add(new StammdatenSpalte("cgbez", "Bezeichnung"));
+            Spalten.Add(new StammdatenSpalte("cgname", "Bezeichnung"));
             BtrvTabelle = clsKahelp.Table.Kacg;
             LogTabelle = clsKalog.enumTabellen.Chipgruppen;
             SperrTabelle = clsKalock.enumTabellen.Chipgruppen;

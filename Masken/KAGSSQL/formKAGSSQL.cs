@@ -19,8 +19,6 @@ namespace KAGSSQL
             sSchluessel = new string[] { "gsnr", "gssort" };
             Spalten.Add(new StammdatenSpalte("gsnr", "GutscheinNr"));
             Spalten.Add(new StammdatenSpalte("gssort", "Sort"));
-            Spalten.Add(new StammdatenSpalte("gsbez", "Bezeichnung"));
-            Spalten.Add(new StammdatenSpalte("gsbetrag", "Betrag"));
             BtrvTabelle = clsKahelp.Table.Kags;
             LogTabelle = clsKalog.enumTabellen.Gutscheine;
             SperrTabelle = clsKalock.enumTabellen.Gutscheine;

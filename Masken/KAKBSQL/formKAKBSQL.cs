@@ -8,7 +8,7 @@ using Pervasive.Data.SqlClient;
 
 namespace KAKBSQL
 {
-    /// <summary>Kassabuch: die Buchungen (kakbsql) und die Konten, auf die gebucht wird (kakbkosql).</summary>
+    /// <summary>Kassabuch: die Kassabücher (kakbsql) und die Konten, auf die gebucht wird (kakbkosql).</summary>
     public class formKAKBSQL : StammdatenMaske
     {
         public formKAKBSQL(PsqlConnection con, string DataPath, string PRSTART, clsKahelp kahelp, string WSNR, Form formParent)
@@ -19,10 +19,6 @@ namespace KAKBSQL
             sDBPraefix = help.DB_NameEX_KB;
             sSchluessel = new string[] { "kbnr" };
             Spalten.Add(new StammdatenSpalte("kbnr", "Nr"));
-            Spalten.Add(new StammdatenSpalte("kbdatum", "Datum"));
-            Spalten.Add(new StammdatenSpalte("kbkonr", "Konto"));
-            Spalten.Add(new StammdatenSpalte("kbtext", "Text"));
-            Spalten.Add(new StammdatenSpalte("kbbetrag", "Betrag"));
             BtrvTabelle = clsKahelp.Table.Kakb;
             LogTabelle = clsKalog.enumTabellen.Kassabuch;
             SperrTabelle = clsKalock.enumTabellen.Kassabuch;
@@ -34,7 +30,6 @@ namespace KAKBSQL
                 unter.sDBPraefix = help.DB_NameEX_KB;
                 unter.sSchluessel = new string[] { "kbkonr" };
                 unter.Spalten.Add(new StammdatenSpalte("kbkonr", "Nr"));
-                unter.Spalten.Add(new StammdatenSpalte("kbkobez", "Bezeichnung"));
                 unter.BtrvTabelle = clsKahelp.Table.KakbKo;
                 return unter;
             });
