@@ -5,10 +5,10 @@ using DorraVo;
 namespace BackEnd.Tests.DorraVo
 {
     // Frische Back-office-Datenbank, angelegt durch den eigenen Start des Codes: ein neuer Ordner
-    // (Ordner) mit PARAM.INI und Datenordner PSQL\DATA (die Masken suchen die Reports neben PSQL),
-    // darauf clsSqlHandler.OpenDatabase(1), das die Datenbank und alle Tabellen erstellt. Der Ordner
-    // liegt im aktuellen Verzeichnis und PARAM.INI nennt ihn relativ (".\NAME\"), denn readParam
-    // schreibt die Werte groß und kahelp schneidet den Datenpfad am letzten Backslash ab. SqlHandler ist danach geöffnet (ErrorNumber 0 bei Erfolg).
+    // (Ordner) mit PARAM.INI und Datenordner PSQL\DATA (die Masken suchen Reports neben PSQL), darauf clsSqlHandler.OpenDatabase(1), das die Datenbank
+    // und alle Tabellen erstellt. Der Ordner liegt im aktuellen Verzeichnis und PARAM.INI nennt ihn
+    // relativ (".\NAME\"), denn readParam schreibt die Werte groß und kahelp schneidet den Datenpfad
+    // am letzten Backslash ab. SqlHandler ist danach geöffnet (ErrorNumber 0 bei Erfolg).
     public sealed class BackOfficeDatenbank : IDisposable
     {
         public string Ordner { get; private set; }
