@@ -214,7 +214,7 @@ namespace KAPRBASQL
             try
             {
                 // Umsatz aus den Artikelzeilen: Anzahl Bons, Menge, Brutto = Menge * Preis
-                DataTable tblUmsatz = Lesen(ds, "Umsatz", "SELECT COUNT(DISTINCT prguid) AS Bons, CAST(SUM(prbomenge) AS DECIMAL(15,3)) AS Menge, CAST(SUM(prbomenge * prbopreis) AS DECIMAL(15,3)) AS Brutto " +
+                DataTable tblUmsatz = Lesen(ds, "Umsatz", "SELECT COUNT(DISTINCT prbobonr) AS Bons, CAST(SUM(prbomenge) AS DECIMAL(15,3)) AS Menge, CAST(SUM(prbomenge * prbopreis) AS DECIMAL(15,3)) AS Brutto " +
                                             "FROM zenlavio INNER JOIN kaprbosql ON prguid = prboguid" + sBedingung, BedNr, iDatumVon, iDatumBis);
                 decimal decBrutto = tblUmsatz.Rows[0]["Brutto"] is DBNull ? 0 : Convert.ToDecimal(tblUmsatz.Rows[0]["Brutto"]);
 

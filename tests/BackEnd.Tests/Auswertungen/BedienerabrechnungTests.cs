@@ -17,20 +17,15 @@ namespace BackEnd.Tests.Auswertungen
             return new PsqlCommand(sql, p.Db.SqlHandler.con).ExecuteScalar().ToString();
         }
 
-        private static void Klick(Form f, string knopf)
-        {
-            // nach dem Schritt, damit ein Dialog, den der Knopf öffnet, bedient werden kann
-            f.BeginInvoke((Action)(() => Protokolldaten.Feld<Button>(f, knopf).PerformClick()));
-        }
-
         [Fact]
         public void Maske_druckt_die_Summen_des_Bedieners_und_setzt_ihn_abgerechnet()
         {
             using (Protokolldaten p = new Protokolldaten())
             using (Maskenbedienung bedienung = new Maskenbedienung())
             {
-                p.Buchung(260105, 1130, 5, 4711, "Cola 0,3", 2m, 3.40m);
-                p.Buchung(260105, 1215, 5, 815, "Schnitzel", 1m, 12.90m);
+                // ein Bon mit zwei Artikeln
+                p.Buchung(260105, 1130, 5, 4711, "Cola 0,3", 2m, 3.40m, bon: 17);
+                p.Buchung(260105, 1130, 5, 815, "Schnitzel", 1m, 12.90m, bon: 17);
                 p.Zahlung(260105, 1220, 5, "BA", 19.70m);
                 // Isteingabe: zwei 20-Euro-Scheine und ihre Summenzeile (Anzahl 0)
                 p.Zahlung(260105, 1230, 5, "BA", 40m, 5, 2);
@@ -40,6 +35,7 @@ namespace BackEnd.Tests.Auswertungen
                 bedienung.Bei<formKAPRBASQL>(f =>
                 {
                     Protokolldaten.Feld<UltraComboEditor>(f, "uceBediener").Value = 5;
+                    Protokolldaten.Feld<UltraCheckEditor>(f, "ucbArtikeldetails").Checked = true;
                     Protokolldaten.Feld<RadioButton>(f, "rbDrucker").Checked = true;
                     Protokolldaten.Feld<Button>(f, "btnAusgabe").PerformClick();
                     f.Close();
@@ -49,7 +45,8 @@ namespace BackEnd.Tests.Auswertungen
                 Assert.False(bedienung.Notbremse);
                 string druck = Assert.Single(p.Ausgaben());
                 Assert.Equal(new[] { "5|Anna|05.01.2026|05.01.2026|001" }, Protokolldaten.Tabelle(druck, "Bedienerabrechnung"));
-                Assert.Equal(new[] { "2|3|19.7" }, Protokolldaten.Tabelle(druck, "Umsatz"));
+                Assert.Equal(new[] { "1|3|19.7" }, Protokolldaten.Tabelle(druck, "Umsatz"));
+                Assert.Equal(new[] { "815|Schnitzel|1|12.9", "4711|Cola 0,3|2|6.8" }, Protokolldaten.Tabelle(druck, "Artikel"));
                 Assert.Equal(new[] { "BA|Bar|EUR|19.7" }, Protokolldaten.Tabelle(druck, "Zahlungen"));
                 Assert.Equal(new[] { "EUR|40" }, Protokolldaten.Tabelle(druck, "Istbestand"));
                 Assert.Equal("1", Wert(p, "SELECT bdsqlabgerechnet FROM kabdsql WHERE bdsqlkurz = '5'"));
@@ -73,7 +70,7 @@ namespace BackEnd.Tests.Auswertungen
                 {
                     Protokolldaten.Feld<UltraComboEditor>(f, "uceBediener").Value = 5;
                     Protokolldaten.Feld<RadioButton>(f, "rbDrucker").Checked = true;
-                    Klick(f, "btnAusgabe");
+                    Protokolldaten.Klick(f, "btnAusgabe");
                 })
                 .Meldung("Datum von ist größer als Datum bis")
                 .Bei<formKAPRBASQL>(f =>
@@ -133,13 +130,13 @@ namespace BackEnd.Tests.Auswertungen
                     Protokolldaten.Feld<Button>(f, "btnDrucken").PerformClick();
                     falscherCodeOffen = f.Visible;
                     Protokolldaten.Feld<TextBox>(f, "tbCode").Text = "1234";
-                    Klick(f, "btnDrucken");
+                    Protokolldaten.Klick(f, "btnDrucken");
                 })
                 .Bei<formKAPRBASQListeingabe>(f =>
                 {
                     Protokolldaten.Feld<CheckBox>(f, "cbGesamtEUR").Checked = true;
                     Protokolldaten.Feld<TextBox>(f, "xtbGesamt_1").Text = "40";
-                    Klick(f, "btnOK");
+                    Protokolldaten.Klick(f, "btnOK");
                 })
                 .Meldung("Eingabe in Ordnung?");
                 p.Db.SqlHandler.ShowAuswBedienerabrechnung(true, 9, 0, string.Empty, string.Empty, 0, false, 1, 1);
@@ -147,7 +144,7 @@ namespace BackEnd.Tests.Auswertungen
                 bedienung.Bei<formKAPRBASQLcode>(f =>
                 {
                     Protokolldaten.Feld<TextBox>(f, "tbCode").Text = "1234";
-                    Klick(f, "btnDrucken");
+                    Protokolldaten.Klick(f, "btnDrucken");
                 })
                 .Meldung("Der Kassen-Istbestand wurde heute bereits eingegeben!");
                 p.Db.SqlHandler.ShowAuswBedienerabrechnung(true, 9, 0, string.Empty, string.Empty, 0, false, 1, 1);

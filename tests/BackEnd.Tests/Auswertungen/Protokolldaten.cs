@@ -17,6 +17,7 @@ namespace BackEnd.Tests.Auswertungen
         public readonly BackOfficeDatenbank Db = new BackOfficeDatenbank();
         public readonly string Ausgabe = Path.Combine(Path.GetTempPath(), "Ausgabe_" + Guid.NewGuid().ToString("N"));
         private int iSort;
+        private int iPosition;
 
         public Protokolldaten()
         {
@@ -24,6 +25,7 @@ namespace BackEnd.Tests.Auswertungen
             Db.SqlHandler.FormHauptmaske = new Form();
             Sql("INSERT INTO kafasql (fakey, faname, fadatum) VALUES ('FA', 'Gasthof Linde', 260105)");
             Sql("INSERT INTO kafalwsql (falwkey) VALUES ('FALW')");
+            Sql("INSERT INTO kafastsql (fastkey, fastmwpr1, fastmwpr2, fastmwpr3, fastmwpr4) VALUES ('FAST', 19, 7, 0, 0)");
             Sql("INSERT INTO kafapsql (fapwsnr, fapbez) VALUES (1, 'Kasse 1')");
             Sql("INSERT INTO kazasql (zakurz, zabez) VALUES ('BA', 'Bar')");
             Sql("INSERT INTO kabdsql (bdsqlkurz, bdsqlname, bdsqlcode) VALUES ('5', 'Anna', '1234')");
@@ -40,7 +42,8 @@ namespace BackEnd.Tests.Auswertungen
         private string Zeile(int datum, int uhrzeit, int bediener, int satzart, int uebung, int loe)
         {
             string guid = Guid.NewGuid().ToString();
-            iSort++;
+            // Position des Tages: steigt mit der Uhrzeit
+            iSort = uhrzeit * 100 + ++iPosition;
             Sql("INSERT INTO zenlavio (prdatum, prsort, prloedatum, prloeke, prloerenr, prloearnr, prart, prdatum2, prsort2, prguid, prsatzart, pruhrz, " +
                 "prpassw, prloe, prwsnr, prlfnr, prke, prke2, pruebung, prtinr, prganr, prrenr, przinr, prart3, prdatum3vorbon, prsort3) " +
                 "VALUES (?, ?, 0, '', 0, 0, 1, ?, ?, ?, ?, ?, 1, ?, 1, ?, ?, ?, ?, 12, '', 0, 0, 1, ?, ?)",
@@ -48,12 +51,12 @@ namespace BackEnd.Tests.Auswertungen
             return guid;
         }
 
-        // Artikelbuchung (Satzart 1) mit Menge und Einzelpreis
-        public void Buchung(int datum, int uhrzeit, int bediener, int artnr, string bez, decimal menge, decimal preis, int uebung = 0, int loe = 0)
+        // Artikelbuchung (Satzart 1) mit Menge und Einzelpreis; ohne Bon-Nr. ein eigener Bon
+        public void Buchung(int datum, int uhrzeit, int bediener, int artnr, string bez, decimal menge, decimal preis, int uebung = 0, int loe = 0, int bon = 0)
         {
             string guid = Zeile(datum, uhrzeit, bediener, 1, uebung, loe);
             Sql("INSERT INTO kaprbosql (prboguid, prbobonr, prboarnr, prbobez, prbomenge, prbopreis, prbopraend) VALUES (?, ?, ?, ?, ?, ?, '')",
-                guid, iSort, artnr, bez, menge, preis);
+                guid, bon > 0 ? bon : iSort, artnr, bez, menge, preis);
         }
 
         // Zahlung (Satzart 2) oder Isteingabe (Satzart 5, Anzahl 0 = Summenzeile)
@@ -76,6 +79,12 @@ namespace BackEnd.Tests.Auswertungen
         {
             return ausgabe.Split(new[] { Environment.NewLine }, StringSplitOptions.None).SkipWhile(z => z != "[" + name + "]").Skip(2)
                 .TakeWhile(z => z.Contains("|")).Select(z => string.Join("|", z.Split('|').Select(t => t.Trim()))).ToArray();
+        }
+
+        // Knopf erst nach dem Schritt klicken, damit ein Dialog, den er öffnet, bedient werden kann
+        public static void Klick(Form f, string knopf)
+        {
+            f.BeginInvoke((Action)(() => Feld<Button>(f, knopf).PerformClick()));
         }
 
         public static T Feld<T>(object maske, string name)
