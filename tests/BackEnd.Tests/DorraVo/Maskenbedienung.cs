@@ -10,7 +10,7 @@ namespace BackEnd.Tests.DorraVo
     // angemeldet; jeder läuft auf dem UI-Thread, sobald ein sichtbares Fenster offen ist, das zu ihm
     // passt (eine Maske, ein Unterdialog oder eine Meldung), und zwar in der angemeldeten Reihenfolge.
     // Bleibt ein Schritt länger als 20 s offen, schließt die Notbremse alle Fenster (der Test scheitert
-    // dann an seinen Prüfungen statt zu hängen).
+    // dann an seinen Prüfungen statt zu hängen, auch wenn danach noch Fenster aufgehen).
     public sealed class Maskenbedienung : IDisposable
     {
         private readonly Queue<KeyValuePair<Func<Form, bool>, Action<Form>>> _schritte = new Queue<KeyValuePair<Func<Form, bool>, Action<Form>>>();
@@ -43,20 +43,25 @@ namespace BackEnd.Tests.DorraVo
 
         private void Tick(object sender, EventArgs e)
         {
+            // Nach der Notbremse wird jedes Fenster geschlossen, das noch aufgeht.
+            if (Notbremse)
+            {
+                foreach (Form f in Application.OpenForms.Cast<Form>().Where(f => f.Visible).ToList()) f.Close();
+                return;
+            }
             if (_schritte.Count == 0) return;
             Form offen = Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Visible && _schritte.Peek().Key(f));
             if (offen != null)
             {
-                _timer.Stop();
+                // Der Timer läuft weiter: öffnet der Schritt einen modalen Dialog, bedienen ihn die nächsten Schritte.
+                _seit = DateTime.Now;
                 _schritte.Dequeue().Value(offen);
                 _seit = DateTime.Now;
-                _timer.Start();
             }
             else if (DateTime.Now - _seit > TimeSpan.FromSeconds(20))
             {
                 Notbremse = true;
                 _schritte.Clear();
-                foreach (Form f in Application.OpenForms.Cast<Form>().ToList()) f.Close();
             }
         }
 
