@@ -32,6 +32,8 @@ namespace StartProgramm
                 return;
             }
 
+            Grunddaten.Anlegen(sqlHandler, sWSNR);
+
             // Ohne Anmeldung arbeitet das Back office auf Passwortebene 1 (Chef)
             sqlHandler.PasswortEbeneAktiv = 1;
             Application.Run(new formHauptmaske(sqlHandler));

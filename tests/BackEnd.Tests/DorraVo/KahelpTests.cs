@@ -6,6 +6,7 @@ using Xunit;
 namespace BackEnd.Tests.DorraVo
 {
     // Die Aufgaben von kahelp.clsKahelp, so wie clsSqlHandler.OpenDatabase es anlegt (help).
+    [Collection("BackOfficeDatenbank")]
     public class KahelpTests
     {
         [Fact]

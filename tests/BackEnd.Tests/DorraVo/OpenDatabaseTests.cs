@@ -11,6 +11,7 @@ using Xunit;
 namespace BackEnd.Tests.DorraVo
 {
     // clsSqlHandler.OpenDatabase auf einem frischen Ordner: Datenbank, Tabellen und ihre Dateien.
+    [Collection("BackOfficeDatenbank")]
     public class OpenDatabaseTests
     {
         // Spalten einer Tabelle so, wie CheckTableFields sie vergleicht: Name, Typ, Länge, Nachkommastellen, Nullable
@@ -79,14 +80,14 @@ namespace BackEnd.Tests.DorraVo
                 List<string> vorher = Schema(db.SqlHandler.con);
                 db.SqlHandler.CloseDB_Connection();
 
-                clsSqlHandler zweiter = new clsSqlHandler("001", 1, db.Ordner);
+                clsSqlHandler zweiter = new clsSqlHandler(db.WSNR, 1, db.Ordner);
                 zweiter.OpenDatabase(1);
                 try
                 {
                     Assert.Equal(0, zweiter.ErrorNumber);
                     Assert.Equal(vorher, Schema(zweiter.con));
                     Assert.Equal("Gasthof Linde", new PsqlCommand("SELECT RTRIM(faname) FROM kafasql WHERE fakey = 'FA'", zweiter.con).ExecuteScalar());
-                    Assert.DoesNotContain("Tabelle angepasst", File.ReadAllText(Path.Combine(db.Ordner, "KALOG001.LOG")));
+                    Assert.DoesNotContain("Tabelle angepasst", File.ReadAllText(Path.Combine(db.Ordner, "KALOG" + db.WSNR + ".LOG")));
                 }
                 finally
                 {
@@ -109,7 +110,7 @@ namespace BackEnd.Tests.DorraVo
                     File.Delete(sDatei);
                 db.SqlHandler.CloseDB_Connection();
 
-                clsSqlHandler zweiter = new clsSqlHandler("001", 1, db.Ordner);
+                clsSqlHandler zweiter = new clsSqlHandler(db.WSNR, 1, db.Ordner);
                 zweiter.OpenDatabase(1);
                 try
                 {
@@ -131,7 +132,7 @@ namespace BackEnd.Tests.DorraVo
         {
             using (BackOfficeDatenbank db = new BackOfficeDatenbank())
             {
-                clsSqlHandler zweiter = new clsSqlHandler("002", 1, db.Ordner);
+                clsSqlHandler zweiter = new clsSqlHandler(db.WSNR, 1, db.Ordner);
                 using (new StreamWriter(Path.Combine(db.Ordner, "CheckDB.bew"), false))
                 {
                     zweiter.OpenDatabase(1);
@@ -151,11 +152,12 @@ namespace BackEnd.Tests.DorraVo
             Directory.CreateDirectory(Path.Combine("c:", "mfserver"));
             try
             {
-                clsSqlHandler handler = new clsSqlHandler("001", 1, sOrdner);
+                string sWSNR = BackOfficeDatenbank.NeueArbeitsstation();
+                clsSqlHandler handler = new clsSqlHandler(sWSNR, 1, sOrdner);
                 Assert.Equal(-1, handler.ErrorNumber);
                 handler.OpenDatabase(1);
                 Assert.Equal(-1, handler.ErrorNumber);
-                Assert.Contains("Datei nicht vorhanden", File.ReadAllText(Path.Combine(sOrdner, "KALOG001.LOG")));
+                Assert.Contains("Datei nicht vorhanden", File.ReadAllText(Path.Combine(sOrdner, "KALOG" + sWSNR + ".LOG")));
             }
             finally
             {
