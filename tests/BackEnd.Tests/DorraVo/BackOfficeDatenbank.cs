@@ -10,10 +10,8 @@ namespace BackEnd.Tests.DorraVo
     // letzten "PSQL" des Datenpfads), darauf clsSqlHandler.OpenDatabase(1), das die Datenbank
     // und alle Tabellen erstellt. Der Ordner liegt im aktuellen Verzeichnis und PARAM.INI nennt ihn
     // relativ (".\NAME\"), denn readParam schreibt die Werte groß und kahelp schneidet den Datenpfad
-    // am letzten Backslash ab. SqlHandler ist danach geöffnet (ErrorNumber 0 bei Erfolg). Jede
-    // Datenbank bekommt eine eigene Arbeitsstation (WSNR), denn kalog schreibt seine Kopie für alle
-    // nach c:\mfserver\KALOG<ws>.LOG und gleichzeitige Schreiber desselben Logbuchs enden in einer
-    // Fehlermeldung. Tests mit dieser Datenbank laufen in der Sammlung "BackOfficeDatenbank"
+    // am letzten Backslash ab. SqlHandler ist danach geöffnet (ErrorNumber 0 bei Erfolg); die
+    // Arbeitsstation ist 001, wenn der Test keine andere nennt. Tests mit dieser Datenbank laufen in der Sammlung "BackOfficeDatenbank"
     // nacheinander (Mono 6.8 stürzt gelegentlich ab, wenn mehrere Threads zugleich dieselben
     // Assemblies laden).
     public sealed class BackOfficeDatenbank : IDisposable
@@ -26,7 +24,7 @@ namespace BackEnd.Tests.DorraVo
         public string DatenPfad { get { return Path.Combine(Ordner, "PSQL"); } }
         public clsSqlHandler SqlHandler { get; private set; }
 
-        public BackOfficeDatenbank() : this(NeueArbeitsstation()) { }
+        public BackOfficeDatenbank() : this("001") { }
 
         public BackOfficeDatenbank(string WSNR)
         {

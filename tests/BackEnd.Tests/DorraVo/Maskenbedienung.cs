@@ -16,6 +16,7 @@ namespace BackEnd.Tests.DorraVo
         private readonly Queue<KeyValuePair<Func<Form, bool>, Action<Form>>> _schritte = new Queue<KeyValuePair<Func<Form, bool>, Action<Form>>>();
         private readonly Timer _timer = new Timer { Interval = 50 };
         private DateTime _seit = DateTime.Now;
+        private bool _wartend;
         public bool Notbremse { get; private set; }
 
         public Maskenbedienung()
@@ -49,14 +50,15 @@ namespace BackEnd.Tests.DorraVo
                 foreach (Form f in Application.OpenForms.Cast<Form>().Where(f => f.Visible).ToList()) f.Close();
                 return;
             }
-            if (_schritte.Count == 0) return;
+            if (_schritte.Count == 0 || _wartend) return;
             Form offen = Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Visible && _schritte.Peek().Key(f));
             if (offen != null)
             {
-                // Der Timer läuft weiter: öffnet der Schritt einen modalen Dialog, bedienen ihn die nächsten Schritte.
-                _seit = DateTime.Now;
-                _schritte.Dequeue().Value(offen);
-                _seit = DateTime.Now;
+                // Der Schritt läuft nach dem Tick (unter Mono tickt der Timer nicht, solange sein Tick
+                // läuft): öffnet er einen modalen Dialog, bedienen ihn die nächsten Schritte.
+                Action<Form> aktion = _schritte.Dequeue().Value;
+                _wartend = true;
+                offen.BeginInvoke(new Action(() => { _wartend = false; _seit = DateTime.Now; aktion(offen); _seit = DateTime.Now; }));
             }
             else if (DateTime.Now - _seit > TimeSpan.FromSeconds(20))
             {
