@@ -2295,6 +2295,7 @@ namespace DorraVo
                 { "wpart1", "CHAR", "1", "", "false" },
                 { "wparnr1", "DECIMAL", "5", "0", "false" },
                 { "wpdatum1", "DECIMAL", "7", "0", "false" },
+                { "wparbez", "CHAR", "60", "", "true" },
                 { "wplinr", "DECIMAL", "3", "0", "true" },
                 { "wpmengeinant", "DECIMAL", "9", "3", "true" },
                 { "wpnetto", "DECIMAL", "11", "3", "true" },

@@ -1,0 +1,86 @@
+using System;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using BackEnd.Tests.DorraVo;
+using KAWEBVSQL;
+using Pervasive.Data.SqlClient;
+using Xunit;
+
+namespace BackEnd.Tests.Lager
+{
+    // 021 Bestellvorschlag (clsSqlHandler.ShowLagerBestellvorschlag): Einkaufsartikel unter dem
+    // Mindestbestand mit der Menge bis zum Sollbestand, gedruckt über Reports\DA4_Bestellvorschlag.mrt.
+    public class BestellvorschlagTests
+    {
+        [Fact]
+        public void Bestellvorschlag_druckt_die_Artikel_unter_dem_Mindestbestand()
+        {
+            using (BackOfficeDatenbank db = new BackOfficeDatenbank())
+            {
+                Sql(db, "INSERT INTO kafasql (fakey, faname, fadatum) VALUES ('FA', 'Gasthof Linde', 260105)");
+                // 0,5-l-Flaschen: 1000 ml Bestand, Mindestbestand 2000, Sollbestand 6000 -> 10 Flaschen
+                Artikel(db, 1, "Weisswein", 1000, 2000, 6000);
+                // über dem Mindestbestand: kein Vorschlag
+                Artikel(db, 2, "Rotwein", 3000, 2000, 6000);
+                Directory.CreateDirectory(Path.Combine(db.Ordner, "Reports"));
+                File.WriteAllText(Path.Combine(db.Ordner, "Reports", "DA4_Bestellvorschlag.mrt"), "<StiReport Name=\"DA4_Bestellvorschlag\"><Page Name=\"Page1\" /></StiReport>");
+
+                string ausgabe = Ausgabe(db, f =>
+                {
+                    Feld<RadioButton>(f, "rbAusgabeDrucker").Checked = true;
+                    Feld<Button>(f, "btnAusgabe").PerformClick();
+                });
+
+                string[] kopf = Spalten(ausgabe.Split('\n').First(z => z.StartsWith("LieferantNr")));
+                string[] zeile = Spalten(ausgabe.Split('\n').Single(z => z.Contains("Weisswein")));
+                Assert.Equal("10", zeile[Array.IndexOf(kopf, "Bestellmenge")]);
+                Assert.DoesNotContain("Rotwein", ausgabe);
+            }
+        }
+
+        private static string Ausgabe(BackOfficeDatenbank db, Action<formKAWEBVSQL> schritt)
+        {
+            string ordner = Path.Combine(db.Ordner, "Ausgabe");
+            Environment.SetEnvironmentVariable("STIMULSOFT_AUSGABE", ordner);
+            try
+            {
+                db.SqlHandler.FormHauptmaske = new Form();
+                using (Maskenbedienung bedienung = new Maskenbedienung().Bei<formKAWEBVSQL>(f => { schritt(f); f.Close(); }))
+                {
+                    db.SqlHandler.ShowLagerBestellvorschlag(false);
+                    Assert.False(bedienung.Notbremse);
+                }
+                return Directory.Exists(ordner) ? string.Concat(Directory.GetFiles(ordner).Select(File.ReadAllText)) : string.Empty;
+            }
+            finally
+            {
+                Environment.SetEnvironmentVariable("STIMULSOFT_AUSGABE", null);
+            }
+        }
+
+        private static void Artikel(BackOfficeDatenbank db, int nr, string bez, double bestand, double mind, double soll)
+        {
+            Sql(db, "INSERT INTO kaarsql (arnr, arbez, arinhalt, areinheit, areinheitoffen, areinkauf) VALUES (?, ?, 0.5, 'L', 'CL', 1)", nr, bez);
+            Sql(db, "INSERT INTO kaarlasql (arlanr, arlalagernr, arlabestinkle, arlamindinkle, arlasollinkle, arlaeinheitengebinde) VALUES (?, 0, ?, ?, ?, 0)", nr, bestand, mind, soll);
+        }
+
+        private static void Sql(BackOfficeDatenbank db, string sql, params object[] werte)
+        {
+            PsqlCommand cmd = new PsqlCommand(sql, db.SqlHandler.con);
+            foreach (object w in werte) cmd.Parameters.Add(new PsqlParameter("p" + cmd.Parameters.Count, w));
+            cmd.ExecuteNonQuery();
+        }
+
+        private static string[] Spalten(string zeile)
+        {
+            return zeile.Split('|').Select(s => s.Trim()).ToArray();
+        }
+
+        private static T Feld<T>(object maske, string name)
+        {
+            return (T)maske.GetType().GetField(name, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(maske);
+        }
+    }
+}
