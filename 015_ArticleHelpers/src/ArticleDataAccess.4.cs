@@ -578,10 +578,9 @@ namespace kahelp
                 cmd.CommandText = sSQL;
                 cmd.Parameters.Clear();
                 dataReader = cmd.ExecuteReader();
-                dataReader.Read();
-                // Only the first returned row is checked. The result is true when its value is
-                // NULL.
-                return (dataReader.GetValue(0) == DBNull.Value);
+                // Only the first returned row is checked. The result is true when there is no
+                // row or its value is NULL.
+                return (!dataReader.Read() || dataReader.GetValue(0) == DBNull.Value);
             }
             catch(PsqlException psqlex)
             {
@@ -617,8 +616,7 @@ namespace kahelp
                 cmd.CommandText = sSQL;
                 cmd.Parameters.Clear();
                 dataReader = cmd.ExecuteReader();
-                dataReader.Read();
-                return (dataReader.GetValue(0) == DBNull.Value);
+                return (!dataReader.Read() || dataReader.GetValue(0) == DBNull.Value);
             }
             catch (PsqlException psqlex)
             {
