@@ -24,14 +24,8 @@ namespace BackEnd.Tests.Lager
                 Artikel(db, 1, "Weisswein", 1000, 2000, 6000);
                 // über dem Mindestbestand: kein Vorschlag
                 Artikel(db, 2, "Rotwein", 3000, 2000, 6000);
-                Directory.CreateDirectory(Path.Combine(db.Ordner, "Reports"));
-                File.WriteAllText(Path.Combine(db.Ordner, "Reports", "DA4_Bestellvorschlag.mrt"), "<StiReport Name=\"DA4_Bestellvorschlag\"><Page Name=\"Page1\" /></StiReport>");
 
-                string ausgabe = Ausgabe(db, f =>
-                {
-                    Feld<RadioButton>(f, "rbAusgabeDrucker").Checked = true;
-                    Feld<Button>(f, "btnAusgabe").PerformClick();
-                });
+                string ausgabe = Ausgabe(db, null);
 
                 string[] kopf = Spalten(ausgabe.Split('\n').First(z => z.StartsWith("LieferantNr")));
                 string[] zeile = Spalten(ausgabe.Split('\n').Single(z => z.Contains("Weisswein")));
@@ -40,15 +34,40 @@ namespace BackEnd.Tests.Lager
             }
         }
 
-        private static string Ausgabe(BackOfficeDatenbank db, Action<formKAWEBVSQL> schritt)
+        [Fact]
+        public void Ueberschritte_eine_Einheit_den_Sollbestand_gibt_es_keinen_Vorschlag()
         {
+            using (BackOfficeDatenbank db = new BackOfficeDatenbank())
+            {
+                Sql(db, "INSERT INTO kafasql (fakey, faname, fadatum) VALUES ('FA', 'Gasthof Linde', 260105)");
+                // unter dem Mindestbestand, doch 1000 + 500 ml lägen über dem Sollbestand 1200
+                Artikel(db, 1, "Weisswein", 1000, 1100, 1200);
+
+                Assert.Equal(string.Empty, Ausgabe(db, "Keine Daten mit den gewählten Filterkriterien"));
+            }
+        }
+
+        // Druckt den Vorschlag (Lager 0, alle Lieferanten) und gibt die Druckausgabe zurück; eine
+        // erwartete Meldung wird bestätigt.
+        private static string Ausgabe(BackOfficeDatenbank db, string meldung)
+        {
+            Directory.CreateDirectory(Path.Combine(db.Ordner, "Reports"));
+            File.WriteAllText(Path.Combine(db.Ordner, "Reports", "DA4_Bestellvorschlag.mrt"), "<StiReport Name=\"DA4_Bestellvorschlag\"><Page Name=\"Page1\" /></StiReport>");
             string ordner = Path.Combine(db.Ordner, "Ausgabe");
             Environment.SetEnvironmentVariable("STIMULSOFT_AUSGABE", ordner);
             try
             {
                 db.SqlHandler.FormHauptmaske = new Form();
-                using (Maskenbedienung bedienung = new Maskenbedienung().Bei<formKAWEBVSQL>(f => { schritt(f); f.Close(); }))
+                using (Maskenbedienung bedienung = new Maskenbedienung())
                 {
+                    bedienung.Bei<formKAWEBVSQL>(f =>
+                    {
+                        Feld<RadioButton>(f, "rbAusgabeDrucker").Checked = true;
+                        if (meldung == null) Feld<Button>(f, "btnAusgabe").PerformClick();
+                        else f.BeginInvoke((Action)Feld<Button>(f, "btnAusgabe").PerformClick);
+                    });
+                    if (meldung != null) bedienung.Meldung(meldung);
+                    bedienung.Bei<formKAWEBVSQL>(f => f.Close());
                     db.SqlHandler.ShowLagerBestellvorschlag(false);
                     Assert.False(bedienung.Notbremse);
                 }

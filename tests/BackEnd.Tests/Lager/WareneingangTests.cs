@@ -1,5 +1,7 @@
 using System;
 using System.Data;
+using System.IO;
+using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
 using BackEnd.Tests.DorraVo;
@@ -10,8 +12,8 @@ using Xunit;
 
 namespace BackEnd.Tests.Lager
 {
-    // 022 Wareneingang (clsSqlHandler.ShowLagerBestellungWareneingang): ein Beleg beim Lieferanten
-    // in kawzsql/kawpsql, der Bestand des Lagers in kaarlasql wächst.
+    // 022 Wareneingang und Bestellung (clsSqlHandler.ShowLagerBestellungWareneingang): ein Beleg beim Lieferanten
+    // in kawzsql/kawpsql, der Bestand des Lagers in kaarlasql wächst; eine Bestellung wird nur gedruckt.
     public class WareneingangTests
     {
         [Fact]
@@ -19,7 +21,7 @@ namespace BackEnd.Tests.Lager
         {
             using (BackOfficeDatenbank db = Datenbank())
             {
-                Buchen(db, 3, f => Feld<DataTable>(f, "tblPos").Rows[0]["Menge"] = 12d);
+                Buchen(db, true, 3);
 
                 // 12 Flaschen zu 4,50 beim Lieferanten 3
                 Assert.Equal(new object[] { "R", 3, 54d }, Zeile(db, "SELECT wzart, CAST(wzlinr AS INT), CAST(wznetto AS DOUBLE) FROM kawzsql"));
@@ -35,8 +37,30 @@ namespace BackEnd.Tests.Lager
         {
             using (BackOfficeDatenbank db = Datenbank())
             {
-                Buchen(db, null, f => { });
+                Buchen(db, true, null);
 
+                Assert.Empty(Zeile(db, "SELECT wzbelegnr FROM kawzsql"));
+                Assert.Equal(new object[] { 1000d }, Zeile(db, "SELECT CAST(arlabestinkle AS DOUBLE) FROM kaarlasql WHERE arlanr = 1"));
+            }
+        }
+
+        [Fact]
+        public void Bestellung_druckt_die_Positionen_und_bucht_nichts()
+        {
+            using (BackOfficeDatenbank db = Datenbank())
+            {
+                Directory.CreateDirectory(Path.Combine(db.Ordner, "Reports"));
+                File.WriteAllText(Path.Combine(db.Ordner, "Reports", "DA4_Bestellung.mrt"), "<StiReport Name=\"DA4_Bestellung\"><Page Name=\"Page1\" /></StiReport>");
+                string ordner = Path.Combine(db.Ordner, "Ausgabe");
+                Environment.SetEnvironmentVariable("STIMULSOFT_AUSGABE", ordner);
+                try { Buchen(db, false, 3); }
+                finally { Environment.SetEnvironmentVariable("STIMULSOFT_AUSGABE", null); }
+
+                string[] zeilen = File.ReadAllText(Directory.GetFiles(ordner).Single()).Split('\n');
+                string[] kopf = Spalten(zeilen.First(z => z.StartsWith("ArtikelNr")));
+                string[] weisswein = Spalten(zeilen.Single(z => z.Contains("Weisswein")));
+                Assert.Equal("12", weisswein[Array.IndexOf(kopf, "Menge")]);
+                Assert.Equal("54", weisswein[Array.IndexOf(kopf, "Netto")]);
                 Assert.Empty(Zeile(db, "SELECT wzbelegnr FROM kawzsql"));
                 Assert.Equal(new object[] { 1000d }, Zeile(db, "SELECT CAST(arlabestinkle AS DOUBLE) FROM kaarlasql WHERE arlanr = 1"));
             }
@@ -54,8 +78,8 @@ namespace BackEnd.Tests.Lager
             return db;
         }
 
-        // Wählt den Lieferanten, nimmt die Artikel 1 und 2 per Nummer auf, ändert die Positionen und bucht.
-        private static void Buchen(BackOfficeDatenbank db, object lieferant, Action<formTELDANIA> positionen)
+        // Wählt den Lieferanten, nimmt die Artikel 1 (12 Flaschen) und 2 (eine) per Nummer auf und bucht bzw. druckt.
+        private static void Buchen(BackOfficeDatenbank db, bool wareneingang, object lieferant)
         {
             db.SqlHandler.FormHauptmaske = new Form();
             using (Maskenbedienung bedienung = new Maskenbedienung().Bei<formTELDANIA>(f =>
@@ -66,12 +90,12 @@ namespace BackEnd.Tests.Lager
                     Feld<TextBox>(f, "tbArtikelNr").Text = nr;
                     f.GetType().GetMethod("tbArtikelNr_KeyDown", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(f, new object[] { null, new KeyEventArgs(Keys.Enter) });
                 }
-                positionen(f);
+                Feld<DataTable>(f, "tblPos").Rows[0]["Menge"] = 12d;
                 Feld<Button>(f, "btnBuchen").PerformClick();
                 f.Close();
             }))
             {
-                db.SqlHandler.ShowLagerBestellungWareneingang(false, true, 9);
+                db.SqlHandler.ShowLagerBestellungWareneingang(false, wareneingang, 9);
                 Assert.False(bedienung.Notbremse);
             }
         }
@@ -91,6 +115,11 @@ namespace BackEnd.Tests.Lager
                 dr.GetValues(werte);
                 return werte;
             }
+        }
+
+        private static string[] Spalten(string zeile)
+        {
+            return zeile.Split('|').Select(s => s.Trim()).ToArray();
         }
 
         private static T Feld<T>(object maske, string name)
