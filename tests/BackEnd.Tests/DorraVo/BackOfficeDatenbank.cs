@@ -5,12 +5,10 @@ using DorraVo;
 namespace BackEnd.Tests.DorraVo
 {
     // Frische Back-office-Datenbank, angelegt durch den eigenen Start des Codes: ein neuer Ordner
-    // (Ordner) mit PARAM.INI und Datenordner, darauf clsSqlHandler.OpenDatabase(1), das die Datenbank
+    // (Ordner) mit PARAM.INI und Datenordner PSQL\DATA (die Masken suchen Reports neben PSQL), darauf clsSqlHandler.OpenDatabase(1), das die Datenbank
     // und alle Tabellen erstellt. Der Ordner liegt im aktuellen Verzeichnis und PARAM.INI nennt ihn
     // relativ (".\NAME\"), denn readParam schreibt die Werte groß und kahelp schneidet den Datenpfad
-    // am letzten Backslash ab. Der Datenordner liegt unter PSQL, wie die Masken ihn erwarten (die
-    // Berichte liegen neben dem letzten "PSQL" des Datenpfads). SqlHandler ist danach geöffnet
-    // (ErrorNumber 0 bei Erfolg).
+    // am letzten Backslash ab. SqlHandler ist danach geöffnet (ErrorNumber 0 bei Erfolg).
     public sealed class BackOfficeDatenbank : IDisposable
     {
         public string Ordner { get; private set; }
