@@ -60,6 +60,8 @@ namespace BackEnd.Tests.Lager
                 db.SqlHandler.FormHauptmaske = new Form();
                 using (Maskenbedienung bedienung = new Maskenbedienung())
                 {
+                    // Eine Meldung während eines Schritts bedient die Maskenbedienung unter Mono nicht
+                    // (der Timer tickt nicht, solange sein Schritt läuft): dann klickt die Nachrichtenschleife.
                     bedienung.Bei<formKAWEBVSQL>(f =>
                     {
                         Feld<RadioButton>(f, "rbAusgabeDrucker").Checked = true;

@@ -66,6 +66,7 @@ namespace BackEnd.Tests.Tagesabschluss
         }
 
         // Öffnet den Tagesabschluss, drückt "Tagesabschluss" und bestätigt die Meldung; gibt die Ausgabe zurück.
+        // Der Klick läuft aus der Nachrichtenschleife: während eines Schritts tickt der Timer unter Mono nicht.
         private static string Tagesabschluss(BackOfficeDatenbank db, string meldung)
         {
             string ordner = Path.Combine(db.Ordner, "Ausgabe");
