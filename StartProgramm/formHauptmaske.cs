@@ -11,10 +11,10 @@ namespace StartProgramm
     /// </summary>
     public partial class formHauptmaske : Form
     {
-        // Tischplan zur Gestaltung: Stellen 0, 1, 3, 7 und 9 der Kennzeichen (Tisch-, Raumgestaltung,
-        // Tische verschieben, jeder auf jeden Tisch, Drucken), danach die Liste ab Stelle 23:
+        // Tischplan zur Gestaltung: Stellen 0, 1, 3, 7, 9 und 14 der Kennzeichen (Tisch-, Raumgestaltung,
+        // Tische verschieben, jeder auf jeden Tisch, Drucken, Tischreservierung), danach die Liste ab Stelle 23:
         // Raum 1, kein Tisch, kein Bediener, keine Zeiten, kein Ordercard-Leser.
-        private const string TISCHPLAN = "11010001010000000000000" + "1|0|0|0| | | |0| |0|0| || |0| |0";
+        private const string TISCHPLAN = "11010001010000100000000" + "1|0|0|0| | | |0| |0|0| || |0| |0";
 
         private clsSqlHandler sqlHandler;
 

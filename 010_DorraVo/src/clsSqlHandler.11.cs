@@ -813,6 +813,68 @@ namespace DorraVo
         }
         #endregion
 
+        #region CreateTableKatpsqlObraNix
+        /// <summary>
+        /// Erstellt eine Tabelle des Tischplans 005 (ObraNix), katpsqltizu oder katpsqlzizu, wie
+        /// katpsqltipl: Tabelle, ihre Spalten und ihr Primärschlüssel.
+        /// </summary>
+        private bool CreateTableKatpsqlObraNix(string Tabelle, string[,] Spalten, string Schluessel, int Status, bool Online)
+        {
+            _conExec = Online ? _con : _conOFF;
+            cmd.Connection = _conExec;
+            // Cleaning
+            cmd.Parameters.Clear();
+
+            sTable = Tabelle;
+
+            sDictionaryTable = string.Empty;
+            sDictionaryIndex = string.Empty;
+
+            try
+            {
+                switch (Status)
+                {
+                    case 0:
+                        break;
+
+                    case 1:
+                        sSQL = "DROP TABLE " + sTable + " IN DICTIONARY";
+                        cmd.CommandText = sSQL;
+                        cmd.ExecuteNonQuery();
+                        break;
+
+                    case 2:
+                        sDictionaryTable = "IN DICTIONARY USING '" + sTable + ".mkd' ";
+                        sDictionaryIndex = "IN DICTIONARY ";
+                        break;
+                }
+
+                sSQL = "CREATE TABLE " + sTable + " " + sDictionaryTable + "(";
+
+                sSQL += Get_SQL_stringForCreateTable(Spalten, Schluessel);
+
+                cmd.CommandText = sSQL;
+                cmd.ExecuteNonQuery();
+
+                // Success
+                return true;
+
+            }
+            catch (PsqlException e)
+            {
+                log.Logfiles_write(clsKalog.enumTabellen.katgsql, "Fehler bei Erstellen von Tabelle " + sTable + ": " + e.Message);
+            }
+            catch (Exception ex)
+            {
+                log.Logfiles_write(clsKalog.enumTabellen.katgsql, "Fehler bei Erstellen von Tabelle " + sTable + ": " + ex.Message);
+            }
+
+            // Error
+            _errorNumber = -3;
+            return false;
+        }
+        #endregion
+
         #region CreateTableKazisql
         /// <summary>
         /// Creates kazisql on _conEX, the previously used _conExec, or _conOFF. It gets a

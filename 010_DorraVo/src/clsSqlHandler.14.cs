@@ -396,6 +396,9 @@ namespace DorraVo
                         case "zagsanzahl":
                             s += " DEFAULT 1 ";
                             break;
+                        case "tischbutton":
+                            s += " DEFAULT 1 ";
+                            break;
                         default:
                             // The comparison is exact and case-sensitive, so "char" falls through
                             // to DEFAULT 0.

@@ -1181,6 +1181,31 @@ namespace DorraVo
                         if (CreateTableKatpsqlbitm(iReturn, Online) == false) break;
                     }
 
+                    // Tabellen des Tischplans 005 (ObraNix)
+                    bVorhanden = false;
+                    iReturn = CheckTableAndFileStatus("katpsqltizu", false);
+                    if (iReturn == 3)
+                    {
+                        bVorhanden = CheckTableFields("katpsqltizu", _conExec, sArrayKatpsqltizu, dtColumns);
+                        if (bVorhanden == false) break;
+                    }
+                    if (iReturn < 3)
+                    {
+                        if (CreateTableKatpsqlObraNix("katpsqltizu", sArrayKatpsqltizu, "id", iReturn, Online) == false) break;
+                    }
+
+                    bVorhanden = false;
+                    iReturn = CheckTableAndFileStatus("katpsqlzizu", false);
+                    if (iReturn == 3)
+                    {
+                        bVorhanden = CheckTableFields("katpsqlzizu", _conExec, sArrayKatpsqlzizu, dtColumns);
+                        if (bVorhanden == false) break;
+                    }
+                    if (iReturn < 3)
+                    {
+                        if (CreateTableKatpsqlObraNix("katpsqlzizu", sArrayKatpsqlzizu, "tischnummer", iReturn, Online) == false) break;
+                    }
+
                     bVorhanden = false;    //Mehrplatz: ollsql
                     // kazisql, kazi2sql and kazi3sql are all checked against the same sArrayKazi,
                     // so the three tables must keep the same layout.

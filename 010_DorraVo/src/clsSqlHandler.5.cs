@@ -78,6 +78,7 @@ namespace DorraVo
 						case "cdgueltigdatb": sColumnDefault = " DEFAULT 991231 "; break;
 						// Drucker
 						case "zagsanzahl": sColumnDefault = " DEFAULT 1 "; break;
+						case "tischbutton": sColumnDefault = " DEFAULT 1 "; break;
 						case "arexportmarketing": sColumnDefault = " DEFAULT 1 "; break;
 						case "wgexportmarketing": sColumnDefault = " DEFAULT 1 "; break;
 						case "cdexportmarketing": sColumnDefault = " DEFAULT 1 "; break;

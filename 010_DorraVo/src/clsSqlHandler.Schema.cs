@@ -13,7 +13,7 @@ namespace DorraVo
         private void CreateColumnArrays()
         {
             // Datentypen, deren Spalten beim Anlegen einen Default bekommen (CHAR/VARCHAR '', sonst 0)
-            sListDatatypesWithDefault = new List<string> { "CHAR", "VARCHAR", "DECIMAL", "INTEGER", "BIGINT", "BIT", "DOUBLE" };
+            sListDatatypesWithDefault = new List<string> { "CHAR", "VARCHAR", "DECIMAL", "INTEGER", "BIGINT", "BIT", "DOUBLE", "TINYINT" };
 
             // kalocksql
             sArrayKalock = new string[,]
@@ -1600,19 +1600,24 @@ namespace DorraVo
                 { "sizeh", "INTEGER", "", "", "false" },
                 { "buttontag", "VARCHAR", "20", "", "false" },
                 { "tischfarbe", "BIGINT", "", "", "false" },
-                { "tischrund", "BIT", "", "", "true" },
+                { "tischrund", "TINYINT", "", "", "true" },
                 { "tischfarbe2", "BIGINT", "", "", "false" },
                 { "raum", "INTEGER", "", "", "false" },
                 { "schriftgroesse", "DOUBLE", "", "", "true" },
                 { "schriftfarbe", "BIGINT", "", "", "true" },
                 { "schriftart", "VARCHAR", "20", "", "true" },
-                { "sichtbar", "BIT", "", "", "true" },
+                { "sichtbar", "TINYINT", "", "", "true" },
                 { "winkel", "INTEGER", "", "", "false" },
                 { "tischnummer", "BIGINT", "", "", "false" },
                 { "personen", "BIGINT", "", "", "false" },
                 { "alternatetable", "BIGINT", "", "", "false" },
                 { "alternatetable2", "BIGINT", "", "", "false" },
-                { "zusatzelement", "BIT", "", "", "false" }
+                { "zusatzelement", "BIT", "", "", "false" },
+                // Spalten des Tischplans 005 (ObraNix), der dieselbe Tabelle liest und schreibt;
+                // die Kennzeichen als TINYINT, die beide Tischpläne als 0/1 lesen
+                { "bezeichnung", "VARCHAR", "10", "", "false" },
+                { "tischbutton", "TINYINT", "", "", "false" },
+                { "tischkomma", "TINYINT", "", "", "false" }
             };
 
             // katpsqlraum
@@ -1638,11 +1643,11 @@ namespace DorraVo
                 { "sizew", "INTEGER", "", "", "false" },
                 { "sizeh", "INTEGER", "", "", "false" },
                 { "labelfarbe", "BIGINT", "", "", "false" },
-                { "labelkursiv", "BIT", "", "", "true" },
-                { "labelfett", "BIT", "", "", "true" },
+                { "labelkursiv", "TINYINT", "", "", "true" },
+                { "labelfett", "TINYINT", "", "", "true" },
                 { "labeltag", "VARCHAR", "20", "", "false" },
                 { "raum", "INTEGER", "", "", "false" },
-                { "gedreht", "BIT", "", "", "true" }
+                { "gedreht", "TINYINT", "", "", "true" }
             };
 
             // katpsqlbitm
@@ -1657,6 +1662,23 @@ namespace DorraVo
                 { "buttontag", "VARCHAR", "20", "", "false" },
                 { "raum", "INTEGER", "", "", "false" },
                 { "sizemode", "INTEGER", "", "", "false" }
+            };
+
+            // katpsqltizu (zusammengelegte Tische des Tischplans 005)
+            sArrayKatpsqltizu = new string[,]
+            {
+                { "id", "INTEGER", "", "", "false" },
+                { "tischnummer", "VARCHAR", "20", "", "false" },
+                { "zusammengelegt", "VARCHAR", "20", "", "false" },
+                { "raum", "INTEGER", "", "", "false" }
+            };
+
+            // katpsqlzizu (Zimmerzuordnung des Tischplans 005)
+            sArrayKatpsqlzizu = new string[,]
+            {
+                { "tischnummer", "BIGINT", "", "", "false" },
+                { "zimmernummer", "BIGINT", "", "", "false" },
+                { "bediener", "CHAR", "2", "", "false" }
             };
 
             // kazi2sql, kazi3sql, kazisql

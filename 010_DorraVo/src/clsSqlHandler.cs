@@ -274,6 +274,8 @@ namespace DorraVo
         private string[,] sArrayKatpsqlraum;
         private string[,] sArrayKatpsqllabel;
         private string[,] sArrayKatpsqlbitm;
+        private string[,] sArrayKatpsqltizu;
+        private string[,] sArrayKatpsqlzizu;
         private string[,] sArrayKazi;
         private string[,] sArrayKares;
         private string[,] sArrayKaressqlsettings;

@@ -55,7 +55,7 @@ namespace BackEnd.Tests.DorraVo
             {
                 Assert.Equal(0, db.SqlHandler.ErrorNumber);
                 List<string> tabellen = db.SqlHandler.con.GetSchema("Tables").Rows.Cast<DataRow>().Select(r => r["TABLE_NAME"].ToString().ToLower()).ToList();
-                Assert.Equal(107, tabellen.Count);
+                Assert.Equal(109, tabellen.Count);
                 foreach (string t in tabellen)
                     Assert.True(File.Exists(Path.Combine(db.DatenPfad, t + ".mkd")), t + ".mkd fehlt");
 
