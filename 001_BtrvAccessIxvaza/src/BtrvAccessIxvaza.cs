@@ -9,7 +9,7 @@ namespace BtrvAccessIxvaza
     /// <summary>
     /// Abfragen des Tischplans (ObraNix): Räume, Tische, Texte, Bilder, zusammengelegte Tische
     /// (katpsql*), eingecheckte Zimmer (kazisql), Gäste (kagasql), belegte Tische (kaketisql) und
-    /// Bonzeilen (kaprsql/kaprbosql), über BtLib gelesen und als DataTable zurückgegeben. Der
+    /// Bonzeilen (zenlavio/kaprbosql), über BtLib gelesen und als DataTable zurückgegeben. Der
     /// Parameter "alle" heißt: alle Sätze der Tabelle statt nur die des Raums bzw. der Nummer.
     /// </summary>
     public class BtrvAccessIxvaza
@@ -238,7 +238,7 @@ namespace BtrvAccessIxvaza
         #region Protokoll
 
         /// <summary>
-        /// Die letzten zehn Bonzeilen des Bedieners am Tag datum (Kopf kaprsql mit prdatum, prke und
+        /// Die letzten zehn Bonzeilen des Bedieners am Tag datum (Kopf zenlavio mit prdatum, prke und
         /// prsatzart, Zeilen kaprbosql über die GUID), die jüngste zuletzt.
         /// </summary>
         public DataTable GetKaprBoLetzte10(string datum, string bediener, int satzart)
@@ -250,7 +250,7 @@ namespace BtrvAccessIxvaza
             dt.Columns.Add("prboPREIS1", typeof(decimal));
             try
             {
-                DataTable kopf = Abfragen("kaprsql", "prdatum = " + Convert.ToInt64(datum) + " AND prke = " + Convert.ToInt64(bediener) + " AND prsatzart = " + satzart, "prsort");
+                DataTable kopf = Abfragen("zenlavio", "prdatum = " + Convert.ToInt64(datum) + " AND prke = " + Convert.ToInt64(bediener) + " AND prsatzart = " + satzart, "prsort");
                 DataTable zeilen = Abfragen("kaprbosql", string.Empty, string.Empty);
                 foreach (DataRow k in kopf.Rows)
                     foreach (DataRow z in zeilen.Select("prboguid = '" + Convert.ToString(k["prguid"]).Replace("'", "''") + "'"))

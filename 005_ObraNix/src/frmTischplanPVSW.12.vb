@@ -287,7 +287,7 @@ Partial Public Class frmTischplanPVSW
         Dim i As Integer = dtAllgemein.Rows.Count
         For Each myrow As DataRow In dtAllgemein.Rows
             If bTag = Trim(myrow.Item("ButtonTag")) Then
-                ButtonTag_Bezeichnungauslesen = Trim(myrow.Item("Bezeichnung"))
+                ButtonTag_Bezeichnungauslesen = Trim(myrow.Item("Tischnummer"))
                 Exit Function
             End If
         Next
@@ -299,7 +299,7 @@ Partial Public Class frmTischplanPVSW
     Public Function Tischnummer_Tagauslesen(ByVal bNr As String) As String
 
         For Each myrow As DataRow In dtAllgemein.Rows
-            If bNr = Trim(myrow.Item("Bezeichnung")) Then
+            If bNr = Trim(myrow.Item("Tischnummer")) Then
                 Tischnummer_Tagauslesen = Trim(myrow.Item("ButtonTag"))
                 Exit Function
             End If

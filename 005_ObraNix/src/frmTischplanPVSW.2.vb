@@ -256,7 +256,8 @@ Partial Public Class frmTischplanPVSW
                 btnTENK.Text = ","
             End If
 
-            aktueller_Bediener = "01"
+            ' Bediener numerisch (Back office): Bediener 01 steht in kaketisql als 1
+            aktueller_Bediener = "1"
             lblBediener.Text = "Reservierung"
 
             ' Font size follows the label length: under 11 characters gives 12 pt, 11 to 15

@@ -94,7 +94,7 @@ Partial Public Class frmTischplanPVSW
                 Buttonleft = CInt(CInt(cRow.Item("ButtonX")) * FaktorAufloesungX)
                 Buttontop = CInt(CInt(cRow.Item("buttony")) * FaktorAufloesungY)
 
-                Bezeichnung = Trim(CStr(cRow.Item("Bezeichnung")))
+                Bezeichnung = Trim(CStr(cRow.Item("Tischnummer")))
 
                 '##########################################################################################################
                 'Hier wird geprüft, ob Tische denselben Namen haben

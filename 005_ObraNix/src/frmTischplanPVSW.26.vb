@@ -94,7 +94,7 @@ Partial Public Class frmTischplanPVSW
                     ' below takes them in that order.
                     linksoben = CInt(cRow.Item("buttony")) * FaktorAufloesungY
 
-                    TextBuchstaben = Trim(cRow.Item("Bezeichnung")) 'Bezeichnung
+                    TextBuchstaben = Trim(cRow.Item("Tischnummer")) 'Bezeichnung
 
                     'hier Abfrage, ob der Tisch in der Liste der belegten Tischdaten enthalten ist.
                     'hier wird die Liste alBelegte_Tische durchlaufen

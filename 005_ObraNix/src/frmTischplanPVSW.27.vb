@@ -135,7 +135,7 @@ Partial Public Class frmTischplanPVSW
             nTopPos = CInt(cRow.Item("buttonY")) * FaktorAufloesungY
 
             'Tischbezeichnung
-            b = Trim(cRow.Item("Bezeichnung"))
+            b = Trim(cRow.Item("Tischnummer"))
 
             ' 
             '  Abfrage, ob der geöffnete Tisch ebenfalls gerade von einer

@@ -56,7 +56,7 @@ Public Class RegelnTests
 
     <Fact>
     Public Sub Belegter_Tisch_wird_nicht_zusammengelegt()
-        umgebung.Schreiben("INSERT INTO kaketisql (ketisqlke, ketisqltinr, ketisqlname, ketisqldatum, ketisqluhrz, ketisqleroeffvonke, ketisqluebung) VALUES ('01', 12, '', 301231, 1200, '01', 0)")
+        umgebung.Schreiben("INSERT INTO kaketisql (ketisqlke, ketisqltinr, ketisqlname, ketisqldatum, ketisqluhrz, ketisqleroeffvonke, ketisqluebung) VALUES (1, 12, '', 301231, 1200, 1, 0)")
         Dim frm As frmTischplanPVSW = umgebung.Tischplan()
         Dim haupttisch As Button = Tischplanumgebung.Element(Of Button)(frm, "11")
         Dim tisch As Button = Tischplanumgebung.Element(Of Button)(frm, "12")

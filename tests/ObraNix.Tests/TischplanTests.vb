@@ -13,9 +13,11 @@ Public Class TischplanTests
 
     <Fact>
     Public Sub Start_zeigt_Raeume_und_Tische_der_Datenbank()
-        ' wie My.MyApplication: Server, Datenbank und Datenpfad aus der PARAM.INI des Arbeitsverzeichnisses
-        ' (readParam schreibt die Werte groß, der Datenpfad ist daher das Arbeitsverzeichnis ".")
-        File.WriteAllText(Path.Combine(umgebung.Ordner, "PARAM.INI"), "[SQL]" & vbCrLf & "SQLSERVER=localhost" & vbCrLf & "SQLDATENBANK=" & umgebung.Datenbank & ";." & vbCrLf)
+        ' ein Tisch, wie der Tischplan des Back office (039) ihn anlegt: Nummer nur in Tischnummer
+        umgebung.Schreiben("INSERT INTO katpsqltipl (id, tischnummer, raum, buttonx, buttony, sizew, sizeh, buttontag, tischfarbe, tischfarbe2, schriftfarbe, schriftgroesse, schriftart, tischrund, winkel, sichtbar, personen, alternatetable, alternatetable2, zusatzelement) VALUES (4, 13, 1, 280, 40, 80, 60, 'Button 4', -32944, -32944, -16777216, 12, 'Microsoft Sans Serif', 0, 0, 1, 1, 0, 0, 0)")
+        ' wie My.MyApplication: Server, Datenbank und Datenpfad aus der PARAM.INI des Arbeitsverzeichnisses,
+        ' hier des Ordners der Datenbank (wie run/)
+        File.WriteAllText(Path.Combine(umgebung.Ordner, "PARAM.INI"), "[SQL]" & vbCrLf & "SQLSERVER=localhost" & vbCrLf & "SQLDATENBANK=" & umgebung.Datenbank & ";.\DATA" & vbCrLf)
         Dim vorher As String = Directory.GetCurrentDirectory()
         Dim frm As Form
         Dim register As String = Environment.GetEnvironmentVariable("PSQL_STANDIN_HOME")
@@ -37,6 +39,7 @@ Public Class TischplanTests
         Assert.NotNull(Tischplanumgebung.Element(Of Button)(frm, "Terrasse"))
         Assert.NotNull(Tischplanumgebung.Element(Of Button)(frm, "11"))
         Assert.NotNull(Tischplanumgebung.Element(Of Button)(frm, "12"))
+        Assert.NotNull(Tischplanumgebung.Element(Of Button)(frm, "13"))
         ' Texte nach Nummer
         Assert.Equal("belegte Tische", Tischplanumgebung.Steuerelement(frm, "btnZiffernblock").Text)
         frm.Dispose()

@@ -126,7 +126,7 @@ namespace BackEnd.Tests.Tischplan
 
                 Assert.False(bedienung.Notbremse);
                 Assert.Equal(new List<string> { "1" }, Abfrage(db, "SELECT raumnummer FROM katpsqlraum"));
-                Assert.Equal(new List<string> { "1 1 100", "2 1 300" }, Abfrage(db, "SELECT tischnummer, raum, buttonx FROM katpsqltipl ORDER BY tischnummer"));
+                Assert.Equal(new List<string> { "1 1 100 Button 1", "2 1 300 Button 2" }, Abfrage(db, "SELECT tischnummer, raum, buttonx, buttontag FROM katpsqltipl ORDER BY tischnummer"));
 
                 // nächster Start des Back office auf derselben Datenbank
                 clsSqlHandler zweiter = new clsSqlHandler("001", 1, db.Ordner);
