@@ -39,6 +39,7 @@ namespace BackEnd.Tests.Tischplan
         private static BackOfficeDatenbank Datenbank()
         {
             BackOfficeDatenbank db = new BackOfficeDatenbank();
+            // der Tischplan übernimmt Größe und Lage der Hauptmaske
             db.SqlHandler.FormHauptmaske = new Form { Size = new System.Drawing.Size(1024, 768) };
             Sql(db, "INSERT INTO kafasql (fakey, fadatum) VALUES ('FA', ?)", int.Parse(DateTime.Today.ToString("yyMMdd")));
             Sql(db, "INSERT INTO kafapsql (fapwsnr) VALUES (1)");
@@ -53,8 +54,8 @@ namespace BackEnd.Tests.Tischplan
             foreach (long tisch in tische)
                 Sql(db, "INSERT INTO katpsqltipl (id, tischnummer, raum, buttonx, buttony, sizew, sizeh, buttontag, tischfarbe, tischfarbe2, schriftfarbe, " +
                         "schriftgroesse, schriftart, tischrund, winkel, sichtbar, personen, alternatetable, alternatetable2, zusatzelement) " +
-                        "VALUES (?, ?, ?, ?, 50, 80, 60, '', -32944, -32944, -16777216, 12, 'Microsoft Sans Serif', 0, 0, 1, 1, 0, 0, 0)",
-                        (int)tisch, tisch, nr, (int)(tisch % 10) * 120);
+                        "VALUES (?, ?, ?, ?, 50, 80, 60, ?, -32944, -32944, -16777216, 12, 'Microsoft Sans Serif', 0, 0, 1, 1, 0, 0, 0)",
+                        (int)tisch, tisch, nr, (int)(tisch % 10) * 120, "Button " + tisch);
         }
 
         private static T Feld<T>(object o, string name)
