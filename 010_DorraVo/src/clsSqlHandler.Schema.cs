@@ -2317,6 +2317,7 @@ namespace DorraVo
                 { "wpart1", "CHAR", "1", "", "false" },
                 { "wparnr1", "DECIMAL", "5", "0", "false" },
                 { "wpdatum1", "DECIMAL", "7", "0", "false" },
+                { "wparbez", "CHAR", "60", "", "true" },
                 { "wplinr", "DECIMAL", "3", "0", "true" },
                 { "wpmengeinant", "DECIMAL", "9", "3", "true" },
                 { "wpnetto", "DECIMAL", "11", "3", "true" },
@@ -2548,8 +2549,6 @@ namespace DorraVo
             {
                 { "gsnr", "DECIMAL", "9", "0", "false" },
                 { "gssort", "DECIMAL", "5", "0", "false" },
-                { "gsbez", "CHAR", "30", "", "true" },
-                { "gsbetrag", "DECIMAL", "9", "2", "true" },
                 { "filler", "CHAR", "50", "", "true" }
             };
 
@@ -2557,10 +2556,6 @@ namespace DorraVo
             sArrayKakb = new string[,]
             {
                 { "kbnr", "DECIMAL", "3", "0", "false" },
-                { "kbdatum", "DECIMAL", "7", "0", "true" },
-                { "kbkonr", "DECIMAL", "5", "0", "true" },
-                { "kbtext", "CHAR", "60", "", "true" },
-                { "kbbetrag", "DECIMAL", "9", "2", "true" },
                 { "filler", "CHAR", "50", "", "true" }
             };
 
@@ -2584,7 +2579,6 @@ namespace DorraVo
             sArrayKakbKo = new string[,]
             {
                 { "kbkonr", "DECIMAL", "5", "0", "false" },
-                { "kbkobez", "CHAR", "30", "", "true" },
                 { "filler", "CHAR", "50", "", "true" }
             };
 

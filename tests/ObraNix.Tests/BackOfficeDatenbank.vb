@@ -3,7 +3,7 @@ Imports DorraVo
 ''' <summary>
 ''' Frische Back-office-Datenbank, angelegt durch den eigenen Start des Back office (wie BackOfficeDatenbank
 ''' in BackEnd.Tests): ein neuer Ordner im aktuellen Verzeichnis mit PARAM.INI und Datenordner, darauf
-''' clsSqlHandler.OpenDatabase(1), das die Datenbank mit allen Tabellen erstellt. PARAM.INI nennt den
+''' clsSqlHandler.OpenDatabase(1), das die Datenbank mit allen Tabellen erstellt (Datenordner PSQL wie run/). PARAM.INI nennt den
 ''' Ordner relativ (".\NAME\"), denn readParam schreibt die Werte groß und kahelp schneidet den Datenpfad
 ''' am letzten Backslash ab.
 ''' </summary>
@@ -16,7 +16,7 @@ Public Class BackOfficeDatenbank
 
     Public ReadOnly Property DatenPfad As String
         Get
-            Return Path.Combine(Ordner, "DATA")
+            Return Path.Combine(Ordner, "PSQL")
         End Get
     End Property
 
@@ -26,7 +26,7 @@ Public Class BackOfficeDatenbank
         Directory.CreateDirectory(Path.Combine("c:", "mfserver"))
         File.WriteAllText(Path.Combine(Ordner, "PARAM.INI"),
             "[SYSTEM]" & vbCrLf & "PRSTART=.\" & Datenbank & "\" & vbCrLf &
-            "[SQL]" & vbCrLf & "SQLSERVER=localhost" & vbCrLf & "SQLDATENBANK=" & Datenbank & ";.\" & Datenbank & "\DATA" & vbCrLf)
+            "[SQL]" & vbCrLf & "SQLSERVER=localhost" & vbCrLf & "SQLDATENBANK=" & Datenbank & ";.\" & Datenbank & "\PSQL" & vbCrLf)
         SqlHandler = New clsSqlHandler("001", 1, Ordner)
         SqlHandler.OpenDatabase(1)
     End Sub

@@ -17,7 +17,7 @@ Public Class TischplanTests
         umgebung.Schreiben("INSERT INTO katpsqltipl (id, tischnummer, raum, buttonx, buttony, sizew, sizeh, buttontag, tischfarbe, tischfarbe2, schriftfarbe, schriftgroesse, schriftart, tischrund, winkel, sichtbar, personen, alternatetable, alternatetable2, zusatzelement) VALUES (4, 13, 1, 280, 40, 80, 60, 'Button 4', -32944, -32944, -16777216, 12, 'Microsoft Sans Serif', 0, 0, 1, 1, 0, 0, 0)")
         ' wie My.MyApplication: Server, Datenbank und Datenpfad aus der PARAM.INI des Arbeitsverzeichnisses,
         ' hier des Ordners der Datenbank (wie run/)
-        File.WriteAllText(Path.Combine(umgebung.Ordner, "PARAM.INI"), "[SQL]" & vbCrLf & "SQLSERVER=localhost" & vbCrLf & "SQLDATENBANK=" & umgebung.Datenbank & ";.\DATA" & vbCrLf)
+        File.WriteAllText(Path.Combine(umgebung.Ordner, "PARAM.INI"), "[SQL]" & vbCrLf & "SQLSERVER=localhost" & vbCrLf & "SQLDATENBANK=" & umgebung.Datenbank & ";.\PSQL" & vbCrLf)
         Dim vorher As String = Directory.GetCurrentDirectory()
         Dim frm As Form
         Dim register As String = Environment.GetEnvironmentVariable("PSQL_STANDIN_HOME")

@@ -6,14 +6,15 @@ using System.Windows.Forms;
 using BackEnd.Tests.DorraVo;
 using DorraVo;
 using Pervasive.Data.SqlClient;
+using StartProgramm;
 using Tischplan;
 using Xunit;
 
 namespace BackEnd.Tests.Tischplan
 {
     // Der Tischplan (039), wie das Back office ihn öffnet: clsSqlHandler.ShowTischplan auf einer frischen
-    // Datenbank. Firmen- und Arbeitsplatzsatz (kafasql 'FA', kafapsql) legt die Einrichtung der Firma an,
-    // nicht der erste Start: sie kommen hier wie von ihr geschrieben in die Datenbank.
+    // Datenbank mit den Grunddaten des Starts (Firma mit Kassendatum, Arbeitsstation).
+    [Collection("BackOfficeDatenbank")]
     public class TischplanTests
     {
         // wie StartProgramm: Tisch-, Raumgestaltung, Tische verschieben, jeder auf jeden Tisch, Drucken,
@@ -41,8 +42,7 @@ namespace BackEnd.Tests.Tischplan
             BackOfficeDatenbank db = new BackOfficeDatenbank();
             // der Tischplan übernimmt Größe und Lage der Hauptmaske
             db.SqlHandler.FormHauptmaske = new Form { Size = new System.Drawing.Size(1024, 768) };
-            Sql(db, "INSERT INTO kafasql (fakey, fadatum) VALUES ('FA', ?)", int.Parse(DateTime.Today.ToString("yyMMdd")));
-            Sql(db, "INSERT INTO kafapsql (fapwsnr) VALUES (1)");
+            Grunddaten.Anlegen(db.SqlHandler, db.WSNR);
             return db;
         }
 
@@ -130,7 +130,7 @@ namespace BackEnd.Tests.Tischplan
                 Assert.Equal(new List<string> { "1 1 100 Button 1", "2 1 300 Button 2" }, Abfrage(db, "SELECT tischnummer, raum, buttonx, buttontag FROM katpsqltipl ORDER BY tischnummer"));
 
                 // nächster Start des Back office auf derselben Datenbank
-                clsSqlHandler zweiter = new clsSqlHandler("001", 1, db.Ordner);
+                clsSqlHandler zweiter = new clsSqlHandler(db.WSNR, 1, db.Ordner);
                 zweiter.OpenDatabase(1);
                 zweiter.FormHauptmaske = db.SqlHandler.FormHauptmaske;
                 List<double> gezeigt = null;
@@ -238,12 +238,6 @@ namespace BackEnd.Tests.Tischplan
             return bedienung.Bei(f => Maskenbedienung.Texte(f).Any(t => t.Contains(textteil)), f => f.DialogResult = DialogResult.No);
         }
 
-        // Ein Klick, der eine Meldung öffnet: erst nach dem Schritt, damit der nächste sie beantworten kann.
-        private static void Spaeter(Form f, Action a)
-        {
-            f.BeginInvoke(a);
-        }
-
         [Fact]
         public void Vergebene_Tischnummer_wird_abgelehnt()
         {
@@ -258,7 +252,7 @@ namespace BackEnd.Tests.Tischplan
                     Klick(f, "btnTischLabelBearbeiten");
                     Maus(Tisch(f, 12), 5, 5);
                     Feld<TextBox>(f, "xtbTischBearbNr").Text = "11";
-                    Spaeter(f, () => Klick(f, "btnTischBearbOK"));
+                    Klick(f, "btnTischBearbOK");
                 }).Meldung("TischNr existiert bereits!").Bei<formTischplan>(f =>
                 {
                     bearbeitungOffen = Feld<Control>(f, "uGroupBoxTischBearb").Visible;
@@ -291,7 +285,7 @@ namespace BackEnd.Tests.Tischplan
                     Button tisch = Tisch(f, nr);
                     typeof(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(tisch, new object[] { new MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0) });
                     tisch.Location = Tisch(f, 11).Location + new System.Drawing.Size(20, 0);
-                    Spaeter(f, () => typeof(Control).GetMethod("OnMouseUp", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(tisch, new object[] { new MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0) }));
+                    typeof(Control).GetMethod("OnMouseUp", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(tisch, new object[] { new MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0) });
                 };
                 bedienung.Bei<formTischplan>(f => { Klick(f, "btnVerschieben"); aufTisch11(f, 12); });
                 Nein(bedienung, "Wollen Sie diese Tische zusammenlegen?")
@@ -320,8 +314,7 @@ namespace BackEnd.Tests.Tischplan
                 {
                     Klick(f, "btnRaumMenu");
                     Klick(f, "btnRaumLoeschen");
-                    Button terrasse = Wert<Button>(Feld<System.Collections.IList>(f, "ListRaeume")[1], "RaumButton");
-                    Spaeter(f, () => terrasse.PerformClick());
+                    Wert<Button>(Feld<System.Collections.IList>(f, "ListRaeume")[1], "RaumButton").PerformClick();
                 }).Meldung("Raum wirklich löschen?").Bei<formTischplan>(f => { Klick(f, "btnRaumBeenden"); f.Close(); });
                 db.SqlHandler.ShowTischplan(false, true, false, TISCHPLAN);
 
