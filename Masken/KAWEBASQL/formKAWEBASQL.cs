@@ -100,8 +100,8 @@ namespace KAWEBASQL
 
         /// <summary>
         /// Setzt den Bestand eines Artikels in einem Lager und schreibt die Inventurbuchung dazu.
-        /// lksort zählt je Artikel und Tag über alle Buchungsarten und Lager, damit beide Schlüssel
-        /// (Art/Artikel/Datum und Lager/Artikel/Datum) eindeutig bleiben.
+        /// lksort zählt je Artikel und Tag über alle Buchungsarten und Lager, damit alle vier Schlüssel
+        /// (Datum/Artikel, Art/Artikel/Datum, Lager/Artikel/Datum und Artikel/Lager/Datum) eindeutig bleiben.
         /// </summary>
         private void Bestand_buchen(int LagerNr, int ArtikelNr, decimal BestandAlt, decimal BestandNeu, int DatumYYMMDD)
         {
@@ -115,8 +115,9 @@ namespace KAWEBASQL
             cmd.Parameters.Clear();
             cmd.CommandText = "INSERT INTO " + help.DB_NameEX_AR + "kalksql"
                 + " (lkart1, lkekarnr1, lkdatum1, lksort1, lklagernrnum2, lkekarnr2, lkdatum2, lksort2"
-                + ", lkbestandaltinkle, lkbestandneuinkle, lkbestveraendinkle, lkdatensatznichtverw)"
-                + " VALUES (4, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, 0)";
+                + ", lkbestandaltinkle, lkbestandneuinkle, lkbestveraendinkle, lkdatensatznichtverw"
+                + ", lkdatum, lkekarnr, lksort, lkekarnr3, lklagernrnum3, lkdatum3, lksort3)"
+                + " VALUES (4, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, 0, ?, ?, ?, ?, ?, ?, ?)";
             cmd.Parameters.AddWithValue("lkekarnr1", ArtikelNr);
             cmd.Parameters.AddWithValue("lkdatum1", DatumYYMMDD);
             cmd.Parameters.AddWithValue("lksort1", lSort);
@@ -127,6 +128,13 @@ namespace KAWEBASQL
             cmd.Parameters.AddWithValue("lkbestandaltinkle", BestandAlt);
             cmd.Parameters.AddWithValue("lkbestandneuinkle", BestandNeu);
             cmd.Parameters.AddWithValue("lkbestveraendinkle", BestandNeu - BestandAlt);
+            cmd.Parameters.AddWithValue("lkdatum", DatumYYMMDD);
+            cmd.Parameters.AddWithValue("lkekarnr", ArtikelNr);
+            cmd.Parameters.AddWithValue("lksort", lSort);
+            cmd.Parameters.AddWithValue("lkekarnr3", ArtikelNr);
+            cmd.Parameters.AddWithValue("lklagernrnum3", LagerNr);
+            cmd.Parameters.AddWithValue("lkdatum3", DatumYYMMDD);
+            cmd.Parameters.AddWithValue("lksort3", lSort);
             cmd.ExecuteNonQuery();
 
             cmd.Parameters.Clear();
