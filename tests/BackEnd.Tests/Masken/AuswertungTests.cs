@@ -167,7 +167,7 @@ namespace BackEnd.Tests.Masken
             using (BackOfficeDatenbank db = new BackOfficeDatenbank())
             {
                 Lager(db);
-                // Zugang von 40 auf 50 am Tag nach dem Stichtag: am Stichtag lagen 40 Bier im Lager
+                // Eine Lagerbewegung von 40 auf 50 am Tag nach dem Stichtag: am Stichtag lagen 40 Bier im Lager
                 Sql(db, "INSERT INTO kalksql (lkart1, lkekarnr1, lkdatum1, lksort1, lklagernrnum2, lkekarnr2, lkdatum2, lksort2, lkbestandaltinkle, lkbestandneuinkle, lkbestveraendinkle)"
                     + " VALUES (2, 10, 260106, 1, 1, 10, 260106, 1, 40, 50, 10)");
 
