@@ -1834,7 +1834,8 @@ namespace DorraVo
                 { "kaekuhrzb", "DECIMAL", "5", "0", "true" },
                 { "kaekwotag", "DECIMAL", "1", "0", "true" },
                 { "kaekprebene", "DECIMAL", "1", "0", "true" },
-                { "kaekarkz", "CHAR", "4", "", "true" }
+                { "kaekarkz", "CHAR", "4", "", "true" },
+                { "filler", "CHAR", "40", "", "true" }
             };
 
             // kakakusql

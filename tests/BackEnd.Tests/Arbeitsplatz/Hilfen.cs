@@ -1,0 +1,57 @@
+using System;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using BackEnd.Tests.DorraVo;
+using Pervasive.Data.SqlClient;
+
+namespace BackEnd.Tests.Arbeitsplatz
+{
+    // Gemeinsames der Tests von 013 und 016: ein frischer Speicher mit dem Firmensatz 'FA' (kalog liest
+    // daraus das Kassendatum jeder Meldung), SQL darauf und die Steuerelemente einer Maske.
+    internal static class Hilfen
+    {
+        public static BackOfficeDatenbank Speicher()
+        {
+            BackOfficeDatenbank db = new BackOfficeDatenbank();
+            db.SqlHandler.FormHauptmaske = new Form();
+            Sql(db, "INSERT INTO kafasql (fakey, faname, fadatum) VALUES ('FA', 'Gasthof Linde', 260105)");
+            return db;
+        }
+
+        public static void Sql(BackOfficeDatenbank db, string sql)
+        {
+            new PsqlCommand(sql, db.SqlHandler.con).ExecuteNonQuery();
+        }
+
+        public static object Wert(BackOfficeDatenbank db, string sql)
+        {
+            return new PsqlCommand(sql, db.SqlHandler.con).ExecuteScalar();
+        }
+
+        public static T Feld<T>(object maske, string name)
+        {
+            return (T)maske.GetType().GetField(name, BindingFlags.NonPublic | BindingFlags.Public | BindingFlags.Instance).GetValue(maske);
+        }
+
+        // Klickt Knopf oder Menüpunkt erst nach dem laufenden Schritt: was er modal öffnet, bedient der nächste
+        public static void Klick(Form maske, string name)
+        {
+            object o = Feld<object>(maske, name);
+            maske.BeginInvoke((Action)(() => { if (o is ToolStripItem) ((ToolStripItem)o).PerformClick(); else ((Button)o).PerformClick(); }));
+        }
+
+        // Schritt für eine Maske T, sobald sie im erwarteten Zustand ist (ein Klick per BeginInvoke ist dann ausgeführt)
+        public static Maskenbedienung Bei<T>(this Maskenbedienung b, Func<T, bool> wenn, Action<T> aktion) where T : Form
+        {
+            return b.Bei(f => f is T && wenn((T)f), f => aktion((T)f));
+        }
+
+        // Meldung mit diesem Textteil mit dem Knopf dieser Beschriftung schließen
+        public static Maskenbedienung Antwort(this Maskenbedienung b, string textteil, string knopf)
+        {
+            return b.Bei(f => Maskenbedienung.Texte(f).Any(t => t.Contains(textteil)),
+                         f => Maskenbedienung.Knoepfe(f).First(k => k.Text.Replace("&", "") == knopf).PerformClick());
+        }
+    }
+}
