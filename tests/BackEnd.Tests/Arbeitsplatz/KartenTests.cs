@@ -1,5 +1,8 @@
 using System;
+using System.Drawing;
+using System.IO;
 using System.Linq;
+using System.Reflection;
 using System.Windows.Forms;
 using BackEnd.Tests.DorraVo;
 using Infragistics.Win.UltraWinEditors;
@@ -133,6 +136,130 @@ namespace BackEnd.Tests.Arbeitsplatz
                 Assert.Equal(2, Anzahl(db, "SELECT COUNT(*) FROM kakakusql WHERE kakukurz = 'ABD' AND (kakukurzbez = 'VOR' OR kakubeil = 'BEI')"));
                 Assert.Equal(3, Anzahl(db, "SELECT kabsnr FROM kakabssql WHERE kabskurz = 'ABD' AND kabswsnr = 1"));
                 Assert.Equal(2, Anzahl(db, "SELECT COUNT(*) FROM kakakusql WHERE kakukurz = 'MEN'"));
+            }
+        }
+
+        [Fact]
+        public void Bonsteuerung_speichert_und_löscht_die_Verknüpfung()
+        {
+            using (BackOfficeDatenbank db = Karten())
+            using (Maskenbedienung b = new Maskenbedienung())
+            {
+                int nachSpeichern = -1;
+                b.Bei<formKAKASQL>(f => Klick(f, "verknuepfungKarteUndBonsteuerungToolStripMenuItem"))
+                 .Bei<formKAKASQLbs>(f =>
+                 {
+                     Feld<Control>(f, "xtbKarte").Text = "GET";
+                     Feld<Control>(f, "xtbArbeitsplatz").Text = "2";
+                     Feld<Control>(f, "xtbBonsteuerung").Text = "4";
+                     Feld<Button>(f, "ubtnSpeichern").PerformClick();
+                     nachSpeichern = Anzahl(db, "SELECT kabsnr FROM kakabssql WHERE kabskurz = 'GET' AND kabswsnr = 2");
+                     UltraGrid grid = Feld<UltraGrid>(f, "ultraGrid1");
+                     grid.Rows[0].Activate();
+                     Feld<Button>(f, "ubtnLoeschen").PerformClick();
+                     f.Close();
+                 })
+                 .Bei<formKAKASQL>(f => f.Close());
+                db.SqlHandler.ShowKarten(false);
+                Assert.False(b.Notbremse);
+                Assert.Equal(4, nachSpeichern);
+                Assert.Equal("MEN", Wert(db, "SELECT RTRIM(kabskurz) FROM kakabssql"));
+            }
+        }
+
+        [Fact]
+        public void Farben_legen_den_Satz_an_und_ändern_ihn_danach()
+        {
+            using (BackOfficeDatenbank db = Karten())
+            using (Maskenbedienung b = new Maskenbedienung())
+            {
+                Action<formKAKASQLfarben, string, string> faerben = (f, farbe, feld) =>
+                {
+                    Feld<RadioButton>(f, farbe).Checked = true;
+                    f.GetType().GetMethod("tb_Click", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(f, new object[] { Feld<TextBox>(f, feld), EventArgs.Empty });
+                    Klick(f, "uBtnSchliessen");
+                };
+                Func<formKAKASQL, bool> zu = f => !Application.OpenForms.OfType<formKAKASQLfarben>().Any();
+                Color geladen = Color.Empty;
+                b.Bei<formKAKASQL>(f => Klick(f, "farbenToolStripMenuItem"))
+                 .Bei<formKAKASQLfarben>(f => faerben(f, "rbRed", "tbUgA"))
+                 .Bei(zu, f => Klick(f, "farbenToolStripMenuItem"))
+                 .Bei<formKAKASQLfarben>(f => { geladen = Feld<TextBox>(f, "tbUgA").BackColor; faerben(f, "rbBlue", "tbKarten"); })
+                 .Bei(zu, f => f.Close());
+                db.SqlHandler.ShowKarten(false);
+                Assert.False(b.Notbremse);
+                Assert.Equal(Color.DarkRed, geladen);
+                Assert.Equal("1 6 1 0", Wert(db, "SELECT COUNT(*) || ' ' || MAX(untergruppe_a) || ' ' || MAX(karten) || ' ' || MAX(untergruppe_b) FROM kakasqlfarben WHERE id = 1"));
+            }
+        }
+
+        [Fact]
+        public void Bearbeiten_wird_abgewiesen_solange_ein_anderer_Arbeitsplatz_die_Karte_oder_alle_sperrt()
+        {
+            using (BackOfficeDatenbank db = Karten())
+            using (Maskenbedienung b = new Maskenbedienung())
+            // Arbeitsplatz 002 läuft (hält seine Startdatei offen) und sperrt die Karte MEN
+            using (new FileStream(Path.Combine(db.Ordner, "PRSTART002.BEW"), FileMode.Create, FileAccess.ReadWrite, FileShare.None))
+            {
+                Sql(db, "INSERT INTO kalocksql (locksqlkey, locksqlwsnr, locksqlwsname, locksqlhostname) VALUES ('KAMEN', 2, 'Kasse 2', '" + SystemInformation.ComputerName.ToUpper() + "')");
+                bool[] bearbeitbar = new bool[2];
+                b.Bei<formKAKASQL>(f => { Waehlen(f, "MEN"); Klick(f, "ubtnKarteBearbeiten"); })
+                 .Antwort("Sperre Karte MEN durch folgenden Arbeitsplatz: 002", "Cancel")
+                 .Bei<formKAKASQL>(f =>
+                 {
+                     bearbeitbar[0] = Feld<Control>(f, "groupBoxKarte").Enabled;
+                     Sql(db, "UPDATE kalocksql SET locksqlkey = 'KAGESAMT'");
+                     Klick(f, "ubtnKarteBearbeiten");
+                 })
+                 .Antwort("Karte GESAMT ist an folgendem Arbeitsplatz gesperrt: 002", "Cancel")
+                 .Bei<formKAKASQL>(f => { bearbeitbar[1] = Feld<Control>(f, "groupBoxKarte").Enabled; f.Close(); });
+                db.SqlHandler.ShowKarten(false);
+                Assert.False(b.Notbremse);
+                Assert.Equal(new[] { false, false }, bearbeitbar);
+                Assert.Equal(2, Anzahl(db, "SELECT locksqlwsnr FROM kalocksql"));
+            }
+        }
+
+        [Fact]
+        public void Duplizieren_ohne_Kurzbezeichnung_bleibt_im_Dialog_und_kopiert_nichts()
+        {
+            using (BackOfficeDatenbank db = Karten())
+            using (Maskenbedienung b = new Maskenbedienung())
+            {
+                bool offen = false;
+                b.Bei<formKAKASQL>(f => { Waehlen(f, "MEN"); Klick(f, "karteDuplizierenToolStripMenuItem"); })
+                 .Bei<formKAKASQLneu>(f => Klick(f, "ubtnOK"))
+                 .Meldung("Bitte Kurzbezeichnung eingeben")
+                 .Bei<formKAKASQLneu>(f => { offen = f.Visible; Feld<Button>(f, "ubtnAbbrechen").PerformClick(); })
+                 .Bei<formKAKASQL>(f => f.Close());
+                db.SqlHandler.ShowKarten(false);
+                Assert.False(b.Notbremse);
+                Assert.True(offen);
+                Assert.Equal(2, Anzahl(db, "SELECT COUNT(*) FROM kakasql"));
+            }
+        }
+
+        [Fact]
+        public void Duplizieren_auf_eine_vorhandene_Karte_nimmt_alles_zurück()
+        {
+            using (BackOfficeDatenbank db = Karten())
+            using (Maskenbedienung b = new Maskenbedienung())
+            {
+                Sql(db, "INSERT INTO kakaeksql (kaekkurz, kaekzeilennr, kaekdatv, kaekdatb, kaekwotag, kaekuhrzv, kaekuhrzb, kaekprebene, kaekarkz) VALUES ('GET', 1, 260301, 260331, 0, 0, 0, 1, 'G')");
+                b.Bei<formKAKASQL>(f => { Waehlen(f, "MEN"); Klick(f, "karteDuplizierenToolStripMenuItem"); })
+                 .Bei<formKAKASQLneu>(f =>
+                 {
+                     Feld<Control>(f, "xtbKurzbez").Text = "GET";
+                     Feld<Control>(f, "tbBezeichnung").Text = "Kopie";
+                     Feld<Button>(f, "ubtnOK").PerformClick();
+                 })
+                 .Meldung("PsqlException")
+                 .Bei<formKAKASQL>(f => f.Close());
+                db.SqlHandler.ShowKarten(false);
+                Assert.False(b.Notbremse);
+                Assert.Equal("Getränke", Wert(db, "SELECT RTRIM(kabez) FROM kakasql WHERE kakurz = 'GET'"));
+                Assert.Equal("G", Wert(db, "SELECT RTRIM(kaekarkz) FROM kakaeksql WHERE kaekkurz = 'GET'"));
+                Assert.Equal(0, Anzahl(db, "SELECT COUNT(*) FROM kakakusql WHERE kakukurz = 'GET'"));
             }
         }
     }

@@ -1,0 +1,109 @@
+using System;
+using System.Windows.Forms;
+using BackEnd.Tests.DorraVo;
+using Infragistics.Win.UltraWinEditors;
+using Infragistics.Win.UltraWinListView;
+using KAFAEAPSQL;
+using Xunit;
+using static BackEnd.Tests.Arbeitsplatz.Hilfen;
+
+namespace BackEnd.Tests.Arbeitsplatz
+{
+    // 013 Einstellungen Arbeitsplatz (clsSqlHandler.ShowEinstArbPlatz): lädt und speichert die Einstellungen
+    // dieses Arbeitsplatzes (kafapsql) mit seinen Zeilen 1 bis 9 (kafapxsql).
+    public class ArbeitsplatzTests
+    {
+        // Betrieb und Lager (die Maske wählt sonst den ersten Eintrag ihrer Liste), Räume 1 und 2, Karte MEN;
+        // Arbeitsplatz 001 mit Satz (diesen Spalten) und Zeile 1
+        private static BackOfficeDatenbank Arbeitsplatz(string Spalten, string Werte)
+        {
+            BackOfficeDatenbank db = Speicher();
+            Sql(db, "INSERT INTO kabesql (besqlnr, besqlbez) VALUES (1, 'Gasthof')");
+            Sql(db, "INSERT INTO kalasql (lasqlnr, lasqlbez) VALUES (1, 'Hauptlager')");
+            Sql(db, "INSERT INTO kafapsql (fapwsnr, fapbez, " + Spalten + ") VALUES (1, 'Theke', " + Werte + ")");
+            Sql(db, "INSERT INTO kafapxsql (fapxwsnr, fapxzeilennr, fapxarkz, fapxarmenge) VALUES (1, 1, 'BIER', 10)");
+            Sql(db, "INSERT INTO katpsqlraum (raumindex, raumnummer, raumbezeichnung, raucher) VALUES (1, 1, 'Saal', 0)");
+            Sql(db, "INSERT INTO katpsqlraum (raumindex, raumnummer, raumbezeichnung, raucher) VALUES (2, 2, 'Stube', 0)");
+            Sql(db, "INSERT INTO kakasql (kakurz, kabez) VALUES ('MEN', 'Menükarte')");
+            return db;
+        }
+
+        [Fact]
+        public void Öffnen_lädt_den_Satz_dieses_Arbeitsplatzes_in_die_Maske()
+        {
+            using (BackOfficeDatenbank db = Arbeitsplatz("fapwsart, fapkarte, faperlaubteraumnrn, fapcopydatumkasseoff", "1, 'MEN', '2', 260110"))
+            using (Maskenbedienung b = new Maskenbedienung())
+            {
+                string geladen = null;
+                b.Bei<formKAFAEAPSQL>(f =>
+                {
+                    UltraListView raeume = Feld<UltraListView>(f, "ulvTischRaeume");
+                    geladen = string.Join("|", Feld<Control>(f, "tbWS_Name").Text, Feld<RadioButton>(f, "rbDivKassenplatz").Checked,
+                        Feld<UltraComboEditor>(f, "uceDivKarte").Value, raeume.Items["1"].CheckState, raeume.Items["2"].CheckState,
+                        Feld<Control>(f, "xtbBonierLimitKZ").Text, Feld<Control>(f, "xtbBonierLimitMenge").Text,
+                        Feld<UltraDateTimeEditor>(f, "udtFormLetzteOfflKop").DateTime.ToString("yyyy-MM-dd"));
+                    f.Close();
+                });
+                db.SqlHandler.ShowEinstArbPlatz(false);
+                Assert.False(b.Notbremse);
+                Assert.Equal("Theke|True|MEN|Unchecked|Checked|BIER|10|2026-01-10", geladen);
+            }
+        }
+
+        [Fact]
+        public void Speichern_schreibt_Satz_und_Zeilen_des_Arbeitsplatzes()
+        {
+            using (BackOfficeDatenbank db = Arbeitsplatz("fapwsart, faperlaubteraumnrn, fapvollbild", "1, '2', 0"))
+            using (Maskenbedienung b = new Maskenbedienung())
+            {
+                b.Bei<formKAFAEAPSQL>(f =>
+                {
+                    Feld<Control>(f, "tbWS_Name").Text = "Bar";
+                    Feld<UltraCheckEditor>(f, "ucbDivVollbild").Checked = true;
+                    Feld<Control>(f, "xtbBonierLimitMenge").Text = "12";
+                    Klick(f, "uBtnSpeichern");
+                });
+                db.SqlHandler.ShowEinstArbPlatz(false);
+                Assert.False(b.Notbremse);
+                Assert.Equal("Bar|1|1|2", Wert(db, "SELECT RTRIM(fapbez) || '|' || fapvollbild || '|' || fapwsart || '|' || RTRIM(faperlaubteraumnrn) FROM kafapsql WHERE fapwsnr = 1"));
+                Assert.Equal("9 BIER 12", Wert(db, "SELECT COUNT(*) || ' ' || MAX(RTRIM(fapxarkz)) || ' ' || MAX(fapxarmenge) FROM kafapxsql WHERE fapxwsnr = 1"));
+            }
+        }
+
+        [Fact]
+        public void Arbeitsplatz_ohne_Satz_meldet_beim_Öffnen_einen_Fehler_und_Speichern_legt_ihn_an()
+        {
+            using (BackOfficeDatenbank db = Arbeitsplatz("fapwsart", "0"))
+            using (Maskenbedienung b = new Maskenbedienung())
+            {
+                Sql(db, "DELETE FROM kafapsql");
+                Sql(db, "DELETE FROM kafapxsql");
+                b.Meldung("Exception")
+                 .Bei<formKAFAEAPSQL>(f => { Feld<Control>(f, "tbWS_Name").Text = "Neu"; Klick(f, "uBtnSpeichern"); });
+                db.SqlHandler.ShowEinstArbPlatz(false);
+                Assert.False(b.Notbremse);
+                Assert.Equal("Neu", Wert(db, "SELECT RTRIM(fapbez) FROM kafapsql WHERE fapwsnr = 1"));
+                Assert.Equal(9, Convert.ToInt32(Wert(db, "SELECT COUNT(*) FROM kafapxsql WHERE fapxwsnr = 1")));
+            }
+        }
+
+        [Fact]
+        public void Art_und_Übertragung_ohne_Lizenz_fallen_auf_Büroplatz_und_keine_zurück()
+        {
+            using (BackOfficeDatenbank db = Arbeitsplatz("fapwsart, faptransfer", "3, 1"))
+            using (Maskenbedienung b = new Maskenbedienung())
+            {
+                string geladen = null;
+                b.Bei<formKAFAEAPSQL>(f =>
+                {
+                    geladen = string.Join("|", Feld<RadioButton>(f, "rbDivPocketPC").Enabled, Feld<RadioButton>(f, "rbDivBueroplatz").Checked,
+                        Feld<Control>(f, "rbTransWalla").Enabled, Feld<RadioButton>(f, "rbTransKein").Checked);
+                    f.Close();
+                });
+                db.SqlHandler.ShowEinstArbPlatz(false);
+                Assert.False(b.Notbremse);
+                Assert.Equal("False|True|False|True", geladen);
+            }
+        }
+    }
+}
