@@ -105,10 +105,10 @@ namespace KAFAEAPSQL
             try
             {
                 Liste_fuellen(uceDivLager, null, "SELECT lasqlnr, RTRIM(lasqlbez) FROM " + help.DB_NameEX_AR + "kalasql ORDER BY lasqlnr");
-                Liste_fuellen(uceDivLagerRezeptur, null, "SELECT lasqlnr, RTRIM(lasqlbez) FROM " + help.DB_NameEX_AR + "kalasql ORDER BY lasqlnr");
+                Liste_fuellen(uceDivLagerRezeptur, 0, "SELECT lasqlnr, RTRIM(lasqlbez) FROM " + help.DB_NameEX_AR + "kalasql ORDER BY lasqlnr");
                 if (NurLager) return;
 
-                Liste_fuellen(uceDivBetriebe, null, "SELECT besqlnr, RTRIM(besqlbez) FROM kabesql ORDER BY besqlnr");
+                Liste_fuellen(uceDivBetriebe, 0, "SELECT besqlnr, RTRIM(besqlbez) FROM kabesql ORDER BY besqlnr");
                 Liste_fuellen(uceDivBed, string.Empty, "SELECT RTRIM(bdsqlkurz), RTRIM(bdsqlname) FROM " + help.DB_NameEX_BD + "kabdsql ORDER BY bdsqlkurz");
                 Liste_fuellen(uceDivKarte, string.Empty, "SELECT RTRIM(kakurz), RTRIM(kabez) FROM " + help.DB_NameEX_AR + "kakasql ORDER BY kakurz");
                 Liste_fuellen(uceDivKarteMenu, string.Empty, "SELECT RTRIM(kakurz), RTRIM(kabez) FROM " + help.DB_NameEX_AR + "kakasql ORDER BY kakurz");

@@ -11,31 +11,30 @@ namespace BackEnd.Tests.Arbeitsplatz
 {
     // 013 Einstellungen Arbeitsplatz (clsSqlHandler.ShowEinstArbPlatz): lädt und speichert die Einstellungen
     // dieses Arbeitsplatzes (kafapsql) mit seinen Zeilen 1 bis 9 (kafapxsql).
+    [Collection("BackOfficeDatenbank")]
     public class ArbeitsplatzTests
     {
-        // Betrieb und Lager (die Maske wählt sonst den ersten Eintrag ihrer Liste), Räume 1 und 2, Karte MEN;
-        // Arbeitsplatz 001 mit Satz (diesen Spalten) und Zeile 1
-        private static BackOfficeDatenbank Arbeitsplatz(string Spalten, string Werte)
+        // Räume 1 und 2, Karte MEN; der Satz der Arbeitsstation (vom Start angelegt) mit diesen Werten und
+        // seine Zeile 1
+        private static BackOfficeDatenbank Arbeitsplatz(string Setzen)
         {
             BackOfficeDatenbank db = Speicher();
-            Sql(db, "INSERT INTO kabesql (besqlnr, besqlbez) VALUES (1, 'Gasthof')");
-            Sql(db, "INSERT INTO kalasql (lasqlnr, lasqlbez) VALUES (1, 'Hauptlager')");
-            Sql(db, "INSERT INTO kafapsql (fapwsnr, fapbez, " + Spalten + ") VALUES (1, 'Theke', " + Werte + ")");
-            Sql(db, "INSERT INTO kafapxsql (fapxwsnr, fapxzeilennr, fapxarkz, fapxarmenge) VALUES (1, 1, 'BIER', 10)");
             Sql(db, "INSERT INTO katpsqlraum (raumindex, raumnummer, raumbezeichnung, raucher) VALUES (1, 1, 'Saal', 0)");
             Sql(db, "INSERT INTO katpsqlraum (raumindex, raumnummer, raumbezeichnung, raucher) VALUES (2, 2, 'Stube', 0)");
             Sql(db, "INSERT INTO kakasql (kakurz, kabez) VALUES ('MEN', 'Menükarte')");
+            Sql(db, "UPDATE kafapsql SET fapbez = 'Theke', " + Setzen + " WHERE fapwsnr = " + db.WSNR);
+            Sql(db, "INSERT INTO kafapxsql (fapxwsnr, fapxzeilennr, fapxarkz, fapxarmenge) VALUES (" + db.WSNR + ", 1, 'BIER', 10)");
             return db;
         }
 
         [Fact]
         public void Öffnen_lädt_den_Satz_dieses_Arbeitsplatzes_in_die_Maske()
         {
-            using (BackOfficeDatenbank db = Arbeitsplatz("fapwsart, fapkarte, faperlaubteraumnrn, fapcopydatumkasseoff", "1, 'MEN', '2', 260110"))
+            using (BackOfficeDatenbank db = Arbeitsplatz("fapwsart = 1, fapkarte = 'MEN', faperlaubteraumnrn = '2', fapcopydatumkasseoff = 260110"))
             using (Maskenbedienung b = new Maskenbedienung())
             {
                 string geladen = null;
-                b.Bei<formKAFAEAPSQL>(f =>
+                b.Bei<formKAFAEAPSQL>(Oben, f =>
                 {
                     UltraListView raeume = Feld<UltraListView>(f, "ulvTischRaeume");
                     geladen = string.Join("|", Feld<Control>(f, "tbWS_Name").Text, Feld<RadioButton>(f, "rbDivKassenplatz").Checked,
@@ -53,10 +52,10 @@ namespace BackEnd.Tests.Arbeitsplatz
         [Fact]
         public void Speichern_schreibt_Satz_und_Zeilen_des_Arbeitsplatzes()
         {
-            using (BackOfficeDatenbank db = Arbeitsplatz("fapwsart, faperlaubteraumnrn, fapvollbild", "1, '2', 0"))
+            using (BackOfficeDatenbank db = Arbeitsplatz("fapwsart = 1, faperlaubteraumnrn = '2'"))
             using (Maskenbedienung b = new Maskenbedienung())
             {
-                b.Bei<formKAFAEAPSQL>(f =>
+                b.Bei<formKAFAEAPSQL>(Oben, f =>
                 {
                     Feld<Control>(f, "tbWS_Name").Text = "Bar";
                     Feld<UltraCheckEditor>(f, "ucbDivVollbild").Checked = true;
@@ -65,36 +64,33 @@ namespace BackEnd.Tests.Arbeitsplatz
                 });
                 db.SqlHandler.ShowEinstArbPlatz(false);
                 Assert.False(b.Notbremse);
-                Assert.Equal("Bar|1|1|2", Wert(db, "SELECT RTRIM(fapbez) || '|' || fapvollbild || '|' || fapwsart || '|' || RTRIM(faperlaubteraumnrn) FROM kafapsql WHERE fapwsnr = 1"));
-                Assert.Equal("9 BIER 12", Wert(db, "SELECT COUNT(*) || ' ' || MAX(RTRIM(fapxarkz)) || ' ' || MAX(fapxarmenge) FROM kafapxsql WHERE fapxwsnr = 1"));
+                Assert.Equal("Bar|1|1|2", Wert(db, "SELECT RTRIM(fapbez) || '|' || fapvollbild || '|' || fapwsart || '|' || RTRIM(faperlaubteraumnrn) FROM kafapsql WHERE fapwsnr = " + db.WSNR));
+                Assert.Equal("9 BIER 12", Wert(db, "SELECT COUNT(*) || ' ' || MAX(RTRIM(fapxarkz)) || ' ' || MAX(fapxarmenge) FROM kafapxsql WHERE fapxwsnr = " + db.WSNR));
             }
         }
 
         [Fact]
-        public void Arbeitsplatz_ohne_Satz_meldet_beim_Öffnen_einen_Fehler_und_Speichern_legt_ihn_an()
+        public void Neue_Datenbank_ohne_Betrieb_und_Lager_öffnet_und_Speichern_legt_die_Zeilen_an()
         {
-            using (BackOfficeDatenbank db = Arbeitsplatz("fapwsart", "0"))
+            using (BackOfficeDatenbank db = Speicher())
             using (Maskenbedienung b = new Maskenbedienung())
             {
-                Sql(db, "DELETE FROM kafapsql");
-                Sql(db, "DELETE FROM kafapxsql");
-                b.Meldung("Exception")
-                 .Bei<formKAFAEAPSQL>(f => { Feld<Control>(f, "tbWS_Name").Text = "Neu"; Klick(f, "uBtnSpeichern"); });
+                b.Bei<formKAFAEAPSQL>(Oben, f => { Feld<Control>(f, "tbWS_Name").Text = "Neu"; Klick(f, "uBtnSpeichern"); });
                 db.SqlHandler.ShowEinstArbPlatz(false);
                 Assert.False(b.Notbremse);
-                Assert.Equal("Neu", Wert(db, "SELECT RTRIM(fapbez) FROM kafapsql WHERE fapwsnr = 1"));
-                Assert.Equal(9, Convert.ToInt32(Wert(db, "SELECT COUNT(*) FROM kafapxsql WHERE fapxwsnr = 1")));
+                Assert.Equal("Neu|0", Wert(db, "SELECT RTRIM(fapbez) || '|' || fapbenr FROM kafapsql WHERE fapwsnr = " + db.WSNR));
+                Assert.Equal(9, Convert.ToInt32(Wert(db, "SELECT COUNT(*) FROM kafapxsql WHERE fapxwsnr = " + db.WSNR)));
             }
         }
 
         [Fact]
         public void Art_und_Übertragung_ohne_Lizenz_fallen_auf_Büroplatz_und_keine_zurück()
         {
-            using (BackOfficeDatenbank db = Arbeitsplatz("fapwsart, faptransfer", "3, 1"))
+            using (BackOfficeDatenbank db = Arbeitsplatz("fapwsart = 3, faptransfer = 1"))
             using (Maskenbedienung b = new Maskenbedienung())
             {
                 string geladen = null;
-                b.Bei<formKAFAEAPSQL>(f =>
+                b.Bei<formKAFAEAPSQL>(Oben, f =>
                 {
                     geladen = string.Join("|", Feld<RadioButton>(f, "rbDivPocketPC").Enabled, Feld<RadioButton>(f, "rbDivBueroplatz").Checked,
                         Feld<Control>(f, "rbTransWalla").Enabled, Feld<RadioButton>(f, "rbTransKein").Checked);

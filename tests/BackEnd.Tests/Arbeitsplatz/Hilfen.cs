@@ -4,18 +4,19 @@ using System.Reflection;
 using System.Windows.Forms;
 using BackEnd.Tests.DorraVo;
 using Pervasive.Data.SqlClient;
+using StartProgramm;
 
 namespace BackEnd.Tests.Arbeitsplatz
 {
-    // Gemeinsames der Tests von 013 und 016: ein frischer Speicher mit dem Firmensatz 'FA' (kalog liest
-    // daraus das Kassendatum jeder Meldung), SQL darauf und die Steuerelemente einer Maske.
+    // Gemeinsames der Tests von 013 und 016: ein frischer Speicher mit den Grunddaten des Starts (Firma,
+    // Satz der Arbeitsstation), SQL darauf und die Steuerelemente einer Maske.
     internal static class Hilfen
     {
         public static BackOfficeDatenbank Speicher()
         {
             BackOfficeDatenbank db = new BackOfficeDatenbank();
             db.SqlHandler.FormHauptmaske = new Form();
-            Sql(db, "INSERT INTO kafasql (fakey, faname, fadatum) VALUES ('FA', 'Gasthof Linde', 260105)");
+            Grunddaten.Anlegen(db.SqlHandler, db.WSNR);
             return db;
         }
 
@@ -45,6 +46,12 @@ namespace BackEnd.Tests.Arbeitsplatz
         public static Maskenbedienung Bei<T>(this Maskenbedienung b, Func<T, bool> wenn, Action<T> aktion) where T : Form
         {
             return b.Bei(f => f is T && wenn((T)f), f => aktion((T)f));
+        }
+
+        // Die Maske ist das oberste Fenster (keine Meldung offen, etwa aus ihrem Load)
+        public static bool Oben(Form maske)
+        {
+            return Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Visible) == maske;
         }
 
         // Meldung mit diesem Textteil mit dem Knopf dieser Beschriftung schließen

@@ -15,13 +15,13 @@ namespace BackEnd.Tests.Arbeitsplatz
 {
     // 016 Karten (clsSqlHandler.ShowKarten): Liste, Bearbeiten mit Sperre, Löschen, Duplizieren und die
     // Unterdialoge Bonsteuerung und Farben.
+    [Collection("BackOfficeDatenbank")]
     public class KartenTests
     {
-        // Karten MEN (mit Gültigkeit 1, Warengruppensteuerung und Bonsteuerung) und GET; Arbeitsplatz 001
+        // Karten MEN (mit Gültigkeit 1, Warengruppensteuerung und Bonsteuerung) und GET
         private static BackOfficeDatenbank Karten()
         {
             BackOfficeDatenbank db = Speicher();
-            Sql(db, "INSERT INTO kafapsql (fapwsnr, fapbez) VALUES (1, 'Büro')");
             Sql(db, "INSERT INTO katgsql (tgnr, tgbez) VALUES (5, 'Terrasse')");
             Sql(db, "INSERT INTO kakasql (kakurz, kabez, kazeile2, kalagerkarte, kaekarte, katigr, kagesperrt) VALUES ('MEN', 'Menükarte', 2, 1, 1, 5, 0)");
             Sql(db, "INSERT INTO kakasql (kakurz, kabez, kazeile2, kalagerkarte, kaekarte, katigr, kagesperrt) VALUES ('GET', 'Getränke', 0, 0, 0, 0, 0)");
@@ -80,7 +80,7 @@ namespace BackEnd.Tests.Arbeitsplatz
                 b.Bei<formKAKASQL>(f => { Waehlen(f, "MEN"); Klick(f, "ubtnKarteBearbeiten"); })
                  .Bei<formKAKASQL>(f => Feld<Control>(f, "ubtnKarteSpeichern").Enabled, f =>
                  {
-                     sperrenBeimBearbeiten = Anzahl(db, "SELECT COUNT(*) FROM kalocksql WHERE locksqlkey = 'KAMEN' AND locksqlwsnr = 1");
+                     sperrenBeimBearbeiten = Anzahl(db, "SELECT COUNT(*) FROM kalocksql WHERE locksqlkey = 'KAMEN' AND locksqlwsnr = " + db.WSNR);
                      Feld<Control>(f, "xtbZeile2").Text = "3";
                      Feld<UltraCheckEditor>(f, "ucbLager").Checked = false;
                      Feld<UltraDateTimeEditor>(f, "uDateTimeBeginn2").Value = new DateTime(2026, 7, 1);
