@@ -283,7 +283,9 @@ namespace KABDSQL
             sSpaltennamen[35, 0] = "bdsqlvorgaberaumnr";
             sSpaltennamen[35, 1] = "VorgabeRaumNr";
 
-            sSpaltennamen[36, 0] = "bdsqlmitzistarten";
+            // bdsqlmitzistarten und bdsqlmitbeltistarten sind in bdtiplanstartmodus aufgegangen
+            // (010 benennt die erste um; 3 = mit belegten Tischen starten)
+            sSpaltennamen[36, 0] = "(CASE bdtiplanstartmodus WHEN 1 THEN 1 ELSE 0 END)";
             sSpaltennamen[36, 1] = "MitZimmerStarten";
 
             sSpaltennamen[37, 0] = "bdsqlstammgaanzeigen";
@@ -292,7 +294,7 @@ namespace KABDSQL
             sSpaltennamen[38, 0] = "bdsqlautotizuordnung";
             sSpaltennamen[38, 1] = "ZugZimmerAnzeigen";
 
-            sSpaltennamen[39, 0] = "bdsqlmitbeltistarten";
+            sSpaltennamen[39, 0] = "(CASE bdtiplanstartmodus WHEN 3 THEN 1 ELSE 0 END)";
             sSpaltennamen[39, 1] = "MitBelTischeStarten";
 
             sSpaltennamen[40, 0] = "bdsqlscreenshot";

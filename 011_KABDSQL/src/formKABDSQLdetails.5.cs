@@ -330,8 +330,8 @@ namespace KABDSQL
                                                                             " bdsqlsond, bdsqlbs, bdsqlpe, bdsqlev, bdsqlku, bdsqlai, bdsqlbr, bdsqlsc, bdsqlvw, bdsqlbedentgelt, bdsqlvorgabetinr, bdsqlpersonalnr, bdsqlladenr," +
                                                                             " bdsqlminus, bdsqlrabattart, bdsqlprotkette, bdsqlinventurkette," +
                                                                             " bdsqlketteumsatz0, bdsqltiverschieben, bdsqltigestaltung, bdsqlraumgestaltung," +
-                                                                            " bdsqlvorgaberaumnr, bdsqlmitzistarten, bdsqlstammgaanzeigen, bdsqlautotizuordnung," +
-                                                                            " bdsqlmitbeltistarten, bdsqlscreenshot, bdsqltireservierung," +
+                                                                            " bdsqlvorgaberaumnr, bdtiplanstartmodus, bdsqlstammgaanzeigen, bdsqlautotizuordnung," +
+                                                                            " bdsqlscreenshot, bdsqltireservierung," +
                                                                             " bdsqlrekorraendernza, bdsqlrekorraendheute, bdsqlrekorransfrueh, bdsqlrekorransheute," +
                                                                             " bdsqlrekorrrgstorno, bdsqlsperrestoumbu, bdsqlumbuti, bdsqlumbutimitbon, bdsqlumbuzi," +
                                                                             " bdsqlumbuaufsati, bdsqltiuebergabe, bdsqltiuebernahme, bdsqlfassung, bdsqlwareneingang," +
@@ -342,13 +342,13 @@ namespace KABDSQL
                                                                             " bdsqlchipauf, bdsqlchiploe, bdsqlchipdat," +
                                                                             " bdsqlistbestand, bdsqlkurzschank, bdsqlkarte, bdheutebarkassiert, bdzeiterfassung, bduebungbondruck, " + formKABDSQL.help.BtrvFiller[kahelp.clsKahelp.Table.kabdsql] + " ) VALUES (";
 
-                                                                    // The INSERT needs exactly 89 placeholders, one for
+                                                                    // The INSERT needs exactly 88 placeholders, one for
                                                                     // each listed column including the filler column.
                                                                     // The parameters added below must match that count
                                                                     // and order. Adding or removing a column means
                                                                     // changing this number, the column list and the
                                                                     // parameter sequence together.
-                                                                    for (int i = 0; i < 89; i++)
+                                                                    for (int i = 0; i < 88; i++)
                                                                         sSQL += "?, ";
                                                                     // Removes the trailing ", " left by the loop, so the
                                                                     // statement ends with "?" before the closing
@@ -373,8 +373,8 @@ namespace KABDSQL
                                                                             " bdsqlsond = ?, bdsqlbs = ?, bdsqlpe = ?, bdsqlev = ?, bdsqlku = ?, bdsqlai = ?, bdsqlbr = ?, bdsqlsc = ?, bdsqlvw = ?, bdsqlbedentgelt = ?, bdsqlvorgabetinr = ?, bdsqlpersonalnr = ?, bdsqlladenr = ?," +
                                                                             " bdsqlminus = ?, bdsqlrabattart = ?, bdsqlprotkette = ?, bdsqlinventurkette = ?," +
                                                                             " bdsqlketteumsatz0 = ?, bdsqltiverschieben = ?, bdsqltigestaltung = ?, bdsqlraumgestaltung = ?," +
-                                                                            " bdsqlvorgaberaumnr = ?, bdsqlmitzistarten = ?, bdsqlstammgaanzeigen = ?, bdsqlautotizuordnung = ?," +
-                                                                            " bdsqlmitbeltistarten = ?, bdsqlscreenshot = ?, bdsqltireservierung = ?," +
+                                                                            " bdsqlvorgaberaumnr = ?, bdtiplanstartmodus = ?, bdsqlstammgaanzeigen = ?, bdsqlautotizuordnung = ?," +
+                                                                            " bdsqlscreenshot = ?, bdsqltireservierung = ?," +
                                                                             " bdsqlrekorraendernza = ?, bdsqlrekorraendheute = ?, bdsqlrekorransfrueh = ?, bdsqlrekorransheute = ?," +
                                                                             " bdsqlrekorrrgstorno = ?, bdsqlsperrestoumbu = ?, bdsqlumbuti = ?, bdsqlumbutimitbon = ?, bdsqlumbuzi = ?," +
                                                                             " bdsqlumbuaufsati = ?, bdsqltiuebergabe = ?, bdsqltiuebernahme = ?, bdsqlfassung = ?, bdsqlwareneingang = ?," +
@@ -511,10 +511,10 @@ namespace KABDSQL
                                                                 cmd.Parameters.Add("Tischgestaltung", PsqlDbType.Decimal).Value = Convert.ToInt32(ucbTischgestaltung.Checked);
                                                                 cmd.Parameters.Add("Raumgestaltung", PsqlDbType.Decimal).Value = Convert.ToInt32(ucbRaumgestaltung.Checked);
                                                                 cmd.Parameters.Add("VorgabeRaumNr", PsqlDbType.Decimal).Value = uceRaeume.Value;
-                                                                cmd.Parameters.Add("MitZimmerStarten", PsqlDbType.Decimal).Value = Convert.ToInt32(ucbMitZiStarten.Checked);
+                                                                // Startmodus des Tischplans: 3 mit belegten Tischen, 1 mit Zimmer, sonst 0
+                                                                cmd.Parameters.Add("Startmodus", PsqlDbType.Decimal).Value = ucbMitBelTiStarten.Checked ? 3 : Convert.ToInt32(ucbMitZiStarten.Checked);
                                                                 cmd.Parameters.Add("StammgästeAnzeigen", PsqlDbType.Decimal).Value = Convert.ToInt32(ucbStammgaeste.Checked);
                                                                 cmd.Parameters.Add("ZugeordneteZimmerAnzeigen", PsqlDbType.Decimal).Value = Convert.ToInt32(ucbZimmerzuordnung.Checked);
-                                                                cmd.Parameters.Add("MitBelTischeStarten", PsqlDbType.Decimal).Value = Convert.ToInt32(ucbMitBelTiStarten.Checked);
                                                                 cmd.Parameters.Add("TischplanDrucken", PsqlDbType.Decimal).Value = Convert.ToInt32(ucbTischplanDrucken.Checked);
                                                                 cmd.Parameters.Add("Tischreservierung", PsqlDbType.Decimal).Value = Convert.ToInt32(ucbTischreservierung.Checked);
                                                                 cmd.Parameters.Add("ReKorrAendernFrueherZA", PsqlDbType.Decimal).Value = Convert.ToInt32(ucbRgAendernFrueherZA.Checked);

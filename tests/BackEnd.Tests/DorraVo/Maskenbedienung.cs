@@ -43,6 +43,8 @@ namespace BackEnd.Tests.DorraVo
 
         private void Tick(object sender, EventArgs e)
         {
+            // nach der Notbremse bleibt kein Fenster offen (auch keins, das ein Schließen erst öffnet)
+            if (Notbremse) { foreach (Form f in Application.OpenForms.Cast<Form>().ToList()) f.Close(); return; }
             if (_schritte.Count == 0) return;
             Form offen = Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Visible && _schritte.Peek().Key(f));
             if (offen != null)

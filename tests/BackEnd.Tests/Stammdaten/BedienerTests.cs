@@ -1,0 +1,231 @@
+using System;
+using System.IO;
+using System.Windows.Forms;
+using BackEnd.Tests.DorraVo;
+using Infragistics.Win.UltraWinGrid;
+using KABDSQL;
+using Xunit;
+using static BackEnd.Tests.Stammdaten.Zugriff;
+
+namespace BackEnd.Tests.Stammdaten
+{
+    // 011 KABDSQL: die Bedienerliste aus clsSqlHandler.ShowBediener mit Details, Kopieren, Löschen
+    // und Filtereinstellungen, auf einer frischen Datenbank.
+    public class BedienerTests
+    {
+        private static BackOfficeDatenbank Datenbank()
+        {
+            BackOfficeDatenbank db = new BackOfficeDatenbank();
+            // Firmenstamm (kalog liest das Kassendatum daraus) und der Arbeitsplatz, dessen Namen die Sperre einträgt
+            Ausfuehren(db.SqlHandler.con, "INSERT INTO kafasql (fakey, fadatum) VALUES ('FA', 260101)");
+            Ausfuehren(db.SqlHandler.con, "INSERT INTO kafapsql (fapwsnr, fapbez) VALUES (1, 'Kasse 1')");
+            db.SqlHandler.FormHauptmaske = new Form();
+            return db;
+        }
+
+        private static void Bediener(BackOfficeDatenbank db, int kurz, string name, string code)
+        {
+            Ausfuehren(db.SqlHandler.con, "INSERT INTO kabdsql (bdsqlkurz, bdsqlname, bdsqlcode) VALUES (?, ?, ?)", kurz, name, code);
+        }
+
+        private static object Wert(BackOfficeDatenbank db, string sql, params object[] werte)
+        {
+            return Zugriff.Wert(db.SqlHandler.con, sql, werte);
+        }
+
+        private static void Eingeben(formKABDSQLdetails f, string kurz, string name, string code)
+        {
+            Feld<TextBox>(f, "xtbKurzbez").Text = kurz;
+            Feld<TextBox>(f, "tbName").Text = name;
+            Feld<TextBox>(f, "tbCode1").Text = code;
+        }
+
+        private static void Zeile(formKABDSQL f, int index)
+        {
+            Feld<UltraGrid>(f, "ultraGrid1").Rows[index].Activate();
+        }
+
+        [Fact]
+        public void Neuer_Bediener_aus_den_Details_steht_in_kabdsql()
+        {
+            using (BackOfficeDatenbank db = Datenbank())
+            using (Maskenbedienung bedienung = new Maskenbedienung())
+            {
+                bedienung.Bei<formKABDSQL>(f => Klick(f, "uBtnNeu"))
+                    .Bei<formKABDSQLdetails>(f => { Eingeben(f, "12", "Anna", "4711"); Feld<CheckBox>(f, "ucbMitBelTiStarten").Checked = true; Klick(f, "uBtnSpeichern"); })
+                    .Oben<formKABDSQLdetails>(f => f.Close())
+                    .Oben<formKABDSQL>(f => f.Close());
+                db.SqlHandler.ShowBediener(false, "");
+
+                Assert.False(bedienung.Notbremse);
+                Assert.Equal("Anna", Wert(db, "SELECT RTRIM(bdsqlname) FROM kabdsql WHERE bdsqlkurz = 12"));
+                Assert.Equal("4711", Wert(db, "SELECT RTRIM(bdsqlcode) FROM kabdsql WHERE bdsqlkurz = 12"));
+                Assert.Equal(3, Convert.ToInt32(Wert(db, "SELECT bdtiplanstartmodus FROM kabdsql WHERE bdsqlkurz = 12")));
+            }
+        }
+
+        [Fact]
+        public void Bearbeiten_sperrt_den_Bediener_und_speichert_die_Aenderung()
+        {
+            using (BackOfficeDatenbank db = Datenbank())
+            using (Maskenbedienung bedienung = new Maskenbedienung())
+            {
+                Bediener(db, 12, "Anna", "4711");
+                object sperreOffen = null, sperreDanach = null;
+                bedienung.Bei<formKABDSQL>(f => { Zeile(f, 0); Klick(f, "ubtnBearbeiten"); })
+                    .Bei<formKABDSQLdetails>(f =>
+                    {
+                        sperreOffen = Wert(db, "SELECT locksqlwsnr FROM kalocksql WHERE locksqlkey = 'BD0012'");
+                        Feld<TextBox>(f, "tbName").Text = "Berta";
+                        Klick(f, "uBtnSpeichern");
+                    })
+                    .Oben<formKABDSQLdetails>(f => f.Close())
+                    .Oben<formKABDSQL>(f => { sperreDanach = Wert(db, "SELECT COUNT(*) FROM kalocksql"); f.Close(); });
+                db.SqlHandler.ShowBediener(false, "4711");
+
+                Assert.False(bedienung.Notbremse);
+                Assert.Equal(1, Convert.ToInt32(sperreOffen));
+                Assert.Equal(0, Convert.ToInt32(sperreDanach));
+                Assert.Equal("Berta", Wert(db, "SELECT RTRIM(bdsqlname) FROM kabdsql WHERE bdsqlkurz = 12"));
+            }
+        }
+
+        [Fact]
+        public void Kopieren_legt_den_neuen_Bediener_mit_Revieren_an()
+        {
+            using (BackOfficeDatenbank db = Datenbank())
+            using (Maskenbedienung bedienung = new Maskenbedienung())
+            {
+                Bediener(db, 12, "Anna", "4711");
+                Ausfuehren(db.SqlHandler.con, "INSERT INTO kabdtisql (bdtisqlkurz, bdtisqlzeilennr, bdtisqltischvon, bdtisqltischbis) VALUES (12, 1, 100, 199)");
+                bedienung.Bei<formKABDSQL>(f => { Zeile(f, 0); Klick(f, "btnKopieren"); })
+                    .Bei<formKABDSQLkopieren>(f => { Feld<TextBox>(f, "tbKurzbez").Text = "13"; Klick(f, "ubtnOK"); })
+                    .Oben<formKABDSQLkopieren>(f => f.Close())
+                    .Oben<formKABDSQL>(f => f.Close());
+                db.SqlHandler.ShowBediener(false, "");
+
+                Assert.False(bedienung.Notbremse);
+                Assert.Equal("Bediener 13", Wert(db, "SELECT RTRIM(bdsqlname) FROM kabdsql WHERE bdsqlkurz = 13"));
+                Assert.Equal("13", Wert(db, "SELECT RTRIM(bdsqlcode) FROM kabdsql WHERE bdsqlkurz = 13"));
+                Assert.Equal(199, Convert.ToInt32(Wert(db, "SELECT bdtisqltischbis FROM kabdtisql WHERE bdtisqlkurz = 13 AND bdtisqlzeilennr = 1")));
+            }
+        }
+
+        [Fact]
+        public void Loeschen_entfernt_den_Bediener_mit_Revieren_und_Rabattstaffeln()
+        {
+            using (BackOfficeDatenbank db = Datenbank())
+            using (Maskenbedienung bedienung = new Maskenbedienung())
+            {
+                Bediener(db, 12, "Anna", "4711");
+                Ausfuehren(db.SqlHandler.con, "INSERT INTO kabdtisql (bdtisqlkurz, bdtisqlzeilennr, bdtisqltischvon, bdtisqltischbis) VALUES (12, 1, 100, 199)");
+                Ausfuehren(db.SqlHandler.con, "INSERT INTO kabdrasql (bdrasqlkurz, bdrasqlzeilennr, bdrasqlrabattstaffel) VALUES (12, 1, 10)");
+                bedienung.Bei<formKABDSQL>(f => { Zeile(f, 0); Klick(f, "uBtnLoeschen"); })
+                    .Meldung("löschen?")
+                    .Oben<formKABDSQL>(f => f.Close());
+                db.SqlHandler.ShowBediener(false, "");
+
+                Assert.False(bedienung.Notbremse);
+                Assert.Equal(0, Convert.ToInt32(Wert(db, "SELECT (SELECT COUNT(*) FROM kabdsql) + (SELECT COUNT(*) FROM kabdtisql) + (SELECT COUNT(*) FROM kabdrasql)")));
+            }
+        }
+
+        [Fact]
+        public void Gespeicherter_Standardfilter_gilt_beim_naechsten_Oeffnen()
+        {
+            using (BackOfficeDatenbank db = Datenbank())
+            using (Maskenbedienung bedienung = new Maskenbedienung())
+            {
+                Bediener(db, 11, "Anna", "1");
+                Bediener(db, 12, "Berta", "2");
+                string anzahl = null;
+                bedienung.Bei<formKABDSQL>(f =>
+                    {
+                        UltraGridBand band = Feld<UltraGrid>(f, "ultraGrid1").DisplayLayout.Bands[0];
+                        band.ColumnFilters[band.Columns["Name"].Index].FilterConditions.Add(FilterComparisionOperator.Contains, "Bert");
+                        Menue(f, "filtereinstellungenToolStripMenuItem");
+                    })
+                    .Bei<formKABDSQLfilter>(f => { Feld<TextBox>(f, "tbFilterName").Text = "Nur Berta"; Feld<CheckBox>(f, "ucbStandard").Checked = true; Klick(f, "ubtnSpeichern"); })
+                    .Oben<formKABDSQLfilter>(f => f.Close())
+                    .Oben<formKABDSQL>(f => f.Close())
+                    .Oben<formKABDSQL>(f => { anzahl = Feld<Control>(f, "lblDatensaetze").Text; f.Close(); });
+                db.SqlHandler.ShowBediener(false, "");
+                db.SqlHandler.ShowBediener(false, "");
+
+                Assert.False(bedienung.Notbremse);
+                Assert.Equal("Anzahl Datensätze: 1", anzahl);
+            }
+        }
+
+        [Fact]
+        public void Sperre_eines_anderen_Arbeitsplatzes_verhindert_Bearbeiten_und_Loeschen()
+        {
+            using (BackOfficeDatenbank db = Datenbank())
+            using (Maskenbedienung bedienung = new Maskenbedienung())
+            // Arbeitsplatz 2 läuft (hält seine Startdatei offen) und hat Bediener 12 gesperrt
+            using (new FileStream(Path.Combine(db.Ordner, "PRSTART002.BEW"), FileMode.Create, FileAccess.ReadWrite, FileShare.None))
+            {
+                Bediener(db, 12, "Anna", "4711");
+                Ausfuehren(db.SqlHandler.con, "INSERT INTO kalocksql (locksqlkey, locksqlwsnr, locksqlwsname, locksqlhostname) VALUES ('BD0012', 2, 'Kasse 2', ?)", SystemInformation.ComputerName.ToUpper());
+                bedienung.Bei<formKABDSQL>(f => { Zeile(f, 0); Klick(f, "ubtnBearbeiten"); })
+                    .Antwort("Sperre Bediener 12", DialogResult.Cancel)
+                    .Oben<formKABDSQL>(f => { Zeile(f, 0); Klick(f, "uBtnLoeschen"); })
+                    .Meldung("kann nicht gelöscht werden")
+                    .Oben<formKABDSQL>(f => f.Close());
+                db.SqlHandler.ShowBediener(false, "");
+
+                Assert.False(bedienung.Notbremse);
+                Assert.Equal("Anna", Wert(db, "SELECT RTRIM(bdsqlname) FROM kabdsql WHERE bdsqlkurz = 12"));
+                Assert.Equal(2, Convert.ToInt32(Wert(db, "SELECT locksqlwsnr FROM kalocksql WHERE locksqlkey = 'BD0012'")));
+            }
+        }
+
+        [Fact]
+        public void Ohne_Name_ohne_Code_oder_mit_vergebenem_Code_wird_nichts_gespeichert()
+        {
+            using (BackOfficeDatenbank db = Datenbank())
+            using (Maskenbedienung bedienung = new Maskenbedienung())
+            {
+                Bediener(db, 11, "Anna", "4711");
+                bedienung.Bei<formKABDSQL>(f => Klick(f, "uBtnNeu"))
+                    .Bei<formKABDSQLdetails>(f => { Eingeben(f, "12", "", "4712"); Klick(f, "uBtnSpeichern"); })
+                    .Oben<formKABDSQLdetails>(f => { Eingeben(f, "12", "Berta", ""); Klick(f, "uBtnSpeichern"); })
+                    .Oben<formKABDSQLdetails>(f => { Eingeben(f, "12", "Berta", "4711"); Klick(f, "uBtnSpeichern"); })
+                    .Meldung("Code wurde mehrfach vergeben: Bediener 11")
+                    .Oben<formKABDSQLdetails>(f => f.Close())
+                    .Oben<formKABDSQL>(f => f.Close());
+                db.SqlHandler.ShowBediener(false, "");
+
+                Assert.False(bedienung.Notbremse);
+                Assert.Equal(1, Convert.ToInt32(Wert(db, "SELECT COUNT(*) FROM kabdsql")));
+            }
+        }
+
+        [Fact]
+        public void Vergebene_Kurzbezeichnung_wird_beim_Anlegen_und_Kopieren_abgelehnt()
+        {
+            using (BackOfficeDatenbank db = Datenbank())
+            using (Maskenbedienung bedienung = new Maskenbedienung())
+            {
+                Bediener(db, 11, "Anna", "4711");
+                Bediener(db, 12, "Berta", "4712");
+                string kurzNachPruefung = null;
+                bedienung.Bei<formKABDSQL>(f => Klick(f, "uBtnNeu"))
+                    .Bei<formKABDSQLdetails>(f => { Eingeben(f, "12", "Carla", "4713"); f.BeginInvoke((Action)(() => { Feld<TextBox>(f, "xtbKurzbez").Focus(); Feld<TextBox>(f, "tbName").Focus(); })); })
+                    .Meldung("Kurzbezeichnung 12 ist bereits vergeben")
+                    .Oben<formKABDSQLdetails>(f => { kurzNachPruefung = Feld<TextBox>(f, "xtbKurzbez").Text; f.Close(); })
+                    .Oben<formKABDSQL>(f => { Zeile(f, 0); Klick(f, "btnKopieren"); })
+                    .Bei<formKABDSQLkopieren>(f => { Feld<TextBox>(f, "tbKurzbez").Text = "12"; Klick(f, "ubtnOK"); })
+                    .Meldung("Bediener ist bereits vorhanden")
+                    .Oben<formKABDSQLkopieren>(f => f.Close())
+                    .Oben<formKABDSQL>(f => f.Close());
+                db.SqlHandler.ShowBediener(false, "");
+
+                Assert.False(bedienung.Notbremse);
+                Assert.Equal("", kurzNachPruefung);
+                Assert.Equal("Berta", Wert(db, "SELECT RTRIM(bdsqlname) FROM kabdsql WHERE bdsqlkurz = 12"));
+                Assert.Equal(2, Convert.ToInt32(Wert(db, "SELECT COUNT(*) FROM kabdsql")));
+            }
+        }
+    }
+}
