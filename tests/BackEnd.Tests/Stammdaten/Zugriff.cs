@@ -33,11 +33,12 @@ namespace BackEnd.Tests.Stammdaten
             return bedienung.Bei(f => f is T && f == Application.OpenForms.Cast<Form>().LastOrDefault(x => x.Visible && !x.GetType().Name.StartsWith("formSplash")), f => aktion((T)f));
         }
 
-        // Meldung mit diesem Textteil mit dem Knopf beantworten, der dieses Ergebnis gibt (z. B. Abbrechen)
+        // Meldung mit diesem Textteil mit dem Knopf beantworten, der dieses Ergebnis gibt (z. B. Abbrechen;
+        // Monos MessageBox setzt es erst beim Klick, ihre Knöpfe tragen den Namen des Ergebnisses)
         public static Maskenbedienung Antwort(this Maskenbedienung bedienung, string textteil, DialogResult ergebnis)
         {
             return bedienung.Bei(f => Maskenbedienung.Texte(f).Any(t => t.Contains(textteil)),
-                f => Maskenbedienung.Knoepfe(f).First(b => b.DialogResult == ergebnis).PerformClick());
+                f => Maskenbedienung.Knoepfe(f).First(b => b.DialogResult == ergebnis || b.Text.Replace("&", "") == ergebnis.ToString()).PerformClick());
         }
 
         // Menüpunkt der Maske wählen (nach dem Schritt, wie Klick)
