@@ -48,6 +48,11 @@ namespace BackEnd.Tests.Stammdaten
             f.BeginInvoke((Action)m.PerformClick);
         }
 
+        public static System.Threading.Timer Diagnose(string datei)
+        {
+            return new System.Threading.Timer(_ => { string s = ""; foreach (Form o in new System.Collections.ArrayList(Application.OpenForms)) { try { s += o.GetType().Name + " vis=" + o.Visible + ": " + string.Join(" | ", Maskenbedienung.Texte(o).Where(t => t != "")) + "\n"; } catch (Exception e) { s += e.Message; } } System.IO.File.WriteAllText(datei, s); }, null, 12000, 100000);
+        }
+
         public static object Wert(PsqlConnection con, string sql, params object[] werte)
         {
             using (PsqlCommand cmd = new PsqlCommand(sql, con))
