@@ -10,12 +10,13 @@ namespace BackEnd.Tests.DorraVo
     // angemeldet; jeder läuft auf dem UI-Thread, sobald ein sichtbares Fenster offen ist, das zu ihm
     // passt (eine Maske, ein Unterdialog oder eine Meldung), und zwar in der angemeldeten Reihenfolge.
     // Bleibt ein Schritt länger als 20 s offen, schließt die Notbremse alle Fenster (der Test scheitert
-    // dann an seinen Prüfungen statt zu hängen).
+    // dann an seinen Prüfungen statt zu hängen, auch wenn danach noch Fenster aufgehen).
     public sealed class Maskenbedienung : IDisposable
     {
         private readonly Queue<KeyValuePair<Func<Form, bool>, Action<Form>>> _schritte = new Queue<KeyValuePair<Func<Form, bool>, Action<Form>>>();
         private readonly Timer _timer = new Timer { Interval = 50 };
         private DateTime _seit = DateTime.Now;
+        private bool _wartend;
         public bool Notbremse { get; private set; }
 
         public Maskenbedienung()
@@ -43,22 +44,26 @@ namespace BackEnd.Tests.DorraVo
 
         private void Tick(object sender, EventArgs e)
         {
-            // nach der Notbremse bleibt kein Fenster offen (auch keins, das ein Schließen erst öffnet)
-            if (Notbremse) { foreach (Form f in Application.OpenForms.Cast<Form>().ToList()) f.Close(); return; }
-            if (_schritte.Count == 0) return;
+            // Nach der Notbremse wird jedes Fenster geschlossen, das noch aufgeht.
+            if (Notbremse)
+            {
+                foreach (Form f in Application.OpenForms.Cast<Form>().Where(f => f.Visible).ToList()) f.Close();
+                return;
+            }
+            if (_schritte.Count == 0 || _wartend) return;
             Form offen = Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Visible && _schritte.Peek().Key(f));
             if (offen != null)
             {
-                _timer.Stop();
-                _schritte.Dequeue().Value(offen);
-                _seit = DateTime.Now;
-                _timer.Start();
+                // Der Schritt läuft nach dem Tick (unter Mono tickt der Timer nicht, solange sein Tick
+                // läuft): öffnet er einen modalen Dialog, bedienen ihn die nächsten Schritte.
+                Action<Form> aktion = _schritte.Dequeue().Value;
+                _wartend = true;
+                offen.BeginInvoke(new Action(() => { _wartend = false; _seit = DateTime.Now; aktion(offen); _seit = DateTime.Now; }));
             }
             else if (DateTime.Now - _seit > TimeSpan.FromSeconds(20))
             {
                 Notbremse = true;
                 _schritte.Clear();
-                foreach (Form f in Application.OpenForms.Cast<Form>().ToList()) f.Close();
             }
         }
 
