@@ -188,6 +188,8 @@ namespace KAGASQL
 						formKAGASQL.help.log.Show_MessageBox(kalog.clsKalog.enumTabellen.Tablekagasql, "Gast-Kurzbezeichnung bereits vergeben!", MessageBoxButtons.OK);
 						xtbKurzbez.Text = string.Empty;
 						xtbKurzbez.Focus();
+						// die offene Transaktion hielte sonst die Datenbank für die Sperren und das nächste Speichern fest
+						trans.Rollback();
 						return;
 					}
 					else

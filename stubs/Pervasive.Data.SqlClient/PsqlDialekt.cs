@@ -40,7 +40,9 @@ namespace Pervasive.Data.SqlClient
             if (x.Success)
             {
                 string tab = x.Groups[1].Value;
-                Ausfuehren(con, "CREATE TABLE \"" + tab + "\" " + Allgemein(con, x.Groups[6].Value, lit));
+                // IDENTITY-Spalten ohne Wert (NOT NULL) nehmen 0, das IdentitaetAnlegen zur nächsten Nummer macht
+                string spalten = Regex.Replace(x.Groups[6].Value, "\\b((SMALL|BIG)?IDENTITY)\\b(?![^,]*\\bDEFAULT\\b)", "$1 DEFAULT 0", O);
+                Ausfuehren(con, "CREATE TABLE \"" + tab + "\" " + Allgemein(con, spalten, lit));
                 IdentitaetAnlegen(con, tab);
                 // der echte Server legt die Datei im Datenpfad an; der Code prüft auf sie
                 string datei = Path.Combine(con.DataPfad, x.Groups[4].Success ? PsqlStore.Pfad(lit[int.Parse(x.Groups[4].Value)]) : tab + ".mkd");

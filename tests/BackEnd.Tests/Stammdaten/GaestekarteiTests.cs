@@ -157,7 +157,6 @@ namespace BackEnd.Tests.Stammdaten
                     .Meldung("Ort 'Innsbruck' löschen?")
                     .Oben<formKAGASQLorte>(f => f.Close())
                     .Oben<formKAGASQL>(f => f.Close());
-                var d = Diagnose("/tmp/diag_orte.txt");
                 db.SqlHandler.ShowGaestekartei(false, false, 0);
 
                 Assert.False(bedienung.Notbremse);
@@ -201,11 +200,135 @@ namespace BackEnd.Tests.Stammdaten
                     .Oben<formKAGASQLdetails>(f => Klick(f, "uBtnSpeichern"))
                     .Oben<formKAGASQLdetails>(f => f.Close())
                     .Oben<formKAGASQL>(f => f.Close());
-                var d = Diagnose("/tmp/diag_chip.txt");
                 db.SqlHandler.ShowGaestekartei(false, false, 0);
 
                 Assert.False(bedienung.Notbremse);
                 Assert.Equal("4711", Wert(db, "SELECT RTRIM(gasqlkartennr) FROM kagasql WHERE gasqlkurz = 'MEIER'"));
+            }
+        }
+
+        private static void Eingeben(Form f, string kurz, string nachname)
+        {
+            Feld<TextBox>(f, "xtbKurzbez").Text = kurz;
+            Feld<TextBox>(f, "tbNachname").Text = nachname;
+        }
+
+        [Fact]
+        public void Ohne_Kurzbezeichnung_ohne_Nachname_oder_mit_Rabatt_ohne_Warengruppe_wird_nichts_gespeichert()
+        {
+            using (BackOfficeDatenbank db = Datenbank())
+            using (Maskenbedienung bedienung = new Maskenbedienung())
+            {
+                bedienung.Bei<formKAGASQL>(f => Klick(f, "ubtnNeu"))
+                    .Bei<formKAGASQLdetails>(f => { Eingeben(f, "", "Meier"); Klick(f, "uBtnSpeichern"); })
+                    .Oben<formKAGASQLdetails>(f => { Eingeben(f, "MEIER", ""); Klick(f, "uBtnSpeichern"); })
+                    .Oben<formKAGASQLdetails>(f => { Eingeben(f, "MEIER", "Meier"); Feld<TextBox>(f, "xtbRab1").Text = "10"; Klick(f, "uBtnSpeichern"); })
+                    .Oben<formKAGASQLdetails>(f => f.Close())
+                    .Oben<formKAGASQL>(f => f.Close());
+                db.SqlHandler.ShowGaestekartei(false, false, 0);
+
+                Assert.False(bedienung.Notbremse);
+                Assert.Equal(0, Convert.ToInt32(Wert(db, "SELECT COUNT(*) FROM kagasql")));
+            }
+        }
+
+        [Fact]
+        public void Vergebene_Kurzbezeichnung_wird_beim_Anlegen_und_Umbenennen_abgelehnt()
+        {
+            using (BackOfficeDatenbank db = Datenbank())
+            using (Maskenbedienung bedienung = new Maskenbedienung())
+            {
+                Gast(db, "HUBER", "Huber", 501);
+                Gast(db, "MEIER", "Meier", 500);
+                string kurzNachPruefung = null;
+                bedienung.Bei<formKAGASQL>(f => Klick(f, "ubtnNeu"))
+                    // beim Verlassen des Feldes
+                    .Bei<formKAGASQLdetails>(f => { Eingeben(f, "MEIER", "Maier"); f.BeginInvoke((Action)(() => { Feld<TextBox>(f, "xtbKurzbez").Focus(); Feld<TextBox>(f, "tbNachname").Focus(); })); })
+                    .Meldung("Kurzbezeichnung MEIER ist bereits vergeben!")
+                    // beim Speichern, ohne das Feld zu verlassen; danach wird unter einer freien gespeichert
+                    .Oben<formKAGASQLdetails>(f => { kurzNachPruefung = Feld<TextBox>(f, "xtbKurzbez").Text; Eingeben(f, "MEIER", "Maier"); Klick(f, "uBtnSpeichern"); })
+                    .Meldung("Gast-Kurzbezeichnung bereits vergeben!")
+                    .Oben<formKAGASQLdetails>(f => { Eingeben(f, "MAIER", "Maier"); Klick(f, "uBtnSpeichern"); })
+                    .Oben<formKAGASQLdetails>(f => f.Close())
+                    .Oben<formKAGASQL>(f => { Zeile(f, 0); Klick(f, "ubtnUmbenennen"); })
+                    .Bei<formKAGASQLkurbezumbenennen>(f => { Feld<TextBox>(f, "tbKurbezNeu").Text = "MEIER"; Klick(f, "uBtnOK"); })
+                    .Meldung("Kurzbezeichnung existiert bereits!")
+                    .Oben<formKAGASQLkurbezumbenennen>(f => f.Close())
+                    .Oben<formKAGASQL>(f => f.Close());
+                db.SqlHandler.ShowGaestekartei(false, false, 0);
+
+                Assert.False(bedienung.Notbremse);
+                Assert.Equal("", kurzNachPruefung);
+                Assert.Equal("Meier", Wert(db, "SELECT RTRIM(gasqlnachname) FROM kagasql WHERE gasqlkurz = 'MEIER'"));
+                Assert.Equal("Huber", Wert(db, "SELECT RTRIM(gasqlnachname) FROM kagasql WHERE gasqlkurz = 'HUBER'"));
+                Assert.Equal("Maier", Wert(db, "SELECT RTRIM(gasqlnachname) FROM kagasql WHERE gasqlkurz = 'MAIER'"));
+            }
+        }
+
+        [Fact]
+        public void Sammeltisch_der_Neuanlage_ist_der_erste_freie_ausser_900_bis_999()
+        {
+            using (BackOfficeDatenbank db = Datenbank(899))
+            using (Maskenbedienung bedienung = new Maskenbedienung())
+            {
+                Gast(db, "MEIER", "Meier", 899);
+                string sammeltisch = null;
+                bedienung.Bei<formKAGASQL>(f => Klick(f, "ubtnNeu"))
+                    .Bei<formKAGASQLdetails>(f => { sammeltisch = Feld<TextBox>(f, "xtbSammeltisch").Text; f.Close(); })
+                    .Oben<formKAGASQL>(f => f.Close());
+                db.SqlHandler.ShowGaestekartei(false, false, 0);
+
+                Assert.False(bedienung.Notbremse);
+                Assert.Equal("1000", sammeltisch.Replace(formKACDSQL.sGroupSep, ""));
+            }
+        }
+
+        [Fact]
+        public void Sperre_eines_anderen_Arbeitsplatzes_verhindert_Bearbeiten()
+        {
+            using (BackOfficeDatenbank db = Datenbank())
+            using (Maskenbedienung bedienung = new Maskenbedienung())
+            using (new FileStream(Path.Combine(db.Ordner, "PRSTART002.BEW"), FileMode.Create, FileAccess.ReadWrite, FileShare.None))
+            {
+                Gast(db, "MEIER", "Meier", 500);
+                Ausfuehren(db.SqlHandler.con, "INSERT INTO kalocksql (locksqlkey, locksqlwsnr, locksqlwsname, locksqlhostname) VALUES ('GAGAMEIER', 2, 'Kasse 2', ?)", SystemInformation.ComputerName.ToUpper());
+                bool detailsOffen = false;
+                bedienung.Bei<formKAGASQL>(f => { Zeile(f, 0); Klick(f, "ubtnBearbeiten"); })
+                    .Antwort("Sperre Gast MEIER", DialogResult.Cancel)
+                    .Oben<Form>(f => { detailsOffen = f is formKAGASQLdetails; f.Close(); });
+                db.SqlHandler.ShowGaestekartei(false, false, 0);
+
+                Assert.False(bedienung.Notbremse);
+                Assert.False(detailsOffen);
+                Assert.Equal(2, Convert.ToInt32(Wert(db, "SELECT locksqlwsnr FROM kalocksql WHERE locksqlkey = 'GAGAMEIER'")));
+            }
+        }
+
+        [Fact]
+        public void Chip_eines_anderen_Gastes_und_belegter_Sammeltisch_werden_nicht_gespeichert()
+        {
+            using (BackOfficeDatenbank db = Datenbank())
+            using (Maskenbedienung bedienung = new Maskenbedienung())
+            {
+                Gast(db, "HUBER", "Huber", 501, "4711");
+                Gast(db, "MEIER", "Meier", 500);
+                // auf Sammeltisch 502 ist boniert
+                Ausfuehren(db.SqlHandler.con, "INSERT INTO kaketisql (ketisqltinr, ketisqlke) VALUES (502, '10')");
+                string chip = null, sammeltisch = null;
+                bedienung.Bei<formKAGASQL>(f => { Zeile(f, 1); Klick(f, "ubtnBearbeiten"); })
+                    .Bei<formKAGASQLdetails>(f => { Feld<TextBox>(f, "tbChipNr").Text = "4711"; Klick(f, "uBtnSpeichern"); })
+                    .Meldung("ChipNr wurde bereits an 'HUBER (Huber)' vergeben")
+                    .Oben<formKAGASQLdetails>(f => { chip = Feld<TextBox>(f, "tbChipNr").Text; Feld<TextBox>(f, "xtbSammeltisch").Text = "502"; Klick(f, "uBtnSpeichern"); })
+                    .Meldung("Sammeltisch 502 ist bereits belegt.")
+                    .Oben<formKAGASQLdetails>(f => { sammeltisch = Feld<TextBox>(f, "xtbSammeltisch").Text; f.Close(); })
+                    .Oben<formKAGASQL>(f => f.Close());
+                db.SqlHandler.ShowGaestekartei(false, false, 0);
+
+                Assert.False(bedienung.Notbremse);
+                Assert.Equal("", chip);
+                Assert.Equal("500", sammeltisch);
+                Assert.Equal("", Wert(db, "SELECT RTRIM(gasqlkartennr) FROM kagasql WHERE gasqlkurz = 'MEIER'"));
+                Assert.Equal(500, Convert.ToInt32(Wert(db, "SELECT gasqltinrka FROM kagasql WHERE gasqlkurz = 'MEIER'")));
             }
         }
     }

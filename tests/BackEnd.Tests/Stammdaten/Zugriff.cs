@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
@@ -20,17 +21,39 @@ namespace BackEnd.Tests.Stammdaten
             throw new MissingFieldException(o.GetType().Name, name);
         }
 
-        // Klick nach dem Schritt: ein Dialog, den der Knopf öffnet, wird dann vom nächsten Schritt bedient.
+        // Masken, in denen gerade ein Klick läuft (je Maske die Zahl der laufenden Klicks)
+        private static readonly Dictionary<Form, int> klicks = new Dictionary<Form, int>();
+
+        // Klick nach dem Schritt: ein Dialog, den der Knopf öffnet, wird dann vom nächsten Schritt
+        // bedient; die Maske selbst erst wieder, wenn ihr Klick fertig ist (Application.DoEvents
+        // im Klick ließe sonst den nächsten Schritt mitten hinein).
         public static void Klick(Form f, string knopf)
         {
             Button b = Feld<Button>(f, knopf);
-            f.BeginInvoke((Action)b.PerformClick);
+            f.BeginInvoke((Action)(() => Laufen(f, b.PerformClick)));
+        }
+
+        private static void Laufen(Form f, Action aktion)
+        {
+            int n;
+            klicks[f] = klicks.TryGetValue(f, out n) ? n + 1 : 1;
+            try { aktion(); }
+            finally { klicks[f]--; }
+        }
+
+        private static bool Laeuft(Form f)
+        {
+            int n;
+            return klicks.TryGetValue(f, out n) && n > 0;
         }
 
         // Schritt für T, wenn T das oberste Fenster ist (kein Dialog und keine Meldung über ihm offen)
+        // und in T kein Klick mehr läuft.
+        // Nicht mitgezählt: der Splash-Schirm und die Hauptmaske (im Test eine schlichte Form), die
+        // clsSqlHandler beim Schließen jeder seiner Masken wieder zeigt, auch der Chipliste aus den Gästedetails.
         public static Maskenbedienung Oben<T>(this Maskenbedienung bedienung, Action<T> aktion) where T : Form
         {
-            return bedienung.Bei(f => f is T && f == Application.OpenForms.Cast<Form>().LastOrDefault(x => x.Visible && !x.GetType().Name.StartsWith("formSplash")), f => aktion((T)f));
+            return bedienung.Bei(f => f is T && !Laeuft(f) && f == Application.OpenForms.Cast<Form>().LastOrDefault(x => x.Visible && x.GetType() != typeof(Form) && !x.GetType().Name.StartsWith("formSplash")), f => aktion((T)f));
         }
 
         // Meldung mit diesem Textteil mit dem Knopf beantworten, der dieses Ergebnis gibt (z. B. Abbrechen;
@@ -45,12 +68,7 @@ namespace BackEnd.Tests.Stammdaten
         public static void Menue(Form f, string punkt)
         {
             ToolStripMenuItem m = Feld<ToolStripMenuItem>(f, punkt);
-            f.BeginInvoke((Action)m.PerformClick);
-        }
-
-        public static System.Threading.Timer Diagnose(string datei)
-        {
-            return new System.Threading.Timer(_ => { string s = ""; foreach (Form o in new System.Collections.ArrayList(Application.OpenForms)) { try { s += o.GetType().Name + " vis=" + o.Visible + ": " + string.Join(" | ", Maskenbedienung.Texte(o).Where(t => t != "")) + "\n"; } catch (Exception e) { s += e.Message; } } System.IO.File.WriteAllText(datei, s); }, null, 12000, 100000);
+            f.BeginInvoke((Action)(() => Laufen(f, m.PerformClick)));
         }
 
         public static object Wert(PsqlConnection con, string sql, params object[] werte)
