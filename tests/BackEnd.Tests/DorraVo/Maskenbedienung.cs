@@ -50,7 +50,14 @@ namespace BackEnd.Tests.DorraVo
                 foreach (Form f in Application.OpenForms.Cast<Form>().Where(f => f.Visible).ToList()) f.Close();
                 return;
             }
-            if (_schritte.Count == 0 || _wartend) return;
+            if (_wartend) return;
+            if (_schritte.Count == 0)
+            {
+                // Alle Schritte gelaufen, aber 20 s später steht noch ein Fenster offen: Notbremse.
+                if (DateTime.Now - _seit > TimeSpan.FromSeconds(20) && Application.OpenForms.Cast<Form>().Any(f => f.Visible))
+                    Notbremse = true;
+                return;
+            }
             Form offen = Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Visible && _schritte.Peek().Key(f));
             if (offen != null)
             {
