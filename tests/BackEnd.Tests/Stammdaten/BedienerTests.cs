@@ -71,6 +71,8 @@ namespace BackEnd.Tests.Stammdaten
             using (Maskenbedienung bedienung = new Maskenbedienung())
             {
                 Bediener(db, 12, "Anna", "4711");
+                // Tischplan startet mit belegten Tischen: bleibt nach dem Speichern erhalten
+                Ausfuehren(db.SqlHandler.con, "UPDATE kabdsql SET bdtiplanstartmodus = 3");
                 object sperreOffen = null, sperreDanach = null;
                 bedienung.Bei<formKABDSQL>(f => { Zeile(f, 0); Klick(f, "ubtnBearbeiten"); })
                     .Bei<formKABDSQLdetails>(f =>
@@ -87,6 +89,7 @@ namespace BackEnd.Tests.Stammdaten
                 Assert.Equal(1, Convert.ToInt32(sperreOffen));
                 Assert.Equal(0, Convert.ToInt32(sperreDanach));
                 Assert.Equal("Berta", Wert(db, "SELECT RTRIM(bdsqlname) FROM kabdsql WHERE bdsqlkurz = 12"));
+                Assert.Equal(3, Convert.ToInt32(Wert(db, "SELECT bdtiplanstartmodus FROM kabdsql WHERE bdsqlkurz = 12")));
             }
         }
 
