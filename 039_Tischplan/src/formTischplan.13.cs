@@ -71,8 +71,7 @@ namespace Tischplan
             Reservierung_S,
             TischUmbuchen,
             Lock,
-            Ordercard,
-            Tischoffen = TischOeffnen // Name, unter dem DorraVo (clsSqlHandler.ShowTischplan) den Wert liest
+            Ordercard
         }
     }
 }
