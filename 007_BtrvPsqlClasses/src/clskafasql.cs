@@ -1003,7 +1003,7 @@ namespace BtrvPsqlClasses
                 _famoduletiketten = rec[GetEnName(kafaKeys.famoduletiketten)].ToString();
                 _famodulmobileinv = rec[GetEnName(kafaKeys.famodulmobileinv)].ToString();
                 _famodulimportlief = rec[GetEnName(kafaKeys.famodulimportlief)].ToString();
-                _famodulpck = rec[GetEnName(kafaKeys.famodulpck)].ToString();
+                _famodulpck = rec["famodulwawinecta"].ToString(); // 010 benennt famodulpck so um
                 _famodulschank = rec[GetEnName(kafaKeys.famodulschank)].ToString();
                 _famodulsc_anschl = rec[GetEnName(kafaKeys.famodulsc_anschl)].ToString();
                 _famodulsc_walla = rec[GetEnName(kafaKeys.famodulsc_walla)].ToString();
@@ -1085,7 +1085,7 @@ namespace BtrvPsqlClasses
                 _famobileinv = rec[GetEnName(kafaKeys.famobileinv)].ToString();
                 _fawelagerauswahl = rec[GetEnName(kafaKeys.fawelagerauswahl)].ToString();
                 _faduplikatfassung = rec[GetEnName(kafaKeys.faduplikatfassung)].ToString();
-                _fapck = rec[GetEnName(kafaKeys.fapck)].ToString();
+                _fapck = rec["fawawi"].ToString(); // 010 benennt fapck so um
                 _fapckimportar = rec[GetEnName(kafaKeys.fapckimportar)].ToString();
                 _fachipsaldeninkartei = rec[GetEnName(kafaKeys.fachipsaldeninkartei)].ToString();
                 _fahotel = rec[GetEnName(kafaKeys.fahotel)].ToString();
@@ -1258,7 +1258,7 @@ namespace BtrvPsqlClasses
             _rec[GetEnName(kafaKeys.famoduletiketten)] = int.Parse(_famoduletiketten);
             _rec[GetEnName(kafaKeys.famodulmobileinv)] = int.Parse(_famodulmobileinv);
             _rec[GetEnName(kafaKeys.famodulimportlief)] = int.Parse(_famodulimportlief);
-            _rec[GetEnName(kafaKeys.famodulpck)] = int.Parse(_famodulpck);
+            _rec["famodulwawinecta"] = int.Parse(_famodulpck);
             _rec[GetEnName(kafaKeys.famodulschank)] = int.Parse(_famodulschank);
             _rec[GetEnName(kafaKeys.famodulsc_anschl)] = int.Parse(_famodulsc_anschl);
             _rec[GetEnName(kafaKeys.famodulsc_walla)] = int.Parse(_famodulsc_walla);
@@ -1340,7 +1340,7 @@ namespace BtrvPsqlClasses
             _rec[GetEnName(kafaKeys.famobileinv)] = int.Parse(_famobileinv);
             _rec[GetEnName(kafaKeys.fawelagerauswahl)] = int.Parse(_fawelagerauswahl);
             _rec[GetEnName(kafaKeys.faduplikatfassung)] = int.Parse(_faduplikatfassung);
-            _rec[GetEnName(kafaKeys.fapck)] = int.Parse(_fapck);
+            _rec["fawawi"] = int.Parse(_fapck);
             _rec[GetEnName(kafaKeys.fapckimportar)] = int.Parse(_fapckimportar);
             _rec[GetEnName(kafaKeys.fachipsaldeninkartei)] = int.Parse(_fachipsaldeninkartei);
             _rec[GetEnName(kafaKeys.fahotel)] = int.Parse(_fahotel);

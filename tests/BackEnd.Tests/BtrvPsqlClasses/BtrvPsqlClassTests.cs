@@ -56,6 +56,8 @@ namespace BackEnd.Tests.BtrvPsqlClasses
             Schreiben("kafawaesql", "fawaekey, fawaekurz1, fawaebez1, fawaegeldkurs1, fawaekurz2, fawaegeldkurs2", "FAWAE", "EUR", "Euro", 1m, "CHF", 0.95m);
 
             Assert.Equal("Gasthof Linde", BtrvPsqlClass.GetKafa().faname);
+            // das Kassendatum steht hinter den von 010 umbenannten Spalten famodulwawinecta und fawawi
+            Assert.Equal(260105, BtrvPsqlClass.GetKafa().fadatum);
             Assert.Equal("Terrasse", BtrvPsqlClass.GetKafaP(2).fapbez);
             clskafawaesql waehrungen = BtrvPsqlClass.GetKafaWae();
             Assert.Equal("Euro", waehrungen.fawaebez1);
