@@ -6,6 +6,7 @@ using Infragistics.Win.UltraWinListView;
 using KAFAEAPSQL;
 using Xunit;
 using static BackEnd.Tests.Arbeitsplatz.Hilfen;
+using static BackEnd.Tests.DorraVo.Maskenbedienung;
 
 namespace BackEnd.Tests.Arbeitsplatz
 {

@@ -5,6 +5,7 @@ using System.Windows.Forms;
 using BackEnd.Tests.DorraVo;
 using Pervasive.Data.SqlClient;
 using StartProgramm;
+using static BackEnd.Tests.DorraVo.Maskenbedienung;
 
 namespace BackEnd.Tests.Arbeitsplatz
 {
@@ -28,11 +29,6 @@ namespace BackEnd.Tests.Arbeitsplatz
         public static object Wert(BackOfficeDatenbank db, string sql)
         {
             return new PsqlCommand(sql, db.SqlHandler.con).ExecuteScalar();
-        }
-
-        public static T Feld<T>(object maske, string name)
-        {
-            return (T)maske.GetType().GetField(name, BindingFlags.NonPublic | BindingFlags.Public | BindingFlags.Instance).GetValue(maske);
         }
 
         // Klickt Knopf oder Menüpunkt erst nach dem laufenden Schritt: was er modal öffnet, bedient der nächste

@@ -10,6 +10,7 @@ using Infragistics.Win.UltraWinGrid;
 using KAKASQL;
 using Xunit;
 using static BackEnd.Tests.Arbeitsplatz.Hilfen;
+using static BackEnd.Tests.DorraVo.Maskenbedienung;
 
 namespace BackEnd.Tests.Arbeitsplatz
 {

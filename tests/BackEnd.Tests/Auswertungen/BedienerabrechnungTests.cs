@@ -34,10 +34,10 @@ namespace BackEnd.Tests.Auswertungen
 
                 bedienung.Bei<formKAPRBASQL>(f =>
                 {
-                    Protokolldaten.Feld<UltraComboEditor>(f, "uceBediener").Value = 5;
-                    Protokolldaten.Feld<UltraCheckEditor>(f, "ucbArtikeldetails").Checked = true;
-                    Protokolldaten.Feld<RadioButton>(f, "rbDrucker").Checked = true;
-                    Protokolldaten.Feld<Button>(f, "btnAusgabe").PerformClick();
+                    Maskenbedienung.Feld<UltraComboEditor>(f, "uceBediener").Value = 5;
+                    Maskenbedienung.Feld<UltraCheckEditor>(f, "ucbArtikeldetails").Checked = true;
+                    Maskenbedienung.Feld<RadioButton>(f, "rbDrucker").Checked = true;
+                    Maskenbedienung.Feld<Button>(f, "btnAusgabe").PerformClick();
                     f.Close();
                 });
                 p.Db.SqlHandler.ShowAuswBedienerabrechnung(true, 9, 0, "260105", "260105", 0, false, 1, 1);
@@ -68,17 +68,17 @@ namespace BackEnd.Tests.Auswertungen
 
                 bedienung.Bei<formKAPRBASQL>(f =>
                 {
-                    Protokolldaten.Feld<UltraComboEditor>(f, "uceBediener").Value = 5;
-                    Protokolldaten.Feld<RadioButton>(f, "rbDrucker").Checked = true;
+                    Maskenbedienung.Feld<UltraComboEditor>(f, "uceBediener").Value = 5;
+                    Maskenbedienung.Feld<RadioButton>(f, "rbDrucker").Checked = true;
                     Protokolldaten.Klick(f, "btnAusgabe");
                 })
                 .Meldung("Datum von ist größer als Datum bis")
                 .Bei<formKAPRBASQL>(f =>
                 {
                     abgewiesenGedruckt = p.Ausgaben().Length;
-                    Protokolldaten.Feld<UltraDateTimeEditor>(f, "udtDatumVon").DateTime = new DateTime(2026, 1, 5);
-                    Protokolldaten.Feld<UltraDateTimeEditor>(f, "udtDatumBis").DateTime = new DateTime(2026, 1, 6);
-                    Protokolldaten.Feld<Button>(f, "btnAusgabe").PerformClick();
+                    Maskenbedienung.Feld<UltraDateTimeEditor>(f, "udtDatumVon").DateTime = new DateTime(2026, 1, 5);
+                    Maskenbedienung.Feld<UltraDateTimeEditor>(f, "udtDatumBis").DateTime = new DateTime(2026, 1, 6);
+                    Maskenbedienung.Feld<Button>(f, "btnAusgabe").PerformClick();
                     f.Close();
                 });
                 p.Db.SqlHandler.ShowAuswBedienerabrechnung(true, 9, 0, "260106", "260105", 0, false, 1, 1);
@@ -126,16 +126,16 @@ namespace BackEnd.Tests.Auswertungen
 
                 bedienung.Bei<formKAPRBASQLcode>(f =>
                 {
-                    Protokolldaten.Feld<TextBox>(f, "tbCode").Text = "9999";
-                    Protokolldaten.Feld<Button>(f, "btnDrucken").PerformClick();
+                    Maskenbedienung.Feld<TextBox>(f, "tbCode").Text = "9999";
+                    Maskenbedienung.Feld<Button>(f, "btnDrucken").PerformClick();
                     falscherCodeOffen = f.Visible;
-                    Protokolldaten.Feld<TextBox>(f, "tbCode").Text = "1234";
+                    Maskenbedienung.Feld<TextBox>(f, "tbCode").Text = "1234";
                     Protokolldaten.Klick(f, "btnDrucken");
                 })
                 .Bei<formKAPRBASQListeingabe>(f =>
                 {
-                    Protokolldaten.Feld<CheckBox>(f, "cbGesamtEUR").Checked = true;
-                    Protokolldaten.Feld<TextBox>(f, "xtbGesamt_1").Text = "40";
+                    Maskenbedienung.Feld<CheckBox>(f, "cbGesamtEUR").Checked = true;
+                    Maskenbedienung.Feld<TextBox>(f, "xtbGesamt_1").Text = "40";
                     Protokolldaten.Klick(f, "btnOK");
                 })
                 .Meldung("Eingabe in Ordnung?");
@@ -143,7 +143,7 @@ namespace BackEnd.Tests.Auswertungen
 
                 bedienung.Bei<formKAPRBASQLcode>(f =>
                 {
-                    Protokolldaten.Feld<TextBox>(f, "tbCode").Text = "1234";
+                    Maskenbedienung.Feld<TextBox>(f, "tbCode").Text = "1234";
                     Protokolldaten.Klick(f, "btnDrucken");
                 })
                 .Meldung("Der Kassen-Istbestand wurde heute bereits eingegeben!");

@@ -26,8 +26,8 @@ namespace BackEnd.Tests.Auswertungen
 
         private static void Drucken(Form f)
         {
-            Protokolldaten.Feld<RadioButton>(f, "rbAusgabeDrucker").Checked = true;
-            Protokolldaten.Feld<Button>(f, "btnAusgabe").PerformClick();
+            Maskenbedienung.Feld<RadioButton>(f, "rbAusgabeDrucker").Checked = true;
+            Maskenbedienung.Feld<Button>(f, "btnAusgabe").PerformClick();
         }
 
         [Fact]
@@ -76,12 +76,12 @@ namespace BackEnd.Tests.Auswertungen
 
                 bedienung.Bei<formZENLAVIO>(f =>
                 {
-                    Protokolldaten.Feld<UltraDateTimeEditor>(f, "udtDatumVon").DateTime = new DateTime(2026, 1, 5);
-                    Protokolldaten.Feld<UltraDateTimeEditor>(f, "udtDatumBis").DateTime = new DateTime(2026, 1, 6);
-                    Protokolldaten.Feld<UltraDateTimeEditor>(f, "udtZeitVon").DateTime = new DateTime(2026, 1, 5, 6, 0, 0);
-                    Protokolldaten.Feld<UltraDateTimeEditor>(f, "udtZeitBis").DateTime = new DateTime(2026, 1, 6, 21, 0, 0);
+                    Maskenbedienung.Feld<UltraDateTimeEditor>(f, "udtDatumVon").DateTime = new DateTime(2026, 1, 5);
+                    Maskenbedienung.Feld<UltraDateTimeEditor>(f, "udtDatumBis").DateTime = new DateTime(2026, 1, 6);
+                    Maskenbedienung.Feld<UltraDateTimeEditor>(f, "udtZeitVon").DateTime = new DateTime(2026, 1, 5, 6, 0, 0);
+                    Maskenbedienung.Feld<UltraDateTimeEditor>(f, "udtZeitBis").DateTime = new DateTime(2026, 1, 6, 21, 0, 0);
                     Drucken(f);
-                    Protokolldaten.Feld<UltraCheckEditor>(f, "ucbUhrzeitAnfangEndeDatum").Checked = true;
+                    Maskenbedienung.Feld<UltraCheckEditor>(f, "ucbUhrzeitAnfangEndeDatum").Checked = true;
                     Drucken(f);
                     f.Close();
                 });
@@ -106,11 +106,11 @@ namespace BackEnd.Tests.Auswertungen
 
                 bedienung.Bei<formZENLAVIO>(f =>
                 {
-                    Protokolldaten.Feld<TextBox>(f, "tbBediener").Text = "5,7-8";
+                    Maskenbedienung.Feld<TextBox>(f, "tbBediener").Text = "5,7-8";
                     Drucken(f);
-                    Protokolldaten.Feld<TextBox>(f, "tbBediener").Text = "3";
+                    Maskenbedienung.Feld<TextBox>(f, "tbBediener").Text = "3";
                     Drucken(f);
-                    Protokolldaten.Feld<TextBox>(f, "tbBediener").Text = "5-7-9";
+                    Maskenbedienung.Feld<TextBox>(f, "tbBediener").Text = "5-7-9";
                     Protokolldaten.Klick(f, "btnAusgabe");
                 })
                 .Meldung("Die Eingabezeichenfolge hat das falsche Format!")
@@ -138,9 +138,9 @@ namespace BackEnd.Tests.Auswertungen
 
                 bedienung.Bei<formZENLAVIO>(f =>
                 {
-                    Protokolldaten.Feld<RadioButton>(f, "rb2Minusbons").Checked = true;
+                    Maskenbedienung.Feld<RadioButton>(f, "rb2Minusbons").Checked = true;
                     Drucken(f);
-                    Protokolldaten.Feld<RadioButton>(f, "rb5kompArtikel").Checked = true;
+                    Maskenbedienung.Feld<RadioButton>(f, "rb5kompArtikel").Checked = true;
                     Protokolldaten.Klick(f, "btnAusgabe");
                 })
                 .Meldung("Ausgabe nur chronologisch")
@@ -166,13 +166,13 @@ namespace BackEnd.Tests.Auswertungen
 
                 bedienung.Bei<formZENLAVIO>(f =>
                 {
-                    Protokolldaten.Feld<RadioButton>(f, "rb2Minusbons").Checked = true;
-                    f.BeginInvoke((Action)(() => Protokolldaten.Feld<ToolStripMenuItem>(f, "filtereinstellungenToolStripMenuItem").PerformClick()));
+                    Maskenbedienung.Feld<RadioButton>(f, "rb2Minusbons").Checked = true;
+                    f.BeginInvoke((Action)(() => Maskenbedienung.Feld<ToolStripMenuItem>(f, "filtereinstellungenToolStripMenuItem").PerformClick()));
                 })
                 .Bei<formZENLAVIOfilter>(f =>
                 {
-                    Protokolldaten.Feld<TextBox>(f, "tbFiltername").Text = "Stornos";
-                    Protokolldaten.Feld<Button>(f, "btnSpeichern").PerformClick();
+                    Maskenbedienung.Feld<TextBox>(f, "tbFiltername").Text = "Stornos";
+                    Maskenbedienung.Feld<Button>(f, "btnSpeichern").PerformClick();
                     f.Close();
                 })
                 .Bei<formZENLAVIO>(f => f.Close());

@@ -5,6 +5,7 @@ using System.Reflection;
 using System.Windows.Forms;
 using BackEnd.Tests.DorraVo;
 using Pervasive.Data.SqlClient;
+using static BackEnd.Tests.DorraVo.Maskenbedienung;
 
 namespace BackEnd.Tests.Auswertungen
 {
@@ -85,11 +86,6 @@ namespace BackEnd.Tests.Auswertungen
         public static void Klick(Form f, string knopf)
         {
             f.BeginInvoke((Action)(() => Feld<Button>(f, knopf).PerformClick()));
-        }
-
-        public static T Feld<T>(object maske, string name)
-        {
-            return (T)maske.GetType().GetField(name, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(maske);
         }
 
         public void Dispose()

@@ -74,6 +74,17 @@ namespace BackEnd.Tests.DorraVo
             }
         }
 
+        // Feld einer Maske (privat, im Designer angelegt), auch aus einer Basisklasse
+        public static T Feld<T>(object o, string name)
+        {
+            for (Type t = o.GetType(); t != null; t = t.BaseType)
+            {
+                FieldInfo fi = t.GetField(name, BindingFlags.NonPublic | BindingFlags.Public | BindingFlags.Instance | BindingFlags.Static);
+                if (fi != null) return (T)fi.GetValue(o);
+            }
+            throw new MissingFieldException(o.GetType().Name, name);
+        }
+
         public static IEnumerable<string> Texte(Control c)
         {
             yield return c.Text;

@@ -7,6 +7,7 @@ using BackEnd.Tests.DorraVo;
 using KAWEBVSQL;
 using Pervasive.Data.SqlClient;
 using Xunit;
+using static BackEnd.Tests.DorraVo.Maskenbedienung;
 
 namespace BackEnd.Tests.Lager
 {
@@ -99,9 +100,5 @@ namespace BackEnd.Tests.Lager
             return zeile.Split('|').Select(s => s.Trim()).ToArray();
         }
 
-        private static T Feld<T>(object maske, string name)
-        {
-            return (T)maske.GetType().GetField(name, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(maske);
-        }
     }
 }

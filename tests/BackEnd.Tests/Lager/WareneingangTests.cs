@@ -9,6 +9,7 @@ using Infragistics.Win.UltraWinEditors;
 using Pervasive.Data.SqlClient;
 using TELDANIA;
 using Xunit;
+using static BackEnd.Tests.DorraVo.Maskenbedienung;
 
 namespace BackEnd.Tests.Lager
 {
@@ -122,9 +123,5 @@ namespace BackEnd.Tests.Lager
             return zeile.Split('|').Select(s => s.Trim()).ToArray();
         }
 
-        private static T Feld<T>(object maske, string name)
-        {
-            return (T)maske.GetType().GetField(name, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(maske);
-        }
     }
 }

@@ -8,6 +8,7 @@ using Infragistics.Win.UltraWinGrid;
 using Pervasive.Data.SqlClient;
 using Reservierung;
 using Xunit;
+using static BackEnd.Tests.DorraVo.Maskenbedienung;
 
 namespace BackEnd.Tests.Reservierung
 {
@@ -39,11 +40,6 @@ namespace BackEnd.Tests.Reservierung
             Ausfuehren(db.SqlHandler.con, "INSERT INTO katpsqltipl (id, raum, tischnummer, personen) VALUES (2, 1, 2, 4)");
             Ausfuehren(db.SqlHandler.con, "INSERT INTO katpsqltipl (id, raum, tischnummer, personen) VALUES (3, 2, 21, 4)");
             return db;
-        }
-
-        private static T Feld<T>(Form frm, string name) where T : Control
-        {
-            return (T)frm.Controls.Find(name, true)[0];
         }
 
         private static void Eingeben(Form frm, string name, long tisch, int von, int bis)

@@ -6,6 +6,7 @@ using Infragistics.Win.UltraWinGrid;
 using KACDSQL;
 using Xunit;
 using static BackEnd.Tests.Stammdaten.Zugriff;
+using static BackEnd.Tests.DorraVo.Maskenbedienung;
 
 namespace BackEnd.Tests.Stammdaten
 {

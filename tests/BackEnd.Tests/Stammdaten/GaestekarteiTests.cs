@@ -9,6 +9,7 @@ using KACDSQL;
 using KAGASQL;
 using Xunit;
 using static BackEnd.Tests.Stammdaten.Zugriff;
+using static BackEnd.Tests.DorraVo.Maskenbedienung;
 
 namespace BackEnd.Tests.Stammdaten
 {

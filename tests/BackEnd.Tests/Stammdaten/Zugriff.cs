@@ -5,22 +5,13 @@ using System.Reflection;
 using System.Windows.Forms;
 using BackEnd.Tests.DorraVo;
 using Pervasive.Data.SqlClient;
+using static BackEnd.Tests.DorraVo.Maskenbedienung;
 
 namespace BackEnd.Tests.Stammdaten
 {
     // Felder der Masken (privat, im Designer angelegt), ihre Knöpfe und SQL auf der Testdatenbank.
     internal static class Zugriff
     {
-        public static T Feld<T>(object o, string name)
-        {
-            for (Type t = o.GetType(); t != null; t = t.BaseType)
-            {
-                FieldInfo fi = t.GetField(name, BindingFlags.NonPublic | BindingFlags.Public | BindingFlags.Instance | BindingFlags.Static);
-                if (fi != null) return (T)fi.GetValue(o);
-            }
-            throw new MissingFieldException(o.GetType().Name, name);
-        }
-
         // Masken, in denen gerade ein Klick läuft (je Maske die Zahl der laufenden Klicks)
         private static readonly Dictionary<Form, int> klicks = new Dictionary<Form, int>();
 

@@ -9,6 +9,7 @@ using Pervasive.Data.SqlClient;
 using StartProgramm;
 using Tischplan;
 using Xunit;
+using static BackEnd.Tests.DorraVo.Maskenbedienung;
 
 namespace BackEnd.Tests.Tischplan
 {
@@ -56,11 +57,6 @@ namespace BackEnd.Tests.Tischplan
                         "schriftgroesse, schriftart, tischrund, winkel, sichtbar, personen, alternatetable, alternatetable2, zusatzelement) " +
                         "VALUES (?, ?, ?, ?, 50, 80, 60, ?, -32944, -32944, -16777216, 12, 'Microsoft Sans Serif', 0, 0, 1, 1, 0, 0, 0)",
                         (int)tisch, tisch, nr, (int)(tisch % 10) * 120, "Button " + tisch);
-        }
-
-        private static T Feld<T>(object o, string name)
-        {
-            return (T)o.GetType().GetField(name, BindingFlags.NonPublic | BindingFlags.Public | BindingFlags.Instance).GetValue(o);
         }
 
         private static T Wert<T>(object o, string name)
