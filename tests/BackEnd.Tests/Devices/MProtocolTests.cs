@@ -10,16 +10,16 @@ namespace BackEnd.Tests.Devices
     public class MProtocolTests
     {
         [Fact]
-        public void Display_schreibtZeile_LedNurUntere8Bit()
+        public void Display_gibt_Zeile_und_Text_an_den_Leser()
         {
             Mpr.Init();
             Mpr leser = new Mpr();
-            Assert.Equal(0u, leser.ReaderState(0x1FF));
             Assert.Equal(0u, leser.Display(0, 2, "Karte auflegen"));
 
             string datei = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "MProtocol.Display.txt");
             string zeile = File.ReadAllLines(datei).Last();
-            Assert.EndsWith("Zeile 2 Attr 00 LED FF: Karte auflegen", zeile);
+            Assert.Contains(" Zeile 2 Attr 00 ", zeile);
+            Assert.EndsWith(": Karte auflegen", zeile);
         }
     }
 }

@@ -4,55 +4,34 @@ using System.Drawing;
 using System.IO;
 using System.Linq;
 using System.Windows.Forms;
+using BackEnd.Tests.DorraVo;
 using Pelrivex.Kasse.Display;
 using Pelrivex.Kasse.Display.ControlsBon;
 using Pelrivex.Kasse.Display.Forms;
-using Pervasive.Data.SqlClient;
 using Xunit;
 
 namespace BackEnd.Tests.KuechenDisplay
 {
-    // Küchendisplay (023) über den Stand-in-Speicher: jede Prüfung mit eigener, frischer Datenbank und
+    // Küchendisplay (023) auf den Tabellen BONDISPLAY, BONDISPLAYARCHIV und BONDISPLAYEINST, so wie
+    // clsSqlHandler.OpenDatabase sie anlegt: jede Prüfung mit eigener, frischer Datenbank und
     // eigenem Bondatei-Ordner. Das Display hält seine Verbindung und Einstellungen statisch, daher
     // laufen die Prüfungen nacheinander (eine Klasse).
+    [Collection("BackOfficeDatenbank")]
     public class KuechenDisplayTests : IDisposable
     {
-        // BONDISPLAY / BONDISPLAYARCHIV, wie das Back office (010, CreateColumnArrays) sie anlegt
-        private const string sBonSpalten = "(id VARCHAR(50) NOT NULL, datumvon DATETIME, datumbis DATETIME, artikelnr CHAR(10), artikelbez VARCHAR(50), preis DOUBLE, " +
-            "kellner CHAR(10), kellnername VARCHAR(50), tisch BIGINT, bon BIGINT, status VARCHAR(1), beilage CHAR(1), beilageid VARCHAR(50), menge BIGINT, " +
-            "beilreihe BIGINT, bonreihe BIGINT, fertigzeitmin BIGINT, knz CHAR(1), nummer IDENTITY NOT NULL, filenamebeilage VARCHAR(255), menge2 BIGINT, bon2 BIGINT, " +
-            "todoliste BIT NOT NULL, sortkz INTEGER, umbukz CHAR(1), tischumbu BIGINT, tischgruppenbez VARCHAR(50), vipsortkz INTEGER, visible BIT NOT NULL, " +
-            "newbon BIT NOT NULL, combibon BIT NOT NULL, zimmernummer CHAR(10), inbearbeitung BIT NOT NULL)";
-
-        private readonly string sOrdner = Path.Combine(Path.GetTempPath(), "kdisp-" + Guid.NewGuid().ToString("N"));
+        private readonly BackOfficeDatenbank db = new BackOfficeDatenbank();
         // relativ und in Großbuchstaben: CheckBonFile benennt die Datei mit dem ganzen Pfad in Großbuchstaben um
         private readonly string sBonOrdner = "KDISP" + Guid.NewGuid().ToString("N").ToUpper();
         private readonly FrmDisplayBons form;
 
         public KuechenDisplayTests()
         {
-            string datenbank = "KD" + Guid.NewGuid().ToString("N").Substring(0, 10);
-            Directory.CreateDirectory(sOrdner);
             Directory.CreateDirectory(sBonOrdner);
-            using (PsqlConnection server = new PsqlConnection("Server Name=localhost"))
-            {
-                server.Open();
-                Ausfuehren(server, "CREATE DATABASE " + datenbank + " DICTIONARY_PATH '" + sOrdner + "' DATA_PATH '" + sOrdner + "'");
-                server.ChangeDatabase(datenbank);
-                Ausfuehren(server, "CREATE TABLE bondisplay " + sBonSpalten);
-                Ausfuehren(server, "CREATE TABLE bondisplayarchiv " + sBonSpalten);
-                Ausfuehren(server, "CREATE TABLE bondisplayeinst (messagepath VARCHAR(100), coffenh INTEGER, coffenv INTEGER, cfertigh INTEGER, cfertigv INTEGER, " +
-                    "cstornoh INTEGER, cstornov INTEGER, cwaith INTEGER, cwaitv INTEGER, ttimewait INTEGER, dispfontfamily VARCHAR(50), dispfontsize DOUBLE, " +
-                    "dispfontbold BIT NOT NULL, arnrvon BIGINT, arnrbis BIGINT, slave BIT NOT NULL, masternumber CHAR(3), gesbonoption BIT NOT NULL, " +
-                    "autmessagesend BIT NOT NULL, bonsignalton BIT NOT NULL, messagetext1 VARCHAR(30), messagetext2 VARCHAR(30), messagetext3 VARCHAR(30), " +
-                    "messagetext4 VARCHAR(30), newbons BIT NOT NULL, newbonsduration INTEGER, nurbonanz BIT NOT NULL)");
-            }
-
             if (DisplayConnectionPvsw.conn != null)
                 DisplayConnectionPvsw.conn.Close();
             DisplayConnectionPvsw.conn = null;
-            DisplayConnectionPvsw.sServer = "localhost";
-            DisplayConnectionPvsw.sDatabase = datenbank;
+            DisplayConnectionPvsw.sServer = db.SqlHandler.con.DataSource;
+            DisplayConnectionPvsw.sDatabase = db.SqlHandler.con.Database;
             Variablen.Kennzeichen = "001";
             Variablen.PfadKdisp = sBonOrdner;
 
@@ -64,12 +43,8 @@ namespace BackEnd.Tests.KuechenDisplay
         {
             form.Dispose();
             DisplayConnectionPvsw.conn.Close();
-            try { Directory.Delete(sOrdner, true); Directory.Delete(sBonOrdner, true); } catch (IOException) { }
-        }
-
-        private static void Ausfuehren(PsqlConnection con, string sql)
-        {
-            new PsqlCommand(sql, con).ExecuteNonQuery();
+            db.Dispose();
+            try { Directory.Delete(sBonOrdner, true); } catch (IOException) { }
         }
 
         // Bondatei einer Kasse: eine Zeile je Artikel (Datum|Zeit|Vorzeichen|Menge|Artikel|Text|Preis in Cent|

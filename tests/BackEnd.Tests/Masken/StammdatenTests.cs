@@ -230,10 +230,10 @@ namespace BackEnd.Tests.Masken
         [Fact]
         public void Allgemeine_Einstellungen_lassen_Firmenname_und_Lizenz_unberuehrt()
         {
-            Ausfuehren("UPDATE kafasql SET falizenznr6 = 1234567");
-            bool neuSichtbar = true, nameFrei = true;
+            object lizenz = Wert("SELECT falizenznr6 FROM kafasql");
+            bool neuSichtbar = true, nameFrei = true, lizenzFeld = true;
             bedienung.Bei<formKAFAEAGSQL>(f => { neuSichtbar = ((Control)Privat(f, "uBtnNeu")).Visible; ZeileWaehlen(f, 0); Klicken(f, "uBtnAendern"); })
-                .Bei<StammdatenDetails>(f => { nameFrei = Feld(f, "Firmenname").Enabled; Eingeben(f, "Firmenname=Fremd;Ort=Innsbruck"); });
+                .Bei<StammdatenDetails>(f => { nameFrei = Feld(f, "Firmenname").Enabled; lizenzFeld = ((Control)Privat(f, "pnlFelder")).Controls.OfType<Label>().Any(l => l.Text.Contains("Lizenz")); Eingeben(f, "Firmenname=Fremd;Ort=Innsbruck"); });
             Oben<formKAFAEAGSQL>(f => f.Close());
 
             db.SqlHandler.ShowEinstAllg(false);
@@ -242,7 +242,8 @@ namespace BackEnd.Tests.Masken
             Assert.False(neuSichtbar);
             Assert.False(nameFrei);
             Assert.Equal("Gasthof Linde", Convert.ToString(Wert("SELECT faname FROM kafasql")).Trim());
-            Assert.Equal(1234567, Convert.ToInt32(Wert("SELECT falizenznr6 FROM kafasql")));
+            Assert.False(lizenzFeld);
+            Assert.Equal(lizenz, Wert("SELECT falizenznr6 FROM kafasql"));
             Assert.Equal("Innsbruck", Convert.ToString(Wert("SELECT faort FROM kafasql")).Trim());
             Assert.Equal(1111, db.SqlHandler.ArtikelReturnValue);
         }

@@ -1,67 +1,25 @@
 using System;
 using System.Collections;
 using System.Data;
-using System.IO;
+using BackEnd.Tests.DorraVo;
 using BtLib;
-using Pervasive.Data.SqlClient;
 using Reservierung;
 using Xunit;
 using Record = BtLib.Record;
 
 namespace BackEnd.Tests.Reservierung
 {
-    // Reservierungen (038) über den Stand-in-Speicher: jede Prüfung mit eigener, frischer Datenbank.
+    // Reservierungen (038) in karessql, so wie clsSqlHandler.OpenDatabase sie anlegt: jede Prüfung mit
+    // eigener, frischer Datenbank.
+    [Collection("BackOfficeDatenbank")]
     public class ReservationHandlerTests : IDisposable
     {
-        private readonly string sOrdner = Path.Combine(Path.GetTempPath(), "res-" + Guid.NewGuid().ToString("N"));
-        private readonly string sDatenbank = "RES" + Guid.NewGuid().ToString("N").Substring(0, 10);
+        private readonly BackOfficeDatenbank db = new BackOfficeDatenbank();
         private readonly DateTime dTag = new DateTime(2030, 5, 17);
-
-        public ReservationHandlerTests()
-        {
-            Directory.CreateDirectory(sOrdner);
-            using (PsqlConnection server = new PsqlConnection("Server Name=localhost"))
-            {
-                server.Open();
-                Ausfuehren(server, "CREATE DATABASE IF NOT EXISTS " + sDatenbank + " DICTIONARY_PATH '" + sOrdner + "' DATA_PATH '" + sOrdner + "' ENCODING 'CP1252'");
-                server.ChangeDatabase(sDatenbank);
-                // karessql, wie 037_DorraVo (CreateDataTablekaressql) sie auf einem neuen Speicher anlegt
-                Ausfuehren(server, "CREATE TABLE karessql (ID VARCHAR(50) NOT NULL ," +
-                              "ART CHAR(1) NOT NULL ," +
-                              "Status CHAR(1) NOT NULL ," +
-                              "DateFrom DATETIME," +
-                              "DateTo DATETIME," +
-                              "TimeFrom DATETIME," +
-                              "TimeTo DATETIME," +
-                              "TableNr BIGINT," +
-                              "RoomNumber BIGINT," +
-                              "GuestID VARCHAR(8)," +
-                              "Titel VARCHAR(25)," +
-                              "Anrede VARCHAR(25)," +
-                              "Name VARCHAR(30)," +
-                              "Vorname VARCHAR(30)," +
-                              "Telefon VARCHAR(25)," +
-                              "Email VARCHAR(30)," +
-                              "Personen BIGINT," +
-                              "Kinder BIGINT," +
-                              "KlKinder BIGINT," +
-                              "Notiz VARCHAR(200)," +
-                              "Notizs VARCHAR(200)," +
-                              "Raucher BIT NOT NULL ," +
-                              "StatusBez VARCHAR(20)," +
-                              "PRIMARY KEY (ID))");
-                Ausfuehren(server, "CREATE UNIQUE INDEX key0 ON karessql (ID, ID)");
-            }
-        }
 
         public void Dispose()
         {
-            try { Directory.Delete(sOrdner, true); } catch (IOException) { }
-        }
-
-        private static void Ausfuehren(PsqlConnection con, string sql)
-        {
-            new PsqlCommand(sql, con).ExecuteNonQuery();
+            db.Dispose();
         }
 
         private ReservationData NeueReservierung(int tisch, int von, int bis)
@@ -73,7 +31,7 @@ namespace BackEnd.Tests.Reservierung
         [Fact]
         public void Reservierung_wird_eingefuegt_gelesen_geaendert_und_geloescht()
         {
-            ReservationHandler handler = new ReservationHandler("localhost", sDatenbank);
+            ReservationHandler handler = new ReservationHandler(db.SqlHandler.con.DataSource, db.SqlHandler.con.Database);
             ReservationData rd = NeueReservierung(7, 18, 20);
 
             Assert.True(handler.InsertReservation(rd));
@@ -92,7 +50,7 @@ namespace BackEnd.Tests.Reservierung
             string sID = handler.GetExistingReservations(dTag, true).Rows[0]["ID"].ToString();
 
             // zurück über einen BtLib-Satz derselben Tabelle, gelesen über key0 (ID)
-            Record rec = new Ddf(sOrdner).GetRecord("karessql");
+            Record rec = new Ddf(db.DatenPfad).GetRecord("karessql");
             rec.Open();
             rec["ID"] = sID;
             Assert.Equal(0, rec.Read(Operation.GetEqual));
@@ -113,7 +71,7 @@ namespace BackEnd.Tests.Reservierung
         [Fact]
         public void Ueberschneidungspruefung_findet_nur_ueberlappende_Zeiten()
         {
-            ReservationHandler handler = new ReservationHandler("localhost", sDatenbank);
+            ReservationHandler handler = new ReservationHandler(db.SqlHandler.con.DataSource, db.SqlHandler.con.Database);
             handler.InsertReservation(NeueReservierung(7, 18, 20));
             DataTable dtTreffer = null;
             handler.ReservationDataReceived += e => dtTreffer = e.DtRes;
@@ -133,7 +91,7 @@ namespace BackEnd.Tests.Reservierung
         [Fact]
         public void Dieselbe_Reservierung_ein_zweites_Mal_einfuegen_schlaegt_fehl()
         {
-            ReservationHandler handler = new ReservationHandler("localhost", sDatenbank);
+            ReservationHandler handler = new ReservationHandler(db.SqlHandler.con.DataSource, db.SqlHandler.con.Database);
             ReservationData rd = NeueReservierung(7, 18, 20);
 
             Assert.True(handler.InsertReservation(rd));

@@ -1,6 +1,8 @@
 using System;
 using System.IO;
+using BackEnd.Tests.DorraVo;
 using BtLib;
+using DorraVo;
 using kalock;
 using Pervasive.Data.SqlClient;
 using Xunit;
@@ -8,71 +10,45 @@ using Record = BtLib.Record;
 
 namespace BackEnd.Tests.SharedHelpers
 {
-    // Satzsperren zwischen Arbeitsplätzen (017) über die Sperrtabelle kalocksql im Stand-in-Speicher.
+    // Satzsperren zwischen Arbeitsplätzen (017) über die Sperrtabelle kalocksql, so wie
+    // clsSqlHandler.OpenDatabase sie anlegt: Arbeitsplatz 001 und 002 auf derselben Datenbank.
+    [Collection("BackOfficeDatenbank")]
     public class KalockTests : IDisposable
     {
-        private readonly string sOrdner = Path.Combine(Path.GetTempPath(), "kalock-" + Guid.NewGuid().ToString("N"));
-        private readonly string sDatenbank = "KL" + Guid.NewGuid().ToString("N").Substring(0, 10);
-        private readonly PsqlConnection con;
+        private readonly BackOfficeDatenbank db = new BackOfficeDatenbank();
+        private readonly clsSqlHandler zweiter;
 
         public KalockTests()
         {
-            Directory.CreateDirectory(sOrdner);
-            Directory.CreateDirectory(Path.Combine("c:", "mfserver"));   // lokale Kopie des Logbuchs
-            using (PsqlConnection server = new PsqlConnection())
-            {
-                server.Open();
-                Ausfuehren(server, "CREATE DATABASE " + sDatenbank + " DICTIONARY_PATH '" + sOrdner + "' DATA_PATH '" + sOrdner + "'");
-            }
-            con = new PsqlConnection("Server Name=localhost;Database Name=" + sDatenbank + ";");
-            con.Open();
-
-            // kalocksql so, wie 037_DorraVo (CreateDataTableLock) sie anlegt
-            Ausfuehren(con, "CREATE TABLE kalocksql (locksqlkey char(32) not null, " +
-                              "locksqlwsnr DECIMAL(3,0), " +
-                              "locksqlwsname char(20), " +
-                              "locksqlhostname char(128), " +
-                              "locksqlFiller char(312))");
-            Ausfuehren(con, "CREATE UNIQUE NOT MODIFIABLE INDEX key0 ON kalocksql (locksqlkey)");
-            Ausfuehren(con, "CREATE INDEX key1 ON kalocksql (locksqlwsnr)");
-
             // die Arbeitsplätze, deren Namen die Sperre einträgt
-            Ausfuehren(con, "CREATE TABLE kafapsql (fapwsnr INTEGER NOT NULL, fapbez CHAR(20))");
-            Ausfuehren(con, "CREATE UNIQUE NOT MODIFIABLE INDEX key0 ON kafapsql (fapwsnr)");
             foreach (int ws in new[] { 1, 2 })
             {
-                PsqlCommand cmd = new PsqlCommand("INSERT INTO kafapsql (fapwsnr, fapbez) VALUES (?, ?)", con);
+                PsqlCommand cmd = new PsqlCommand("INSERT INTO kafapsql (fapwsnr, fapbez) VALUES (?, ?)", db.SqlHandler.con);
                 cmd.Parameters.Add(new PsqlParameter("fapwsnr", ws));
                 cmd.Parameters.Add(new PsqlParameter("fapbez", "Kasse " + ws));
                 cmd.ExecuteNonQuery();
             }
+            zweiter = new clsSqlHandler("002", 1, db.Ordner);
+            zweiter.OpenDatabase(1);
         }
 
         public void Dispose()
         {
-            con.Close();
-            try { Directory.Delete(sOrdner, true); } catch (IOException) { }
-            foreach (string ws in new[] { "001", "002" })
-                File.Delete(Path.Combine("c:", "mfserver", "KALOG" + ws + ".LOG"));
-        }
-
-        private static void Ausfuehren(PsqlConnection c, string sql)
-        {
-            new PsqlCommand(sql, c).ExecuteNonQuery();
+            zweiter.CloseDB_Connection();
+            db.Dispose();
         }
 
         private Record Satz(string tabelle)
         {
-            Record rec = new Ddf(sOrdner).GetRecord(tabelle);
+            Record rec = new Ddf(db.DatenPfad).GetRecord(tabelle);
             rec.Open();
             return rec;
         }
 
-        // ein Arbeitsplatz mit eigenen Sätzen, wie ihn clsKahelp anlegt
+        // die Sperren des Arbeitsplatzes, wie clsKahelp sie anlegt
         private clsKalock Arbeitsplatz(string ws)
         {
-            return new clsKalock(ws, sOrdner, sOrdner, false, false, false, false, false, false, false, false, false, false,
-                Satz("kalocksql"), Satz("kalocksql"), null, Satz("kafapsql"));
+            return (ws == "001" ? db.SqlHandler : zweiter).help.kalock;
         }
 
         [Fact]
@@ -82,7 +58,7 @@ namespace BackEnd.Tests.SharedHelpers
             clsKalock kasse2 = Arbeitsplatz("002");
 
             // Arbeitsplatz 001 läuft: sein Programm hält die Startdatei offen
-            using (FileStream start = new FileStream(Path.Combine(sOrdner, "PRSTART001.BEW"), FileMode.Create, FileAccess.ReadWrite, FileShare.None))
+            using (FileStream start = new FileStream(Path.Combine(db.Ordner, "PRSTART001.BEW"), FileMode.Create, FileAccess.ReadWrite, FileShare.None))
             {
                 Assert.True(kasse1.Try_insert_lock("42", clsKalock.enumTabellen.Artikel, false));
                 Assert.False(kasse2.Try_insert_lock("42", clsKalock.enumTabellen.Artikel, false));

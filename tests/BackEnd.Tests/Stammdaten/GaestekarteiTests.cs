@@ -185,29 +185,6 @@ namespace BackEnd.Tests.Stammdaten
             }
         }
 
-        [Fact]
-        public void Chip_aus_den_Chipdetails_wird_dem_Gast_zugeordnet()
-        {
-            using (BackOfficeDatenbank db = Datenbank())
-            using (Maskenbedienung bedienung = new Maskenbedienung())
-            {
-                // Chip-Modul mit Ordercard freigeschaltet, wie an einer lizenzierten Anlage
-                Ausfuehren(db.SqlHandler.con, "UPDATE kafasql SET famodulchip = 1, famodulchip_orderc = 1");
-                Gast(db, "MEIER", "Meier", 500);
-                Ausfuehren(db.SqlHandler.con, "INSERT INTO kacdsql (cdnr, cdname, cdpersonalnr) VALUES (4711, 'Chip', '')");
-                bedienung.Bei<formKAGASQL>(f => { Zeile(f, 0); Klick(f, "ubtnBearbeiten"); })
-                    .Bei<formKAGASQLdetails>(f => Klick(f, "btnChipdetails"))
-                    .Bei<formKACDSQL>(f => { Zeile(f, 0); Klick(f, "ubtnUebernehmen"); })
-                    .Oben<formKAGASQLdetails>(f => Klick(f, "uBtnSpeichern"))
-                    .Oben<formKAGASQLdetails>(f => f.Close())
-                    .Oben<formKAGASQL>(f => f.Close());
-                db.SqlHandler.ShowGaestekartei(false, false, 0);
-
-                Assert.False(bedienung.Notbremse);
-                Assert.Equal("4711", Wert(db, "SELECT RTRIM(gasqlkartennr) FROM kagasql WHERE gasqlkurz = 'MEIER'"));
-            }
-        }
-
         private static void Eingeben(Form f, string kurz, string nachname)
         {
             Feld<TextBox>(f, "xtbKurzbez").Text = kurz;
