@@ -5,6 +5,8 @@ using System.IO;
 using Mono.Data.Sqlite;
 using Pervasive.Data.SqlClient;
 
+[assembly: System.Runtime.CompilerServices.InternalsVisibleTo("lybtrcom")]
+
 namespace BtLib
 {
     public class Ddf

@@ -7,11 +7,12 @@ using System.IO;
 using Mono.Data.Sqlite;
 
 [assembly: System.Runtime.CompilerServices.InternalsVisibleTo("BtLib")]
+[assembly: System.Runtime.CompilerServices.InternalsVisibleTo("lybtrcom")]
 
 namespace Pervasive.Data.SqlClient
 {
     /// <summary>
-    /// Namensregister und Dateien des Speichers; von BtLib mitbenutzt.
+    /// Namensregister und Dateien des Speichers; von BtLib und lybtrcom mitbenutzt.
     /// </summary>
     internal static class PsqlStore
     {

@@ -1,9 +1,12 @@
 using System;
 using System.IO;
 using System.Linq;
+using BackEnd.Tests.DorraVo;
 using BtrvPsqlClasses;
 using DorraVo;
 using Pervasive.Data.SqlClient;
+using StartProgramm;
+using VeltaTo;
 using Xunit;
 
 namespace BackEnd.Tests.BtrvPsqlClasses
@@ -121,11 +124,27 @@ namespace BackEnd.Tests.BtrvPsqlClasses
         }
 
         [Fact]
-        public void VeltaTo_Tabellen_ohne_Btrieve_Datei()
+        public void VeltaTo_Tabellen_lesen_ueber_Btrieve_was_das_Back_office_schrieb()
         {
-            // Die Engine hinter lybtrcom kennt keine Datei: Öffnen gibt 12, Lesen 3.
-            Assert.Equal(string.Empty, BtrvPsqlClass.GetTblKafa());
-            BtrvPsqlClass.GetTblkaar();
+            using (BackOfficeDatenbank db = new BackOfficeDatenbank())
+            {
+                Grunddaten.Anlegen(db.SqlHandler, db.WSNR);   // Firma "FA" mit dem heutigen Kassendatum
+                foreach (string sSQL in new[] { "INSERT INTO kaarsql (arnr, arbez) VALUES (1002, 'Fanta')", "INSERT INTO kaarsql (arnr, arbez) VALUES (1001, 'Cola')" })
+                    new PsqlCommand(sSQL, db.SqlHandler.con).ExecuteNonQuery();
+                BtrvPsqlClass.Initialize(db.SqlHandler);
+
+                Assert.Equal(BtrvPsqlClass.GetKafa().fadatum.ToString(), BtrvPsqlClass.GetTblKafa());
+                ArticleTable artikel = new ArticleTable(db.SqlHandler.DataPath, true);
+                Assert.Equal(0, artikel.btrOpen(ArticleTable.OpenModes.Normal));
+                artikel.Keys.idx00_key0.sgm00_arnr = 1000;
+                Assert.Equal(0, artikel.btrGetGreaterThanOrEqual(ArticleTable.KeyName.key0));
+                Assert.Equal("1001 Cola", artikel.fldarnr + " " + artikel.fldarbez);
+                Assert.Equal(0, artikel.btrGetNext(ArticleTable.KeyName.key0));
+                Assert.Equal("1002 Fanta", artikel.fldarnr + " " + artikel.fldarbez);
+                artikel.Keys.idx00_key0.sgm00_arnr = 1003;
+                Assert.Equal(4, artikel.btrGetEqual(ArticleTable.KeyName.key0));
+                Assert.Equal(0, artikel.btrClose());
+            }
         }
     }
 }
