@@ -8,7 +8,9 @@ namespace StartProgramm
     /// Grunddaten einer neuen Datenbank: CREATE TABLE legt keine Sätze an, kahelp und die Masken lesen
     /// aber bei jedem Aufruf die Einstellungssätze Firma (FA), Laufwerke (FALW), Belegnummern (FANR),
     /// Steuer (FAST), Währungen (FAWAE) und den Satz der Arbeitsstation. Fehlt einer, wird er mit
-    /// leeren Werten angelegt, die Firma mit dem heutigen Kassendatum.
+    /// leeren Werten angelegt, die Firma mit dem heutigen Kassendatum. Die Staaten (kagasqlstaaten),
+    /// die Gästekartei und Orte anbieten und ohne die kein Gast gespeichert wird, füllt keine Maske:
+    /// fehlt A oder D, wird er angelegt.
     /// </summary>
     public static class Grunddaten
     {
@@ -20,6 +22,8 @@ namespace StartProgramm
             SatzAnlegen(SqlHandler.con, "kafastsql", "fastkey", "FAST");
             SatzAnlegen(SqlHandler.con, "kafawaesql", "fawaekey", "FAWAE");
             SatzAnlegen(SqlHandler.con, SqlHandler.help.DB_NameEX_FAP + "kafapsql", "fapwsnr", int.Parse(WSNR));
+            SatzAnlegen(SqlHandler.con, "kagasqlstaaten", "staatid, staat", "A", "Österreich");
+            SatzAnlegen(SqlHandler.con, "kagasqlstaaten", "staatid, staat", "D", "Deutschland");
         }
 
         // Spalten: der Schlüssel zuerst; Werte in derselben Reihenfolge

@@ -30,7 +30,8 @@ namespace KAFAEAGSQL
             Spalten.Add(new StammdatenSpalte("faort", "Ort"));
             Spalten.Add(new StammdatenSpalte("fastaat", "Staat"));
             Spalten.Add(new StammdatenSpalte("fabetrieb", "Betrieb"));
-            Spalten.Add(new StammdatenSpalte("fawawi", "Warenwirtschaft", true));
+            // 0 keine, 1 Necta, 2 Kost (kahelp liest die Zahl)
+            Spalten.Add(new StammdatenSpalte("fawawi", "Warenwirtschaft"));
             Spalten.Add(new StammdatenSpalte("falager", "Lagerverwaltung", true));
             Spalten.Add(new StammdatenSpalte("fainveintragen", "InventurEintragen", true));
             Spalten.Add(new StammdatenSpalte("faarsort", "ArtikelSortiert", true));
@@ -40,6 +41,32 @@ namespace KAFAEAGSQL
             Spalten.Add(new StammdatenSpalte("fazeiterfassung", "Zeiterfassung", true));
             Spalten.Add(new StammdatenSpalte("faprotmengekomma", "ProtMengeKomma"));
             Spalten.Add(new StammdatenSpalte("faprotbetragkomma", "ProtBetragKomma"));
+            // Tagesabschluss (kahelp.TagesabschlussParameter)
+            Spalten.Add(new StammdatenSpalte("fatabdabr", "TABedienerabrechnung", true));
+            Spalten.Add(new StammdatenSpalte("fatabdabrcopies", "TABedAbrAnzahl"));
+            Spalten.Add(new StammdatenSpalte("fatabdabrdetails", "TABedAbrDetails", true));
+            Spalten.Add(new StammdatenSpalte("fatatagesabdrucken", "TAZahlungsaufstellung", true));
+            Spalten.Add(new StammdatenSpalte("fatatibar", "TATiBar", true));
+            Spalten.Add(new StammdatenSpalte("fatatibardrucken", "TATiBarDrucken", true));
+            Spalten.Add(new StammdatenSpalte("fatabon0", "TABon0", true));
+            Spalten.Add(new StammdatenSpalte("fataprotokollkette", "TAProtokollkette"));
+            Spalten.Add(new StammdatenSpalte("fatasteuerauswertung", "TASteuerauswertung", true));
+            Spalten.Add(new StammdatenSpalte("fatatioffen", "TATischeOffen", true));
+            Spalten.Add(new StammdatenSpalte("fatalisteoffeneti", "TAListeOffeneTische", true));
+            Spalten.Add(new StammdatenSpalte("fatastornobons", "TAStornobons", true));
+            Spalten.Add(new StammdatenSpalte("fatazi", "TAZimmer", true));
+            Spalten.Add(new StammdatenSpalte("fataziprorg", "TAZimmerProRg", true));
+            Spalten.Add(new StammdatenSpalte("fatabd", "TABediener", true));
+            Spalten.Add(new StammdatenSpalte("fatabdeigeneseite", "TABedEigeneSeite", true));
+            Spalten.Add(new StammdatenSpalte("fatahideneutral", "TANeutraleAusblenden", true));
+            Spalten.Add(new StammdatenSpalte("fataausgprobetrstand", "TAAusgProBetrStand", true));
+            Spalten.Add(new StammdatenSpalte("fataverbuchenhotel", "TAVerbuchenHotel", true));
+            Spalten.Add(new StammdatenSpalte("fataverbuchenhotelrz", "TAVerbuchenHotelRz", true));
+            Spalten.Add(new StammdatenSpalte("fataexportkb", "TAExportKassabuch", true));
+            Spalten.Add(new StammdatenSpalte("fataemail", "TAEmail"));
+            Spalten.Add(new StammdatenSpalte("fatawghgstandard", "TAWgHgStandard", true));
+            Spalten.Add(new StammdatenSpalte("fatarabattrechnungen", "TARabattRechnungen", true));
+            Spalten.Add(new StammdatenSpalte("fataausgabesumme0", "TAAusgabeSumme0", true));
             BtrvTabelle = clsKahelp.Table.Kafa;
             LogTabelle = clsKalog.enumTabellen.Firmenstamm;
             SperrTabelle = clsKalock.enumTabellen.Firmenstamm;

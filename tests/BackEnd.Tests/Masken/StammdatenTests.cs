@@ -230,7 +230,8 @@ namespace BackEnd.Tests.Masken
         [Fact]
         public void Allgemeine_Einstellungen_lassen_Firmenname_und_Lizenz_unberuehrt()
         {
-            Ausfuehren("UPDATE kafasql SET falizenznr6 = 1234567");
+            // Warenwirtschaft 2 (Kost) ist eine Zahl, kein Schalter
+            Ausfuehren("UPDATE kafasql SET falizenznr6 = 1234567, fawawi = 2");
             bool neuSichtbar = true, nameFrei = true;
             bedienung.Bei<formKAFAEAGSQL>(f => { neuSichtbar = ((Control)Privat(f, "uBtnNeu")).Visible; ZeileWaehlen(f, 0); Klicken(f, "uBtnAendern"); })
                 .Bei<StammdatenDetails>(f => { nameFrei = Feld(f, "Firmenname").Enabled; Eingeben(f, "Firmenname=Fremd;Ort=Innsbruck"); });
@@ -244,6 +245,7 @@ namespace BackEnd.Tests.Masken
             Assert.Equal("Gasthof Linde", Convert.ToString(Wert("SELECT faname FROM kafasql")).Trim());
             Assert.Equal(1234567, Convert.ToInt32(Wert("SELECT falizenznr6 FROM kafasql")));
             Assert.Equal("Innsbruck", Convert.ToString(Wert("SELECT faort FROM kafasql")).Trim());
+            Assert.Equal(2, Convert.ToInt32(Wert("SELECT fawawi FROM kafasql")));
             Assert.Equal(1111, db.SqlHandler.ArtikelReturnValue);
         }
 

@@ -7,6 +7,7 @@ using Infragistics.Win.UltraWinGrid;
 using Infragistics.Win.UltraWinListView;
 using KACDSQL;
 using KAGASQL;
+using StartProgramm;
 using Xunit;
 using static BackEnd.Tests.Stammdaten.Zugriff;
 using static BackEnd.Tests.DorraVo.Maskenbedienung;
@@ -80,6 +81,25 @@ namespace BackEnd.Tests.Stammdaten
                 Assert.Equal(10, Convert.ToInt32(Wert(db, "SELECT garasqlrab FROM kagarasql WHERE garasqlkurz = 'MEIER' AND garasqlrabwg = 1")));
                 Assert.Equal("UR", Wert(db, "SELECT RTRIM(gamosqlmotiv) FROM kagamosql WHERE gamosqlkurz = 'MEIER'"));
                 Assert.Equal("Fensterplatz", Wert(db, "SELECT RTRIM(gabemsqlbemerkung) FROM kagabemsql WHERE gabemsqlkurz = 'MEIER'"));
+            }
+        }
+
+        [Fact]
+        public void Auf_einer_neuen_Datenbank_wird_der_erste_Gast_mit_einem_Staat_des_Starts_gespeichert()
+        {
+            using (BackOfficeDatenbank db = new BackOfficeDatenbank())
+            using (Maskenbedienung bedienung = new Maskenbedienung())
+            {
+                Grunddaten.Anlegen(db.SqlHandler, db.WSNR);
+                db.SqlHandler.FormHauptmaske = new Form();
+                bedienung.Bei<formKAGASQL>(f => Klick(f, "ubtnNeu"))
+                    .Bei<formKAGASQLdetails>(f => { Eingeben(f, "MEIER", "Meier"); Feld<UltraComboEditor>(f, "uComboEditorStaat").Value = "D"; Klick(f, "uBtnSpeichern"); })
+                    .Oben<formKAGASQLdetails>(f => f.Close())
+                    .Oben<formKAGASQL>(f => f.Close());
+                db.SqlHandler.ShowGaestekartei(false, false, 0);
+
+                Assert.False(bedienung.Notbremse);
+                Assert.Equal("D", Wert(db, "SELECT RTRIM(gasqlstaat) FROM kagasql WHERE gasqlkurz = 'MEIER'"));
             }
         }
 

@@ -5,9 +5,14 @@ using System.Reflection;
 using System.Windows.Forms;
 using BackEnd.Tests.DorraVo;
 using DorraVo;
+using Infragistics.Win.UltraWinGrid;
+using KAFAEAGSQL;
 using KAPRTASQL;
+using Masken.Gemeinsam;
 using Pervasive.Data.SqlClient;
 using Xunit;
+using static BackEnd.Tests.DorraVo.Maskenbedienung;
+using static BackEnd.Tests.Stammdaten.Zugriff;
 
 namespace BackEnd.Tests.Tagesabschluss
 {
@@ -27,6 +32,32 @@ namespace BackEnd.Tests.Tagesabschluss
                 Assert.Equal(new[] { "BA", "Bargeld", "EUR", "2", "20" }, zeile);
                 Assert.Equal(260106, Convert.ToInt32(new PsqlCommand("SELECT fadatum FROM kafasql WHERE fakey = 'FA'", db.SqlHandler.con).ExecuteScalar()));
                 Assert.Equal(clsSqlHandler.TA_Rueck.KeineAktion, db.SqlHandler.TagesabschlussRueckgabe);
+            }
+        }
+
+        [Fact]
+        public void In_den_Allgemeinen_Einstellungen_eingeschaltet_druckt_der_Tagesabschluss_die_Zahlungen()
+        {
+            using (BackOfficeDatenbank db = Datenbank())
+            {
+                Sql(db, "UPDATE kafasql SET fatatagesabdrucken = 0");
+                db.SqlHandler.FormHauptmaske = new Form();
+                using (Maskenbedienung bedienung = new Maskenbedienung().Bei<formKAFAEAGSQL>(f => { Feld<UltraGrid>(f, "ultraGrid1").Rows[0].Activate(); Klick(f, "uBtnAendern"); })
+                    .Bei<StammdatenDetails>(f =>
+                    {
+                        Control[] felder = Feld<Panel>(f, "pnlFelder").Controls.Cast<Control>().ToArray();
+                        ((CheckBox)felder[Array.FindIndex(felder, c => c.Text == "TAZahlungsaufstellung") + 1]).Checked = true;
+                        Klick(f, "uBtnSpeichern");
+                    })
+                    .Oben<formKAFAEAGSQL>(f => f.Close()))
+                {
+                    db.SqlHandler.ShowEinstAllg(false);
+                    Assert.False(bedienung.Notbremse);
+                }
+
+                string ausgabe = Tagesabschluss(db, "Tageswechsel auf 06.01.2026");
+
+                Assert.Contains("\nBA ", ausgabe);
             }
         }
 
