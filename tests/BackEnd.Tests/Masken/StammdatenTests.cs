@@ -230,6 +230,8 @@ namespace BackEnd.Tests.Masken
         [Fact]
         public void Allgemeine_Einstellungen_lassen_Firmenname_und_Lizenz_unberuehrt()
         {
+            // Warenwirtschaft 2 (Kost) ist eine Zahl, kein Schalter
+            Ausfuehren("UPDATE kafasql SET fawawi = 2");
             object lizenz = Wert("SELECT falizenznr6 FROM kafasql");
             bool neuSichtbar = true, nameFrei = true, lizenzFeld = true;
             bedienung.Bei<formKAFAEAGSQL>(f => { neuSichtbar = ((Control)Privat(f, "uBtnNeu")).Visible; ZeileWaehlen(f, 0); Klicken(f, "uBtnAendern"); })
@@ -245,6 +247,7 @@ namespace BackEnd.Tests.Masken
             Assert.False(lizenzFeld);
             Assert.Equal(lizenz, Wert("SELECT falizenznr6 FROM kafasql"));
             Assert.Equal("Innsbruck", Convert.ToString(Wert("SELECT faort FROM kafasql")).Trim());
+            Assert.Equal(2, Convert.ToInt32(Wert("SELECT fawawi FROM kafasql")));
             Assert.Equal(1111, db.SqlHandler.ArtikelReturnValue);
         }
 
