@@ -100,7 +100,8 @@ namespace KAGASQL
             DataTable _dt2 = new DataTable("StatischeFelder");
             string sAnrede, sTitel;
             // Relative path, resolved against the process working directory.
-            string Report = "Reports\\DA4_GaestekarteiDetails.mrt";
+            // The leading .\ lets Mono's path mapping find it.
+            string Report = ".\\Reports\\DA4_GaestekarteiDetails.mrt";
             if (!System.IO.File.Exists(Report))
             {
                 // Datei nicht vorhanden: {0}

@@ -32,6 +32,10 @@ namespace BackEnd.Tests.DorraVo
             Datenbank = "BO" + Guid.NewGuid().ToString("N").Substring(0, 10).ToUpperInvariant();
             Ordner = Path.Combine(Directory.GetCurrentDirectory(), Datenbank);
             Directory.CreateDirectory(DatenPfad);
+            // die ausgelieferten Berichtsvorlagen (run/Reports, im Testordner unter Reports) neben PSQL
+            Directory.CreateDirectory(Path.Combine(Ordner, "Reports"));
+            foreach (string vorlage in Directory.GetFiles("Reports", "*.mrt"))
+                File.Copy(vorlage, Path.Combine(Ordner, "Reports", Path.GetFileName(vorlage)));
             // kalog schreibt seine Kopie nach c:\mfserver (unter Mono im aktuellen Verzeichnis)
             Directory.CreateDirectory(Path.Combine("c:", "mfserver"));
             File.WriteAllText(Path.Combine(Ordner, "PARAM.INI"),

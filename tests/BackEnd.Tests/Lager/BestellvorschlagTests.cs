@@ -52,8 +52,6 @@ namespace BackEnd.Tests.Lager
         // erwartete Meldung wird bestätigt.
         private static string Ausgabe(BackOfficeDatenbank db, string meldung)
         {
-            Directory.CreateDirectory(Path.Combine(db.Ordner, "Reports"));
-            File.WriteAllText(Path.Combine(db.Ordner, "Reports", "DA4_Bestellvorschlag.mrt"), "<StiReport Name=\"DA4_Bestellvorschlag\"><Page Name=\"Page1\" /></StiReport>");
             string ordner = Path.Combine(db.Ordner, "Ausgabe");
             Environment.SetEnvironmentVariable("STIMULSOFT_AUSGABE", ordner);
             try

@@ -50,8 +50,6 @@ namespace BackEnd.Tests.Lager
         {
             using (BackOfficeDatenbank db = Datenbank())
             {
-                Directory.CreateDirectory(Path.Combine(db.Ordner, "Reports"));
-                File.WriteAllText(Path.Combine(db.Ordner, "Reports", "DA4_Bestellung.mrt"), "<StiReport Name=\"DA4_Bestellung\"><Page Name=\"Page1\" /></StiReport>");
                 string ordner = Path.Combine(db.Ordner, "Ausgabe");
                 Environment.SetEnvironmentVariable("STIMULSOFT_AUSGABE", ordner);
                 try { Buchen(db, false, 3); }
@@ -64,6 +62,34 @@ namespace BackEnd.Tests.Lager
                 Assert.Equal("54", weisswein[Array.IndexOf(kopf, "Netto")]);
                 Assert.Empty(Zeile(db, "SELECT wzbelegnr FROM kawzsql"));
                 Assert.Equal(new object[] { 1000d }, Zeile(db, "SELECT CAST(arlabestinkle AS DOUBLE) FROM kaarlasql WHERE arlanr = 1"));
+            }
+        }
+
+        [Fact]
+        public void Statistik_druckt_die_gebuchten_Wareneingaenge()
+        {
+            using (BackOfficeDatenbank db = Datenbank())
+            {
+                Buchen(db, true, 3);
+                string ordner = Path.Combine(db.Ordner, "Ausgabe");
+                Environment.SetEnvironmentVariable("STIMULSOFT_AUSGABE", ordner);
+                try
+                {
+                    using (Maskenbedienung bedienung = new Maskenbedienung()
+                        .Bei<formTELDANIA>(f => f.BeginInvoke((Action)Feld<Button>(f, "btnStatistik").PerformClick))
+                        .Bei<formTELDANIAstatistik>(f => { Feld<RadioButton>(f, "rbAusgabeDrucker").Checked = true; Feld<Button>(f, "btnAusgabe").PerformClick(); f.Close(); })
+                        .Bei<formTELDANIA>(f => f.Close()))
+                    {
+                        db.SqlHandler.ShowLagerBestellungWareneingang(false, true, 9);
+                        Assert.False(bedienung.Notbremse);
+                    }
+                }
+                finally { Environment.SetEnvironmentVariable("STIMULSOFT_AUSGABE", null); }
+
+                // Warenein-/ausgänge, nach Artikeln komprimiert
+                string text = File.ReadAllText(Directory.GetFiles(ordner, "DA4_WareneingangLieferantArtikel_*").Single());
+                Assert.Contains("[kawpsql]", text);
+                Assert.Contains("Weisswein", text);
             }
         }
 

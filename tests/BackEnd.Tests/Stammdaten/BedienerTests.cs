@@ -135,6 +135,31 @@ namespace BackEnd.Tests.Stammdaten
         }
 
         [Fact]
+        public void Ausgabe_druckt_die_Bedienerliste_ueber_die_Vorlage()
+        {
+            using (BackOfficeDatenbank db = Datenbank())
+            using (Maskenbedienung bedienung = new Maskenbedienung())
+            {
+                Bediener(db, 12, "Anna", "4711");
+                string ordner = Path.Combine(db.Ordner, "Ausgabe");
+                Environment.SetEnvironmentVariable("STIMULSOFT_AUSGABE", ordner);
+                try
+                {
+                    bedienung.Bei<formKABDSQL>(f => { Feld<RadioButton>(f, "rbAusgabeDrucker").Checked = true; Klick(f, "uBtnAusgabe"); })
+                        .Oben<formKABDSQL>(f => f.Close());
+                    db.SqlHandler.ShowBediener(false, "");
+                }
+                finally { Environment.SetEnvironmentVariable("STIMULSOFT_AUSGABE", null); }
+
+                Assert.False(bedienung.Notbremse);
+                // ohne A4-Ausgabe am Arbeitsplatz die Vorlage DBO_Bediener.mrt
+                string text = File.ReadAllText(Assert.Single(Directory.GetFiles(ordner, "DBO_Bediener_*")));
+                Assert.Contains("[kabdsql]", text);
+                Assert.Contains("Anna", text);
+            }
+        }
+
+        [Fact]
         public void Gespeicherter_Standardfilter_gilt_beim_naechsten_Oeffnen()
         {
             using (BackOfficeDatenbank db = Datenbank())

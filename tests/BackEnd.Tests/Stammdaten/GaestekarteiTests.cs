@@ -110,6 +110,32 @@ namespace BackEnd.Tests.Stammdaten
         }
 
         [Fact]
+        public void Ausgabe_der_Details_druckt_den_Gast_ueber_die_Vorlage()
+        {
+            using (BackOfficeDatenbank db = Datenbank())
+            using (Maskenbedienung bedienung = new Maskenbedienung())
+            {
+                Gast(db, "MEIER", "Meier", 500);
+                string ordner = Path.Combine(db.Ordner, "Ausgabe");
+                Environment.SetEnvironmentVariable("STIMULSOFT_AUSGABE", ordner);
+                try
+                {
+                    bedienung.Bei<formKAGASQL>(f => { Zeile(f, 0); Klick(f, "ubtnBearbeiten"); })
+                        .Bei<formKAGASQLdetails>(f => { Feld<RadioButton>(f, "rbAusgabeDrucker").Checked = true; Klick(f, "ubtnAusgabe"); })
+                        .Oben<formKAGASQLdetails>(f => f.Close())
+                        .Oben<formKAGASQL>(f => f.Close());
+                    db.SqlHandler.ShowGaestekartei(false, false, 0);
+                }
+                finally { Environment.SetEnvironmentVariable("STIMULSOFT_AUSGABE", null); }
+
+                Assert.False(bedienung.Notbremse);
+                string text = File.ReadAllText(Assert.Single(Directory.GetFiles(ordner)));
+                Assert.Contains("[kagasql]", text);
+                Assert.Contains("MEIER", text);
+            }
+        }
+
+        [Fact]
         public void Umbenennen_bringt_Gast_Rabatte_Motive_und_Bemerkung_unter_die_neue_Kurzbezeichnung()
         {
             using (BackOfficeDatenbank db = Datenbank())

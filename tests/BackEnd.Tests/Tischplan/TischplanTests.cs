@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.IO;
 using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
@@ -169,6 +170,29 @@ namespace BackEnd.Tests.Tischplan
         }
 
         // wie das Reservierungsprogramm sie schreibt (ReservationData.GetInsertSqlParameters): Tag als DATE, Zeiten als TIME
+        [Fact]
+        public void Drucken_gibt_den_Raum_ueber_die_Vorlage_aus()
+        {
+            using (BackOfficeDatenbank db = Datenbank())
+            using (Maskenbedienung bedienung = new Maskenbedienung())
+            {
+                Raum(db, 1, "Terrasse", 1);
+                string ordner = Path.Combine(db.Ordner, "Ausgabe");
+                Environment.SetEnvironmentVariable("STIMULSOFT_AUSGABE", ordner);
+                try
+                {
+                    bedienung.Bei<formTischplan>(f => { Klick(f, "btnDrucken"); f.Close(); });
+                    db.SqlHandler.ShowTischplan(false, true, false, TISCHPLAN);
+                }
+                finally { Environment.SetEnvironmentVariable("STIMULSOFT_AUSGABE", null); }
+
+                Assert.False(bedienung.Notbremse);
+                string text = File.ReadAllText(Directory.GetFiles(ordner, "DA4_Tischplan_*").Single());
+                Assert.Contains("[Raum]", text);
+                Assert.Contains("Terrasse", text);
+            }
+        }
+
         private static void Reservierung(BackOfficeDatenbank db, long tisch, DateTime tag, string status)
         {
             Func<PsqlDbType, DateTime, PsqlParameter> p = (typ, wert) => { PsqlParameter par = new PsqlParameter("p", typ); par.Value = wert; return par; };
