@@ -32,6 +32,8 @@ namespace Masken.Gemeinsam
 
         /// <summary>Die zuletzt berechneten Zeilen und ihr Zeitraum.</summary>
         protected DataTable tblZeilen;
+        /// <summary>Die Spalten der Abfrage, wie die Datenbank sie beschreibt (GetSchemaTable).</summary>
+        private DataTable tblSchema;
         protected DateTime dtVon;
         protected DateTime dtBis;
         #endregion
@@ -180,6 +182,7 @@ namespace Masken.Gemeinsam
                 cmd.CommandText = SQL_Zeilen();
                 cmd.Parameters.Clear();
                 Parameter_setzen(cmd, von, bis);
+                using (PsqlDataReader r = cmd.ExecuteReader(CommandBehavior.SchemaOnly)) tblSchema = r.GetSchemaTable();
                 _da.SelectCommand = cmd;
 
                 DataTable tbl = new DataTable(Berichtsname);
@@ -219,15 +222,23 @@ namespace Masken.Gemeinsam
             e.Layout.Override.HeaderClickAction = HeaderClickAction.SortSingle;
             e.Layout.Override.FilterUIType = FilterUIType.FilterRow;
 
-            // Zahlen rechtsbündig, Beträge und Mengen mit zwei bis vier Nachkommastellen
+            // Zahlen rechtsbündig, Beträge und Mengen mit zwei bis vier Nachkommastellen, ganze Zahlen (z. B. Artikelnummern) ohne
             foreach (UltraGridColumn col in e.Layout.Bands[0].Columns)
             {
                 if (col.DataType == typeof(string)) continue;
                 col.CellAppearance.TextHAlign = Infragistics.Win.HAlign.Right;
-                if (col.DataType == typeof(decimal) || col.DataType == typeof(double)) col.Format = "#,##0.00##";
+                if (col.DataType == typeof(decimal) || col.DataType == typeof(double)) col.Format = Ganzzahlig(col.Key) ? null : "#,##0.00##";
             }
 
             Spalten_einrichten(e.Layout);
+        }
+
+        /// <summary>Eine Spalte der Abfrage, die die Datenbank ohne Nachkommastellen angibt (DECIMAL(n,0)).</summary>
+        private bool Ganzzahlig(string spalte)
+        {
+            foreach (DataRow dr in tblSchema.Rows)
+                if (Convert.ToString(dr["ColumnName"]) == spalte) return Convert.ToString(dr["NumericScale"]) == "0";
+            return false;
         }
         #endregion
 

@@ -40,7 +40,7 @@ namespace Masken.Gemeinsam
                 lbl.Text = sp.Ueberschrift;
                 pnlFelder.Controls.Add(lbl);
 
-                Control feld = Feld(sp, typ);
+                Control feld = Feld(sp, typ, _form.Nachkommastellen(sp, typ));
                 feld.Location = new Point(200, y);
                 feld.Width = 250;
                 pnlFelder.Controls.Add(feld);
@@ -50,6 +50,12 @@ namespace Masken.Gemeinsam
                 if (werte != null) wert = werte[sp.Name];
                 else if (_form.Vorgaben.ContainsKey(sp.Name)) wert = _form.Vorgaben[sp.Name];
                 WertSetzen(feld, wert);
+                // Der Schlüssel einer neuen Zeile bleibt leer, bis er eingegeben ist, auch als Zahl.
+                if (bNeuanlage && wert == null && _form.IstSchluessel(sp.Name) && feld is XTextBox.XTextBox)
+                {
+                    ((XTextBox.XTextBox)feld).NumericAcceptStringEmpty = true;
+                    feld.Text = string.Empty;
+                }
 
                 feld.Enabled = !(sp.NurLesen || _form.Vorgaben.ContainsKey(sp.Name) || (!bNeuanlage && _form.IstSchluessel(sp.Name)));
                 y += 28;
@@ -62,7 +68,7 @@ namespace Masken.Gemeinsam
                 || typ == typeof(decimal) || typ == typeof(double) || typ == typeof(float);
         }
 
-        private static Control Feld(StammdatenSpalte sp, Type typ)
+        private static Control Feld(StammdatenSpalte sp, Type typ, int iNachkommastellen)
         {
             if (sp.Schalter || typ == typeof(bool)) return new UltraCheckEditor();
             if (typ == typeof(DateTime)) return new UltraDateTimeEditor();
@@ -71,7 +77,7 @@ namespace Masken.Gemeinsam
                 XTextBox.XTextBox xtb = new XTextBox.XTextBox();
                 xtb.InsertMode = XTextBox.XTextBox.enumInsertMode.Numeric;
                 xtb.DigitsPredecimal = 12;
-                xtb.DigitsDecimal = (typ == typeof(decimal) || typ == typeof(double) || typ == typeof(float)) ? 4 : 0;
+                xtb.DigitsDecimal = iNachkommastellen;
                 xtb.AcceptMinus = true;
                 xtb.ShowGroupSeparator = false;
                 return xtb;
@@ -114,8 +120,8 @@ namespace Masken.Gemeinsam
                     f.Value.Focus();
                     return;
                 }
-                // Eine neue Zeile braucht ihren Schlüssel.
-                if (bNeuanlage && _form.IstSchluessel(f.Key.Name) && wert is string && (string)wert == string.Empty)
+                // Eine neue Zeile braucht ihren Schlüssel (Text oder Zahl).
+                if (bNeuanlage && _form.IstSchluessel(f.Key.Name) && f.Value is TextBox && f.Value.Text.Trim() == string.Empty)
                 {
                     _form.Meldung("Bitte " + f.Key.Ueberschrift + " eingeben");
                     f.Value.Focus();

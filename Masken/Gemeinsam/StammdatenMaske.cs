@@ -27,6 +27,8 @@ namespace Masken.Gemeinsam
         protected PsqlCommand cmd;
         private PsqlDataAdapter _da;
         private DataSet _ds;
+        /// <summary>Die Spalten der Abfrage, wie die Datenbank sie beschreibt (GetSchemaTable).</summary>
+        private DataTable _tblSchema;
         private string sSQL;
 
         protected string sDataPath;
@@ -119,6 +121,7 @@ namespace Masken.Gemeinsam
             try
             {
                 cmd.CommandText = sSQL;
+                using (PsqlDataReader r = cmd.ExecuteReader(CommandBehavior.SchemaOnly)) _tblSchema = r.GetSchemaTable();
                 _da.SelectCommand = cmd;
                 _ds.Clear();
                 _da.Fill(_ds, sTabelle);
@@ -164,6 +167,15 @@ namespace Masken.Gemeinsam
             DataTable t = _ds.Tables[sTabelle];
             if (t == null || !t.Columns.Contains(spalte.Ueberschrift)) return typeof(string);
             return t.Columns[spalte.Ueberschrift].DataType;
+        }
+
+        /// <summary>Nachkommastellen einer Zahlenspalte: die Skala, die die Datenbank angibt (DECIMAL(n,s)), sonst 4 bei Kommazahlen.</summary>
+        internal int Nachkommastellen(StammdatenSpalte spalte, Type typ)
+        {
+            if (_tblSchema != null)
+                foreach (DataRow dr in _tblSchema.Rows)
+                    if (Convert.ToString(dr["ColumnName"]) == spalte.Ueberschrift && !(dr["NumericScale"] is DBNull)) return Convert.ToInt32(dr["NumericScale"]);
+            return (typ == typeof(decimal) || typ == typeof(double) || typ == typeof(float)) ? 4 : 0;
         }
 
         /// <summary>Meldung unter dem Bereich der Maske.</summary>

@@ -50,7 +50,7 @@ namespace Pervasive.Data.SqlClient
         }
 
         /// <summary>SQLite-Befehl mit übersetztem Text und gebundenen Parametern; null, wenn der Befehl schon erledigt ist.</summary>
-        SqliteCommand Vorbereiten(out int erledigt, out Type[] typen)
+        SqliteCommand Vorbereiten(out int erledigt, out string[] typen)
         {
             if (_con == null || _con.State != ConnectionState.Open)
                 throw new InvalidOperationException("Die Verbindung ist nicht geöffnet.");
@@ -69,7 +69,7 @@ namespace Pervasive.Data.SqlClient
         public override int ExecuteNonQuery()
         {
             int erledigt;
-            Type[] typen;
+            string[] typen;
             try
             {
                 using (SqliteCommand sc = Vorbereiten(out erledigt, out typen))
@@ -92,7 +92,7 @@ namespace Pervasive.Data.SqlClient
         public new PsqlDataReader ExecuteReader(CommandBehavior behavior)
         {
             int erledigt;
-            Type[] typen;
+            string[] typen;
             try
             {
                 using (SqliteCommand sc = Vorbereiten(out erledigt, out typen))

@@ -22,7 +22,7 @@ namespace Pervasive.Data.SqlClient
         internal PsqlDataReader(SqliteDataReader r, bool nurSchema) : this(r, nurSchema, null) { }
 
         /// <summary>typen: Spaltentypen aus CAST(x AS typ) für Ausdrücke ohne Spaltentyp.</summary>
-        internal PsqlDataReader(SqliteDataReader r, bool nurSchema, Type[] typen)
+        internal PsqlDataReader(SqliteDataReader r, bool nurSchema, string[] typen)
         {
             int n = r.FieldCount;
             _namen = new string[n];
@@ -32,8 +32,8 @@ namespace Pervasive.Data.SqlClient
             {
                 _namen[i] = r.GetName(i);
                 _decl[i] = r.GetDataTypeName(i) ?? string.Empty;
+                if (_decl[i].Length == 0 && typen != null && i < typen.Length) _decl[i] = typen[i] ?? string.Empty;
                 _typen[i] = PsqlStore.Typ(_decl[i]);
-                if (_typen[i] == null && typen != null && i < typen.Length) _typen[i] = typen[i];
             }
             while (!nurSchema && r.Read())
             {
@@ -68,7 +68,18 @@ namespace Pervasive.Data.SqlClient
                     if (_typen[i] == null) _typen[i] = typeof(string);
                 }
                 foreach (object[] z in _zeilen) z[i] = PsqlStore.Lesewert(z[i], _typen[i]);
+                // DECIMAL(p,s) mit genau s Nachkommastellen, wie Pervasive ihn liefert (10 in DECIMAL(3,0) als 10, 1.5 in DECIMAL(9,2) als 1.50)
+                int? skala = Skala(i);
+                if (skala != null)
+                    foreach (object[] z in _zeilen) if (z[i] is decimal) z[i] = decimal.Round((decimal)z[i], skala.Value) + new decimal(0, 0, 0, false, (byte)skala.Value);
             }
+        }
+
+        /// <summary>Skala einer DECIMAL(p,s)-Spalte; null bei anderen Spalten.</summary>
+        int? Skala(int i)
+        {
+            PsqlSpalte sp = new PsqlSpalte { Decl = _decl[i] };
+            return _typen[i] == typeof(decimal) && sp.Praezision != null ? (int?)sp.Skala : null;
         }
 
         object Wert(int i)
@@ -177,7 +188,7 @@ namespace Pervasive.Data.SqlClient
             t.Columns.Add("BaseColumnName", typeof(string));
             t.Columns.Add("DataTypeName", typeof(string));
             for (int i = 0; i < _namen.Length; i++)
-                t.Rows.Add(_namen[i], i, -1, DBNull.Value, DBNull.Value, _typen[i], 0, false, true, false, false, false, false, false,
+                t.Rows.Add(_namen[i], i, -1, DBNull.Value, Skala(i) != null ? (object)(short)Skala(i).Value : DBNull.Value, _typen[i], 0, false, true, false, false, false, false, false,
                     DBNull.Value, DBNull.Value, DBNull.Value, _namen[i], _decl[i]);
             return t;
         }

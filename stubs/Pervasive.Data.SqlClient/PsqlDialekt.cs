@@ -18,7 +18,7 @@ namespace Pervasive.Data.SqlClient
         /// <summary>
         /// Führt DDL mit Sonderform selbst aus (Rückgabe null, erledigt = Zeilenzahl); sonst der Text für SQLite.
         /// </summary>
-        internal static string Ausfuehren(PsqlConnection con, string sql, out int erledigt, out Type[] typen)
+        internal static string Ausfuehren(PsqlConnection con, string sql, out int erledigt, out string[] typen)
         {
             erledigt = 0;
             typen = null;
@@ -81,10 +81,10 @@ namespace Pervasive.Data.SqlClient
         }
 
         /// <summary>
-        /// Typen der Ergebnisspalten, die die Auswahlliste mit CAST(x AS typ) angibt (SQLite kennt für
-        /// Ausdrücke keinen Spaltentyp); null für andere Spalten.
+        /// Typen der Ergebnisspalten, die die Auswahlliste mit CAST(x AS typ) angibt, mit Länge und Skala
+        /// (SQLite kennt für Ausdrücke keinen Spaltentyp); null für andere Spalten.
         /// </summary>
-        static Type[] CastTypen(string t)
+        static string[] CastTypen(string t)
         {
             Match m = Regex.Match(t, "^\\s*SELECT\\s+(DISTINCT\\s+)?(TOP\\s+\\d+\\s+)?", O);
             if (!m.Success) return null;
@@ -99,12 +99,12 @@ namespace Pervasive.Data.SqlClient
                     && char.IsWhiteSpace(t[i - 1]) && (i + 4 >= t.Length || !char.IsLetterOrDigit(t[i + 4]))) break;
             }
             spalten.Add(t.Substring(start, i - start));
-            Type[] typen = new Type[spalten.Count];
+            string[] typen = new string[spalten.Count];
             for (int k = 0; k < spalten.Count; k++)
             {
                 if (spalten[k].Trim().EndsWith("*")) break;   // danach stimmen die Stellen nicht mehr
                 Match c = Regex.Match(spalten[k].Trim(), "^CAST\\s*\\(.*\\s+AS\\s+([A-Za-z]+)\\s*(\\([^)]*\\))?\\s*\\)(\\s+(AS\\s+)?\"?[\\w$]+\"?)?$", O);
-                if (c.Success) typen[k] = PsqlStore.Typ(c.Groups[1].Value);
+                if (c.Success) typen[k] = c.Groups[1].Value + c.Groups[2].Value;
             }
             return typen;
         }

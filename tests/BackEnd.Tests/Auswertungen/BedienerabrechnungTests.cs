@@ -45,10 +45,10 @@ namespace BackEnd.Tests.Auswertungen
                 Assert.False(bedienung.Notbremse);
                 string druck = Assert.Single(p.Ausgaben());
                 Assert.Equal(new[] { "5|Anna|05.01.2026|05.01.2026|001" }, Protokolldaten.Tabelle(druck, "Bedienerabrechnung"));
-                Assert.Equal(new[] { "1|3|19.7" }, Protokolldaten.Tabelle(druck, "Umsatz"));
-                Assert.Equal(new[] { "815|Schnitzel|1|12.9", "4711|Cola 0,3|2|6.8" }, Protokolldaten.Tabelle(druck, "Artikel"));
-                Assert.Equal(new[] { "BA|Bar|EUR|19.7" }, Protokolldaten.Tabelle(druck, "Zahlungen"));
-                Assert.Equal(new[] { "EUR|40" }, Protokolldaten.Tabelle(druck, "Istbestand"));
+                Assert.Equal(new[] { "1|3.000|19.700" }, Protokolldaten.Tabelle(druck, "Umsatz"));
+                Assert.Equal(new[] { "815|Schnitzel|1.000|12.900", "4711|Cola 0,3|2.000|6.800" }, Protokolldaten.Tabelle(druck, "Artikel"));
+                Assert.Equal(new[] { "BA|Bar|EUR|19.70" }, Protokolldaten.Tabelle(druck, "Zahlungen"));
+                Assert.Equal(new[] { "EUR|40.00" }, Protokolldaten.Tabelle(druck, "Istbestand"));
                 Assert.Equal("1", Wert(p, "SELECT bdsqlabgerechnet FROM kabdsql WHERE bdsqlkurz = '5'"));
                 Assert.Equal("0", Wert(p, "SELECT bdsqlabgerechnet FROM kabdsql WHERE bdsqlkurz = '6'"));
             }
@@ -85,7 +85,7 @@ namespace BackEnd.Tests.Auswertungen
 
                 Assert.False(bedienung.Notbremse);
                 Assert.Equal(0, abgewiesenGedruckt);
-                Assert.Equal(new[] { "2|2|6" }, Protokolldaten.Tabelle(Assert.Single(p.Ausgaben()), "Umsatz"));
+                Assert.Equal(new[] { "2|2.000|6.000" }, Protokolldaten.Tabelle(Assert.Single(p.Ausgaben()), "Umsatz"));
             }
         }
 
@@ -152,8 +152,8 @@ namespace BackEnd.Tests.Auswertungen
                 Assert.False(bedienung.Notbremse);
                 Assert.True(falscherCodeOffen);
                 string druck = Assert.Single(p.Ausgaben());
-                Assert.Equal(new[] { "1|2|6.8" }, Protokolldaten.Tabelle(druck, "Umsatz"));
-                Assert.Equal(new[] { "EUR|40" }, Protokolldaten.Tabelle(druck, "Istbestand"));
+                Assert.Equal(new[] { "1|2.000|6.800" }, Protokolldaten.Tabelle(druck, "Umsatz"));
+                Assert.Equal(new[] { "EUR|40.00" }, Protokolldaten.Tabelle(druck, "Istbestand"));
                 Assert.Equal("1", Wert(p, "SELECT bdsqlistbestand FROM kabdsql WHERE bdsqlkurz = '5'"));
             }
         }

@@ -184,7 +184,7 @@ namespace BackEnd.Tests.Auswertungen
                 Assert.False(bedienung.Notbremse);
                 string[] ausgaben = p.Ausgaben();
                 Assert.Equal(2, ausgaben.Length);
-                Assert.Equal(new[] { "2|1|3.4" }, Protokolldaten.Tabelle(ausgaben[0], "Umsatz"));
+                Assert.Equal(new[] { "2|1.000|3.400" }, Protokolldaten.Tabelle(ausgaben[0], "Umsatz"));
                 Assert.Equal(new[] { "Cola Storno" }, Artikel(ausgaben[1], "Cola 0,3", "Cola Storno", "Bier Storno"));
             }
         }

@@ -68,16 +68,16 @@ namespace BackEnd.Tests.Masken
         public static IEnumerable<object[]> Statistiken()
         {
             yield return new object[] { "Artikelstatistik", (Action<clsSqlHandler>)(h => h.ShowAuswArtikelstatistik(false)),
-                new[] { "10|Bier|3|13.5", "20|Schnitzel|1|12" } };
+                new[] { "10|Bier|3.000|13.50", "20|Schnitzel|1.000|12.00" } };
             yield return new object[] { "Warengruppenstatistik", (Action<clsSqlHandler>)(h => h.ShowAuswWarengruppenstatistik(false)),
-                new[] { "1|Getränke|3|13.5", "2|Speisen|1|12" } };
+                new[] { "1|Getränke|3.000|13.50", "2|Speisen|1.000|12.00" } };
             yield return new object[] { "Tischgruppenstatistik", (Action<clsSqlHandler>)(h => h.ShowAuswTischgruppenstatistik(false)),
-                new[] { "1|Saal|3|21", "2|Terrasse|1|4.5" } };
+                new[] { "1|Saal|3.000|21.00", "2|Terrasse|1.000|4.50" } };
             yield return new object[] { "Zahlungsaufstellung", (Action<clsSqlHandler>)(h => h.ShowAuswZahlungsaufstellung(false, true)),
-                new[] { "BA|Bar|EUR|1|21", "KK|Kreditkarte|EUR|1|4.5" } };
+                new[] { "BA|Bar|EUR|1|21.00", "KK|Kreditkarte|EUR|1|4.50" } };
             // Netto = Brutto * 100 / (100 + Satz), MwSt = Brutto - Netto
             yield return new object[] { "Steuerauswertung", (Action<clsSqlHandler>)(h => h.ShowAuswSteuerauswertung(false, true)),
-                new[] { "1|20|13.5|11.25|2.25", "2|10|12|10.91|1.09" } };
+                new[] { "1|20.00|13.50|11.25|2.25", "2|10.00|12.00|10.91|1.09" } };
         }
 
         [Theory]
@@ -88,6 +88,30 @@ namespace BackEnd.Tests.Masken
             {
                 Buchungen(db);
                 Assert.Equal(erwartet, Drucken(db, bericht, show));
+            }
+        }
+
+        // Im Raster: Artikelnummern (DECIMAL(n,0)) als ganze Zahlen, Beträge mit Nachkommastellen
+        [Fact]
+        public void Statistik_zeigt_ganze_Zahlen_ohne_Nachkommastellen()
+        {
+            using (BackOfficeDatenbank db = new BackOfficeDatenbank())
+            using (Maskenbedienung bedienung = new Maskenbedienung())
+            {
+                Buchungen(db);
+                db.SqlHandler.FormHauptmaske = new Form();
+                object artikel = null, umsatz = null;
+                bedienung.Bei<formAuswertung>(f =>
+                {
+                    DataGridViewRow zeile = ((DataGridView)f.Controls["ultraGrid1"]).Rows[0];
+                    artikel = zeile.Cells["ArtikelNr"].FormattedValue;
+                    umsatz = zeile.Cells["Umsatz"].FormattedValue;
+                    f.Close();
+                });
+                db.SqlHandler.ShowAuswArtikelstatistik(false);
+                Assert.False(bedienung.Notbremse);
+                Assert.Equal("10", artikel);
+                Assert.Equal(13.5m.ToString("#,##0.00##"), umsatz);
             }
         }
 
@@ -140,7 +164,7 @@ namespace BackEnd.Tests.Masken
                 db.SqlHandler.ShowLagerKorrBestandAbspeichernDiffKorr(false, true, 9);
                 Assert.False(bedienung.Notbremse);
 
-                Assert.Equal(new[] { "10|48", "20|0" }, Abfrage(db, "SELECT arlanr, arlabestinkle FROM kaarlasql ORDER BY arlanr"));
+                Assert.Equal(new[] { "10|48.000", "20|0.000" }, Abfrage(db, "SELECT arlanr, arlabestinkle FROM kaarlasql ORDER BY arlanr"));
                 Assert.Equal(new[] { "1|10|Bier|50|48|-2", "1|20|Cola|8|0|-8" },
                     Drucken(db, "Differenzenliste", h => h.ShowLagerInventurlisteDifferenzenliste(false, false, 9, true)));
             }
@@ -157,7 +181,7 @@ namespace BackEnd.Tests.Masken
                 db.SqlHandler.ShowLagerKorrBestandAbspeichernDiffKorr(false, false, 9);
                 Assert.False(bedienung.Notbremse);
 
-                Assert.Equal(new[] { "10|55", "20|8" }, Abfrage(db, "SELECT arlanr, arlabestinkle FROM kaarlasql ORDER BY arlanr"));
+                Assert.Equal(new[] { "10|55.000", "20|8.000" }, Abfrage(db, "SELECT arlanr, arlabestinkle FROM kaarlasql ORDER BY arlanr"));
             }
         }
 

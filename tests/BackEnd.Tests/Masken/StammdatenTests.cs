@@ -179,6 +179,31 @@ namespace BackEnd.Tests.Masken
             Assert.Equal("Bar", Convert.ToString(Wert("SELECT zabez FROM kazasql")).Trim());
         }
 
+        // Eine Zahl als Schlüssel: leer gelassen abgewiesen (nicht als 0 gespeichert); die Nr (DECIMAL(3,0))
+        // steht nach dem Verlassen des Feldes ohne Nachkommastellen da, auch in der Meldung.
+        [Fact]
+        public void Leere_Nr_wird_abgewiesen_und_doppelte_Nr_als_ganze_Zahl_gemeldet()
+        {
+            Ausfuehren("INSERT INTO kawgsql (wgnr, wgbez) VALUES (10, 'Bier')");
+            bedienung.Bei<formKAWGSQL>(f => Klicken(f, "uBtnNeu"))
+                .Bei<StammdatenDetails>(f => Eingeben(f, "Bezeichnung=Wein"))
+                .Meldung("Bitte Nr eingeben");
+            Oben<StammdatenDetails>(f =>
+            {
+                XTextBox.XTextBox nr = (XTextBox.XTextBox)Feld(f, "Nr");
+                nr.Text = "10";
+                nr.FormateXTextBox();   // wie beim Verlassen des Feldes
+                Klicken(f, "uBtnSpeichern");
+            }).Meldung("Warengruppen 10 bereits vorhanden!");
+            Oben<StammdatenDetails>(f => Klicken(f, "uBtnAbbrechen"));
+            Oben<formKAWGSQL>(f => f.Close());
+
+            db.SqlHandler.ShowWarengruppen(false);
+
+            Assert.False(bedienung.Notbremse);
+            Assert.Equal(1, Convert.ToInt32(Wert("SELECT COUNT(*) FROM kawgsql")));
+        }
+
         [Fact]
         public void Tischbereiche_werden_mit_ihrer_Tischgruppe_geloescht()
         {

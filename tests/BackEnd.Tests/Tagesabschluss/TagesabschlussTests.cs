@@ -24,7 +24,7 @@ namespace BackEnd.Tests.Tagesabschluss
 
                 // Zahlungsaufstellung: zwei Barzahlungen des Tages
                 string[] zeile = ausgabe.Split('\n').Single(z => z.StartsWith("BA ")).Split('|').Select(s => s.Trim()).ToArray();
-                Assert.Equal(new[] { "BA", "Bargeld", "EUR", "2", "20" }, zeile);
+                Assert.Equal(new[] { "BA", "Bargeld", "EUR", "2", "20.00" }, zeile);
                 Assert.Equal(260106, Convert.ToInt32(new PsqlCommand("SELECT fadatum FROM kafasql WHERE fakey = 'FA'", db.SqlHandler.con).ExecuteScalar()));
                 Assert.Equal(clsSqlHandler.TA_Rueck.KeineAktion, db.SqlHandler.TagesabschlussRueckgabe);
             }
