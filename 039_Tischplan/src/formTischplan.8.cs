@@ -480,9 +480,11 @@ namespace Tischplan
                 {
                     sSQL = "INSERT INTO katpsqllabel (id, bezeichnung, buttonx, buttony, sizew, sizeh, labelfarbe, labelkursiv, labelfett, labeltag, raum, gedreht) VALUES (" +
                                             ID + ", ?, " + (int)(location.X / dblWidthFaktor) + ", " +
-                                            (int)(location.Y / dblHeightFaktor) + ", " + 0 + ", " + 0 + ", " + fontcolor.ToArgb() + ", 0, " + Convert.ToInt16(Fett) + ", '', " + RaumAktuell.RaumNr + ", 0)";
+                                            (int)(location.Y / dblHeightFaktor) + ", " + 0 + ", " + 0 + ", " + fontcolor.ToArgb() + ", 0, " + Convert.ToInt16(Fett) + ", ?, " + RaumAktuell.RaumNr + ", 0)";
                     cmd.Parameters.Clear();
                     cmd.Parameters.Add(new PsqlParameter("bezeichnung", Text));
+                    // Das Tag benennt das Label wie der Tischplan 005 (ObraNix), der die Steuerelemente danach benennt
+                    cmd.Parameters.Add(new PsqlParameter("labeltag", "Text " + ID + "Raum " + RaumAktuell.RaumNr));
                     cmd.CommandText = sSQL;
                     cmd.ExecuteNonQuery();
                 }

@@ -711,6 +711,24 @@ namespace Infragistics.Win.UltraWinGrid
             base.OnCurrentCellChanged(e);
         }
 
+        /// <summary>Mono's DataGridView bindet sich neu, wenn sein Fenster entsteht oder der BindingContext wechselt, und
+        /// macht dabei die erste Zelle aktuell; das UltraGrid wählt dabei keine Zeile, die aktive bleibt, wie sie war.</summary>
+        protected override void OnHandleCreated(EventArgs e) { AktiveZeileHalten(() => base.OnHandleCreated(e)); }
+
+        protected override void OnBindingContextChanged(EventArgs e) { AktiveZeileHalten(() => base.OnBindingContextChanged(e)); }
+
+        private void AktiveZeileHalten(Action aktion)
+        {
+            Point zelle = CurrentCellAddress;
+            _halten++;
+            try
+            {
+                Intern(aktion);
+                Intern(() => CurrentCell = zelle.Y < 0 || zelle.Y >= base.Rows.Count ? null : base.Rows[zelle.Y].Cells[zelle.X]);
+            }
+            finally { _halten--; }
+        }
+
         protected override void OnCellDoubleClick(DataGridViewCellEventArgs e)
         {
             base.OnCellDoubleClick(e);
@@ -768,6 +786,7 @@ namespace Infragistics.Win.UltraWinGrid
 
         private EventHandler _afterRowActivate;
         private UltraGridRow _zuletztAktiv;
+        private int _halten;
 
         /// <summary>Eine andere Zeile ist aktiv geworden (durch Klick, Tastatur, Activate oder das Binden einer Datenquelle).</summary>
         public event EventHandler AfterRowActivate
@@ -782,6 +801,7 @@ namespace Infragistics.Win.UltraWinGrid
 
         private void AktiveZeileGewechselt(object sender, EventArgs e)
         {
+            if (_halten > 0) return;
             UltraGridRow row = _filterAktiv ? null : ActiveRow;
             // Ohne aktive Zeile wird die nächste wieder aktiviert, auch wenn es dieselbe ist
             if (row == null) _zuletztAktiv = null;

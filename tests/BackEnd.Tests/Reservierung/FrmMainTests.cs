@@ -7,6 +7,7 @@ using Infragistics.Win.UltraWinEditors;
 using Infragistics.Win.UltraWinGrid;
 using Pervasive.Data.SqlClient;
 using Reservierung;
+using X3000StartRes;
 using Xunit;
 using static BackEnd.Tests.DorraVo.Maskenbedienung;
 
@@ -105,6 +106,38 @@ namespace BackEnd.Tests.Reservierung
                 Assert.Equal(new List<string> { "Muster", "Beispiel" }, Namen(db.SqlHandler.con));
                 using (frmMain frm = Oeffnen(db, 1))
                     Assert.Equal(new List<string> { "1 Muster", "2 Beispiel" }, Raster(frm));
+            }
+        }
+
+        // Wie die Kasse sie öffnet (040 StartResDll, modal): keine Zeile gewählt, "Neu" und "Speichern" legen an
+        [Fact]
+        public void Ueber_StartResDll_geoeffnet_legt_Speichern_eine_weitere_Reservierung_an()
+        {
+            using (BackOfficeDatenbank db = DatenbankMitTischen())
+            {
+                using (frmMain frm = Oeffnen(db, 1))
+                {
+                    Eingeben(frm, "Muster", 1, 18, 20);
+                    Druecken(frm, "ubtnSpeichern");
+                    Eingeben(frm, "Beispiel", 2, 19, 21);
+                    Druecken(frm, "ubtnSpeichern");
+                }
+                bool loeschenAktiv = true;
+                using (Maskenbedienung bedienung = new Maskenbedienung())
+                {
+                    bedienung.Bei<frmMain>(f =>
+                    {
+                        loeschenAktiv = Feld<Button>(f, "ubtnLoeschen").Enabled;
+                        Feld<Button>(f, "ubtnNeu").PerformClick();
+                        Eingeben(f, "Dritte", 2, 21, 23);
+                        Feld<Button>(f, "ubtnSpeichern").PerformClick();
+                        f.Close();
+                    });
+                    Assert.True(new StartResDll(false, db.SqlHandler, new Point(0, 0), new Size(1024, 768), 1, false, null).ShowReservierung());
+                    Assert.False(bedienung.Notbremse);
+                }
+                Assert.False(loeschenAktiv);
+                Assert.Equal(new List<string> { "Muster", "Beispiel", "Dritte" }, Namen(db.SqlHandler.con));
             }
         }
 

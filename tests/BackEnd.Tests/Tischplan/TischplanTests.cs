@@ -137,6 +137,47 @@ namespace BackEnd.Tests.Tischplan
             }
         }
 
+        // Ein Label aus dem Tischplan des Back office im Raum: ObraNix (005) auf derselben Datenbank gibt beim Klick
+        // auf einen Tisch dessen Nummer mal 100
+        [Fact]
+        public void Mit_Label_aus_dem_Tischplan_gibt_ObraNix_beim_Klick_die_Tischnummer()
+        {
+            using (BackOfficeDatenbank db = Datenbank())
+            using (Maskenbedienung bedienung = new Maskenbedienung())
+            {
+                Raum(db, 1, "Restaurant", 11, 12);
+                bedienung.Bei<formTischplan>(f =>
+                {
+                    Klick(f, "btnTischMenu");
+                    Klick(f, "btnLabelAnlegen");
+                    Feld<TextBox>(f, "tbLabelAnlegenText").Text = "Bar";
+                    Maus(Wert<Control>(Feld<object>(f, "RaumAktuell"), "TischPanel"), 400, 300);
+                    Klick(f, "btnTischMenuBeenden");
+                    f.Close();
+                });
+                db.SqlHandler.ShowTischplan(false, true, false, TISCHPLAN);
+                Assert.Single(Abfrage(db, "SELECT bezeichnung FROM katpsqllabel WHERE raum = 1"));
+
+                // wie der Start von ObraNix (My.MyApplication), in deutscher Schreibweise wie unter LANG=de_DE
+                System.Globalization.CultureInfo kultur = System.Threading.Thread.CurrentThread.CurrentCulture;
+                System.Threading.Thread.CurrentThread.CurrentCulture = new System.Globalization.CultureInfo("de-DE");
+                try
+                {
+                    using (ObraNix.frmTischplanPVSW obraNix = new ObraNix.frmTischplanPVSW(0, 0, 0, "localhost", db.Datenbank, new BtrvAccessIxvaza.BtrvAccessIxvaza(db.DatenPfad)))
+                    {
+                        obraNix.Show();
+                        Application.DoEvents();
+                        Func<Control, IEnumerable<Control>> alle = null;
+                        alle = c => c.Controls.Cast<Control>().SelectMany(k => new[] { k }.Concat(alle(k)));
+                        Maus(alle(obraNix).OfType<Button>().First(b => b.Visible && b.Text == "12"), 5, 5);
+                        Assert.Equal(1200L, obraNix.Tischnummer_GALRETOR_uebergeben());
+                    }
+                }
+                finally { System.Threading.Thread.CurrentThread.CurrentCulture = kultur; }
+                Assert.False(bedienung.Notbremse);
+            }
+        }
+
         [Fact]
         public void Tisch_per_Klick_oder_Nummer_und_OK_wird_geoeffnet()
         {
