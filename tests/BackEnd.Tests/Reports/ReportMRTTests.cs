@@ -29,10 +29,10 @@ namespace BackEnd.Tests.Reports
             try { Directory.Delete(_ordner, true); } catch { }
         }
 
-        private void Vorlage(string datei, string quelle)
+        /// <summary>Kopiert eine ausgelieferte Vorlage (run/BON.MRT, run/Reports; im Testordner unter Reports) in den Ordner.</summary>
+        private void Vorlage(string ausgeliefert, string datei)
         {
-            File.WriteAllText(Path.Combine(_ordner, datei), "<StiReport Name=\"Bon\"><Dictionary><DataSource Name=\"" + quelle +
-                "\" Type=\"Csv\" /></Dictionary><Page Name=\"Page1\" MarginLeft=\"0.3\" /></StiReport>");
+            File.Copy(Path.Combine(_vorher, "Reports", ausgeliefert), Path.Combine(_ordner, datei));
         }
 
         /// <summary>Konstruktor und Ausgabe auf einem eigenen Thread: libcups liest CUPS_SERVER je Thread.</summary>
@@ -52,7 +52,7 @@ namespace BackEnd.Tests.Reports
             File.WriteAllText(Path.Combine(_ordner, "C:", "elvorix", "MRT01.BEW"),
                 "Bonnummer;ArtikelBezeichnung;Zahlungsaufstellung_Zahlungsart_1\r\n000123;Cola 0,3;\r\n000123;Käse;\r\n",
                 Encoding.GetEncoding(1252));
-            Vorlage("BON.MRT", "BonRg");
+            Vorlage("BON.MRT", "BON.MRT");
             string export = Path.Combine(_ordner, "bon.txt");
 
             int ergebnis;
@@ -75,7 +75,7 @@ namespace BackEnd.Tests.Reports
         [Fact]
         public void Ausgabe_mit_Vorlage_ohne_Datenquelle_BonRg_gibt_3()
         {
-            Vorlage("RECHNUNG.MRT", "Rechnung");
+            Vorlage("DA4_Bediener.mrt", "RECHNUNG.MRT");
 
             Assert.Equal(3, Ausgabe("RECHNUNG.MRT", "a", Path.Combine(_ordner, "bon.txt")));
         }

@@ -34,8 +34,8 @@ namespace BackEnd.Tests.Reports
         {
             Directory.CreateDirectory(Path.Combine(_wurzel, ordner));
             string pfad = Path.Combine(_wurzel, ordner, datei);
-            File.WriteAllText(pfad, "<StiReport Name=\"Bon\"><Dictionary><DataSource Name=\"BonRg\" Type=\"Csv\" CodePage=\"1252\">" +
-                "<Column Name=\"Bonnummer\" /></DataSource></Dictionary><Page Name=\"Page1\" MarginLeft=\"0.3\" /></StiReport>");
+            // die ausgelieferte Bonvorlage run/BON.MRT (im Testordner unter Reports)
+            File.Copy(Path.Combine(_vorher, "Reports", "BON.MRT"), pfad);
             return pfad;
         }
 
@@ -56,8 +56,8 @@ namespace BackEnd.Tests.Reports
 
             Assert.Equal(3, Spalten(bon1));
             Assert.Equal(3, Spalten(bon2));
-            Assert.Equal(1, Spalten(fremd));
-            Assert.Equal("0.3", (string)XDocument.Load(bon1).Root.Element("Page").Attribute("MarginLeft"));
+            Assert.Equal(0, Spalten(fremd));
+            Assert.Equal("Page1", (string)XDocument.Load(bon1).Root.Element("Page").Attribute("Name"));
         }
     }
 }
