@@ -3,6 +3,7 @@ using System.IO;
 using System.Windows.Forms;
 using DorraVo;
 using kalog;
+using readParam;
 
 namespace StartProgramm
 {
@@ -36,7 +37,12 @@ namespace StartProgramm
 
             // Ohne Anmeldung arbeitet das Back office auf Passwortebene 1 (Chef)
             sqlHandler.PasswortEbeneAktiv = 1;
-            Application.Run(new formHauptmaske(sqlHandler));
+
+            // Startdatei PRSTART<ws>.BEW, wo kalock sie sucht: im Ordner PRSTART aus PARAM.INI, ohne ihn im
+            // Arbeitsverzeichnis von kahelp (unter Mono mit "/", denn File.Delete sieht keine Backslash-Pfade)
+            string sPRSTART = new clsReadParam(Directory.GetCurrentDirectory() + @"\PARAM.INI").PRSTART;
+            if (string.IsNullOrEmpty(sPRSTART)) sPRSTART = sqlHandler.help.WorkingDirectory + @"\";
+            Application.Run(new formHauptmaske(sqlHandler, (sPRSTART + "PRSTART" + sWSNR + ".BEW").Replace('\\', Path.DirectorySeparatorChar)));
         }
     }
 }

@@ -58,6 +58,9 @@ namespace StartProgramm
             this.ubtnLagerBestellungWareneingang = new Infragistics.Win.Misc.UltraButton();
             this.ubtnLagerInventurlisteDifferenzenliste = new Infragistics.Win.Misc.UltraButton();
             this.ubtnLagerKorrBestandAbspeichernDiffKorr = new Infragistics.Win.Misc.UltraButton();
+            this.ubtnLagerWareneingang = new Infragistics.Win.Misc.UltraButton();
+            this.ubtnLagerDifferenzenliste = new Infragistics.Win.Misc.UltraButton();
+            this.ubtnLagerDiffKorr = new Infragistics.Win.Misc.UltraButton();
             this.ubtnLagerBestellvorschlag = new Infragistics.Win.Misc.UltraButton();
             this.ubtnTischplan = new Infragistics.Win.Misc.UltraButton();
             this.SuspendLayout();
@@ -387,30 +390,60 @@ namespace StartProgramm
             this.ubtnLagerBestellungWareneingang.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
             this.ubtnLagerBestellungWareneingang.Location = new System.Drawing.Point(630, 510);
             this.ubtnLagerBestellungWareneingang.Name = "ubtnLagerBestellungWareneingang";
-            this.ubtnLagerBestellungWareneingang.Size = new System.Drawing.Size(300, 40);
+            this.ubtnLagerBestellungWareneingang.Size = new System.Drawing.Size(145, 40);
             this.ubtnLagerBestellungWareneingang.TabIndex = 32;
-            this.ubtnLagerBestellungWareneingang.Text = "Bestellung / Wareneingang";
+            this.ubtnLagerBestellungWareneingang.Text = "Bestellung";
             this.ubtnLagerBestellungWareneingang.Click += new System.EventHandler(this.ubtnLagerBestellungWareneingang_Click);
+            // 
+            // ubtnLagerWareneingang
+            // 
+            this.ubtnLagerWareneingang.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
+            this.ubtnLagerWareneingang.Location = new System.Drawing.Point(785, 510);
+            this.ubtnLagerWareneingang.Name = "ubtnLagerWareneingang";
+            this.ubtnLagerWareneingang.Size = new System.Drawing.Size(145, 40);
+            this.ubtnLagerWareneingang.TabIndex = 37;
+            this.ubtnLagerWareneingang.Text = "Wareneingang";
+            this.ubtnLagerWareneingang.Click += new System.EventHandler(this.ubtnLagerWareneingang_Click);
             // 
             // ubtnLagerInventurlisteDifferenzenliste
             // 
             this.ubtnLagerInventurlisteDifferenzenliste.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
             this.ubtnLagerInventurlisteDifferenzenliste.Location = new System.Drawing.Point(10, 560);
             this.ubtnLagerInventurlisteDifferenzenliste.Name = "ubtnLagerInventurlisteDifferenzenliste";
-            this.ubtnLagerInventurlisteDifferenzenliste.Size = new System.Drawing.Size(300, 40);
+            this.ubtnLagerInventurlisteDifferenzenliste.Size = new System.Drawing.Size(145, 40);
             this.ubtnLagerInventurlisteDifferenzenliste.TabIndex = 33;
-            this.ubtnLagerInventurlisteDifferenzenliste.Text = "Inventurliste / Differenzenliste";
+            this.ubtnLagerInventurlisteDifferenzenliste.Text = "Inventurliste";
             this.ubtnLagerInventurlisteDifferenzenliste.Click += new System.EventHandler(this.ubtnLagerInventurlisteDifferenzenliste_Click);
+            // 
+            // ubtnLagerDifferenzenliste
+            // 
+            this.ubtnLagerDifferenzenliste.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
+            this.ubtnLagerDifferenzenliste.Location = new System.Drawing.Point(165, 560);
+            this.ubtnLagerDifferenzenliste.Name = "ubtnLagerDifferenzenliste";
+            this.ubtnLagerDifferenzenliste.Size = new System.Drawing.Size(145, 40);
+            this.ubtnLagerDifferenzenliste.TabIndex = 38;
+            this.ubtnLagerDifferenzenliste.Text = "Differenzenliste";
+            this.ubtnLagerDifferenzenliste.Click += new System.EventHandler(this.ubtnLagerDifferenzenliste_Click);
             // 
             // ubtnLagerKorrBestandAbspeichernDiffKorr
             // 
             this.ubtnLagerKorrBestandAbspeichernDiffKorr.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
             this.ubtnLagerKorrBestandAbspeichernDiffKorr.Location = new System.Drawing.Point(320, 560);
             this.ubtnLagerKorrBestandAbspeichernDiffKorr.Name = "ubtnLagerKorrBestandAbspeichernDiffKorr";
-            this.ubtnLagerKorrBestandAbspeichernDiffKorr.Size = new System.Drawing.Size(300, 40);
+            this.ubtnLagerKorrBestandAbspeichernDiffKorr.Size = new System.Drawing.Size(145, 40);
             this.ubtnLagerKorrBestandAbspeichernDiffKorr.TabIndex = 34;
-            this.ubtnLagerKorrBestandAbspeichernDiffKorr.Text = "Bestand abspeichern / Differenzen korrigieren";
+            this.ubtnLagerKorrBestandAbspeichernDiffKorr.Text = "Bestand abspeichern";
             this.ubtnLagerKorrBestandAbspeichernDiffKorr.Click += new System.EventHandler(this.ubtnLagerKorrBestandAbspeichernDiffKorr_Click);
+            // 
+            // ubtnLagerDiffKorr
+            // 
+            this.ubtnLagerDiffKorr.Font = new System.Drawing.Font("Microsoft Sans Serif", 9.75F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
+            this.ubtnLagerDiffKorr.Location = new System.Drawing.Point(475, 560);
+            this.ubtnLagerDiffKorr.Name = "ubtnLagerDiffKorr";
+            this.ubtnLagerDiffKorr.Size = new System.Drawing.Size(145, 40);
+            this.ubtnLagerDiffKorr.TabIndex = 39;
+            this.ubtnLagerDiffKorr.Text = "Differenzen korrigieren";
+            this.ubtnLagerDiffKorr.Click += new System.EventHandler(this.ubtnLagerDiffKorr_Click);
             // 
             // ubtnLagerBestellvorschlag
             // 
@@ -437,7 +470,7 @@ namespace StartProgramm
             this.AutoScaleDimensions = new System.Drawing.SizeF(6F, 13F);
             this.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font;
             this.BackColor = System.Drawing.Color.White;
-            this.ClientSize = new System.Drawing.Size(940, 660);
+            this.ClientSize = new System.Drawing.Size(1008, 730);
             this.Controls.Add(this.ubtnEinstAllg);
             this.Controls.Add(this.ubtnBelegnummern);
             this.Controls.Add(this.ubtnPasswoerter);
@@ -475,8 +508,11 @@ namespace StartProgramm
             this.Controls.Add(this.ubtnLagerKorrBestandAbspeichernDiffKorr);
             this.Controls.Add(this.ubtnLagerBestellvorschlag);
             this.Controls.Add(this.ubtnTischplan);
+            this.Controls.Add(this.ubtnLagerWareneingang);
+            this.Controls.Add(this.ubtnLagerDifferenzenliste);
+            this.Controls.Add(this.ubtnLagerDiffKorr);
             this.Name = "formHauptmaske";
-            this.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen;
+            this.StartPosition = System.Windows.Forms.FormStartPosition.Manual;
             this.Text = "Back office";
             this.FormClosed += new System.Windows.Forms.FormClosedEventHandler(this.formHauptmaske_FormClosed);
             this.ResumeLayout(false);
@@ -522,5 +558,8 @@ namespace StartProgramm
         private Infragistics.Win.Misc.UltraButton ubtnLagerKorrBestandAbspeichernDiffKorr;
         private Infragistics.Win.Misc.UltraButton ubtnLagerBestellvorschlag;
         private Infragistics.Win.Misc.UltraButton ubtnTischplan;
+        private Infragistics.Win.Misc.UltraButton ubtnLagerWareneingang;
+        private Infragistics.Win.Misc.UltraButton ubtnLagerDifferenzenliste;
+        private Infragistics.Win.Misc.UltraButton ubtnLagerDiffKorr;
     }
 }

@@ -1,4 +1,5 @@
 using System;
+using System.IO;
 using System.Windows.Forms;
 using DorraVo;
 
@@ -7,6 +8,8 @@ namespace StartProgramm
     /// <summary>
     /// Hauptmaske des Back office: je Maske des clsSqlHandler ein Knopf. Sie ist die FormHauptmaske,
     /// zu der die Masken zurückkehren; beim Schließen werden die Datenbankverbindungen geschlossen.
+    /// Solange sie offen ist, hält sie die Startdatei des Arbeitsplatzes offen (kalock erkennt daran,
+    /// dass seine Sperren gelten); beim Schließen wird sie gelöscht.
     /// Alle Aufrufe laufen als Arbeitsplatz ohne Kasse (WSistKassenplatz false).
     /// </summary>
     public partial class formHauptmaske : Form
@@ -17,10 +20,14 @@ namespace StartProgramm
         private const string TISCHPLAN = "11010001010000100000000" + "1|0|0|0| | | |0| |0|0| || |0| |0";
 
         private clsSqlHandler sqlHandler;
+        private string sStartdatei;
+        private FileStream fsStartdatei;
 
-        public formHauptmaske(clsSqlHandler SqlHandler)
+        public formHauptmaske(clsSqlHandler SqlHandler, string Startdatei)
         {
             sqlHandler = SqlHandler;
+            sStartdatei = Startdatei;
+            fsStartdatei = new FileStream(sStartdatei, FileMode.Create, FileAccess.ReadWrite, FileShare.None);
             InitializeComponent();
             sqlHandler.FormHauptmaske = this;
         }
@@ -28,6 +35,8 @@ namespace StartProgramm
         private void formHauptmaske_FormClosed(object sender, FormClosedEventArgs e)
         {
             sqlHandler.CloseDB_Connection();
+            fsStartdatei.Close();
+            File.Delete(sStartdatei);
         }
 
         private void ubtnEinstAllg_Click(object sender, EventArgs e)
@@ -195,14 +204,29 @@ namespace StartProgramm
             sqlHandler.ShowLagerBestellungWareneingang(false, false, sqlHandler.PasswortEbeneAktiv);
         }
 
+        private void ubtnLagerWareneingang_Click(object sender, EventArgs e)
+        {
+            sqlHandler.ShowLagerBestellungWareneingang(false, true, sqlHandler.PasswortEbeneAktiv);
+        }
+
         private void ubtnLagerInventurlisteDifferenzenliste_Click(object sender, EventArgs e)
         {
             sqlHandler.ShowLagerInventurlisteDifferenzenliste(false, true, sqlHandler.PasswortEbeneAktiv, true);
         }
 
+        private void ubtnLagerDifferenzenliste_Click(object sender, EventArgs e)
+        {
+            sqlHandler.ShowLagerInventurlisteDifferenzenliste(false, false, sqlHandler.PasswortEbeneAktiv, true);
+        }
+
         private void ubtnLagerKorrBestandAbspeichernDiffKorr_Click(object sender, EventArgs e)
         {
             sqlHandler.ShowLagerKorrBestandAbspeichernDiffKorr(false, true, sqlHandler.PasswortEbeneAktiv);
+        }
+
+        private void ubtnLagerDiffKorr_Click(object sender, EventArgs e)
+        {
+            sqlHandler.ShowLagerKorrBestandAbspeichernDiffKorr(false, false, sqlHandler.PasswortEbeneAktiv);
         }
 
         private void ubtnLagerBestellvorschlag_Click(object sender, EventArgs e)

@@ -146,7 +146,7 @@ namespace KAPRBASQL
             this.AutoScaleDimensions = new System.Drawing.SizeF(6F, 13F);
             this.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font;
             this.BackColor = System.Drawing.Color.FromArgb(((int)(((byte)(231)))), ((int)(((byte)(235)))), ((int)(((byte)(239)))));
-            this.ClientSize = new System.Drawing.Size(424, 254);
+            this.ClientSize = new System.Drawing.Size(1008, 730);
             this.Controls.Add(this.uGroupBox1);
             this.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog;
@@ -155,7 +155,7 @@ namespace KAPRBASQL
             this.Name = "formKAPRBASQL";
             this.ShowIcon = false;
             this.ShowInTaskbar = false;
-            this.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent;
+            this.StartPosition = System.Windows.Forms.FormStartPosition.Manual;
             this.Text = "Bedienerabrechnung";
             this.AcceptButton = this.btnAusgabe;
             ((System.ComponentModel.ISupportInitialize)(this.uGroupBox1)).EndInit();

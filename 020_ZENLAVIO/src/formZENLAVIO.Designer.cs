@@ -1518,8 +1518,9 @@ namespace ZENLAVIO
             // 
             this.AutoScaleDimensions = new System.Drawing.SizeF(6F, 13F);
             this.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font;
+            this.AutoScroll = true;
             this.BackColor = System.Drawing.Color.FromArgb(((int)(((byte)(231)))), ((int)(((byte)(235)))), ((int)(((byte)(239)))));
-            this.ClientSize = new System.Drawing.Size(1250, 695);
+            this.ClientSize = new System.Drawing.Size(1008, 730);
             this.Controls.Add(this.uGroupBoxAuswahl1);
             this.Controls.Add(this.uGroupBoxAuswahl2);
             this.Controls.Add(this.uGroupBoxAuswahl3);
@@ -1530,7 +1531,7 @@ namespace ZENLAVIO
             this.ForeColor = System.Drawing.Color.FromArgb(((int)(((byte)(53)))), ((int)(((byte)(79)))), ((int)(((byte)(112)))));
             this.MainMenuStrip = this.menuStrip1;
             this.Name = "formZENLAVIO";
-            this.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen;
+            this.StartPosition = System.Windows.Forms.FormStartPosition.Manual;
             this.Text = "Auswertung Protokoll Verkauf";
             ((System.ComponentModel.ISupportInitialize)(this.uGroupBoxAuswahl1)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.uGroupBoxAuswahl2)).EndInit();

@@ -86,14 +86,14 @@ namespace Masken.Gemeinsam
             | System.Windows.Forms.AnchorStyles.Right)));
             this.ultraGrid1.Location = new System.Drawing.Point(12, 45);
             this.ultraGrid1.Name = "ultraGrid1";
-            this.ultraGrid1.Size = new System.Drawing.Size(960, 520);
+            this.ultraGrid1.Size = new System.Drawing.Size(984, 633);
             this.ultraGrid1.TabIndex = 6;
             this.ultraGrid1.InitializeLayout += new Infragistics.Win.UltraWinGrid.InitializeLayoutEventHandler(this.ultraGrid1_InitializeLayout);
             // 
             // rbAusgabeBildschirm
             // 
             this.rbAusgabeBildschirm.Anchor = ((System.Windows.Forms.AnchorStyles)((System.Windows.Forms.AnchorStyles.Bottom | System.Windows.Forms.AnchorStyles.Left)));
-            this.rbAusgabeBildschirm.Location = new System.Drawing.Point(12, 580);
+            this.rbAusgabeBildschirm.Location = new System.Drawing.Point(12, 693);
             this.rbAusgabeBildschirm.Name = "rbAusgabeBildschirm";
             this.rbAusgabeBildschirm.Size = new System.Drawing.Size(110, 24);
             this.rbAusgabeBildschirm.TabIndex = 7;
@@ -104,7 +104,7 @@ namespace Masken.Gemeinsam
             // rbAusgabeDrucker
             // 
             this.rbAusgabeDrucker.Anchor = ((System.Windows.Forms.AnchorStyles)((System.Windows.Forms.AnchorStyles.Bottom | System.Windows.Forms.AnchorStyles.Left)));
-            this.rbAusgabeDrucker.Location = new System.Drawing.Point(130, 580);
+            this.rbAusgabeDrucker.Location = new System.Drawing.Point(130, 693);
             this.rbAusgabeDrucker.Name = "rbAusgabeDrucker";
             this.rbAusgabeDrucker.Size = new System.Drawing.Size(110, 24);
             this.rbAusgabeDrucker.TabIndex = 8;
@@ -114,7 +114,7 @@ namespace Masken.Gemeinsam
             // btnAusgabe
             // 
             this.btnAusgabe.Anchor = ((System.Windows.Forms.AnchorStyles)((System.Windows.Forms.AnchorStyles.Bottom | System.Windows.Forms.AnchorStyles.Left)));
-            this.btnAusgabe.Location = new System.Drawing.Point(250, 577);
+            this.btnAusgabe.Location = new System.Drawing.Point(250, 690);
             this.btnAusgabe.Name = "btnAusgabe";
             this.btnAusgabe.Size = new System.Drawing.Size(110, 30);
             this.btnAusgabe.TabIndex = 9;
@@ -125,7 +125,7 @@ namespace Masken.Gemeinsam
             // btnSchliessen
             // 
             this.btnSchliessen.Anchor = ((System.Windows.Forms.AnchorStyles)((System.Windows.Forms.AnchorStyles.Bottom | System.Windows.Forms.AnchorStyles.Right)));
-            this.btnSchliessen.Location = new System.Drawing.Point(862, 577);
+            this.btnSchliessen.Location = new System.Drawing.Point(886, 690);
             this.btnSchliessen.Name = "btnSchliessen";
             this.btnSchliessen.Size = new System.Drawing.Size(110, 30);
             this.btnSchliessen.TabIndex = 10;
@@ -137,7 +137,7 @@ namespace Masken.Gemeinsam
             // 
             this.AutoScaleDimensions = new System.Drawing.SizeF(6F, 13F);
             this.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font;
-            this.ClientSize = new System.Drawing.Size(984, 617);
+            this.ClientSize = new System.Drawing.Size(1008, 730);
             this.Controls.Add(this.ulblKassendatum);
             this.Controls.Add(this.ulblVon);
             this.Controls.Add(this.udteVon);
@@ -150,7 +150,7 @@ namespace Masken.Gemeinsam
             this.Controls.Add(this.btnAusgabe);
             this.Controls.Add(this.btnSchliessen);
             this.Name = "formAuswertung";
-            this.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen;
+            this.StartPosition = System.Windows.Forms.FormStartPosition.Manual;
             this.Text = "Auswertung";
             this.Shown += new System.EventHandler(this.formAuswertung_Shown);
             ((System.ComponentModel.ISupportInitialize)(this.ultraGrid1)).EndInit();

@@ -140,7 +140,7 @@ namespace KAPRTASQL
             // 
             this.AutoScaleDimensions = new System.Drawing.SizeF(6F, 13F);
             this.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font;
-            this.ClientSize = new System.Drawing.Size(434, 231);
+            this.ClientSize = new System.Drawing.Size(1008, 730);
             this.Controls.Add(this.ulblKassendatum);
             this.Controls.Add(this.ulblVon);
             this.Controls.Add(this.udteVon);
@@ -154,7 +154,7 @@ namespace KAPRTASQL
             this.Controls.Add(this.btnTagesabschluss);
             this.Controls.Add(this.btnSchliessen);
             this.Name = "formKAPRTASQL";
-            this.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen;
+            this.StartPosition = System.Windows.Forms.FormStartPosition.Manual;
             this.Text = "Tagesabschluss";
             this.Shown += new System.EventHandler(this.formKAPRTASQL_Shown);
             ((System.ComponentModel.ISupportInitialize)(this.nudAnzahl)).EndInit();

@@ -12,7 +12,7 @@ namespace KAWEBASQL
             // btnSpeichern
             // 
             this.btnSpeichern.Anchor = ((System.Windows.Forms.AnchorStyles)((System.Windows.Forms.AnchorStyles.Bottom | System.Windows.Forms.AnchorStyles.Left)));
-            this.btnSpeichern.Location = new System.Drawing.Point(380, 577);
+            this.btnSpeichern.Location = new System.Drawing.Point(380, 690);
             this.btnSpeichern.Name = "btnSpeichern";
             this.btnSpeichern.Size = new System.Drawing.Size(170, 30);
             this.btnSpeichern.TabIndex = 11;
@@ -23,6 +23,7 @@ namespace KAWEBASQL
             // formKAWEBASQL
             // 
             this.Controls.Add(this.btnSpeichern);
+            this.Controls.SetChildIndex(this.btnSpeichern, 0);
             this.Name = "formKAWEBASQL";
             this.ResumeLayout(false);
 
