@@ -226,7 +226,8 @@ namespace TELDANIA
 
         /// <summary>
         /// Ein Beleg (wzart 'R') mit einer Position je Artikel; der Bestand des gewählten Lagers
-        /// wächst um die Menge in kleinsten Einheiten (negative Mengen sind Warenausgänge).
+        /// wächst um die Menge in kleinsten Einheiten (negative Mengen sind Warenausgänge), je Position
+        /// mit einer Lagerbewegung der Art 1 in kalksql.
         /// </summary>
         private void Wareneingang_buchen()
         {
@@ -261,6 +262,27 @@ namespace TELDANIA
                     cmd.ExecuteNonQuery();
 
                     double dKlEinheiten = help.GebGanzeOffeneUmrechnenInKlEinheiten(0d, dMenge, 0d, row["EinheitInhalt"].ToString(), Convert.ToDouble(row["Inhalt"]), row["EinheitOffen"].ToString(), Convert.ToInt32(row["EinhProGebinde"]));
+                    cmd.Parameters.Clear();
+                    cmd.CommandText = "SELECT arlabestinkle FROM " + help.DB_NameEX_AR + "kaarlasql WHERE arlanr = ? AND arlalagernr = ?";
+                    cmd.Parameters.Add(new PsqlParameter("arlanr", row["ArtikelNr"]));
+                    cmd.Parameters.Add(new PsqlParameter("arlalagernr", iLager));
+                    object oBestand = cmd.ExecuteScalar();
+                    double dBestandAlt = oBestand == null || oBestand == DBNull.Value ? 0 : Convert.ToDouble(oBestand);
+
+                    // Zugangsbuchung (Art 1); lksort zählt je Artikel und Tag über alle Buchungsarten
+                    cmd.Parameters.Clear();
+                    cmd.CommandText = "SELECT ISNULL(MAX(lksort1), 0) + 1 FROM " + help.DB_NameEX_AR + "kalksql WHERE lkekarnr1 = ? AND lkdatum1 = ?";
+                    cmd.Parameters.Add(new PsqlParameter("lkekarnr1", row["ArtikelNr"]));
+                    cmd.Parameters.Add(new PsqlParameter("lkdatum1", iDatum));
+                    long lSort = Convert.ToInt64(cmd.ExecuteScalar());
+                    cmd.Parameters.Clear();
+                    cmd.CommandText = "INSERT INTO " + help.DB_NameEX_AR + "kalksql (lkart1, lkekarnr1, lkdatum1, lksort1, lklagernrnum2, lkekarnr2, lkdatum2, lksort2" +
+                        ", lkbestandaltinkle, lkbestandneuinkle, lkbestveraendinkle, lkbestveraendinant, lkekbetragnetto, lkdatensatznichtverw" +
+                        ", lkdatum, lkekarnr, lksort, lkekarnr3, lklagernrnum3, lkdatum3, lksort3) VALUES (1, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, 0, ?, ?, ?, ?, ?, ?, ?)";
+                    foreach (object o in new object[] { row["ArtikelNr"], iDatum, lSort, iLager, row["ArtikelNr"], iDatum, lSort, dBestandAlt, dBestandAlt + dKlEinheiten, dKlEinheiten, dMenge, dPosNetto, iDatum, row["ArtikelNr"], lSort, row["ArtikelNr"], iLager, iDatum, lSort })
+                        cmd.Parameters.Add(new PsqlParameter("p" + cmd.Parameters.Count, o));
+                    cmd.ExecuteNonQuery();
+
                     cmd.Parameters.Clear();
                     cmd.CommandText = "UPDATE " + help.DB_NameEX_AR + "kaarlasql SET arlabestinkle = arlabestinkle + ? WHERE arlanr = ? AND arlalagernr = ?";
                     cmd.Parameters.Add(new PsqlParameter("arlabestinkle", dKlEinheiten));

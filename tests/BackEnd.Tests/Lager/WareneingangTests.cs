@@ -30,6 +30,10 @@ namespace BackEnd.Tests.Lager
                 // 1000 ml + 12 x 500 ml; der Artikel ohne Lagerzeile bekommt eine mit einer Flasche
                 Assert.Equal(new object[] { 7000d }, Zeile(db, "SELECT CAST(arlabestinkle AS DOUBLE) FROM kaarlasql WHERE arlanr = 1 AND arlalagernr = 0"));
                 Assert.Equal(new object[] { 500d }, Zeile(db, "SELECT CAST(arlabestinkle AS DOUBLE) FROM kaarlasql WHERE arlanr = 2 AND arlalagernr = 0"));
+                // je Position eine Zugangsbuchung (Art 1) mit altem und neuem Bestand, am Buchungstag
+                Assert.Equal(new object[] { 260105, 1, 1000d, 7000d, 12d, 54d, 0 }, Zeile(db, "SELECT CAST(lkdatum1 AS INT), CAST(lksort1 AS INT), CAST(lkbestandaltinkle AS DOUBLE), CAST(lkbestandneuinkle AS DOUBLE), CAST(lkbestveraendinant AS DOUBLE), CAST(lkekbetragnetto AS DOUBLE), CAST(lkdatensatznichtverw AS INT) FROM kalksql WHERE lkart1 = 1 AND lkekarnr1 = 1 AND lklagernrnum2 = 0"));
+                Assert.Equal(new object[] { 0d, 500d }, Zeile(db, "SELECT CAST(lkbestandaltinkle AS DOUBLE), CAST(lkbestandneuinkle AS DOUBLE) FROM kalksql WHERE lkart1 = 1 AND lkekarnr1 = 2"));
+                Assert.Equal(new object[] { 2 }, Zeile(db, "SELECT COUNT(*) FROM kalksql"));
             }
         }
 
