@@ -47,7 +47,9 @@ namespace Stimulsoft.Report
                     Multiline = true,
                     ReadOnly = true,
                     ScrollBars = ScrollBars.Both,
-                    WordWrap = false,
+                    // mit Umbruch: ohne ihn misst Monos TextBox eine Zeile Zeichen für Zeichen je ab ihrem Anfang,
+                    // bei Tausenden Zeichen (Bedienerliste) viele Sekunden lang, bevor das Fenster erscheint
+                    WordWrap = true,
                     Dock = DockStyle.Fill,
                     Font = new Font(FontFamily.GenericMonospace, 9F),
                     Text = text

@@ -141,21 +141,36 @@ namespace BackEnd.Tests.Stammdaten
             using (Maskenbedienung bedienung = new Maskenbedienung())
             {
                 Bediener(db, 12, "Anna", "4711");
+                Bediener(db, 13, "Bert", "4712");
                 string ordner = Path.Combine(db.Ordner, "Ausgabe");
+                DateTime geklickt = DateTime.MaxValue;
+                TimeSpan bisVorschau = TimeSpan.MaxValue;
+                string vorschau = null;
+                bool frei = false;
                 Environment.SetEnvironmentVariable("STIMULSOFT_AUSGABE", ordner);
                 try
                 {
+                    // erst auf den Drucker, dann auf den Bildschirm: die Vorschau ist ein modaler Dialog über der Maske.
+                    // Ihr Schritt läuft erst, wenn das Fenster gezeigt (gemappt) und der UI-Thread wieder frei ist.
                     bedienung.Bei<formKABDSQL>(f => { Feld<RadioButton>(f, "rbAusgabeDrucker").Checked = true; Klick(f, "uBtnAusgabe"); })
-                        .Oben<formKABDSQL>(f => f.Close());
+                        .Oben<formKABDSQL>(f => { Feld<RadioButton>(f, "rbAusgabeBildschirm").Checked = true; geklickt = DateTime.Now; Klick(f, "uBtnAusgabe"); })
+                        .Bei(f => f.Text.StartsWith("Vorschau - DBO_Bediener_"), f => { bisVorschau = DateTime.Now - geklickt; vorschau = string.Join("\n", Texte(f)); f.Close(); })
+                        .Oben<formKABDSQL>(f => { frei = f.Enabled; f.Close(); });
                     db.SqlHandler.ShowBediener(false, "");
                 }
                 finally { Environment.SetEnvironmentVariable("STIMULSOFT_AUSGABE", null); }
 
                 Assert.False(bedienung.Notbremse);
                 // ohne A4-Ausgabe am Arbeitsplatz die Vorlage DBO_Bediener.mrt
-                string text = File.ReadAllText(Assert.Single(Directory.GetFiles(ordner, "DBO_Bediener_*")));
+                string text = File.ReadAllText(Assert.Single(Directory.GetFiles(ordner, "DBO_Bediener_*_Druck.txt")));
                 Assert.Contains("[kabdsql]", text);
                 Assert.Contains("Anna", text);
+                // die Vorschau zeigt beide Bediener bald nach dem Klick (die Zeilen der Liste sind Tausende Zeichen lang)
+                Assert.True(bisVorschau < TimeSpan.FromSeconds(5), "Vorschau erst nach " + bisVorschau);
+                Assert.Contains("Anna", vorschau);
+                Assert.Contains("Bert", vorschau);
+                // nach dem Schließen der Vorschau ist die Maske wieder bedienbar
+                Assert.True(frei);
             }
         }
 
