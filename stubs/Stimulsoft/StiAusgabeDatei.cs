@@ -42,18 +42,16 @@ namespace Stimulsoft.Report
         {
             using (Form fenster = new Form())
             {
-                TextBox anzeige = new TextBox
+                // eine Liste mit einer Zeile je Eintrag: Monos TextBox misst eine lange Zeile ohne Umbruch Zeichen für
+                // Zeichen je ab ihrem Anfang, bei Tausenden Zeichen (Bedienerliste) viele Sekunden, bevor das Fenster erscheint
+                ListBox anzeige = new ListBox
                 {
-                    Multiline = true,
-                    ReadOnly = true,
-                    ScrollBars = ScrollBars.Both,
-                    // mit Umbruch: ohne ihn misst Monos TextBox eine Zeile Zeichen für Zeichen je ab ihrem Anfang,
-                    // bei Tausenden Zeichen (Bedienerliste) viele Sekunden lang, bevor das Fenster erscheint
-                    WordWrap = true,
+                    HorizontalScrollbar = true,
+                    IntegralHeight = false,
                     Dock = DockStyle.Fill,
-                    Font = new Font(FontFamily.GenericMonospace, 9F),
-                    Text = text
+                    Font = new Font(FontFamily.GenericMonospace, 9F)
                 };
+                anzeige.Items.AddRange(text.Replace("\r", string.Empty).Split('\n'));
                 fenster.Text = "Vorschau - " + titel;
                 fenster.Size = new Size(900, 700);
                 fenster.StartPosition = FormStartPosition.CenterScreen;

@@ -1,5 +1,6 @@
 using System;
 using System.IO;
+using System.Linq;
 using System.Windows.Forms;
 using BackEnd.Tests.DorraVo;
 using Infragistics.Win.UltraWinGrid;
@@ -154,7 +155,7 @@ namespace BackEnd.Tests.Stammdaten
                     // Ihr Schritt läuft erst, wenn das Fenster gezeigt (gemappt) und der UI-Thread wieder frei ist.
                     bedienung.Bei<formKABDSQL>(f => { Feld<RadioButton>(f, "rbAusgabeDrucker").Checked = true; Klick(f, "uBtnAusgabe"); })
                         .Oben<formKABDSQL>(f => { Feld<RadioButton>(f, "rbAusgabeBildschirm").Checked = true; geklickt = DateTime.Now; Klick(f, "uBtnAusgabe"); })
-                        .Bei(f => f.Text.StartsWith("Vorschau - DBO_Bediener_"), f => { bisVorschau = DateTime.Now - geklickt; vorschau = string.Join("\n", Texte(f)); f.Close(); })
+                        .Bei(f => f.Text.StartsWith("Vorschau - DBO_Bediener_"), f => { bisVorschau = DateTime.Now - geklickt; vorschau = string.Join("\n", f.Controls.OfType<ListBox>().Single().Items.Cast<string>()); f.Close(); })
                         .Oben<formKABDSQL>(f => { frei = f.Enabled; f.Close(); });
                     db.SqlHandler.ShowBediener(false, "");
                 }
