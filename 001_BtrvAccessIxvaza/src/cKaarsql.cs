@@ -168,9 +168,9 @@ namespace BtrvAccessIxvaza
                 }
                 else
                 {
-                    // The first handler is wrapped in a new delegate, so removing it later must
-                    // match that wrapper.
-                    this.OnBtrvResult = new BtrvEventResultHandlerDelegate(value.Invoke);
+                    // The first handler is stored as given, so removing it later matches it
+                    // directly.
+                    this.OnBtrvResult = value;
                 }
             }
             remove
