@@ -82,7 +82,7 @@ namespace IPelrivexEcomaticDispenser.Classes
         
 
         /// <summary>
-        /// Same offsets as clsDPN, but Volume is 3 characters, so data must be at least 25
+        /// Same offsets as clsDPN, but Volume is 3 characters, so data must be at least 27
         /// characters long or Substring throws; nothing is caught here.
         /// </summary>
         public clsPVR(string data)
@@ -91,11 +91,10 @@ namespace IPelrivexEcomaticDispenser.Classes
             this._timestamp = data.Substring(3,14);
             this._auditnumber = data.Substring(17, 2);
             this._pvrversion = data.Substring(19, 3);
-            // Index 20 overlaps the version read from 19..21, so Tab and Button come from the
-            // version's second and third characters, and Volume starts at 22.
-            this._tab = data.Substring(20, 1);
-            this._button = data.Substring(21, 1);
-            this._volume = data.Substring(22, 3);
+            // Tab and Button follow the version read from 19..21, and Volume starts at 24.
+            this._tab = data.Substring(22, 1);
+            this._button = data.Substring(23, 1);
+            this._volume = data.Substring(24, 3);
         }
     }
 }
