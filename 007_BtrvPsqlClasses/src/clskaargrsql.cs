@@ -117,9 +117,10 @@ namespace BtrvPsqlClasses
             _rec[GetEnName(kaargrKeys.argrbez)] = _argrbez;
             _rec[GetEnName(kaargrKeys.argrnrvon)] = int.Parse(_argrnrvon);
             _rec[GetEnName(kaargrKeys.argrnrbis)] = int.Parse(_argrnrbis);
-            // This int.Parse throws if _argrvk holds "True" or "False" text that came from the
-            // database rather than from the setter.
-            _rec[GetEnName(kaargrKeys.argrvk)] = int.Parse(_argrvk);
+            // _argrvk may hold "True" or "False" text that came from the database rather than from
+            // the setter; such text is read through the getter and written as 1 or 0.
+            int vk;
+            _rec[GetEnName(kaargrKeys.argrvk)] = int.TryParse(_argrvk, out vk) ? vk : (argrvk ? 1 : 0);
             return _rec;
         }
 
