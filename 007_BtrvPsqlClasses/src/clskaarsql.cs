@@ -1239,9 +1239,8 @@ namespace BtrvPsqlClasses
 
         public clskaarsql(Record rec)
         {
-            // SetRecordValues catches its own exceptions, so this catch only matters if something
-            // fails outside that inner try. Either way the object is always constructed, possibly
-            // with null fields.
+            // SetRecordValues records and rethrows its own exceptions, and this catch drops them,
+            // so the object is always constructed, possibly with null fields.
             try
             {
                 SetRecordValues(rec);
@@ -1260,9 +1259,9 @@ namespace BtrvPsqlClasses
         {
             _rec = rec;
 
-            // If a column lookup or ToString throws, the catch below swallows it. The fields not
-            // yet reached keep their previous values, or stay null on first use, and nothing is
-            // reported to the caller.
+            // If a column lookup or ToString throws, the catch below records it and rethrows it to
+            // the caller. The fields not yet reached keep their previous values, or stay null on
+            // first use.
             try
             {
                 this._arnr = rec["arnr"].ToString();
@@ -1347,6 +1346,9 @@ namespace BtrvPsqlClasses
             }
             catch (Exception ex)
             {
+                this._error = true;
+                this._errortext = ex.Message;
+                throw;
             }
         }
 
