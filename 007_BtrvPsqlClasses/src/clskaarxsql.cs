@@ -463,6 +463,7 @@ namespace BtrvPsqlClasses
             }
             catch (Exception)
             {
+                throw;
                 
             }
         }
