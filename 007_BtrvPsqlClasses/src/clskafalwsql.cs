@@ -38,8 +38,7 @@ namespace BtrvPsqlClasses
 
         public string falwkey
         {
-            // Throws NullReferenceException if this field was never loaded, for example because
-            // loading stopped at an earlier missing key.
+            // Throws NullReferenceException if this field was never loaded.
             get { return _falwkey.Trim(); }
             set { _falwkey = value; }
         }
@@ -81,8 +80,7 @@ namespace BtrvPsqlClasses
         }
 
         /// <summary>
-        /// Failures while loading are silently ignored. Callers cannot tell a fully loaded object
-        /// from a partial one.
+        /// Failures while loading are silently ignored.
         /// </summary>
         public clskafalwsql(BtLib.Record rec)
         {
@@ -100,14 +98,14 @@ namespace BtrvPsqlClasses
             _rec = rec;
             try
             {
-                // A missing key stops loading at that point. Every later field stays null.
-                _falwkey = ((Hashtable)rec)[GetEnName(BtrvPsqlClasses.clskafalwsql.kafalwKeys.falwkey)].ToString();
-                _falwho = ((Hashtable)rec)[GetEnName(BtrvPsqlClasses.clskafalwsql.kafalwKeys.falwho)].ToString();
-                _falwchip = ((Hashtable)rec)[GetEnName(BtrvPsqlClasses.clskafalwsql.kafalwKeys.falwchip)].ToString();
-                _falwfibu = ((Hashtable)rec)[GetEnName(BtrvPsqlClasses.clskafalwsql.kafalwKeys.falwfibu)].ToString();
-                _falwfilebdabr = ((Hashtable)rec)[GetEnName(BtrvPsqlClasses.clskafalwsql.kafalwKeys.falwfilebdabr)].ToString();
-                _falwekarte = ((Hashtable)rec)[GetEnName(BtrvPsqlClasses.clskafalwsql.kafalwKeys.falwekarte)].ToString();
-                _falwmarketing = ((Hashtable)rec)[GetEnName(BtrvPsqlClasses.clskafalwsql.kafalwKeys.falwmarketing)].ToString();
+                // A missing key or null value loads as an empty string.
+                _falwkey = Convert.ToString(((Hashtable)rec)[GetEnName(BtrvPsqlClasses.clskafalwsql.kafalwKeys.falwkey)]);
+                _falwho = Convert.ToString(((Hashtable)rec)[GetEnName(BtrvPsqlClasses.clskafalwsql.kafalwKeys.falwho)]);
+                _falwchip = Convert.ToString(((Hashtable)rec)[GetEnName(BtrvPsqlClasses.clskafalwsql.kafalwKeys.falwchip)]);
+                _falwfibu = Convert.ToString(((Hashtable)rec)[GetEnName(BtrvPsqlClasses.clskafalwsql.kafalwKeys.falwfibu)]);
+                _falwfilebdabr = Convert.ToString(((Hashtable)rec)[GetEnName(BtrvPsqlClasses.clskafalwsql.kafalwKeys.falwfilebdabr)]);
+                _falwekarte = Convert.ToString(((Hashtable)rec)[GetEnName(BtrvPsqlClasses.clskafalwsql.kafalwKeys.falwekarte)]);
+                _falwmarketing = Convert.ToString(((Hashtable)rec)[GetEnName(BtrvPsqlClasses.clskafalwsql.kafalwKeys.falwmarketing)]);
             }
             catch (Exception ex)
             {
@@ -115,8 +113,7 @@ namespace BtrvPsqlClasses
         }
 
         /// <summary>
-        /// Writes the untrimmed stored strings back. A field that never loaded writes null into the
-        /// record instead of throwing.
+        /// Writes the untrimmed stored strings back.
         /// </summary>
         public BtLib.Record Save()
         {
