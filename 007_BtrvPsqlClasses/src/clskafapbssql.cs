@@ -219,10 +219,9 @@ namespace BtrvPsqlClasses
         /// </summary>
         public Record Save()
         {
-            // Number and flag columns are parsed back to int with int.Parse. A flag that was read
-            // as "true" and never set through its property is still that text, so this parse
-            // throws a FormatException. After a setter runs, the field always holds "1" or "0",
-            // and the parse succeeds.
+            // Number columns are parsed back to int with int.Parse. A flag that was read as "true"
+            // and never set through its property is still that text, so FlagToInt writes it as 1
+            // or 0; after a setter runs, the field always holds "1" or "0".
             _rec[GetEnName(kafapbsKeys.fapbswsnr)] = int.Parse(_fapbswsnr);
             _rec[GetEnName(kafapbsKeys.fapbsnr)] = int.Parse(_fapbsnr);
             _rec[GetEnName(kafapbsKeys.fapbszeilennr)] = int.Parse(_fapbszeilennr);
@@ -246,18 +245,18 @@ namespace BtrvPsqlClasses
             _rec[GetEnName(kafapbsKeys.fapbslsdrucker)] = _fapbslsdrucker;
             _rec[GetEnName(kafapbsKeys.fapbsfa)] = _fapbsfa;
             _rec[GetEnName(kafapbsKeys.fapbsfadrucker)] = _fapbsfadrucker;
-            _rec[GetEnName(kafapbsKeys.fapbsbocopies)] = int.Parse(_fapbsbocopies);
+            _rec[GetEnName(kafapbsKeys.fapbsbocopies)] = FlagToInt(_fapbsbocopies);
             _rec[GetEnName(kafapbsKeys.fapbsbo)] = _fapbsbo;
             _rec[GetEnName(kafapbsKeys.fapbsbodrucker)] = _fapbsbodrucker;
             _rec[GetEnName(kafapbsKeys.fapbskadisp)] = int.Parse(_fapbskadisp);
             _rec[GetEnName(kafapbsKeys.fapbsbokomm)] = _fapbsbokomm;
             _rec[GetEnName(kafapbsKeys.fapbsboart)] = _fapbsboart;
-            _rec[GetEnName(kafapbsKeys.fapbsboeinzelmenge)] = int.Parse(_fapbsboeinzelmenge);
-            _rec[GetEnName(kafapbsKeys.fapbsbomgsamml)] = int.Parse(_fapbsbomgsamml);
-            _rec[GetEnName(kafapbsKeys.fapbsbomgsammlall)] = int.Parse(_fapbsbomgsammlall);
+            _rec[GetEnName(kafapbsKeys.fapbsboeinzelmenge)] = FlagToInt(_fapbsboeinzelmenge);
+            _rec[GetEnName(kafapbsKeys.fapbsbomgsamml)] = FlagToInt(_fapbsbomgsamml);
+            _rec[GetEnName(kafapbsKeys.fapbsbomgsammlall)] = FlagToInt(_fapbsbomgsammlall);
             _rec[GetEnName(kafapbsKeys.fapbsboprogangarnr)] = _fapbsboprogangarnr;
-            _rec[GetEnName(kafapbsKeys.fapbsbonumschalten)] = int.Parse(_fapbsbonumschalten);
-            _rec[GetEnName(kafapbsKeys.fapbsab1000normal)] = int.Parse(_fapbsab1000normal);
+            _rec[GetEnName(kafapbsKeys.fapbsbonumschalten)] = FlagToInt(_fapbsbonumschalten);
+            _rec[GetEnName(kafapbsKeys.fapbsab1000normal)] = FlagToInt(_fapbsab1000normal);
             _rec[GetEnName(kafapbsKeys.fapbsbe)] = _fapbsbe;
             _rec[GetEnName(kafapbsKeys.fapbsbedrucker)] = _fapbsbedrucker;
             _rec[GetEnName(kafapbsKeys.fapbswe)] = _fapbswe;
@@ -271,7 +270,7 @@ namespace BtrvPsqlClasses
             _rec[GetEnName(kafapbsKeys.fapbsdruckkzbusbonmb)] = _fapbsdruckkzbusbonmb;
             _rec[GetEnName(kafapbsKeys.fapbsdruckkzletztbon)] = _fapbsdruckkzletztbon;
             _rec[GetEnName(kafapbsKeys.fapbscc)] = _fapbscc;
-            _rec[GetEnName(kafapbsKeys.fapbsterminaljournal)] = int.Parse(_fapbsterminaljournal);
+            _rec[GetEnName(kafapbsKeys.fapbsterminaljournal)] = FlagToInt(_fapbsterminaljournal);
             _rec[GetEnName(kafapbsKeys.fapbsccdruckbreite)] = int.Parse(_fapbsccdruckbreite);
             return _rec;
         }
@@ -290,6 +289,13 @@ namespace BtrvPsqlClasses
         {
             string v = (value ?? string.Empty).Trim();
             return v == "1" || string.Equals(v, "true", StringComparison.OrdinalIgnoreCase);
+        }
+
+        private int FlagToInt(string value)
+        {
+            bool b;
+            if (bool.TryParse(value, out b)) return b ? 1 : 0;
+            return int.Parse(value);
         }
 
         /// <summary>
