@@ -142,6 +142,9 @@ namespace BtrvPsqlClasses
             }
             catch (Exception ex)
             {
+                _error = true;
+                _errortext = ex.Message;
+                throw;
             }
         }
 
