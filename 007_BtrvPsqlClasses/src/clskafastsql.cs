@@ -182,18 +182,17 @@ namespace BtrvPsqlClasses
       _rec[GetEnName(kafastKeys.fastmwpr2)] = clsHelp.GetDoubleString(clsHelp.GetDouble(_fastmwpr2, 0));
       _rec[GetEnName(kafastKeys.fastmwpr3)] = clsHelp.GetDoubleString(clsHelp.GetDouble(_fastmwpr3, 0));
       _rec[GetEnName(kafastKeys.fastmwpr4)] = clsHelp.GetDoubleString(clsHelp.GetDouble(_fastmwpr4, 0));
-      // Int32.Parse throws on null or on a flag loaded as "True"/"False" that was never
-      // reassigned, leaving the record partly updated.
-      _rec[GetEnName(kafastKeys.fastbsmw)] = Int32.Parse(_fastbsmw);
-      _rec[GetEnName(kafastKeys.fastbsbd)] = Int32.Parse(_fastbsbd);
-      _rec[GetEnName(kafastKeys.fastpemw)] = Int32.Parse(_fastpemw);
-      _rec[GetEnName(kafastKeys.fastpebd)] = Int32.Parse(_fastpebd);
-      _rec[GetEnName(kafastKeys.fastevmw)] = Int32.Parse(_fastevmw);
-      _rec[GetEnName(kafastKeys.fastevbd)] = Int32.Parse(_fastevbd);
-      _rec[GetEnName(kafastKeys.fastkumw)] = Int32.Parse(_fastkumw);
-      _rec[GetEnName(kafastKeys.fastkubd)] = Int32.Parse(_fastkubd);
-      _rec[GetEnName(kafastKeys.fastaimw)] = Int32.Parse(_fastaimw);
-      _rec[GetEnName(kafastKeys.fastaibd)] = Int32.Parse(_fastaibd);
+      // Numeric flag text keeps its value; a flag loaded as "True"/"False" is saved as 1 or 0.
+      _rec[GetEnName(kafastKeys.fastbsmw)] = FlagValue(_fastbsmw);
+      _rec[GetEnName(kafastKeys.fastbsbd)] = FlagValue(_fastbsbd);
+      _rec[GetEnName(kafastKeys.fastpemw)] = FlagValue(_fastpemw);
+      _rec[GetEnName(kafastKeys.fastpebd)] = FlagValue(_fastpebd);
+      _rec[GetEnName(kafastKeys.fastevmw)] = FlagValue(_fastevmw);
+      _rec[GetEnName(kafastKeys.fastevbd)] = FlagValue(_fastevbd);
+      _rec[GetEnName(kafastKeys.fastkumw)] = FlagValue(_fastkumw);
+      _rec[GetEnName(kafastKeys.fastkubd)] = FlagValue(_fastkubd);
+      _rec[GetEnName(kafastKeys.fastaimw)] = FlagValue(_fastaimw);
+      _rec[GetEnName(kafastKeys.fastaibd)] = FlagValue(_fastaibd);
       return _rec;
     }
 
@@ -239,6 +238,12 @@ namespace BtrvPsqlClasses
       if (Boolean.TryParse(value, out result)) { return result; }
       int number;
       return Int32.TryParse(value, out number) && number != 0;
+    }
+    private static int FlagValue(string value)
+    {
+      bool flag;
+      if (Boolean.TryParse(value, out flag)) { return flag ? 1 : 0; }
+      return Int32.Parse(value);
     }
     #endregion
 
