@@ -152,17 +152,16 @@ namespace BtrvPsqlClasses
       _rec[GetEnName(kafaupKeys.faupsortnr)] = Int32.Parse(_faupsortnr);
       _rec[GetEnName(kafaupKeys.faupcodecobol)] = _faupcodecobol;
       _rec[GetEnName(kafaupKeys.faupbez)] = _faupbez;
-      // Fails for flags loaded as "True"/"False" and not reassigned, since Int32.Parse accepts
-      // digits only.
-      _rec[GetEnName(kafaupKeys.faupberechtigung1)] = Int32.Parse(_faupberechtigung1);
-      _rec[GetEnName(kafaupKeys.faupberechtigung2)] = Int32.Parse(_faupberechtigung2);
-      _rec[GetEnName(kafaupKeys.faupberechtigung3)] = Int32.Parse(_faupberechtigung3);
-      _rec[GetEnName(kafaupKeys.faupberechtigung4)] = Int32.Parse(_faupberechtigung4);
-      _rec[GetEnName(kafaupKeys.faupberechtigung5)] = Int32.Parse(_faupberechtigung5);
-      _rec[GetEnName(kafaupKeys.faupberechtigung6)] = Int32.Parse(_faupberechtigung6);
-      _rec[GetEnName(kafaupKeys.faupberechtigung7)] = Int32.Parse(_faupberechtigung7);
-      _rec[GetEnName(kafaupKeys.faupberechtigung8)] = Int32.Parse(_faupberechtigung8);
-      _rec[GetEnName(kafaupKeys.faupberechtigung9)] = Int32.Parse(_faupberechtigung9);
+      // Flags loaded as "True"/"False" are written as 1 or 0; other values are parsed as integers.
+      _rec[GetEnName(kafaupKeys.faupberechtigung1)] = FlagToInt(_faupberechtigung1);
+      _rec[GetEnName(kafaupKeys.faupberechtigung2)] = FlagToInt(_faupberechtigung2);
+      _rec[GetEnName(kafaupKeys.faupberechtigung3)] = FlagToInt(_faupberechtigung3);
+      _rec[GetEnName(kafaupKeys.faupberechtigung4)] = FlagToInt(_faupberechtigung4);
+      _rec[GetEnName(kafaupKeys.faupberechtigung5)] = FlagToInt(_faupberechtigung5);
+      _rec[GetEnName(kafaupKeys.faupberechtigung6)] = FlagToInt(_faupberechtigung6);
+      _rec[GetEnName(kafaupKeys.faupberechtigung7)] = FlagToInt(_faupberechtigung7);
+      _rec[GetEnName(kafaupKeys.faupberechtigung8)] = FlagToInt(_faupberechtigung8);
+      _rec[GetEnName(kafaupKeys.faupberechtigung9)] = FlagToInt(_faupberechtigung9);
       return _rec;
     }
 
@@ -203,6 +202,12 @@ namespace BtrvPsqlClasses
       if (Boolean.TryParse(value, out result)) { return result; }
       int number;
       return Int32.TryParse(value, out number) && number != 0;
+    }
+    private static int FlagToInt(string value)
+    {
+      bool flag;
+      if (Boolean.TryParse(value, out flag)) { return flag ? 1 : 0; }
+      return Int32.Parse(value);
     }
     #endregion
 
