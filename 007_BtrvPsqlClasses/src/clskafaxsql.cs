@@ -117,7 +117,7 @@ namespace BtrvPsqlClasses
             get { return ParseFlag(_faxzeitprebene1); }
             set 
             { 
-                // Stored as "1"/"0" rather than bool text so that int.Parse in Save succeeds.
+                // Stored as "1"/"0" rather than bool text, matching the value written by Save.
                 if (value)
                     _faxzeitprebene1 = "1";
                 else
@@ -231,11 +231,11 @@ namespace BtrvPsqlClasses
             _rec[GetEnName(kafaxKeys.faxzeittinrb)] = Int64.Parse(_faxzeittinrb);
             _rec[GetEnName(kafaxKeys.faxminutenproeinheit)] = int.Parse(_faxminutenproeinheit);
             _rec[GetEnName(kafaxKeys.faxtoleranz)] = int.Parse(_faxtoleranz);
-            // A flag loaded as "True" or "False" text and never set through its property makes
-            // int.Parse throw here.
-            _rec[GetEnName(kafaxKeys.faxzeitprebene1)] = int.Parse(_faxzeitprebene1);
-            _rec[GetEnName(kafaxKeys.faxzeitprebene2)] = int.Parse(_faxzeitprebene2);
-            _rec[GetEnName(kafaxKeys.faxzeitprebene3)] = int.Parse(_faxzeitprebene3);
+            // A flag loaded as "True" or "False" text and never set through its property is
+            // written as 1 or 0; other text is parsed as a number.
+            _rec[GetEnName(kafaxKeys.faxzeitprebene1)] = FlagToInt(_faxzeitprebene1);
+            _rec[GetEnName(kafaxKeys.faxzeitprebene2)] = FlagToInt(_faxzeitprebene2);
+            _rec[GetEnName(kafaxKeys.faxzeitprebene3)] = FlagToInt(_faxzeitprebene3);
             _rec[GetEnName(kafaxKeys.faxdrtext)] = _faxdrtext;
             _rec[GetEnName(kafaxKeys.faxzimmerkontov)] = int.Parse(_faxzimmerkontov);
             _rec[GetEnName(kafaxKeys.faxzimmerkontob)] = int.Parse(_faxzimmerkontob);
@@ -248,6 +248,13 @@ namespace BtrvPsqlClasses
                 return result;
             // Trim lets a padded " 1" count as true.
             return value != null && value.Trim() == "1";
+        }
+        private static int FlagToInt(string value)
+        {
+            bool result;
+            if (bool.TryParse(value, out result))
+                return result ? 1 : 0;
+            return int.Parse(value);
         }
         private string GetEnName(kafaxKeys e)
         {
