@@ -414,7 +414,7 @@ namespace XTextBox
                             {
                                 // Überschreiben der aktuellen Cursorposition
                                 iSelStart = this.SelectionStart;
-                                this.Text = this.Text.Replace(this.Text.Substring(this.SelectionStart, this.SelectionLength), e.KeyChar.ToString());
+                                this.Text = this.Text.Remove(iSelStart, this.SelectionLength).Insert(iSelStart, e.KeyChar.ToString());
                                 this.SelectionStart = iSelStart + 1;
                             }
 
@@ -444,10 +444,9 @@ namespace XTextBox
                             {
                                 // Überschreiben der aktuellen Cursorposition
                                 iSelStart = this.SelectionStart;
-                                // Replace swaps every occurrence of the selected substring, not
-                                // just the selection. The cursor is then placed one character past
-                                // the old selection start.
-                                this.Text = this.Text.Replace(this.Text.Substring(this.SelectionStart, this.SelectionLength), e.KeyChar.ToString());
+                                // Only the selected range is replaced by the typed character. The
+                                // cursor is then placed one character past the old selection start.
+                                this.Text = this.Text.Remove(iSelStart, this.SelectionLength).Insert(iSelStart, e.KeyChar.ToString());
                                 this.SelectionStart = iSelStart + 1;
                                 e.Handled = true;
                             }
@@ -489,7 +488,7 @@ namespace XTextBox
                             {
                                 // Überschreiben der aktuellen Cursorposition
                                 iSelStart = this.SelectionStart;
-                                this.Text = this.Text.Replace(this.Text.Substring(this.SelectionStart, this.SelectionLength), e.KeyChar.ToString());
+                                this.Text = this.Text.Remove(iSelStart, this.SelectionLength).Insert(iSelStart, e.KeyChar.ToString());
                                 this.SelectionStart = iSelStart + 1;
                                 e.Handled = true;
                             }
