@@ -17,8 +17,8 @@ namespace DorraVo
 		private bool CreateTableKatgsql(int Status, bool Online)
 		{
 			// _conExec is a field and keeps this connection after the method returns.
-			// CreateTableKazisql and CreateTableKazi2sql rely on that value when bDB_extern_ZI is
-			// not set.
+			// CreateTableKazisql and CreateTableKazi2sql choose _con themselves when bDB_extern_ZI
+			// is not set.
 			_conExec = Online ? _con : _conOFF;
 			// cmd is shared by every create method, so it is pointed at the chosen connection
 			// before any statement runs. Its parameters are cleared so none left over from earlier
@@ -877,15 +877,14 @@ namespace DorraVo
 
         #region CreateTableKazisql
         /// <summary>
-        /// Creates kazisql on _conEX, the previously used _conExec, or _conOFF. It gets a
+        /// Creates kazisql on _conEX, _con, or _conOFF. It gets a
         /// non-unique, unchangeable key0 on zizinr and a plain key1 on zitinr.
         /// </summary>
         private bool CreateTableKazisql(int Status, bool Online)
         {
             // When Online is true this uses _conEX only if bDB_extern_ZI is set. Otherwise
-            // _conExec keeps whatever connection the previous create method stored in it, so the
-            // target database depends on which method ran before.
-            _conExec = Online ? bDB_extern_ZI == true ? _conEX : _conExec : _conOFF;
+            // it uses _con, the online database.
+            _conExec = Online ? bDB_extern_ZI == true ? _conEX : _con : _conOFF;
             cmd.Connection = _conExec;
             // Cleaning
             cmd.Parameters.Clear();
@@ -955,9 +954,9 @@ namespace DorraVo
         /// </summary>
         private bool CreateTableKazi2sql(int Status, bool Online)
         {
-            // Same selection as in CreateTableKazisql: online without bDB_extern_ZI reuses the
-            // connection _conExec already holds.
-            _conExec = Online ? bDB_extern_ZI == true ? _conEX : _conExec : _conOFF;
+            // Same selection as in CreateTableKazisql: online without bDB_extern_ZI uses
+            // _con.
+            _conExec = Online ? bDB_extern_ZI == true ? _conEX : _con : _conOFF;
             cmd.Connection = _conExec;
             // Cleaning
             cmd.Parameters.Clear();
