@@ -24,6 +24,8 @@ namespace DorraVo
             {
                 if (bDB_extern_ZI)
                     _conExec = _conEX;
+                else
+                    _conExec = _con;
             }
             else
                 _conExec = _conOFF;
@@ -840,7 +842,7 @@ namespace DorraVo
                 cmd.CommandText = sSQL;
                 cmd.ExecuteNonQuery();
 
-                CreateIndexesKarp(_conExec, "");
+                CreateIndexesKarp(_conExec, sDictionaryIndex);
             }
             catch (PsqlException ex)
             {
