@@ -347,11 +347,9 @@ namespace DorraVo
         /// </summary>
         private bool CreateTableKagssql(int Status, bool Online)
         {
-            // When online and bDB_extern_GS is false, _conExec is not reassigned. It keeps
-            // whatever connection the previous call on this handler left in it, so that can be the
-            // offline or the external one.
+            // When online and bDB_extern_GS is false, the table goes to the online connection.
             if (Online)
-                _conExec = (bDB_extern_GS) ? _conEX : _conExec;
+                _conExec = (bDB_extern_GS) ? _conEX : _con;
             else
                 _conExec = _conOFF;
 
@@ -410,9 +408,9 @@ namespace DorraVo
         private bool CreateTableKakbsql(int Status, bool Online)
         {
             // Same rule as for kagssql, keyed on bDB_extern_KB. Without the flag, the table goes
-            // to whichever connection _conExec last held.
+            // to the online connection.
             if (Online)
-                _conExec = (bDB_extern_KB) ? _conEX : _conExec;
+                _conExec = (bDB_extern_KB) ? _conEX : _con;
             else
                 _conExec = _conOFF;
 
@@ -464,7 +462,7 @@ namespace DorraVo
         private bool CreateTableKakbXsql(int Status, bool Online)
         {
             if (Online)
-                _conExec = (bDB_extern_KB) ? _conEX : _conExec;
+                _conExec = (bDB_extern_KB) ? _conEX : _con;
             else
                 _conExec = _conOFF;
 
@@ -517,7 +515,7 @@ namespace DorraVo
         private bool CreateTableKakbKosql(int Status, bool Online)
         {
             if (Online)
-                _conExec = (bDB_extern_KB) ? _conEX : _conExec;
+                _conExec = (bDB_extern_KB) ? _conEX : _con;
             else
                 _conExec = _conOFF;
 
@@ -569,7 +567,7 @@ namespace DorraVo
         private bool CreateTableKakbBusql(int Status, bool Online)
         {
             if (Online)
-                _conExec = (bDB_extern_KB) ? _conEX : _conExec;
+                _conExec = (bDB_extern_KB) ? _conEX : _con;
             else
                 _conExec = _conOFF;
 
