@@ -239,8 +239,8 @@ namespace DorraVo
                 cmd.ExecuteNonQuery();
                 log.Logfiles_write(clsKalog.enumTabellen.PSQLStrukturanpassung, "Tabellenfeld angepasst: Tabelle kabdtisql, Feld bdtisqlkurz CHAR (4)", clsKalog.enumLogModus.Protokoll);
 
-                // fapsckreditbedkurz is widened too, but it is not mapped through the code table
-                // below. Only a blank value is set to 0.
+                // fapsckreditbedkurz is widened too and mapped through the code table below.
+                // A blank value is set to 0.
                 sSQL = "ALTER TABLE kafapsql" +
                   " (MODIFY fapautobd CHAR (4) DEFAULT ''," +
                   " MODIFY fapsckreditbedkurz CHAR (4) DEFAULT '')";
@@ -379,11 +379,11 @@ namespace DorraVo
 
                 // Aktualisierung Kartei Auto-Belegung // 14.0
                 splash.UdpateStatusText("Update kafapsql (Bediener numerisch 4-stellig)");
-                // fapsckreditbedkurz is not looked up in the mapping. Only a blank value is set to
-                // 0, so the DECIMAL conversion below gets a numeric value. Any other content is
-                // left as it is.
+                // fapsckreditbedkurz is looked up in the mapping. A blank value is set to
+                // 0, so the DECIMAL conversion below gets a numeric value. Any other unmapped
+                // content is left as it is.
                 sSQL = "UPDATE kafapsql SET fapautobd = CASE fapautobd " + whenlist + "ELSE fapautobd END," +
-                  " fapsckreditbedkurz = CASE WHEN fapsckreditbedkurz = '' THEN 0 ELSE fapsckreditbedkurz END";
+                  " fapsckreditbedkurz = CASE fapsckreditbedkurz " + whenlist + "WHEN '' THEN '0' ELSE fapsckreditbedkurz END";
                 cmd.CommandText = sSQL;
                 cmd.ExecuteNonQuery();
                 log.Logfiles_write(clsKalog.enumTabellen.PSQLStrukturanpassung, "Tabellenfeld upgedatet: Tabelle kafapsql, Feld fapautobd", clsKalog.enumLogModus.Protokoll);
