@@ -87,7 +87,7 @@ namespace DorraVo
 			}
 			if(frmMonatsAuswertungen.ProtokollKetten.Count != 0)
 			{
-                ShowAuswProtokoll(bWSistKassenplatz, true, iPasswortEbeneAktiv);
+                ShowAuswProtokoll(WSistKassenplatz, true, PasswortEbene);
 			}
 
 			// Email versenden
