@@ -150,6 +150,18 @@ namespace DorraVo
                     { //SQL_SPECIFIED_DATABASE_NOT_FOUND -> CreateDatabase
                         if (!CreateDatabase())
                             _errorNumber = -1;
+                        else
+                        {
+                            try
+                            {
+                                _con.Open();
+                            }
+                            catch (Exception ex2)
+                            {
+                                log.Logfiles_write(clsKalog.enumTabellen.Keiner, "DB-Online: " + ex2.Message);
+                                _errorNumber = -1;
+                            }
+                        }
                     }
                     else
                     {
@@ -191,6 +203,18 @@ namespace DorraVo
                     {
                         if (!CreateDatabaseOFF())
                             _errorNumber = -1;
+                        else
+                        {
+                            try
+                            {
+                                _conOFF.Open();
+                            }
+                            catch (Exception ex2)
+                            {
+                                log.Logfiles_write(clsKalog.enumTabellen.Keiner, "DB-Offline: " + ex2.Message);
+                                _errorNumber = -3;
+                            }
+                        }
                     }
                     else
                     {
