@@ -1604,15 +1604,17 @@ namespace DorraVo
                         cmd.ExecuteNonQuery();
                         log.Logfiles_write(clsKalog.enumTabellen.kasqlnet, "Tabelle upgedatet: zenlavio Feld prchef", clsKalog.enumLogModus.norm);
 
-                        // splash is used directly here, which assumes the thread started above has
-                        // already created it.
-                        splash.UdpateStatusText("Update karpsql.rpchef");
+                        // The thread started above may not have created splash yet, so the text
+                        // is only updated once it exists.
+                        if (splash != null)
+                            splash.UdpateStatusText("Update karpsql.rpchef");
                         sSQL = "UPDATE karpsql SET rpchef = 1 WHERE rpbd2 IN (SELECT bdsqlkurz FROM kabdsql WHERE bdsqlchef = 1)";
                         cmd.CommandText = sSQL;
                         cmd.ExecuteNonQuery();
                         log.Logfiles_write(clsKalog.enumTabellen.kasqlnet, "Tabelle upgedatet: karpsql Feld rpchef", clsKalog.enumLogModus.norm);
 
-                        splash.UdpateStatusText("Update karzsql.rzchef");
+                        if (splash != null)
+                            splash.UdpateStatusText("Update karzsql.rzchef");
                         sSQL = "UPDATE karzsql SET rzchef = 1 WHERE rzbd2 IN (SELECT bdsqlkurz FROM kabdsql WHERE bdsqlchef = 1)";
                         cmd.CommandText = sSQL;
                         cmd.ExecuteNonQuery();
@@ -1699,10 +1701,10 @@ namespace DorraVo
                         cmd.Parameters.Clear();
                         cmd.CommandTimeout = 60000;
 
-                        // When articles are kept externally, both tables are named with the
-                        // external database as a prefix ("db.table"), even though the command runs
-                        // on _conExec.
-                        string sPath = bDB_extern_AR ? _conEX.Database + "." : string.Empty;
+                        // When online and articles are kept externally, both tables are named with
+                        // the external database as a prefix ("db.table"), even though the command
+                        // runs on _conExec.
+                        string sPath = Online && bDB_extern_AR ? _conEX.Database + "." : string.Empty;
                         // Recipe number 0 and an empty filler are fixed values for every copied
                         // row.
                         sSQL = "INSERT INTO " + sPath + "kaarrzzusql (arrzzuarnr, arrzzurezeptnr, arrzzuzeilennr, arrzzurezeptarnr, arrzzurezeptmenge, arrzzurezepteinheit, arrzzurezeptlanr, filler) " +
