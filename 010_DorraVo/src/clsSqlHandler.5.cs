@@ -321,7 +321,7 @@ namespace DorraVo
 										cmd.CommandTimeout = 60000;
 										cmd.ExecuteNonQuery();
 
-										sSQL2 = string.Concat("UPDATE kaprbosql SET ", sColArray[iCol, 0], " = '0' WHERE ", sColArray[iCol, 0], " <> 'J'");
+										sSQL2 = string.Concat("UPDATE kaprbosql SET ", sColArray[iCol, 0], " = '0' WHERE ", sColArray[iCol, 0], " <> '1'");
 										cmd.CommandText = sSQL2;
 										cmd.Parameters.Clear();
 										cmd.CommandTimeout = 60000;
@@ -368,7 +368,7 @@ namespace DorraVo
 						}
 
 						// Datentypen
-						if (!bModify && (sColArray[iCol, 1] == "DECIMAL" || sColArray[iCol, 1] == "CHAR" || sColArray[iCol, 1] == "VARCHAR"))
+						if (sColArray[iCol, 1] == "DECIMAL" || sColArray[iCol, 1] == "CHAR" || sColArray[iCol, 1] == "VARCHAR")
 						{
 							// Länge
 							if (sColArray[iCol, 2] != listColCurrent[iCol]["Numeric_precision"].ToString())
