@@ -290,7 +290,7 @@ namespace KABDSQL
                     ucbUebungBondruck.Checked = _dr.GetBoolean(116);
                 }
                 // The reader is closed before the label and formatting helpers run. If a read
-                // fails, the catch blocks below are reached without passing this line.
+                // fails, the finally block below closes it.
                 _dr.Close();
                 lblBediener_Text();
                 // Formatting runs after all the text boxes are filled, so it applies to the loaded
@@ -304,6 +304,10 @@ namespace KABDSQL
             catch (System.Exception ex)
             {
                 formKABDSQL.help.log.Show_MessageBox_Exception(clsKalog.enumTabellen.BDSQL, ex, MessageBoxButtons.OK);
+            }
+            finally
+            {
+                if (_dr != null && !_dr.IsClosed) _dr.Close();
             }
         }
     }
