@@ -112,11 +112,11 @@ namespace KABDSQL
                                 }
 
                                 // The branch is entered when TischeAbgerechnetAusserSammelt is
-                                // false. There a switch to "U" only shows the warning that the
+                                // true. There a switch to "U" only shows the warning that the
                                 // training waiter also appears in the tax office output, and the
-                                // save continues. When it is true, the switch is refused with the
+                                // save continues. When it is false, the switch is refused with the
                                 // "tables already open" message.
-                                if (!formKABDSQL.help.TischeAbgerechnetAusserSammelt)
+                                if (formKABDSQL.help.TischeAbgerechnetAusserSammelt)
                                 {
                                     if (nUmstellung == 1)
                                     {
@@ -320,6 +320,8 @@ namespace KABDSQL
                                                                 // it to false. Only while it stays true are the save
                                                                 // indicator and the follow-up state changes run.
                                                                 PsqlTransaction PSQLtr = cmd.Connection.BeginTransaction();
+                                                                try
+                                                                {
 
                                                                 #region INSERT, UPDATE auf kabdsql
                                                                 if (bNeuanlage)
@@ -585,9 +587,9 @@ namespace KABDSQL
                                                                     // -4994 on the main INSERT is handled as "short name
                                                                     // already exists". The user is told, the short name
                                                                     // field is cleared and the transaction is rolled
-                                                                    // back before returning. Any other error only sets
-                                                                    // bErrors to false and the save carries on to the
-                                                                    // area and discount rows.
+                                                                    // back before returning. Any other error sets
+                                                                    // bErrors to false, and the transaction is then
+                                                                    // rolled back before returning.
                                                                     if (PSQLex1.Number == -4994)
                                                                     {
                                                                         formKABDSQL.help.log.Show_MessageBox(kalog.clsKalog.enumTabellen.Bediener, "Bediener-Kurzbezeichnung bereits vergeben!", MessageBoxButtons.OK);
@@ -610,6 +612,15 @@ namespace KABDSQL
                                                                 {
                                                                     bErrors = false;
                                                                     formKABDSQL.help.log.Show_MessageBox_Exception(kalog.clsKalog.enumTabellen.Bediener, ex1, MessageBoxButtons.OK);
+                                                                }
+                                                                if (!bErrors)
+                                                                {
+                                                                    try
+                                                                    {
+                                                                        PSQLtr.Rollback();
+                                                                    }
+                                                                    catch { }
+                                                                    return;
                                                                 }
                                                                 #endregion
                                                                 #region INSERT, UPDATE auf kabdtisql
@@ -792,6 +803,17 @@ namespace KABDSQL
                                                                     }
                                                                 }
                                                                 #endregion
+                                                                }
+                                                                catch (Exception exParse)
+                                                                {
+                                                                    formKABDSQL.help.log.Show_MessageBox_Exception(kalog.clsKalog.enumTabellen.Bediener, exParse, MessageBoxButtons.OK);
+                                                                    try
+                                                                    {
+                                                                        PSQLtr.Rollback();
+                                                                    }
+                                                                    catch { }
+                                                                    return;
+                                                                }
                                                                 try
                                                                 {
                                                                     // The commit runs even when an earlier statement set
