@@ -133,11 +133,15 @@ namespace KACDSQL
                     formKACDSQL.help.BtrvRec[kahelp.clsKahelp.Table.Chipdetailar]["cdarzeilennr"] = 1;
                     iRes = formKACDSQL.help.BtrvRec[kahelp.clsKahelp.Table.Chipdetailar].Read(BtLib.Operation.GetGreaterOrEqual);
                     while (iRes == 0
-                        && Convert.ToInt64(formKACDSQL.help.BtrvRec[kahelp.clsKahelp.Table.Chipdetailar]["cdarnr"]) == i64Chip)
+                        && Convert.ToInt64(formKACDSQL.help.BtrvRec[kahelp.clsKahelp.Table.Chipdetailar]["cdarnr"]) == i64ChipNr)
                     {
                         // arbeitsdaten schreiben
                         formKACDSQL.help.BtrvRec[kahelp.clsKahelp.Table.Chipdetailar]["cdarnr"] = i64Chip;
                         formKACDSQL.help.BtrvRec[kahelp.clsKahelp.Table.Chipdetailar].Write(BtLib.Operation.Insert);
+                        // nächsten arbeitsdatensatz des quell-chips lesen
+                        formKACDSQL.help.BtrvRec[kahelp.clsKahelp.Table.Chipdetailar]["cdarnr"] = i64ChipNr;
+                        formKACDSQL.help.BtrvRec[kahelp.clsKahelp.Table.Chipdetailar]["cdarzeilennr"] = Convert.ToInt32(formKACDSQL.help.BtrvRec[kahelp.clsKahelp.Table.Chipdetailar]["cdarzeilennr"]) + 1;
+                        iRes = formKACDSQL.help.BtrvRec[kahelp.clsKahelp.Table.Chipdetailar].Read(BtLib.Operation.GetGreaterOrEqual);
                     }
 
                     // arbeitsdatensätze 1 bis 5 kopieren, soweit vorhanden
