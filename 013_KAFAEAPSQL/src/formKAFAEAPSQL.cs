@@ -356,6 +356,10 @@ namespace KAFAEAPSQL
                     {
                         if (i == 1)
                         {
+                            this.xtbBonierLimitKZ.Text = string.Empty;
+                            this.xtbBonierLimitMenge.Text = string.Empty;
+                            this.xtbBonierLimitTischVon.Text = string.Empty;
+                            this.xtbBonierLimitTischBis.Text = string.Empty;
                             this.tbFormBonsParken1.Text = string.Empty;
                             this.tbFormBonsParkenBez1.Text = string.Empty;
                         }
