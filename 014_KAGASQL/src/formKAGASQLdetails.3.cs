@@ -115,17 +115,19 @@ namespace KAGASQL
                 // GetPrevious moves relative to it.
                 retval = formKAGASQL.help.BtrvRec[clsKahelp.Table.KAGASQL].Read(Operation.GetEqual);
                 retval = formKAGASQL.help.BtrvRec[clsKahelp.Table.KAGASQL].Read(Operation.GetPrevious); // zurueck
-                // If a read throws, sNeuKurz stays empty and the lock is then tried for an empty
-                // short name.
+                // If a read throws, the error is shown and the form stays on the current
+                // record.
                 sNeuKurz = ((Hashtable)formKAGASQL.help.BtrvRec[clsKahelp.Table.KAGASQL])["gasqlkurz"].ToString();
             }
             catch (BtLib.Exception ex)
             {
                 formKAGASQL.help.log.Show_MessageBox_BtrieveException(clsKalog.enumTabellen.KAGASQL, ex, MessageBoxButtons.OK);
+                return;
             }
             catch (System.Exception ex)
             {
                 formKAGASQL.help.log.Show_MessageBox_Exception(clsKalog.enumTabellen.KAGASQL, ex, MessageBoxButtons.OK);
+                return;
             }
 
             // Lock setzen
@@ -163,10 +165,12 @@ namespace KAGASQL
             catch (BtLib.Exception ex)
             {
                 formKAGASQL.help.log.Show_MessageBox_BtrieveException(clsKalog.enumTabellen.KAGASQL, ex, MessageBoxButtons.OK);
+                return;
             }
             catch (System.Exception ex)
             {
                 formKAGASQL.help.log.Show_MessageBox_Exception(clsKalog.enumTabellen.KAGASQL, ex, MessageBoxButtons.OK);
+                return;
             }
 
             // Lock setzen
