@@ -100,19 +100,19 @@ namespace KAGASQL
             sSQL = "DELETE kagamosql WHERE gamosqlkurz = ?";
             this.cmd.CommandText = sSQL;
             this.cmd.Parameters.Clear();
-            this.cmd.Parameters.Add("Kurzbez", PsqlDbType.PsqlVarChar, 3).Value = this.sKurzbezNeu;
+            this.cmd.Parameters.Add("Kurzbez", PsqlDbType.PsqlVarChar).Value = this.sKurzbezNeu;
             this.cmd.ExecuteNonQuery();
 
             sSQL = "DELETE kagarasql WHERE garasqlkurz = ?";
             this.cmd.CommandText = sSQL;
             this.cmd.Parameters.Clear();
-            this.cmd.Parameters.Add("Kurzbez", PsqlDbType.PsqlVarChar, 3).Value = this.sKurzbezNeu;
+            this.cmd.Parameters.Add("Kurzbez", PsqlDbType.PsqlVarChar).Value = this.sKurzbezNeu;
             this.cmd.ExecuteNonQuery();
 
             sSQL = "DELETE kagabemsql WHERE gabemsqlkurz = ?";
             this.cmd.CommandText = sSQL;
             this.cmd.Parameters.Clear();
-            this.cmd.Parameters.Add("Kurzbez", PsqlDbType.PsqlVarChar, 3).Value = this.sKurzbezNeu;
+            this.cmd.Parameters.Add("Kurzbez", PsqlDbType.PsqlVarChar).Value = this.sKurzbezNeu;
             this.cmd.ExecuteNonQuery();
 
 
@@ -150,7 +150,7 @@ namespace KAGASQL
 
               formKAGASQL.help.BtrvRec[clsKahelp.Table.GAMOSQL].Write(Operation.INSERT);
 
-              iZeilen++;
+              iZeilen = Convert.ToInt32(formKAGASQL.help.BtrvRec[clsKahelp.Table.GAMOSQL]["gamosqlzeilennr"].ToString()) + 1;
               // The buffer now holds the new code, so the old code and the next row number are
               // restored for the next search.
               formKAGASQL.help.BtrvRec[clsKahelp.Table.GAMOSQL]["gamosqlkurz"] = this.sKurzbezAlt;
@@ -174,7 +174,7 @@ namespace KAGASQL
 
               formKAGASQL.help.BtrvRec[clsKahelp.Table.GARASQL].Write(Operation.INSERT);
 
-              iZeilen++;
+              iZeilen = Convert.ToInt32(formKAGASQL.help.BtrvRec[clsKahelp.Table.GARASQL]["garasqlzeilennr"].ToString()) + 1;
               formKAGASQL.help.BtrvRec[clsKahelp.Table.GARASQL]["garasqlkurz"] = this.sKurzbezAlt;
               formKAGASQL.help.BtrvRec[clsKahelp.Table.GARASQL]["garasqlzeilennr"] = iZeilen;
             }
