@@ -53,8 +53,7 @@ namespace kahelp
                 _recKapr["prsort"] = 0;
                 // The loop below runs until GetNext fails and never checks prdatum, so records of
                 // later dates are renumbered too.
-                _recKapr.Read(Operation.GetGreaterOrEqual);
-                retval = 0;
+                retval = _recKapr.Read(Operation.GetGreaterOrEqual);
 
                 while (retval == 0)
                 {
@@ -76,6 +75,7 @@ namespace kahelp
             }
             catch (Exception ex)
             {
+                kalock.Delete_lock(string.Empty, global::kalock.clsKalock.enumTabellen.BKAPR);
                 MessageBox.Show("Vorgang fehlgeschlagen: \n" + ex.Message);
             }
 
@@ -180,10 +180,12 @@ namespace kahelp
             }
             catch (BtLib.Exception ex)
             {
+                kalock.Delete_lock(string.Empty, global::kalock.clsKalock.enumTabellen.BKAPR);
                 log.Show_MessageBox_BtrieveException(kalog.clsKalog.enumTabellen.NULL, ex);
             }
             catch (Exception ex)
             {
+                kalock.Delete_lock(string.Empty, global::kalock.clsKalock.enumTabellen.BKAPR);
                 log.Show_MessageBox_Exception(kalog.clsKalog.enumTabellen.NULL, ex);
             }
             return false;
