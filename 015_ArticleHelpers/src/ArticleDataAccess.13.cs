@@ -449,14 +449,17 @@ namespace kahelp
             return "REPLACE(REPLACE(REPLACE(REPLACE(REPLACE(REPLACE(REPLACE(REPLACE(REPLACE(REPLACE(REPLACE(REPLACE(UPPER(" + s + "), 'Ä', 'AZZZ'), 'Ö', 'OZZZ'), 'Ü', 'UZZZ'), 'ß', 'SZZZ'), 'Á', 'A'), 'À', 'A'), 'É', 'E'), 'È', 'E'), 'Ó', 'O'), 'Ò', 'O'), 'Ú', 'U'), 'Ù', 'U')";
         }
 
+        private readonly ManualResetEvent splash2Ready = new ManualResetEvent(false);
+
         /// <summary>
         /// The splash runs on its own background thread, so it keeps painting while the caller
         /// works, and it cannot keep the process alive.
         /// </summary>
         public void ShowSplashScreen2(Point location)
         {
-            if (splash2 == null)
+            if (splashthread2 == null)
             {
+                splash2Ready.Reset();
                 splash2location = location;
                 splashthread2 = new Thread(_ShowSplashScreen2);
                 splashthread2.IsBackground = true;
@@ -471,18 +474,21 @@ namespace kahelp
                 // The form is created on the splash thread itself, so it belongs to that thread's
                 // message loop.
                 splash2 = new formSplashScreen2(splash2location);
+                splash2Ready.Set();
                 splash2.ShowSplashScreen();
             }
         }
 
         public void CloseSplashScreen2()
         {
-            if (splash2 != null)
+            if (splashthread2 != null)
             {
+                splash2Ready.WaitOne();
                 splash2.CloseSplashScreen();
                 splash2 = null;
                 // Waits until the splash thread has ended after the form was told to close.
                 splashthread2.Join();
+                splashthread2 = null;
             }
         }
 
