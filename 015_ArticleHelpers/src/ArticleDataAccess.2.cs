@@ -369,11 +369,13 @@ namespace kahelp
 				}
 					catch (BtLib.Exception be)
 						{
+						    btrieveDdf = null;
 						    log.Show_MessageBox(clsKalog.enumTabellen.fehler, "Btrieve-Verbindung fehlgeschlagen. Pfad: " + sDataPath + " \n" + be.Message, MessageBoxButtons.OK);
 							return false;
 					}
 					catch (System.Exception e)
 					{
+                        btrieveDdf = null;
                         log.Show_MessageBox(clsKalog.enumTabellen.fehler, "Btrieve-Verbindung fehlgeschlagen. Pfad: " + sDataPath + " \n" + e.Message, MessageBoxButtons.OK);
 						return false;
 				}
