@@ -23,6 +23,7 @@ namespace kahelp
 
         public bool TagesabschlussPrlfnrNeuVergeben(DateTime AbDatum)
         {
+            bool bLockGesetzt = false;
             try
             {
                 // Waits on the lock for the _kapr table, polling every 100 ms, so no two
@@ -32,6 +33,7 @@ namespace kahelp
                 {
                     Thread.Sleep(100);
                 }
+                bLockGesetzt = true;
 
                 // Positions on the last journal entry of the day before AbDatum. prdatum is yyMMdd
                 // text, and prsort is set to the highest sort value so that GetLessOrEqual lands
@@ -97,11 +99,13 @@ namespace kahelp
             }
             catch (BtException e)
             {
+                if (bLockGesetzt) kalock.Delete_lock(string.Empty, global::kalock.clsKalock.enumTabellen._kapr);
                 log.Show_MessageBox_BtrieveException(kalog.clsKalog.enumTabellen._kahelp, e, MessageBoxButtons.OK);
                 return false;
             }
             catch (Exception e)
             {
+                if (bLockGesetzt) kalock.Delete_lock(string.Empty, global::kalock.clsKalock.enumTabellen._kapr);
                 log.Show_MessageBox_Exception(kalog.clsKalog.enumTabellen._kahelp, e, MessageBoxButtons.OK);
                 return false;
             }
