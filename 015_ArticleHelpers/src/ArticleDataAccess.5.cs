@@ -113,7 +113,8 @@ namespace kahelp
                     ((Hashtable)BtrvRec[Table.Kaar])["arwearnr"] = 0;       //numerisch
                     // The insert is keyed by the target number. The buffer keeps these values, so
                     // the next pass starts from this copy rather than from a fresh read.
-                    BtrvRec[Table.Kaar].Write(Operation.Insert);
+                    if (BtrvRec[Table.Kaar].Write(Operation.Insert) != 0)
+                        return 2;
 
                     // The key is set back to the source number on every line, because a successful
                     // copy leaves the target number in the buffer. Source lines that are missing
@@ -170,6 +171,11 @@ namespace kahelp
                         //copy
                         ((Hashtable)BtrvRec[Table.KaarBx])["arbxnr"] = KopienArtNr;
                         BtrvRec[Table.KaarBx].Write(Operation.Insert);
+                        // next source line
+                        ((Hashtable)BtrvRec[Table.KaarBx])["arbxnr"] = ArtikelNr;
+                        ((Hashtable)BtrvRec[Table.KaarBx])["arbxbenr"] = Betriebszuordnung;
+                        ((Hashtable)BtrvRec[Table.KaarBx])["arbxzeilennr"] = Convert.ToInt32(((Hashtable)BtrvRec[Table.KaarBx])["arbxzeilennr"]) + 1;
+                        retval = BtrvRec[Table.KaarBx].Read(Operation.GetGreaterThanOrEqual);
                     }
 
                     // Stammdaten_Aend_Del eintragen    (New Article)
