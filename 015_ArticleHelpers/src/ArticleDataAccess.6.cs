@@ -613,6 +613,7 @@ namespace kahelp
         public bool BedienerSchichtEndeEintragen(int BedNr, DateTime Datum)
         {
             long lngSort;
+            bool gesperrt = false;
 
             // Serialises writers on the protocol table: the highest sort number for the date is
             // read and then incremented, so two stations doing this at once could pick the same
@@ -623,6 +624,7 @@ namespace kahelp
                 {
                     Thread.Sleep(100);
                 }
+                gesperrt = true;
 
                 lngSort = 0;
                 ((Hashtable)_recKapr)["prdatum"] = Datum.ToString("yyMMdd");
@@ -676,9 +678,10 @@ namespace kahelp
                 ((Hashtable)_recKapr)[_BtrvFiller[Table.Kapr]] = string.Empty;
                 retval = (short)_recKapr.Write(Operation.INSERT);
 
-                // The lock is only released on this path; when an exception is thrown before this
-                // line, the catch blocks below do not release it.
+                // The lock is released here on success; when an exception is thrown before this
+                // line, the finally block below releases it.
                 kalock.Delete_lock(string.Empty, global::kalock.clsKalock.enumTabellen.Kapr);
+                gesperrt = false;
 
                 return retval == 0;
             }
@@ -689,6 +692,10 @@ namespace kahelp
             catch (System.Exception ex)
             {
                 log.Show_MessageBox_Exception(kalog.clsKalog.enumTabellen.Prg_Bedienerabrechnung_gv_kahelp, ex);
+            }
+            finally
+            {
+                if (gesperrt) kalock.Delete_lock(string.Empty, global::kalock.clsKalock.enumTabellen.Kapr);
             }
 
             return false;
