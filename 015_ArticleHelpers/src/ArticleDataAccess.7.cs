@@ -472,7 +472,8 @@ namespace kahelp
                 _recKaarRzZu["arrzzuarnr"] = ArtikelNr;
                 // The recipe number is only part of the key when the article's arrezeptnrverwenden
                 // flag is set. Otherwise recipe 0 is read.
-                _recKaarRzZu["arrzzurezeptnr"] = (Convert.ToBoolean(Convert.ToInt32(_recKaar["arrezeptnrverwenden"])) ? RezepturNr : 0);
+                RezepturNr = (Convert.ToBoolean(Convert.ToInt32(_recKaar["arrezeptnrverwenden"])) ? RezepturNr : 0);
+                _recKaarRzZu["arrzzurezeptnr"] = RezepturNr;
                 _recKaarRzZu["arrzzuzeilennr"] = 1;
                 retval = _recKaarRzZu.Read(Operation.Equal);
                 // If there is no recipe line, or the first line names no ingredient, the article's
@@ -512,7 +513,14 @@ namespace kahelp
                             lstEinheitSchwund.Add(_recKaar["areinheitschwund"].ToString());
                         }
                         else
+                        {
+                            lstKaarxsqlPreis.Add(0);
+                            lstInhalt.Add(0);
+                            lstEinheitInhalt.Add("");
+                            lstSchwund.Add(0);
+                            lstEinheitSchwund.Add("");
                             continue;
+                        }
 
 
                         //umrechnen der gesuchten Menge in Standard-Einheiten
