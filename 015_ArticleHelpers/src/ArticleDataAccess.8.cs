@@ -84,7 +84,8 @@ namespace kahelp
 					{
                         _recKaarRzZu["arrzzuarnr"] = ArtikelNr;
                         // Rezeptnummer verwenden
-                        _recKaarRzZu["arrzzurezeptnr"] = Convert.ToBoolean(Convert.ToInt32(_recKaar["arrezeptnrverwenden"])) ? RezepturNr : 0;
+                        int RezeptNrSchluessel = Convert.ToBoolean(Convert.ToInt32(_recKaar["arrezeptnrverwenden"])) ? RezepturNr : 0;
+                        _recKaarRzZu["arrzzurezeptnr"] = RezeptNrSchluessel;
                         _recKaarRzZu["arrzzuzeilennr"] = 1;
 
                         retval = _recKaarRzZu.Read(Operation.GetEqual);
@@ -96,7 +97,7 @@ namespace kahelp
 						while (retval == 0 && Convert.ToInt32(
                             _recKaarRzZu["arrzzuarnr"])
                             == ArtikelNr && Convert.ToInt32(
-                            _recKaarRzZu["arrzzurezeptnr"]) == RezepturNr)
+                            _recKaarRzZu["arrzzurezeptnr"]) == RezeptNrSchluessel)
 						{
 							// gehört hier zur Originalrezeptur
                             _recKaar["arnr"] = _recKaarRzZu["arrzzurezeptarnr"];
@@ -544,7 +545,8 @@ namespace kahelp
                 {
                     _recKaarRzZu["arrzzuarnr"] = ArtikelNr;
                     // Rezeptnummer verwenden
-                    _recKaarRzZu["arrzzurezeptnr"] = Convert.ToBoolean(Convert.ToInt32(_recKaar["arrezeptnrverwenden"])) ? RezepturNr : 0;
+                    int RezeptNrSchluessel = Convert.ToBoolean(Convert.ToInt32(_recKaar["arrezeptnrverwenden"])) ? RezepturNr : 0;
+                    _recKaarRzZu["arrzzurezeptnr"] = RezeptNrSchluessel;
                     _recKaarRzZu["arrzzuzeilennr"] = 1;
 
                     retval = _recKaarRzZu.Read(Operation.GetEqual);
@@ -553,7 +555,7 @@ namespace kahelp
                         return Double.Parse(_recKaar["arkalkekp"].ToString().Replace(".", sDecSep)); //gibt es keinen Rezept, then EK-Kalk zurückgeben
                     }
 
-                    while (retval == 0 && Convert.ToInt32(_recKaarRzZu["arrzzuarnr"]) == ArtikelNr && Convert.ToInt32(_recKaarRzZu["arrzzurezeptnr"]) == RezepturNr)
+                    while (retval == 0 && Convert.ToInt32(_recKaarRzZu["arrzzuarnr"]) == ArtikelNr && Convert.ToInt32(_recKaarRzZu["arrzzurezeptnr"]) == RezeptNrSchluessel)
                     {
                         // gehört hier zur Originalrezeptur
                         _recKaar["arnr"] = _recKaarRzZu["arrzzurezeptarnr"];
@@ -683,6 +685,11 @@ namespace kahelp
             {
                 log.Show_MessageBox_Exception(kalog.clsKalog.enumTabellen.Sonstiges, ex2, MessageBoxButtons.OK);
                 return (0);
+            }
+            finally
+            {
+                if (dataReader != null && !dataReader.IsClosed)
+                    dataReader.Close();
             }
             return (dblRetVal);
         }
