@@ -363,6 +363,7 @@ namespace kahelp
             }
             catch (PsqlException psEX) { log.Show_MessageBox_PSQLException((kalog.clsKalog.enumTabellen)41, psEX, System.Windows.Forms.MessageBoxButtons.OK); }
             catch (System.Exception ex) { log.Show_MessageBox_Exception((kalog.clsKalog.enumTabellen)41, ex, System.Windows.Forms.MessageBoxButtons.OK); }
+            finally { if (dataReader != null && !dataReader.IsClosed) dataReader.Close(); }
 
             return oParamRet;
         }
