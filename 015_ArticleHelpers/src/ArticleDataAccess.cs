@@ -523,7 +523,7 @@ namespace kahelp
             printsetMonatsauswertungen = new PrinterSettings();
         }
 
-        private formSplashScreen splash = null;
+        private volatile formSplashScreen splash = null;
         private formSplashScreen2 splash2 = null;
 
         /// <summary>
@@ -567,6 +567,10 @@ namespace kahelp
 
         public void SplashScreenClose()
         {
+                // Waits while a started splash thread has not yet assigned its form.
+                Thread pending = splashthread;
+                while (splash == null && pending != null && pending.IsAlive)
+                    Thread.Sleep(10);
                 // Does nothing when no splash is set, so repeated close calls are harmless.
                 if (splash != null)
                 {
