@@ -66,6 +66,8 @@ namespace KAKASQL
             {
                 this.cmd.Parameters.Clear();
                 trans = _con.BeginTransaction();
+                cmd.Transaction = trans;
+                cmd1.Transaction = trans;
 
                 #region "Lösche evtl. schon vorhandene Datenbankeinträge"
 
@@ -234,6 +236,8 @@ namespace KAKASQL
                 // Commit runs only after all three tables are copied. Any exception before this
                 // point rolls the whole copy back.
                 trans.Commit();
+                cmd.Transaction = null;
+                cmd1.Transaction = null;
 
                 // Activating the new row fires AfterRowActivate, which loads its fields.
                 ultraGrid1_refresh();
@@ -259,6 +263,11 @@ namespace KAKASQL
                 help.log.Show_MessageBox_Exception(clsKalog.enumTabellen.kakasql, ex, MessageBoxButtons.OK);
                 try { trans.Rollback(); }
                 catch { }
+            }
+            finally
+            {
+                cmd.Transaction = null;
+                cmd1.Transaction = null;
             }
         }
         #endregion
