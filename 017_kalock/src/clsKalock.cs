@@ -646,9 +646,8 @@ namespace kalock
                 case enumTabellen.Tisch:
                     sTabelle = "TI";
                     sTabBezeichnung = "Tisch";
-                    // No pad character is set here. The one left from the previously selected
-                    // table is used, or '\0' if none was ever set.
                     iLockKeyStellen = 16;
+                    chLockKeyFiller = '0';
                     if (LockTabIsLogTab) _LogTab = clsKalog.enumTabellen.Tischplan;
 
                     _recKalockExec = _recKalock;
@@ -680,8 +679,8 @@ namespace kalock
                 case enumTabellen.KassabuchBuchung:
                     sTabelle = "KBBU"; // gleich wie Tabelle "KASSABUCH_BELEG"      
                     sTabBezeichnung = "Kassabuch Beleg";
-                    // No width or pad character is set here. Both keep the values from the
-                    // previous table selection.
+                    // The index is used as given, without padding.
+                    iLockKeyStellen = 0;
                     if (LockTabIsLogTab) _LogTab = clsKalog.enumTabellen.Kassabuch;
 
                     _recKalockExec = bDB_EX_KB ? _recKalockEX : _recKalock;
