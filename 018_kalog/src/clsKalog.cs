@@ -444,7 +444,7 @@ namespace kalog
                 // Only used when no record was passed; an empty argument keeps the previous
                 // business date, which starts as eight blanks so the KD column keeps its width.
                 if (KassendatumYYMMDD != string.Empty)
-                    sKassendatum = DateTime.ParseExact(KassendatumYYMMDD.PadLeft(6, '0'), "yyMMdd", null).ToString("yy.MM.dd");
+                    sKassendatum = DateTime.ParseExact(KassendatumYYMMDD.PadLeft(6, '0'), "yyMMdd", null).ToString("dd.MM.yy");
             }
 
             foreach (var sFile in sFileList)
