@@ -385,7 +385,7 @@ namespace ZENLAVIO
                     frmGroup.SetGroupCriteria(_dr.GetString(86).Split(new string[] { Environment.NewLine }, StringSplitOptions.None).ToList<string>());
                     GruppierungButtonColorTooltip();
                     // The reader is closed on both success paths. If an exception occurs after
-                    // ExecuteReader, it is left open.
+                    // ExecuteReader, the finally block closes it.
                     _dr.Close();
                     return true;
                 }
@@ -402,6 +402,10 @@ namespace ZENLAVIO
             {
                 help.log.Show_MessageBox_Exception(kalog.clsKalog.enumTabellen.zenlaviofilter, ex, MessageBoxButtons.OK);
                 return false;
+            }
+            finally
+            {
+                if (_dr != null && !_dr.IsClosed) _dr.Close();
             }
             return false;
         }
