@@ -266,6 +266,8 @@ namespace Pelrivex.Kasse.Display
             {
                 string s=ex.Message;
                 ListViewItem lvw = new ListViewItem("Ein fehler ist aufgetreten bei " + data.Arnr +" " + data.BonNr.ToString());
+                lvw.Tag = data;
+                lstVBon.Items.Add(lvw);
 
             }
         }
@@ -358,8 +360,8 @@ namespace Pelrivex.Kasse.Display
             ReservationData rdata)
             : this()
         {
-            // This constructor never sets bonList, _getbons or _insertBons. The Nachricht and
-            // BonNr buttons both use _getbons.
+            // This constructor never sets bonList, _getbons or _insertBons, so the Nachricht
+            // button does nothing here; the BonNr button also uses _getbons.
             _einstDisp = einstDisp;
             this._rData = rdata;
             Color backC = Color.Gray;
@@ -545,6 +547,8 @@ namespace Pelrivex.Kasse.Display
         private void ultraButton1_Click(object sender, EventArgs e)
         {
             // Passes bonList, which can hold lines that are not shown in lstVBon.
+            if (this._getbons == null)
+                return;
             frmSendMessage frm = new frmSendMessage(this.bonList,this._getbons.GetKellner(),_einstDisp);
             frm.ShowDialog();
         }
