@@ -1060,7 +1060,7 @@ namespace Pelrivex.Kasse.Display.ControlsBon
                                         if (datakomm.PrintmengeProSorzkz)
                                         {
                                             ControlColor cc = GetColor(datakomm);
-                                            datax.PrintMenge = datax.Menge;
+                                            datax.PrintMenge = 0;
                                             // Writing 0 removes the entry from the shared quantity
                                             // map, so the choice is not restored when rows are
                                             // rebuilt.
