@@ -980,7 +980,7 @@ namespace Pelrivex.Kasse.Display.ControlsBon
                                         if (datakomm.PrintmengeProSorzkz)
                                         {
                                             ControlColor color = GetColor(datakomm);
-                                            data2.PrintMenge = data2.Menge;
+                                            data2.PrintMenge = 0;
                                             UpdatePrintmengeInList(data2.ID, 0, color.BackColor, color.ForeColor);
 
                                             ctr2.Text = data2.Menge.ToString();
