@@ -1155,6 +1155,9 @@ namespace Pelrivex.Kasse.Display
 
                 // This lookup also runs outside the try, so a database error here is thrown to the
                 // caller.
+                if (conn.State == ConnectionState.Closed)
+                    conn.Open();
+
                 PsqlCommand command = new PsqlCommand(sqlstring, conn);
                 object obj = command.ExecuteScalar();
 
@@ -1172,6 +1175,9 @@ namespace Pelrivex.Kasse.Display
 
             try
             {
+                if (conn.State == ConnectionState.Closed)
+                    conn.Open();
+
                 PsqlCommand command = new PsqlCommand(sqlstring, conn);
                 int row = command.ExecuteNonQuery();
 
