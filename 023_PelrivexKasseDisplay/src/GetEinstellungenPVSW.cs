@@ -167,11 +167,15 @@ namespace Pelrivex.Kasse.Display
             // The connection is opened again because this method closes it at the end.
             if (!(conn.State == ConnectionState.Open))
                 conn.Open();
+            PsqlTransaction trans   = conn.BeginTransaction();
+            try
+            {
 
             PsqlCommand cmdDel      = new PsqlCommand();
             // The table holds a single settings row, so the old row is deleted before the insert.
             cmdDel.CommandText      = @"Delete BonDisplayEinst";
             cmdDel.Connection       = conn;
+            cmdDel.Transaction      = trans;
             cmdDel.ExecuteNonQuery();
 
             PsqlCommand cmd         = new PsqlCommand();
@@ -253,12 +257,22 @@ namespace Pelrivex.Kasse.Display
                 cmd.Parameters.Add(":nurAnzBons", PsqlDbType.Boolean).Value = 0;
 
             cmd.Connection          = conn;
+            cmd.Transaction         = trans;
             cmd.CommandText         = cmdTxt;
             cmd.ExecuteNonQuery();
-
+            trans.Commit();
+            }
+            catch
+            {
+                trans.Rollback();
+                throw;
+            }
+            finally
+            {
             // Closing here means a later call on this instance must reopen the connection, which
             // the check at the top does.
             conn.Close();
+            }
            
 
         }//end InsertEinst
