@@ -70,13 +70,13 @@ namespace Pelrivex.Kasse.Display
 
                 if (swRead == 1 && input.ToUpper().Contains("SQLUSER="))
                 {
-                    // Each value is the text after the last '=', so a password containing '=' is
-                    // cut.
+                    // Each value is the text after the last '='; the password is the text after
+                    // the first '=', so it may contain '='.
                     username = input.Substring(input.LastIndexOf('=') + 1);
                 }
                 if (swRead == 1 && input.ToUpper().Contains("SQLPW="))
                 {
-                    password = input.Substring(input.LastIndexOf('=') + 1);
+                    password = input.Substring(input.IndexOf('=') + 1);
                 }
 
             }
