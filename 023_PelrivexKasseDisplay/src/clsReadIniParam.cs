@@ -80,9 +80,9 @@ namespace Pelrivex.Kasse.Display
                     swRead = 1;
                     return;
                 }
-                // Any line containing REM, anywhere and in any case, is skipped inside the
+                // A line starting with REM, in any case, is skipped inside the
                 // section.
-                if (swRead == 1 && input.ToUpper().Contains("REM"))
+                if (swRead == 1 && input.Trim().ToUpper().StartsWith("REM"))
                 {
                     return;
                 }
