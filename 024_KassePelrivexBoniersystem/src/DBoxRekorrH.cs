@@ -988,7 +988,7 @@ namespace KassePelrivexBoniersystem
         {
             if (aktTextbox != null)
                 aktTextbox.Focus();
-            SendKeys.Send(",");
+            SendKeys.Send(clsVariablen.schweiz ? "." : ",");
         }
 
         private void mskZimmer_MaskInputRejected(object sender, MaskInputRejectedEventArgs e)
@@ -999,7 +999,7 @@ namespace KassePelrivexBoniersystem
         private void ZeileSelection()
         {
             if (lstRekorr.Items.Count > 0)
-                if (aktZeile >= 0)
+                if (aktZeile >= 0 && aktZeile < lstRekorr.Items.Count)
                     lstRekorr.Items[aktZeile].Selected = true;
                 else
                     lstRekorr.Items[lstRekorr.Items.Count - 1].Selected = true;
