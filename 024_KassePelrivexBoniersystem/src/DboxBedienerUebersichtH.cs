@@ -68,6 +68,10 @@ namespace KassePelrivexBoniersystem
                 // On any setup failure the register still gets the cancel code, and the flag lets
                 // the close pass FormClosing.
                 KassePelrivexFilePCOM.WriteKasseFile("C", clsVariablen.Workstation);
+                if ((this._MKD != null) && this._MKD.KasseDaten.SchlossAktiviert)
+                {
+                    this._MKD.KasseDaten.TmSchlossTimer.Enabled = true;
+                }
                 this.isClosingOK = true;
                 base.Close();
             }
