@@ -773,6 +773,13 @@ namespace KassePelrivexBoniersystem
             try
             {
                 this.SuspendLayout();
+                while (pnArtikel.Controls.Count > 0)
+                {
+                    Control alterButton = pnArtikel.Controls[0];
+                    Font alterFont = alterButton.Font;
+                    alterButton.Dispose();
+                    if (alterFont != pnArtikel.Font) alterFont.Dispose();
+                }
                 pnArtikel.Controls.Clear();
 
                 DataRow[] dr;
