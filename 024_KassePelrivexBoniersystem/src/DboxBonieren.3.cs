@@ -73,6 +73,8 @@ namespace KassePelrivexBoniersystem
             try
             {
                 this.SuspendLayout();
+                for (int k = this.pnArtikel.Controls.Count - 1; k >= 0; k--)
+                    this.pnArtikel.Controls[k].Dispose();
                 this.pnArtikel.Controls.Clear();
 
                 string datei = "c:\\mfserver\\kaar2-nurku-" + clsVariablen.Workstation + ".txt";
@@ -296,19 +298,19 @@ namespace KassePelrivexBoniersystem
                     }
 
                     // This is read for the next-page button as well. That button therefore takes
-                    // this row's colours in place of red, and it gets no click handler when farbe
-                    // is 0.
+                    // this row's colours in place of red, but when farbe is 0 it stays red, visible
+                    // and clickable.
                     int farbe = int.Parse(d["farbe"].ToString());
 
-                    // A zero colour hides the button, but it still takes its grid slot and price
-                    // entry, since the position and myindx advance below.
-                    if (farbe == 0)
+                    // A zero colour hides an article button, but it still takes its grid slot and
+                    // price entry, since the position and myindx advance below.
+                    if (farbe == 0 && bLast == false)
                     {
                         b1.Visible = false;
                         b1.Text = string.Empty;
                     }
 
-                    KassePelrivexFarben parnr = this.GetColors(farbe);
+                    KassePelrivexFarben parnr = (farbe == 0 && bLast == true) ? new KassePelrivexFarben(Color.White, Color.Red) : this.GetColors(farbe);
 
                     b1.BackColor = parnr.BackColor;
                     b1.ForeColor = parnr.ForeColor;
@@ -329,7 +331,7 @@ namespace KassePelrivexBoniersystem
                     // Hover uses the same colours as the normal state.
                     b1.MouseOverStyle = b1.DefaultStyle;
 
-                    if (farbe != 0)
+                    if (farbe != 0 || bLast == true)
                     {
                         b1.Click += new EventHandler(this.bArtikel_Click);
                         b1.DoubleClick += new EventHandler(this.bArtikel_DoubleClick);
@@ -612,12 +614,12 @@ namespace KassePelrivexBoniersystem
 
                     int farbe = int.Parse(d["farbe"].ToString());
 
-                    // A zero colour blanks the text and leaves out the handlers, but the button
-                    // stays visible as an empty cell.
-                    if (farbe == 0)
+                    // A zero colour blanks an article button's text and leaves out the handlers,
+                    // but the button stays visible as an empty cell.
+                    if (farbe == 0 && bLast == false)
                         b1.Text = string.Empty;
 
-                    KassePelrivexFarben parnr = this.GetColors(farbe);
+                    KassePelrivexFarben parnr = (farbe == 0 && bLast == true) ? new KassePelrivexFarben(Color.White, Color.Red) : this.GetColors(farbe);
 
                     b1.BackColor = parnr.BackColor;
                     b1.ForeColor = parnr.ForeColor;
@@ -628,7 +630,7 @@ namespace KassePelrivexBoniersystem
                     b1.Font = f1;
                     b1.Appearance.ForeColor = parnr.ForeColor;
 
-                    if (farbe != 0)
+                    if (farbe != 0 || bLast == true)
                     {
                         b1.Click += new EventHandler(this.bArtikel_Click);
                         b1.DoubleClick += new EventHandler(this.bArtikel_DoubleClick);
@@ -839,10 +841,17 @@ namespace KassePelrivexBoniersystem
                         }
                         else
                         {
-                            // A missing or non-numeric price entry throws here. The catch below
-                            // then ends the build, leaving the buttons added so far.
-                            if (double.Parse(p[myindx]) > 0)
-                                pice = clsHelpFunc.GetFormatedDouble2(p[myindx]);
+                            // A missing or non-numeric price entry shows "0", as in the other
+                            // grids.
+                            try
+                            {
+                                if (double.Parse(p[myindx]) > 0)
+                                    pice = clsHelpFunc.GetFormatedDouble2(p[myindx]);
+                            }
+                            catch
+                            {
+                                pice = "0";
+                            }
                         }
 
                         b1.Location = new Point(xpos, ypos);
