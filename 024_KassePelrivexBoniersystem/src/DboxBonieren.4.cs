@@ -69,7 +69,7 @@ namespace KassePelrivexBoniersystem
 
                     this.Controls.Remove(pnArtikel);
                     pnArtikel = (Panel)clsVariablen.hashArtikelPanel[dispTabNr];
-                    int pgmIndex = 0;
+                    int pgmIndex = nextsite ? 71 : 0;
 
                     foreach (Control ctr in pnArtikel.Controls)
                     {
@@ -78,8 +78,8 @@ namespace KassePelrivexBoniersystem
                         if (ctr is SBButton)
                         {
                             SBButton sbtn = (SBButton)ctr;
-                            // pgmIndex counts every SBButton in control order from 0, paging
-                            // buttons included. Buttons beyond the end of liData get an empty
+                            // pgmIndex counts every SBButton in control order from 0 on page 1 and
+                            // from 71 on page 2, paging buttons included. Buttons beyond the end of liData get an empty
                             // price line.
                             if (pgmIndex < liData.Length)
                             {
@@ -966,8 +966,8 @@ namespace KassePelrivexBoniersystem
                         }
                         else
                             qtyString = txtEingabe.Text;
-                        // The quantity comes from the input and is 0 when the input is empty or
-                        // unparsable.
+                        // The quantity comes from the input and falls back to 1 when the input is
+                        // empty, unparsable or 0.
                         double qty = 0;
 
                         try
@@ -983,7 +983,7 @@ namespace KassePelrivexBoniersystem
                         }
 
                         if (qty == 0)
-                            qty = 0;
+                            qty = 1;
 
                         string vzString;
                         // The sign travels separately, and the amount is kept positive.
