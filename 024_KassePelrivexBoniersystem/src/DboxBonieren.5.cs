@@ -260,7 +260,7 @@ namespace KassePelrivexBoniersystem
                             return;
                         }
                         string sEinzelpreis = string.Format("{0:D13}", long.Parse(txtEingabe.Text));
-                        double dAnzg = 0;
+                        double dAnzg = 1;
                         string sAnzgBere = "+";
 
 
