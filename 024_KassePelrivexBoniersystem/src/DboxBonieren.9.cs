@@ -342,7 +342,7 @@ namespace KassePelrivexBoniersystem
 
                                     KassePelrivexFilePCOM.WriteKasseFile("CHIPSTATUS", clsVariablen.m_ChipEvis.GetUebergabeString(), _MKD.WS);
 
-                                    lblGastKurz.Text = @"ChipBenutzer: " + clsVariablen.m_ChipEvis.BenutzerNr  + " " + details.Name;
+                                    lblGastKurz.Text = @"ChipBenutzer: " + clsVariablen.m_ChipEvis.BenutzerNr  + " " + (details != null ? details.Name : String.Empty);
 
                                     string formatSaldo = string.Empty;
 
@@ -367,7 +367,7 @@ namespace KassePelrivexBoniersystem
 
                                     // The guest line shows price list and balance only for chips
                                     // that are debited one way or the other.
-                                    if(details.Abbuchen || details.AbbuchenIntern)
+                                    if(details != null && (details.Abbuchen || details.AbbuchenIntern))
                                       lblGastname.Text = @"Details: " + "Preis" + clsVariablen.m_ChipEvis.PreisKat + " Guthaben: " + formatSaldo;
                                     else
                                         lblGastname.Text = @"";
@@ -858,7 +858,7 @@ namespace KassePelrivexBoniersystem
                         sql += " AND";
 
                     sql += " LCASE(arbez) LIKE ?";
-                    sqlParameter.Add("%" + arbez + "%");
+                    sqlParameter.Add("%" + arbez.ToLower() + "%");
                 }
 
                 if (!string.IsNullOrEmpty(arkarte))
