@@ -935,6 +935,14 @@ namespace KassePelrivexBoniersystem
             isWindowShown = false;
             // Closing stops the idle timer so it cannot close the form a second time.
             tmTg.Enabled = false;
+            // The reader handlers wired in Shown are detached, so a closed form gets no card events.
+            if (clsVariablen.informACR89QOT != null)
+            {
+                clsVariablen.informACR89QOT.InformACRCardAvailableEvent -= informACR89QOT_InformACRCardAvailableEvent;
+                clsVariablen.informACR89QOT.InformACRNoCardEvent -= informACR89QOT_InformACRNoCardEvent;
+                clsVariablen.informACR89QOT.InformACRCardError -= informACR89QOT_InformACRCardError;
+                clsVariablen.informACR89QOT.InformACRNTransactionResult -= informACR89QOT_InformACRNTransactionResult;
+            }
         }
         private void tmTg_Tick(object sender, EventArgs e)
         {

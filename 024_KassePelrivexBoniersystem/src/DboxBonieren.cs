@@ -365,6 +365,10 @@ namespace KassePelrivexBoniersystem
                             {
                                 // These handlers are subscribed here, not in Load, on every Shown
                                 // that reaches this case.
+                                clsVariablen.informACR89QOT.InformACRCardAvailableEvent -= new cInformARC89QOT.KassePelrivexInformACRHandler(informACR89QOT_InformACRCardAvailableEvent);
+                                clsVariablen.informACR89QOT.InformACRNoCardEvent -= informACR89QOT_InformACRNoCardEvent;
+                                clsVariablen.informACR89QOT.InformACRCardError -= informACR89QOT_InformACRCardError;
+                                clsVariablen.informACR89QOT.InformACRNTransactionResult -= new cInformARC89QOT.KassePelrivexInformACRHandler(informACR89QOT_InformACRNTransactionResult);
                                 clsVariablen.informACR89QOT.InformACRCardAvailableEvent+=new cInformARC89QOT.KassePelrivexInformACRHandler(informACR89QOT_InformACRCardAvailableEvent);
                                 clsVariablen.informACR89QOT.InformACRNoCardEvent += informACR89QOT_InformACRNoCardEvent;
                                 clsVariablen.informACR89QOT.InformACRCardError += informACR89QOT_InformACRCardError;
