@@ -515,6 +515,24 @@ namespace KassePelrivexBoniersystem
             btn.Tag = i.ToString();
         }
 
+        /// <summary>
+        /// Removes all controls from the panel and disposes them with their own fonts, except keep.
+        /// </summary>
+        private void ClearPanelControls(Panel panel, Control keep)
+        {
+            Control[] alt = new Control[panel.Controls.Count];
+            panel.Controls.CopyTo(alt, 0);
+            Font[] fonts = new Font[alt.Length];
+            for (int i = 0; i < alt.Length; i++) fonts[i] = alt[i].Font;
+            panel.Controls.Clear();
+            for (int i = 0; i < alt.Length; i++)
+            {
+                if (alt[i] == keep) continue;
+                alt[i].Dispose();
+                if (fonts[i] != panel.Font) fonts[i].Dispose();
+            }
+        }
+
 
         /// <summary>
         /// Builds the menu-category buttons for the given menu, 8 per row, and asks for prices of
@@ -567,7 +585,7 @@ namespace KassePelrivexBoniersystem
             {
                 this.SuspendLayout();
                 
-                pnSparten.Controls.Clear();
+                ClearPanelControls(pnSparten, pnBeilKarte);
                    
                 DataRow [] drsparten = clsVariablen.tabKarten.Select("kkurz LIKE '" + karte + "'");
                 string withoutValueButton = "\r\n";
@@ -891,7 +909,7 @@ namespace KassePelrivexBoniersystem
             try
             {
                 this.SuspendLayout();
-                pnArtikel.Controls.Clear();
+                ClearPanelControls(pnArtikel, null);
                    
                 DataRow [] drArtikel;
 
@@ -1086,10 +1104,10 @@ namespace KassePelrivexBoniersystem
                     }
 
                     // Colour 0 hides the tile and attaches no click handlers. It still takes a
-                    // grid position and a price index. It also hides the next-page tile if that
-                    // row has colour 0.
+                    // grid position and a price index. The next-page tile stays visible whatever
+                    // colour that row has, and red when it is 0.
                     int farbnr = int.Parse(datarow["farbe"].ToString());
-                    if (farbnr == 0)
+                    if (farbnr == 0 && !nextPage)
                     {
                         btnartikel.Text = string.Empty;
                         btnartikel.Visible = false;
@@ -1107,7 +1125,7 @@ namespace KassePelrivexBoniersystem
                         }
                     }
 
-                    KassePelrivexFarben farbobj = GetColors(farbnr);
+                    KassePelrivexFarben farbobj = (farbnr == 0 && nextPage) ? new KassePelrivexFarben(Color.White, Color.Red) : GetColors(farbnr);
                     btnartikel.BackColor=farbobj.BackColor;
                     btnartikel.ForeColor=farbobj.ForeColor;
                     btnartikel.DefaultStyle.BackColor1=farbobj.BackColor;
@@ -1119,8 +1137,8 @@ namespace KassePelrivexBoniersystem
                     btnartikel.DefaultStyle.TextColor=farbobj.ForeColor;
                     btnartikel.DefaultStyle.Font=fonttemp;
                     btnartikel.MouseOverStyle=btnartikel.DefaultStyle;
-                    // Only visible articles respond to click, double-click and press/release.
-                    if (farbnr != 0)
+                    // Only visible tiles respond to click, double-click and press/release.
+                    if (farbnr != 0 || nextPage)
                     {
                         btnartikel.Click+=new System.EventHandler(bArtikel_Click);
                         btnartikel.DoubleClick+=new System.EventHandler(bArtikel_DoubleClick);
