@@ -35,6 +35,8 @@ namespace KassePelrivexBoniersystem
                 // Layout stays suspended while up to 73 buttons are added.
                 this.SuspendLayout();
                 // Alle Artikelbutton lschen 
+                for (int _i = pnArtikel.Controls.Count - 1; _i >= 0; _i--)
+                    pnArtikel.Controls[_i].Dispose();
                 pnArtikel.Controls.Clear();
                 string _path;
                 _path = @"c:\mfserver\kaar2-nurku-" + clsVariablen.Workstation + ".txt";
@@ -383,9 +385,10 @@ namespace KassePelrivexBoniersystem
                 // Alle Artikelbutton lschen 
 
 
-                foreach (System.Windows.Forms.Control _c in pnArtikel.Controls)
+                foreach (System.Windows.Forms.Control _c in new System.Collections.ArrayList(pnArtikel.Controls))
                 {
                     pnArtikel.Controls.Remove(_c);
+                    _c.Dispose();
                 }
                 pnArtikel.Controls.Clear();
 
@@ -671,9 +674,10 @@ namespace KassePelrivexBoniersystem
             try
             {
                 // Alle Artikelbutton lschen 
-                foreach (System.Windows.Forms.Control _c in pnArtikel.Controls)
+                foreach (System.Windows.Forms.Control _c in new System.Collections.ArrayList(pnArtikel.Controls))
                 {
                     pnArtikel.Controls.Remove(_c);
+                    _c.Dispose();
                 }
                 pnArtikel.Controls.Clear();
                 DataRow[] wRows;
@@ -791,11 +795,17 @@ namespace KassePelrivexBoniersystem
                         }
                         else
                         {
-                            // This parse has no local catch. A missing or unparsable field ends
-                            // the build in the outer catch, and the panel keeps only the buttons
-                            // added so far.
-                            if (double.Parse(_text[_textarraystartposition + _count]) > 0)
-                                _einheit = clsHelpFunc.GetFormatedDouble2(_text[_textarraystartposition + _count]);
+                            // A missing or unparsable field gives "0". A price of zero or less
+                            // leaves the text empty.
+                            try
+                            {
+                                if (double.Parse(_text[_textarraystartposition + _count]) > 0)
+                                    _einheit = clsHelpFunc.GetFormatedDouble2(_text[_textarraystartposition + _count]);
+                            }
+                            catch
+                            {
+                                _einheit = "0";
+                            }
                         }
 
                         _newArticlebutton.Location = new Point(_x, _y);
