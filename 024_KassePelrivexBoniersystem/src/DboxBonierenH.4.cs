@@ -79,7 +79,7 @@ namespace KassePelrivexBoniersystem
                     this.Controls.Remove(pnArtikel);
 
                     pnArtikel = (Panel)clsVariablen.hashArtikelPanel[ss];
-                    p = 0;
+                    p = nextsite ? 71 : 0;
 
                     foreach (Control c in pnArtikel.Controls)
                     {
@@ -90,8 +90,9 @@ namespace KassePelrivexBoniersystem
                             SBButton btn = (SBButton)c;
 
                             // Prices are applied in the panel's control order, one entry per
-                            // SBButton, starting at index 0. Arrow buttons and blank placeholders
-                            // also use up an entry, although their text is left alone.
+                            // SBButton, starting at index 0, or 71 on page 2. Arrow buttons and
+                            // blank placeholders also use up an entry, although their text is left
+                            // alone.
                             if (p < prices.Length)
                             {
                                 // A price of zero or less shows no price line.
@@ -360,27 +361,27 @@ namespace KassePelrivexBoniersystem
                     int farbe = int.Parse(item["farbe"].ToString());
 
                     // Farbe verstecken
-                    if (farbe == 0)
+                    if (farbe == 0 && !bAbbruch)
                         button.Text = string.Empty;
 
                     // This also runs for the forward button, so its colours come from the row it
-                    // replaces rather than staying red.
-                    KassePelrivexFarben f0 = GetColors(farbe);
+                    // replaces rather than staying red, unless that row is a placeholder.
+                    KassePelrivexFarben f0 = (bAbbruch && farbe == 0) ? new KassePelrivexFarben(Color.White, Color.Red) : GetColors(farbe);
 
                     button.BackColor = f0.BackColor;
                     button.ForeColor = f0.ForeColor;
 
-                    button.DefaultStyle.BackColor1 = GetColors(farbe).BackColor;
-                    button.DefaultStyle.BackColor2 = GetColors(farbe).BackColor;
-                    button.DefaultStyle.GlowColor =  GetColors(farbe).BackColor;
+                    button.DefaultStyle.BackColor1 = f0.BackColor;
+                    button.DefaultStyle.BackColor2 = f0.BackColor;
+                    button.DefaultStyle.GlowColor =  f0.BackColor;
                     button.DefaultStyle.HightLightOpacity1 = 200;
                     button.DefaultStyle.HightLightOpacity2 = 0;
-                    button.DefaultStyle.TextColor = GetColors(farbe).ForeColor;
+                    button.DefaultStyle.TextColor = f0.ForeColor;
                     button.DefaultStyle.Font = f;
                     button.MouseOverStyle = button.DefaultStyle;
 
                     // Ereignis hinzufügen
-                    if (farbe != 0)
+                    if (farbe != 0 || bAbbruch)
                     {
                         button.Click += new EventHandler(bArtikel_Click);
                         button.DoubleClick += new EventHandler(bArtikel_DoubleClick);
@@ -467,6 +468,11 @@ namespace KassePelrivexBoniersystem
             catch (Exception ex)
             {
                 clsLogException expLog = new clsLogException(ex, clsVariablen.Workstation);
+
+                if (!this.Controls.Contains(pnArtikel))
+                    this.Controls.Add(pnArtikel);
+
+                pnArtikel.Visible = true;
             }
         }
 
@@ -542,6 +548,18 @@ namespace KassePelrivexBoniersystem
 
             try
             {
+                    if (clsVariablen.hashArtikelPanel != null && clsVariablen.hashArtikelPanel.ContainsValue(pnArtikel))
+                    {
+                        this.Controls.Remove(pnArtikel);
+
+                        Panel pnBeil = new Panel();
+                        pnBeil.Location = pnArtikel.Location;
+                        pnBeil.Size = pnArtikel.Size;
+
+                        pnArtikel = pnBeil;
+                        this.Controls.Add(pnArtikel);
+                    }
+
                     pnArtikel.Controls.Clear();
 
                     foreach (string data in ldata)
