@@ -1206,7 +1206,7 @@ namespace KassePelrivexBoniersystem
                             cboEditBonsort.Text = int.Parse(splitted[9].Trim()).ToString();
                             foreach (string st in listeClb)
                             {
-                                if (st.Contains(int.Parse(splitted[9].Trim()).ToString() + "-"))
+                                if (st.StartsWith(int.Parse(splitted[9].Trim()).ToString() + "-"))
                                 {
                                     cboEditBonsort.Text = st;
                                 }
