@@ -440,7 +440,7 @@ namespace KassePelrivexBoniersystem
 								// The quantity is sent in thousandths with the sign as a separate
 								// field. For example, -2.5 becomes "-", "00002500" and then the
 								// row number.
-								int iMenge = (int)(dMenge * 1000);
+								int iMenge = (int)Math.Round(dMenge * 1000);
 								iMenge = Math.Abs(iMenge);
 								string txt = sMenge + sDel + string.Format("{0:D8}", iMenge) + sDel + GetZeilenummer();
 
