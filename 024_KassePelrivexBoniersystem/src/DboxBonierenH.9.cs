@@ -15,7 +15,7 @@ namespace KassePelrivexBoniersystem
             // Polling pauses while a booking, storno, up/down move, price refresh or load is
             // running, so a reader poll never interleaves with those operations on the same form
             // state.
-            if (!(isBonierungAktiv || isStornoAktiv || isUpDown || isPreiseRefreshAktiv) && !isLoading)
+            if (!(isBonierungAktiv || isStornoAktiv || isUpDown || isPreiseRefreshAktiv) && !isLoading && !lockReadChip)
             {
                 // lockReadChip stays set for the whole tick. The finally block clears it on every
                 // exit path, including the early returns inside the switch.
@@ -817,7 +817,7 @@ namespace KassePelrivexBoniersystem
                     // For example, arbez "schnitzel" becomes the parameter "%schnitzel%", which
                     // matches anywhere in the lower-cased description.
                     sqlStr += " LCASE(arbez) LIKE ?";
-                    sqlParams.Add("%" + arbez + "%");
+                    sqlParams.Add("%" + arbez.ToLower() + "%");
                 }
                 if (!string.IsNullOrEmpty(arkarte))
                 {
@@ -826,7 +826,7 @@ namespace KassePelrivexBoniersystem
                         sqlStr += " WHERE";
                     }
                     else sqlStr += " AND";
-                    sqlStr += " (arku_a LIKE ? OR arku_b LIKE ? OR arku_c LIKE ? OR arku_d LIKE ? OR arku_e LIKE ? OR arku_f LIKE ? OR arku_g LIKE ? OR arku_g LIKE ? OR arku_i LIKE ? OR arku_j LIKE ? OR arku_k LIKE ? OR arku_l LIKE ? OR arku_m LIKE ? OR arku_n LIKE ?)";
+                    sqlStr += " (arku_a LIKE ? OR arku_b LIKE ? OR arku_c LIKE ? OR arku_d LIKE ? OR arku_e LIKE ? OR arku_f LIKE ? OR arku_g LIKE ? OR arku_h LIKE ? OR arku_i LIKE ? OR arku_j LIKE ? OR arku_k LIKE ? OR arku_l LIKE ? OR arku_m LIKE ? OR arku_n LIKE ?)";
                     // There are 14 parameters, one for each ? in the card clause above. The count
                     // and order must match the placeholders, because the values bind by position
                     // after the name parameter.
