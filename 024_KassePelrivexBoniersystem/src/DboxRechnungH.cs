@@ -59,7 +59,7 @@ namespace KassePelrivexBoniersystem
                 Close();
             }
             //ok
-            if (e.KeyCode == Keys.Return)
+            if (e.KeyCode == Keys.Return && btnZ1.Enabled)
             {
                 btnZ1_Click(sender, new EventArgs());
             }
