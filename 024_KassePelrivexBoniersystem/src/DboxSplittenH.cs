@@ -212,7 +212,7 @@ namespace KassePelrivexBoniersystem
                 // the one coloured red for headers.
                 item1.SubItems.Add(int.Parse(strings[0].Trim()).ToString());
 
-                if (strings.Length > 5)
+                if (strings.Length > 6)
                 {
                     if (strings[6] == "1")
                     {
@@ -243,6 +243,9 @@ namespace KassePelrivexBoniersystem
                         item1.Tag = new SplittItems("N", string.Format("{0:D5}", index), isPrice);
                     }
                 }
+                else
+                    // A record without the type field (six fields) counts as a plain item.
+                    item1.Tag = new SplittItems("N", string.Format("{0:D5}", index), isPrice);
 
                 return item1;
             }
@@ -276,7 +279,7 @@ namespace KassePelrivexBoniersystem
                 item1.SubItems.Add(strings[4].Trim().PadRight(20) + clsHelpFunc.FormatDouble2(einzelpreis));
                 item1.SubItems.Add(int.Parse(strings[0].Trim()).ToString());
 
-                if (strings.Length > 5)
+                if (strings.Length > 6)
                 {
                     if (strings[6] == "1")
                     {
@@ -303,6 +306,8 @@ namespace KassePelrivexBoniersystem
                         item1.Tag = new SplittItems("N", string.Format("{0:D5}", index), isPrice);
                     }
                 }
+                else
+                    item1.Tag = new SplittItems("N", string.Format("{0:D5}", index), isPrice);
 
                 return item1;
             }
@@ -753,7 +758,7 @@ namespace KassePelrivexBoniersystem
 
                         foreach (ListViewItem it in si.ListItems)
                         {
-                            s = string.Format("{0:D5}", index) + "|" + swRetrKomp.ToString() + "|" + string.Format("{0:D3}", menge);
+                            s = (it.Tag as SplittItems).Zeilennummer + "|" + swRetrKomp.ToString() + "|" + string.Format("{0:D3}", menge);
                             strl.Add(s);
                         }
 
@@ -770,7 +775,7 @@ namespace KassePelrivexBoniersystem
 
                         foreach (ListViewItem it in si.ListItems)
                         {
-                            s = string.Format("{0:D5}", index) + "|" + swRetrKomp.ToString() + "|" + string.Format("{0:D3}", menge);
+                            s = (it.Tag as SplittItems).Zeilennummer + "|" + swRetrKomp.ToString() + "|" + string.Format("{0:D3}", menge);
                             strl.Add(s);
                         }
 
