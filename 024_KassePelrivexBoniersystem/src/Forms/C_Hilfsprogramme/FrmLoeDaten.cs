@@ -197,9 +197,10 @@ namespace KassePelrivexBoniersystem.Forms.C_Hilfsprogramme
 
             int bd = 0;
             long plu = 0;
-            // An empty table box leaves 0, which the label offers as all tables. Otherwise the
+            // An empty or unparsable table box leaves 0, which the label offers as all tables. Otherwise the
             // value is parsed in the current culture and scaled by 100, so "12,5" becomes 1250.
-            if (txtTisch.Text != String.Empty) plu = (Int64)(decimal.Parse(txtTisch.Text) * 100);
+            decimal tisch;
+            if (txtTisch.Text != String.Empty && decimal.TryParse(txtTisch.Text, out tisch)) plu = (Int64)(tisch * 100);
             // The staff number goes out as four digits, and unparsable text becomes "0000".
             host.Append((int.TryParse(txtBed.Text, out bd)) ? string.Format("{0:d4}", bd) : "0000");
             host.Append(S);
