@@ -48,6 +48,7 @@ namespace KassePelrivexBoniersystem.Schloesser
                     data = _vglSendCode;
                     _sendCodeIfNecessary = false;
                     _vglSendCode = String.Empty;
+                    return data;
                 }
                 else
                 {
