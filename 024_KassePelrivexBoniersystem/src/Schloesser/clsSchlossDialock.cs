@@ -88,11 +88,13 @@ namespace KassePelrivexBoniersystem.Schloesser
                         }
                         else
                         {
+                            this.scounter = 0;
                             return code;
                         }
                     }
                     else
                     {
+                        this.scounter = 0;
                         if (serialPort.IsOpen) serialPort.DiscardInBuffer();
                         return "KE0";
                     }
