@@ -207,8 +207,7 @@ namespace KassePelrivexBoniersystem
                         }
                         else
                         {
-                            // After Cancel, or after the WPF manual form closes, execution
-                            // continues into the key dialog below.
+                            // After Cancel, execution continues into the key dialog below.
                             if (System.Windows.Forms.MessageBox.Show("Wollen sie das Kellnerschloss deaktivieren?", "Meldung", System.Windows.Forms.MessageBoxButtons.OKCancel) == System.Windows.Forms.DialogResult.OK)
                             {
                                 if (clsVariablen.isWpfForms)
@@ -219,6 +218,8 @@ namespace KassePelrivexBoniersystem
                                     mkd.KasseDaten.Tagedatum = dataanmeldung.Tagesdatum;
                                     mkd.KasseDaten.DataAnmeldung = dataanmeldung;
                                     frmAnmdlg.ShowDialog();
+                                    clsVariablen.SchlossDeactivated = true;
+                                    return;
                                 }
                                 else
                                 {
