@@ -129,18 +129,17 @@ namespace KassePelrivexBoniersystem
                         mkd.KasseDaten.Daten2 = string.Empty;
                     }
                 }
-                // WEDISPR commands always use the desktop _wedispr field, even in handheld mode
-                // where CreateMask fills _wedisprH; a null field throws here because this method
-                // has no catch.
+                // WEDISPR commands use the handheld _wedisprH field that CreateMask fills in
+                // handheld mode.
                 if (mkd.KasseDaten.Daten == "WEDISPR")
                 {
-                    _wedispr.FillListWithData(mkd.KasseDaten);
+                    _wedisprH.FillListWithData(mkd.KasseDaten);
                     mkd.KasseDaten.Daten = string.Empty;
                     mkd.KasseDaten.Daten2 = string.Empty;
                 }
                 if (mkd.KasseDaten.Daten == "WEDISPRRETOUR")
                 {
-                    _wedispr.Retour();   
+                    _wedisprH.Retour();   
                     mkd.KasseDaten.Daten = string.Empty;
                     mkd.KasseDaten.Daten2 = string.Empty;
                 }
