@@ -90,6 +90,7 @@ namespace KassePelrivexBoniersystem
                     }
                     else
                     {
+						this.scounter = 0;
 						return code;
                     }
                  }
