@@ -326,7 +326,7 @@ namespace KassePelrivexBoniersystem
                     // is reported and the journal is not attempted.
                     if (!CloseEft())
                     {
-                        KassePelrivexFilePCOM.WriteKasseFile("F", clsVariablen.PepperHandler.ErrorMessage, _MKD.WS);
+                        KassePelrivexFilePCOM.WriteKasseFile("F", clsVariablen.PepperHandler != null ? clsVariablen.PepperHandler.ErrorMessage : string.Empty, _MKD.WS);
                         lblInfo5.Text = "EFT TerminalJournal wurde abgebrochen";
                         isClosingOK = true;
                         this.Close();
