@@ -182,9 +182,9 @@ namespace SolroNex
                 if (File.Exists(pathFile))
                 {
                     DateTime fileLastDate = File.GetLastWriteTime(pathFile);
-                    // This records the write time of the file about to be consumed. It is the same
-                    // field that HogaBookFile compares against.
-                    lastFileDate = fileLastDate;
+                    // This records the write time of the file about to be consumed in its own
+                    // field, apart from the one that HogaBookFile compares against.
+                    lastFileDateHoleLim = fileLastDate;
 
                     //DateiName bauen:
                     string appendText = DateTime.Now.Day.ToString() + "." + DateTime.Now.Month.ToString() + "." + DateTime.Now.Year.ToString() + "Z"
@@ -208,7 +208,7 @@ namespace SolroNex
                     while ((readLine = file.ReadLine()) != null)
                     {
                         Charges charge = new Charges(readLine);
-                        chargelist.Add(charge);
+                        if (readLine.Length >= 87) chargelist.Add(charge);
                     }
                     file.Close();
 
@@ -256,6 +256,9 @@ namespace SolroNex
                 int billCount = 1;
                 foreach (Charges charge in chargelist)
                 {
+                    artnoWg = "";
+                    artnoWs = "";
+                    artnoWa = "";
                     StringBuilder makedBill = new StringBuilder();
                     bool insertHead = false;
 
@@ -267,7 +270,7 @@ namespace SolroNex
                         // the id, so for "12=0400" a match on "0400" yields "12". An entry without
                         // "=" is compared as a whole, and if it matches, Substring(0, -1) throws
                         // and nothing is appended for the whole run. When several entries match,
-                        // the last one wins, and the variable is not cleared between charges.
+                        // the last one wins, and the variable is cleared for each charge.
                         if (checkWg.Substring(checkWg.LastIndexOf("=") + 1) == charge.ArtikelNumber.Trim()) artnoWg = checkWg.Substring(0, checkWg.IndexOf("="));
                     }
                     //Pruefe Warenschluessel und gebe Ident-Nr. der Warengruppe zurueck
@@ -386,7 +389,7 @@ namespace SolroNex
                 if (File.Exists(pathFile))
                 {
                     DateTime fileLastDate = File.GetLastWriteTime(pathFile);
-                    lastFileDate = fileLastDate;
+                    lastFileDateHoleLim = fileLastDate;
 
                     //DateiName bauen:
                     string appendText = DateTime.Now.Day.ToString() + "." + DateTime.Now.Month.ToString() + "." + DateTime.Now.Year.ToString() + "Z"
@@ -404,7 +407,7 @@ namespace SolroNex
                     while ((readLine = file.ReadLine()) != null)
                     {
                         // Empty lines are skipped here because the fixed-width constructor would
-                        // fail on them. HogaChargeFile has no such check.
+                        // fail on them. HogaChargeFile skips any line shorter than its layout.
                         if (readLine.Length != 0)
                         {
                             ChargesZa charge = new ChargesZa(readLine);
@@ -457,6 +460,8 @@ namespace SolroNex
                 int billCount = 1;
                 foreach (ChargesZa charge in chargezalist)
                 {
+                    artnoPm = "";
+                    artnoCC = "";
                     StringBuilder makedBill = new StringBuilder();
                     bool insertHead = false;
 
@@ -605,8 +610,8 @@ namespace SolroNex
         public Charges() { }
         /// <summary>
         /// Fields are cut from fixed columns, and a line must be at least 87 characters. A shorter
-        /// line throws here, the error is only logged, and the remaining fields stay null, so the
-        /// first property read on them throws NullReferenceException inside the charge method.
+        /// line throws here, the error is only logged, and the remaining fields stay null, so
+        /// HogaChargeFile does not take such a line.
         /// </summary>
         public Charges(string holedata)
         {
