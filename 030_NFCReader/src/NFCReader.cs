@@ -328,7 +328,7 @@ namespace NFCReader
             
             try
             {
-                if (_nfcDriver != null)
+                if (_nfcDriver != null && !isTypP)
                 {
                     _nfcDriver.CanHandleIso += new OrdercardDriverNFC2.CanHandleIsoEvent(_nfcDriver_CanHandleIso);
                     _nfcDriver.Error += new OrdercardDriverNFC2.ErrorEvent(_nfcDriver_Error);
