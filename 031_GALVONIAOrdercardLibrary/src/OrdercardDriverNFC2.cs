@@ -192,8 +192,11 @@ namespace GALVONIA.OrdercardLibrary
 
         public void Dispose()
         {
-            _serial.WriteLine("CMD_OC_OFF");
-            _serial.WriteLine("CMD_ISO_OFF");
+            if (_serial.IsOpen)
+            {
+                _serial.WriteLine("CMD_OC_OFF");
+                _serial.WriteLine("CMD_ISO_OFF");
+            }
             _serial.Close();
             _serial.Dispose();
         }
@@ -227,11 +230,13 @@ namespace GALVONIA.OrdercardLibrary
             {
                 string data = _serial.ReadExisting();
 
-                // A chunk of more than 10 characters is split on '\n' directly. Any earlier
-                // partial line in _receiveBuffer is dropped rather than joined with it.
+                // A chunk of more than 10 characters is split on '\n' directly, after any earlier
+                // partial line in _receiveBuffer is put in front of it. An unfinished tail is kept.
                 if (data.Length > 10)
                 {
-                    string[] split = data.Split('\n');
+                    string[] split = (_receiveBuffer + data).Split('\n');
+                    string tail = split[split.Length - 1];
+                    split[split.Length - 1] = string.Empty;
                     string ordercard = string.Empty;
 
                     foreach (string s in split)
@@ -252,6 +257,8 @@ namespace GALVONIA.OrdercardLibrary
                             }
                         }
                     }
+
+                    _receiveBuffer = tail;
 
                     if (!string.IsNullOrEmpty(ordercard))
                     {
