@@ -243,14 +243,15 @@ namespace GALVONIA.WaiterKey
         }
         /// <summary>
         /// Runs on a thread-pool thread. The timer is one-shot, with period -1, and is re-armed at
-        /// the end of each successful pass, so passes never overlap.
+        /// the end of each pass, so passes never overlap.
         /// </summary>
         private void OnTimer (Object state)
         {
           
-            if (_adapter != null && State == StateTypes.Connected)
+            PortAdapter adapter = _adapter;
+            if (adapter != null && State == StateTypes.Connected)
             {
-                lock (_adapter)
+                lock (adapter)
                 {
                     try
                     {
@@ -284,10 +285,6 @@ namespace GALVONIA.WaiterKey
                             }
                         }
 
-                        // Re-arming sits inside the try, so after an exception no next read is
-                        // scheduled and polling stops.
-                        if (_timer != null)
-                            this._timer.Change (_readInterval, -1);
                     }
                     catch (Exception e)
                     {
@@ -299,6 +296,18 @@ namespace GALVONIA.WaiterKey
                         // again here.
                         if (_adapter != null)
                             _adapter.EndExclusive();
+                        // Re-armed here so that a failed pass still schedules the next read.
+                        Timer timer = _timer;
+                        if (timer != null)
+                        {
+                            try
+                            {
+                                timer.Change (_readInterval, -1);
+                            }
+                            catch (ObjectDisposedException)
+                            {
+                            }
+                        }
                     }
                 }
             }
