@@ -107,7 +107,7 @@ namespace readParam
                                 sCategory = string.Empty;
                         }
                         else if (sCategory != string.Empty)
-                            readParamValues(sInput.Trim().ToUpper());
+                            readParamValues(sInput.Trim());
                     }
 
                     sr.Close();
@@ -123,8 +123,8 @@ namespace readParam
         #endregion
 
         /// <summary>
-        /// Parses one key=value line for the current section. The line arrives already trimmed and
-        /// upper-cased, so keys match without regard to case.
+        /// Parses one key=value line for the current section. The line arrives already trimmed, and
+        /// keys are upper-cased when compared, so they match without regard to case.
         /// </summary>
         private void readParamValues(string sInput)
         {

@@ -36,11 +36,11 @@ namespace BackEnd.Tests.Foundation
             Assert.Equal("C:\\PROG\\", p.PRSTART);
             Assert.True(p.WG_dreistellig);
             Assert.Equal(1, p.SQLDB);
-            Assert.Equal("DEMODATA", p.DatabaseName);
-            Assert.Equal("C:\\DATEN", p.DataPath_Server);
-            Assert.Equal("C:\\DATEN", p.DataPath_Client);
-            Assert.Equal("Server Name=SRV1;Database Name=DEMODATA;", p.ConnectionString);
-            Assert.Equal("C:\\EX", p.DataPathEX_Client);
+            Assert.Equal("demodata", p.DatabaseName);
+            Assert.Equal("c:\\daten", p.DataPath_Server);
+            Assert.Equal("c:\\daten", p.DataPath_Client);
+            Assert.Equal("Server Name=srv1;Database Name=demodata;", p.ConnectionString);
+            Assert.Equal("c:\\ex", p.DataPathEX_Client);
             Assert.True(p.ExternAR);
             // Schlüssel in einem unbekannten Abschnitt zählen nicht.
             Assert.False(p.ExternBD);
