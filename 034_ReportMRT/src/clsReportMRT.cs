@@ -215,12 +215,14 @@ namespace ReportMRT
                         System.IO.File.Copy(sDatasourceAlt, sDatasourceNeu, true);
                         // Mode "e" sets ExportPDF. Drucken then ignores the copy count and the
                         // margin offset.
-                        tblPrint.Rows.Add(ReportName, printset, Anzahl, Datasource, sDatasourceNeu, KassendatumYYMMDD, (double)SeiteneinzugPlusMinusMillimeter / 10, AusgabeArt.ToLower() == "e", FileName);
+                        lock (tblPrint) tblPrint.Rows.Add(ReportName, printset, Anzahl, Datasource, sDatasourceNeu, KassendatumYYMMDD, (double)SeiteneinzugPlusMinusMillimeter / 10, AusgabeArt.ToLower() == "e", FileName);
 
                         bPrintJobInWork = false;
                         break;
 
                     case "a":
+                        lock (sListReports)
+                        {
                         int iIndex = 0;
                         double dblSeiteneinzug = (double)SeiteneinzugPlusMinusMillimeter / 10;
                         
@@ -295,9 +297,12 @@ namespace ReportMRT
                         // The text export settings are built once and reused for every later "a"
                         // call.
                         rpt.ExportDocument(Stimulsoft.Report.StiExportFormat.Text, FileName, _StiTxtExportSettings);
+                        }
                         break;
 
                     case "b":
+                        lock (sListReports)
+                        {
                         int iIndex2 = 0;
                         double dblSeiteneinzug2 = (double)SeiteneinzugPlusMinusMillimeter / 10;
 
@@ -375,6 +380,7 @@ namespace ReportMRT
 
                         }
                         rpt.Show();
+                        }
                         break;
 
                     default:
@@ -433,6 +439,7 @@ namespace ReportMRT
 
 
             bool bExportPDF = false;
+            System.Data.DataTable tblJob;
             
             while(true)
             {
@@ -447,13 +454,20 @@ namespace ReportMRT
                     {
 
                         
-                        bExportPDF = (bool)tblPrint.Rows[0]["ExportPDF"];
-                        sFile = tblPrint.Rows[0]["rpt"].ToString();
-                        sKassendatumYYMMdd = tblPrint.Rows[0]["Kassendatum"].ToString();
+                        lock (tblPrint)
+                        {
+                            tblJob = tblPrint.Clone();
+                            tblJob.ImportRow(tblPrint.Rows[0]);
+                        }
+                        bExportPDF = (bool)tblJob.Rows[0]["ExportPDF"];
+                        sFile = tblJob.Rows[0]["rpt"].ToString();
+                        sKassendatumYYMMdd = tblJob.Rows[0]["Kassendatum"].ToString();
                         
                         // A PDF export always uses the template's own margin, so a receipt-printer
                         // offset does not shift it.
-                        dblSeiteneinzug = (bExportPDF) ? 0 : System.Convert.ToDouble(tblPrint.Rows[0]["Seiteneinzug"]);
+                        dblSeiteneinzug = (bExportPDF) ? 0 : System.Convert.ToDouble(tblJob.Rows[0]["Seiteneinzug"]);
+                        lock (sListReports)
+                        {
 
                         //wenn nicht drucken, sondern PDF-Export, dann Normalausdruck (nicht Bondrucker)!
 
@@ -484,18 +498,18 @@ namespace ReportMRT
 
 
                         // A PDF export is written once, whatever copy count was requested.
-                        iAnzahl = (bExportPDF) ? 1 : (int)tblPrint.Rows[0]["Anzahl"];
+                        iAnzahl = (bExportPDF) ? 1 : (int)tblJob.Rows[0]["Anzahl"];
 
-                        i = (int)tblPrint.Rows[0]["DS_Index"];
+                        i = (int)tblJob.Rows[0]["DS_Index"];
                         sDataSourceName = "BonRg";
-                        sDatasourceOrig = tblPrint.Rows[0]["DS_Path"].ToString();
+                        sDatasourceOrig = tblJob.Rows[0]["DS_Path"].ToString();
                         // The job's data is copied to one fixed working file per workstation. The
                         // report always reads from this name, while the per-job copy stays intact
                         // until the finally block.
                         sDatasourceNew = @"C:\elvorix\MRT" + sWSNR + "x.BEW";
                         System.IO.File.Copy(sDatasourceOrig, sDatasourceNew, true);
                         //03.05.16: Umstellung Bon auf Encoding 1252 (davor 8560):
-                        if ((int)tblPrint.Rows[0]["DS_Index"] == 1)
+                        if ((int)tblJob.Rows[0]["DS_Index"] == 1)
                         {
                             string sZeile = string.Empty; ;
                             sZeile = System.IO.File.ReadAllText(sDatasourceNew, Encoding.GetEncoding(1252));
@@ -553,18 +567,18 @@ namespace ReportMRT
                                 {
                                     // The folder part of the PDF path is everything before the
                                     // last backslash. It is created if missing.
-                                    if(!System.IO.Directory.Exists(tblPrint.Rows[0]["ExportPDF_FileName"].ToString().Remove(tblPrint.Rows[0]["ExportPDF_FileName"].ToString().LastIndexOf("\\"))))
+                                    if(!System.IO.Directory.Exists(tblJob.Rows[0]["ExportPDF_FileName"].ToString().Remove(tblJob.Rows[0]["ExportPDF_FileName"].ToString().LastIndexOf("\\"))))
                                     {
-                                        System.IO.Directory.CreateDirectory(tblPrint.Rows[0]["ExportPDF_FileName"].ToString().Remove(tblPrint.Rows[0]["ExportPDF_FileName"].ToString().LastIndexOf("\\")));
+                                        System.IO.Directory.CreateDirectory(tblJob.Rows[0]["ExportPDF_FileName"].ToString().Remove(tblJob.Rows[0]["ExportPDF_FileName"].ToString().LastIndexOf("\\")));
                                     }
-                                    rpt.ExportDocument(Stimulsoft.Report.StiExportFormat.Pdf, tblPrint.Rows[0]["ExportPDF_FileName"].ToString());
+                                    rpt.ExportDocument(Stimulsoft.Report.StiExportFormat.Pdf, tblJob.Rows[0]["ExportPDF_FileName"].ToString());
                                 }catch(Exception Ex)
                                 {
-                                    log.Logfiles_write(kalog.clsKalog.enumTabellen.MRT, "Fehler bei Export PDF (" + tblPrint.Rows[0]["ExportPDF_FileName"] + "): \n" + Ex.Message, kalog.clsKalog.enumLogModus.no_echo,sKassendatumYYMMdd);
+                                    log.Logfiles_write(kalog.clsKalog.enumTabellen.MRT, "Fehler bei Export PDF (" + tblJob.Rows[0]["ExportPDF_FileName"] + "): \n" + Ex.Message, kalog.clsKalog.enumLogModus.no_echo,sKassendatumYYMMdd);
                                 }
                             }else{
                                 //nun in Tabelle:
-                                rpt.Print(false, (System.Drawing.Printing.PrinterSettings)tblPrint.Rows[0]["printset"]);
+                                rpt.Print(false, (System.Drawing.Printing.PrinterSettings)tblJob.Rows[0]["printset"]);
                             }
 
 
@@ -573,7 +587,7 @@ namespace ReportMRT
                             {
                                 string sLog;
                                 sLog = DateTime.Now.ToString("dd.MM.yyyy, HH:mm:ss") + ": ";
-                                if (bExportPDF) sLog = sLog + "Export PDF: " + tblPrint.Rows[0]["ExportPDF_FileName"]+ "; "; else sLog = sLog + "Drucker: " + ((System.Drawing.Printing.PrinterSettings)tblPrint.Rows[0]["printset"]).PrinterName + "; ";
+                                if (bExportPDF) sLog = sLog + "Export PDF: " + tblJob.Rows[0]["ExportPDF_FileName"]+ "; "; else sLog = sLog + "Drucker: " + ((System.Drawing.Printing.PrinterSettings)tblJob.Rows[0]["printset"]).PrinterName + "; ";
                                 sLog = sLog + "Report: " + sFile + "; ";
                                 
                                 //Artikelbezeichnung
@@ -640,6 +654,7 @@ namespace ReportMRT
 
                         }
 
+                        }
                     }
                     catch(Exception Ex)
                     {
@@ -648,7 +663,7 @@ namespace ReportMRT
                     finally
                     {
                         //Datei löschen
-                        tblPrint.Rows[0].Delete();
+                        lock (tblPrint) tblPrint.Rows[0].Delete();
                         if (!string.IsNullOrEmpty(sDatasourceOrig)) System.IO.File.Delete(sDatasourceOrig);
                     }
                 }
