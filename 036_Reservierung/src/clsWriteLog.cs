@@ -16,10 +16,10 @@ namespace Reservierung
             // interrupts the user.
             try
             {
-                // The file is opened without append, so each call overwrites it and only the
-                // latest entry remains; the relative name resolves against the current working
+                // The file is opened in append mode, so each call adds its entry after the
+                // earlier ones; the relative name resolves against the current working
                 // directory.
-                using (StreamWriter sw = new StreamWriter("Reservierungen.log"))
+                using (StreamWriter sw = new StreamWriter("Reservierungen.log", true))
                 {
                     sw.WriteLine(DateTime.Now.ToString() + " " + action + ": " + message);
                     sw.Close();
