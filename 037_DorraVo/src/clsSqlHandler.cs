@@ -195,7 +195,8 @@ namespace DorraVo
         /// <summary>
         /// Lists the tables in the connected database's dictionary and creates or re-links every
         /// expected table that is not usable. A table counts as present only when its dictionary
-        /// entry exists and its .mkd file is found under sDataPath. When the entry exists but the
+        /// entry exists and its .mkd file is found under sDataPath, or sDataPathLi for the supplier
+        /// tables. When the entry exists but the
         /// file is gone, the matching "new" flag is set and the create method first drops the stale
         /// entry. A missing entry leaves both flags false, and the table is created without a drop.
         /// </summary>
@@ -280,10 +281,10 @@ namespace DorraVo
                     if (tName.ToLower() == "kalisql")
                     {
                         exkausql = true;
-                        // The file name is built from sDataPath for every table, including the
-                        // supplier tables checked on the supplier connection. For example,
+                        // The file name is built from sDataPathLi for the supplier tables and
+                        // from sDataPath for all other tables. For example,
                         // "D:\\Daten" gives "D:\\Daten\\kalisql.mkd".
-                        string name = sDataPath + "\\kalisql.mkd";
+                        string name = sDataPathLi + "\\kalisql.mkd";
                         if (!File.Exists(name))
                         {
                             exkausql = false;
@@ -293,7 +294,7 @@ namespace DorraVo
                     if (tName.ToLower() == "kalisqlfilter")
                     {
                         exkausqlfilter = true;
-                        string name = sDataPath + "\\kalisqlfilter.mkd";
+                        string name = sDataPathLi + "\\kalisqlfilter.mkd";
                         if (!File.Exists(name))
                         {
                             exkausqlfilter = false;
@@ -303,7 +304,7 @@ namespace DorraVo
                     if (tName.ToLower() == "kalisqloptionen")
                     {
                         exkausqlopt = true;
-                        string name = sDataPath + "\\kalisqloptionen.mkd";
+                        string name = sDataPathLi + "\\kalisqloptionen.mkd";
                         if (!File.Exists(name))
                         {
                             exkausqlopt = false;
