@@ -360,8 +360,8 @@ namespace Reservierung
                     // Column 3 (Raumbezeichnung) is selected but not copied into ResTables.
                     rt.Tablenr = pDR.GetInt64(0);
                     rt.Personen = pDR.GetInt64(1);
-                    rt.Roomnr = pDR.GetInt32(2);
-                    rt.Raucher = pDR.GetBoolean(4);
+                    rt.Roomnr = pDR.IsDBNull(2) ? 0 : pDR.GetInt32(2);
+                    rt.Raucher = !pDR.IsDBNull(4) && pDR.GetBoolean(4);
                     lstRT.Add(rt);
                 }
                 pDR.Close();
@@ -446,10 +446,9 @@ namespace Reservierung
                 while (pDR.Read())
                 {
                     ReservationData rd = new ReservationData(pDR);
-                    // Hashtable.Add throws ArgumentException if a second booking for the same
-                    // table is read. That exception is not a PsqlException, so it is not caught
-                    // here and leaves this method.
-                    htRes.Add(rd.Table, rd);
+                    // If a second booking for the same table is read, it replaces the one read
+                    // before it.
+                    htRes[rd.Table] = rd;
                 }
 
                 pDR.Close();
@@ -477,8 +476,8 @@ namespace Reservierung
                 while (pDR.Read())
                 {
                     ReservationData rd = new ReservationData(pDR);
-                    // As in the overload above, a second booking for the same table throws
-                    // ArgumentException, and it is not caught here.
+                    // A second booking for the same table throws ArgumentException, and it is
+                    // not caught here.
                     htRes.Add(rd.Table, rd);
                 }
 
@@ -565,7 +564,10 @@ namespace Reservierung
                     frmResInfo = new TiReservationHandler.frmResInfo(tablenu, dtDateFrom);
                 }
                 else
+                {
+                    pDR.Close();
                     return false;
+                }
 
                 while (pDR.Read())
                 {
