@@ -282,20 +282,21 @@ namespace Tischplan
         pvswcon.ConnectionString = connectStringPVSW;
         sqlcon.Open();
         pvswcon.Open();
+        PsqlTransaction trans = pvswcon.BeginTransaction();
 
         // Must run before the inserts, which translate room numbers through hashR. Example: a room
         // with index 2 and number 5 puts an element from room 5 into room 2.
         CheckRaeume(sqlcon);
         // Tabellen in Pvsw löschen
-        PsqlCommand del = new PsqlCommand("Delete katpsqltipl", pvswcon);
-        // All four target tables are emptied before anything is copied, so a failing stage leaves
-        // them holding only the rows inserted up to that point.
+        PsqlCommand del = new PsqlCommand("Delete katpsqltipl", pvswcon, trans);
+        // All four target tables are emptied inside one transaction before anything is copied, so
+        // a failing stage rolls back and leaves the previous data in place.
         del.ExecuteNonQuery();
-        del = new PsqlCommand("Delete katpsqllabel", pvswcon);
+        del = new PsqlCommand("Delete katpsqllabel", pvswcon, trans);
         del.ExecuteNonQuery();
-        del = new PsqlCommand("Delete katpsqlbitm", pvswcon);
+        del = new PsqlCommand("Delete katpsqlbitm", pvswcon, trans);
         del.ExecuteNonQuery();
-        del = new PsqlCommand("Delete katpsqlraum", pvswcon);
+        del = new PsqlCommand("Delete katpsqlraum", pvswcon, trans);
         del.ExecuteNonQuery();
 
         // Beginne mit Tischplan Tabelle
@@ -304,16 +305,16 @@ namespace Tischplan
         SqlCommand cmd = new SqlCommand("Select * from Tischplan", sqlcon);
         SqlDataReader reader = cmd.ExecuteReader();
 
-        // i counts the rows of all four tables, starting at 10. The bar's Maximum is 1000, so more
-        // than 990 rows in total push Value past it, which throws.
+        // i counts the rows of all four tables, starting at 10. The bar's Maximum is 1000, so the
+        // value shown is capped there once more than 990 rows have been read.
         int i = 10;
         try
         {
         while (reader.Read())
         {
           i++;
-          progressBar1.Value = i;
-          PsqlCommand insertCmd = new PsqlCommand(insertcmdTischplan, pvswcon);
+          progressBar1.Value = Math.Min(i, progressBar1.Maximum);
+          PsqlCommand insertCmd = new PsqlCommand(insertcmdTischplan, pvswcon, trans);
           zaehler++;
           // Target ids are renumbered 1, 2, 3… in read order, and Tischplan is read without ORDER
           // BY.
@@ -375,6 +376,7 @@ namespace Tischplan
         catch (Exception ex)
         {
           MessageBox.Show("Tischplan: " + ex.Message);
+          trans.Rollback();
           progressBar1.Value = 0;
           return;
         }
@@ -391,8 +393,8 @@ namespace Tischplan
           while(reader.Read())
           {
                 i++;
-                progressBar1.Value = i;
-            PsqlCommand insertCmd = new PsqlCommand(insertcmdLabel, pvswcon);
+                progressBar1.Value = Math.Min(i, progressBar1.Maximum);
+            PsqlCommand insertCmd = new PsqlCommand(insertcmdLabel, pvswcon, trans);
             zaehler1++;
             insertCmd.Parameters.Add("@p1",PsqlDbType.Integer,4,"ID").Value = zaehler1;
             insertCmd.Parameters.Add("@p2",PsqlDbType.VarChar,20,"Bezeichnung").Value = reader.GetString(1);
@@ -422,6 +424,7 @@ namespace Tischplan
         catch (Exception ex)
         {
           MessageBox.Show("Label: " + ex.Message);
+          trans.Rollback();
           progressBar1.Value = 0;
           return;
         }
@@ -434,8 +437,8 @@ namespace Tischplan
           while(reader.Read())
           {
                 i++;
-                progressBar1.Value = i;
-            PsqlCommand insertCmd = new PsqlCommand(insertcmdBitmaps, pvswcon);
+                progressBar1.Value = Math.Min(i, progressBar1.Maximum);
+            PsqlCommand insertCmd = new PsqlCommand(insertcmdBitmaps, pvswcon, trans);
             zaehler2++;
             insertCmd.Parameters.Add("@p1",PsqlDbType.Integer,4,"ID").Value = zaehler2;
             insertCmd.Parameters.Add("@p2",PsqlDbType.VarChar,50,"Bezeichnung").Value = reader.GetString(1);
@@ -460,6 +463,7 @@ namespace Tischplan
         catch (Exception ex)
         {
           MessageBox.Show("Bitmaps: " + ex.Message);
+          trans.Rollback();
           progressBar1.Value = 0;
           return;
         }
@@ -473,8 +477,8 @@ namespace Tischplan
 			    while(reader.Read())
 			    {
                   i++;
-                  progressBar1.Value = i;
-				    PsqlCommand insertCmd = new PsqlCommand(insertcmdRaum, pvswcon);
+                  progressBar1.Value = Math.Min(i, progressBar1.Maximum);
+				    PsqlCommand insertCmd = new PsqlCommand(insertcmdRaum, pvswcon, trans);
 				    if (reader.GetInt32(0) != reader.GetInt32(1))
 					    anders = true;
 
@@ -498,9 +502,11 @@ namespace Tischplan
 		    catch (Exception ex)
 		    {
 			    MessageBox.Show("Raum: " + ex.Message);
+			    trans.Rollback();
 			    progressBar1.Value = 0;
 			    return;
 		    }
+        trans.Commit();
         progressBar1.Value = 1000;
         sqlcon.Close();
         pvswcon.Close();
@@ -510,6 +516,7 @@ namespace Tischplan
       catch(Exception ex)
       {
         MessageBox.Show(ex.Message);
+        if (pvswcon != null) pvswcon.Close();
       }
     }
   }
