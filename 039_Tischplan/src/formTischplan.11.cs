@@ -211,7 +211,14 @@ namespace Tischplan
         private void btnReKorr_Click(object sender, EventArgs e)
         {
             // Expects a number in the table field. Parse uses the current culture.
-            dblTischNr = double.Parse(xtbTischNr.Text);
+            double dblEingabe;
+            if (!double.TryParse(xtbTischNr.Text, out dblEingabe))
+            {
+                xtbTischNr.Focus();
+                xtbTischNr.SelectAll();
+                return;
+            }
+            dblTischNr = dblEingabe;
             returnValue = enumReturnValue.ReKorr;
             Close();
         }
