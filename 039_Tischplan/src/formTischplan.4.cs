@@ -115,8 +115,8 @@ namespace Tischplan
                         }
                     }
                 }
-                // The reader is closed only on success; after an exception the message is shown
-                // and the reader stays open.
+                // The reader is closed here on success; after an exception the message is shown
+                // and the reader is closed afterwards.
                 _dr.Close();
             }
             catch (PsqlException oError)
@@ -126,6 +126,10 @@ namespace Tischplan
             catch (Exception oError)
             {
                 help.log.Show_MessageBox(kalog.clsKalog.enumTabellen.Tischplan, oError.Message + " \n" + oError.StackTrace, MessageBoxButtons.OK);
+            }
+            finally
+            {
+                if (_dr != null && !_dr.IsClosed) _dr.Close();
             }
         }
 
@@ -351,6 +355,7 @@ namespace Tischplan
                     if (result == DialogResult.No)
                         return;
 
+                    PsqlTransaction t = null;
                     try
                     {
                         cmd.Parameters.Clear();
@@ -358,7 +363,7 @@ namespace Tischplan
                         // All eight statements belong to one transaction, so a failure before
                         // Commit leaves no half-deleted room with shifted numbers; the numbers go
                         // into the SQL text directly because RaumNr is an integer.
-                        PsqlTransaction t = cmd.Connection.BeginTransaction();
+                        t = cmd.Connection.BeginTransaction();
 
                         // Room deletion removes the room row and its tables, labels and bitmaps,
                         // then shifts every higher room number down by one so the numbers stay
@@ -394,6 +399,8 @@ namespace Tischplan
                         cmd.ExecuteNonQuery();
 
                         t.Commit();
+                        t.Dispose();
+                        t = null;
 
                         RefreshRaeume();
 
@@ -413,11 +420,13 @@ namespace Tischplan
                     }
                     catch (PsqlException oError)
                     {
+                        if (t != null) { t.Rollback(); t.Dispose(); }
                         help.log.Show_MessageBox(kalog.clsKalog.enumTabellen.Tischplan, oError.Message + " \n" + oError.StackTrace, MessageBoxButtons.OK);
                         return;
                     }
                     catch (Exception oError)
                     {
+                        if (t != null) { t.Rollback(); t.Dispose(); }
                         help.log.Show_MessageBox(kalog.clsKalog.enumTabellen.Tischplan, oError.Message + " \n" + oError.StackTrace, MessageBoxButtons.OK);
                         return;
                     }
