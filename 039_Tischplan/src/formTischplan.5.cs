@@ -86,8 +86,11 @@ namespace Tischplan
                     e.Location.Y > locMouseDownAbs.Y - iTischMinWidthHeight && e.Location.Y < locMouseDownAbs.Y + iTischMinWidthHeight)
                 {
                     locTisch = e.Location;
-                    sizeTisch.Width = int.Parse(xtbTischAnlegenBreite.Text);
-                    sizeTisch.Height = int.Parse(xtbTischAnlegenHoehe.Text);
+                    int iBreite, iHoehe;
+                    if (!int.TryParse(xtbTischAnlegenBreite.Text, out iBreite) || !int.TryParse(xtbTischAnlegenHoehe.Text, out iHoehe))
+                        return;
+                    sizeTisch.Width = iBreite;
+                    sizeTisch.Height = iHoehe;
                 }
                 else
                 {
@@ -350,6 +353,7 @@ namespace Tischplan
         private void btnRaumBearbOK_Click(object sender, EventArgs e)
         {
             dtInput = DateTime.Now;
+            int iPos;
 
             // Each check puts the focus on the first field that fails and saves nothing. The name
             // must contain more than blanks.
@@ -370,19 +374,20 @@ namespace Tischplan
             {
                 comboRaumBearbFontSize.Focus();
             }
-            else if (int.Parse(xtbRaumBearbRaumPosition.Text) == 0 || int.Parse(xtbRaumBearbRaumPosition.Text) > ListRaeume.Count)
+            else if (!int.TryParse(xtbRaumBearbRaumPosition.Text, out iPos) || iPos == 0 || iPos > ListRaeume.Count)
             {
                 xtbRaumBearbRaumPosition.Focus();
                 xtbRaumBearbRaumPosition.SelectAll();
             }
             else
             {
+                PsqlTransaction pst = null;
                 try
                 {
                     cmd.Parameters.Clear();
                     // The transaction is opened on the shared connection of cmd. The statements
                     // below run on that connection.
-                    PsqlTransaction pst = cmd.Connection.BeginTransaction();
+                    pst = cmd.Connection.BeginTransaction();
 
                     // Colours are stored as ARGB integers. The font size is the selected combo
                     // item, one of 8 to 20. Only the name goes in as a parameter.
@@ -478,6 +483,7 @@ namespace Tischplan
                     // Everything from the name and colour update to the last renumbering statement
                     // is committed together.
                     pst.Commit();
+                    pst = null;
 
                     // A changed position renumbers rooms in the database, so the room list and the
                     // occupied tables are reloaded. The first room is then selected, or the first
@@ -511,10 +517,14 @@ namespace Tischplan
                 }
                 catch (PsqlException ex)
                 {
+                    if (pst != null)
+                        pst.Rollback();
                     help.log.Show_MessageBox(clsKalog.enumTabellen.tischplan, ex.Message + " \n" + ex.StackTrace, MessageBoxButtons.OK);
                 }
                 catch (Exception ex)
                 {
+                    if (pst != null)
+                        pst.Rollback();
                     help.log.Show_MessageBox(clsKalog.enumTabellen.tischplan, ex.Message + " \n" + ex.StackTrace, MessageBoxButtons.OK);
                 }
             }
