@@ -41,7 +41,13 @@ namespace Tischplan
 
             // The menu opens only if the lock on the Zuordnung table is obtained; on failure the
             // method returns before the menu is shown.
-            if (!help.kalock.Try_insert_lock(String.Empty, clsKalock.enumTabellen.Zuordnung, true)) return;
+            if (!help.kalock.Try_insert_lock(String.Empty, clsKalock.enumTabellen.Zuordnung, true))
+            {
+                ListBelTischeRaeume[0].RaumButton.Enabled = true;
+                if (ListZimmerRaeume.Count > 0) ListZimmerRaeume[0].RaumButton.Enabled = true;
+                if (ListGaesteRaeume.Count > 0) ListGaesteRaeume[0].RaumButton.Enabled = true;
+                return;
+            }
 
             // Runs only after the lock has been obtained and before the menu is shown.
             TischplanAenderungPruefen(false, true);
