@@ -89,7 +89,7 @@ namespace BtrvPsqlClasses
         }
 
         /// <summary>
-        /// Exceptions from loading are swallowed here and in SetRecordValues, so a wrapper always
+        /// Exceptions from loading are swallowed here, so a wrapper always
         /// comes back; getters on unloaded fields then throw (int.Parse on null) or fall back to
         /// GetDouble's default.
         /// </summary>
@@ -124,15 +124,15 @@ namespace BtrvPsqlClasses
             }
             catch (Exception ex)
             {
-
+                throw;
             }
         }
 
         public Record Save()
         {
             // Save parses the cached strings back with int.Parse, so a field that failed to load
-            // (still null) or holds non-numeric text makes Save throw, even though loading
-            // swallowed the same problem.
+            // (still null) or holds non-numeric text makes Save throw, even though the
+            // constructor swallowed the same problem.
             _rec[GetEnName(kaarprKeys.arprnr)] = int.Parse(this._arprnr);
             _rec[GetEnName(kaarprKeys.arprpreisebene)] = int.Parse(this._arprpreisebene);
             _rec[GetEnName(kaarprKeys.arprfilnr)] = int.Parse(this._arprfilnr);
@@ -250,7 +250,7 @@ namespace BtrvPsqlClasses
             }
             catch (Exception ex)
             {
-
+                throw;
             }
         }
 
@@ -334,7 +334,7 @@ namespace BtrvPsqlClasses
             }
             catch (Exception ex)
             {
-
+                throw;
             }
         }
 
@@ -536,7 +536,7 @@ namespace BtrvPsqlClasses
             }
             catch (Exception ex)
             {
-
+                throw;
             }
         }
 

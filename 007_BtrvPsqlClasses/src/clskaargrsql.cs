@@ -104,6 +104,7 @@ namespace BtrvPsqlClasses
             }
             catch (Exception ex)
             {
+                throw;
             }
         }
 

@@ -261,6 +261,7 @@ namespace BtrvPsqlClasses
             }
             catch (Exception ex)
             {
+                throw;
             }
         }
 

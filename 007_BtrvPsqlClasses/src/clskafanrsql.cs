@@ -317,7 +317,7 @@ namespace BtrvPsqlClasses
 		#region Constructors
 
 		/// <summary>
-		/// Any exception while reading is swallowed here as well, so construction always succeeds.
+		/// Any exception while reading is swallowed here, so construction always succeeds.
 		/// A field that could not be read only shows up later, when its getter or Save fails on the
 		/// null string.
 		/// </summary>
@@ -346,7 +346,7 @@ namespace BtrvPsqlClasses
 		{
 			_rec = rec;
 			// Fields are read one after another in the order listed below. If any lookup throws,
-			// the exception is dropped and every field after it keeps its earlier value. On a
+			// the exception is passed on and every field after it keeps its earlier value. On a
 			// fresh instance that earlier value is null.
 			try
 			{
@@ -391,7 +391,7 @@ namespace BtrvPsqlClasses
 					}
 			catch(Exception)
 			{
-				
+				throw;
 			}
 
 							

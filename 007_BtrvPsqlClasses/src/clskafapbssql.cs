@@ -125,7 +125,7 @@ namespace BtrvPsqlClasses
 
 
         /// <summary>
-        /// Exceptions thrown while reading the record are swallowed here and in SetRecordValues, so
+        /// Exceptions thrown while reading the record are swallowed here, so
         /// construction never fails. Fields read before the failing column hold their values. The
         /// rest stay null, and their getters then throw (Trim or int.Parse on null).
         /// </summary>
@@ -207,7 +207,7 @@ namespace BtrvPsqlClasses
             }
             catch (Exception excep)
             {
-
+                throw;
             }
         }
 

@@ -83,7 +83,7 @@ namespace BtrvPsqlClasses {
 
     public clskafapcomsql(Record rec) {
       try {
-        // Failures are swallowed here and inside SetRecordValues, so construction always succeeds,
+        // Failures are swallowed here, so construction always succeeds,
         // possibly with some fields left null.
         SetRecordValues(rec);
         }
@@ -106,6 +106,7 @@ namespace BtrvPsqlClasses {
         _fapcomtimeout = ((Hashtable)rec)[GetEnName(kafapcomKeys.fapcomtimeout)].ToString();
         }
       catch (System.Exception) {
+        throw;
         }
       }
 

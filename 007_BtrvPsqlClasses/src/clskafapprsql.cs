@@ -135,6 +135,7 @@ namespace BtrvPsqlClasses {
         _fapprprioritaetar = ((Hashtable)rec)[GetEnName(kafapprKeys.fapprprioritaetar)].ToString();
         }
       catch (System.Exception) {
+        throw;
         }
       }
 

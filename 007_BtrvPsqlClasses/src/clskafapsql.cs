@@ -2520,7 +2520,7 @@ namespace BtrvPsqlClasses
                 // the enum but missing here is never loaded.
                 _fapchipordercardart = rec[GetEnName(kafapKeys.fapchipordercardart)].ToString();
             }
-            catch (Exception ex) { }
+            catch (Exception ex) { throw; }
         }
 
         /// <summary>

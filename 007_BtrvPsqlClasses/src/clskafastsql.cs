@@ -166,7 +166,7 @@ namespace BtrvPsqlClasses
         _fastaimw = rec[GetEnName(kafastKeys.fastaimw)].ToString();
         _fastaibd = rec[GetEnName(kafastKeys.fastaibd)].ToString();
       }
-      catch (Exception) { }
+      catch (Exception) { throw; }
     }
 
     /// <summary>

@@ -139,7 +139,7 @@ namespace BtrvPsqlClasses
         _faupberechtigung8 = rec[GetEnName(kafaupKeys.faupberechtigung8)].ToString();
         _faupberechtigung9 = rec[GetEnName(kafaupKeys.faupberechtigung9)].ToString();
       }
-      catch (Exception) { }
+      catch (Exception) { throw; }
     }
 
     /// <summary>

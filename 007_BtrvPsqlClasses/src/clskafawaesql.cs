@@ -365,6 +365,7 @@ namespace BtrvPsqlClasses
             }
             catch (System.Exception )
             {
+                throw;
             }
         }
 

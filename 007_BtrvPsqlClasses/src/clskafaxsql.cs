@@ -191,7 +191,7 @@ namespace BtrvPsqlClasses
             _rec = rec;
             try
             {
-                // Reads stop at the first missing field and the error is swallowed, leaving the
+                // Reads stop at the first missing field and the error is passed on, leaving the
                 // rest at their previous values.
                 _faxzeilennr = rec[GetEnName(kafaxKeys.faxzeilennr)].ToString();
                 _faxpseudozimmerv = rec[GetEnName(kafaxKeys.faxpseudozimmerv)].ToString();
@@ -211,6 +211,7 @@ namespace BtrvPsqlClasses
             }
             catch (System.Exception )
             {
+                throw;
             }
         }
 
