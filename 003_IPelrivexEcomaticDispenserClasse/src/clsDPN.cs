@@ -84,23 +84,22 @@ namespace IPelrivexEcomaticDispenser.Classes
         public clsDPN(string data)
         {
             // Fixed-width layout: 3-char name, 14-char timestamp, 2-digit audit number, then
-            // version from index 19; data shorter than 35 characters makes Substring throw, and
+            // version from index 19; data shorter than 37 characters makes Substring throw, and
             // nothing here catches it.
             this._messagename = data.Substring(0, 3);
             this._timestamp = data.Substring(3,14);
             this._auditnumber = data.Substring(17, 2);
             this._pvrversion = data.Substring(19, 3);
-            // Index 20 lies inside the 3-char version read from 19, so Tab repeats the version's
-            // second character and Button its third.
-            this._tab = data.Substring(20, 1);
-            this._button = data.Substring(21, 1);
+            // Tab and Button follow the version read from 19..21.
+            this._tab = data.Substring(22, 1);
+            this._button = data.Substring(23, 1);
             // Volume takes 4 characters here, while clsPVR takes 3 from the same offset; the three
-            // button fields then follow at 26, 29 and 32.
-            this._volume = data.Substring(22, 4);
+            // button fields then follow at 28, 31 and 34.
+            this._volume = data.Substring(24, 4);
             // The three button fields are kept only privately and no member exposes them.
-            this._button1 = data.Substring(26, 3);
-            this._button2 = data.Substring(29, 3);
-            this._button3 = data.Substring(32, 3);
+            this._button1 = data.Substring(28, 3);
+            this._button2 = data.Substring(31, 3);
+            this._button3 = data.Substring(34, 3);
        }
     }
 }
