@@ -464,7 +464,7 @@ namespace XTextBox
                             {
                                 // Überschreiben der aktuellen Cursorposition
                                 iSelStart = this.SelectionStart;
-                                this.Text = this.Text.Replace(this.Text.Substring(this.SelectionStart, this.SelectionLength), e.KeyChar.ToString());
+                                this.Text = this.Text.Remove(iSelStart, this.SelectionLength).Insert(iSelStart, e.KeyChar.ToString());
                                 this.SelectionStart = iSelStart + 1;
                             }
 
