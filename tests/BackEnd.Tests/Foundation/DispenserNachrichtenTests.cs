@@ -29,6 +29,13 @@ namespace BackEnd.Tests.Foundation
         }
 
         [Fact]
+        public void PVR_liest_Zapfstelle_Knopf_und_Menge_hinter_der_Version()
+        {
+            var pvr = new clsPVR("PVR" + "20261214120000" + "07" + "000" + "2" + "3" + "+05");
+            Assert.Equal("2|3|+05", pvr.Tab + "|" + pvr.Button + "|" + pvr.Volume);
+        }
+
+        [Fact]
         public void DIM_wird_gelesen_und_Status_als_Text_geliefert()
         {
             string dim = "DIM" + "20261214120000" + "07" + "000" + "042"

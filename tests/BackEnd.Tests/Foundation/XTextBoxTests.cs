@@ -74,6 +74,18 @@ namespace BackEnd.Tests.Foundation
         }
 
         [Fact]
+        public void Markierte_Ziffer_wird_nur_an_ihrer_Stelle_ueberschrieben()
+        {
+            var zahl = Neu(XTextBox.XTextBox.enumInsertMode.Numeric);
+            zahl.DigitsPredecimal = 3;
+            zahl.Text = "121";
+            zahl.SelectionStart = 2;
+            zahl.SelectionLength = 1;
+            Assert.False(zahl.Tippe('5'));
+            Assert.Equal("125", zahl.Text);
+        }
+
+        [Fact]
         public void Formatiert_numerischen_Wert()
         {
             var zahl = Neu(XTextBox.XTextBox.enumInsertMode.Numeric);
