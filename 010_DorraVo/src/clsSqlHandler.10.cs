@@ -25,9 +25,8 @@ namespace DorraVo {
             if (Online) // If database is online
             {
                 // When online, _conExec switches to _conEX only if bDB_extern_GA is true.
-                // Otherwise it keeps whatever connection it already held, so the local online
-                // connection must be assigned before this call.
-                _conExec = bDB_extern_GA != true ? _conExec : _conEX;
+                // Otherwise it is the local online connection _con.
+                _conExec = bDB_extern_GA != true ? _con : _conEX;
             }
             else _conExec = _conOFF;
 
@@ -121,7 +120,7 @@ namespace DorraVo {
             // kagamosql from sArrayKagamo with a single unique index.
             if (Online) // If database is online
             {
-                _conExec = bDB_extern_GA != true ? _conExec : _conEX;
+                _conExec = bDB_extern_GA != true ? _con : _conEX;
             }
             else _conExec = _conOFF;
 
@@ -184,7 +183,7 @@ namespace DorraVo {
             // kagarasql from sArrayKagara with a single unique index.
             if (Online) // If database is online
             {
-                _conExec = bDB_extern_GA != true ? _conExec : _conEX;
+                _conExec = bDB_extern_GA != true ? _con : _conEX;
             }
             else _conExec = _conOFF;
 
@@ -247,7 +246,7 @@ namespace DorraVo {
             // kagasqlmotive from sArrayKagamotive with a unique index on motivid.
             if (Online) // If database is online
             {
-                _conExec = bDB_extern_GA != true ? _conExec : _conEX;
+                _conExec = bDB_extern_GA != true ? _con : _conEX;
             }
             else _conExec = _conOFF;
 
@@ -310,7 +309,7 @@ namespace DorraVo {
             // ran.
             if (Online) // If database is online
             {
-                _conExec = bDB_extern_GA != true ? _conExec : _conEX;
+                _conExec = bDB_extern_GA != true ? _con : _conEX;
             }
             else _conExec = _conOFF;
 
@@ -371,7 +370,7 @@ namespace DorraVo {
             // kagasqltitel from sArrayKagatitel with a unique index on titelid.
             if (Online) // If database is online
             {
-                _conExec = bDB_extern_GA != true ? _conExec : _conEX;
+                _conExec = bDB_extern_GA != true ? _con : _conEX;
             }
             else _conExec = _conOFF;
 
@@ -437,7 +436,7 @@ namespace DorraVo {
             // kagasqlanreden from sArrayKagaanreden with a unique index on anredeid.
             if (Online) // If database is online
             {
-                _conExec = bDB_extern_GA != true ? _conExec : _conEX;
+                _conExec = bDB_extern_GA != true ? _con : _conEX;
             }
             else _conExec = _conOFF;
 
@@ -500,7 +499,7 @@ namespace DorraVo {
             // kagasqlstaaten from sArrayKagastaaten with a unique index on staatid.
             if (Online) // If database is online
             {
-                _conExec = bDB_extern_GA != true ? _conExec : _conEX;
+                _conExec = bDB_extern_GA != true ? _con : _conEX;
             }
             else _conExec = _conOFF;
 
@@ -566,7 +565,7 @@ namespace DorraVo {
             // kagabemsql from sArrayKagabem with a unique index on gabemsqlkurz.
             if (Online) // If database is online
             {
-                _conExec = bDB_extern_GA != true ? _conExec : _conEX;
+                _conExec = bDB_extern_GA != true ? _con : _conEX;
             }
             else _conExec = _conOFF;
 
@@ -627,7 +626,7 @@ namespace DorraVo {
             // kagabmsql from sArrayKagabm with a single unique index.
             if (Online) // If database is online
             {
-                _conExec = bDB_extern_GA != true ? _conExec : _conEX;
+                _conExec = bDB_extern_GA != true ? _con : _conEX;
             }
             else _conExec = _conOFF;
 
@@ -689,7 +688,7 @@ namespace DorraVo {
             // kagasqlfilter from sArrayFilterDetails and creates no index here.
             if (Online) // If database is online
             {
-                _conExec = bDB_extern_GA != true ? _conExec : _conEX;
+                _conExec = bDB_extern_GA != true ? _con : _conEX;
             }
             else _conExec = _conOFF;
 
@@ -748,9 +747,9 @@ namespace DorraVo {
             if (Online) // If database is online
             {
                 // The external switch depends on bDB_extern_KI, so this table can sit on a
-                // different connection than the guest tables. If the flag is false, _conExec keeps
-                // its previous value.
-                _conExec = bDB_extern_KI != true ? _conExec : _conEX;
+                // different connection than the guest tables. If the flag is false, _con is
+                // used.
+                _conExec = bDB_extern_KI != true ? _con : _conEX;
             }
             else _conExec = _conOFF;
 
@@ -815,8 +814,8 @@ namespace DorraVo {
             if (Online) // If database is online
             {
                 // The external switch depends on bDB_extern_LI, the same flag used for
-                // kalisqlfilter. If it is false, _conExec keeps its previous value.
-                _conExec = bDB_extern_LI != true ? _conExec : _conEX;
+                // kalisqlfilter. If it is false, _con is used.
+                _conExec = bDB_extern_LI != true ? _con : _conEX;
             }
             else _conExec = _conOFF;
 
@@ -882,7 +881,7 @@ namespace DorraVo {
             {
                 // Uses the same bDB_extern_LI flag as kalisql, so both tables always follow the
                 // same connection choice.
-                _conExec = bDB_extern_LI != true ? _conExec : _conEX;
+                _conExec = bDB_extern_LI != true ? _con : _conEX;
             }
             else _conExec = _conOFF;
 

@@ -25,8 +25,8 @@ namespace DorraVo
         private bool CreateTableKafaPcomSql(int Status, bool Online)
         {
             // Offline always uses _conOFF. Online uses _conEX only when bDB_extern_FAP is set;
-            // otherwise _conExec keeps whatever connection it held before this call.
-            _conExec = Online ? ((bDB_extern_FAP) ? _conEX : _conExec) : _conOFF;
+            // otherwise the online connection _con.
+            _conExec = Online ? ((bDB_extern_FAP) ? _conEX : _con) : _conOFF;
 
             cmd.Connection = _conExec;
             // cmd is shared by all table methods, so parameters left from an earlier use are
@@ -115,7 +115,7 @@ namespace DorraVo
         {
             // This uses the same connection choice as above, but keyed on bDB_extern_AR. All the
             // item tables below use this flag.
-            _conExec = Online ? ((bDB_extern_AR) ? _conEX : _conExec) : _conOFF;
+            _conExec = Online ? ((bDB_extern_AR) ? _conEX : _con) : _conOFF;
 
             cmd.Connection = _conExec;
             cmd.Parameters.Clear();
@@ -185,7 +185,7 @@ namespace DorraVo
         /// </summary>
         private bool CreateTableKaarxsql(int Status, bool Online)
         {
-            _conExec = Online ? ((bDB_extern_AR) ? _conEX : _conExec) : _conOFF;
+            _conExec = Online ? ((bDB_extern_AR) ? _conEX : _con) : _conOFF;
 
             cmd.Connection = _conExec;
             cmd.Parameters.Clear();
@@ -252,7 +252,7 @@ namespace DorraVo
         /// </summary>
         private bool CreateTableKaarprsql(int Status, bool Online)
         {
-            _conExec = Online ? ((bDB_extern_AR) ? _conEX : _conExec) : _conOFF;
+            _conExec = Online ? ((bDB_extern_AR) ? _conEX : _con) : _conOFF;
 
             cmd.Connection = _conExec;
             cmd.Parameters.Clear();
@@ -319,7 +319,7 @@ namespace DorraVo
         /// </summary>
         private bool CreateTableKaarlasql(int Status, bool Online)
         {
-            _conExec = Online ? ((bDB_extern_AR) ? _conEX : _conExec) : _conOFF;
+            _conExec = Online ? ((bDB_extern_AR) ? _conEX : _con) : _conOFF;
 
             cmd.Connection = _conExec;
             cmd.Parameters.Clear();
@@ -386,7 +386,7 @@ namespace DorraVo
         /// </summary>
         private bool CreateTableKaargrsql(int Status, bool Online)
         {
-            _conExec = Online ? ((bDB_extern_AR) ? _conEX : _conExec) : _conOFF;
+            _conExec = Online ? ((bDB_extern_AR) ? _conEX : _con) : _conOFF;
 
             cmd.Connection = _conExec;
             cmd.Parameters.Clear();
@@ -453,7 +453,7 @@ namespace DorraVo
         /// </summary>
         private bool CreateTableKaarrzsql(int Status, bool Online)
         {
-            _conExec = Online ? ((bDB_extern_AR) ? _conEX : _conExec) : _conOFF;
+            _conExec = Online ? ((bDB_extern_AR) ? _conEX : _con) : _conOFF;
 
             cmd.Connection = _conExec;
             cmd.Parameters.Clear();
@@ -520,7 +520,7 @@ namespace DorraVo
         /// </summary>
         private bool CreateTableKaarrzzusql(int Status, bool Online)
         {
-            _conExec = Online ? ((bDB_extern_AR) ? _conEX : _conExec) : _conOFF;
+            _conExec = Online ? ((bDB_extern_AR) ? _conEX : _con) : _conOFF;
 
             cmd.Connection = _conExec;
             cmd.Parameters.Clear();
@@ -588,7 +588,7 @@ namespace DorraVo
         /// </summary>
         private bool CreateTableKaarscsql(int Status, bool Online)
         {
-            _conExec = Online ? ((bDB_extern_AR) ? _conEX : _conExec) : _conOFF;
+            _conExec = Online ? ((bDB_extern_AR) ? _conEX : _con) : _conOFF;
 
             cmd.Connection = _conExec;
             cmd.Parameters.Clear();
@@ -656,7 +656,7 @@ namespace DorraVo
         /// </summary>
         private bool CreateTableKaarscarsql(int Status, bool Online)
         {
-            _conExec = Online ? ((bDB_extern_AR) ? _conEX : _conExec) : _conOFF;
+            _conExec = Online ? ((bDB_extern_AR) ? _conEX : _con) : _conOFF;
 
             cmd.Connection = _conExec;
             cmd.Parameters.Clear();
@@ -724,7 +724,7 @@ namespace DorraVo
         /// </summary>
         private bool CreateTableKaarsczusql(int Status, bool Online)
         {
-            _conExec = Online ? ((bDB_extern_AR) ? _conEX : _conExec) : _conOFF;
+            _conExec = Online ? ((bDB_extern_AR) ? _conEX : _con) : _conOFF;
 
             cmd.Connection = _conExec;
             cmd.Parameters.Clear();
@@ -791,7 +791,7 @@ namespace DorraVo
         /// </summary>
         private bool CreateTableKaarmmsql(int Status, bool Online)
         {
-            _conExec = Online ? ((bDB_extern_AR) ? _conEX : _conExec) : _conOFF;
+            _conExec = Online ? ((bDB_extern_AR) ? _conEX : _con) : _conOFF;
 
             cmd.Connection = _conExec;
             cmd.Parameters.Clear();
@@ -858,7 +858,7 @@ namespace DorraVo
         /// </summary>
         private bool CreateTableKaarmmzusql(int Status, bool Online)
         {
-            _conExec = Online ? ((bDB_extern_AR) ? _conEX : _conExec) : _conOFF;
+            _conExec = Online ? ((bDB_extern_AR) ? _conEX : _con) : _conOFF;
 
             cmd.Connection = _conExec;
             cmd.Parameters.Clear();
@@ -926,7 +926,7 @@ namespace DorraVo
         /// </summary>
         private bool CreateTableKaarprbzsql(int Status, bool Online)
         {
-            _conExec = Online ? ((bDB_extern_AR) ? _conEX : _conExec) : _conOFF;
+            _conExec = Online ? ((bDB_extern_AR) ? _conEX : _con) : _conOFF;
 
             cmd.Connection = _conExec;
             cmd.Parameters.Clear();

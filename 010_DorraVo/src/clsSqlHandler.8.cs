@@ -16,9 +16,9 @@ namespace DorraVo
         /// </summary>
         private bool CreateTableKaarsgsql(int Status, bool Online)
         {
-            // When Online is set but bDB_extern_AR is false, _conExec is left as it was, so the
-            // statements run on whichever connection the previous call chose.
-            if (Online) _conExec = bDB_extern_AR ? _conEX : _conExec;
+            // When Online is set but bDB_extern_AR is false, the statements run on the online
+            // connection _con.
+            if (Online) _conExec = bDB_extern_AR ? _conEX : _con;
             else _conExec = _conOFF;
 
             cmd.Connection = _conExec;
@@ -102,7 +102,7 @@ namespace DorraVo
         /// </summary>
         private bool CreateTableKaarsqlFilter(int Status, bool Online)
         {
-            if (Online) _conExec = bDB_extern_AR ? _conEX : _conExec;
+            if (Online) _conExec = bDB_extern_AR ? _conEX : _con;
             else _conExec = _conOFF;
 
             cmd.Connection = _conExec;
@@ -159,7 +159,7 @@ namespace DorraVo
         /// </summary>
         private bool CreateTableKawgsql(int Status, bool Online)
         {
-            if (Online) _conExec = bDB_extern_AR ? _conEX : _conExec;
+            if (Online) _conExec = bDB_extern_AR ? _conEX : _con;
             else _conExec = _conOFF;
 
             cmd.Connection = _conExec;
@@ -219,7 +219,7 @@ namespace DorraVo
         /// </summary>
         private bool CreateTableKawgxsql(int Status, bool Online)
         {
-            if (Online) _conExec = bDB_extern_AR ? _conEX : _conExec;
+            if (Online) _conExec = bDB_extern_AR ? _conEX : _con;
             else _conExec = _conOFF;
 
             cmd.Connection = _conExec;
@@ -282,7 +282,7 @@ namespace DorraVo
         /// </summary>
         private bool CreateTableKawgsqlFilter(int Status, bool Online)
         {
-            if (Online) _conExec = bDB_extern_AR ? _conEX : _conExec;
+            if (Online) _conExec = bDB_extern_AR ? _conEX : _con;
             else _conExec = _conOFF;
 
             cmd.Connection = _conExec;
@@ -339,7 +339,7 @@ namespace DorraVo
         /// </summary>
         private bool CreateTableKawhsql(int Status, bool Online)
         {
-            if (Online) _conExec = bDB_extern_AR ? _conEX : _conExec;
+            if (Online) _conExec = bDB_extern_AR ? _conEX : _con;
             else _conExec = _conOFF;
 
             cmd.Connection = _conExec;
@@ -400,7 +400,7 @@ namespace DorraVo
         /// </summary>
         private bool CreateTableKakasql(int Status, bool Online)
         {
-            if (Online) _conExec = bDB_extern_AR ? _conEX : _conExec;
+            if (Online) _conExec = bDB_extern_AR ? _conEX : _con;
             else _conExec = _conOFF;
 
             cmd.Connection = _conExec;
@@ -461,7 +461,7 @@ namespace DorraVo
         /// </summary>
         private bool CreateTableKakaeksql(int Status, bool Online)
         {
-            if (Online) _conExec = bDB_extern_AR ? _conEX : _conExec;
+            if (Online) _conExec = bDB_extern_AR ? _conEX : _con;
             else _conExec = _conOFF;
 
             cmd.Connection = _conExec;
@@ -523,7 +523,7 @@ namespace DorraVo
         /// </summary>
         private bool CreateTableKakakusql(int Status, bool Online)
         {
-            if (Online) _conExec = bDB_extern_AR ? _conEX : _conExec;
+            if (Online) _conExec = bDB_extern_AR ? _conEX : _con;
             else _conExec = _conOFF;
 
             cmd.Connection = _conExec;
@@ -586,7 +586,7 @@ namespace DorraVo
         /// </summary>
         private bool CreateTableKakasqlfarben(int Status, bool Online)
         {
-            if (Online) _conExec = bDB_extern_AR ? _conEX : _conExec;
+            if (Online) _conExec = bDB_extern_AR ? _conEX : _con;
             else _conExec = _conOFF;
 
             cmd.Connection = _conExec;
@@ -647,7 +647,7 @@ namespace DorraVo
         /// </summary>
         private bool CreateTableKakabssql(int Status, bool Online)
         {
-            if (Online) _conExec = bDB_extern_AR ? _conEX : _conExec;
+            if (Online) _conExec = bDB_extern_AR ? _conEX : _con;
             else _conExec = _conOFF;
 
             cmd.Connection = _conExec;
@@ -708,7 +708,7 @@ namespace DorraVo
         /// </summary>
         private bool CreateTableKalasql(int Status, bool Online)
         {
-            if (Online) _conExec = bDB_extern_AR ? _conEX : _conExec;
+            if (Online) _conExec = bDB_extern_AR ? _conEX : _con;
             else _conExec = _conOFF;
 
             cmd.Connection = _conExec;
@@ -770,7 +770,7 @@ namespace DorraVo
         /// </summary>
         private bool CreateTableKalksql(int Status, bool Online)
         {
-            if (Online) _conExec = bDB_extern_AR ? _conEX : _conExec;
+            if (Online) _conExec = bDB_extern_AR ? _conEX : _con;
             else _conExec = _conOFF;
 
             cmd.Connection = _conExec;

@@ -318,10 +318,8 @@ namespace DorraVo
         /// <returns>true = alles okay</returns>
         private bool CreateTableKabdsql(int Status, bool Online)
         {
-            // When online without bDB_extern_BD, _conExec keeps whatever it already holds, so it
-            // must already point at the intended online database before this call. Only the
-            // offline and external cases pick a connection here.
-            _conExec = Online ? (bDB_extern_BD ? _conEX : _conExec) : _conOFF;
+            // When online without bDB_extern_BD, the online connection _con is used.
+            _conExec = Online ? (bDB_extern_BD ? _conEX : _con) : _conOFF;
             cmd.Connection = _conExec;
             cmd.Parameters.Clear();
 
@@ -389,7 +387,7 @@ namespace DorraVo
         {
             // Same connection rule as kabdsql: online without bDB_extern_BD keeps the current
             // _conExec.
-            _conExec = Online ? (bDB_extern_BD ? _conEX : _conExec) : _conOFF;
+            _conExec = Online ? (bDB_extern_BD ? _conEX : _con) : _conOFF;
             cmd.Connection = _conExec;
             cmd.Parameters.Clear();
 
@@ -455,7 +453,7 @@ namespace DorraVo
         {
             // Same connection rule as kabdsql: online without bDB_extern_BD keeps the current
             // _conExec.
-            _conExec = Online ? (bDB_extern_BD ? _conEX : _conExec) : _conOFF;
+            _conExec = Online ? (bDB_extern_BD ? _conEX : _con) : _conOFF;
             cmd.Connection = _conExec;
             cmd.Parameters.Clear();
 
@@ -521,7 +519,7 @@ namespace DorraVo
         {
             // Same connection rule as kabdsql: online without bDB_extern_BD keeps the current
             // _conExec.
-            _conExec = Online ? (bDB_extern_BD ? _conEX : _conExec) : _conOFF;
+            _conExec = Online ? (bDB_extern_BD ? _conEX : _con) : _conOFF;
             cmd.Connection = _conExec;
             cmd.Parameters.Clear();
 
@@ -715,10 +713,10 @@ namespace DorraVo
         /// <returns>true = alles okay</returns>
         private bool CreateTableKacgsql(int Status, bool Online)
         {
-            // When online without bDB_extern_CD, _conExec keeps its current value. The
+            // When online without bDB_extern_CD, _con is used. The
             // customer-group and contact tables follow the CD flag, while the booking tables
             // follow the BD flag.
-            _conExec = Online ? (bDB_extern_CD ? _conEX : _conExec) : _conOFF;
+            _conExec = Online ? (bDB_extern_CD ? _conEX : _con) : _conOFF;
             cmd.Connection = _conExec;
             cmd.Parameters.Clear();
 
@@ -788,7 +786,7 @@ namespace DorraVo
         {
             // Same connection rule as kacgsql: online without bDB_extern_CD keeps the current
             // _conExec.
-            _conExec = Online ? (bDB_extern_CD ? _conEX : _conExec) : _conOFF;
+            _conExec = Online ? (bDB_extern_CD ? _conEX : _con) : _conOFF;
             cmd.Connection = _conExec;
             cmd.Parameters.Clear();
 
@@ -863,7 +861,7 @@ namespace DorraVo
         {
             // Same connection rule as kacgsql: online without bDB_extern_CD keeps the current
             // _conExec.
-            _conExec = Online ? (bDB_extern_CD ? _conEX : _conExec) : _conOFF;
+            _conExec = Online ? (bDB_extern_CD ? _conEX : _con) : _conOFF;
             cmd.Connection = _conExec;
             cmd.Parameters.Clear();
 
@@ -931,7 +929,7 @@ namespace DorraVo
         {
             // Same connection rule as kacgsql: online without bDB_extern_CD keeps the current
             // _conExec.
-            _conExec = Online ? (bDB_extern_CD ? _conEX : _conExec) : _conOFF;
+            _conExec = Online ? (bDB_extern_CD ? _conEX : _con) : _conOFF;
             cmd.Connection = _conExec;
             cmd.Parameters.Clear();
 
