@@ -34,6 +34,9 @@ namespace DorraVo
                     splashthread = new Thread(new ThreadStart(ShowSplashScreen));
                     splashthread.IsBackground = true;
                     splashthread.Start();
+                    // splash is used below without a check, so wait until the thread has created it.
+                    while (splash == null && splashthread.IsAlive)
+                        Thread.Sleep(10);
                 }
 
                 cmd.Connection = _conExec; // 13.2

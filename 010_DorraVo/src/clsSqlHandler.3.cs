@@ -1665,12 +1665,14 @@ namespace DorraVo
                         cmd.CommandText = sSQL;
                         cmd.ExecuteNonQuery();
 
-                        splash.UdpateStatusText("Initialisiere karpsql.rppreisprogramm");
+                        if (splash != null)
+                            splash.UdpateStatusText("Initialisiere karpsql.rppreisprogramm");
                         sSQL = "UPDATE karpsql SET rppreisprogramm = 100 WHERE rpgramm != 0";
                         cmd.CommandText = sSQL;
                         cmd.ExecuteNonQuery();
 
-                        splash.UdpateStatusText("Initialisiere katisql.tipreisprogramm");
+                        if (splash != null)
+                            splash.UdpateStatusText("Initialisiere katisql.tipreisprogramm");
                         sSQL = "UPDATE katisql SET tipreisprogramm = 100 WHERE tigramm != 0";
                         cmd.CommandText = sSQL;
                         cmd.ExecuteNonQuery();
