@@ -253,6 +253,18 @@ namespace DorraVo
                         // errors.
                         if (!CreateDatabaseEX())
                             _errorNumber = -1;
+                        else
+                        {
+                            try
+                            {
+                                _conEX.Open();
+                            }
+                            catch (Exception ex2)
+                            {
+                                log.Logfiles_write(clsKalog.enumTabellen.Keiner, "DB-Artikel: " + ex2.Message);
+                                _errorNumber = -3;
+                            }
+                        }
                     }
                     else
                     {
