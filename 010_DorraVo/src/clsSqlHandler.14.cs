@@ -313,7 +313,7 @@ namespace DorraVo
             cmd.Parameters.Clear();
 
             // This key0 is not unique, so several rows may share rpdatum, rprenr and rpsort.
-            sSQL = "CREATE NOT MODIFIABLE INDEX key0 " + sDictionaryIndex + "ON karpsql (rpdatum, rprenr, rpsort)";
+            sSQL = "CREATE NOT MODIFIABLE INDEX key0 " + DictionaryIndex + "ON karpsql (rpdatum, rprenr, rpsort)";
             cmd.CommandText = sSQL;
             cmd.ExecuteNonQuery();
 
