@@ -1053,20 +1053,19 @@ namespace KABDSQL
                 sSQL = "DELETE kabdsql WHERE bdsqlkurz = ?";
                 cmd.CommandText = sSQL;
                 cmd.Parameters.Clear();
-                // Char 3 matches the width of the Kurzbez key.
-                cmd.Parameters.Add("KurzBez", PsqlDbType.Char, 3).Value = sRowKey;
+                cmd.Parameters.Add("KurzBez", PsqlDbType.Char).Value = sRowKey;
                 cmd.ExecuteNonQuery();
                 
                 sSQL = "DELETE kabdtisql WHERE bdtisqlkurz = ?";
                 cmd.CommandText = sSQL;
                 cmd.Parameters.Clear();
-                cmd.Parameters.Add("KurzBez", PsqlDbType.Char, 3).Value = sRowKey;
+                cmd.Parameters.Add("KurzBez", PsqlDbType.Char).Value = sRowKey;
                 cmd.ExecuteNonQuery();
                 
                 sSQL = "DELETE kabdrasql WHERE bdrasqlkurz = ?";
                 cmd.CommandText = sSQL;
                 cmd.Parameters.Clear();
-                cmd.Parameters.Add("KurzBez", PsqlDbType.Char, 3).Value = sRowKey;
+                cmd.Parameters.Add("KurzBez", PsqlDbType.Char).Value = sRowKey;
                 cmd.ExecuteNonQuery();
 
                 _trans.Commit();

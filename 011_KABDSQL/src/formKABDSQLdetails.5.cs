@@ -365,7 +365,7 @@ namespace KABDSQL
                                                                     // is bound last, for the WHERE clause. Everything
                                                                     // added after this point must keep the column order
                                                                     // of both statements.
-                                                                    cmd.Parameters.Add("Kurzbez", PsqlDbType.Char, 3).Value = xtbKurzbez.Text;
+                                                                    cmd.Parameters.Add("Kurzbez", PsqlDbType.Char).Value = xtbKurzbez.Text;
                                                                 }
                                                                 else
                                                                 {
@@ -397,7 +397,7 @@ namespace KABDSQL
                                                                 cmd.Parameters.Add("Name", PsqlDbType.Char, 60).Value = tbName.Text;
                                                                 cmd.Parameters.Add("Code1", PsqlDbType.Char, 20).Value = tbCode1.Text;
                                                                 cmd.Parameters.Add("Code2", PsqlDbType.Char, 20).Value = tbCode2.Text;
-                                                                cmd.Parameters.Add("Commis", PsqlDbType.Char, 3).Value = xtbCommis.Text;
+                                                                cmd.Parameters.Add("Commis", PsqlDbType.Char).Value = xtbCommis.Text;
                                                                 cmd.Parameters.Add("ZimmerNr", PsqlDbType.Decimal).Value = decimal.Parse(xtbZimmerNr.Text);
                                                                 // Only the INSERT lists bdsqlabgerechnet, so this
                                                                 // parameter is added only for a new record. Adding
