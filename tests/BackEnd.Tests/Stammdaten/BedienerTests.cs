@@ -3,6 +3,7 @@ using System.IO;
 using System.Linq;
 using System.Windows.Forms;
 using BackEnd.Tests.DorraVo;
+using Infragistics.Win.UltraWinEditors;
 using Infragistics.Win.UltraWinGrid;
 using KABDSQL;
 using Xunit;
@@ -92,6 +93,25 @@ namespace BackEnd.Tests.Stammdaten
                 Assert.Equal(0, Convert.ToInt32(sperreDanach));
                 Assert.Equal("Berta", Wert(db, "SELECT RTRIM(bdsqlname) FROM kabdsql WHERE bdsqlkurz = 12"));
                 Assert.Equal(3, Convert.ToInt32(Wert(db, "SELECT bdtiplanstartmodus FROM kabdsql WHERE bdsqlkurz = 12")));
+            }
+        }
+
+        [Fact]
+        public void Umstellung_auf_Uebungsbediener_ohne_offene_Tische_warnt_und_speichert()
+        {
+            using (BackOfficeDatenbank db = Datenbank())
+            using (Maskenbedienung bedienung = new Maskenbedienung())
+            {
+                Bediener(db, 12, "Anna", "4711");
+                bedienung.Bei<formKABDSQL>(f => { Zeile(f, 0); Klick(f, "ubtnBearbeiten"); })
+                    .Bei<formKABDSQLdetails>(f => { Feld<UltraOptionSet>(f, "uOptionSetBedienerFuer").Value = "U"; Klick(f, "uBtnSpeichern"); })
+                    .Meldung("ACHTUNG: Der Übungsbediener wird bei der Finanzamtausgabe auch angeführt!")
+                    .Oben<formKABDSQLdetails>(f => f.Close())
+                    .Oben<formKABDSQL>(f => f.Close());
+                db.SqlHandler.ShowBediener(false, "");
+
+                Assert.False(bedienung.Notbremse);
+                Assert.Equal("U", Wert(db, "SELECT bdsqlsond FROM kabdsql WHERE bdsqlkurz = 12"));
             }
         }
 
