@@ -90,5 +90,21 @@ namespace BackEnd.Tests.SharedHelpers
             Assert.Equal(0, sperren.Read(Operation.GetEqual));
             Assert.Equal(2, Convert.ToInt32(sperren["locksqlwsnr"]));
         }
+
+        [Fact]
+        public void Sperre_einer_Kassabuchbuchung_wird_auch_nach_anderen_Tabellen_gelöscht()
+        {
+            clsKalock kasse1 = Arbeitsplatz("001");
+            Assert.True(kasse1.Try_insert_lock("7", clsKalock.enumTabellen.Bediener, false));
+            Assert.True(kasse1.Try_insert_lock("00010015", clsKalock.enumTabellen.KassabuchBuchung, false));
+            Assert.True(kasse1.Try_insert_lock("5", clsKalock.enumTabellen.Tisch, false));
+            kasse1.Delete_lock("00010015", clsKalock.enumTabellen.KassabuchBuchung);
+
+            Record sperren = Satz("kalocksql");
+            sperren["locksqlkey"] = "KBBU00010015";
+            Assert.NotEqual(0, sperren.Read(Operation.GetEqual));
+            sperren["locksqlkey"] = "TI0000000000000005";
+            Assert.Equal(0, sperren.Read(Operation.GetEqual));
+        }
     }
 }
