@@ -188,6 +188,7 @@ namespace kahelp
             {
                 log.Show_MessageBox_Exception(kalog.clsKalog.enumTabellen._kahelp, e, MessageBoxButtons.OK);
             }
+            finally { if (dataReader != null && !dataReader.IsClosed) dataReader.Close(); }
 
             // If an error occurs, the list returned holds only the names read before it, and may
             // be empty.

@@ -69,6 +69,7 @@ namespace kahelp
             {
                 log.Show_MessageBox_Exception(clsKalog.enumTabellen.kahelp, ex, MessageBoxButtons.OK);
             }
+            finally { if (dataReader != null && !dataReader.IsClosed) dataReader.Close(); }
             return xRetlist;
         }
 

@@ -53,6 +53,7 @@ namespace kahelp
                 retval = false;
                 log.Logfiles_write(kalog.clsKalog.enumTabellen.Prg_Bedienerabrechnung_gv_kahelp, ex.Message); 
             }
+            finally { if (dataReader != null && !dataReader.IsClosed) dataReader.Close(); }
 
             if (retval)
             {
@@ -340,6 +341,7 @@ namespace kahelp
             {
                 log.Show_MessageBox_Exception(kalog.clsKalog.enumTabellen.Prg_Bedienerabrechnung_gv_kahelp, ex);
             }
+            finally { if (dataReader != null && !dataReader.IsClosed) dataReader.Close(); }
 
             return sZahlungsartKurz;
         }
@@ -747,6 +749,7 @@ namespace kahelp
             {
                 log.Show_MessageBox_Exception(kalog.clsKalog.enumTabellen.Prg_Bedienerabrechnung_gv_kahelp, ex);
             }
+            finally { if (dataReader != null && !dataReader.IsClosed) dataReader.Close(); }
 
             return retval;
         }

@@ -621,6 +621,7 @@ namespace kahelp
                 log.Show_MessageBox_Exception(clsKalog.enumTabellen.kaarsql, e, MessageBoxButtons.OK);
                 return 0; ;
             }
+            finally { if (dataReader != null && !dataReader.IsClosed) dataReader.Close(); }
 
             return dblEk;
         }
