@@ -1,4 +1,8 @@
 using System;
+using System.Drawing;
+using System.Linq;
+using System.Threading;
+using System.Windows.Forms;
 using DorraVo;
 using Pervasive.Data.SqlClient;
 using Xunit;
@@ -34,6 +38,39 @@ namespace BackEnd.Tests.DorraVo
                 Assert.Equal(260106, Convert.ToInt32(new PsqlCommand("SELECT fadatum FROM kafasql WHERE fakey = 'FA'", db.SqlHandler.con).ExecuteScalar()));
                 Assert.Equal("Gasthof Linde", db.SqlHandler.help.FaName.Trim());
                 Assert.Equal(new DateTime(2026, 1, 6), db.SqlHandler.help.KassendatumDateTime);
+            }
+        }
+
+        [Fact]
+        public void Gleich_wieder_geschlossener_Wartebildschirm_bleibt_nicht_offen()
+        {
+            using (BackOfficeDatenbank db = new BackOfficeDatenbank())
+            {
+                // wie formKAFAEAPSQL_Load: zeigen und gleich danach schließen
+                try
+                {
+                    db.SqlHandler.help.SplashScreenShow(new Point(0, 0), new Size(300, 200));
+                    db.SqlHandler.help.SplashScreenClose();
+                    Thread.Sleep(500);
+                    Assert.True(db.SqlHandler.help.SplashIsNull);
+                }
+                finally { db.SqlHandler.help.SplashScreenClose(); }
+            }
+        }
+
+        [Fact]
+        public void Gleich_wieder_geschlossener_Wartebildschirm2_bleibt_nicht_offen()
+        {
+            using (BackOfficeDatenbank db = new BackOfficeDatenbank())
+            {
+                try
+                {
+                    db.SqlHandler.help.ShowSplashScreen2(new Point(0, 0));
+                    db.SqlHandler.help.CloseSplashScreen2();
+                    Thread.Sleep(500);
+                    Assert.DoesNotContain(Application.OpenForms.Cast<Form>(), f => f is kahelp.formSplashScreen2);
+                }
+                finally { db.SqlHandler.help.CloseSplashScreen2(); }
             }
         }
     }
