@@ -361,7 +361,7 @@ namespace Pelrivex.Kasse.Display
             : this()
         {
             // This constructor never sets bonList, _getbons or _insertBons, so the Nachricht
-            // button does nothing here; the BonNr button also uses _getbons.
+            // and BonNr buttons do nothing here.
             _einstDisp = einstDisp;
             this._rData = rdata;
             Color backC = Color.Gray;
@@ -556,6 +556,8 @@ namespace Pelrivex.Kasse.Display
         private void ultraButton2_Click(object sender, EventArgs e)
         {
             // The dialog gets the table number and this tile's slip number.
+            if (this._getbons == null)
+                return;
             Pelrivex.Kasse.Display.Forms.frmBonnummer frm = new Forms.frmBonnummer(this._getbons, this.Tischnummer,this._bonnummer);
             if (frm.ShowDialog() == System.Windows.Forms.DialogResult.OK)
             {
