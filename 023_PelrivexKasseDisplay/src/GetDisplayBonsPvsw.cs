@@ -1223,6 +1223,9 @@ namespace Pelrivex.Kasse.Display
 
                 // This runs outside the try, so an error in this lookup propagates to the caller
                 // instead of returning false.
+                if (conn.State == ConnectionState.Closed)
+                    conn.Open();
+
                 PsqlCommand command = new PsqlCommand(sqlstring, conn);
                 object obj = command.ExecuteScalar();
 
@@ -1238,6 +1241,9 @@ namespace Pelrivex.Kasse.Display
 
             try
             {
+                if (conn.State == ConnectionState.Closed)
+                    conn.Open();
+
                 PsqlCommand command = new PsqlCommand(sqlstring, conn);
                 int row = command.ExecuteNonQuery();
 
