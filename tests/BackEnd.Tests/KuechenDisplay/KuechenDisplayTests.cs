@@ -227,6 +227,15 @@ namespace BackEnd.Tests.KuechenDisplay
         }
 
         [Fact]
+        public void Param_ini_Namen_mit_rem_werden_gelesen()
+        {
+            string ini = Path.Combine(sBonOrdner, "PARAM.INI");
+            File.WriteAllLines(ini, new[] { "[SQL]", "REM SQLDATENBANK=ALT", "SQLSERVER=Bremerhaven", "SQLDATENBANK=BREMEN" });
+            clsReadIniParam param = new clsReadIniParam(ini);
+            Assert.Equal(new[] { "Bremerhaven", "BREMEN" }, new[] { param.SqlServer, param.SqlDatenbank });
+        }
+
+        [Fact]
         public void Teilmenge_fertig_dann_der_Rest()
         {
             Bondatei("001", "00003|3010|Kaiserschmarrn|000990|2|Bernd|500|104|N||1|");
