@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.Drawing;
 using System.IO;
 using System.Linq;
+using System.Reflection;
 using System.Windows.Forms;
 using BackEnd.Tests.DorraVo;
 using Pelrivex.Kasse.Display;
@@ -90,6 +91,12 @@ namespace BackEnd.Tests.KuechenDisplay
         private static List<BonDisplayData> Offen()
         {
             return new GetDisplayBonsPvsw().GetOpenBons(false, true, false);
+        }
+
+        // Klick auf ein Label einer Kachel
+        private static void Klick(Control label)
+        {
+            typeof(Control).GetMethod("OnClick", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(label, new object[] { EventArgs.Empty });
         }
 
         [Fact]
@@ -224,6 +231,22 @@ namespace BackEnd.Tests.KuechenDisplay
             Fertig(Kachel(101), Artikel(Kachel(101), "Zwiebelrostbraten"));
             Assert.Empty(Offen());
             Assert.Equal("O", new GetDisplayBonsPvsw().GetOpenBonsArchiv().Single(d => d.Arnr == "9901").Status);
+        }
+
+        [Fact]
+        public void Zweiter_Klick_auf_Kommentarartikel_hebt_die_Auswahl_auf()
+        {
+            BonTisch12();
+            BonCtrl2 kachel = Kachel(101);
+            BonDisplayData schnitzel = Artikel(kachel, "Wiener Schnitzel");
+            Klick(Artikel(kachel, "ohne Zwiebeln").label);
+            Assert.Equal(2, schnitzel.PrintMenge);
+            Klick(Artikel(kachel, "ohne Zwiebeln").label);
+            Assert.Equal(0, schnitzel.PrintMenge);
+
+            // danach wählt ein Klick auf den Artikel ihn wieder ganz aus
+            Klick(schnitzel.label);
+            Assert.Equal(2, schnitzel.PrintMenge);
         }
 
         [Fact]
