@@ -979,7 +979,7 @@ namespace KassePelrivexBoniersystem
                     // hidden article leaves a gap in the grid and keeps the stock position in step
                     // with the row order.
                     int farbindex = int.Parse(dr2["farbe"].ToString());
-                    if (farbindex == 0)
+                    if (farbindex == 0 && !nextSiteButtonPressed)
                     {
                         button.Text = String.Empty;
                         button.Visible = false;
@@ -997,9 +997,10 @@ namespace KassePelrivexBoniersystem
                             }
                         }
                     }
-                    // The NEXTSITE button also takes its colours, its visibility and any pgm marks
-                    // from the row it stands in for. The red set above is overwritten here.
-                    KassePelrivexFarben farben = GetColors(farbindex);
+                    // The NEXTSITE button also takes its colours and any pgm marks from the row it
+                    // stands in for. The red set above is overwritten here. On a row with colour 0
+                    // it stays red, visible and clickable.
+                    KassePelrivexFarben farben = (farbindex == 0 && nextSiteButtonPressed) ? new KassePelrivexFarben(Color.White, Color.Red) : GetColors(farbindex);
                     button.BackColor = farben.BackColor;
                     button.ForeColor = farben.ForeColor;
 
@@ -1018,7 +1019,7 @@ namespace KassePelrivexBoniersystem
                     button.MouseOverStyle = button.DefaultStyle;
 
 
-                    if (farbindex != 0)
+                    if (farbindex != 0 || nextSiteButtonPressed)
                     {
 
                         button.Click += new EventHandler(bArtikel_Click);

@@ -902,18 +902,18 @@ namespace KassePelrivexBoniersystem
                     int farbe = int.Parse(d["farbe"].ToString());
 
                     // As in the Infragistics grid, the blank button stays visible and takes no
-                    // clicks.
-                    if (farbe == 0)
+                    // clicks, and the next-page button stays red and clickable.
+                    if (farbe == 0 && bLast == false)
                         b1.Text = string.Empty;
 
-                    KassePelrivexFarben parnr = this.GetColors(farbe);
+                    KassePelrivexFarben parnr = (farbe == 0 && bLast == true) ? new KassePelrivexFarben(Color.White, Color.Red) : this.GetColors(farbe);
 
                     b1.BackColor = parnr.BackColor;
                     b1.ForeColor = parnr.ForeColor;
 
                     b1.Font = f1;
 
-                    if (farbe != 0)
+                    if (farbe != 0 || bLast == true)
                     {
                         b1.Click += new EventHandler(this.bArtikel_Click);
                         b1.DoubleClick += new EventHandler(this.bArtikel_DoubleClick);

@@ -321,28 +321,29 @@ namespace KassePelrivexBoniersystem
                     }
 
                     // Colour code 0 gives a blank slot with no text, the panel's colour and no
-                    // click handlers. It still takes a grid position and a price position.
+                    // click handlers. It still takes a grid position and a price position. The
+                    // forward button on such a row stays red and clickable.
                     int farb = int.Parse(row["farbe"].ToString());
-                    if (farb == 0)
+                    if (farb == 0 && !abortFlag)
                         ctrl.Text = string.Empty;
 
-                    KassePelrivexFarben colors = GetColors(farb);
+                    KassePelrivexFarben colors = (farb == 0 && abortFlag) ? new KassePelrivexFarben(Color.White, Color.Red) : GetColors(farb);
 
                     ctrl.BackColor = colors.BackColor;
                     ctrl.ForeColor = colors.ForeColor;
 
-                    ctrl.DefaultStyle.BackColor1 = GetColors(farb).BackColor;
-                    ctrl.DefaultStyle.BackColor2 = GetColors(farb).BackColor;
-                    ctrl.DefaultStyle.GlowColor = GetColors(farb).BackColor;
+                    ctrl.DefaultStyle.BackColor1 = colors.BackColor;
+                    ctrl.DefaultStyle.BackColor2 = colors.BackColor;
+                    ctrl.DefaultStyle.GlowColor = colors.BackColor;
                     ctrl.DefaultStyle.HightLightOpacity1 = 200;
                     ctrl.DefaultStyle.HightLightOpacity2 = 0;
-                    ctrl.DefaultStyle.TextColor = GetColors(farb).ForeColor;
+                    ctrl.DefaultStyle.TextColor = colors.ForeColor;
                     ctrl.DefaultStyle.Font = arFont;
                     // Hover uses the same style, so the button does not change its look under the
                     // mouse.
                     ctrl.MouseOverStyle = ctrl.DefaultStyle;
 
-                    if (farb != 0)
+                    if (farb != 0 || abortFlag)
                     {
                         ctrl.Click += new EventHandler(bArtikel_Click);
                         ctrl.DoubleClick += new EventHandler(bArtikel_DoubleClick);

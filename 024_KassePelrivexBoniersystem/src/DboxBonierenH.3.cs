@@ -260,9 +260,9 @@ namespace KassePelrivexBoniersystem
                     // Case Farbcode=0 mache invisible
                     // 
                     int _arFarbcode = int.Parse(row["farbe"].ToString());
-                    // A colour code of 0 hides the button, but _x still advances below. The button
-                    // leaves an empty slot in the grid instead of closing the gap.
-                    if (_arFarbcode == 0)
+                    // A colour code of 0 hides an article button, but _x still advances below. The
+                    // button leaves an empty slot in the grid instead of closing the gap.
+                    if (_arFarbcode == 0 && !_bcounter)
                     {
                         _newArticlebutton.Visible = false;
                         _newArticlebutton.Text = string.Empty;
@@ -271,8 +271,8 @@ namespace KassePelrivexBoniersystem
                     KassePelrivexFarben _newkmf;
                     // The colour table overrides the Cyan or Red set above, so the row's farbe
                     // decides the final look. For the NEXTSITE button this is the farbe of the row
-                    // it replaced.
-                    _newkmf = GetColors(_arFarbcode);
+                    // it replaced, or red if that row has colour 0.
+                    _newkmf = (_arFarbcode == 0 && _bcounter) ? new KassePelrivexFarben(Color.White, Color.Red) : GetColors(_arFarbcode);
                     _newArticlebutton.BackColor = _newkmf.BackColor;
                     _newArticlebutton.ForeColor = _newkmf.ForeColor;
 
@@ -294,10 +294,10 @@ namespace KassePelrivexBoniersystem
                     //
                     // Funktionen
                     //
-                    if (_arFarbcode != 0)
+                    if (_arFarbcode != 0 || _bcounter)
                     {
-                        // Buttons with colour code 0 get no handlers and do not react to touches.
-                        // This includes a NEXTSITE button made from such a row.
+                        // Article buttons with colour code 0 get no handlers and do not react to
+                        // touches. A NEXTSITE button made from such a row still gets them.
                         _newArticlebutton.Click += new EventHandler(bArtikel_Click);
                         _newArticlebutton.DoubleClick += new EventHandler(bArtikel_DoubleClick);
                         _newArticlebutton.MouseDown += new MouseEventHandler(bArtikel_MouseDown);
@@ -579,12 +579,12 @@ namespace KassePelrivexBoniersystem
                     int _arFarbcode = int.Parse(row["farbe"].ToString());
                     // Colour code 0 only empties the text here. The button stays visible and takes
                     // its slot, but gets no handlers.
-                    if (_arFarbcode == 0)
+                    if (_arFarbcode == 0 && !_bcounter)
                         _newInfragisticsArticlebutton.Text = string.Empty;
                     KassePelrivexFarben _newkmf;
-                    _newkmf = GetColors(_arFarbcode);
+                    _newkmf = (_arFarbcode == 0 && _bcounter) ? new KassePelrivexFarben(Color.White, Color.Red) : GetColors(_arFarbcode);
                     // These override the Cyan or Red set above. The NEXTSITE button takes the
-                    // colours of the row it replaced.
+                    // colours of the row it replaced, or red if that row has colour 0.
                     _newInfragisticsArticlebutton.BackColor = _newkmf.BackColor;
                     _newInfragisticsArticlebutton.ForeColor = _newkmf.ForeColor;
                     _newInfragisticsArticlebutton.Appearance.BackColor = _newkmf.BackColor;
@@ -597,7 +597,7 @@ namespace KassePelrivexBoniersystem
                     //
                     // Funktionen
                     //
-                    if (_arFarbcode != 0)
+                    if (_arFarbcode != 0 || _bcounter)
                     {
                         _newInfragisticsArticlebutton.Click += new EventHandler(bArtikel_Click);
                         _newInfragisticsArticlebutton.DoubleClick += new EventHandler(bArtikel_DoubleClick);
@@ -864,10 +864,10 @@ namespace KassePelrivexBoniersystem
                     int _arFarbcode = int.Parse(row["farbe"].ToString());
                     // Colour code 0 only empties the text here. The button stays visible and takes
                     // its slot, but gets no handlers.
-                    if (_arFarbcode == 0)
+                    if (_arFarbcode == 0 && !_bcounter)
                         _newArticlebutton.Text = string.Empty;
                     KassePelrivexFarben _newkmf;
-                    _newkmf = GetColors(_arFarbcode);
+                    _newkmf = (_arFarbcode == 0 && _bcounter) ? new KassePelrivexFarben(Color.White, Color.Red) : GetColors(_arFarbcode);
                     _newArticlebutton.BackColor = _newkmf.BackColor;
                     _newArticlebutton.ForeColor = _newkmf.ForeColor;
 
@@ -876,7 +876,7 @@ namespace KassePelrivexBoniersystem
                     //
                     // Funktionen
                     //
-                    if (_arFarbcode != 0)
+                    if (_arFarbcode != 0 || _bcounter)
                     {
                         _newArticlebutton.Click += new EventHandler(bArtikel_Click);
                         _newArticlebutton.DoubleClick += new EventHandler(bArtikel_DoubleClick);
