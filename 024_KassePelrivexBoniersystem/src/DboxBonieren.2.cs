@@ -476,6 +476,8 @@ namespace KassePelrivexBoniersystem
             try
             {
                 this.SuspendLayout();
+                for (int i = pnSparten.Controls.Count - 1; i >= 0; i--)
+                    if (pnSparten.Controls[i] != pnBeilKarte) pnSparten.Controls[i].Dispose();
                 pnSparten.Controls.Clear();
 
                 DataRow[] dr =
@@ -625,6 +627,8 @@ namespace KassePelrivexBoniersystem
             
             try
             {
+                for (int i = pnSparten.Controls.Count - 1; i >= 0; i--)
+                    if (pnSparten.Controls[i] != pnBeilKarte) pnSparten.Controls[i].Dispose();
                 pnSparten.Controls.Clear();
 
                 DataRow[] dr = clsVariablen.tabSubSparten.Select("kkurz LIKE '" + karte + "' AND sparte LIKE '" + hauptsparte + "' ");

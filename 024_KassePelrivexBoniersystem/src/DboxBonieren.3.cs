@@ -428,8 +428,8 @@ namespace KassePelrivexBoniersystem
             try
             {
                 this.SuspendLayout();
-                foreach (Control child in this.pnArtikel.Controls)
-                    this.pnArtikel.Controls.Remove(child);
+                for (int k = this.pnArtikel.Controls.Count - 1; k >= 0; k--)
+                    this.pnArtikel.Controls[k].Dispose();
 
                 this.pnArtikel.Controls.Clear();
 
@@ -720,8 +720,8 @@ namespace KassePelrivexBoniersystem
 
             try
             {
-                foreach (Control child in this.pnArtikel.Controls)
-                    this.pnArtikel.Controls.Remove(child);
+                for (int k = this.pnArtikel.Controls.Count - 1; k >= 0; k--)
+                    this.pnArtikel.Controls[k].Dispose();
 
                 this.pnArtikel.Controls.Clear();
 

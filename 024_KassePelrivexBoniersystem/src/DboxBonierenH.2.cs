@@ -737,7 +737,7 @@ namespace KassePelrivexBoniersystem
             {
                 hashproUSp = new Hashtable();
                 
-                pnSparten.Controls.Clear();
+                ClearPanelControls(pnSparten, pnBeilKarte);
 
                 DataRow [] subpartendrs = clsVariablen.tabSubSparten.Select("kkurz LIKE '" + karte + "' AND sparte LIKE '" + hauptsparte + "' ");
 
