@@ -1072,7 +1072,7 @@ namespace KassePelrivexBoniersystem
 
                             try
                             {
-                                // Input that does not parse gives a quantity of 0.
+                                // Input that does not parse gives a quantity of 0, booked as 1.
                                 if (!double.TryParse(value1, out num))
                                 {
                                     num = 0;
@@ -1083,7 +1083,7 @@ namespace KassePelrivexBoniersystem
                                 num = 1;
                             }
 
-                            if (num == 0) num = 0;
+                            if (num == 0) num = 1;
 
                             string vorkomma;
 
