@@ -224,10 +224,9 @@ namespace KassePelrivexBoniersystem {
                         }
 
                         string Artnummer = string.Format("{0:D13}", Int64.Parse(txtEingabe.Text));
-                        double menge = 0d;
+                        double menge = 1d;
                         string vorzeichen = "+";
-                        // The quantity stays 0 here, so a bare article number is sent with a
-                        // quantity of 0. In the side-dish case, the count is not raised.
+                        // A bare article number is booked with a quantity of 1.
                         int iMenge = Math.Abs((int)(menge * 1000d));
 
                         if (FixeBeilagenAktiv) {
