@@ -420,9 +420,14 @@ namespace KassePelrivexBoniersystem
             }
             catch (Exception e)
             {
-                // Every error is logged and swallowed. The previous panel was hidden above, so the
-                // grid can stay empty.
+                // Every error is logged and swallowed. The previous panel, hidden above, is shown
+                // again.
                 clsLogException _LogException = new clsLogException(e, clsVariablen.Workstation);
+
+                if (!this.Controls.Contains(pnArtikel))
+                    this.Controls.Add(pnArtikel);
+
+                pnArtikel.Visible = true;
             }
         }
 
