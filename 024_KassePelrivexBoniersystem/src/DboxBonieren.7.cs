@@ -141,14 +141,14 @@ namespace KassePelrivexBoniersystem
                         {
                             // A non-numeric sorting field throws, and the catch below disables the
                             // combo and empties it. A number is first shown bare and then replaced
-                            // by the list entry that contains the number followed by "-"; if
+                            // by the list entry that starts with the number followed by "-"; if
                             // several match, the last one wins.
                             cboEditBonsort.Text = int.Parse(posData[9].Trim()).ToString();
 
                             // Anzeige aus Liste vereinheitlichen
                             foreach (string liste in bonsorlist)
                             {
-                                if (liste.Contains(int.Parse(posData[9].Trim()).ToString() + "-"))
+                                if (liste.StartsWith(int.Parse(posData[9].Trim()).ToString() + "-"))
                                 {
                                     cboEditBonsort.Text = liste;
                                 }
