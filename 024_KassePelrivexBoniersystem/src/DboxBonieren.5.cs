@@ -220,7 +220,7 @@ namespace KassePelrivexBoniersystem
                         dMenge = 1;
 
                     if (dMenge < 0) sBereich = "-";
-                    int iMenge = Math.Abs((int)(dMenge * 1000));
+                    int iMenge = Math.Abs((int)Math.Round(dMenge * 1000));
                     // With fixed side dishes active, the quantities add up in thousandths. Once
                     // the total exceeds GrenzMengeFixeBeilagen, the category is reopened, the
                     // sequence ends and this entry is not booked.

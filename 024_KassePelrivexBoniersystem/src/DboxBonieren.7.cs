@@ -697,9 +697,9 @@ namespace KassePelrivexBoniersystem
                             }
                             // The till expects the quantity in thousandths as eight digits with
                             // the sign sent apart. For example, 2.5 becomes "00002500", and -2.5
-                            // becomes "-" plus "00002500". The int cast drops anything below a
-                            // thousandth, so 0.0004 goes out as zero.
-                            int imenge = Math.Abs((int)(menge * 1000));
+                            // becomes "-" plus "00002500". It is rounded to whole thousandths, so
+                            // 1.001 goes out as 1001 and 0.0004 as zero.
+                            int imenge = Math.Abs((int)Math.Round(menge * 1000));
                             string data;
 
                             data = vorz + sDel +

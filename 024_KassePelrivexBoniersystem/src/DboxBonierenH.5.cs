@@ -186,9 +186,9 @@ namespace KassePelrivexBoniersystem {
 
                         if (menge < 0d) vorzeichen = "-";
 
-                        // The quantity is sent in thousandths, truncated. For example, 2.5 becomes
+                        // The quantity is sent in thousandths, rounded. For example, 2.5 becomes
                         // 2500, and -1 becomes 1000 with the sign "-".
-                        int iMenge = Math.Abs((int)(menge * 1000d));
+                        int iMenge = Math.Abs((int)Math.Round(menge * 1000d));
 
                         // Fixed side dishes count up the booked quantity. When the count passes
                         // GrenzMengeFixeBeilagen, the entry is not booked. Instead the group
