@@ -29,10 +29,10 @@ namespace KassePelrivexBoniersystem
 
             #region Aktive Boniersysteme
 
-            // Skips the poll while a booking, storno, up/down move, price refresh or load is
-            // running. This return comes before the try, so lockReadChip keeps whatever value it
-            // had.
-            if (isBonierungAktiv || isStornoAktiv || isUpDown || isPreiseRefreshAktiv || this.isLoading)
+            // Skips the poll while a booking, storno, up/down move, price refresh, load or an
+            // earlier tick is running. This return comes before the try, so lockReadChip keeps
+            // whatever value it had.
+            if (isBonierungAktiv || isStornoAktiv || isUpDown || isPreiseRefreshAktiv || this.isLoading || lockReadChip)
             {
                 return;
             }
