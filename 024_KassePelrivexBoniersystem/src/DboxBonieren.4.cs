@@ -507,6 +507,19 @@ namespace KassePelrivexBoniersystem
 
             try
             {
+                // A cached group panel keeps its buttons: the side dishes get a panel of their own.
+                if (clsVariablen.hashArtikelPanel != null && clsVariablen.hashArtikelPanel.ContainsValue(pnArtikel))
+                {
+                    this.Controls.Remove(pnArtikel);
+
+                    Panel pnBeil = new Panel();
+                    pnBeil.Location = pnArtikel.Location;
+                    pnBeil.Size = pnArtikel.Size;
+
+                    pnArtikel = pnBeil;
+                    this.Controls.Add(pnArtikel);
+                }
+
                 pnArtikel.Controls.Clear();
 
                 foreach (string disp in ldata)
