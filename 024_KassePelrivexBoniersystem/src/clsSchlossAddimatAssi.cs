@@ -198,6 +198,7 @@ namespace KassePelrivexBoniersystem
                             else
                             {
                                 if (AddimatPort.IsOpen) AddimatPort.DiscardInBuffer();
+                                this.scounter = 0;
                                 WriteLog.WriteLogFile("Checksumme nicht in Ordnung: " + System.Text.Encoding.GetEncoding(1252).GetString(inbuffer));
                                 return "KE0";
                             }

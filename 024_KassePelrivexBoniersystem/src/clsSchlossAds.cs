@@ -51,13 +51,13 @@ namespace KassePelrivexBoniersystem
                 {
 
                     string keycode = "\x1b\x61"; //ESC a
-                    // A wrong prefix always returns the retry marker; the counter is reset only
-                    // from the second consecutive miss on.
+                    // A wrong prefix always returns the retry marker and resets the counter.
                     if (pushedkey.Substring(0, 2) !=  keycode) 
                     {
                         if (this.scounter < 2)
                         {
                             if(serialPort.IsOpen) serialPort.DiscardInBuffer();
+                            this.scounter = 0;
                             return "KE0";
                         }
                         else
