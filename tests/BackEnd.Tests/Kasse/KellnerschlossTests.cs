@@ -102,6 +102,37 @@ namespace BackEnd.Tests.Kasse
         }
 
         [Fact]
+        public void Nach_einem_Schluessel_gibt_der_erste_Rahmen_ohne_Schluessel_KE0()
+        {
+            foreach (string[] a in new[] {
+                new[] { "clsSchlossAds", "\u001ba 123456789012", "\u001ba 000000000000" },
+                new[] { "Schloesser.clsSchlossDialock", "12345678\u0008\r", "00000000\0\r" } })
+            {
+                InterfaceSchloss treiber = Treiber(a[0]);
+                Assert.NotEqual("KE0", Lies(treiber, a[1]));
+                Assert.Equal("KE0", Lies(treiber, a[2]));
+                Assert.Equal("0", Lies(treiber, a[2]));
+                Schliessen();
+            }
+        }
+
+        [Fact]
+        public void Tmr900_ohne_Polling_liefert_den_Schluessel_beim_naechsten_Aufruf()
+        {
+            clsVariablen.bNoPollingKey = true;
+            try
+            {
+                InterfaceSchloss treiber = Treiber("Schloesser.ClsSchlossTmr900");
+                Assert.Equal("KE0", Lies(treiber, "1A2B3C4D5E6F7081\r\n"));
+                Assert.Equal("1A2B3C4D5E6F7081", treiber.HandleIncomingData());
+            }
+            finally
+            {
+                clsVariablen.bNoPollingKey = false;
+            }
+        }
+
+        [Fact]
         public void Unvollstaendiger_Rahmen_wird_nachgelesen()
         {
             // Weniger Bytes als ein Rahmen: "KE0", die Bytes bleiben und der Rest vervollständigt ihn.
