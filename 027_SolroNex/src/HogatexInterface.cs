@@ -411,7 +411,7 @@ namespace SolroNex
                         if (readLine.Length != 0)
                         {
                             ChargesZa charge = new ChargesZa(readLine);
-                            chargezalist.Add(charge);
+                            if (readLine.Length >= 93) chargezalist.Add(charge);
                         }
                         
                     }
