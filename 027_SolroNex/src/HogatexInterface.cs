@@ -460,6 +460,9 @@ namespace SolroNex
                 int billCount = 1;
                 foreach (ChargesZa charge in chargezalist)
                 {
+                    artnoWg = "";
+                    artnoWs = "";
+                    artnoWa = "";
                     artnoPm = "";
                     artnoCC = "";
                     StringBuilder makedBill = new StringBuilder();
