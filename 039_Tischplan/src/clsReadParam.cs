@@ -97,11 +97,10 @@ namespace Tischplan
                             {
                                 if (sCategory != String.Empty)
                                 {
-                                    // Values from param.ini are upper-cased before parsing, so
-                                    // server names, database names and paths come out in upper
-                                    // case. The paramtp.ini values at the second call keep their
-                                    // case.
-                                    readParamValues(sBuffer.Trim().ToUpper());
+                                    // Values from param.ini keep their case, like the
+                                    // paramtp.ini values at the second call; keys are
+                                    // upper-cased when compared.
+                                    readParamValues(sBuffer.Trim());
                                 }
                             }
                         }
