@@ -476,9 +476,9 @@ namespace Reservierung
                 while (pDR.Read())
                 {
                     ReservationData rd = new ReservationData(pDR);
-                    // A second booking for the same table throws ArgumentException, and it is
-                    // not caught here.
-                    htRes.Add(rd.Table, rd);
+                    // As in the overload above, a second booking for the same table replaces the
+                    // one read before it.
+                    htRes[rd.Table] = rd;
                 }
 
                 pDR.Close();
