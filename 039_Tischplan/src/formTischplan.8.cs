@@ -266,7 +266,8 @@ namespace Tischplan
             {
                 // A table number of 0 is only allowed for extra elements;
                 // cbTischBearbZusatz_CheckedChanged sets 0 and locks the field for them.
-                if (Convert.ToInt64(xtbTischBearbNr.Text) == 0 && cbTischBearbZusatz.Checked == false)
+                long lTischNr;
+                if (!long.TryParse(xtbTischBearbNr.Text, out lTischNr) || (lTischNr == 0 && cbTischBearbZusatz.Checked == false))
                 {
                     xtbTischBearbNr.Focus();
                     return;
@@ -277,7 +278,8 @@ namespace Tischplan
                     return;
                 }
                 // Angles outside -180..180 are refused by focusing the field without a message.
-                if (Convert.ToInt32(xtbTischBearbWinkel.Text) < -180 || Convert.ToInt32(xtbTischBearbWinkel.Text) > 180)
+                int iWinkel;
+                if (!int.TryParse(xtbTischBearbWinkel.Text, out iWinkel) || iWinkel < -180 || iWinkel > 180)
                 {
                     xtbTischBearbWinkel.Focus();
                     return;
