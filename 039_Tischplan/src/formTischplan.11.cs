@@ -522,6 +522,10 @@ namespace Tischplan
             {
                 help.log.Show_MessageBox(clsKalog.enumTabellen.Tischplan, E.Message + " \n" + E.StackTrace, MessageBoxButtons.OK);
             }
+            finally
+            {
+                if (_dr != null && !_dr.IsClosed) _dr.Close();
+            }
         }
 
         private string LetzteBonGetSQL_Command(bool NurLetzteZeile)

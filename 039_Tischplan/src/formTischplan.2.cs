@@ -731,6 +731,10 @@ namespace Tischplan
             {
                 help.log.Show_MessageBox(kalog.clsKalog.enumTabellen.Kellner, ex.Message + " \n" + ex.StackTrace, MessageBoxButtons.OK);
             }
+            finally
+            {
+                if (_dr != null && !_dr.IsClosed) _dr.Close();
+            }
         }
         #endregion
     }

@@ -357,6 +357,10 @@ namespace Tischplan
             {
                 help.log.Show_MessageBox(kalog.clsKalog.enumTabellen.EXCEPTION, exc.Message + " \n" + exc.StackTrace, MessageBoxButtons.OK);
             }
+            finally
+            {
+                if (_dr != null && !_dr.IsClosed) _dr.Close();
+            }
         }
 
         #endregion erstellen Gäste
