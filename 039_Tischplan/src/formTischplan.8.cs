@@ -613,7 +613,14 @@ namespace Tischplan
 
             //Lock anfordern
             if (!help.kalock.Try_insert_lock(string.Empty, kalock.clsKalock.enumTabellen.When, true))
+            {
+                ListBelTischeRaeume[0].RaumButton.Enabled = true;
+                if (ListZimmerRaeume.Count > 0)
+                    ListZimmerRaeume[0].RaumButton.Enabled = true;
+                if (ListGaesteRaeume.Count > 0)
+                    ListGaesteRaeume[0].RaumButton.Enabled = true;
                 return;
+            }
             
             // Reloads the plan if another client changed it before editing starts.
             TischplanAenderungPruefen(false, true);
