@@ -100,6 +100,19 @@ namespace BackEnd.Tests.Devices
         }
 
         [Fact]
+        public void Unbekannter_Artikel_bekommt_nicht_die_Warengruppe_der_vorigen_Buchung()
+        {
+            File.WriteAllLines(kasse + "hole.lim", new[] { Buchung("815", "0400", "+", "1250", "102"), Buchung("816", "0999", "+", "990", "7") });
+            var hoga = new HogatexInterface();
+
+            Assert.True(hoga.HogaChargeFile());
+            hoga.HogaXCharge1File();
+
+            Assert.Equal(new[] { "B,EX102,WA7,DP1,CH815,PM2,111250", "B,EX7,WA7,DP1,CH816,PM2,990" },
+                File.ReadAllLines(hotel + "belast.txt"));
+        }
+
+        [Fact]
         public void Fehlende_unveraenderte_und_zu_kurze_Dateien()
         {
             var hoga = new HogatexInterface();
