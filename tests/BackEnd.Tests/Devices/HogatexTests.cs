@@ -113,6 +113,24 @@ namespace BackEnd.Tests.Devices
         }
 
         [Fact]
+        public void Geaenderte_Gaestedatei_wird_auch_nach_neuerer_hole_lim_gelesen()
+        {
+            File.WriteAllLines(hotel + "gaeste.csv", new[] { "4711,102,Maier Hans" });
+            var hoga = new HogatexInterface();
+            hoga.HogaBookFile();
+
+            // Die Gästedatei ändert sich, die hole.lim ist noch neuer und wird zuerst übernommen.
+            File.WriteAllLines(hotel + "gaeste.csv", new[] { "4712,7,Huber Franz" });
+            File.SetLastWriteTime(hotel + "gaeste.csv", DateTime.Now.AddMinutes(1));
+            File.WriteAllLines(kasse + "hole.lim", new[] { Buchung("815", "0400", "+", "1250", "102") });
+            File.SetLastWriteTime(kasse + "hole.lim", DateTime.Now.AddMinutes(2));
+            Assert.True(hoga.HogaChargeFile());
+            hoga.HogaBookFile();
+
+            Assert.Single(hoga.BookingList);
+        }
+
+        [Fact]
         public void Fehlende_unveraenderte_und_zu_kurze_Dateien()
         {
             var hoga = new HogatexInterface();
