@@ -237,7 +237,7 @@ namespace Tischplan
                         sMS_DB_User = sInput.Substring(sInput.LastIndexOf('=') + 1);
                     } else if (sInput.ToUpper().Contains("SQLPW="))
                     {
-                        sMS_DB_Password = sInput.Substring(sInput.LastIndexOf('=') + 1);
+                        sMS_DB_Password = sInput.Substring(sInput.IndexOf('=') + 1);
                     }
                 }
             } catch
