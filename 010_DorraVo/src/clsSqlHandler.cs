@@ -658,6 +658,9 @@ namespace DorraVo
         {
             try
             {
+                // The splash thread may not have created the form yet; wait for it, or it stays open.
+                while (splash == null && splashthread.IsAlive)
+                    Thread.Sleep(10);
                 splash.CloseSplashScreen();
                 splash = null;
                 // The join waits until the splash thread has ended. Without it the next status
