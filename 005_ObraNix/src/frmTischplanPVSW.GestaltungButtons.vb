@@ -116,7 +116,7 @@ Partial Public Class frmTischplanPVSW
                 Pan.Controls.Add(Button)
                 'Hier wird der Button auch in die Datenbank eingetragen
                 NeuenButton_speichern(Zuord_ID, it, buttonXPos, buttonYPos, ButtonName, _
-                                      Button_TextColor, Button_BackColor, CInt(0), True, 0)
+                                      Button_TextColor, Button_BackColor, 0, True, 0)
                 'Der Tag wird geändert, dabei wird die Variable aktualisiert, die bei NeuenButton_speichern
                 'als Referenzparameter übergeben wird (Aktuelle ID wird dort eingesetzt). Daher
                 'hat sie den Wert Premium000xy. Also muss der Tag geändert werden
@@ -139,7 +139,7 @@ Partial Public Class frmTischplanPVSW
 
                 'Hier wird der Button auch in die Datenbank eingetragen
                 NeuenButton_speichern(Zuord_ID, it, buttonXPos, buttonYPos, ButtonName, _
-                                       Button_TextColor, Button_BackColor, CInt(0), True, 0)
+                                       Button_TextColor, Button_BackColor, 0, True, 0)
                 'Der Tag wird geändert, dabei wird die Variable aktualisiert, die bei NeuenButton_speichern
                 'als Referenzparameter übergeben wird (Aktuelle ID wird dort eingesetzt). Daher
                 'hat sie den Wert Premium000xy. Also muss der Tag geändert werden
@@ -163,7 +163,7 @@ Partial Public Class frmTischplanPVSW
 
                 'Hier wird der Button auch in die Datenbank eingetragen
                 NeuenButton_speichern(Zuord_ID, it, buttonXPos, buttonYPos, ButtonName, _
-                                      Button_TextColor, Button_BackColor, CInt(1), True, 0)
+                                      Button_TextColor, Button_BackColor, 1, True, 0)
                 'Der Tag wird geändert, dabei wird die Variable aktualisiert, die bei NeuenButton_speichern
                 'als Referenzparameter übergeben wird (Aktuelle ID wird dort eingesetzt). Daher
                 'hat sie den Wert Premium000xy. Also muss der Tag geändert werden
@@ -185,7 +185,7 @@ Partial Public Class frmTischplanPVSW
 
                 'Hier wird der Button auch in die Datenbank eingetragen
                 NeuenButton_speichern(Zuord_ID, it, buttonXPos, buttonYPos, ButtonName, _
-                                      Button_TextColor, Button_BackColor, CInt(1), True, 0)
+                                      Button_TextColor, Button_BackColor, 1, True, 0)
 
                 'Der Tag wird geändert, dabei wird die Variable aktualisiert, die bei NeuenButton_speichern
                 'als Referenzparameter übergeben wird (Aktuelle ID wird dort eingesetzt). Daher

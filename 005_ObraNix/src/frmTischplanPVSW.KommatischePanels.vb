@@ -965,13 +965,13 @@ Partial Public Class frmTischplanPVSW
     Public Sub Tischplanfarbe_zuweisen(ByVal Farbe As Integer)
         ' Color.FromArgb(Integer) takes alpha from the highest byte, so a value without it, such
         ' as &H00FF0000, gives a fully transparent colour.
-        Aktuelle_Farbe = Color.FromArgb(CInt(Farbe))
+        Aktuelle_Farbe = Color.FromArgb(Farbe)
         lblAktuelleFarbe.BackColor = Aktuelle_Farbe
         Einfaerben = True
     End Sub
 
     Public Sub Tischplanfarbe2_zuweisen(ByVal Farbe As Integer)
-        Aktuelle_Farbe2 = Color.FromArgb(CInt(Farbe))
+        Aktuelle_Farbe2 = Color.FromArgb(Farbe)
         lblZweiteFarbe.BackColor = Aktuelle_Farbe2
         Einfaerben = True
         ' The first-colour method never sets this back to False, so two colours stay in use once a

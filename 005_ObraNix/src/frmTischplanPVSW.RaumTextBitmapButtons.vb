@@ -166,7 +166,7 @@ WeiterMitFelder:
             Me.Controls.Add(DynamischerRaum)
             ' RaumNr may be a reused gap, while NaechsteRaumNr is always the row count + 1; the
             ' two differ whenever a gap was found.
-            NeuenRaum_speichern(CInt(RaumNr), "", backClr, foreClr, NaechsteRaumNr)
+            NeuenRaum_speichern(RaumNr, "", backClr, foreClr, NaechsteRaumNr)
             Tischplan_geaendert = True
             GleicherRaum = RaumNr
             Panel_unsichtbar()

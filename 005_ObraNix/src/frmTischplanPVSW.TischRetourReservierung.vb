@@ -746,7 +746,7 @@ Partial Public Class frmTischplanPVSW
                 ' ReserierungLoaded is raised before the modal card dialog, and ReserierungClosed
                 ' is raised on both outcomes, so each Loaded has a matching Closed.
                 RaiseEvent ReserierungLoaded(sender, e)
-                If DirectCast(OrdercardForm, Form).ShowDialog() = Windows.Forms.DialogResult.OK Then
+                If OrdercardForm.ShowDialog() = Windows.Forms.DialogResult.OK Then
                     Me.Ordercard_uebergeben(OrdercardForm.OrderCardIDNum.ToString)
                     ' "T-OC" marks a table chosen through an order card. The card ID is handed
                     ' over first.

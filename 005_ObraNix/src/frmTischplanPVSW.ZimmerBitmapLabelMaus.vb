@@ -287,7 +287,7 @@ Partial Public Class frmTischplanPVSW
                             ' that table-room link removed through
                             ' TischZimmerzugehoerigkeit_loeschen before it is used.
                             ButtonDataset_erstellen(0, 13)
-                            If Tischnummerzuordnung_Stammgast(CType(Aktdbl, Double)) Then
+                            If Tischnummerzuordnung_Stammgast(Aktdbl) Then
                                 Dim frmMsg As New frmMessagebox(clsTrans.TransText(1512), clsTrans.TransText(1058).Trim, 4, 1)
                                 frmMsg.ShowDialog()
                                 cmdAbbrechen_Click(sender, e)
@@ -297,7 +297,7 @@ Partial Public Class frmTischplanPVSW
                                 txtTischeingabe.Focus()
                                 Exit Sub
                             Else
-                                If Tischnummerzuordnung_Tisch(CType(Aktdbl, Double)) Then
+                                If Tischnummerzuordnung_Tisch(Aktdbl) Then
                                     TischZimmerzugehoerigkeit_loeschen(Aktdbl)
                                 End If
                                 Tischnummer_uebergeben(Aktdbl)
@@ -394,7 +394,7 @@ Partial Public Class frmTischplanPVSW
                             End If
                         Else
                             ButtonDataset_erstellen(0, 13)
-                            If Tischnummerzuordnung_Stammgast(CType(Aktdbl, Double)) Then
+                            If Tischnummerzuordnung_Stammgast(Aktdbl) Then
                                 Dim frmMsg As New frmMessagebox(clsTrans.TransText(1512), clsTrans.TransText(1058).Trim, 4, 1)
                                 frmMsg.ShowDialog()
                                 cmdAbbrechen_Click(sender, e)
@@ -404,7 +404,7 @@ Partial Public Class frmTischplanPVSW
                                 txtTischeingabe.Focus()
                                 Exit Sub
                             Else
-                                If Tischnummerzuordnung_Tisch(CType(Aktdbl, Double)) Then
+                                If Tischnummerzuordnung_Tisch(Aktdbl) Then
                                     TischZimmerzugehoerigkeit_loeschen(Aktdbl)
                                 End If
                                 Tischnummer_uebergeben(Aktdbl)
