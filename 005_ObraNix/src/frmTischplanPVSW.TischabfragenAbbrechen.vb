@@ -723,7 +723,7 @@ Partial Public Class frmTischplanPVSW
     Public Sub Verstecken()
         ' Form verstecken
 
-        SetWindowPos(Me.Handle.ToInt32(), 0, 0, 0, 0, 0, 131)
+        SetWindowPos(Me.Handle.ToInt32(), 0, 0, 0, 0, 0, SWP_HIDEWINDOW Or SWP_NOMOVE Or SWP_NOSIZE)
 
     End Sub
 
