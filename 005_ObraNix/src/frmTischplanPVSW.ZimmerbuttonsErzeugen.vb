@@ -694,7 +694,7 @@ Partial Public Class frmTischplanPVSW
                                 btn.BackColor = System.Drawing.Color.OrangeRed
                             Else
                                 btn.ForeColor = System.Drawing.Color.Black
-                                btn.BackColor = System.Drawing.Color.FromArgb(255, SWP_HIDEWINDOW, SWP_HIDEWINDOW)
+                                btn.BackColor = System.Drawing.Color.FromArgb(255, 128, 128)
                             End If
                             'Anmelden möglich
                         Else
@@ -830,7 +830,7 @@ Partial Public Class frmTischplanPVSW
                                 btn.BackColor = System.Drawing.Color.OrangeRed
                             Else
                                 btn.ForeColor = System.Drawing.Color.Black
-                                btn.BackColor = System.Drawing.Color.FromArgb(255, SWP_HIDEWINDOW, SWP_HIDEWINDOW)
+                                btn.BackColor = System.Drawing.Color.FromArgb(255, 128, 128)
                             End If
                             'Anmelden möglich
                         Else
