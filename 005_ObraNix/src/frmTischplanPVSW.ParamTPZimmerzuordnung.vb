@@ -30,12 +30,12 @@ Partial Public Class frmTischplanPVSW
         Dim sInput As String
         Dim ParamTP As String = "ParamTP.ini"
 
-        Dim Impofr As String = GetAppDLLPath_alt() & "\" & ParamTP
+        Dim ParamTPPfad As String = GetAppDLLPath_alt() & "\" & ParamTP
 
         Dim IOStream As System.IO.StreamReader
-        If System.IO.File.Exists(Impofr) Then
+        If System.IO.File.Exists(ParamTPPfad) Then
             ' Encoding.Default reads the file in the system ANSI code page.
-            IOStream = New System.IO.StreamReader(New System.IO.FileStream(Impofr, System.IO.FileMode.Open), System.Text.Encoding.Default)
+            IOStream = New System.IO.StreamReader(New System.IO.FileStream(ParamTPPfad, System.IO.FileMode.Open), System.Text.Encoding.Default)
 
             IOStream.BaseStream.Seek(0, System.IO.SeekOrigin.Begin)
             Do While IOStream.Peek() > -1
