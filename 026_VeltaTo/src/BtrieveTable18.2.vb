@@ -1,5 +1,0 @@
-Partial Public Class BtrieveTable18
-
-
-
-End Class	'BtrieveTable18
