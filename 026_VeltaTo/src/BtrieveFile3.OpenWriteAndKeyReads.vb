@@ -283,7 +283,7 @@ Partial Public Class BtrieveFile3
         Dim ret As Short
         ' Lock_Bias is added to the operation code, so one call both reads and locks. The no-lock
         ' overloads pass RecordLocks.NoRecordLock.
-        ret = CShort(lyfunc.BTRCALLID(5 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr, ClientId))
+        ret = lyfunc.BTRCALLID(5 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr, ClientId)
 
         ' On failure, DBtoStruct and KBtoVar are skipped. The record fields keep their previous
         ' values and the key variables keep the search value.
@@ -318,7 +318,7 @@ Partial Public Class BtrieveFile3
         'BTRCALL(Operation, POS, Data, dataLen, Key, KeyBufferLen, KeyNumber)
         Dim ret As Short
         ' Operation 5 plus the lock bias, as in the ClientId overload.
-        ret = CShort(lyfunc.BTRCALL(5 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr))
+        ret = lyfunc.BTRCALL(5 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr)
 
         ' On failure, the record fields and key variables are left unchanged.
         If ret = 0 Then
@@ -355,7 +355,7 @@ Partial Public Class BtrieveFile3
         ' Get next continues from the position block. The key buffer is rebuilt from the key
         ' variables, which KBtoVar set to the current record's key after the last successful read.
         ' Changing those variables between calls changes the key sent.
-        ret = CShort(lyfunc.BTRCALLID(6 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr, ClientId))
+        ret = lyfunc.BTRCALLID(6 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr, ClientId)
 
         ' The key variables move to the new record only on success, so a failed call leaves them
         ' at the previous record.
@@ -388,7 +388,7 @@ Partial Public Class BtrieveFile3
         Dim ret As Short
         ' Operation 6 plus the lock bias. The key buffer comes from the key variables, as in the
         ' ClientId overload.
-        ret = CShort(lyfunc.BTRCALL(6 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr))
+        ret = lyfunc.BTRCALL(6 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr)
 
         If ret = 0 Then
             DBtoStruct(lData, lDatalen)
@@ -442,7 +442,7 @@ Partial Public Class BtrieveFile3
             ' Fill up key with 'search' value(s)
             VartoKB(KeyBuffer, Key_nr)
 
-            ret = CShort(lyfunc.BTRCALLID(6 + Lock_Bias, _positionBlock, lData, lDatalen, KeyBuffer, _keyBufferLength, Key_nr, ClientId))
+            ret = lyfunc.BTRCALLID(6 + Lock_Bias, _positionBlock, lData, lDatalen, KeyBuffer, _keyBufferLength, Key_nr, ClientId)
 
             ' The key variables are not updated here. The returned key stays only in KeyBuffer.
             If ret = 0 Then
@@ -451,7 +451,7 @@ Partial Public Class BtrieveFile3
 
         Else
             ' An existing buffer is passed as-is, without refilling it from the key variables.
-            ret = CShort(lyfunc.BTRCALLID(6 + Lock_Bias, _positionBlock, lData, lDatalen, KeyBuffer, _keyBufferLength, Key_nr, ClientId))
+            ret = lyfunc.BTRCALLID(6 + Lock_Bias, _positionBlock, lData, lDatalen, KeyBuffer, _keyBufferLength, Key_nr, ClientId)
 
             If ret = 0 Then
                 DBtoStruct(lData, lDatalen)
@@ -484,14 +484,14 @@ Partial Public Class BtrieveFile3
             ' Fill up key with 'search' value(s)
             VartoKB(KeyBuffer, Key_nr)
 
-            ret = CShort(lyfunc.BTRCALL(6 + Lock_Bias, _positionBlock, lData, lDatalen, KeyBuffer, _keyBufferLength, Key_nr))
+            ret = lyfunc.BTRCALL(6 + Lock_Bias, _positionBlock, lData, lDatalen, KeyBuffer, _keyBufferLength, Key_nr)
 
             If ret = 0 Then
                 DBtoStruct(lData, lDatalen)
             End If
 
         Else
-            ret = CShort(lyfunc.BTRCALL(6 + Lock_Bias, _positionBlock, lData, lDatalen, KeyBuffer, _keyBufferLength, Key_nr))
+            ret = lyfunc.BTRCALL(6 + Lock_Bias, _positionBlock, lData, lDatalen, KeyBuffer, _keyBufferLength, Key_nr)
 
             If ret = 0 Then
                 DBtoStruct(lData, lDatalen)
@@ -537,7 +537,7 @@ Partial Public Class BtrieveFile3
         Dim ret As Short
         ' Operation 7 plus the lock bias. The key buffer is rebuilt from the key variables of the
         ' current record.
-        ret = CShort(lyfunc.BTRCALLID(7 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr, ClientId))
+        ret = lyfunc.BTRCALLID(7 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr, ClientId)
 
         ' On failure, the record fields and key variables are left unchanged.
         If ret = 0 Then
@@ -569,7 +569,7 @@ Partial Public Class BtrieveFile3
 
         Dim ret As Short
         ' Operation 7 plus the lock bias, without a client identification.
-        ret = CShort(lyfunc.BTRCALL(7 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr))
+        ret = lyfunc.BTRCALL(7 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr)
 
         If ret = 0 Then
             DBtoStruct(lData, lDatalen)
@@ -621,7 +621,7 @@ Partial Public Class BtrieveFile3
             ' Fill up key with 'search' value(s)
             VartoKB(KeyBuffer, Key_nr)
 
-            ret = CShort(lyfunc.BTRCALLID(7 + Lock_Bias, _positionBlock, lData, lDatalen, KeyBuffer, _keyBufferLength, Key_nr, ClientId))
+            ret = lyfunc.BTRCALLID(7 + Lock_Bias, _positionBlock, lData, lDatalen, KeyBuffer, _keyBufferLength, Key_nr, ClientId)
             If ret = 0 Then
                 DBtoStruct(lData, lDatalen)
             End If
@@ -629,7 +629,7 @@ Partial Public Class BtrieveFile3
         Else
             ' An existing buffer is sent unchanged, and the key variables are never updated in
             ' this variant.
-            ret = CShort(lyfunc.BTRCALLID(7 + Lock_Bias, _positionBlock, lData, lDatalen, KeyBuffer, _keyBufferLength, Key_nr, ClientId))
+            ret = lyfunc.BTRCALLID(7 + Lock_Bias, _positionBlock, lData, lDatalen, KeyBuffer, _keyBufferLength, Key_nr, ClientId)
             If ret = 0 Then
                 DBtoStruct(lData, lDatalen)
             End If
@@ -658,13 +658,13 @@ Partial Public Class BtrieveFile3
             ' Fill up key with 'search' value(s)
             VartoKB(KeyBuffer, Key_nr)
 
-            ret = CShort(lyfunc.BTRCALL(7 + Lock_Bias, _positionBlock, lData, lDatalen, KeyBuffer, _keyBufferLength, Key_nr))
+            ret = lyfunc.BTRCALL(7 + Lock_Bias, _positionBlock, lData, lDatalen, KeyBuffer, _keyBufferLength, Key_nr)
             If ret = 0 Then
                 DBtoStruct(lData, lDatalen)
             End If
 
         Else
-            ret = CShort(lyfunc.BTRCALL(7 + Lock_Bias, _positionBlock, lData, lDatalen, KeyBuffer, _keyBufferLength, Key_nr))
+            ret = lyfunc.BTRCALL(7 + Lock_Bias, _positionBlock, lData, lDatalen, KeyBuffer, _keyBufferLength, Key_nr)
             If ret = 0 Then
                 DBtoStruct(lData, lDatalen)
             End If
@@ -721,7 +721,7 @@ Partial Public Class BtrieveFile3
         Dim ret As Short
         ' Operation 8 plus the lock bias. It searches with the value VartoKB put into the key
         ' buffer.
-        ret = CShort(lyfunc.BTRCALLID(8 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr, ClientId))
+        ret = lyfunc.BTRCALLID(8 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr, ClientId)
 
         ' On success, the key variables take the found record's key in place of the search value.
         If ret = 0 Then
@@ -756,7 +756,7 @@ Partial Public Class BtrieveFile3
         'BTRCALL(Operation, POS, Data, dataLen, Key, KeyBufferLen, KeyNumber)
         Dim ret As Short
         ' Operation 8 plus the lock bias, without a client identification.
-        ret = CShort(lyfunc.BTRCALL(8 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr))
+        ret = lyfunc.BTRCALL(8 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr)
 
         If ret = 0 Then
             DBtoStruct(lData, lDatalen)
@@ -808,7 +808,7 @@ Partial Public Class BtrieveFile3
         'BTRCALL(Operation, POS, Data, dataLen, Key, KeyBufferLen, KeyNumber)
         Dim ret As Short
         ' Operation 9 plus the lock bias.
-        ret = CShort(lyfunc.BTRCALLID(9 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr, ClientId))
+        ret = lyfunc.BTRCALLID(9 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr, ClientId)
 
         ' On success, the key variables hold the found key, which may differ from the search
         ' value.
@@ -844,7 +844,7 @@ Partial Public Class BtrieveFile3
         'BTRCALL(Operation, POS, Data, dataLen, Key, KeyBufferLen, KeyNumber)
         Dim ret As Short
         ' Operation 9 plus the lock bias, without a client identification.
-        ret = CShort(lyfunc.BTRCALL(9 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr))
+        ret = lyfunc.BTRCALL(9 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr)
 
         If ret = 0 Then
             DBtoStruct(lData, lDatalen)
@@ -892,7 +892,7 @@ Partial Public Class BtrieveFile3
         'BTRCALL(Operation, POS, Data, dataLen, Key, KeyBufferLen, KeyNumber)
         Dim ret As Short
         ' Operation 10 plus the lock bias.
-        ret = CShort(lyfunc.BTRCALLID(10 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr, ClientId))
+        ret = lyfunc.BTRCALLID(10 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr, ClientId)
 
         If ret = 0 Then
             DBtoStruct(lData, lDatalen)
@@ -927,7 +927,7 @@ Partial Public Class BtrieveFile3
 
         Dim ret As Short
         ' Operation 10 plus the lock bias, without a client identification.
-        ret = CShort(lyfunc.BTRCALL(10 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr))
+        ret = lyfunc.BTRCALL(10 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr)
 
         If ret = 0 Then
             DBtoStruct(lData, lDatalen)
@@ -974,7 +974,7 @@ Partial Public Class BtrieveFile3
         'BTRCALL(Operation, POS, Data, dataLen, Key, KeyBufferLen, KeyNumber)
         Dim ret As Short
         ' Operation 11 plus the lock bias.
-        ret = CShort(lyfunc.BTRCALLID(11 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr, ClientId))
+        ret = lyfunc.BTRCALLID(11 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr, ClientId)
 
         If ret = 0 Then
             DBtoStruct(lData, lDatalen)
@@ -1007,7 +1007,7 @@ Partial Public Class BtrieveFile3
         'BTRCALL(Operation, POS, Data, dataLen, Key, KeyBufferLen, KeyNumber)
         Dim ret As Short
         ' Operation 11 plus the lock bias, without a client identification.
-        ret = CShort(lyfunc.BTRCALL(11 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr))
+        ret = lyfunc.BTRCALL(11 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr)
 
         If ret = 0 Then
             DBtoStruct(lData, lDatalen)
@@ -1050,7 +1050,7 @@ Partial Public Class BtrieveFile3
         'BTRCALL(Operation, POS, Data, dataLen, Key, KeyBufferLen, KeyNumber)
         Dim ret As Short
         ' Operation 12 plus the lock bias.
-        ret = CShort(lyfunc.BTRCALLID(12 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr, ClientId))
+        ret = lyfunc.BTRCALLID(12 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr, ClientId)
 
         ' On success, the record and its key become the starting point for following get next
         ' calls.
