@@ -106,7 +106,7 @@ namespace kahelp
         }
 
         /************************************************************************* 
-         * TASK_3596 Preisrundung
+         * Preisrundung
          *-----------------------------------------------------------------------*
          * 
          * Ermittlung dieser Beträge
@@ -138,7 +138,7 @@ namespace kahelp
         }
 
         /************************************************************************* 
-         * TASK_3619 Vorschaudrucker
+         * MwSt-Sätze
          *-----------------------------------------------------------------------*
          * 
          * Ermittlung dieser Beträge
@@ -329,9 +329,6 @@ namespace kahelp
             }
         }
 
-        /// <summary>
-        /// TASK_3506
-        /// </summary>
         private string Refresh_PfadFibu()
         {
             string Pfad = string.Empty;
@@ -356,7 +353,7 @@ namespace kahelp
         }
 
         /// <summary>
-        /// TASK_3660: Etikettendruck
+        /// Etikettendruck
         /// </summary>
         private void Refresh_EtikettenDruck()
         {
@@ -428,7 +425,6 @@ namespace kahelp
         }
 
         /// <summary>
-        /// TASK_3536
         ///     IfBelegabgleich
         ///             PseudozimmerV und PseudozimmerB
         /// </summary>
@@ -714,7 +710,7 @@ namespace kahelp
         }
 
         /// <summary>
-        /// TASK_3554: Testen ob der aktuelle Benutzer die Berechtigung für Schankzuordnungen im Artikelstamm hat
+        /// Testen ob der aktuelle Benutzer die Berechtigung für Schankzuordnungen im Artikelstamm hat
         /// </summary>
         public bool StammdatenArtikelSchankzuordnungen_erlaubt(int Passwortebene)
         {
