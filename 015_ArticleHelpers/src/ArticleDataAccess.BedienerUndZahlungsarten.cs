@@ -149,7 +149,7 @@ namespace kahelp
                 ((Hashtable)_recKafaPbs)["fapbswsnr"] = WSNR;
                 ((Hashtable)_recKafaPbs)["fapbsnr"] = 1;
                 ((Hashtable)_recKafaPbs)["fapbszeilennr"] = 1;
-                if ((short)_recKafaPbs.Read(Operation.RETRIEVE_EQUAL) == 0)
+                if (_recKafaPbs.Read(Operation.RETRIEVE_EQUAL) == 0)
                 {
                     return "KEABR." + ((Hashtable)_recKafaPbs)["fapbsbdabrextension"].ToString();
                 }
@@ -176,20 +176,20 @@ namespace kahelp
                 ((Hashtable)_recKafaPbs)["fapbswsnr"] = WSNR;
                 ((Hashtable)_recKafaPbs)["fapbsnr"] = Bonsteuerung;
                 ((Hashtable)_recKafaPbs)["fapbszeilennr"] = 1;
-                retval = (short)_recKafaPbs.Read(Operation.RETRIEVE_EQUAL);
+                retval = _recKafaPbs.Read(Operation.RETRIEVE_EQUAL);
                 // When the chosen setting is missing or has no printer, setting 1 is tried
                 // instead; for setting 1 itself there is no further fallback.
-                if (retval != (short)0 || ((Hashtable)_recKafaPbs)["fapbsbdabrdrucker"].ToString() == string.Empty)
+                if (retval != 0 || ((Hashtable)_recKafaPbs)["fapbsbdabrdrucker"].ToString() == string.Empty)
                 {
                     if( Bonsteuerung > 1)
                     {
                         ((Hashtable)_recKafaPbs)["fapbsnr"] = 1;
-                        retval = (short)_recKafaPbs.Read(Operation.RETRIEVE_EQUAL);
+                        retval = _recKafaPbs.Read(Operation.RETRIEVE_EQUAL);
                     }
                 }
                 // A missing record yields an empty string, but an existing fallback record with an
                 // empty printer name is still passed on.
-                if (retval != (short)0) return string.Empty;
+                if (retval != 0) return string.Empty;
 
                 return DruckerAliasDruckername(((Hashtable)_recKafaPbs)["fapbsbdabrdrucker"].ToString());
             }
@@ -234,7 +234,7 @@ namespace kahelp
             try
             {
                 ((Hashtable)_recKaza)["zakurz"] = Kurzbezeichnung;
-                if ((short)_recKaza.Read(Operation.RETRIEVE_EQUAL) == 0) return ((Hashtable)_recKaza)["zabez"].ToString();
+                if (_recKaza.Read(Operation.RETRIEVE_EQUAL) == 0) return ((Hashtable)_recKaza)["zabez"].ToString();
                 return string.Empty;
             }
             catch (BtLib.Exception Bex)
@@ -254,7 +254,7 @@ namespace kahelp
             try
             {
                 ((Hashtable)_recKaza)["zakurz"] = Kurzbezeichnung;
-                if ((short)_recKaza.Read(Operation.RETRIEVE_EQUAL) == 0) return Convert.ToInt32(((Hashtable)_recKaza)["zasortierung"]);
+                if (_recKaza.Read(Operation.RETRIEVE_EQUAL) == 0) return Convert.ToInt32(((Hashtable)_recKaza)["zasortierung"]);
                 return 0;
             }
             catch (BtLib.Exception Bex)
@@ -274,7 +274,7 @@ namespace kahelp
             try
             {
                 ((Hashtable)_recKaza)["zakurz"] = Kurzbezeichnung;
-                return ((short)_recKaza.Read(Operation.RETRIEVE_EQUAL) == 0) ? Convert.ToInt32(((Hashtable)_recKaza)["zakonto"]) : 0;
+                return (_recKaza.Read(Operation.RETRIEVE_EQUAL) == 0) ? Convert.ToInt32(((Hashtable)_recKaza)["zakonto"]) : 0;
             }
             catch (BtLib.Exception Bex)
             {
@@ -297,7 +297,7 @@ namespace kahelp
             try
             {
                 ((Hashtable)_recKaza)["zakurz"] = ZA;
-                if ((short)_recKaza.Read(Operation.RETRIEVE_EQUAL) == 0) return Convert.ToInt32(((Hashtable)_recKaza)["zasummecash"]) == 1;
+                if (_recKaza.Read(Operation.RETRIEVE_EQUAL) == 0) return Convert.ToInt32(((Hashtable)_recKaza)["zasummecash"]) == 1;
             }
             catch (BtLib.Exception Bex)
             {
@@ -351,7 +351,7 @@ namespace kahelp
             try
             {
                 ((Hashtable)_recKabd)["bdsqlkurz"] = BedNr;
-                if ((short)_recKabd.Read(Operation.RETRIEVE_EQUAL) == 0) return ((Hashtable)_recKabd)["bdsqlname"].ToString();
+                if (_recKabd.Read(Operation.RETRIEVE_EQUAL) == 0) return ((Hashtable)_recKabd)["bdsqlname"].ToString();
                 return string.Empty;
             }
             catch (BtLib.Exception Bex)
@@ -371,7 +371,7 @@ namespace kahelp
             try
             {
                 ((Hashtable)_recKabd)["bdsqlkurz"] = BedNr;
-                if ((short)_recKabd.Read(Operation.RETRIEVE_EQUAL) == 0) return Convert.ToInt32(((Hashtable)_recKabd)["bdsqlistbestand"]) > 0;
+                if (_recKabd.Read(Operation.RETRIEVE_EQUAL) == 0) return Convert.ToInt32(((Hashtable)_recKabd)["bdsqlistbestand"]) > 0;
                 return false;
             }
             catch (BtLib.Exception Bex)
@@ -394,10 +394,10 @@ namespace kahelp
             try
             {
                 ((Hashtable)_recKabd)["bdsqlkurz"] = BedNr;
-                if ((short)_recKabd.Read(Operation.RETRIEVE_EQUAL) == 0)
+                if (_recKabd.Read(Operation.RETRIEVE_EQUAL) == 0)
                 {
                     ((Hashtable)_recKabd)["bdsqlistbestand"] = True ? 1 : 0;
-                    return (short)_recKabd.Write(Operation.UPDATE) == 0;
+                    return _recKabd.Write(Operation.UPDATE) == 0;
                 }
                 return false;
             }
@@ -458,7 +458,7 @@ namespace kahelp
                     ((Hashtable)_recKabdBx)["bdbxnr"] = BedNr;
                     ((Hashtable)_recKabdBx)["bdbxbenr"] = BetriebsNr;
                     ((Hashtable)_recKabdBx)["bdbxzeilennr"] = 1;
-                    if((short)_recKabdBx.Read(Operation.RETRIEVE_EQUAL) != (short)0)
+                    if(_recKabdBx.Read(Operation.RETRIEVE_EQUAL) != 0)
                     {
                         _recKabdBx.Write(Operation.INSERT);
                         // The record is read again after the insert so the following update works
@@ -466,12 +466,12 @@ namespace kahelp
                         _recKabdBx.Read(Operation.RETRIEVE_EQUAL);
                     }
                     ((Hashtable)_recKabdBx)["bdbxabgerechnet"] = Convert.ToInt32(Abgerechnet);
-                    return (short)_recKabdBx.Write(Operation.UPDATE) == 0;
+                    return _recKabdBx.Write(Operation.UPDATE) == 0;
                 }
                 ((Hashtable)_recKabd)["bdsqlkurz"] = BedNr;
-                if ((short)_recKabd.Read(Operation.RETRIEVE_EQUAL) != 0) return false;
+                if (_recKabd.Read(Operation.RETRIEVE_EQUAL) != 0) return false;
                 ((Hashtable)_recKabd)["bdsqlabgerechnet"] = Convert.ToInt32(Abgerechnet);
-                return (short)_recKabd.Write(Operation.UPDATE) == 0;
+                return _recKabd.Write(Operation.UPDATE) == 0;
             }
             catch (BtLib.Exception Bex)
             {
@@ -499,7 +499,7 @@ namespace kahelp
             try
             {
                 ((Hashtable)_recKabd)["bdsqlkurz"] = BedNr;
-                if ((short)_recKabd.Read(Operation.RETRIEVE_EQUAL) == 0)
+                if (_recKabd.Read(Operation.RETRIEVE_EQUAL) == 0)
                 {
                     zeiterfassungAktiv[0] = Convert.ToInt32(((Hashtable)_recKabd)["bdzeiterfassung"]) == 1;
                     zeiterfassungAktiv[1] = Convert.ToInt32(((Hashtable)_recKabd)["bdsqlzeit"]) == 0;
@@ -525,9 +525,9 @@ namespace kahelp
             {
                 // "kabd"
                 ((Hashtable)_recKabd)["bdsqlkurz"] = BedNr;
-                if ((short)_recKabd.Read(Operation.RETRIEVE_EQUAL) != 0) return false;
+                if (_recKabd.Read(Operation.RETRIEVE_EQUAL) != 0) return false;
                 ((Hashtable)_recKabd)["bdsqlzeit"] = Convert.ToInt32(!Beginn);
-                if ((short)_recKabd.Write(Operation.UPDATE) != 0) return false;
+                if (_recKabd.Write(Operation.UPDATE) != 0) return false;
 
                 // "kaze"                
                 if (!Beginn)
@@ -631,7 +631,7 @@ namespace kahelp
                 lngSort = 0;
                 ((Hashtable)_recKapr)["prdatum"] = Datum.ToString("yyMMdd");
                 ((Hashtable)_recKapr)["prsort"] = "9999999999";
-                if ((short)_recKapr.Read(Operation.RETRIEVE_LE) == 0)
+                if (_recKapr.Read(Operation.RETRIEVE_LE) == 0)
                 {
                     // The stored date comes back as a number, so a date such as 050107 loses its
                     // leading zero; padding to six digits restores it before comparing with the
@@ -678,7 +678,7 @@ namespace kahelp
                 ((Hashtable)_recKapr)["prchef"] = 0;
                 ((Hashtable)_recKapr)["prganr"] = string.Empty;
                 ((Hashtable)_recKapr)[_BtrvFiller[Table.Kapr]] = string.Empty;
-                retval = (short)_recKapr.Write(Operation.INSERT);
+                retval = _recKapr.Write(Operation.INSERT);
 
                 // The lock is released here on success; when an exception is thrown before this
                 // line, the finally block below releases it.
@@ -708,7 +708,7 @@ namespace kahelp
             try
             {
                 ((Hashtable)_recKali)["lisqlnr"] = LieferantNr;
-                if ((short)_recKali.Read(Operation.RETRIEVE_EQUAL) == 0) return ((Hashtable)_recKali)["lisqlname"].ToString();
+                if (_recKali.Read(Operation.RETRIEVE_EQUAL) == 0) return ((Hashtable)_recKali)["lisqlname"].ToString();
                 return string.Empty;
             }
             catch (BtLib.Exception Bex)
@@ -765,7 +765,7 @@ namespace kahelp
             {
                 if (LagerNr == 0) return "Hauptlager";
                 ((Hashtable)_recKala)["lasqlnr"] = LagerNr;
-                if ((short)_recKala.Read(Operation.RETRIEVE_EQUAL) == 0) retval = ((Hashtable)_recKala)["lasqlbez"].ToString();
+                if (_recKala.Read(Operation.RETRIEVE_EQUAL) == 0) retval = ((Hashtable)_recKala)["lasqlbez"].ToString();
             }
             catch (BtLib.Exception Bex)
             {
