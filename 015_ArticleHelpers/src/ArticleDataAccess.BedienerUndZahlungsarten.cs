@@ -389,14 +389,14 @@ namespace kahelp
         /// <summary>
         /// Returns false when the operator does not exist, so no record is created here.
         /// </summary>
-        public bool BedienerSetIsteingabe(int BedNr, bool True)
+        public bool BedienerSetIsteingabe(int BedNr, bool Erfolgt)
         {
             try
             {
                 ((Hashtable)_recKabd)["bdsqlkurz"] = BedNr;
                 if (_recKabd.Read(Operation.RETRIEVE_EQUAL) == 0)
                 {
-                    ((Hashtable)_recKabd)["bdsqlistbestand"] = True ? 1 : 0;
+                    ((Hashtable)_recKabd)["bdsqlistbestand"] = Erfolgt ? 1 : 0;
                     return _recKabd.Write(Operation.UPDATE) == 0;
                 }
                 return false;
