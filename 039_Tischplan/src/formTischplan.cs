@@ -383,7 +383,7 @@ namespace Tischplan
         {
             get { if (ListBelTischeRaeume != null && ListBelTischeRaeume.Count > 0) return ListBelTischeRaeume[0].RaumButton.Width; else return 0; }
         }
-        // Menü-Status-Enums: einmal, in formTischplan.13.cs
+        // Menü-Status-Enums: einmal, in formTischplan.Enums.cs
         // Aktueller Menustatus
         private enumRaumMenuStatus RaumMenuStatus;
         private enumTischMenuStatus TischMenuStatus;
