@@ -416,7 +416,7 @@ namespace Tischplan
             // The idle timer counts from here. Key presses reset it in formTischplan_KeyDown.
             dtInput = DateTime.Now;
             lblZeit.Text = DateTime.Now.ToString("HH:mm");
-            timerZeit.Start();        //#335
+            timerZeit.Start();
 
             dblTischNr = 0;
             sTischname = string.Empty;
@@ -531,7 +531,7 @@ namespace Tischplan
                     // The waiter is logged out after iAbmeldenNachMinuten minutes without a key
                     // press. A value of 0 or less disables this. Open design menus are cancelled
                     // first so the form closes in a consistent state.
-                    if ((DateTime.Now - dtInput).TotalMinutes >= iAbmeldenNachMinuten)  //#335
+                    if ((DateTime.Now - dtInput).TotalMinutes >= iAbmeldenNachMinuten)
                     {
                         //Offene Gestaltungsmenüs schließen
                         if (uGroupBoxRaumBearb != null && uGroupBoxRaumBearb.Visible) btnRaumBearbAbbrechen_Click(btnRaumBearbAbbrechen, new System.EventArgs());
