@@ -352,7 +352,7 @@ namespace Tischplan
 
             // Printing only works for room type 0 and not while table join mode is active, which
             // is shown by the orange button.
-            if (RaumAktuell.Raumart != 0 || btnTischZusammen.BackColor == Color.Orange)
+            if (RaumAktuell.Raumart != clsRaum.RaumArt.Raum || btnTischZusammen.BackColor == Color.Orange)
                 return;
 
             try
