@@ -454,7 +454,7 @@ namespace ZENLAVIO {
 
         private void ultraGridArtikel_KeyDown(object sender, KeyEventArgs e) {
             // Key 13 (Enter) adds the active row the same way a double click does.
-            if (e.KeyValue == 13 && ultraGridArtikel.ActiveRow != null) {
+            if (e.KeyCode == Keys.Enter && ultraGridArtikel.ActiveRow != null) {
                 DoubleClickRowEventArgs AndereReihe = new DoubleClickRowEventArgs(ultraGridArtikel.ActiveRow, RowArea.Cell);
                 ultraGridArtikel_DoubleClickRow(new object(), AndereReihe);
             }
@@ -462,7 +462,7 @@ namespace ZENLAVIO {
             // Key 40 (Down arrow) from the filter row, whose index is -1, moves to the first data
             // row. Visible row 0 is the filter row, so index 1 is the first data row. The check
             // that more than one row is visible keeps index 1 in range.
-            if (e.KeyValue == 40 && ultraGridArtikel.ActiveRow != null && ultraGridArtikel.ActiveRow.Index == -1 && ultraGridArtikel.Rows.VisibleRowCount > 1) {	 //Filterzeile und DropDown
+            if (e.KeyCode == Keys.Down && ultraGridArtikel.ActiveRow != null && ultraGridArtikel.ActiveRow.Index == -1 && ultraGridArtikel.Rows.VisibleRowCount > 1) {	 //Filterzeile und DropDown
                 ultraGridArtikel.DisplayLayout.RowScrollRegions[0].VisibleRows[1].Row.Activate();
                 e.Handled = true;
             }

@@ -737,7 +737,7 @@ namespace ZENLAVIO
         {
             // Key value 13 is Enter. The Enabled check stops Enter from starting an output that
             // the button itself would not allow.
-            if( e.KeyValue == 13 && btnAusgabe.Enabled )
+            if( e.KeyCode == Keys.Enter && btnAusgabe.Enabled )
             {
                 btnAusgabe_Click( btnAusgabe,new EventArgs() );
             }

@@ -16,7 +16,7 @@ namespace Tischplan
         {
             if (uGroupBoxTischBearb.Visible == true)
             {
-                if (e.KeyValue == 13)//return
+                if (e.KeyCode == Keys.Return)//return
                 {
                     // Return in the number field acts like the OK button, but only while the edit
                     // dialog is shown.

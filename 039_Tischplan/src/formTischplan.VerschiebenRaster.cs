@@ -502,11 +502,11 @@ namespace Tischplan
 
         private void xtbTischNr_KeyDown(object sender, KeyEventArgs e)
         {
-            if (e.KeyValue == 13)       // Return
+            if (e.KeyCode == Keys.Return)       // Return
             {
                 btnOK_Click(btnOK, new EventArgs());
             }
-            else if (e.KeyValue == 27)  // Escape
+            else if (e.KeyCode == Keys.Escape)  // Escape
             {
                 returnValue = enumReturnValue.Abmeldung;
                 this.Close();
@@ -611,7 +611,7 @@ namespace Tischplan
 
         private void textBox_KeyUp(object sender, KeyEventArgs e)
         {
-            if (e.KeyValue == 33 || e.KeyValue == 34)   // Bild auf / Bild ab
+            if (e.KeyCode == Keys.PageUp || e.KeyCode == Keys.PageDown)   // Bild auf / Bild ab
             {
                 ((TextBox)sender).SelectAll();
             }
