@@ -155,7 +155,7 @@ namespace GALVONIA.OrdercardLibrary
         [DllImport("libc", SetLastError = true)]
         private static extern int tcflush(int fd, int queue);
 
-        // Für die Schlosstreiber von 024 (KassePelrivexBoniersystem.SerialPort, SerialPort.024.cs):
+        // Für die Schlosstreiber von 024 (KassePelrivexBoniersystem.SerialPort, SerialPort.KassePelrivexBoniersystem.cs):
         public new int BytesToRead
         {
             get
