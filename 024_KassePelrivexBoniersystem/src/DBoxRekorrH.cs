@@ -178,7 +178,7 @@ namespace KassePelrivexBoniersystem
                     int rgNr = Int32.Parse(rekorr[1].Trim());
                     lstItem.SubItems.Add(rgNr.ToString());
 
-                    //60401 Ohne Komma übernehmen.
+                    // Ohne Komma übernehmen.
                     string bedCom = Int32.Parse(rekorr[3].Trim()).ToString() + "/" + Int32.Parse(rekorr[4].Trim()).ToString();
                     lstItem.SubItems.Add(bedCom);
 
@@ -810,7 +810,7 @@ namespace KassePelrivexBoniersystem
 
         private void btnPageDown_Click(object sender, EventArgs e)
         {
-            //*****Bei 20 Einträgen in der Liste funktioniert die Übernahme von aktZeile nicht mehr.(Fälle #000012346 und 000012344) Bildschirmliste wird von 0-20 gebildet
+            //*****Bei 20 Einträgen in der Liste funktioniert die Übernahme von aktZeile nicht mehr. Bildschirmliste wird von 0-20 gebildet
             if (lstRekorr.Items.Count > 20)
             {
                 DisableUpDownButtons();
@@ -825,7 +825,7 @@ namespace KassePelrivexBoniersystem
         
         private void btnDown_Click(object sender, EventArgs e)
         {
-            //*****Bei 20 Einträgen in der Liste funktioniert die Übernahme von aktZeile nicht mehr.(Fälle #000012346 und 000012344) Bildschirmliste wird von 0-20 gebildet
+            //*****Bei 20 Einträgen in der Liste funktioniert die Übernahme von aktZeile nicht mehr. Bildschirmliste wird von 0-20 gebildet
             if (lstRekorr.Items.Count > 20)
             {
                 DisableUpDownButtons();
@@ -837,10 +837,9 @@ namespace KassePelrivexBoniersystem
                 ZeileSelection();
         }
 
-        //58696
         private void btnEnd_Click(object sender, EventArgs e)
         {
-            //*****Bei 20 Einträgen in der Liste funktioniert die Übernahme von aktZeile nicht mehr.(Fälle #000012346 und 000012344) Bildschirmliste wird von 0-20 gebildet
+            //*****Bei 20 Einträgen in der Liste funktioniert die Übernahme von aktZeile nicht mehr. Bildschirmliste wird von 0-20 gebildet
             if (lstRekorr.Items.Count > 20)
             {
                 DisableUpDownButtons();
@@ -1125,7 +1124,6 @@ namespace KassePelrivexBoniersystem
             this.Close();
         }
 
-        //60801
         private void DBoxRekorr_Shown(object sender, EventArgs e)
         {
             if (_MKD.KasseDaten.Vollbild)
@@ -1173,7 +1171,6 @@ namespace KassePelrivexBoniersystem
             msk.SelectionStart = 0;
             msk.Select(0, msk.Text.Length);
         }
-        //60502
         private void chkNurGast_CheckedChanged(object sender, EventArgs e)
         {
             if (chkNurGast.Checked)
@@ -1277,7 +1274,6 @@ namespace KassePelrivexBoniersystem
                 KassePelrivexFilePCOM.WriteKasseFile("ANZEIGEN", GetUebergabeString(), _MKD.WS);
             }
         }
-        //66301
         public void ShowDboxZaDisp()
         {
             try
@@ -1299,13 +1295,11 @@ namespace KassePelrivexBoniersystem
                 KassePelrivexFilePCOM.WriteKasseFile("ANZEIGEN", GetUebergabeString(), _MKD.WS);
             }
         }
-        //71022
         public void StartProg(string befehl)
         {
-            clsVariablen.SqlHandler.FormHauptmaske = this;// neu 70401
+            clsVariablen.SqlHandler.FormHauptmaske = this;
         }
 
-        //71022
         public void EndeProg(string befehl)
         {
         }
