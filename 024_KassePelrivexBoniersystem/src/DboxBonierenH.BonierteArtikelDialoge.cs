@@ -1257,7 +1257,7 @@ namespace KassePelrivexBoniersystem
                 // is 0 when field 5 is not a number.
                 if (double.TryParse(splitted[5].Trim(), out menge))
                 {
-                    mwst = (double)menge / 1000;
+                    mwst = menge / 1000;
                 }
                 else mwst = 0;
                 if (typ == "-") mwst *= -1;
