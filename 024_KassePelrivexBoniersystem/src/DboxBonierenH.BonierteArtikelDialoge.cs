@@ -1248,21 +1248,21 @@ namespace KassePelrivexBoniersystem
                 txtEditRetr.Text = splitted[3].Trim();
 
 
-                double mwst;
+                double realMenge;
                 double menge;
                 typ = splitted[4].Trim();
                 menge = 0;
-                mwst = 0;
-                // mwst holds the quantity here: "2500" gives 2.500. It is negated for sign "-" and
+                realMenge = 0;
+                // realMenge is the quantity: "2500" gives 2.500. It is negated for sign "-" and
                 // is 0 when field 5 is not a number.
                 if (double.TryParse(splitted[5].Trim(), out menge))
                 {
-                    mwst = menge / 1000;
+                    realMenge = menge / 1000;
                 }
-                else mwst = 0;
-                if (typ == "-") mwst *= -1;
+                else realMenge = 0;
+                if (typ == "-") realMenge *= -1;
 
-                txtEditMenge.Text = clsHelpFunc.FormatDouble3(mwst);
+                txtEditMenge.Text = clsHelpFunc.FormatDouble3(realMenge);
 
                 txtEditPreis.Text = clsHelpFunc.GetFormatedDouble2(splitted[6]);
 
