@@ -778,8 +778,7 @@ namespace KassePelrivexBoniersystem
         {
             try
             {
-                DateTime result = DateTime.Parse(data);
-                return result;
+                return DateTime.Parse(data);
             }
             catch
             {

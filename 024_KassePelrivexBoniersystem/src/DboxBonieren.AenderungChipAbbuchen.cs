@@ -351,8 +351,7 @@ namespace KassePelrivexBoniersystem
                     // Only the first matching row is used; further rows for the same chip number
                     // are ignored.
                     DataRow dr = dt.Rows[0] as DataRow;
-                    clsChipDetails chip2 = new clsChipDetails(dr);
-                    return chip2;
+                    return new clsChipDetails(dr);
                 }
                 else
                 {

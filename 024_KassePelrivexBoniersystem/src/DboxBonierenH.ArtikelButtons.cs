@@ -872,8 +872,7 @@ namespace KassePelrivexBoniersystem
         {
             if (farbe == 0)
             {
-                KassePelrivexFarben f0 = new KassePelrivexFarben(Color.White, pnArtikel.BackColor);
-                return f0;
+                return new KassePelrivexFarben(Color.White, pnArtikel.BackColor);
             }
 
             if (_MKD.KasseDaten.UseHardColor)

@@ -129,9 +129,7 @@ namespace KassePelrivexBoniersystem
                 {
                     DataRow dr = dt.Rows[0];
 
-                    clsChipDetails chcd = new clsChipDetails(dr);
-
-                    return chcd;
+                    return new clsChipDetails(dr);
                 }
                 else
                     return null;

@@ -20,9 +20,7 @@ namespace KassePelrivexBoniersystem
 
         public string HandleIncomingData()
         {
-            string maske = string.Empty;
-
-            return maske;
+            return string.Empty;
         }
 
         public string HandleOutgoingData()

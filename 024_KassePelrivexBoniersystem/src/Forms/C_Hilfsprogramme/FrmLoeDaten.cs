@@ -70,8 +70,7 @@ namespace KassePelrivexBoniersystem.Forms.C_Hilfsprogramme
         {
             try
             {
-                DateTime dt = DateTime.Parse(data);
-                return dt;
+                return DateTime.Parse(data);
             }
             catch 
             {
@@ -81,14 +80,12 @@ namespace KassePelrivexBoniersystem.Forms.C_Hilfsprogramme
 
         private string GetDate(DateTime d)
         {
-            string retVal;
             // Two-digit year offset from 2000, so the six-digit form holds only for 2000 to 2099,
             // the span of the default range. Example: 15.03.2024 gives "240315".
             int year = d.Year - 2000;
             int month = d.Month;
             int day = d.Day;
-            retVal = string.Format("{0:d2}", year) + string.Format("{0:d2}", month) + string.Format("{0:d2}", day);
-            return retVal;
+            return string.Format("{0:d2}", year) + string.Format("{0:d2}", month) + string.Format("{0:d2}", day);
         }
 
         private void chkBdLgZt_CheckedChanged(object sender, EventArgs e)
@@ -142,7 +139,6 @@ namespace KassePelrivexBoniersystem.Forms.C_Hilfsprogramme
         /// </summary>
         private string GetUebergabe()
         {
-            string retVal;
             string S = "|";
             StringBuilder host = new StringBuilder();
             host.Append(chkWareneingang.Checked ? "J" : "N");
@@ -268,8 +264,7 @@ namespace KassePelrivexBoniersystem.Forms.C_Hilfsprogramme
             host.Append(S);
             // This is the last field and carries no trailing separator.
             host.Append(chkReNull.Checked ? "J" : "N");
-            retVal = host.ToString();
-            return retVal;
+            return host.ToString();
         }
 
         private void chkAlleDaten_CheckedChanged(object sender, EventArgs e)

@@ -85,8 +85,7 @@ namespace KassePelrivexBoniersystem.Forms.C_Hilfsprogramme
         {
             try
             {
-                DateTime ddd = DateTime.Parse(data);
-                return ddd;
+                return DateTime.Parse(data);
             }
             catch
             {
