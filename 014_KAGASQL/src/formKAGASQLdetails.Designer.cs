@@ -6,7 +6,7 @@ namespace KAGASQL
 
         /// <summary>
         /// Erforderliche Methode für die Designerunterstützung (die Felder stehen in
-        /// formKAGASQLdetails.cs, Dispose in formKAGASQLdetails.5.cs).
+        /// formKAGASQLdetails.cs, Dispose in formKAGASQLdetails.Ereignisse.cs).
         /// </summary>
         private void InitializeComponent()
         {
