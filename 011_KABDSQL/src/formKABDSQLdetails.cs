@@ -347,12 +347,12 @@ namespace KABDSQL {
                 // comparison is by short code, so a record that is both first and last disables
                 // both buttons.
                 formKABDSQL.help.BtrvRec[kahelp.clsKahelp.Table.kassenbedsql_].Read(BtLib.Operation.GetFirst);
-                if (sKurzbez == (String)formKABDSQL.help.BtrvRec[kahelp.clsKahelp.Table.kassenbedsql_]["bdsqlkurz"].ToString())
+                if (sKurzbez == formKABDSQL.help.BtrvRec[kahelp.clsKahelp.Table.kassenbedsql_]["bdsqlkurz"].ToString())
                     ubtnZurueck.Enabled = false;
                 else
                     ubtnZurueck.Enabled = true;
                 formKABDSQL.help.BtrvRec[kahelp.clsKahelp.Table.kassenbedsql_].Read(BtLib.Operation.GetLast);
-                if (sKurzbez == (String)formKABDSQL.help.BtrvRec[kahelp.clsKahelp.Table.kassenbedsql_]["bdsqlkurz"].ToString())
+                if (sKurzbez == formKABDSQL.help.BtrvRec[kahelp.clsKahelp.Table.kassenbedsql_]["bdsqlkurz"].ToString())
                     ubtnVor.Enabled = false;
                 else
                     ubtnVor.Enabled = true;
