@@ -1857,18 +1857,18 @@ namespace KABDSQL
             {
                 // Key codes 13, 40 and 46 are Enter, Down arrow and Delete. ActiveRow index -1
                 // means the filter row is active.
-                if (e.KeyValue == 13 && ultraGrid1.ActiveRow != null) // Enter gedrückt
+                if (e.KeyValue == (int)Keys.Enter && ultraGrid1.ActiveRow != null) // Enter gedrückt
                 {
                     ultraGrid1_DoubleClickRow(new object(), new DoubleClickRowEventArgs(ultraGrid1.ActiveRow, RowArea.DataArea));
                 }
-                if (e.KeyValue == 40 && ultraGrid1.ActiveRow.Index == -1 && ultraGrid1.Rows.VisibleRowCount > 1) // Filterzeile und Pfeil abwärts gedrückt
+                if (e.KeyValue == (int)Keys.Down && ultraGrid1.ActiveRow.Index == -1 && ultraGrid1.Rows.VisibleRowCount > 1) // Filterzeile und Pfeil abwärts gedrückt
                 {
                     // Down from the filter row jumps to the first data row. Visible row 0 is the
                     // filter row itself.
                     ultraGrid1.DisplayLayout.RowScrollRegions[0].VisibleRows[1].Row.Activate();
                     e.Handled = true;
                 }
-                if (e.KeyValue == 46 && ultraGrid1.ActiveRow.Index > -1) // Löschen gedrückt
+                if (e.KeyValue == (int)Keys.Delete && ultraGrid1.ActiveRow.Index > -1) // Löschen gedrückt
                 {
                     uBtnLoeschen_Click(uBtnLoeschen, new EventArgs());
                 }

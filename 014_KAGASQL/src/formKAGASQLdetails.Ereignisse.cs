@@ -374,7 +374,7 @@ namespace KAGASQL
         private void textBox_KeyUp(object sender, KeyEventArgs e)
         {
             // Key values 33 and 34 are Page Up and Page Down.
-            if (e.KeyValue == 33 || e.KeyValue == 34)
+            if (e.KeyValue == (int)Keys.PageUp || e.KeyValue == (int)Keys.PageDown)
             {
                 // we have JUST gotten focus on page up/down, but since pg up/down doesn't
                 // give us the MouseUp event, we get no chance to select all

@@ -282,7 +282,7 @@ namespace KAGASQL
     {
       // Key value 13 is Enter, which confirms like the OK button; the handler ignores its
       // arguments.
-      if (e.KeyValue == 13)
+      if (e.KeyValue == (int)Keys.Enter)
         this.ubtnOK_Click(new Object(), new EventArgs());
     }
 

@@ -153,7 +153,7 @@ namespace TELDANIA
         private void tbArtikelNr_KeyDown(object sender, KeyEventArgs e)
         {
             int iArtNr;
-            if (e.KeyValue == 13 && int.TryParse(tbArtikelNr.Text.Trim(), out iArtNr))
+            if (e.KeyValue == (int)Keys.Enter && int.TryParse(tbArtikelNr.Text.Trim(), out iArtNr))
             {
                 Artikel_hinzufuegen(iArtNr);
                 e.Handled = true;

@@ -93,7 +93,7 @@ namespace TELDANIA {
         private void textBox_KeyUp(object sender, KeyEventArgs e) {
             // Key codes 33 and 34 are PageUp and PageDown in Keys; the text is selected again
             // after them.
-            if (e.KeyValue == 33 || e.KeyValue == 34) {
+            if (e.KeyValue == (int)Keys.PageUp || e.KeyValue == (int)Keys.PageDown) {
                 if (sender is Infragistics.Win.UltraWinEditors.UltraDateTimeEditor) (sender as Infragistics.Win.UltraWinEditors.UltraDateTimeEditor).SelectAll(); else (sender as TextBox).SelectAll();
             }
         }

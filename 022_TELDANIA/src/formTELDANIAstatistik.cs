@@ -630,7 +630,7 @@ namespace TELDANIA
 
     private void ultraGridLief_KeyDown(object sender, KeyEventArgs e)
     {
-      if (e.KeyValue == 13 && this.ultraGridLief.ActiveRow != null)
+      if (e.KeyValue == (int)Keys.Enter && this.ultraGridLief.ActiveRow != null)
         this.ultraGridLief_DoubleClickRow((object) new object(), new DoubleClickRowEventArgs(this.ultraGridLief.ActiveRow, RowArea.PreRowScrollRegion));
       // Down arrow (40) on a row whose index is -1 moves to the second visible row of the first
       // scroll region. This only happens when more than one row is visible.

@@ -150,7 +150,7 @@ namespace KACDSQL
         private void tb_KeyDown(object sender, KeyEventArgs e)
         {
             // Enter acts like clicking the button.
-            if (e.KeyValue == 13)
+            if (e.KeyValue == (int)Keys.Enter)
             {
                 ubtnLoeschen_Click(new Object(), new EventArgs());
             }
@@ -180,7 +180,7 @@ namespace KACDSQL
         private void textBox_KeyUp(object sender, KeyEventArgs e)
         {
             // Page Up and Page Down select the whole text.
-            if (e.KeyValue == 33 || e.KeyValue == 34)
+            if (e.KeyValue == (int)Keys.PageUp || e.KeyValue == (int)Keys.PageDown)
             {
                 ((TextBox)sender).SelectAll();
             }

@@ -202,7 +202,7 @@ namespace KACDSQL
         {
             // Key value 13 is Enter. All fields are formatted first so the OK handler parses
             // normalised text without group separators.
-            if (e.KeyValue == 13)
+            if (e.KeyValue == (int)Keys.Enter)
             {
                 this.XTextBox_alle_formatieren();
                 ubtnOK_Click(new object(), new EventArgs());
