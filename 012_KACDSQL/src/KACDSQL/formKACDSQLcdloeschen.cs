@@ -100,7 +100,7 @@ namespace KACDSQL
                     // threshold.
                     iProzentWert = Convert.ToInt32((double)iAnzahl_Fertig / (double)iAnzahl * 100);
                     // Shows at most one step per record, so with fewer than 20 records the bar
-                    // lags behind the percentage; line 113 fills it at the end.
+                    // lags behind the percentage; setting Value to Maximum after the loop fills it.
                     if (iProzentWert >= iProzent)
                     {
                         ulblLoeschen.Text = "Lösche Chipdaten: " + iProzentWert.ToString() + "%";
