@@ -29,57 +29,33 @@ namespace MProtocol
 
       public uint WriteField(uint nTyp, uint nNum, uint nOfs, uint nSiz, uint nVal)
       {
-         uint d;
-
-         d = MnsWriteField(nHnd, nTyp, nNum, nOfs, nSiz, nVal);
-
-         return d;
+         return MnsWriteField(nHnd, nTyp, nNum, nOfs, nSiz, nVal);
       }
 
       public uint SetBlockAttr(uint nNum, byte cTyp, byte cAtr)
       {
-         uint d;
-
-         d = MnsSetBlockAttr(nHnd, nNum, cTyp, cAtr);
-
-         return d;
+         return MnsSetBlockAttr(nHnd, nNum, cTyp, cAtr);
       }
 
       public uint SetUsedBytes(ushort wUse)
       {
-         uint d;
-
-         d = MnsSetUsedBytes(nHnd, wUse);
-
-         return d;
+         return MnsSetUsedBytes(nHnd, wUse);
       }
 
       internal uint WaitAck(uint nSec)
       {
-         uint d;
-
-         d = MnpWaitAck(nHnd, nSec);
-
-         return d;
+         return MnpWaitAck(nHnd, nSec);
       }
 
       public uint Flush()
       {
-         uint d;
-
-         d = MnpFlush(nHnd);
-
-         return d;
+         return MnpFlush(nHnd);
       }
 
       public uint ReaderState(uint cLed)
       {
-         uint d;
-
          // Only the low 8 bits of cLed reach the native call. For example, 0x1FF is sent as 0xFF.
-         d = MnpReaderState(nHnd, (byte)cLed);
-
-         return d;
+         return MnpReaderState(nHnd, (byte)cLed);
       }
 
       public unsafe uint Display(byte cAtr, int nLin, string sTxt)
@@ -105,21 +81,13 @@ namespace MProtocol
 
       public static uint About()
       {
-         uint d;
-
-         d = MnpAbout();
-
-         return d;
+         return MnpAbout();
       }
 
       public static unsafe uint Init()
       {
-         uint d;
-
          // A null pointer is passed, so no name string is allocated or freed.
-         d = MnpInit(null);
-
-         return d;
+         return MnpInit(null);
       }
 
       public static unsafe uint Init(string sNam)
@@ -143,11 +111,7 @@ namespace MProtocol
 
       public static uint Exit()
       {
-         uint d;
-
-         d = MnpExit();
-
-         return d;
+         return MnpExit();
       }
 
       public static unsafe uint GetIndx(string sStr)
@@ -169,39 +133,23 @@ namespace MProtocol
 
       public uint Close()
       {
-         uint d;
-
-         d = MnpClose(nHnd);
-
-         return d;
+         return MnpClose(nHnd);
       }
 
       public static bool ComChk(uint nCom)
       {
-         bool b;
-
          // Any nonzero native result counts as true.
-         b = (MpcComChk(nCom) != 0) ? (true) : (false);
-
-         return b;
+         return (MpcComChk(nCom) != 0) ? (true) : (false);
       }
 
       public static uint UsbDev()
       {
-         uint d;
-
-         d = MpcUsbDev();
-
-         return d;
+         return MpcUsbDev();
       }
 
       public static uint UsbSnr(uint nDev)
       {
-         uint d;
-
-         d = MpcUsbSnr(nDev);
-
-         return d;
+         return MpcUsbSnr(nDev);
       }
 
       [StructLayout(LayoutKind.Sequential)]

@@ -18,29 +18,17 @@ namespace MProtocol
       /// </summary>
       public static uint AND(uint a, uint b)
       {
-         uint d;
-
-         d = MpuAND(a, b);
-
-         return d;
+         return MpuAND(a, b);
       }
 
       public static uint OR(uint a, uint b)
       {
-         uint d;
-
-         d = MpuOR(a, b);
-
-         return d;
+         return MpuOR(a, b);
       }
 
       public static uint XOR(uint a, uint b)
       {
-         uint d;
-
-         d = MpuXOR(a, b);
-
-         return d;
+         return MpuXOR(a, b);
       }
 
       /// <summary>
@@ -48,20 +36,12 @@ namespace MProtocol
       /// </summary>
       public static uint SHL(uint v, int n)
       {
-         uint d;
-
-         d = MpuSHL(v, n);
-
-         return d;
+         return MpuSHL(v, n);
       }
 
       public static uint SHR(uint v, int n)
       {
-         uint d;
-
-         d = MpuSHR(v, n);
-
-         return d;
+         return MpuSHR(v, n);
       }
 
       /// <summary>
@@ -70,29 +50,17 @@ namespace MProtocol
       /// </summary>
       public static uint SetBit(uint v, int n)
       {
-         uint d;
-
-         d = MpuSetBit(v, n);
-
-         return d;
+         return MpuSetBit(v, n);
       }
 
       public static uint DelBit(uint v, int n)
       {
-         uint d;
-
-         d = MpuDelBit(v, n);
-
-         return d;
+         return MpuDelBit(v, n);
       }
 
       public static uint GetBit(uint v, int n)
       {
-         uint d;
-
-         d = MpuGetBit(v, n);
-
-         return d;
+         return MpuGetBit(v, n);
       }
 
       /// <summary>
@@ -100,11 +68,7 @@ namespace MProtocol
       /// </summary>
       public static bool TstBit(uint v, int n)
       {
-         bool b;
-
-         b = MpuTstBit(v, n);
-
-         return b;
+         return MpuTstBit(v, n);
       }
 
       /// <summary>
@@ -112,11 +76,7 @@ namespace MProtocol
       /// </summary>
       public static ushort Mask(int o, int s)
       {
-         ushort d;
-
-         d = MpuMask(o, s);
-
-         return d;
+         return MpuMask(o, s);
       }
 
       /// <summary>
@@ -124,11 +84,7 @@ namespace MProtocol
       /// </summary>
       public static uint EncodeDate(uint d, uint m, uint y)
       {
-         uint v;
-
-         v = MpuEncodeDate(d, m, y);
-
-         return (v);
+         return MpuEncodeDate(d, m, y);
       }
 
       /// <summary>
@@ -137,11 +93,7 @@ namespace MProtocol
       /// </summary>
       public static uint SystemDate()
       {
-         uint d;
-
-         d = MpuSystemDate();
-
-         return d;
+         return MpuSystemDate();
       }
    }
 }
