@@ -334,7 +334,7 @@ namespace DorraVo
                 int.Parse(result[7]), int.Parse(result[9]), long.Parse(result[10]), 
                 result[11].Trim() == string.Empty ? 0 : int.Parse(result[11]), // tischnr ist sqlinteger.
                 result[12] == string.Empty ? 0 : int.Parse(result[12]), // Zimmer
-                int.Parse(result[14]), result[15], result[16].ToString() == "1");
+                int.Parse(result[14]), result[15], result[16] == "1");
             help.BtrieveIndexNumber0();
 
             // TelvevexClose closed the plan from outside, so telvevexReturnValue stays SchlossOUT and
