@@ -514,13 +514,12 @@ Public Class OvalButton
             If frmTischplanPVSW.Tischplan.TischEinstellungenKopieren = True And frmTischplanPVSW.Tischplan.TischKopieren = False Then
                 '02/08/06 Revision 108 : neu
                 'Kopieren der Eigenschaften für alle anderen Tische
-                frmTischplanPVSW.Tischplan.TischKopieren = True
-                clsCopyProperty.frmProp = New frmProperty
-                Dim ovalerbutton As Boolean = False
-
                 If frmTischplanPVSW.Tischplan.Tisch_belegt(sTouchnr) = True Then
                     Exit Sub
                 End If
+                frmTischplanPVSW.Tischplan.TischKopieren = True
+                clsCopyProperty.frmProp = New frmProperty
+                Dim ovalerbutton As Boolean = False
                 If frmTischplanPVSW.Tischplan.Tischnr_Zimmerauslesen(sTouchnr) Then
                     Dim dWert As Double = frmTischplanPVSW.Tischplan.Faktor_Maximieren
                     Dim oFont As String
@@ -1406,6 +1405,7 @@ Public Class OvalButton
             End If
 
             g.DrawString(xtext, Font, TextBrush, (width - s.Width) / 2, (height - s.Height) / 2)
+            g.Dispose()
 
             If MyOB.text = "" Then
                 ' Refresh repaints through OvalButton_Paint, replacing what was just drawn with
@@ -1452,6 +1452,8 @@ Public Class OvalButton
 
                 Exit Sub
             End If
+        Finally
+            MyPen.Dispose()
         End Try
     End Sub
 
@@ -1918,6 +1920,7 @@ Public Class OvalButton
         End If
 
         g.DrawString(xtext, Font, TextBrush, (width - s.Width) / 2.0!, (height - s.Height) / 2.0!)
+        g.Dispose()
 
     End Sub
 
@@ -1929,8 +1932,11 @@ Public Class OvalButton
     Private Sub OvalButton_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
         ' The frame is drawn into a bitmap of the bounding-box size and copied in one step. An
         ' xWidth or xHeight of 0 makes the Bitmap constructor throw.
+        If back_buffer IsNot Nothing Then back_buffer.Dispose()
         back_buffer = New Bitmap(xWidth, xHeight)
         Dim g As Graphics = Graphics.FromImage(back_buffer)
+        Dim oldRegion As System.Drawing.Region = MyBase.Region
+        Dim focusPen As Pen = Nothing
 
         Dim MyOB As OvalButton
         MyOB = sender
@@ -1956,8 +1962,10 @@ Public Class OvalButton
             If (oFarbe1 = -65536 Or oFarbe1 = -4565549 Or oFarbe1 = -32640 Or oFarbe1 = -65281) AndAlso (oFarbe2 = -65536 Or oFarbe2 = -4565549 Or oFarbe2 = -32640 Or oFarbe2 = -65281) Then
                 ' When both ends are in the listed ARGB set, the focus brush becomes black. It
                 ' stays black until ReCreateBrushes builds a new one.
+                FocusBrush.Dispose()
                 FocusBrush = New SolidBrush(Color.Black)
             End If
+            focusPen = New Pen(FocusBrush)
 
             If oButtonAussehen = 1 Then
 
@@ -1967,10 +1975,10 @@ Public Class OvalButton
                 ' Names starting with "Zusa" get no inner border.
                 If MyOB.Name.Substring(0, 4) = "Zusa" Then
                 Else
-                    g.DrawEllipse(New Pen(FocusBrush), 2, 2, width - 4, height - 4)
+                    g.DrawEllipse(focusPen, 2, 2, width - 4, height - 4)
                 End If
 
-                If HaveFocus And xShowFocus Then g.DrawEllipse(New Pen(FocusBrush), 2, 2, width - 4, height - 4)
+                If HaveFocus And xShowFocus Then g.DrawEllipse(focusPen, 2, 2, width - 4, height - 4)
                 mypath.AddEllipse(0, 0, xWidth, xHeight)
                 reg = New Region(mypath)
                 ' Setting Region clips the control to the ellipse. The corners of the bounding box
@@ -2016,10 +2024,10 @@ Public Class OvalButton
 
                     If MyOB.Name.Substring(0, 4) = "Zusa" Then
                     Else
-                        g.DrawRectangle(New Pen(FocusBrush), 2, 2, width - 4, height - 4)
+                        g.DrawRectangle(focusPen, 2, 2, width - 4, height - 4)
                     End If
 
-                    If HaveFocus And xShowFocus Then g.DrawRectangle(New Pen(FocusBrush), 2, 2, width - 4, height - 4)
+                    If HaveFocus And xShowFocus Then g.DrawRectangle(focusPen, 2, 2, width - 4, height - 4)
                     r = New Rectangle(0, 0, xWidth, xHeight)
                     mypath.AddRectangle(r)
                     reg = New Region(mypath)
@@ -2041,10 +2049,10 @@ Public Class OvalButton
 
                         If MyOB.Name.Substring(0, 4) = "Zusa" Then
                         Else
-                            g.DrawRectangle(New Pen(FocusBrush), 2, 2, width - 4, height - 4)
+                            g.DrawRectangle(focusPen, 2, 2, width - 4, height - 4)
                         End If
 
-                        If HaveFocus And xShowFocus Then g.DrawRectangle(New Pen(FocusBrush), 2, 2, width - 4, height - 4)
+                        If HaveFocus And xShowFocus Then g.DrawRectangle(focusPen, 2, 2, width - 4, height - 4)
 
                         If MyOB.text.IndexOf("/") = -1 Then
                             If useIco = True Then
@@ -2086,6 +2094,7 @@ Public Class OvalButton
                         MyBase.Region = reg
 
                         g.Dispose()
+                        gr1.Dispose()
                         e.Graphics.DrawImageUnscaled(back_buffer, 0, 0)
                         Return
                     Else
@@ -2108,7 +2117,7 @@ Public Class OvalButton
 
                             If MyOB.Name.Substring(0, 4) = "Zusa" Then
                             Else
-                                gr1.DrawRectangle(New Pen(FocusBrush), 2, 2, Owidth - 4, Oheight - 4)
+                                gr1.DrawRectangle(focusPen, 2, 2, Owidth - 4, Oheight - 4)
                             End If
 
                             If MyOB.text.IndexOf("/") = -1 Then
@@ -2165,6 +2174,8 @@ Public Class OvalButton
                             reg = New Region(groupPath)
                             MyBase.Region = reg
                             gr1.Dispose()
+                            groupPath.Dispose()
+                            myMatrix.Dispose()
                             e.Graphics.DrawImageUnscaled(back_buffer, 0, 0)
                             Return
 
@@ -2180,7 +2191,8 @@ Public Class OvalButton
                             gr1.FillRectangle(ButtonBrush, 0, 0, Owidth, Oheight)
 
                             If MyOB.Name.Substring(0, 4) = "Zusa" Then
-                                gr1.DrawRectangle(New Pen(FocusBrush), 2, 2, Owidth - 4, Oheight - 4)
+                            Else
+                                gr1.DrawRectangle(focusPen, 2, 2, Owidth - 4, Oheight - 4)
                             End If
 
                             gr1.ResetTransform()
@@ -2204,6 +2216,8 @@ Public Class OvalButton
                             reg = New Region(groupPath)
                             MyBase.Region = reg
                             gr1.Dispose()
+                            groupPath.Dispose()
+                            myMatrix.Dispose()
                             e.Graphics.DrawImageUnscaled(back_buffer, 0, 0)
                             Return
 
@@ -2270,13 +2284,19 @@ Public Class OvalButton
         Catch ex As Exception
             Dim message As String
             message = ex.Message
+        Finally
+            g.Dispose()
+            If focusPen IsNot Nothing Then focusPen.Dispose()
+            mypath.Dispose()
+            myStringFormat.Dispose()
+            If oldRegion IsNot Nothing AndAlso oldRegion IsNot MyBase.Region Then oldRegion.Dispose()
         End Try
     End Sub
 
 #End Region
 
     Private Sub OvalButton_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.GotFocus
-        HaveFocus = False
+        HaveFocus = True
         Refresh()
     End Sub
 
