@@ -15,6 +15,7 @@ Public Class clsLabeldrehen
         End Get
         Set(ByVal Wert As String)
             lblText = Wert
+            Me.Invalidate()
         End Set
     End Property
 
