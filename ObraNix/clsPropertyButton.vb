@@ -54,6 +54,8 @@ Public Class clsPropertyButton
 
     Public Sub SetNewButton(ByVal opTag As String, ByVal opTischButton As Integer, ByVal opOriginalForm As Integer, ByVal pTischnr As String)
         bTag = opTag
+        bTischButton = opTischButton
+        bOriginalForm = opOriginalForm
         bTischnummer = pTischnr
     End Sub
 
@@ -63,9 +65,8 @@ Public Class clsPropertyButton
             Return bWidth
         End Get
         Set(ByVal Value As String)
-            If Groesse_nichtveraendern Then
+            If Not Groesse_nichtveraendern Then
                 If IsNumeric(Value) Then
-                    Dim intTischbreite As Integer
                     If Value.ToString.IndexOf(",") <> -1 Or Value.ToString.IndexOf(".") <> -1 Then
                         Dim MsgBox As New frmMessagebox("Bitte nur ganzzahlige Nummern eingeben!", "Tischplan", 4, 1)
                         MsgBox.ShowDialog()
@@ -78,11 +79,6 @@ Public Class clsPropertyButton
                         bWidth = OriginalTischbreite
                         Exit Property
                     End If
-                    intTischbreite = Value
-                    If CInt(intTischbreite / clsFaktor.FaktorX) > 150 Or CInt(intTischbreite / clsFaktor.FaktorX) < 25 Then
-                        bWidth = OriginalTischbreite
-                        Exit Property
-                    End If
                     bWidth = Value
                 Else
                     Dim MsgBox As New frmMessagebox("Es ist ein Eingabefehler aufgetreten - bitte überprüfen sie den entsprechenden Wert!", "Tischplan", 4, 1)
@@ -90,7 +86,7 @@ Public Class clsPropertyButton
                     bWidth = OriginalTischbreite
                 End If
             Else
-                bWidth = Value
+                Exit Property
             End If
 
         End Set
@@ -102,9 +98,8 @@ Public Class clsPropertyButton
             Return bHeight
         End Get
         Set(ByVal Value As String)
-            If Groesse_nichtveraendern Then
+            If Not Groesse_nichtveraendern Then
                 If IsNumeric(Value) Then
-                    Dim intTischhoehe As Integer
                     If Value.ToString.IndexOf(",") <> -1 Or Value.ToString.IndexOf(".") <> -1 Then
                         Dim MsgBox As New frmMessagebox("Bitte nur ganzzahlige Nummern eingeben!", "Tischplan", 4, 1)
                         MsgBox.ShowDialog()
@@ -117,11 +112,6 @@ Public Class clsPropertyButton
                         bHeight = OriginalTischhoehe
                         Exit Property
                     End If
-                    intTischhoehe = Value
-                    If CInt(intTischhoehe / clsFaktor.FaktorY) > 75 Or CInt(intTischhoehe / clsFaktor.FaktorY) < 25 Then
-                        bHeight = OriginalTischhoehe
-                        Exit Property
-                    End If
                     bHeight = Value
                 Else
                     Dim MsgBox As New frmMessagebox("Es ist ein Eingabefehler aufgetreten - bitte überprüfen sie den entsprechenden Wert!", "Tischplan", 4, 1)
@@ -129,7 +119,7 @@ Public Class clsPropertyButton
                     bHeight = OriginalTischhoehe
                 End If
             Else
-                bHeight = Value
+                Exit Property
             End If
 
         End Set
