@@ -61,7 +61,7 @@ Public Class clsSQLConnection
 
         While i
             Try
-                connSQL = New SqlConnection(strConn)
+                connSQL = New SqlConnection("Data Source=" & Server_name & ";Initial Catalog=" & database_name & ";Integrated Security=True")
                 Dim sDAC As New SqlCommand(strSQL, connSQL)
                 sDA = New SqlDataAdapter(sDAC)
                 sDataset = New DataSet
