@@ -116,7 +116,7 @@ Partial Public Class frmTischplanPVSW
         CreateRaum(True)
         For Each cControl As Control In Me.Controls
             If TypeOf (cControl) Is Button Then
-                If cControl.Name.Substring(0, 4) = "Raum" AndAlso CInt(cControl.Tag) = origRaumnummer Then
+                If cControl.Name.StartsWith("Raum", StringComparison.Ordinal) AndAlso CInt(cControl.Tag) = origRaumnummer Then
                     cControl.ForeColor = Color.Black
                     cControl.BackColor = Color.White
                     Exit For
@@ -129,8 +129,8 @@ Partial Public Class frmTischplanPVSW
         Dim sName As String
         For Each cControl As Control In Me.Controls
             If TypeOf (cControl) Is Button Then
-                ' Unnamed buttons are skipped before the prefix check.
-                If cControl.Name = "" Then Continue For
+                ' Unnamed and short-named buttons are skipped before the prefix check.
+                If cControl.Name.Length < 4 Then Continue For
                 sName = cControl.Name.Substring(0, 4)
                 If sName = "Raum" Then
                     Zaehler += 1
@@ -149,7 +149,7 @@ Partial Public Class frmTischplanPVSW
         Dim Raum_weiss As Boolean = False
         For Each cControl As Control In Me.Controls
             If TypeOf (cControl) Is Button Then
-                If cControl.Name = "" Then Continue For
+                If cControl.Name.Length < 4 Then Continue For
                 sName = cControl.Name.Substring(0, 4)
                 If sName = "Raum" Then
                     If cControl.BackColor.Equals(Color.White) And cControl.ForeColor.Equals(Color.Black) Then
@@ -466,7 +466,7 @@ Partial Public Class frmTischplanPVSW
 
             If IsNothing(cControl) Then
             Else
-                If cControl.Name.Substring(0, 4) = "paBT" Then
+                If cControl.Name.StartsWith("paBT", StringComparison.Ordinal) Then
                     TischpanelZaehler += 1
                 End If
             End If
