@@ -313,7 +313,7 @@ Partial Public Class frmTischplanPVSW
             If chkTextdrehen.Checked = True Then
                 Dim Height As Integer
                 Dim Width As Integer
-                Height = lbl_neu.Height
+                Height = lbl_neu.Width
                 Width = lbl_neu.Height
                 Dim neuerLabel As New clsLabeldrehen
                 neuerLabel.Text = Name_ohneUmbruch
@@ -518,6 +518,7 @@ Partial Public Class frmTischplanPVSW
             Location = New Point(Xpos, Ypos)
         Else
             HoehePic = Screen.PrimaryScreen.Bounds.Size.Height
+            BreitePic = Screen.PrimaryScreen.Bounds.Size.Width
             WindowState = FormWindowState.Maximized
         End If
 
