@@ -98,7 +98,7 @@ Partial Public Class frmTischplanPVSW
                 topDownRaum = 32
             End If
             'Max. 12 Raeume anzeigen
-            If AktuelleRaumNr > 12 Then
+            If AktuelleRaumNr >= 12 Then
                 Exit Sub
             End If
             ' An even count is rounded up to the next odd number, so 4 rooms count as 5 in the
