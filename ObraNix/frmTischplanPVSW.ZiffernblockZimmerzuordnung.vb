@@ -344,7 +344,7 @@ Partial Public Class frmTischplanPVSW
             If txtTischeingabe.Text <> "0.00" Then
                 ' Entries below 1, such as "0.50", are not passed on. The pad is cleared and the
                 ' form stays open.
-                If txtTischeingabe.Text.Substring(0, 2) = "0." Then
+                If txtTischeingabe.Text.StartsWith("0.", StringComparison.Ordinal) Then
                     btnTEloeschen_Click(sender, e)
                     Exit Sub
                 End If
@@ -408,7 +408,7 @@ Partial Public Class frmTischplanPVSW
             If txtTischeingabe.Text <> "0,00" Then
                 ' Same rule as the Swiss branch: entries starting with "0," reset the pad. The
                 ' conversion below uses CDbl, which follows the current culture.
-                If txtTischeingabe.Text.Substring(0, 2) = "0," Then
+                If txtTischeingabe.Text.StartsWith("0,", StringComparison.Ordinal) Then
                     btnTEloeschen_Click(sender, e)
                     Exit Sub
                 End If
@@ -609,7 +609,7 @@ Partial Public Class frmTischplanPVSW
                 ' The list is shifted up by 2 pixels scaled by resolution. With a factor of 1.5
                 ' this is 3 pixels.
                 lstbZimmerzuordnung.Top = pnlTisch.Top - CInt(2.0 * FaktorAufloesungX)
-                btnSgzu.BackColor = Color.OrangeRed
+                btnSgzu.BackColor = Color.FromArgb(0, 78, 152)
                 btnZizu.BackColor = Color.FromKnownColor(KnownColor.OrangeRed)
                 lstbZimmerzuordnung.Visible = True
                 lstbZimmerzuordnung.ClearSelected()
