@@ -290,9 +290,9 @@ Partial Public Class frmTischplanPVSW
                 End If
 
                 Dim pos = 0
-                ' Any exception in the room check is only logged, together with the last pos
-                ' reached. Execution then falls through and the table is still passed on and the
-                ' form closed.
+                ' Any exception in the room check is logged, together with the last pos reached,
+                ' and reported. The table is then not opened, and the current room's buttons and
+                ' the room list are rebuilt before leaving.
                 Try
                     ' Tischnr is 0 when the tag description is not numeric. That skips the room
                     ' check entirely and opens the table by its description alone.
@@ -349,6 +349,13 @@ Partial Public Class frmTischplanPVSW
 
                 Catch newexc As Exception
                     Dim LogException As New LogException.clsLogException("Button_MouseUp - Position: " & pos.ToString, newexc, WSNR)
+                    Dim msgbox As New frmMessagebox(clsTrans.TransText(1501) & newexc.Message & "!", clsTrans.TransText(1058).Trim, 2, 1)
+                    msgbox.ShowDialog()
+                    Tisch_nicht_oeffnen = False
+                    ButtonDataset_erstellen(Aktueller_Raum, 1)
+                    nurButtons_neuaufbauen()
+                    ZimmerListbox_auslesen()
+                    Exit Sub
                 End Try
 
                 Tischnummer_uebergeben(Bezeichnung)
