@@ -64,13 +64,16 @@ Partial Public Class frmTischplanPVSW
         Zimmerbutton_angelegt = False
 
         'Zimmerbuttons durchgehen und die löschen
-        For Each ctrl As Control In Me.Controls
+        Dim arrCtrl(Me.Controls.Count - 1) As Control
+        Me.Controls.CopyTo(arrCtrl, 0)
+        For Each ctrl As Control In arrCtrl
             If TypeOf (ctrl) Is Button Then
                 ' The lowercase test also catches the "zimZ" buttons created below. The handler is
                 ' detached before the button is removed.
                 If ctrl.Name.ToLower.Contains("zimz") Then
                     RemoveHandler ctrl.MouseDown, AddressOf ZimmerRaum_Mousedown
                     Me.Controls.Remove(ctrl)
+                    ctrl.Dispose()
                 End If
             End If
         Next
@@ -309,7 +312,7 @@ Partial Public Class frmTischplanPVSW
                 If blnZimmerAnzeigen Then
                     ' Checks whether the room panels alone fit. If they do, the guests are dropped
                     ' and only the room panel count is kept.
-                    If intAnzZimmer + AnzahlangelegterZimmer - Anzahl_Tische > 14 Then
+                    If lngSumme + AnzahlangelegterZimmer - Anzahl_Tische > 14 Then
                         If AnzahlZimmer_gesamt = 0 Then
                             belegteTische_Raumanlegen(btnTemp_special, CInt(intZimmerNummer * FaktorAufloesungY), False)
                         Else
@@ -636,7 +639,7 @@ Partial Public Class frmTischplanPVSW
                                             blnStgTisch = False
                                         End If
                                     End If
-                                    BlnViolett = Tischrot_violett(CInt(allebelegtentische), blnSperreUnterGastzimmer)
+                                    BlnViolett = Tischrot_violett(CInt(Fix(dblSuchErgebnis)), blnSperreUnterGastzimmer)
 
                                 Else
                                     BlnViolett = Tischrot_violett(CInt(allebelegtentische))
@@ -790,7 +793,7 @@ Partial Public Class frmTischplanPVSW
                             dblSuchErgebnis = Double.Parse(belegterTisch)
                             ' einfache Logik, sowohl Kellner als auch GC-Ebene 
                             dblMinGastzimmer = dblZimmer
-                            dblMaxGastzimmer = dblMinGastzimmer + 0.99
+                            dblMaxGastzimmer = Math.Floor(dblMinGastzimmer) + 0.99
                             If CStr(dblZimmer) = belegterTisch Or dblSuchErgebnis >= dblMinGastzimmer And dblSuchErgebnis <= dblMaxGastzimmer Then
                                 alBelegte_Tische.Remove(belegterTisch)
                                 Exit For
@@ -802,7 +805,7 @@ Partial Public Class frmTischplanPVSW
                             ' Tische bereits vom Zimmer aus belegt
 
                             dblMinGastzimmer = dblZimmer
-                            dblMaxGastzimmer = dblMinGastzimmer + 0.99
+                            dblMaxGastzimmer = Math.Floor(dblMinGastzimmer) + 0.99
                             If CStr(dblZimmer) = allebelegtentische Or dblSuchErgebnis >= dblMinGastzimmer And dblSuchErgebnis <= dblMaxGastzimmer Then
                                 ' Regular guests have no operator check: any match marks the table
                                 ' occupied, and the range match only selects the Tischrot_violett
