@@ -346,8 +346,9 @@ Partial Public Class frmTischplanPVSW
         For Each iControl In Me.Controls
             If TypeOf iControl Is Button Then
                 If iControl.Name = "btnZiffernblockneu" Then
-                    RemoveHandler zb.MouseDown, AddressOf belegteTische_Mousedown
+                    RemoveHandler iControl.MouseDown, AddressOf belegteTische_Mousedown
                     Me.Controls.Remove(iControl)
+                    iControl.Dispose()
                 End If
             End If
         Next
@@ -618,8 +619,8 @@ Partial Public Class frmTischplanPVSW
         ' Size is panelX by panelY in base units, scaled per axis.
         aktPanel.Width = panelX * FaktorAufloesungX
         aktPanel.Height = panelY * FaktorAufloesungY
-        aktPanel.Top = 8 * FaktorAufloesungX
-        aktPanel.Left = 8 * FaktorAufloesungY
+        aktPanel.Top = 8 * FaktorAufloesungY
+        aktPanel.Left = 8 * FaktorAufloesungX
         aktPanel.Name = pnlName
         aktPanel.Visible = False
         ' Clearing drops any buttons a reused panel still holds. The panel stays hidden until the
@@ -657,8 +658,8 @@ Partial Public Class frmTischplanPVSW
         aktPanel.BackColor = Me.BackColor
         aktPanel.Width = panelX * FaktorAufloesungX
         aktPanel.Height = panelY * FaktorAufloesungY
-        aktPanel.Top = 8 * FaktorAufloesungX
-        aktPanel.Left = 8 * FaktorAufloesungY
+        aktPanel.Top = 8 * FaktorAufloesungY
+        aktPanel.Left = 8 * FaktorAufloesungX
         aktPanel.Name = pnlName
         aktPanel.Visible = False
         aktPanel.Controls.Clear()
@@ -687,7 +688,8 @@ Partial Public Class frmTischplanPVSW
     'kleiner 3 um z.b den Zimmerplanpanel im aktuellen Tischplanpanel zu löschen
     Private Sub Panel_loeschen()
         Dim iControl As Control
-        For Each iControl In Me.Controls
+        For i As Integer = Me.Controls.Count - 1 To 0 Step -1
+            iControl = Me.Controls(i)
             If IsNothing(iControl) Then
             ElseIf iControl.Name.Substring(0, 4) = "pnlZ" Then
                 iControl.Controls.Clear()
