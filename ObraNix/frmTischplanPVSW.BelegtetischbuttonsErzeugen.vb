@@ -107,6 +107,8 @@ Partial Public Class frmTischplanPVSW
             If TypeOf ctlControl Is Panel Then
                 If ctlControl.Name.Substring(0, 4) = "paBT" Then
                     Me.Controls.Remove(ctlControl)
+                    alAktPanel.Remove(DirectCast(ctlControl, Panel))
+                    ctlControl.Dispose()
                 End If
             End If
         Next
@@ -234,7 +236,7 @@ Partial Public Class frmTischplanPVSW
 
                                     ' A "ZZ" table opened by another waiter is still shown, but is
                                     ' marked for the foreign colour below.
-                                    If Trim(cRow("ketisqlke")) = "ZZ" And Trim(cRow("ketisqleroeffvonke")) <> aktueller_Bediener2.Trim Then
+                                    If Trim(cRow("ketisqlke")) = "ZZ" AndAlso Not IsDBNull(cRow("ketisqleroeffvonke")) AndAlso Trim(cRow("ketisqleroeffvonke")) <> aktueller_Bediener2.Trim Then
 
                                         ' Hashtable.Add throws on a duplicate key, so a table
                                         ' number may occur only once among these rows.
