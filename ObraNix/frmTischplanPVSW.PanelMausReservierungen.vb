@@ -92,7 +92,7 @@ Partial Public Class frmTischplanPVSW
         Dim aktPoint As Point, rect As Rectangle
 
         aktPoint = New Point(startX, startY)
-        aktPoint = PointToScreen(aktPoint)
+        aktPoint = DirectCast(sender, Control).PointToScreen(aktPoint)
         rect = New Rectangle(aktPoint.X, aktPoint.Y, endX - startX, endY - startY)
         ControlPaint.DrawReversibleFrame(rect, Color.Black, FrameStyle.Dashed)
         ' altes Rechteck löschen
@@ -210,10 +210,10 @@ no_tischnr:
                     End If
                 Next
 
-                If telvevexAccess.CheckButtonID(newID, False) = True Then
+                Do While telvevexAccess.CheckButtonID(newID, False) = True
                     ' falls in dem Raum die ID der Buttons schon vergeben ist
-                    GoTo no_tischnr
-                End If
+                    newID += 1
+                Loop
 
 
                 zus = 0
@@ -386,6 +386,7 @@ no_tischnr:
                 If Not String.IsNullOrEmpty(reservationArival) Then
 
                     Dim Calculated_Code As Integer = 0
+                    Dim oldImage As Image = b.Image
 
                     If ResStatus = "A" Then
 
@@ -449,6 +450,10 @@ no_tischnr:
 
                         b.Image = iconRes.ToBitmap()
 
+                    End If
+
+                    If oldImage IsNot Nothing AndAlso oldImage IsNot b.Image Then
+                        oldImage.Dispose()
                     End If
 
                     If ResStatus = "E" Then
@@ -534,6 +539,7 @@ no_tischnr:
             If Not String.IsNullOrEmpty(reservationArival) Then
 
                 Dim Calculated_Code As Integer = 0
+                Dim oldImage As Image = b.PictureBox1.Image
 
                 If ResStatus = "A" Then
 
@@ -597,6 +603,10 @@ no_tischnr:
 
                     b.PictureBox1.Image = iconRes.ToBitmap()
 
+                End If
+
+                If oldImage IsNot Nothing AndAlso oldImage IsNot b.PictureBox1.Image Then
+                    oldImage.Dispose()
                 End If
 
                 If ResStatus = "E" Then
