@@ -145,9 +145,9 @@ Partial Public Class frmTischplanPVSW
 
                         If ineinbuttonhaengender_Tisch = True Then
 
-                            ' CInt rounds a fractional entry to the nearest whole number, with
-                            ' halves going to the even one: 12.5 becomes 12 but 13.5 becomes 14.
-                            farbumschalten = Tischrot_violett(CInt(aktuellerTisch), ineinbuttonhaengender_Tisch)
+                            ' Fix drops the fractional part of the entry, so 12.5 gives 12 and
+                            ' 13.6 gives 13.
+                            farbumschalten = Tischrot_violett(CInt(Fix(tnrAlleBelegungen)), ineinbuttonhaengender_Tisch)
 
                         Else
 
@@ -464,13 +464,18 @@ Partial Public Class frmTischplanPVSW
                         '*********************************************************************
 
 
-                        oset.ButtonOval = newButtonOval
-                        oset.isOvalButton = True
+                        Dim osetKomma As New clsButtonSetting
+                        osetKomma.backColor = oset.backColor
+                        osetKomma.backColor2 = oset.backColor2
+                        osetKomma.forecolor = oset.forecolor
+                        osetKomma.bezeichnung = oset.bezeichnung
+                        osetKomma.ButtonOval = newButtonOval
+                        osetKomma.isOvalButton = True
 
                         If hashButtons.ContainsKey(newButtonOval.Tag) = False Then
-                            hashButtons.Add(newButtonOval.Tag, oset)
+                            hashButtons.Add(newButtonOval.Tag, osetKomma)
                         Else
-                            hashButtons.Item(newButtonOval.Tag) = oset
+                            hashButtons.Item(newButtonOval.Tag) = osetKomma
                         End If
                         ' This is called once per part, right after the part is added. The oval
                         ' branches pass True and the plain branch passes False.
