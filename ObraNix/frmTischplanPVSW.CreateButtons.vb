@@ -102,14 +102,15 @@ Partial Public Class frmTischplanPVSW
                 YPosition = CType(cRow("buttony"), Integer) * FaktorAufloesungY
                 BezButtons = Trim(cRow("Bezeichnung"))
                 For Each myfremdTisch In alBelegte_Tische
-                    ' Double.Parse throws for text that is not a number, such as an empty
-                    ' Bezeichnung, and it reads the decimal separator of the current culture.
+                    ' Double.Parse throws for an entry that is not a number. A label that is not
+                    ' a number, such as an empty Bezeichnung, matches no entry. Both parses read
+                    ' the decimal separator of the current culture.
                     ' These parses run only when alBelegte_Tische has entries.
                     myfremdTisch2 = Double.Parse(myfremdTisch)
                     'BezButtons ist ein String aus der Datenbank;dann muss ein Trim
                     'gemacht werden.
 
-                    myTisch = Double.Parse(Trim(BezButtons))
+                    If Not Double.TryParse(Trim(BezButtons), myTisch) Then Exit For
                     ' A row matches an occupied entry whose number lies between the table number
                     ' and that number plus 0.99, so table 12 matches entries 12 through 12.99. An
                     ' entry above 12, for example 12.5, marks a sub-table; 12 itself marks the
@@ -134,7 +135,7 @@ Partial Public Class frmTischplanPVSW
                         ' fremdtischbelegt is True, and this row sets that flag only on the same
                         ' path that assigns tisch_fremdbelegt here.
                         If istTeiltisch = True Then
-                            tisch_fremdbelegt = Tischrot_violett(CInt(myfremdTisch), istTeiltisch)
+                            tisch_fremdbelegt = Tischrot_violett(CInt(Math.Floor(myfremdTisch2)), istTeiltisch)
                         Else
                             tisch_fremdbelegt = Tischrot_violett(CInt(myfremdTisch))
                         End If
@@ -210,7 +211,7 @@ Partial Public Class frmTischplanPVSW
                 ' The font size scales with the X factor only, for every shape.
                 Schriftgroesse = CType(cRow("Schriftgroesse"), Single) * FaktorAufloesungX
 
-                ButtonObject.Font = New Font(Chr(34) & Schriftart & Chr(34), Schriftgroesse, FontStyle.Regular)
+                ButtonObject.Font = New Font(Schriftart, Schriftgroesse, FontStyle.Regular)
 
                 TischKomma = CType(cRow("Tischkomma"), Integer)
 
@@ -274,7 +275,7 @@ Partial Public Class frmTischplanPVSW
                                 OvalButtonf1.Tag = ButtonName
                                 OvalButtonf1.Name = ButtonName
                                 OvalButtonf1.ForeColor = Color.Black
-                                OvalButtonf1.Font = New Font(Chr(34) & Schriftart & Chr(34), Schriftgroesse, FontStyle.Regular)
+                                OvalButtonf1.Font = New Font(Schriftart, Schriftgroesse, FontStyle.Regular)
                                 If isTischdeaktiv Then
                                     OvalButtonf1.Enabled = False
                                 Else
@@ -316,7 +317,7 @@ Partial Public Class frmTischplanPVSW
                                 OvalButtonf2.Tag = ButtonName
                                 OvalButtonf2.Name = ButtonName
                                 OvalButtonf2.ForeColor = Color.Black
-                                OvalButtonf2.Font = New Font(Chr(34) & Schriftart & Chr(34), Schriftgroesse, FontStyle.Regular)
+                                OvalButtonf2.Font = New Font(Schriftart, Schriftgroesse, FontStyle.Regular)
                                 If isTischdeaktiv Then
                                     OvalButtonf2.Enabled = False
                                 Else
@@ -361,7 +362,7 @@ Partial Public Class frmTischplanPVSW
                             OvalButtonf3.Tag = ButtonName
                             OvalButtonf3.Name = ButtonName
                             OvalButtonf3.ForeColor = Color.Black
-                            OvalButtonf3.Font = New Font(Chr(34) & Schriftart & Chr(34), Schriftgroesse, FontStyle.Regular)
+                            OvalButtonf3.Font = New Font(Schriftart, Schriftgroesse, FontStyle.Regular)
                             If isTischdeaktiv Then
                                 OvalButtonf3.Enabled = False
                             Else
@@ -408,7 +409,7 @@ Partial Public Class frmTischplanPVSW
                         OvalButtonf1.Name = ButtonName
 
                         OvalButtonf1.ForeColor = Color.FromArgb(Schriftfarbe)
-                        OvalButtonf1.Font = New Font(Chr(34) & Schriftart & Chr(34), Schriftgroesse, FontStyle.Regular)
+                        OvalButtonf1.Font = New Font(Schriftart, Schriftgroesse, FontStyle.Regular)
                         If isTischdeaktiv Then
                             OvalButtonf1.Enabled = False
                         Else
@@ -445,7 +446,7 @@ Partial Public Class frmTischplanPVSW
                         OvalButtonKomma.Name = "" & ButtonName & "," & iCounter & ""
 
                         OvalButtonKomma.ForeColor = Color.FromArgb(Schriftfarbe)
-                        OvalButtonKomma.Font = New Font(Chr(34) & Schriftart & Chr(34), Schriftgroesse, FontStyle.Regular)
+                        OvalButtonKomma.Font = New Font(Schriftart, Schriftgroesse, FontStyle.Regular)
                         If isTischdeaktiv Then
                             OvalButtonKomma.Enabled = False
                         Else
@@ -458,15 +459,19 @@ Partial Public Class frmTischplanPVSW
 
                         pnlObject.Controls.Add(OvalButtonKomma)
 
-                        ' DateObject is the same instance already stored under the main table's
-                        ' tag. After this loop both keys point to it, and ButtonOval holds the
-                        ' last sub-table button created.
-                        DateObject.ButtonOval = OvalButtonKomma
-                        DateObject.isOvalButton = True
+                        ' Each sub-table gets its own settings entry with the layout values of its
+                        ' table, so the main table's entry keeps its own button.
+                        Dim KommaObject As New clsButtonSetting
+                        KommaObject.backColor = Color.FromArgb(TischFarbe)
+                        KommaObject.backColor2 = Color.FromArgb(TischFarbe2)
+                        KommaObject.forecolor = Color.FromArgb(Schriftfarbe)
+                        KommaObject.bezeichnung = BezButtons
+                        KommaObject.ButtonOval = OvalButtonKomma
+                        KommaObject.isOvalButton = True
                         If hashButtons.ContainsKey(OvalButtonKomma.Tag) = False Then
-                            hashButtons.Add(OvalButtonKomma.Tag, DateObject)
+                            hashButtons.Add(OvalButtonKomma.Tag, KommaObject)
                         Else
-                            hashButtons(OvalButtonKomma.Tag) = DateObject
+                            hashButtons(OvalButtonKomma.Tag) = KommaObject
                         End If
                         'Lage der Kommatische
                         Kommatische_verschieben(pnlObject, ButtonName, True)
@@ -497,7 +502,7 @@ Partial Public Class frmTischplanPVSW
                     ButtonObject.Tag = ButtonName
                     ButtonObject.Name = ButtonName
                     ButtonObject.ForeColor = Color.FromArgb(Schriftfarbe)
-                    ButtonObject.Font = New Font(Chr(34) & Schriftart & Chr(34), Schriftgroesse, FontStyle.Regular)
+                    ButtonObject.Font = New Font(Schriftart, Schriftgroesse, FontStyle.Regular)
                     If fremdtischbelegt = True Then
                         'status farbe Belegung mit Bediener-Zimmernrummer
                         If tisch_fremdbelegt = True Then
@@ -560,7 +565,7 @@ Partial Public Class frmTischplanPVSW
                         lblKomma.Name = "" & ButtonName & "," & iCounter & ""
 
                         lblKomma.ForeColor = Color.FromArgb(Schriftfarbe)
-                        lblKomma.Font = New Font(Chr(34) & Schriftart & Chr(34), Schriftgroesse, FontStyle.Regular)
+                        lblKomma.Font = New Font(Schriftart, Schriftgroesse, FontStyle.Regular)
                         ' Sub-tables keep the layout colour even when the main table shows a
                         ' status colour.
                         lblKomma.BackColor = Color.FromArgb(TischFarbe)
@@ -631,7 +636,7 @@ Partial Public Class frmTischplanPVSW
                                 OvalButtonf1.Tag = ButtonName
                                 OvalButtonf1.Name = ButtonName
                                 OvalButtonf1.ForeColor = Color.Black
-                                OvalButtonf1.Font = New Font(Chr(34) & Schriftart & Chr(34), Schriftgroesse, FontStyle.Regular)
+                                OvalButtonf1.Font = New Font(Schriftart, Schriftgroesse, FontStyle.Regular)
                                 If isTischdeaktiv Then
                                     OvalButtonf1.Enabled = False
                                 Else
@@ -676,7 +681,7 @@ Partial Public Class frmTischplanPVSW
                                 OvalButtonf2.Tag = ButtonName
                                 OvalButtonf2.Name = ButtonName
                                 OvalButtonf2.ForeColor = Color.Black
-                                OvalButtonf2.Font = New Font(Chr(34) & Schriftart & Chr(34), Schriftgroesse, FontStyle.Regular)
+                                OvalButtonf2.Font = New Font(Schriftart, Schriftgroesse, FontStyle.Regular)
                                 If isTischdeaktiv Then
                                     OvalButtonf2.Enabled = False
                                 Else
@@ -721,7 +726,7 @@ Partial Public Class frmTischplanPVSW
                             OvalButtonf3.Tag = ButtonName
                             OvalButtonf3.Name = ButtonName
                             OvalButtonf3.ForeColor = Color.Black
-                            OvalButtonf3.Font = New Font(Chr(34) & Schriftart & Chr(34), Schriftgroesse, FontStyle.Regular)
+                            OvalButtonf3.Font = New Font(Schriftart, Schriftgroesse, FontStyle.Regular)
                             If isTischdeaktiv Then
                                 OvalButtonf3.Enabled = False
                             Else
@@ -771,7 +776,7 @@ Partial Public Class frmTischplanPVSW
                         OvalButtonf1.Name = ButtonName
 
                         OvalButtonf1.ForeColor = Color.FromArgb(Schriftfarbe)
-                        OvalButtonf1.Font = New Font(Chr(34) & Schriftart & Chr(34), Schriftgroesse, FontStyle.Regular)
+                        OvalButtonf1.Font = New Font(Schriftart, Schriftgroesse, FontStyle.Regular)
                         If isTischdeaktiv Then    'Deaktiver Button fuer nicht sichtbare Tisch.
                             OvalButtonf1.Enabled = False
                         Else
@@ -805,7 +810,7 @@ Partial Public Class frmTischplanPVSW
                             OvalButtonKomma.Name = "" & ButtonName & "," & iCounter & ""
 
                             OvalButtonKomma.ForeColor = Color.FromArgb(Schriftfarbe)
-                            OvalButtonKomma.Font = New Font(Chr(34) & Schriftart & Chr(34), Schriftgroesse, FontStyle.Regular)
+                            OvalButtonKomma.Font = New Font(Schriftart, Schriftgroesse, FontStyle.Regular)
                             If isTischdeaktiv Then
                                 OvalButtonKomma.Enabled = False
                             Else
@@ -822,7 +827,7 @@ Partial Public Class frmTischplanPVSW
                             OvalButtonKomma.Name = "" & ButtonName & "," & iCounter & ""
 
                             OvalButtonKomma.ForeColor = Color.FromArgb(Schriftfarbe)
-                            OvalButtonKomma.Font = New Font(Chr(34) & Schriftart & Chr(34), Schriftgroesse, FontStyle.Regular)
+                            OvalButtonKomma.Font = New Font(Schriftart, Schriftgroesse, FontStyle.Regular)
                             If isTischdeaktiv Then
                                 OvalButtonKomma.Enabled = False
                             Else
