@@ -138,7 +138,7 @@ Partial Public Class frmTischplanPVSW
                                 ' Passes the list entry, not the label, to Tischrot_violett. The
                                 ' result decides between red or magenta and Farbe_fremdbelegt
                                 ' below.
-                                rotfarbig = Tischrot_violett(CInt(StammTischnummer), kommaTisch)
+                                rotfarbig = Tischrot_violett(CInt(Math.Floor(stammauflistungszahl)), kommaTisch)
                             Else
                                 rotfarbig = Tischrot_violett(CInt(StammTischnummer))
                             End If
@@ -485,7 +485,7 @@ istbelegtTischFound2:
                             Else 'not rotfarbig
 
                                 Tisch.BackColor = Farbe_fremdbelegt
-                                Tisch.ForeColor = Farbe_fremdbelegt
+                                Tisch.ForeColor = Color.Black
                             End If
                         Else
                             ' Free plain buttons use only Tischfarbe; Tischfarbe2 applies to the
