@@ -179,7 +179,7 @@ Partial Public Class frmTischplanPVSW
 
                     If bTeilungsTisch Then
                         'Abfrage, Tischfarbe Rot oder nicht
-                        s = Tischrot_violett(CInt(sTischnr), bTeilungsTisch)
+                        s = Tischrot_violett(CInt(Fix(nNummer)), bTeilungsTisch)
 
                     Else
 
