@@ -202,6 +202,7 @@ Partial Public Class frmTischplanPVSW
         ' while it is being enumerated.
         For Each das_Control In alRaumButtons
             Me.Controls.Remove(das_Control)
+            das_Control.Dispose()
         Next das_Control
 
         For Each cRow In dtRaumAuslesen.Rows
@@ -329,6 +330,7 @@ Partial Public Class frmTischplanPVSW
 
         For Each das_Control In alRaumButtons
             Me.Controls.Remove(das_Control)
+            das_Control.Dispose()
         Next das_Control
 
         Raumbutton_angelegt = False
