@@ -250,9 +250,8 @@ Partial Public Class frmTischplanPVSW
                 If Datenbank_nichtgefunden = True Then 'Falls die DB nicht gefunden wurde, wird abgebrochen
                     Exit Sub
                 End If
-                ' Here LabelDTAllg gets the same room-filtered query as LabelDT, reusing LabelDA
-                ' and LabelDS.
-                sqlConnTP.CreateDataSet(connButtonTP, LabelDA, LabelDS, LabelDTAllg, "SELECT * FROM katpsqllabel where Raum = " & RaumNummer & " order by ID", "katpsqllabel", Datenbank_nichtgefunden)
+                ' Here LabelDTAllg is loaded with all labels, as in cases 18 and 20.
+                LabelDTAllg = telvevexAccess.GetTischplanLabel(RaumNummer, True)
                 If Datenbank_nichtgefunden = True Then 'Falls die DB nicht gefunden wurde, wird abgebrochen
                     Exit Sub
                 End If
@@ -386,7 +385,7 @@ Partial Public Class frmTischplanPVSW
         cmd_Button.Parameters.Add(p16_Button).Value = 1
         cmd_Button.Parameters.Add(p17_Button).Value = 0
         cmd_Button.Parameters.Add(p18_Button).Value = 0
-        If bTag = "Zusatzelement " & num & "" Then
+        If ZusatzTisch = True Then
             cmd_Button.Parameters.Add(p19_Button).Value = 0
         Else
             cmd_Button.Parameters.Add(p19_Button).Value = CLng(TNum)
