@@ -73,15 +73,16 @@ Partial Public Class frmTischplanPVSW
                 End If
             End If
 
-            ' The rotated label takes its size from lbl.Height, which depends on the font set
-            ' above, so this block must stay after the font assignment.
+            ' The rotated label takes its size from lbl.PreferredWidth and lbl.Height, which depend on the
+            ' font set above, so this block must stay after the font assignment. lbl is on no panel yet,
+            ' where Mono leaves the Width of an AutoSize label at 0.
             If CType(cRow.Item("Gedreht"), Integer) = 1 Then
-                dc_Weite = lbl.Width
+                dc_Weite = lbl.PreferredWidth
                 dc_Hoehe = lbl.Height
                 lblGedreht = New clsLabeldrehen
                 lblGedreht.Text = bezeichnung
                 lblGedreht.Width = dc_Hoehe
-                lblGedreht.Height = dc_Hoehe
+                lblGedreht.Height = dc_Weite
                 lblGedreht.Left = dc_X
                 lblGedreht.Top = dc_Y
                 lblGedreht.Tag = dc_labeltag
