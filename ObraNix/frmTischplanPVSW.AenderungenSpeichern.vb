@@ -353,7 +353,7 @@ Partial Public Class frmTischplanPVSW
         myParam4.Value = rIndexalt
         pCmd.Parameters.Add(myParam1)
         pCmd.Parameters.Add(myParam2)
-        iAnzahl = pCmd.ExecuteNonQuery()
+        iAnzahl = If(pCmd.ExecuteScalar() Is Nothing, 0, 1)
         ' A positive count stops here, before any table is touched.
         If iAnzahl > 0 Then
             MessageBox.Show("Diese Position oder Raumnummer ist schon vergeben")
@@ -366,6 +366,7 @@ Partial Public Class frmTischplanPVSW
             sSql = "UPDATE katpsqlraum SET Raumindex = ?, RaumNummer = ? WHERE RaumIndex = ? AND RaumNummer = ?"
             pCmd = New PsqlCommand(sSql, connButtonTP)
             If connButtonTP.State = ConnectionState.Closed Then connButtonTP.Open()
+            pTrans = connButtonTP.BeginTransaction()
             myParam1 = New PsqlParameter("@p1", PsqlDbType.Integer, 4, "RaumIndex")
             myParam2 = New PsqlParameter("@p2", PsqlDbType.Integer, 4, "RaumNummer")
             myParam3 = New PsqlParameter("@p1", PsqlDbType.Integer, 4, "RaumIndex")
@@ -385,6 +386,7 @@ Partial Public Class frmTischplanPVSW
             If iAnzahl > 0 Then
                 sSql = "UPDATE katpsqltipl SET Raum = ? WHERE Raum = ?"
                 pCmd = New PsqlCommand(sSql, connButtonTP)
+                pCmd.Transaction = pTrans
                 myParam1 = New PsqlParameter("@p1", PsqlDbType.Integer, 4, "RaumIndex")
                 myParam3 = New PsqlParameter("@p1", PsqlDbType.Integer, 4, "RaumIndex")
                 myParam1.Value = rIndexneu
@@ -395,6 +397,7 @@ Partial Public Class frmTischplanPVSW
 
                 sSql = "UPDATE katpsqllabel SET Raum = ? WHERE Raum = ?"
                 pCmd = New PsqlCommand(sSql, connButtonTP)
+                pCmd.Transaction = pTrans
                 myParam1 = New PsqlParameter("@p1", PsqlDbType.Integer, 4, "RaumIndex")
                 myParam3 = New PsqlParameter("@p1", PsqlDbType.Integer, 4, "RaumIndex")
                 myParam1.Value = rIndexneu
@@ -405,6 +408,7 @@ Partial Public Class frmTischplanPVSW
 
                 sSql = "UPDATE katpsqlbitm SET Raum = ? WHERE Raum = ?"
                 pCmd = New PsqlCommand(sSql, connButtonTP)
+                pCmd.Transaction = pTrans
                 myParam1 = New PsqlParameter("@p1", PsqlDbType.Integer, 4, "RaumIndex")
                 myParam3 = New PsqlParameter("@p1", PsqlDbType.Integer, 4, "RaumIndex")
                 myParam1.Value = rIndexneu
@@ -415,9 +419,13 @@ Partial Public Class frmTischplanPVSW
             End If
             pTrans.Commit()
         Catch ex As Exception
-            ' The error is kept only in sFehler. The refresh below runs whether the updates went
-            ' through or not.
+            ' The error is logged, the changes are rolled back and a message is shown. The refresh
+            ' below runs whether the updates went through or not.
             Dim sFehler As String = ex.Message
+            Dim logex As New clsLogException(ex, WSNR)
+            If pTrans IsNot Nothing Then pTrans.Rollback()
+            Dim frmMsg As New frmMessagebox(clsTrans.TransText(1520), clsTrans.TransText(1058).Trim, 2, 1)
+            frmMsg.ShowDialog()
         End Try
 
         ButtonDataset_erstellen(Aktueller_Raum, 2)
