@@ -60,6 +60,7 @@ Partial Public Class frmTischplanPVSW
             Dim LogError As New LogException.clsLogException(ex, WSNR)
             Dim mbTischResult As New frmMessagebox(clsTransTischplan.clsTrans.TransText(1521), clsTransTischplan.clsTrans.TransText(1058).Trim, 2, 1)
             mbTischResult.ShowDialog()
+            Exit Sub
         End Try
         If ButtonRaumIndex = 1 Then   'wenn es der 1. Raum ist, der gelöscht wird, muß der nächste auf "1" gesetzt werden
             befehlC2 = 2
