@@ -222,8 +222,8 @@ Partial Public Class frmTischplanPVSW
 
             If txtTischeingabe.Text <> "0.00" Then
                 ' Input starting with a zero and a separator, such as "0.5", is not passed on.
-                ' The text needs at least two characters here, otherwise Substring throws.
-                If txtTischeingabe.Text.Substring(0, 2) = "0." Then Exit Function
+                ' Shorter input is passed on.
+                If txtTischeingabe.Text.StartsWith("0.", StringComparison.Ordinal) Then Exit Function
                 ' CDbl parses with the current culture, so "12.5" reads as 12.5 only where the
                 ' dot is the decimal sign. Kultur_Schweiz only picks the zero placeholder.
                 Tischnummer = CDbl(Trim(txtTischeingabe.Text))
@@ -233,7 +233,7 @@ Partial Public Class frmTischplanPVSW
             If txtTischeingabe.Text = "" Then txtTischeingabe.Text = "0,00"
 
             If txtTischeingabe.Text <> "0,00" Then
-                If txtTischeingabe.Text.Substring(0, 2) = "0," Then Exit Function
+                If txtTischeingabe.Text.StartsWith("0,", StringComparison.Ordinal) Then Exit Function
                 Tischnummer = CDbl(Trim(txtTischeingabe.Text))
                 Tischnummer2_uebergeben(Tischnummer)
             End If
@@ -292,7 +292,7 @@ Partial Public Class frmTischplanPVSW
         Tisch_nichtzusammengelegt = False
         pnl = aktPanel()
         For Each ctr In pnl.Controls
-            If ctr.Name.Substring(0, 4) = "Butt" Then
+            If ctr.Name.StartsWith("Butt", StringComparison.Ordinal) Then
                 If ctr.Name = bname Then
                     Continue For
                 End If
@@ -314,6 +314,7 @@ Partial Public Class frmTischplanPVSW
                         ' In delete mode the method returns at once and also skips the step
                         ' after the label.
                         If Loeschen = True Then
+                            frmMsgbox.Dispose()
                             Exit Sub
                         End If
                         ''''''''''''''''''''''
@@ -379,6 +380,7 @@ Partial Public Class frmTischplanPVSW
             End If
         Next
 vorzeitigAbbruch:
+        frmMsgbox.Dispose()
         If Neuaufbauen = True Then
             Neuaufbauen = False
             If Verschieben = True Then
@@ -553,7 +555,7 @@ vorzeitigAbbruch:
             ' redrawn. Entries with an empty bezeichnung are skipped.
             For Each ctr In aktPnl.Controls
                 If TypeOf (ctr) Is Button Then
-                    buttonart = ctr.Name.Substring(0, 4)
+                    buttonart = ctr.Name.Substring(0, Math.Min(4, ctr.Name.Length))
                     If buttonart = "Butt" Then
                         If hashButtons.ContainsKey(ctr.Tag) Then
                             Dim editButtonRawSetting As clsButtonSetting = DirectCast(hashButtons(ctr.Tag), clsButtonSetting)
