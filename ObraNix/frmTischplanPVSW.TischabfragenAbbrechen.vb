@@ -149,6 +149,8 @@ Partial Public Class frmTischplanPVSW
         End If
 
         ' Schleife durchlaufen, um den eingecheckten Namen auszulesen
+        Dim zimmerGefunden As Boolean = False
+        belegterTischgastname = ""
 
         For Each drSearchRoom In eingecheckteZimmerDT.Rows
             ' ziZinrMitNachkomma holds the room number times ten: 125 becomes 12.5. The match
@@ -156,6 +158,7 @@ Partial Public Class frmTischplanPVSW
             Dim doubZimmernr As Double = CDbl(drSearchRoom("ziZinrMitNachkomma")) / 10
             ' 1.09.2015
             If doubZimmernr = zimmer Then
+                zimmerGefunden = True
                 ' A row with a null name sets an empty name but does not end the loop. A later
                 ' matching row that has a name overwrites it.
                 If IsDBNull(drSearchRoom("ziName")) Then
@@ -167,9 +170,9 @@ Partial Public Class frmTischplanPVSW
             End If
         Next
 
-        ' This returns True whenever the query found any row, even if no row matched zimmer. In
-        ' that case belegterTischgastname keeps whatever value it had before the call.
-        Tischnummer_alsZimmervorhanden = True
+        ' This returns True only when a row matched zimmer. Otherwise belegterTischgastname is
+        ' left empty.
+        Tischnummer_alsZimmervorhanden = zimmerGefunden
 
         Return Tischnummer_alsZimmervorhanden
 
