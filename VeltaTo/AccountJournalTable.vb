@@ -526,15 +526,15 @@ Partial Public Class AccountJournalTable
         lCnt1 = pvStBld.Length - 2
         ' Pairs digits from the right into the bytes before the sign byte. One remaining digit
         ' goes, by the step after the loop, into the low nibble of the current byte; byte 0 is
-        ' only ever written by that single-digit step, never by this loop.
-        Do While lCnt1 > 0 And lByte > 0
+        ' written either by this loop or by that single-digit step.
+        Do While lCnt1 > 0 And lByte >= 0
             lNibbleL = Cmmn_ChrToInt(pvStBld(lCnt1))
             lNibbleH = Cmmn_ChrToInt(pvStBld(lCnt1 - 1))
             pvFieldsIntern.DateBytes(lByte) = lNibbleL + lNibbleH * &H10
             lByte -= 1
             lCnt1 -= 2
         Loop
-        If lCnt1 >= 0 Then
+        If lCnt1 >= 0 AndAlso lByte >= 0 Then
             pvFieldsIntern.DateBytes(lByte) = Cmmn_ChrToInt(pvStBld(lCnt1))
             lByte -= 1
         End If
@@ -560,14 +560,14 @@ Partial Public Class AccountJournalTable
         lNibbleH = Cmmn_ChrToInt(pvStBld(pvStBld.Length - 1))
         pvFieldsIntern.SortBytes(5) = lSign + lNibbleH * &H10
         lCnt1 = pvStBld.Length - 2
-        Do While lCnt1 > 0 And lByte > 0
+        Do While lCnt1 > 0 And lByte >= 0
             lNibbleL = Cmmn_ChrToInt(pvStBld(lCnt1))
             lNibbleH = Cmmn_ChrToInt(pvStBld(lCnt1 - 1))
             pvFieldsIntern.SortBytes(lByte) = lNibbleL + lNibbleH * &H10
             lByte -= 1
             lCnt1 -= 2
         Loop
-        If lCnt1 >= 0 Then
+        If lCnt1 >= 0 AndAlso lByte >= 0 Then
             pvFieldsIntern.SortBytes(lByte) = Cmmn_ChrToInt(pvStBld(lCnt1))
             lByte -= 1
         End If
@@ -594,14 +594,14 @@ Partial Public Class AccountJournalTable
         lNibbleH = Cmmn_ChrToInt(pvStBld(pvStBld.Length - 1))
         pvFieldsIntern.TimeBytes(2) = lSign + lNibbleH * &H10
         lCnt1 = pvStBld.Length - 2
-        Do While lCnt1 > 0 And lByte > 0
+        Do While lCnt1 > 0 And lByte >= 0
             lNibbleL = Cmmn_ChrToInt(pvStBld(lCnt1))
             lNibbleH = Cmmn_ChrToInt(pvStBld(lCnt1 - 1))
             pvFieldsIntern.TimeBytes(lByte) = lNibbleL + lNibbleH * &H10
             lByte -= 1
             lCnt1 -= 2
         Loop
-        If lCnt1 >= 0 Then
+        If lCnt1 >= 0 AndAlso lByte >= 0 Then
             pvFieldsIntern.TimeBytes(lByte) = Cmmn_ChrToInt(pvStBld(lCnt1))
             lByte -= 1
         End If
@@ -613,7 +613,7 @@ Partial Public Class AccountJournalTable
         pvFieldsIntern.z_014_cctjjournalsatz_nullable = 0
         ' PadRight fills the fixed 200-character field with spaces. The property must not be
         ' Nothing here, or PadRight throws.
-        pvFieldsIntern.JournalEntryChars = pvFields.fldcctjjournalsatz.PadRight(200).ToCharArray()
+        pvFieldsIntern.JournalEntryChars = pvFields.fldcctjjournalsatz.PadRight(200).ToCharArray(0, 200)
 
         pvFieldsIntern.z_215_filler_nullable = 0
         ' Same padding for the fixed 50-character filler; Nothing would throw here as well.
