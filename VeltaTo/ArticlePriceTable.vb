@@ -756,7 +756,7 @@ Partial Public Class ArticlePriceTable
     tmpInt = Cmmn_ChrToInt(sVal(sVal.Length - 1))
     pvFieldsIntern._articleNumberBytes(2) = tmpsgn + (tmpInt * &H10)
     i = sVal.Length - 2
-    While i > 0 And sU > 0
+    While i > 0 And sU >= 0
       uB = Cmmn_ChrToInt(sVal(i))
       tmpInt = Cmmn_ChrToInt(sVal(i - 1))
       pvFieldsIntern._articleNumberBytes(sU) = uB + (tmpInt * &H10)
@@ -764,7 +764,7 @@ Partial Public Class ArticlePriceTable
       i -= 2
     End While
     ' A single leftover digit goes into the low nibble of byte sU, with a zero high nibble.
-    If i >= 0 Then
+    If i >= 0 And sU >= 0 Then
       pvFieldsIntern._articleNumberBytes(sU) = Cmmn_ChrToInt(sVal(i))
       sU -= 1
     End If
@@ -787,14 +787,14 @@ Partial Public Class ArticlePriceTable
     tmpInt = Cmmn_ChrToInt(sVal(sVal.Length - 1))
     pvFieldsIntern._priceLevelBytes(2) = tmpsgn + (tmpInt * &H10)
     i = sVal.Length - 2
-    While i > 0 And sU > 0
+    While i > 0 And sU >= 0
       uB = Cmmn_ChrToInt(sVal(i))
       tmpInt = Cmmn_ChrToInt(sVal(i - 1))
       pvFieldsIntern._priceLevelBytes(sU) = uB + (tmpInt * &H10)
       sU -= 1
       i -= 2
     End While
-    If i >= 0 Then
+    If i >= 0 And sU >= 0 Then
       pvFieldsIntern._priceLevelBytes(sU) = Cmmn_ChrToInt(sVal(i))
       sU -= 1
     End If
@@ -817,14 +817,14 @@ Partial Public Class ArticlePriceTable
     tmpInt = Cmmn_ChrToInt(sVal(sVal.Length - 1))
     pvFieldsIntern._branchNumberBytes(2) = tmpsgn + (tmpInt * &H10)
     i = sVal.Length - 2
-    While i > 0 And sU > 0
+    While i > 0 And sU >= 0
       uB = Cmmn_ChrToInt(sVal(i))
       tmpInt = Cmmn_ChrToInt(sVal(i - 1))
       pvFieldsIntern._branchNumberBytes(sU) = uB + (tmpInt * &H10)
       sU -= 1
       i -= 2
     End While
-    If i >= 0 Then
+    If i >= 0 And sU >= 0 Then
       pvFieldsIntern._branchNumberBytes(sU) = Cmmn_ChrToInt(sVal(i))
       sU -= 1
     End If
@@ -852,14 +852,14 @@ Partial Public Class ArticlePriceTable
     tmpInt = Cmmn_ChrToInt(sVal(sVal.Length - 1))
     pvFieldsIntern._priceBytes(3) = tmpsgn + (tmpInt * &H10)
     i = sVal.Length - 2
-    While i > 0 And sU > 0
+    While i > 0 And sU >= 0
       uB = Cmmn_ChrToInt(sVal(i))
       tmpInt = Cmmn_ChrToInt(sVal(i - 1))
       pvFieldsIntern._priceBytes(sU) = uB + (tmpInt * &H10)
       sU -= 1
       i -= 2
     End While
-    If i >= 0 Then
+    If i >= 0 And sU >= 0 Then
       pvFieldsIntern._priceBytes(sU) = Cmmn_ChrToInt(sVal(i))
       sU -= 1
     End If
@@ -883,14 +883,14 @@ Partial Public Class ArticlePriceTable
     tmpInt = Cmmn_ChrToInt(sVal(sVal.Length - 1))
     pvFieldsIntern._priceAmountBytes(3) = tmpsgn + (tmpInt * &H10)
     i = sVal.Length - 2
-    While i > 0 And sU > 0
+    While i > 0 And sU >= 0
       uB = Cmmn_ChrToInt(sVal(i))
       tmpInt = Cmmn_ChrToInt(sVal(i - 1))
       pvFieldsIntern._priceAmountBytes(sU) = uB + (tmpInt * &H10)
       sU -= 1
       i -= 2
     End While
-    If i >= 0 Then
+    If i >= 0 And sU >= 0 Then
       pvFieldsIntern._priceAmountBytes(sU) = Cmmn_ChrToInt(sVal(i))
       sU -= 1
     End If
@@ -916,14 +916,14 @@ Partial Public Class ArticlePriceTable
     tmpInt = Cmmn_ChrToInt(sVal(sVal.Length - 1))
     pvFieldsIntern._pricePercentBytes(2) = tmpsgn + (tmpInt * &H10)
     i = sVal.Length - 2
-    While i > 0 And sU > 0
+    While i > 0 And sU >= 0
       uB = Cmmn_ChrToInt(sVal(i))
       tmpInt = Cmmn_ChrToInt(sVal(i - 1))
       pvFieldsIntern._pricePercentBytes(sU) = uB + (tmpInt * &H10)
       sU -= 1
       i -= 2
     End While
-    If i >= 0 Then
+    If i >= 0 And sU >= 0 Then
       pvFieldsIntern._pricePercentBytes(sU) = Cmmn_ChrToInt(sVal(i))
       sU -= 1
     End If
@@ -947,14 +947,14 @@ Partial Public Class ArticlePriceTable
     tmpInt = Cmmn_ChrToInt(sVal(sVal.Length - 1))
     pvFieldsIntern._newPriceBytes(3) = tmpsgn + (tmpInt * &H10)
     i = sVal.Length - 2
-    While i > 0 And sU > 0
+    While i > 0 And sU >= 0
       uB = Cmmn_ChrToInt(sVal(i))
       tmpInt = Cmmn_ChrToInt(sVal(i - 1))
       pvFieldsIntern._newPriceBytes(sU) = uB + (tmpInt * &H10)
       sU -= 1
       i -= 2
     End While
-    If i >= 0 Then
+    If i >= 0 And sU >= 0 Then
       pvFieldsIntern._newPriceBytes(sU) = Cmmn_ChrToInt(sVal(i))
       sU -= 1
     End If
