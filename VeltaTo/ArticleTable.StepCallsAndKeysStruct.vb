@@ -101,12 +101,13 @@ Partial Public Class ArticleTable
     End Function
 
     Public Overridable Function btrSetDirectory(ClientId As Byte()) As Short
-        ' The buffer is one byte longer than the string to hold the trailing zero. For a
-        ' 7-character path that is 8 bytes, with the zero at index 7. pvDirectory must be set
-        ' first, because a Nothing value throws at .Length.
-        Dim keyBuffer As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, keyBuffer, pvDirectory.Length)
-        lybtrcom.Translate.Cmmn_WriteByte(keyBuffer, pvDirectory.Length, CByte(0))
+        ' The buffer is one byte longer than the encoded path to hold the trailing zero. For a
+        ' 7-byte path that is 8 bytes, with the zero at index 7. pvDirectory must be set
+        ' first, because a Nothing value throws.
+        Dim dirBytes As Byte() = Encoding.Default.GetBytes(pvDirectory)
+        Dim keyBuffer As IntPtr = Marshal.AllocHGlobal(dirBytes.Length + 1)
+        Marshal.Copy(dirBytes, 0, keyBuffer, dirBytes.Length)
+        lybtrcom.Translate.Cmmn_WriteByte(keyBuffer, dirBytes.Length, CByte(0))
         Dim operation As Integer = 17
         Dim dataBuffer As IntPtr = IntPtr.Zero
         Dim status As Short
@@ -119,9 +120,10 @@ Partial Public Class ArticleTable
     End Function
 
     Public Overridable Function btrSetDirectory() As Short
-        Dim keyBuffer As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, keyBuffer, pvDirectory.Length)
-        lybtrcom.Translate.Cmmn_WriteByte(keyBuffer, pvDirectory.Length, CByte(0))
+        Dim dirBytes As Byte() = Encoding.Default.GetBytes(pvDirectory)
+        Dim keyBuffer As IntPtr = Marshal.AllocHGlobal(dirBytes.Length + 1)
+        Marshal.Copy(dirBytes, 0, keyBuffer, dirBytes.Length)
+        lybtrcom.Translate.Cmmn_WriteByte(keyBuffer, dirBytes.Length, CByte(0))
         Dim operation As Integer = 17
         Dim dataBuffer As IntPtr = IntPtr.Zero
         Dim status As Short
