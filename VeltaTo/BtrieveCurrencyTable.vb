@@ -1010,8 +1010,8 @@ Partial Public Class BtrieveCurrencyTable
         pvFieldsIntern.ExchangeRate1Bytes(3) = lVal + (lPos * 16)
         i = lSBld.Length - 2
         ' Each pass puts digit i in the low nibble and digit i - 1 in the high nibble, moving two
-        ' digits left. The loop stops once byte 1 is filled or fewer than two digits remain.
-        While (i > 0) And (lBrgInt > 0)
+        ' digits left. The loop stops once byte 0 is filled or fewer than two digits remain.
+        While (i > 0) And (lBrgInt >= 0)
             lPos = Cmmn_ChrToInt(lSBld.Chars(i))
             lVal = Cmmn_ChrToInt(lSBld.Chars(i - 1))
             pvFieldsIntern.ExchangeRate1Bytes(lBrgInt) = lPos + (lVal * 16)
@@ -1020,7 +1020,7 @@ Partial Public Class BtrieveCurrencyTable
         End While
         ' A single leftover digit goes alone into the low nibble of the next byte, and that byte's
         ' high nibble is zero.
-        If i >= 0 Then
+        If (i >= 0) And (lBrgInt >= 0) Then
             pvFieldsIntern.ExchangeRate1Bytes(lBrgInt) = Cmmn_ChrToInt(lSBld.Chars(i))
             lBrgInt -= 1
         End If
@@ -1050,14 +1050,14 @@ Partial Public Class BtrieveCurrencyTable
         lPos = Cmmn_ChrToInt(lSBld.Chars(lSBld.Length - 1))
         pvFieldsIntern.SmallestAmount1Bytes(3) = lVal + (lPos * 16)
         i = lSBld.Length - 2
-        While (i > 0) And (lBrgInt > 0)
+        While (i > 0) And (lBrgInt >= 0)
             lPos = Cmmn_ChrToInt(lSBld.Chars(i))
             lVal = Cmmn_ChrToInt(lSBld.Chars(i - 1))
             pvFieldsIntern.SmallestAmount1Bytes(lBrgInt) = lPos + (lVal * 16)
             lBrgInt -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If (i >= 0) And (lBrgInt >= 0) Then
             pvFieldsIntern.SmallestAmount1Bytes(lBrgInt) = Cmmn_ChrToInt(lSBld.Chars(i))
             lBrgInt -= 1
         End If
@@ -1088,14 +1088,14 @@ Partial Public Class BtrieveCurrencyTable
         lPos = Cmmn_ChrToInt(lSBld.Chars(lSBld.Length - 1))
         pvFieldsIntern.ExchangeRate2Bytes(3) = lVal + (lPos * 16)
         i = lSBld.Length - 2
-        While (i > 0) And (lBrgInt > 0)
+        While (i > 0) And (lBrgInt >= 0)
             lPos = Cmmn_ChrToInt(lSBld.Chars(i))
             lVal = Cmmn_ChrToInt(lSBld.Chars(i - 1))
             pvFieldsIntern.ExchangeRate2Bytes(lBrgInt) = lPos + (lVal * 16)
             lBrgInt -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If (i >= 0) And (lBrgInt >= 0) Then
             pvFieldsIntern.ExchangeRate2Bytes(lBrgInt) = Cmmn_ChrToInt(lSBld.Chars(i))
             lBrgInt -= 1
         End If
@@ -1122,14 +1122,14 @@ Partial Public Class BtrieveCurrencyTable
         lPos = Cmmn_ChrToInt(lSBld.Chars(lSBld.Length - 1))
         pvFieldsIntern.SmallestAmount2Bytes(3) = lVal + (lPos * 16)
         i = lSBld.Length - 2
-        While (i > 0) And (lBrgInt > 0)
+        While (i > 0) And (lBrgInt >= 0)
             lPos = Cmmn_ChrToInt(lSBld.Chars(i))
             lVal = Cmmn_ChrToInt(lSBld.Chars(i - 1))
             pvFieldsIntern.SmallestAmount2Bytes(lBrgInt) = lPos + (lVal * 16)
             lBrgInt -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If (i >= 0) And (lBrgInt >= 0) Then
             pvFieldsIntern.SmallestAmount2Bytes(lBrgInt) = Cmmn_ChrToInt(lSBld.Chars(i))
             lBrgInt -= 1
         End If
@@ -1161,14 +1161,14 @@ Partial Public Class BtrieveCurrencyTable
         lPos = Cmmn_ChrToInt(lSBld.Chars(lSBld.Length - 1))
         pvFieldsIntern.ExchangeRate3Bytes(3) = lVal + (lPos * 16)
         i = lSBld.Length - 2
-        While (i > 0) And (lBrgInt > 0)
+        While (i > 0) And (lBrgInt >= 0)
             lPos = Cmmn_ChrToInt(lSBld.Chars(i))
             lVal = Cmmn_ChrToInt(lSBld.Chars(i - 1))
             pvFieldsIntern.ExchangeRate3Bytes(lBrgInt) = lPos + (lVal * 16)
             lBrgInt -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If (i >= 0) And (lBrgInt >= 0) Then
             pvFieldsIntern.ExchangeRate3Bytes(lBrgInt) = Cmmn_ChrToInt(lSBld.Chars(i))
             lBrgInt -= 1
         End If
@@ -1195,14 +1195,14 @@ Partial Public Class BtrieveCurrencyTable
         lPos = Cmmn_ChrToInt(lSBld.Chars(lSBld.Length - 1))
         pvFieldsIntern.SmallestAmount3Bytes(3) = lVal + (lPos * 16)
         i = lSBld.Length - 2
-        While (i > 0) And (lBrgInt > 0)
+        While (i > 0) And (lBrgInt >= 0)
             lPos = Cmmn_ChrToInt(lSBld.Chars(i))
             lVal = Cmmn_ChrToInt(lSBld.Chars(i - 1))
             pvFieldsIntern.SmallestAmount3Bytes(lBrgInt) = lPos + (lVal * 16)
             lBrgInt -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If (i >= 0) And (lBrgInt >= 0) Then
             pvFieldsIntern.SmallestAmount3Bytes(lBrgInt) = Cmmn_ChrToInt(lSBld.Chars(i))
             lBrgInt -= 1
         End If
@@ -1231,14 +1231,14 @@ Partial Public Class BtrieveCurrencyTable
         lPos = Cmmn_ChrToInt(lSBld.Chars(lSBld.Length - 1))
         pvFieldsIntern.ExchangeRate4Bytes(3) = lVal + (lPos * 16)
         i = lSBld.Length - 2
-        While (i > 0) And (lBrgInt > 0)
+        While (i > 0) And (lBrgInt >= 0)
             lPos = Cmmn_ChrToInt(lSBld.Chars(i))
             lVal = Cmmn_ChrToInt(lSBld.Chars(i - 1))
             pvFieldsIntern.ExchangeRate4Bytes(lBrgInt) = lPos + (lVal * 16)
             lBrgInt -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If (i >= 0) And (lBrgInt >= 0) Then
             pvFieldsIntern.ExchangeRate4Bytes(lBrgInt) = Cmmn_ChrToInt(lSBld.Chars(i))
             lBrgInt -= 1
         End If
@@ -1263,14 +1263,14 @@ Partial Public Class BtrieveCurrencyTable
         lPos = Cmmn_ChrToInt(lSBld.Chars(lSBld.Length - 1))
         pvFieldsIntern.SmallestAmount4Bytes(3) = lVal + (lPos * 16)
         i = lSBld.Length - 2
-        While (i > 0) And (lBrgInt > 0)
+        While (i > 0) And (lBrgInt >= 0)
             lPos = Cmmn_ChrToInt(lSBld.Chars(i))
             lVal = Cmmn_ChrToInt(lSBld.Chars(i - 1))
             pvFieldsIntern.SmallestAmount4Bytes(lBrgInt) = lPos + (lVal * 16)
             lBrgInt -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If (i >= 0) And (lBrgInt >= 0) Then
             pvFieldsIntern.SmallestAmount4Bytes(lBrgInt) = Cmmn_ChrToInt(lSBld.Chars(i))
             lBrgInt -= 1
         End If
@@ -1299,14 +1299,14 @@ Partial Public Class BtrieveCurrencyTable
         lPos = Cmmn_ChrToInt(lSBld.Chars(lSBld.Length - 1))
         pvFieldsIntern.ExchangeRate5Bytes(3) = lVal + (lPos * 16)
         i = lSBld.Length - 2
-        While (i > 0) And (lBrgInt > 0)
+        While (i > 0) And (lBrgInt >= 0)
             lPos = Cmmn_ChrToInt(lSBld.Chars(i))
             lVal = Cmmn_ChrToInt(lSBld.Chars(i - 1))
             pvFieldsIntern.ExchangeRate5Bytes(lBrgInt) = lPos + (lVal * 16)
             lBrgInt -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If (i >= 0) And (lBrgInt >= 0) Then
             pvFieldsIntern.ExchangeRate5Bytes(lBrgInt) = Cmmn_ChrToInt(lSBld.Chars(i))
             lBrgInt -= 1
         End If
@@ -1331,14 +1331,14 @@ Partial Public Class BtrieveCurrencyTable
         lPos = Cmmn_ChrToInt(lSBld.Chars(lSBld.Length - 1))
         pvFieldsIntern.SmallestAmount5Bytes(3) = lVal + (lPos * 16)
         i = lSBld.Length - 2
-        While (i > 0) And (lBrgInt > 0)
+        While (i > 0) And (lBrgInt >= 0)
             lPos = Cmmn_ChrToInt(lSBld.Chars(i))
             lVal = Cmmn_ChrToInt(lSBld.Chars(i - 1))
             pvFieldsIntern.SmallestAmount5Bytes(lBrgInt) = lPos + (lVal * 16)
             lBrgInt -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If (i >= 0) And (lBrgInt >= 0) Then
             pvFieldsIntern.SmallestAmount5Bytes(lBrgInt) = Cmmn_ChrToInt(lSBld.Chars(i))
             lBrgInt -= 1
         End If
@@ -1367,14 +1367,14 @@ Partial Public Class BtrieveCurrencyTable
         lPos = Cmmn_ChrToInt(lSBld.Chars(lSBld.Length - 1))
         pvFieldsIntern.ExchangeRate6Bytes(3) = lVal + (lPos * 16)
         i = lSBld.Length - 2
-        While (i > 0) And (lBrgInt > 0)
+        While (i > 0) And (lBrgInt >= 0)
             lPos = Cmmn_ChrToInt(lSBld.Chars(i))
             lVal = Cmmn_ChrToInt(lSBld.Chars(i - 1))
             pvFieldsIntern.ExchangeRate6Bytes(lBrgInt) = lPos + (lVal * 16)
             lBrgInt -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If (i >= 0) And (lBrgInt >= 0) Then
             pvFieldsIntern.ExchangeRate6Bytes(lBrgInt) = Cmmn_ChrToInt(lSBld.Chars(i))
             lBrgInt -= 1
         End If
@@ -1399,14 +1399,14 @@ Partial Public Class BtrieveCurrencyTable
         lPos = Cmmn_ChrToInt(lSBld.Chars(lSBld.Length - 1))
         pvFieldsIntern.SmallestAmount6Bytes(3) = lVal + (lPos * 16)
         i = lSBld.Length - 2
-        While (i > 0) And (lBrgInt > 0)
+        While (i > 0) And (lBrgInt >= 0)
             lPos = Cmmn_ChrToInt(lSBld.Chars(i))
             lVal = Cmmn_ChrToInt(lSBld.Chars(i - 1))
             pvFieldsIntern.SmallestAmount6Bytes(lBrgInt) = lPos + (lVal * 16)
             lBrgInt -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If (i >= 0) And (lBrgInt >= 0) Then
             pvFieldsIntern.SmallestAmount6Bytes(lBrgInt) = Cmmn_ChrToInt(lSBld.Chars(i))
             lBrgInt -= 1
         End If
@@ -1435,14 +1435,14 @@ Partial Public Class BtrieveCurrencyTable
         lPos = Cmmn_ChrToInt(lSBld.Chars(lSBld.Length - 1))
         pvFieldsIntern.ExchangeRate7Bytes(3) = lVal + (lPos * 16)
         i = lSBld.Length - 2
-        While (i > 0) And (lBrgInt > 0)
+        While (i > 0) And (lBrgInt >= 0)
             lPos = Cmmn_ChrToInt(lSBld.Chars(i))
             lVal = Cmmn_ChrToInt(lSBld.Chars(i - 1))
             pvFieldsIntern.ExchangeRate7Bytes(lBrgInt) = lPos + (lVal * 16)
             lBrgInt -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If (i >= 0) And (lBrgInt >= 0) Then
             pvFieldsIntern.ExchangeRate7Bytes(lBrgInt) = Cmmn_ChrToInt(lSBld.Chars(i))
             lBrgInt -= 1
         End If
@@ -1467,14 +1467,14 @@ Partial Public Class BtrieveCurrencyTable
         lPos = Cmmn_ChrToInt(lSBld.Chars(lSBld.Length - 1))
         pvFieldsIntern.SmallestAmount7Bytes(3) = lVal + (lPos * 16)
         i = lSBld.Length - 2
-        While (i > 0) And (lBrgInt > 0)
+        While (i > 0) And (lBrgInt >= 0)
             lPos = Cmmn_ChrToInt(lSBld.Chars(i))
             lVal = Cmmn_ChrToInt(lSBld.Chars(i - 1))
             pvFieldsIntern.SmallestAmount7Bytes(lBrgInt) = lPos + (lVal * 16)
             lBrgInt -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If (i >= 0) And (lBrgInt >= 0) Then
             pvFieldsIntern.SmallestAmount7Bytes(lBrgInt) = Cmmn_ChrToInt(lSBld.Chars(i))
             lBrgInt -= 1
         End If
@@ -1503,14 +1503,14 @@ Partial Public Class BtrieveCurrencyTable
         lPos = Cmmn_ChrToInt(lSBld.Chars(lSBld.Length - 1))
         pvFieldsIntern.ExchangeRate8Bytes(3) = lVal + (lPos * 16)
         i = lSBld.Length - 2
-        While (i > 0) And (lBrgInt > 0)
+        While (i > 0) And (lBrgInt >= 0)
             lPos = Cmmn_ChrToInt(lSBld.Chars(i))
             lVal = Cmmn_ChrToInt(lSBld.Chars(i - 1))
             pvFieldsIntern.ExchangeRate8Bytes(lBrgInt) = lPos + (lVal * 16)
             lBrgInt -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If (i >= 0) And (lBrgInt >= 0) Then
             pvFieldsIntern.ExchangeRate8Bytes(lBrgInt) = Cmmn_ChrToInt(lSBld.Chars(i))
             lBrgInt -= 1
         End If
@@ -1535,14 +1535,14 @@ Partial Public Class BtrieveCurrencyTable
         lPos = Cmmn_ChrToInt(lSBld.Chars(lSBld.Length - 1))
         pvFieldsIntern.SmallestAmount8Bytes(3) = lVal + (lPos * 16)
         i = lSBld.Length - 2
-        While (i > 0) And (lBrgInt > 0)
+        While (i > 0) And (lBrgInt >= 0)
             lPos = Cmmn_ChrToInt(lSBld.Chars(i))
             lVal = Cmmn_ChrToInt(lSBld.Chars(i - 1))
             pvFieldsIntern.SmallestAmount8Bytes(lBrgInt) = lPos + (lVal * 16)
             lBrgInt -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If (i >= 0) And (lBrgInt >= 0) Then
             pvFieldsIntern.SmallestAmount8Bytes(lBrgInt) = Cmmn_ChrToInt(lSBld.Chars(i))
             lBrgInt -= 1
         End If
