@@ -618,8 +618,8 @@ Partial Public Class BtrieveFaxTable
         pvFieldsIntern.LineNumberBcd(2) = _insign + _inib2 * 16 'high nibble of last byte, low nibble sign
         _ub2 = _strtmp.Length - 2
         ' Each pass puts two digits into one byte, the lower digit in the low nibble. The loop
-        ' stops once _ipos reaches 0, so byte 0 is filled only by the single-digit step below.
-        Do While _ub2 > 0 And _ipos > 0
+        ' runs down to byte 0, so the single-digit step below takes only an unpaired leading digit.
+        Do While _ub2 > 0 And _ipos >= 0
             _inib1 = Cmmn_ChrToInt(_strtmp.Chars(_ub2))
             _inib2 = Cmmn_ChrToInt(_strtmp.Chars(_ub2 - 1))
             pvFieldsIntern.LineNumberBcd(_ipos) = _inib1 + _inib2 * 16 ' high nibble, low nibble
@@ -629,7 +629,7 @@ Partial Public Class BtrieveFaxTable
         ' Worked number for 1234 in a 3-byte field: byte 2 becomes 4C, the loop writes 23 into
         ' byte 1 and this step writes 01 into byte 0. That gives 01 23 4C, which DBtoStruct reads
         ' back as 1234.
-        If _ub2 >= 0 Then
+        If _ub2 >= 0 And _ipos >= 0 Then
             pvFieldsIntern.LineNumberBcd(_ipos) = Cmmn_ChrToInt(_strtmp.Chars(_ub2))
             _ipos -= 1
         End If
@@ -654,14 +654,14 @@ Partial Public Class BtrieveFaxTable
         _inib2 = Cmmn_ChrToInt(_strtmp.Chars(_strtmp.Length - 1))
         pvFieldsIntern.PseudoRoomVBcd(2) = _insign + _inib2 * 16 'high nibble of last byte, low nibble sign
         _ub2 = _strtmp.Length - 2
-        Do While _ub2 > 0 And _ipos > 0
+        Do While _ub2 > 0 And _ipos >= 0
             _inib1 = Cmmn_ChrToInt(_strtmp.Chars(_ub2))
             _inib2 = Cmmn_ChrToInt(_strtmp.Chars(_ub2 - 1))
             pvFieldsIntern.PseudoRoomVBcd(_ipos) = _inib1 + _inib2 * 16 ' high nibble, low nibble
             _ipos -= 1
             _ub2 -= 2
         Loop
-        If _ub2 >= 0 Then
+        If _ub2 >= 0 And _ipos >= 0 Then
             pvFieldsIntern.PseudoRoomVBcd(_ipos) = Cmmn_ChrToInt(_strtmp.Chars(_ub2))
             _ipos -= 1
         End If
@@ -684,14 +684,14 @@ Partial Public Class BtrieveFaxTable
         _inib2 = Cmmn_ChrToInt(_strtmp.Chars(_strtmp.Length - 1))
         pvFieldsIntern.PseudoRoomBBcd(2) = _insign + _inib2 * 16 'high nibble of last byte, low nibble sign
         _ub2 = _strtmp.Length - 2
-        Do While _ub2 > 0 And _ipos > 0
+        Do While _ub2 > 0 And _ipos >= 0
             _inib1 = Cmmn_ChrToInt(_strtmp.Chars(_ub2))
             _inib2 = Cmmn_ChrToInt(_strtmp.Chars(_ub2 - 1))
             pvFieldsIntern.PseudoRoomBBcd(_ipos) = _inib1 + _inib2 * 16 ' high nibble, low nibble
             _ipos -= 1
             _ub2 -= 2
         Loop
-        If _ub2 >= 0 Then
+        If _ub2 >= 0 And _ipos >= 0 Then
             pvFieldsIntern.PseudoRoomBBcd(_ipos) = Cmmn_ChrToInt(_strtmp.Chars(_ub2))
             _ipos -= 1
         End If
@@ -714,14 +714,14 @@ Partial Public Class BtrieveFaxTable
         _inib2 = Cmmn_ChrToInt(_strtmp.Chars(_strtmp.Length - 1))
         pvFieldsIntern.ItemStartBcd(2) = _insign + _inib2 * 16 'high nibble of last byte, low nibble sign
         _ub2 = _strtmp.Length - 2
-        Do While _ub2 > 0 And _ipos > 0
+        Do While _ub2 > 0 And _ipos >= 0
             _inib1 = Cmmn_ChrToInt(_strtmp.Chars(_ub2))
             _inib2 = Cmmn_ChrToInt(_strtmp.Chars(_ub2 - 1))
             pvFieldsIntern.ItemStartBcd(_ipos) = _inib1 + _inib2 * 16 ' high nibble, low nibble
             _ipos -= 1
             _ub2 -= 2
         Loop
-        If _ub2 >= 0 Then
+        If _ub2 >= 0 And _ipos >= 0 Then
             pvFieldsIntern.ItemStartBcd(_ipos) = Cmmn_ChrToInt(_strtmp.Chars(_ub2))
             _ipos -= 1
         End If
@@ -744,14 +744,14 @@ Partial Public Class BtrieveFaxTable
         _inib2 = Cmmn_ChrToInt(_strtmp.Chars(_strtmp.Length - 1))
         pvFieldsIntern.ItemEndBcd(2) = _insign + _inib2 * 16 'high nibble of last byte, low nibble sign
         _ub2 = _strtmp.Length - 2
-        Do While _ub2 > 0 And _ipos > 0
+        Do While _ub2 > 0 And _ipos >= 0
             _inib1 = Cmmn_ChrToInt(_strtmp.Chars(_ub2))
             _inib2 = Cmmn_ChrToInt(_strtmp.Chars(_ub2 - 1))
             pvFieldsIntern.ItemEndBcd(_ipos) = _inib1 + _inib2 * 16 ' high nibble, low nibble
             _ipos -= 1
             _ub2 -= 2
         Loop
-        If _ub2 >= 0 Then
+        If _ub2 >= 0 And _ipos >= 0 Then
             pvFieldsIntern.ItemEndBcd(_ipos) = Cmmn_ChrToInt(_strtmp.Chars(_ub2))
             _ipos -= 1
         End If
@@ -776,14 +776,14 @@ Partial Public Class BtrieveFaxTable
         _inib2 = Cmmn_ChrToInt(_strtmp.Chars(_strtmp.Length - 1))
         pvFieldsIntern.TimeInVBcd(7) = _insign + _inib2 * 16 'high nibble of last byte, low nibble sign
         _ub2 = _strtmp.Length - 2
-        Do While _ub2 > 0 And _ipos > 0
+        Do While _ub2 > 0 And _ipos >= 0
             _inib1 = Cmmn_ChrToInt(_strtmp.Chars(_ub2))
             _inib2 = Cmmn_ChrToInt(_strtmp.Chars(_ub2 - 1))
             pvFieldsIntern.TimeInVBcd(_ipos) = _inib1 + _inib2 * 16 ' high nibble, low nibble
             _ipos -= 1
             _ub2 -= 2
         Loop
-        If _ub2 >= 0 Then
+        If _ub2 >= 0 And _ipos >= 0 Then
             pvFieldsIntern.TimeInVBcd(_ipos) = Cmmn_ChrToInt(_strtmp.Chars(_ub2))
             _ipos -= 1
         End If
@@ -806,14 +806,14 @@ Partial Public Class BtrieveFaxTable
         _inib2 = Cmmn_ChrToInt(_strtmp.Chars(_strtmp.Length - 1))
         pvFieldsIntern.TimeInBBcd(7) = _insign + _inib2 * 16 'high nibble of last byte, low nibble sign
         _ub2 = _strtmp.Length - 2
-        Do While _ub2 > 0 And _ipos > 0
+        Do While _ub2 > 0 And _ipos >= 0
             _inib1 = Cmmn_ChrToInt(_strtmp.Chars(_ub2))
             _inib2 = Cmmn_ChrToInt(_strtmp.Chars(_ub2 - 1))
             pvFieldsIntern.TimeInBBcd(_ipos) = _inib1 + _inib2 * 16 ' high nibble, low nibble
             _ipos -= 1
             _ub2 -= 2
         Loop
-        If _ub2 >= 0 Then
+        If _ub2 >= 0 And _ipos >= 0 Then
             pvFieldsIntern.TimeInBBcd(_ipos) = Cmmn_ChrToInt(_strtmp.Chars(_ub2))
             _ipos -= 1
         End If
@@ -832,21 +832,21 @@ Partial Public Class BtrieveFaxTable
                 _strtmp = _strtmp.Remove(_ub2, 1)
             End If
         Next _ub2
-        ' For the 2-byte fields _ipos starts at 0, so the pair loop never runs. Byte 1 takes the
+        ' For the 2-byte fields _ipos starts at 0, so the pair loop runs only for a hundreds digit. Byte 1 takes the
         ' units digit and the sign, and the step below puts the tens digit alone in the low nibble
         ' of byte 0, so 42 becomes 04 2C.
         _ipos = 0
         _inib2 = Cmmn_ChrToInt(_strtmp.Chars(_strtmp.Length - 1))
         pvFieldsIntern.MinutesPerUnitBcd(1) = _insign + _inib2 * 16 'high nibble of last byte, low nibble sign
         _ub2 = _strtmp.Length - 2
-        Do While _ub2 > 0 And _ipos > 0
+        Do While _ub2 > 0 And _ipos >= 0
             _inib1 = Cmmn_ChrToInt(_strtmp.Chars(_ub2))
             _inib2 = Cmmn_ChrToInt(_strtmp.Chars(_ub2 - 1))
             pvFieldsIntern.MinutesPerUnitBcd(_ipos) = _inib1 + _inib2 * 16 ' high nibble, low nibble
             _ipos -= 1
             _ub2 -= 2
         Loop
-        If _ub2 >= 0 Then
+        If _ub2 >= 0 And _ipos >= 0 Then
             pvFieldsIntern.MinutesPerUnitBcd(_ipos) = Cmmn_ChrToInt(_strtmp.Chars(_ub2))
             _ipos -= 1
         End If
@@ -869,14 +869,14 @@ Partial Public Class BtrieveFaxTable
         _inib2 = Cmmn_ChrToInt(_strtmp.Chars(_strtmp.Length - 1))
         pvFieldsIntern.ToleranceBcd(1) = _insign + _inib2 * 16 'high nibble of last byte, low nibble sign
         _ub2 = _strtmp.Length - 2
-        Do While _ub2 > 0 And _ipos > 0
+        Do While _ub2 > 0 And _ipos >= 0
             _inib1 = Cmmn_ChrToInt(_strtmp.Chars(_ub2))
             _inib2 = Cmmn_ChrToInt(_strtmp.Chars(_ub2 - 1))
             pvFieldsIntern.ToleranceBcd(_ipos) = _inib1 + _inib2 * 16 ' high nibble, low nibble
             _ipos -= 1
             _ub2 -= 2
         Loop
-        If _ub2 >= 0 Then
+        If _ub2 >= 0 And _ipos >= 0 Then
             pvFieldsIntern.ToleranceBcd(_ipos) = Cmmn_ChrToInt(_strtmp.Chars(_ub2))
             _ipos -= 1
         End If
@@ -995,14 +995,14 @@ Partial Public Class BtrieveFaxTable
         _inib2 = Cmmn_ChrToInt(_strtmp.Chars(_strtmp.Length - 1))
         pvFieldsIntern.RoomAccountVBcd(2) = _insign + _inib2 * 16 'high nibble of last byte, low nibble sign
         _ub2 = _strtmp.Length - 2
-        Do While _ub2 > 0 And _ipos > 0
+        Do While _ub2 > 0 And _ipos >= 0
             _inib1 = Cmmn_ChrToInt(_strtmp.Chars(_ub2))
             _inib2 = Cmmn_ChrToInt(_strtmp.Chars(_ub2 - 1))
             pvFieldsIntern.RoomAccountVBcd(_ipos) = _inib1 + _inib2 * 16 ' high nibble, low nibble
             _ipos -= 1
             _ub2 -= 2
         Loop
-        If _ub2 >= 0 Then
+        If _ub2 >= 0 And _ipos >= 0 Then
             pvFieldsIntern.RoomAccountVBcd(_ipos) = Cmmn_ChrToInt(_strtmp.Chars(_ub2))
             _ipos -= 1
         End If
@@ -1025,14 +1025,14 @@ Partial Public Class BtrieveFaxTable
         _inib2 = Cmmn_ChrToInt(_strtmp.Chars(_strtmp.Length - 1))
         pvFieldsIntern.RoomAccountBBcd(2) = _insign + _inib2 * 16 'high nibble of last byte, low nibble sign
         _ub2 = _strtmp.Length - 2
-        Do While _ub2 > 0 And _ipos > 0
+        Do While _ub2 > 0 And _ipos >= 0
             _inib1 = Cmmn_ChrToInt(_strtmp.Chars(_ub2))
             _inib2 = Cmmn_ChrToInt(_strtmp.Chars(_ub2 - 1))
             pvFieldsIntern.RoomAccountBBcd(_ipos) = _inib1 + _inib2 * 16 ' high nibble, low nibble
             _ipos -= 1
             _ub2 -= 2
         Loop
-        If _ub2 >= 0 Then
+        If _ub2 >= 0 And _ipos >= 0 Then
             pvFieldsIntern.RoomAccountBBcd(_ipos) = Cmmn_ChrToInt(_strtmp.Chars(_ub2))
             _ipos -= 1
         End If
@@ -1119,29 +1119,35 @@ Partial Public Class BtrieveFaxTable
         Dim irecl As Short = 150
         Dim pvPtrFC As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CInt(irecl))
         Dim pvPtr3 As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(pvPtrFC)
-        Dim i04 As Short = Func.BTRCALLID(2, pvPB, pvPtrFC, irecl, pvPtr3, pbKBL, Key_nr, ClientId)
-        ' A negative key number asks for no currency change, so there is no returned key to
-        ' decode.
-        If Key_nr >= 0 AndAlso i04 = 0 Then
-            KBtoVar(pvPtr3, Key_nr)
-        End If
-        Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr3)
-        Runtime.InteropServices.Marshal.FreeHGlobal(pvPtrFC)
-        btrInsert = i04
+        Try
+            StructtoDB(pvPtrFC)
+            Dim i04 As Short = Func.BTRCALLID(2, pvPB, pvPtrFC, irecl, pvPtr3, pbKBL, Key_nr, ClientId)
+            ' A negative key number asks for no currency change, so there is no returned key to
+            ' decode.
+            If Key_nr >= 0 AndAlso i04 = 0 Then
+                KBtoVar(pvPtr3, Key_nr)
+            End If
+            btrInsert = i04
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr3)
+            Runtime.InteropServices.Marshal.FreeHGlobal(pvPtrFC)
+        End Try
     End Function
     Public Overridable Function btrInsert(ByVal Key_nr As KeyName) As Short
         Dim irecl As Short = 150
         Dim pvPtrFC As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CInt(irecl))
         Dim pvPtr3 As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(pvPtrFC)
-        Dim i04 As Short = Func.BTRCALL(2, pvPB, pvPtrFC, irecl, pvPtr3, pbKBL, Key_nr)
-        If Key_nr >= 0 AndAlso i04 = 0 Then
-            KBtoVar(pvPtr3, Key_nr)
-        End If
-        Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr3)
-        Runtime.InteropServices.Marshal.FreeHGlobal(pvPtrFC)
-        btrInsert = i04
+        Try
+            StructtoDB(pvPtrFC)
+            Dim i04 As Short = Func.BTRCALL(2, pvPB, pvPtrFC, irecl, pvPtr3, pbKBL, Key_nr)
+            If Key_nr >= 0 AndAlso i04 = 0 Then
+                KBtoVar(pvPtr3, Key_nr)
+            End If
+            btrInsert = i04
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr3)
+            Runtime.InteropServices.Marshal.FreeHGlobal(pvPtrFC)
+        End Try
     End Function
     ''' <summary>
     ''' Update, operation 3, rewrites the record at the current position, so a successful read of
@@ -1152,27 +1158,33 @@ Partial Public Class BtrieveFaxTable
         Dim irecl As Short = 150
         Dim pvPtrFC As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CInt(irecl))
         Dim pvPtr3 As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(pvPtrFC)
-        Dim i04 As Short = Func.BTRCALLID(3, pvPB, pvPtrFC, irecl, pvPtr3, pbKBL, Key_nr, ClientId)
-        If Key_nr >= 0 AndAlso i04 = 0 Then
-            KBtoVar(pvPtr3, Key_nr)
-        End If
-        Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr3)
-        Runtime.InteropServices.Marshal.FreeHGlobal(pvPtrFC)
-        btrUpdate = i04
+        Try
+            StructtoDB(pvPtrFC)
+            Dim i04 As Short = Func.BTRCALLID(3, pvPB, pvPtrFC, irecl, pvPtr3, pbKBL, Key_nr, ClientId)
+            If Key_nr >= 0 AndAlso i04 = 0 Then
+                KBtoVar(pvPtr3, Key_nr)
+            End If
+            btrUpdate = i04
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr3)
+            Runtime.InteropServices.Marshal.FreeHGlobal(pvPtrFC)
+        End Try
     End Function
     Public Overridable Function btrUpdate(ByVal Key_nr As KeyName) As Short
         Dim irecl As Short = 150
         Dim pvPtrFC As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CInt(irecl))
         Dim pvPtr3 As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(pvPtrFC)
-        Dim i04 As Short = Func.BTRCALL(3, pvPB, pvPtrFC, irecl, pvPtr3, pbKBL, Key_nr)
-        If Key_nr >= 0 AndAlso i04 = 0 Then
-            KBtoVar(pvPtr3, Key_nr)
-        End If
-        Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr3)
-        Runtime.InteropServices.Marshal.FreeHGlobal(pvPtrFC)
-        btrUpdate = i04
+        Try
+            StructtoDB(pvPtrFC)
+            Dim i04 As Short = Func.BTRCALL(3, pvPB, pvPtrFC, irecl, pvPtr3, pbKBL, Key_nr)
+            If Key_nr >= 0 AndAlso i04 = 0 Then
+                KBtoVar(pvPtr3, Key_nr)
+            End If
+            btrUpdate = i04
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr3)
+            Runtime.InteropServices.Marshal.FreeHGlobal(pvPtrFC)
+        End Try
     End Function
     ''' <summary>
     ''' Delete, operation 4, removes the record at the current position. It needs no data or key
