@@ -919,16 +919,19 @@ Partial Public Class BtrieveFile
         _pdl = (142)
         _pvPtr2 = AllocHGlobal(_pdl)
         Dim _pvPtr3 As IntPtr
-        _pvPtr3 = AllocHGlobal(pbKBL)
-        ' The current Fields are encoded into the data buffer before the call. String fields must
-        ' not be Nothing at this point, because StructtoDB pads them.
-        StructtoDB(_pvPtr2)
-        btrInsert = BTRCALLID(2, pvPB, _pvPtr2, _pdl, _pvPtr3, pbKBL, Key_nr, ClientId)
-        ' The returned key is copied back only on success and only for a real key. With
-        ' NoCurrencyChange (-1), Keys keeps its earlier value.
-        If (Key_nr >= 0 AndAlso btrInsert = 0) Then KBtoVar(_pvPtr3, Key_nr)
-        FreeHGlobal(_pvPtr3)
-        FreeHGlobal(_pvPtr2)
+        Try
+            _pvPtr3 = AllocHGlobal(pbKBL)
+            ' The current Fields are encoded into the data buffer before the call. String fields must
+            ' not be Nothing at this point, because StructtoDB pads them.
+            StructtoDB(_pvPtr2)
+            btrInsert = BTRCALLID(2, pvPB, _pvPtr2, _pdl, _pvPtr3, pbKBL, Key_nr, ClientId)
+            ' The returned key is copied back only on success and only for a real key. With
+            ' NoCurrencyChange (-1), Keys keeps its earlier value.
+            If (Key_nr >= 0 AndAlso btrInsert = 0) Then KBtoVar(_pvPtr3, Key_nr)
+        Finally
+            FreeHGlobal(_pvPtr3)
+            FreeHGlobal(_pvPtr2)
+        End Try
     End Function
     Public Overridable Function btrInsert(ByVal Key_nr As KeyName) As Int16
         Dim _pdl As Int16
@@ -949,12 +952,15 @@ Partial Public Class BtrieveFile
         _pdl = (142)
         _pvPtr2 = AllocHGlobal(_pdl)
         Dim _pvPtr3 As IntPtr
-        _pvPtr3 = AllocHGlobal(pbKBL)
-        StructtoDB(_pvPtr2)
-        btrUpdate = BTRCALLID(3, pvPB, _pvPtr2, _pdl, _pvPtr3, pbKBL, Key_nr, ClientId)
-        If (Key_nr >= 0 AndAlso btrUpdate = 0) Then KBtoVar(_pvPtr3, Key_nr)
-        FreeHGlobal(_pvPtr3)
-        FreeHGlobal(_pvPtr2)
+        Try
+            _pvPtr3 = AllocHGlobal(pbKBL)
+            StructtoDB(_pvPtr2)
+            btrUpdate = BTRCALLID(3, pvPB, _pvPtr2, _pdl, _pvPtr3, pbKBL, Key_nr, ClientId)
+            If (Key_nr >= 0 AndAlso btrUpdate = 0) Then KBtoVar(_pvPtr3, Key_nr)
+        Finally
+            FreeHGlobal(_pvPtr3)
+            FreeHGlobal(_pvPtr2)
+        End Try
     End Function
     Public Overridable Function btrUpdate(ByVal Key_nr As KeyName) As Int16
         Dim _pdl As Int16
