@@ -393,16 +393,19 @@ Partial Public Class BtrieveFile2
         ' The key buffer is allocated at the full 255 bytes passed as its length, so the
         ' engine may write the whole buffer.
         Dim pKBP As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CType(Me.pbKBL, Integer))
-        StructtoDB(pPtr1)
-        Dim pstat As Short = BTRCALLID(2S, pvPB, pPtr1, pDBL, pKBP, pbKBL, Key_nr, ClientId)
-        ' A negative key number (NoCurrencyChange) asks the engine not to set key currency, so
-        ' the key buffer holds nothing to copy back into Keys.
-        If CType(Key_nr, Short) >= 0 AndAlso pstat = 0 Then
-            Me.KBtoVar(pKBP, CType(Key_nr, Short))
-        End If
-        Runtime.InteropServices.Marshal.FreeHGlobal(pKBP)
-        Runtime.InteropServices.Marshal.FreeHGlobal(pPtr1)
-        Return pstat
+        Try
+            StructtoDB(pPtr1)
+            Dim pstat As Short = BTRCALLID(2S, pvPB, pPtr1, pDBL, pKBP, pbKBL, Key_nr, ClientId)
+            ' A negative key number (NoCurrencyChange) asks the engine not to set key currency, so
+            ' the key buffer holds nothing to copy back into Keys.
+            If CType(Key_nr, Short) >= 0 AndAlso pstat = 0 Then
+                Me.KBtoVar(pKBP, CType(Key_nr, Short))
+            End If
+            Return pstat
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(pKBP)
+            Runtime.InteropServices.Marshal.FreeHGlobal(pPtr1)
+        End Try
     End Function
     Public Overridable Function btrInsert(ByVal Key_nr As KeyName) As Short
         Dim pDBL As Short = CType(800, Short)
@@ -425,14 +428,17 @@ Partial Public Class BtrieveFile2
         Dim pDBL As Short = CType(800, Short)
         Dim pPtr1 As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CType(800S, Integer))
         Dim pKBP As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CType(Me.pbKBL, Integer))
-        StructtoDB(pPtr1)
-        Dim pstat As Short = BTRCALLID(3S, pvPB, pPtr1, pDBL, pKBP, pbKBL, Key_nr, ClientId)
-        If CType(Key_nr, Short) >= 0 AndAlso pstat = 0 Then
-            Me.KBtoVar(pKBP, CType(Key_nr, Short))
-        End If
-        Runtime.InteropServices.Marshal.FreeHGlobal(pKBP)
-        Runtime.InteropServices.Marshal.FreeHGlobal(pPtr1)
-        Return pstat
+        Try
+            StructtoDB(pPtr1)
+            Dim pstat As Short = BTRCALLID(3S, pvPB, pPtr1, pDBL, pKBP, pbKBL, Key_nr, ClientId)
+            If CType(Key_nr, Short) >= 0 AndAlso pstat = 0 Then
+                Me.KBtoVar(pKBP, CType(Key_nr, Short))
+            End If
+            Return pstat
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(pKBP)
+            Runtime.InteropServices.Marshal.FreeHGlobal(pPtr1)
+        End Try
     End Function
     Public Overridable Function btrUpdate(ByVal Key_nr As KeyName) As Short
         Dim pDBL As Short = CType(800, Short)
