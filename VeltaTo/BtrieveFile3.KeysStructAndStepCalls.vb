@@ -135,14 +135,15 @@ Partial Public Class BtrieveFile3
         Marshal.FreeHGlobal(DB)
     End Function
     Public Overridable Function btrSetDirectory(ByVal ClientId As Byte()) As Int16
-        ' One extra byte holds the terminating zero. pvDirectory must not be Nothing, since its
-        ' Length is read here.
-        Dim DB As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
+        ' One extra byte holds the terminating zero. pvDirectory must not be Nothing, since it is
+        ' encoded here.
+        Dim DirBytes As Byte() = System.Text.Encoding.Default.GetBytes(pvDirectory)
+        Dim DB As IntPtr = Marshal.AllocHGlobal(DirBytes.Length + 1)
 
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, DB, pvDirectory.Length)
+        Marshal.Copy(DirBytes, 0, DB, DirBytes.Length)
 
-        ' For example, a 7-character directory fills bytes 0 to 6, and byte 7 gets the zero.
-        lybtrcom.Translate.Cmmn_WriteByte(DB, pvDirectory.Length, 0)
+        ' For example, a 7-byte directory fills bytes 0 to 6, and byte 7 gets the zero.
+        lybtrcom.Translate.Cmmn_WriteByte(DB, DirBytes.Length, 0)
 
         ' No position block and an empty data buffer are passed. The directory travels in the key
         ' buffer, with a key length of 0.
@@ -152,11 +153,12 @@ Partial Public Class BtrieveFile3
     End Function
 
     Public Overridable Function btrSetDirectory() As Int16
-        Dim DB As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
+        Dim DirBytes As Byte() = System.Text.Encoding.Default.GetBytes(pvDirectory)
+        Dim DB As IntPtr = Marshal.AllocHGlobal(DirBytes.Length + 1)
 
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, DB, pvDirectory.Length)
+        Marshal.Copy(DirBytes, 0, DB, DirBytes.Length)
 
-        lybtrcom.Translate.Cmmn_WriteByte(DB, pvDirectory.Length, 0)
+        lybtrcom.Translate.Cmmn_WriteByte(DB, DirBytes.Length, 0)
 
         btrSetDirectory = lybtrcom.Func.BTRCALL(17, Nothing, IntPtr.Zero, CShort(0), DB, 0, 0)
 
