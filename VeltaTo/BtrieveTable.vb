@@ -1298,7 +1298,7 @@ Partial Public Class BtrieveTable
 	''' nonzero status, StatInformation keeps its earlier values.
 	''' </summary>
 	Public Overridable Function btrGetStat() As Short
-		Dim dataLen As Short = 33
+		Dim dataLen As Short = Short.MaxValue
 		Dim dataPtr As IntPtr = Marshal.AllocHGlobal(dataLen)
 		Dim keyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
 		Dim status As Short = lybtrcom.Func.BTRCALL(15, pvPB, dataPtr, dataLen, keyPtr, pbKBL, -1)
