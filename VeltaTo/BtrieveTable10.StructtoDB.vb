@@ -44,8 +44,8 @@ Partial Public Class BtrieveTable10
             End If
         Next
         ' The sign byte goes to index 1, so the number occupies bytes 0-1. This layout takes at
-        ' most two digits: one beside the sign and one in byte 0. Any higher digits are not
-        ' written. For example, 42 packs as 04 2C and -12 packs as 01 2D.
+        ' most three digits: one beside the sign and two in byte 0. Any higher digits do not
+        ' fit. For example, 42 packs as 04 2C, -12 packs as 01 2D and 100 packs as 10 0C.
         k = 0
         ' The lowest digit goes into the high nibble of the sign byte, with the sign in the low
         ' nibble. For example, 42 gives 2*16 + 12 = &H2C.
@@ -53,9 +53,10 @@ Partial Public Class BtrieveTable10
         pvFieldsIntern.FapBez(1) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
         ' Each pass packs two digits, with the more significant one high. The loop stops when
-        ' fewer than two digits remain (i = 0) or when k reaches byte 0, which the step below
-        ' fills. VB's And evaluates both sides, but both are plain comparisons.
-        While i > 0 And k > 0
+        ' fewer than two digits remain (i = 0) or when k moves past byte 0; a single leftover
+        ' digit is filled by the step below. VB's And evaluates both sides, but both are plain
+        ' comparisons.
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapBez(k) = CByte(digNibble1 + digNibble0 * 16)
@@ -64,7 +65,7 @@ Partial Public Class BtrieveTable10
         End While
         ' A single leftover digit goes alone into the low nibble of byte k, and the high nibble is
         ' 0. For 42 this writes 4 into byte 0 as &H04.
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapBez(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -188,20 +189,20 @@ Partial Public Class BtrieveTable10
                 s = s.Remove(i, 1)
             End If
         Next
-        ' Two bytes with the sign at index 1: at most two digits are written. For example, 7 packs
+        ' Two bytes with the sign at index 1: at most three digits are written. For example, 7 packs
         ' as 00 7C, because the zero fill clears byte 0.
         k = 0
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapOmcom(1) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapOmcom(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapOmcom(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -220,20 +221,20 @@ Partial Public Class BtrieveTable10
                 s = s.Remove(i, 1)
             End If
         Next
-        ' Two bytes with the sign at index 1. For example, 99 packs as 09 9C, and a third digit
-        ' would not be stored.
+        ' Two bytes with the sign at index 1. For example, 99 packs as 09 9C, and 999 packs as
+        ' 99 9C.
         k = 0
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapOmip(1) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapOmip(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapOmip(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -1211,20 +1212,20 @@ Partial Public Class BtrieveTable10
                 s = s.Remove(i, 1)
             End If
         Next
-        ' Sign byte at index 2, so the number occupies bytes 0-2 and holds up to four digits. For
+        ' Sign byte at index 2, so the number occupies bytes 0-2 and holds up to five digits. For
         ' example, 1234 packs as 01 23 4C, and 56 packs as 00 05 6C.
         k = 1
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapVorgabeRaumnr(2) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapVorgabeRaumnr(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapVorgabeRaumnr(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -1243,19 +1244,19 @@ Partial Public Class BtrieveTable10
                 s = s.Remove(i, 1)
             End If
         Next
-        ' Two bytes with the sign at index 1: at most two digits. For example, 10 packs as 01 0C.
+        ' Two bytes with the sign at index 1: at most three digits. For example, 10 packs as 01 0C.
         k = 0
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapTinrUeberspringen(1) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapTinrUeberspringen(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapTinrUeberspringen(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -1405,20 +1406,20 @@ Partial Public Class BtrieveTable10
                 s = s.Remove(i, 1)
             End If
         Next
-        ' Three bytes with the sign at index 2, holding up to four digits. For example, 250 packs
+        ' Three bytes with the sign at index 2, holding up to five digits. For example, 250 packs
         ' as 00 25 0C: the pair loop writes 25 into byte 1 and the zero fill clears byte 0.
         k = 1
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapMengenkzZw(2) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapMengenkzZw(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapMengenkzZw(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -1626,20 +1627,20 @@ Partial Public Class BtrieveTable10
                 s = s.Remove(i, 1)
             End If
         Next
-        ' Sign byte at index 3, so the number occupies bytes 0-3 and holds up to six digits. For
+        ' Sign byte at index 3, so the number occupies bytes 0-3 and holds up to seven digits. For
         ' example, 123456 packs as 01 23 45 6C, and 12345 packs as 00 12 34 5C.
         k = 2
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapAusgabeA4(3) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapAusgabeA4(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapAusgabeA4(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -1695,20 +1696,20 @@ Partial Public Class BtrieveTable10
                 s = s.Remove(i, 1)
             End If
         Next
-        ' Two bytes with the sign at index 1, so no more than two digits are written. For example,
+        ' Two bytes with the sign at index 1, so no more than three digits are written. For example,
         ' 3 packs as 00 3C.
         k = 0
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapLadeCom(1) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapLadeCom(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapLadeCom(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -1732,14 +1733,14 @@ Partial Public Class BtrieveTable10
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapLade2Com(1) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapLade2Com(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapLade2Com(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -1763,14 +1764,14 @@ Partial Public Class BtrieveTable10
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapLade3Com(1) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapLade3Com(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapLade3Com(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -1789,19 +1790,19 @@ Partial Public Class BtrieveTable10
                 s = s.Remove(i, 1)
             End If
         Next
-        ' Two-byte field holding at most two digits. For example, 20 packs as 02 0C.
+        ' Two-byte field holding at most three digits. For example, 20 packs as 02 0C.
         k = 0
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapLadeAufsBleererti(1) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapLadeAufsBleererti(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapLadeAufsBleererti(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -1856,14 +1857,14 @@ Partial Public Class BtrieveTable10
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapDisplayCom(1) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapDisplayCom(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapDisplayCom(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -1887,14 +1888,14 @@ Partial Public Class BtrieveTable10
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapDisplayOhnePreis(1) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapDisplayOhnePreis(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapDisplayOhnePreis(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -1975,19 +1976,19 @@ Partial Public Class BtrieveTable10
                 s = s.Remove(i, 1)
             End If
         Next
-        ' Two bytes, sign at index 1, at most two digits. For example, 5 packs as 00 5C.
+        ' Two bytes, sign at index 1, at most three digits. For example, 5 packs as 00 5C.
         k = 0
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapChipCom(1) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapChipCom(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapChipCom(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -2011,14 +2012,14 @@ Partial Public Class BtrieveTable10
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapChipPreisUmrechn(1) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapChipPreisUmrechn(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapChipPreisUmrechn(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -2135,14 +2136,14 @@ Partial Public Class BtrieveTable10
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapCcCom(1) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapCcCom(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapCcCom(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -2166,14 +2167,14 @@ Partial Public Class BtrieveTable10
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapBk(1) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapBk(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapBk(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -2228,14 +2229,14 @@ Partial Public Class BtrieveTable10
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapWaageCom(1) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapWaageCom(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapWaageCom(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -2254,19 +2255,19 @@ Partial Public Class BtrieveTable10
                 s = s.Remove(i, 1)
             End If
         Next
-        ' Two-byte packed value holding at most two digits. For example, 50 packs as 05 0C.
+        ' Two-byte packed value holding at most three digits. For example, 50 packs as 05 0C.
         k = 0
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapWaageProbergrenze(1) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapWaageProbergrenze(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapWaageProbergrenze(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -2294,14 +2295,14 @@ Partial Public Class BtrieveTable10
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapScannerPreisProKg(1) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapScannerPreisProKg(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapScannerPreisProKg(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -2351,19 +2352,19 @@ Partial Public Class BtrieveTable10
                 s = s.Remove(i, 1)
             End If
         Next
-        ' Two-byte field, at most two digits. For example, 4 packs as 00 4C.
+        ' Two-byte field, at most three digits. For example, 4 packs as 00 4C.
         k = 0
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapSchluesselCom(1) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapSchluesselCom(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapSchluesselCom(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -2387,14 +2388,14 @@ Partial Public Class BtrieveTable10
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapSchluesselAutoAb(1) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapSchluesselAutoAb(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapSchluesselAutoAb(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -2480,14 +2481,14 @@ Partial Public Class BtrieveTable10
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapTransferCom(1) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapTransferCom(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapTransferCom(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -2506,20 +2507,20 @@ Partial Public Class BtrieveTable10
                 s = s.Remove(i, 1)
             End If
         Next
-        ' Two bytes with the sign at index 1, so at most two digits are written. For example, 8
+        ' Two bytes with the sign at index 1, so at most three digits are written. For example, 8
         ' packs as 00 8C.
         k = 0
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapTransferIp(1) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapTransferIp(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapTransferIp(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -2541,20 +2542,20 @@ Partial Public Class BtrieveTable10
                 s = s.Remove(i, 1)
             End If
         Next
-        ' Three bytes with the sign at index 2, up to four digits. For example, 100 packs as 00 10
+        ' Three bytes with the sign at index 2, up to five digits. For example, 100 packs as 00 10
         ' 0C.
         k = 1
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapSchankDebit1Zu1(2) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapSchankDebit1Zu1(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapSchankDebit1Zu1(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -2666,20 +2667,20 @@ Partial Public Class BtrieveTable10
                 s = s.Remove(i, 1)
             End If
         Next
-        ' Three bytes, sign at index 2. For example, 9999 packs as 09 99 9C, the largest value
+        ' Three bytes, sign at index 2. For example, 99999 packs as 99 99 9C, the largest value
         ' that fits.
         k = 1
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapSchankDebitSubtrB(2) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapSchankDebitSubtrB(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapSchankDebitSubtrB(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -2698,19 +2699,19 @@ Partial Public Class BtrieveTable10
                 s = s.Remove(i, 1)
             End If
         Next
-        ' Three-byte field holding up to four digits. For example, 12 packs as 00 01 2C.
+        ' Three-byte field holding up to five digits. For example, 12 packs as 00 01 2C.
         k = 1
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapSchankAusgang(2) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapSchankAusgang(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapSchankAusgang(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -2729,20 +2730,20 @@ Partial Public Class BtrieveTable10
                 s = s.Remove(i, 1)
             End If
         Next
-        ' Sign byte at index 4, so the number occupies bytes 0-4 and holds up to eight digits. For
+        ' Sign byte at index 4, so the number occupies bytes 0-4 and holds up to nine digits. For
         ' example, 12345678 packs as 01 23 45 67 8C.
         k = 3
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapSchankAusgangV(4) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapSchankAusgangV(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapSchankAusgangV(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -2766,14 +2767,14 @@ Partial Public Class BtrieveTable10
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapSchankAusgangB(1) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapSchankAusgangB(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapSchankAusgangB(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -2792,19 +2793,19 @@ Partial Public Class BtrieveTable10
                 s = s.Remove(i, 1)
             End If
         Next
-        ' Two-byte field, at most two digits. For example, 2 packs as 00 2C.
+        ' Two-byte field, at most three digits. For example, 2 packs as 00 2C.
         k = 0
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapSchankUmschalter(1) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapSchankUmschalter(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapSchankUmschalter(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -3014,14 +3015,14 @@ Partial Public Class BtrieveTable10
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapSchankAnzZapf(1) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapSchankAnzZapf(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapSchankAnzZapf(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -3107,14 +3108,14 @@ Partial Public Class BtrieveTable10
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapSchankMitPreis(1) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapSchankMitPreis(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapSchankMitPreis(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -3226,20 +3227,20 @@ Partial Public Class BtrieveTable10
                 s = s.Remove(i, 1)
             End If
         Next
-        ' Three bytes with the sign at index 2, up to four digits. For example, 250 packs as 00 25
+        ' Three bytes with the sign at index 2, up to five digits. For example, 250 packs as 00 25
         ' 0C.
         k = 1
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapSchankWallaEurom(2) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapSchankWallaEurom(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapSchankWallaEurom(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -3382,20 +3383,20 @@ Partial Public Class BtrieveTable10
                 s = s.Remove(i, 1)
             End If
         Next
-        ' Three bytes, sign at index 2, up to four digits. For example, 7 packs as 00 00 7C: the
+        ' Three bytes, sign at index 2, up to five digits. For example, 7 packs as 00 00 7C: the
         ' leftover step does nothing and the fill clears bytes 1 and 0.
         k = 1
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapSchankTischAddBd(2) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapSchankTischAddBd(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapSchankTischAddBd(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -3600,20 +3601,20 @@ Partial Public Class BtrieveTable10
                 s = s.Remove(i, 1)
             End If
         Next
-        ' Three bytes with the sign at index 2, holding up to four digits. Any higher digits are
-        ' not written. For example, 12345 packs as 02 34 5C.
+        ' Three bytes with the sign at index 2, holding up to five digits. Any higher digits do
+        ' not fit. For example, 12345 packs as 12 34 5C.
         k = 1
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapAruebertrDate(2) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapAruebertrDate(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapAruebertrDate(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -3632,19 +3633,19 @@ Partial Public Class BtrieveTable10
                 s = s.Remove(i, 1)
             End If
         Next
-        ' Four bytes, sign at index 3, up to six digits. For example, 123456 packs as 01 23 45 6C.
+        ' Four bytes, sign at index 3, up to seven digits. For example, 123456 packs as 01 23 45 6C.
         k = 2
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapAruebertrTime(3) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapAruebertrTime(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapAruebertrTime(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -3663,20 +3664,20 @@ Partial Public Class BtrieveTable10
                 s = s.Remove(i, 1)
             End If
         Next
-        ' Five bytes with the sign at index 4, up to eight digits. For example, 1234567 packs as
+        ' Five bytes with the sign at index 4, up to nine digits. For example, 1234567 packs as
         ' 00 12 34 56 7C.
         k = 3
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapBduebertrDate(4) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapBduebertrDate(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapBduebertrDate(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -3695,19 +3696,19 @@ Partial Public Class BtrieveTable10
                 s = s.Remove(i, 1)
             End If
         Next
-        ' Four-byte field, six digits at most. For example, 1200 packs as 00 01 20 0C.
+        ' Four-byte field, seven digits at most. For example, 1200 packs as 00 01 20 0C.
         k = 2
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapBduebertrTime(3) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapBduebertrTime(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapBduebertrTime(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -3731,14 +3732,14 @@ Partial Public Class BtrieveTable10
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapGauebertrDate(4) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapGauebertrDate(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapGauebertrDate(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -3762,14 +3763,14 @@ Partial Public Class BtrieveTable10
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapGauebertrTime(3) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapGauebertrTime(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapGauebertrTime(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -3788,19 +3789,19 @@ Partial Public Class BtrieveTable10
                 s = s.Remove(i, 1)
             End If
         Next
-        ' Five-byte field holding up to eight digits. For example, 0 packs as 00 00 00 00 0C.
+        ' Five-byte field holding up to nine digits. For example, 0 packs as 00 00 00 00 0C.
         k = 3
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapKostimpMittagDate(4) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapKostimpMittagDate(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapKostimpMittagDate(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -3819,19 +3820,19 @@ Partial Public Class BtrieveTable10
                 s = s.Remove(i, 1)
             End If
         Next
-        ' Four bytes, sign at index 3, up to six digits. For example, 5 packs as 00 00 00 5C.
+        ' Four bytes, sign at index 3, up to seven digits. For example, 5 packs as 00 00 00 5C.
         k = 2
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapKostimpAbendDate(3) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapKostimpAbendDate(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapKostimpAbendDate(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -3855,14 +3856,14 @@ Partial Public Class BtrieveTable10
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapKreditLoeschDatum(3) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapKreditLoeschDatum(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapKreditLoeschDatum(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -3886,14 +3887,14 @@ Partial Public Class BtrieveTable10
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapDellogFiles(3) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapDellogFiles(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapDellogFiles(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -3943,19 +3944,19 @@ Partial Public Class BtrieveTable10
                 s = s.Remove(i, 1)
             End If
         Next
-        ' Two bytes with the sign at index 1, at most two digits. For example, 2 packs as 00 2C.
+        ' Two bytes with the sign at index 1, at most three digits. For example, 2 packs as 00 2C.
         k = 0
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapHandyCc(1) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapHandyCc(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapHandyCc(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -4010,14 +4011,14 @@ Partial Public Class BtrieveTable10
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapReportKommentarDr(1) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapReportKommentarDr(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapReportKommentarDr(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -4070,19 +4071,19 @@ Partial Public Class BtrieveTable10
                 s = s.Remove(i, 1)
             End If
         Next
-        ' Three bytes, sign at index 2, up to four digits. For example, 42 packs as 00 04 2C.
+        ' Three bytes, sign at index 2, up to five digits. For example, 42 packs as 00 04 2C.
         k = 1
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapChipHks(2) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapChipHks(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapChipHks(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -4168,14 +4169,14 @@ Partial Public Class BtrieveTable10
         digNibble0 = Cmmn_ChrToInt(s(s.Length - 1))
         pvFieldsIntern.FapChipOrderCardArt(1) = CByte(sign + digNibble0 * 16)
         i = s.Length - 2
-        While i > 0 And k > 0
+        While i > 0 And k >= 0
             digNibble1 = Cmmn_ChrToInt(s(i))
             digNibble0 = Cmmn_ChrToInt(s(i - 1))
             pvFieldsIntern.FapChipOrderCardArt(k) = CByte(digNibble1 + digNibble0 * 16)
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapChipOrderCardArt(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
