@@ -22,7 +22,7 @@ Partial Public Class BtrieveTable10
         temp = Me.pvDataPath & Translate.Cmmn_GetChar(32)
         ' Example: an 8-character path gives a 9-character temp and KBL_Dat = 10. Bytes 0 to 8 are
         ' copied, byte 8 is then set to 0, and byte 9 is left as allocated.
-        KBL_Dat = temp.Length + 1
+        KBL_Dat = CShort(System.Text.Encoding.Default.GetByteCount(temp) + 1)
         pDatei = System.Runtime.InteropServices.Marshal.AllocHGlobal(KBL_Dat)
 
         ' pvOwnerName must not be Nothing, since Trim is called on it. A blank or all-whitespace
@@ -40,8 +40,8 @@ Partial Public Class BtrieveTable10
             Translate.Cmmn_WriteByte(pOwner, OwnerLen - 1, CType(0, Byte))
         End If
 
-        ' The copy count is the character count, not the byte count. With a multibyte
-        ' Encoding.Default the encoded path is cut off after that many bytes.
+        ' The copy count is the byte count of the encoded path, so a multibyte
+        ' Encoding.Default still sends the whole path.
         System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(temp), 0, pDatei, KBL_Dat - 1)
         Translate.Cmmn_WriteByte(pDatei, KBL_Dat - 2, CType(0, Byte))
 
@@ -67,7 +67,7 @@ Partial Public Class BtrieveTable10
         Dim temp As String
 
         temp = Me.pvDataPath & Translate.Cmmn_GetChar(32)
-        KBL_Dat = temp.Length + 1
+        KBL_Dat = CShort(System.Text.Encoding.Default.GetByteCount(temp) + 1)
         pDatei = System.Runtime.InteropServices.Marshal.AllocHGlobal(KBL_Dat)
 
         If Me.pvOwnerName.Trim.Length = 0 Then
