@@ -153,19 +153,19 @@ Partial Public Class BtrieveTable10
     Public Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Short
         Dim locDirBuf As IntPtr
         ' The extra byte holds the terminating zero written after the copy.
-        locDirBuf = Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Runtime.InteropServices.Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, locDirBuf, pvDirectory.Length)
+        locDirBuf = Runtime.InteropServices.Marshal.AllocHGlobal(Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Runtime.InteropServices.Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, locDirBuf, Encoding.Default.GetByteCount(pvDirectory))
         ' Without this zero the string would run into whatever unmanaged memory follows.
-        Translate.Cmmn_WriteByte(locDirBuf, pvDirectory.Length, 0)
+        Translate.Cmmn_WriteByte(locDirBuf, Encoding.Default.GetByteCount(pvDirectory), 0)
         btrSetDirectory = Func.BTRCALLID(17, Nothing, IntPtr.Zero, 0, locDirBuf, 0, 0, ClientId)
         Runtime.InteropServices.Marshal.FreeHGlobal(locDirBuf)
     End Function
 
     Public Overridable Function btrSetDirectory() As Short
         Dim locDirBuf As IntPtr
-        locDirBuf = Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Runtime.InteropServices.Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, locDirBuf, pvDirectory.Length)
-        Translate.Cmmn_WriteByte(locDirBuf, pvDirectory.Length, 0)
+        locDirBuf = Runtime.InteropServices.Marshal.AllocHGlobal(Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Runtime.InteropServices.Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, locDirBuf, Encoding.Default.GetByteCount(pvDirectory))
+        Translate.Cmmn_WriteByte(locDirBuf, Encoding.Default.GetByteCount(pvDirectory), 0)
         btrSetDirectory = Func.BTRCALL(17, Nothing, IntPtr.Zero, 0, locDirBuf, 0, 0)
         Runtime.InteropServices.Marshal.FreeHGlobal(locDirBuf)
     End Function
