@@ -463,7 +463,7 @@ Partial Public Class BtrieveTable11
         ' then goes alone into byte 0 as &H01.
         pvFieldsIntern._wsnrPacked(1) = h + (k * 16)
         y = pvS.Length - 2
-        Do While y > 0 And x > 0
+        Do While y > 0 And x >= 0
             z = lybtrcom.Translate.Cmmn_ChrToInt(pvS(y))
             k = lybtrcom.Translate.Cmmn_ChrToInt(pvS(y - 1))
             pvFieldsIntern._wsnrPacked(x) = z + (k * 16)
@@ -472,7 +472,7 @@ Partial Public Class BtrieveTable11
         Loop
         ' A single digit left over goes into the low nibble of the next byte to the left, with a
         ' zero high nibble.
-        If y >= 0 Then
+        If y >= 0 And x >= 0 Then
             pvFieldsIntern._wsnrPacked(x) = lybtrcom.Translate.Cmmn_ChrToInt(pvS(y))
             x -= 1
         End If
@@ -498,14 +498,14 @@ Partial Public Class BtrieveTable11
         ' so the record holds 00 04 2C. -7 gives 00 00 7D.
         pvFieldsIntern._linePacked(2) = h + (k * 16)
         y = pvS.Length - 2
-        Do While y > 0 And x > 0
+        Do While y > 0 And x >= 0
             z = lybtrcom.Translate.Cmmn_ChrToInt(pvS(y))
             k = lybtrcom.Translate.Cmmn_ChrToInt(pvS(y - 1))
             pvFieldsIntern._linePacked(x) = z + (k * 16)
             x -= 1
             y -= 2
         Loop
-        If y >= 0 Then
+        If y >= 0 And x >= 0 Then
             pvFieldsIntern._linePacked(x) = lybtrcom.Translate.Cmmn_ChrToInt(pvS(y))
             x -= 1
         End If
@@ -538,14 +538,14 @@ Partial Public Class BtrieveTable11
         k = lybtrcom.Translate.Cmmn_ChrToInt(pvS(pvS.Length - 1))
         pvFieldsIntern._exemptionFromPacked(2) = h + (k * 16)
         y = pvS.Length - 2
-        Do While y > 0 And x > 0
+        Do While y > 0 And x >= 0
             z = lybtrcom.Translate.Cmmn_ChrToInt(pvS(y))
             k = lybtrcom.Translate.Cmmn_ChrToInt(pvS(y - 1))
             pvFieldsIntern._exemptionFromPacked(x) = z + (k * 16)
             x -= 1
             y -= 2
         Loop
-        If y >= 0 Then
+        If y >= 0 And x >= 0 Then
             pvFieldsIntern._exemptionFromPacked(x) = lybtrcom.Translate.Cmmn_ChrToInt(pvS(y))
             x -= 1
         End If
@@ -568,14 +568,14 @@ Partial Public Class BtrieveTable11
         k = lybtrcom.Translate.Cmmn_ChrToInt(pvS(pvS.Length - 1))
         pvFieldsIntern._exemptionToPacked(2) = h + (k * 16)
         y = pvS.Length - 2
-        Do While y > 0 And x > 0
+        Do While y > 0 And x >= 0
             z = lybtrcom.Translate.Cmmn_ChrToInt(pvS(y))
             k = lybtrcom.Translate.Cmmn_ChrToInt(pvS(y - 1))
             pvFieldsIntern._exemptionToPacked(x) = z + (k * 16)
             x -= 1
             y -= 2
         Loop
-        If y >= 0 Then
+        If y >= 0 And x >= 0 Then
             pvFieldsIntern._exemptionToPacked(x) = lybtrcom.Translate.Cmmn_ChrToInt(pvS(y))
             x -= 1
         End If
@@ -601,14 +601,14 @@ Partial Public Class BtrieveTable11
         k = lybtrcom.Translate.Cmmn_ChrToInt(pvS(pvS.Length - 1))
         pvFieldsIntern._bonusNumberPacked(1) = h + (k * 16)
         y = pvS.Length - 2
-        Do While y > 0 And x > 0
+        Do While y > 0 And x >= 0
             z = lybtrcom.Translate.Cmmn_ChrToInt(pvS(y))
             k = lybtrcom.Translate.Cmmn_ChrToInt(pvS(y - 1))
             pvFieldsIntern._bonusNumberPacked(x) = z + (k * 16)
             x -= 1
             y -= 2
         Loop
-        If y >= 0 Then
+        If y >= 0 And x >= 0 Then
             pvFieldsIntern._bonusNumberPacked(x) = lybtrcom.Translate.Cmmn_ChrToInt(pvS(y))
             x -= 1
         End If
