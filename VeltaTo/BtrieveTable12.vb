@@ -659,7 +659,7 @@ Partial Public Class BtrieveTable12
         pos = tmpString.Length - 2
         ' Packs the remaining digits in pairs from right to left into the bytes below byte 2. For
         ' 1234, pos starts at 2 and byte 1 receives '3' + '2' × 16 = 0x23.
-        Do While pos > 0 And cnt > 0
+        Do While pos > 0 And cnt >= 0
             intTemp = Translate.Cmmn_ChrToInt(tmpString.Chars(pos))
             chrInt = Translate.Cmmn_ChrToInt(tmpString.Chars(pos - 1))
             pvFieldsIntern._sortNumberBytes(cnt) = CByte(intTemp + (chrInt * 16))
@@ -669,7 +669,7 @@ Partial Public Class BtrieveTable12
 
         ' One unpaired leading digit goes alone into the low nibble. For 1234, byte 0 becomes
         ' 0x01.
-        If pos >= 0 Then
+        If pos >= 0 And cnt >= 0 Then
             pvFieldsIntern._sortNumberBytes(cnt) = CByte(Translate.Cmmn_ChrToInt(tmpString.Chars(pos)))
             cnt -= 1
         End If
