@@ -624,7 +624,7 @@ Partial Public Class BtrieveTable13
         For i_01 = eval.Length - 1 To 0 Step -1
             If Not Cmmn_IsDigit(eval(i_01)) Then eval = eval.Remove(i_01, 1)
         Next i_01
-        ' bt is the lowest byte index that still takes a full digit pair, and the last byte is
+        ' bt is the highest byte index that takes a full digit pair, and the last byte is
         ' filled first with the final digit and the sign. Example for 1234: byte 2 = 4*16+C = 4C.
         ' The loop then packs 3 and 2 into byte 1 as 23, and the leftover 1 goes alone into byte
         ' 0, giving 01 23 4C.
@@ -632,7 +632,7 @@ Partial Public Class BtrieveTable13
         eval_hi = Cmmn_ChrToInt(eval(eval.Length - 1))
         pvFieldsIntern.LineNumberBytes(2) = CByte(eval_sgn + eval_hi * 16)
         i_01 = eval.Length - 2
-        Do While i_01 > 0 And bt > 0
+        Do While i_01 > 0 And bt >= 0
             eval_bt = Cmmn_ChrToInt(eval(i_01))
             eval_hi = Cmmn_ChrToInt(eval(i_01 - 1))
             pvFieldsIntern.LineNumberBytes(bt) = CByte(eval_bt + eval_hi * 16)
@@ -641,7 +641,7 @@ Partial Public Class BtrieveTable13
         Loop
         ' An odd digit left over goes into the low nibble of the next lower byte, with a zero high
         ' nibble.
-        If i_01 >= 0 Then
+        If i_01 >= 0 And bt >= 0 Then
             pvFieldsIntern.LineNumberBytes(bt) = CByte(Cmmn_ChrToInt(eval(i_01)))
             bt -= 1
         End If
@@ -662,14 +662,14 @@ Partial Public Class BtrieveTable13
         eval_hi = Cmmn_ChrToInt(eval(eval.Length - 1))
         pvFieldsIntern.DateFromBytes(3) = CByte(eval_sgn + eval_hi * 16)
         i_01 = eval.Length - 2
-        Do While i_01 > 0 And bt > 0
+        Do While i_01 > 0 And bt >= 0
             eval_bt = Cmmn_ChrToInt(eval(i_01))
             eval_hi = Cmmn_ChrToInt(eval(i_01 - 1))
             pvFieldsIntern.DateFromBytes(bt) = CByte(eval_bt + eval_hi * 16)
             bt -= 1
             i_01 -= 2
         Loop
-        If i_01 >= 0 Then
+        If i_01 >= 0 And bt >= 0 Then
             pvFieldsIntern.DateFromBytes(bt) = CByte(Cmmn_ChrToInt(eval(i_01)))
             bt -= 1
         End If
@@ -687,14 +687,14 @@ Partial Public Class BtrieveTable13
         eval_hi = Cmmn_ChrToInt(eval(eval.Length - 1))
         pvFieldsIntern.DateToBytes(3) = CByte(eval_sgn + eval_hi * 16)
         i_01 = eval.Length - 2
-        Do While i_01 > 0 And bt > 0
+        Do While i_01 > 0 And bt >= 0
             eval_bt = Cmmn_ChrToInt(eval(i_01))
             eval_hi = Cmmn_ChrToInt(eval(i_01 - 1))
             pvFieldsIntern.DateToBytes(bt) = CByte(eval_bt + eval_hi * 16)
             bt -= 1
             i_01 -= 2
         Loop
-        If i_01 >= 0 Then
+        If i_01 >= 0 And bt >= 0 Then
             pvFieldsIntern.DateToBytes(bt) = CByte(Cmmn_ChrToInt(eval(i_01)))
             bt -= 1
         End If
@@ -712,14 +712,14 @@ Partial Public Class BtrieveTable13
         eval_hi = Cmmn_ChrToInt(eval(eval.Length - 1))
         pvFieldsIntern.TimeFromBytes(2) = CByte(eval_sgn + eval_hi * 16)
         i_01 = eval.Length - 2
-        Do While i_01 > 0 And bt > 0
+        Do While i_01 > 0 And bt >= 0
             eval_bt = Cmmn_ChrToInt(eval(i_01))
             eval_hi = Cmmn_ChrToInt(eval(i_01 - 1))
             pvFieldsIntern.TimeFromBytes(bt) = CByte(eval_bt + eval_hi * 16)
             bt -= 1
             i_01 -= 2
         Loop
-        If i_01 >= 0 Then
+        If i_01 >= 0 And bt >= 0 Then
             pvFieldsIntern.TimeFromBytes(bt) = CByte(Cmmn_ChrToInt(eval(i_01)))
             bt -= 1
         End If
@@ -737,14 +737,14 @@ Partial Public Class BtrieveTable13
         eval_hi = Cmmn_ChrToInt(eval(eval.Length - 1))
         pvFieldsIntern.TimeToBytes(2) = CByte(eval_sgn + eval_hi * 16)
         i_01 = eval.Length - 2
-        Do While i_01 > 0 And bt > 0
+        Do While i_01 > 0 And bt >= 0
             eval_bt = Cmmn_ChrToInt(eval(i_01))
             eval_hi = Cmmn_ChrToInt(eval(i_01 - 1))
             pvFieldsIntern.TimeToBytes(bt) = CByte(eval_bt + eval_hi * 16)
             bt -= 1
             i_01 -= 2
         Loop
-        If i_01 >= 0 Then
+        If i_01 >= 0 And bt >= 0 Then
             pvFieldsIntern.TimeToBytes(bt) = CByte(Cmmn_ChrToInt(eval(i_01)))
             bt -= 1
         End If
