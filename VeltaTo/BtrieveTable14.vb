@@ -722,14 +722,15 @@ Partial Public Class BtrieveTable14
             End If
         Next
         ' Packing runs from the right. The last digit goes into the high nibble of byte 2, beside
-        ' the sign. The two digits before it fill byte 1. A single leftover digit goes into the
-        ' low nibble of byte 0, and any byte not reached is cleared. Examples: 123 becomes 00 12
-        ' 3C, 1234 becomes 01 23 4C, -5 becomes 00 00 5D, and 0 becomes 00 00 0C.
+        ' the sign. Digit pairs before it fill byte 1, then byte 0. A single leftover digit goes
+        ' into the low nibble of the next byte, and any byte not reached is cleared. Examples: 123
+        ' becomes 00 12 3C, 1234 becomes 01 23 4C, 12345 becomes 12 34 5C, -5 becomes 00 00 5D,
+        ' and 0 becomes 00 00 0C.
         pvByte1 = 1
         pvNib1 = Cmmn_ChrToInt(pvStBld.Chars(pvStBld.Length - 1))
         pvFieldsIntern.IndexBytes(2) = CByte(pvNib2 + (pvNib1 * 16))
         pvZ1 = pvStBld.Length - 2
-        Do While pvZ1 > 0 And pvByte1 > 0
+        Do While pvZ1 > 0 And pvByte1 >= 0
             pvNib2 = Cmmn_ChrToInt(pvStBld.Chars(pvZ1))
             pvNib1 = Cmmn_ChrToInt(pvStBld.Chars(pvZ1 - 1))
             pvFieldsIntern.IndexBytes(pvByte1) = CByte(pvNib2 + (pvNib1 * 16))
@@ -738,7 +739,7 @@ Partial Public Class BtrieveTable14
         Loop
         ' Reached when one digit is left after the pairs. It goes alone into the low nibble with a
         ' high nibble of 0, e.g. the 1 of 1234 gives byte 0 = 01.
-        If pvZ1 >= 0 Then pvFieldsIntern.IndexBytes(pvByte1) = CByte(Cmmn_ChrToInt(pvStBld.Chars(pvZ1))) : pvByte1 = pvByte1 - 1
+        If pvZ1 >= 0 AndAlso pvByte1 >= 0 Then pvFieldsIntern.IndexBytes(pvByte1) = CByte(Cmmn_ChrToInt(pvStBld.Chars(pvZ1))) : pvByte1 = pvByte1 - 1
         ' Clears the leading bytes so that digits from an earlier record held in pvFieldsIntern do
         ' not survive into this one.
         For pvByte1 = pvByte1 To 0 Step -1
@@ -761,14 +762,14 @@ Partial Public Class BtrieveTable14
         pvNib1 = Cmmn_ChrToInt(pvStBld.Chars(pvStBld.Length - 1))
         pvFieldsIntern.IndexSecondaryBytes(2) = CByte(pvNib2 + (pvNib1 * 16))
         pvZ1 = pvStBld.Length - 2
-        Do While pvZ1 > 0 And pvByte1 > 0
+        Do While pvZ1 > 0 And pvByte1 >= 0
             pvNib2 = Cmmn_ChrToInt(pvStBld.Chars(pvZ1))
             pvNib1 = Cmmn_ChrToInt(pvStBld.Chars(pvZ1 - 1))
             pvFieldsIntern.IndexSecondaryBytes(pvByte1) = CByte(pvNib2 + (pvNib1 * 16))
             pvByte1 = pvByte1 - 1
             pvZ1 = pvZ1 - 2
         Loop
-        If pvZ1 >= 0 Then pvFieldsIntern.IndexSecondaryBytes(pvByte1) = CByte(Cmmn_ChrToInt(pvStBld.Chars(pvZ1))) : pvByte1 = pvByte1 - 1
+        If pvZ1 >= 0 AndAlso pvByte1 >= 0 Then pvFieldsIntern.IndexSecondaryBytes(pvByte1) = CByte(Cmmn_ChrToInt(pvStBld.Chars(pvZ1))) : pvByte1 = pvByte1 - 1
         For pvByte1 = pvByte1 To 0 Step -1
             pvFieldsIntern.IndexSecondaryBytes(pvByte1) = 0
         Next
@@ -829,20 +830,20 @@ Partial Public Class BtrieveTable14
                 pvStBld = pvStBld.Remove(pvZ1, 1)
             End If
         Next
-        ' Byte 1 takes the last digit and the sign, and the low nibble of byte 0 takes the digit
-        ' before it. Examples: 12 becomes 01 2C and 5 becomes 00 5C.
+        ' Byte 1 takes the last digit and the sign, and byte 0 takes the one or two digits before
+        ' it. Examples: 123 becomes 12 3C, 12 becomes 01 2C and 5 becomes 00 5C.
         pvByte1 = 0
         pvNib1 = Cmmn_ChrToInt(pvStBld.Chars(pvStBld.Length - 1))
         pvFieldsIntern.Line2Bytes(1) = CByte(pvNib2 + (pvNib1 * 16))
         pvZ1 = pvStBld.Length - 2
-        Do While pvZ1 > 0 And pvByte1 > 0
+        Do While pvZ1 > 0 And pvByte1 >= 0
             pvNib2 = Cmmn_ChrToInt(pvStBld.Chars(pvZ1))
             pvNib1 = Cmmn_ChrToInt(pvStBld.Chars(pvZ1 - 1))
             pvFieldsIntern.Line2Bytes(pvByte1) = CByte(pvNib2 + (pvNib1 * 16))
             pvByte1 = pvByte1 - 1
             pvZ1 = pvZ1 - 2
         Loop
-        If pvZ1 >= 0 Then pvFieldsIntern.Line2Bytes(pvByte1) = CByte(Cmmn_ChrToInt(pvStBld.Chars(pvZ1))) : pvByte1 = pvByte1 - 1
+        If pvZ1 >= 0 AndAlso pvByte1 >= 0 Then pvFieldsIntern.Line2Bytes(pvByte1) = CByte(Cmmn_ChrToInt(pvStBld.Chars(pvZ1))) : pvByte1 = pvByte1 - 1
         For pvByte1 = pvByte1 To 0 Step -1
             pvFieldsIntern.Line2Bytes(pvByte1) = 0
         Next
@@ -994,12 +995,15 @@ Partial Public Class BtrieveTable14
         Dim pvRBL As Short = 100
         Dim pvRecBuf As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CInt(pvRBL))
         Dim pKeyBuffer As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CInt(pbKBL))
-        StructtoDB(pvRecBuf)               'pvRBL -> RecLength
-        btrInsert = BTRCALLID(2, pvPB, pvRecBuf, pvRBL, pKeyBuffer, pbKBL, CShort(Key_nr), ClientId)
-        ' The key buffer is read back only on status 0 and only for key numbers 0 and up.
-        If Key_nr >= KeyName.PrimaryIndex AndAlso btrInsert = 0 Then KBtoVar(pKeyBuffer, CShort(Key_nr))
-        Runtime.InteropServices.Marshal.FreeHGlobal(pKeyBuffer)
-        Runtime.InteropServices.Marshal.FreeHGlobal(pvRecBuf)
+        Try
+            StructtoDB(pvRecBuf)               'pvRBL -> RecLength
+            btrInsert = BTRCALLID(2, pvPB, pvRecBuf, pvRBL, pKeyBuffer, pbKBL, CShort(Key_nr), ClientId)
+            ' The key buffer is read back only on status 0 and only for key numbers 0 and up.
+            If Key_nr >= KeyName.PrimaryIndex AndAlso btrInsert = 0 Then KBtoVar(pKeyBuffer, CShort(Key_nr))
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(pKeyBuffer)
+            Runtime.InteropServices.Marshal.FreeHGlobal(pvRecBuf)
+        End Try
 
     End Function
     ''' <summary>
@@ -1013,11 +1017,14 @@ Partial Public Class BtrieveTable14
         Dim pvRBL As Short = 100
         Dim pvRecBuf As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CInt(pvRBL))
         Dim pKeyBuffer As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CInt(pbKBL))
-        StructtoDB(pvRecBuf)               'pvRBL -> RecLength
-        btrInsert = BTRCALL(2, pvPB, pvRecBuf, pvRBL, pKeyBuffer, pbKBL, CShort(Key_nr))
-        If Key_nr >= KeyName.PrimaryIndex AndAlso btrInsert = 0 Then KBtoVar(pKeyBuffer, CShort(Key_nr))
-        Runtime.InteropServices.Marshal.FreeHGlobal(pKeyBuffer)
-        Runtime.InteropServices.Marshal.FreeHGlobal(pvRecBuf)
+        Try
+            StructtoDB(pvRecBuf)               'pvRBL -> RecLength
+            btrInsert = BTRCALL(2, pvPB, pvRecBuf, pvRBL, pKeyBuffer, pbKBL, CShort(Key_nr))
+            If Key_nr >= KeyName.PrimaryIndex AndAlso btrInsert = 0 Then KBtoVar(pKeyBuffer, CShort(Key_nr))
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(pKeyBuffer)
+            Runtime.InteropServices.Marshal.FreeHGlobal(pvRecBuf)
+        End Try
 
     End Function
 
@@ -1038,11 +1045,14 @@ Partial Public Class BtrieveTable14
         Dim pvRBL As Short = 100
         Dim pvRecBuf As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CInt(pvRBL))
         Dim pKeyBuffer As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CInt(pbKBL))
-        StructtoDB(pvRecBuf)               'pvRBL -> RecLength
-        btrUpdate = BTRCALLID(3, pvPB, pvRecBuf, pvRBL, pKeyBuffer, pbKBL, CShort(Key_nr), ClientId)
-        If Key_nr >= KeyName.PrimaryIndex AndAlso btrUpdate = 0 Then KBtoVar(pKeyBuffer, CShort(Key_nr))
-        Runtime.InteropServices.Marshal.FreeHGlobal(pKeyBuffer)
-        Runtime.InteropServices.Marshal.FreeHGlobal(pvRecBuf)
+        Try
+            StructtoDB(pvRecBuf)               'pvRBL -> RecLength
+            btrUpdate = BTRCALLID(3, pvPB, pvRecBuf, pvRBL, pKeyBuffer, pbKBL, CShort(Key_nr), ClientId)
+            If Key_nr >= KeyName.PrimaryIndex AndAlso btrUpdate = 0 Then KBtoVar(pKeyBuffer, CShort(Key_nr))
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(pKeyBuffer)
+            Runtime.InteropServices.Marshal.FreeHGlobal(pvRecBuf)
+        End Try
 
     End Function
     ''' <summary>
@@ -1056,11 +1066,14 @@ Partial Public Class BtrieveTable14
         Dim pvRBL As Short = 100
         Dim pvRecBuf As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CInt(pvRBL))
         Dim pKeyBuffer As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CInt(pbKBL))
-        StructtoDB(pvRecBuf)               'pvRBL -> RecLength
-        btrUpdate = BTRCALL(3, pvPB, pvRecBuf, pvRBL, pKeyBuffer, pbKBL, CShort(Key_nr))
-        If Key_nr >= KeyName.PrimaryIndex AndAlso btrUpdate = 0 Then KBtoVar(pKeyBuffer, CShort(Key_nr))
-        Runtime.InteropServices.Marshal.FreeHGlobal(pKeyBuffer)
-        Runtime.InteropServices.Marshal.FreeHGlobal(pvRecBuf)
+        Try
+            StructtoDB(pvRecBuf)               'pvRBL -> RecLength
+            btrUpdate = BTRCALL(3, pvPB, pvRecBuf, pvRBL, pKeyBuffer, pbKBL, CShort(Key_nr))
+            If Key_nr >= KeyName.PrimaryIndex AndAlso btrUpdate = 0 Then KBtoVar(pKeyBuffer, CShort(Key_nr))
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(pKeyBuffer)
+            Runtime.InteropServices.Marshal.FreeHGlobal(pvRecBuf)
+        End Try
 
     End Function
 
@@ -2284,14 +2297,17 @@ Partial Public Class BtrieveTable14
         Dim pvRBL As Short = CShort(102 * pvFieldsExtr.Length + 2)
         Dim pvRecBuf As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pvRBL)
         Dim pKeyBuffer As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CInt(pbKBL))
-        VartoDB_ext(pvRecBuf)
-        btrInsertExtended = BTRCALLID(CShort(40), pvPB, pvRecBuf, pvRBL, pKeyBuffer, pbKBL, CShort(Key_nr), ClientId)
-        If Key_nr >= KeyName.PrimaryIndex AndAlso btrInsertExtended = 0 Then KBtoVar(pKeyBuffer, CShort(Key_nr))
-        ' AmountInserted is read from offset 0 whatever the returned status, so check the status
-        ' before relying on it.
-        pvStatExt.AmountInserted = Cmmn_ReadInt16(pvRecBuf, 0)
-        Runtime.InteropServices.Marshal.FreeHGlobal(pKeyBuffer)
-        Runtime.InteropServices.Marshal.FreeHGlobal(pvRecBuf)
+        Try
+            VartoDB_ext(pvRecBuf)
+            btrInsertExtended = BTRCALLID(CShort(40), pvPB, pvRecBuf, pvRBL, pKeyBuffer, pbKBL, CShort(Key_nr), ClientId)
+            If Key_nr >= KeyName.PrimaryIndex AndAlso btrInsertExtended = 0 Then KBtoVar(pKeyBuffer, CShort(Key_nr))
+            ' AmountInserted is read from offset 0 whatever the returned status, so check the status
+            ' before relying on it.
+            pvStatExt.AmountInserted = Cmmn_ReadInt16(pvRecBuf, 0)
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(pKeyBuffer)
+            Runtime.InteropServices.Marshal.FreeHGlobal(pvRecBuf)
+        End Try
 
     End Function
     ''' <summary>
@@ -2305,12 +2321,15 @@ Partial Public Class BtrieveTable14
         Dim pvRBL As Short = CShort(102 * pvFieldsExtr.Length + 2)
         Dim pvRecBuf As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pvRBL)
         Dim pKeyBuffer As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CInt(pbKBL))
-        VartoDB_ext(pvRecBuf)
-        btrInsertExtended = BTRCALL(CShort(40), pvPB, pvRecBuf, pvRBL, pKeyBuffer, pbKBL, CShort(Key_nr))
-        If Key_nr >= KeyName.PrimaryIndex AndAlso btrInsertExtended = 0 Then KBtoVar(pKeyBuffer, CShort(Key_nr))
-        pvStatExt.AmountInserted = Cmmn_ReadInt16(pvRecBuf, 0)
-        Runtime.InteropServices.Marshal.FreeHGlobal(pKeyBuffer)
-        Runtime.InteropServices.Marshal.FreeHGlobal(pvRecBuf)
+        Try
+            VartoDB_ext(pvRecBuf)
+            btrInsertExtended = BTRCALL(CShort(40), pvPB, pvRecBuf, pvRBL, pKeyBuffer, pbKBL, CShort(Key_nr))
+            If Key_nr >= KeyName.PrimaryIndex AndAlso btrInsertExtended = 0 Then KBtoVar(pKeyBuffer, CShort(Key_nr))
+            pvStatExt.AmountInserted = Cmmn_ReadInt16(pvRecBuf, 0)
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(pKeyBuffer)
+            Runtime.InteropServices.Marshal.FreeHGlobal(pvRecBuf)
+        End Try
 
     End Function
 
