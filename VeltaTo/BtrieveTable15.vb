@@ -679,14 +679,14 @@ Partial Public Class BtrieveTable15
         pVal2 = Cmmn_ChrToInt(pValStr.Chars(pValStr.Length - 1))
         Me.pvFieldsIntern.Line2Packed(1) = pVal3 + (pVal2 * &H10)
         pPos = pValStr.Length - 2
-        Do While pPos > 0 And pIdx > 0
+        Do While pPos > 0 And pIdx >= 0
             pVal1 = Cmmn_ChrToInt(pValStr.Chars(pPos))
             pVal2 = Cmmn_ChrToInt(pValStr.Chars(pPos - 1))
             Me.pvFieldsIntern.Line2Packed(pIdx) = pVal1 + (pVal2 * &H10)
             pIdx -= 1
             pPos -= 2
         Loop
-        If pPos >= 0 Then
+        If pPos >= 0 AndAlso pIdx >= 0 Then
             Me.pvFieldsIntern.Line2Packed(pIdx) = Cmmn_ChrToInt(pValStr.Chars(pPos))
             pIdx -= 1
         End If
@@ -764,14 +764,14 @@ Partial Public Class BtrieveTable15
         pVal2 = Cmmn_ChrToInt(pValStr.Chars(pValStr.Length - 1))
         Me.pvFieldsIntern.TigrPacked(1) = pVal3 + (pVal2 * &H10)
         pPos = pValStr.Length - 2
-        Do While pPos > 0 And pIdx > 0
+        Do While pPos > 0 And pIdx >= 0
             pVal1 = Cmmn_ChrToInt(pValStr.Chars(pPos))
             pVal2 = Cmmn_ChrToInt(pValStr.Chars(pPos - 1))
             Me.pvFieldsIntern.TigrPacked(pIdx) = pVal1 + (pVal2 * &H10)
             pIdx -= 1
             pPos -= 2
         Loop
-        If pPos >= 0 Then
+        If pPos >= 0 AndAlso pIdx >= 0 Then
             Me.pvFieldsIntern.TigrPacked(pIdx) = Cmmn_ChrToInt(pValStr.Chars(pPos))
             pIdx -= 1
         End If
