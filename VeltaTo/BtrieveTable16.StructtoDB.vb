@@ -98,7 +98,7 @@ Partial Public Class BtrieveTable16
             pvFieldsIntern.RecordFlag(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.RecordFlag(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -505,7 +505,7 @@ Partial Public Class BtrieveTable16
             pvFieldsIntern.RecordStatus(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.RecordStatus(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -707,7 +707,7 @@ Partial Public Class BtrieveTable16
             pvFieldsIntern.PasswPart(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.PasswPart(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -869,7 +869,7 @@ Partial Public Class BtrieveTable16
             pvFieldsIntern.DatensatzNichtVerwPart(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.DatensatzNichtVerwPart(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
