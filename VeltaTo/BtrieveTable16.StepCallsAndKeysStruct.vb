@@ -98,9 +98,10 @@ Partial Public Class BtrieveTable16
 	Public Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Short
 		' One extra byte holds the zero terminator. An empty directory yields a 1-byte buffer
 		' holding only the terminator, and a Nothing pvDirectory throws here.
-		Dim dirBuffer As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-		Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, dirBuffer, pvDirectory.Length)
-		lybtrcom.Translate.Cmmn_WriteByte(dirBuffer, pvDirectory.Length, 0)
+		Dim dirBytes() As Byte = Encoding.Default.GetBytes(pvDirectory)
+		Dim dirBuffer As IntPtr = Marshal.AllocHGlobal(dirBytes.Length + 1)
+		Marshal.Copy(dirBytes, 0, dirBuffer, dirBytes.Length)
+		lybtrcom.Translate.Cmmn_WriteByte(dirBuffer, dirBytes.Length, 0)
 		Dim operation As Integer = 17
 		Dim dataBuffer As IntPtr = IntPtr.Zero
 		Dim status As Short
@@ -113,9 +114,10 @@ Partial Public Class BtrieveTable16
 	End Function
 
 	Public Overridable Function btrSetDirectory() As Short
-		Dim dirBuffer As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-		Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, dirBuffer, pvDirectory.Length)
-		lybtrcom.Translate.Cmmn_WriteByte(dirBuffer, pvDirectory.Length, 0)
+		Dim dirBytes() As Byte = Encoding.Default.GetBytes(pvDirectory)
+		Dim dirBuffer As IntPtr = Marshal.AllocHGlobal(dirBytes.Length + 1)
+		Marshal.Copy(dirBytes, 0, dirBuffer, dirBytes.Length)
+		lybtrcom.Translate.Cmmn_WriteByte(dirBuffer, dirBytes.Length, 0)
 		Dim operation As Integer = 17
 		Dim dataBuffer As IntPtr = IntPtr.Zero
 		Dim status As Short
