@@ -507,8 +507,8 @@ Partial Public Class BtrieveTable17
         pvFieldsIntern._rowNumberBytes(2) = CByte(v_pbt_sg + (v_pbt_n * 16))
         v_pbt_cvli = v_pbt_cms.Length - 2
         ' Pairs of digits fill the remaining bytes right to left. The loop stops when one digit or
-        ' none is left, or when byte 0 is reached. For 123, byte 1 becomes 0x12.
-        Do While v_pbt_cvli > 0 And v_pbt_i > 0
+        ' none is left, or when byte 0 has been filled. For 123, byte 1 becomes 0x12.
+        Do While v_pbt_cvli > 0 And v_pbt_i >= 0
             Dim v_pbt_t As Integer = Cmmn_ChrToInt(v_pbt_cms.Chars(v_pbt_cvli))
             v_pbt_cvla = Cmmn_ChrToInt(v_pbt_cms.Chars(v_pbt_cvli - 1))
             pvFieldsIntern._rowNumberBytes(v_pbt_i) = CByte(v_pbt_t + (v_pbt_cvla * 16))
@@ -516,7 +516,7 @@ Partial Public Class BtrieveTable17
             v_pbt_cvli = v_pbt_cvli - 2
         Loop
         ' An odd leading digit goes into the low nibble of the next free byte.
-        If v_pbt_cvli >= 0 Then
+        If v_pbt_cvli >= 0 AndAlso v_pbt_i >= 0 Then
             pvFieldsIntern._rowNumberBytes(v_pbt_i) = CByte((Cmmn_ChrToInt(v_pbt_cms.Chars(v_pbt_cvli))))
             v_pbt_i = v_pbt_i - 1
         End If
@@ -539,20 +539,20 @@ Partial Public Class BtrieveTable17
             End If
             v_pbt_cvli = v_pbt_cvli - 1
         Loop
-        ' Starting at byte 0, the pair loop never runs. For 42 the last byte is 0x2C and the
-        ' leading digit lands in byte 0, giving 04 2C.
+        ' For 42 the last byte is 0x2C and the leading digit lands in byte 0, giving 04 2C; for
+        ' 123 the pair loop fills byte 0, giving 12 3C.
         v_pbt_i = 0                             ' first byte
         v_pbt_n = Cmmn_ChrToInt(v_pbt_cms.Chars(v_pbt_cms.Length - 1))
         pvFieldsIntern._pauGroupNumberBytes(1) = CByte(v_pbt_sg + (v_pbt_n * 16))
         v_pbt_cvli = v_pbt_cms.Length - 2
-        Do While v_pbt_cvli > 0 And v_pbt_i > 0
+        Do While v_pbt_cvli > 0 And v_pbt_i >= 0
             Dim v_pbt_t As Integer = Cmmn_ChrToInt(v_pbt_cms.Chars(v_pbt_cvli))
             v_pbt_cvla = Cmmn_ChrToInt(v_pbt_cms.Chars(v_pbt_cvli - 1))
             pvFieldsIntern._pauGroupNumberBytes(v_pbt_i) = CByte(v_pbt_t + (v_pbt_cvla * 16))
             v_pbt_i = v_pbt_i - 1
             v_pbt_cvli = v_pbt_cvli - 2
         Loop
-        If v_pbt_cvli >= 0 Then
+        If v_pbt_cvli >= 0 AndAlso v_pbt_i >= 0 Then
             pvFieldsIntern._pauGroupNumberBytes(v_pbt_i) = CByte((Cmmn_ChrToInt(v_pbt_cms.Chars(v_pbt_cvli))))
             v_pbt_i = v_pbt_i - 1
         End If
@@ -579,14 +579,14 @@ Partial Public Class BtrieveTable17
         v_pbt_n = Cmmn_ChrToInt(v_pbt_cms.Chars(v_pbt_cms.Length - 1))
         pvFieldsIntern._pauPercentBytes(3) = CByte(v_pbt_sg + (v_pbt_n * 16))
         v_pbt_cvli = v_pbt_cms.Length - 2
-        Do While v_pbt_cvli > 0 And v_pbt_i > 0
+        Do While v_pbt_cvli > 0 And v_pbt_i >= 0
             Dim v_pbt_t As Integer = Cmmn_ChrToInt(v_pbt_cms.Chars(v_pbt_cvli))
             v_pbt_cvla = Cmmn_ChrToInt(v_pbt_cms.Chars(v_pbt_cvli - 1))
             pvFieldsIntern._pauPercentBytes(v_pbt_i) = CByte(v_pbt_t + (v_pbt_cvla * 16))
             v_pbt_i = v_pbt_i - 1
             v_pbt_cvli = v_pbt_cvli - 2
         Loop
-        If v_pbt_cvli >= 0 Then
+        If v_pbt_cvli >= 0 AndAlso v_pbt_i >= 0 Then
             pvFieldsIntern._pauPercentBytes(v_pbt_i) = CByte((Cmmn_ChrToInt(v_pbt_cms.Chars(v_pbt_cvli))))
             v_pbt_i = v_pbt_i - 1
         End If
@@ -648,14 +648,14 @@ Partial Public Class BtrieveTable17
         v_pbt_n = Cmmn_ChrToInt(v_pbt_cms.Chars(v_pbt_cms.Length - 1))
         pvFieldsIntern._pauMwstRateBytes(2) = CByte(v_pbt_sg + (v_pbt_n * 16))
         v_pbt_cvli = v_pbt_cms.Length - 2
-        Do While v_pbt_cvli > 0 And v_pbt_i > 0
+        Do While v_pbt_cvli > 0 And v_pbt_i >= 0
             Dim v_pbt_t As Integer = Cmmn_ChrToInt(v_pbt_cms.Chars(v_pbt_cvli))
             v_pbt_cvla = Cmmn_ChrToInt(v_pbt_cms.Chars(v_pbt_cvli - 1))
             pvFieldsIntern._pauMwstRateBytes(v_pbt_i) = CByte(v_pbt_t + (v_pbt_cvla * 16))
             v_pbt_i = v_pbt_i - 1
             v_pbt_cvli = v_pbt_cvli - 2
         Loop
-        If v_pbt_cvli >= 0 Then
+        If v_pbt_cvli >= 0 AndAlso v_pbt_i >= 0 Then
             pvFieldsIntern._pauMwstRateBytes(v_pbt_i) = CByte((Cmmn_ChrToInt(v_pbt_cms.Chars(v_pbt_cvli))))
             v_pbt_i = v_pbt_i - 1
         End If
