@@ -536,9 +536,9 @@ End Property	'StatInformation
 	pvFieldsIntern.LineNumberPacked(2) = CType(pSign + pByteI * 16, Byte)
 
 	pLoop1 = pStr03.Length - 2
-	' Digit pairs fill byte 1 and downward, so "1234" puts 23 in byte 1. The loop stops at pLoop2
-	' = 0, so byte 0 only ever receives one digit or zero.
-	Do While pLoop1 > 0 And pLoop2 > 0
+	' Digit pairs fill byte 1 and downward, so "1234" puts 23 in byte 1. The loop runs down to
+	' pLoop2 = 0, so byte 0 can receive a pair as well.
+	Do While pLoop1 > 0 And pLoop2 >= 0
 		pByteI = Translate.Cmmn_ChrToInt(pStr03.Chars(pLoop1))
 		pByteJ = Translate.Cmmn_ChrToInt(pStr03.Chars(pLoop1 - 1))
 		pvFieldsIntern.LineNumberPacked(pLoop2) = CType(pByteI + pByteJ * 16, Byte)
@@ -547,7 +547,7 @@ End Property	'StatInformation
 	Loop
 
 	' An odd leftover digit goes in the low nibble, so the 1 of 1234 gives 01 in byte 0.
-	If pLoop1 >= 0 Then
+	If pLoop1 >= 0 AndAlso pLoop2 >= 0 Then
 		pvFieldsIntern.LineNumberPacked(pLoop2) = CType(Translate.Cmmn_ChrToInt(pStr03.Chars(pLoop1)), Byte)
 		pLoop2 -= 1
 	End If
@@ -581,7 +581,7 @@ End Property	'StatInformation
 	pvFieldsIntern.AmountPacked(4) = CType(pSign + pByteI * 16, Byte)
 
 	pLoop1 = pStr05.Length - 2
-	Do While pLoop1 > 0 And pLoop2 > 0
+	Do While pLoop1 > 0 And pLoop2 >= 0
 		pByteI = Translate.Cmmn_ChrToInt(pStr05.Chars(pLoop1))
 		pByteJ = Translate.Cmmn_ChrToInt(pStr05.Chars(pLoop1 - 1))
 		pvFieldsIntern.AmountPacked(pLoop2) = CType(pByteI + pByteJ * 16, Byte)
@@ -589,7 +589,7 @@ End Property	'StatInformation
 		pLoop1 -= 2
 	Loop
 
-	If pLoop1 >= 0 Then
+	If pLoop1 >= 0 AndAlso pLoop2 >= 0 Then
 		pvFieldsIntern.AmountPacked(pLoop2) = CType(Translate.Cmmn_ChrToInt(pStr05.Chars(pLoop1)), Byte)
 		pLoop2 -= 1
 	End If
@@ -619,7 +619,7 @@ End Property	'StatInformation
 	pvFieldsIntern.Amount3Packed(5) = CType(pSign + pByteI * 16, Byte)
 
 	pLoop1 = pStr06.Length - 2
-	Do While pLoop1 > 0 And pLoop2 > 0
+	Do While pLoop1 > 0 And pLoop2 >= 0
 		pByteI = Translate.Cmmn_ChrToInt(pStr06.Chars(pLoop1))
 		pByteJ = Translate.Cmmn_ChrToInt(pStr06.Chars(pLoop1 - 1))
 		pvFieldsIntern.Amount3Packed(pLoop2) = CType(pByteI + pByteJ * 16, Byte)
@@ -627,7 +627,7 @@ End Property	'StatInformation
 		pLoop1 -= 2
 	Loop
 
-	If pLoop1 >= 0 Then
+	If pLoop1 >= 0 AndAlso pLoop2 >= 0 Then
 		pvFieldsIntern.Amount3Packed(pLoop2) = CType(Translate.Cmmn_ChrToInt(pStr06.Chars(pLoop1)), Byte)
 		pLoop2 -= 1
 	End If
@@ -665,7 +665,7 @@ End Property	'StatInformation
 	pvFieldsIntern.ForeignRatePacked(3) = CType(pSign + pByteI * 16, Byte)
 
 	pLoop1 = pStr08.Length - 2
-	Do While pLoop1 > 0 And pLoop2 > 0
+	Do While pLoop1 > 0 And pLoop2 >= 0
 		pByteI = Translate.Cmmn_ChrToInt(pStr08.Chars(pLoop1))
 		pByteJ = Translate.Cmmn_ChrToInt(pStr08.Chars(pLoop1 - 1))
 		pvFieldsIntern.ForeignRatePacked(pLoop2) = CType(pByteI + pByteJ * 16, Byte)
@@ -673,7 +673,7 @@ End Property	'StatInformation
 		pLoop1 -= 2
 	Loop
 
-	If pLoop1 >= 0 Then
+	If pLoop1 >= 0 AndAlso pLoop2 >= 0 Then
 		pvFieldsIntern.ForeignRatePacked(pLoop2) = CType(Translate.Cmmn_ChrToInt(pStr08.Chars(pLoop1)), Byte)
 		pLoop2 -= 1
 	End If
@@ -697,13 +697,13 @@ End Property	'StatInformation
 		End If
 	Next pLoop1
 
-	' With two bytes the pair loop never runs, so 12 becomes 01 2C.
+	' With two bytes the pair loop fills only byte 0, so 123 becomes 12 3C and 12 becomes 01 2C.
 	pLoop2 = 0
 	pByteI = Translate.Cmmn_ChrToInt(pStr09.Chars(pStr09.Length - 1))
 	pvFieldsIntern.PaymentPacked(1) = CType(pSign + pByteI * 16, Byte)
 
 	pLoop1 = pStr09.Length - 2
-	Do While pLoop1 > 0 And pLoop2 > 0
+	Do While pLoop1 > 0 And pLoop2 >= 0
 		pByteI = Translate.Cmmn_ChrToInt(pStr09.Chars(pLoop1))
 		pByteJ = Translate.Cmmn_ChrToInt(pStr09.Chars(pLoop1 - 1))
 		pvFieldsIntern.PaymentPacked(pLoop2) = CType(pByteI + pByteJ * 16, Byte)
@@ -711,7 +711,7 @@ End Property	'StatInformation
 		pLoop1 -= 2
 	Loop
 
-	If pLoop1 >= 0 Then
+	If pLoop1 >= 0 AndAlso pLoop2 >= 0 Then
 		pvFieldsIntern.PaymentPacked(pLoop2) = CType(Translate.Cmmn_ChrToInt(pStr09.Chars(pLoop1)), Byte)
 		pLoop2 -= 1
 	End If
