@@ -1020,19 +1020,18 @@ Private Sub StructtoDB(ByRef pPtr2 As IntPtr)
 	' Takes digits two at a time from the right: the right one goes to the low nibble, the left
 	' one to the high nibble. For 1234 the first pair gives byte 3 = 3 + 2*16 = 0x23.
 	For i = fldb.Length - 2 To 1 Step - 2
-		' Stops pairing when byte 0 is reached. Byte 0 only ever receives one digit from the
-		' leftover step, so this field keeps at most 8 digits (6 before the decimal point). Higher
-		' digits are dropped without an error.
-		if j <= 0 then exit for
+		' Stops pairing once byte 0 has been filled, so this field keeps at most 9 digits (7
+		' before the decimal point).
+		if j < 0 then exit for
 		k = Translate.Cmmn_ChrToInt(fldb(i))
 		m = Translate.Cmmn_ChrToInt(fldb(i-1))
 		pvFieldsIntern._rebateBcd(j) = k + m*16
 		j = j-1
 	Next
 	' After the loop, i >= 0 means one digit is left over: either an odd count remains, or the
-	' loop stopped at byte 0. It goes into the low nibble of byte j. For 1234 this puts 1 in byte
-	' 2.
-	if (i >= 0) then
+	' loop ran out of bytes. If a byte is left it goes into the low nibble of byte j, else it is
+	' dropped. For 1234 this puts 1 in byte 2.
+	if (i >= 0) AndAlso (j >= 0) then
 		pvFieldsIntern._rebateBcd(j) = Translate.Cmmn_ChrToInt(fldb(i))
 		j = j-1
 	End if
@@ -1042,8 +1041,8 @@ Private Sub StructtoDB(ByRef pPtr2 As IntPtr)
 		pvFieldsIntern._rebateBcd(i) = 0
 	Next
 	pvFieldsIntern.z_056_przlrebetr3nachk_nullable = 0
-	' Three decimals to match the 8-plus-3 layout the read side uses. At most 10 digits are
-	' written: one with the sign, four pairs, one in byte 0.
+	' Three decimals to match the 8-plus-3 layout the read side uses. At most 11 digits are
+	' written: one with the sign and five pairs.
 	fldb = pvFields.fldprzlrebetr3nachk.ToString("F3")
 	If fldb(0) = "-" Then l = 13 Else l = 12
 	For i = fldb.Length - 1 To 0 Step - 1
@@ -1053,13 +1052,13 @@ Private Sub StructtoDB(ByRef pPtr2 As IntPtr)
 	k = Translate.Cmmn_ChrToInt(fldb(fldb.Length - 1))
 	pvFieldsIntern._rebatePreciseBcd(5) = l + k*16
 	For i = fldb.Length - 2 To 1 Step - 2
-		if j <= 0 then exit for
+		if j < 0 then exit for
 		k = Translate.Cmmn_ChrToInt(fldb(i))
 		m = Translate.Cmmn_ChrToInt(fldb(i-1))
 		pvFieldsIntern._rebatePreciseBcd(j) = k + m*16
 		j = j-1
 	Next
-	if (i >= 0) then
+	if (i >= 0) AndAlso (j >= 0) then
 		pvFieldsIntern._rebatePreciseBcd(j) = Translate.Cmmn_ChrToInt(fldb(i))
 		j = j-1
 	End if
@@ -1068,7 +1067,7 @@ Private Sub StructtoDB(ByRef pPtr2 As IntPtr)
 	Next
 	pvFieldsIntern.z_063_przlanzg_nullable = 0
 	' Whole number: F0 rounds away any fraction. Example: 7 gives byte 2 = 12 + 7*16 = 0x7C, the
-	' loop does not run, and bytes 1 and 0 are zeroed. At most 4 digits are written.
+	' loop does not run, and bytes 1 and 0 are zeroed. At most 5 digits are written.
 	fldb = pvFields.Quantity.ToString("F0")
 	If fldb(0) = "-" Then l = 13 Else l = 12
 	For i = fldb.Length - 1 To 0 Step - 1
@@ -1078,13 +1077,13 @@ Private Sub StructtoDB(ByRef pPtr2 As IntPtr)
 	k = Translate.Cmmn_ChrToInt(fldb(fldb.Length - 1))
 	pvFieldsIntern._quantityBcd(2) = l + k*16
 	For i = fldb.Length - 2 To 1 Step - 2
-		if j <= 0 then exit for
+		if j < 0 then exit for
 		k = Translate.Cmmn_ChrToInt(fldb(i))
 		m = Translate.Cmmn_ChrToInt(fldb(i-1))
 		pvFieldsIntern._quantityBcd(j) = k + m*16
 		j = j-1
 	Next
-	if (i >= 0) then
+	if (i >= 0) AndAlso (j >= 0) then
 		pvFieldsIntern._quantityBcd(j) = Translate.Cmmn_ChrToInt(fldb(i))
 		j = j-1
 	End if
@@ -1105,13 +1104,13 @@ Private Sub StructtoDB(ByRef pPtr2 As IntPtr)
 	k = Translate.Cmmn_ChrToInt(fldb(fldb.Length - 1))
 	pvFieldsIntern._accountBcd(4) = l + k*16
 	For i = fldb.Length - 2 To 1 Step - 2
-		if j <= 0 then exit for
+		if j < 0 then exit for
 		k = Translate.Cmmn_ChrToInt(fldb(i))
 		m = Translate.Cmmn_ChrToInt(fldb(i-1))
 		pvFieldsIntern._accountBcd(j) = k + m*16
 		j = j-1
 	Next
-	if (i >= 0) then
+	if (i >= 0) AndAlso (j >= 0) then
 		pvFieldsIntern._accountBcd(j) = Translate.Cmmn_ChrToInt(fldb(i))
 		j = j-1
 	End if
@@ -1128,18 +1127,18 @@ Private Sub StructtoDB(ByRef pPtr2 As IntPtr)
 	For i = fldb.Length - 1 To 0 Step - 1
 		If (Translate.Cmmn_IsDigit(fldb(i))) = false Then fldb = fldb.Remove(i,1)
 	Next
-	' At most 18 digits are written into this 10-byte field.
+	' At most 19 digits are written into this 10-byte field.
 	j = 8
 	k = Translate.Cmmn_ChrToInt(fldb(fldb.Length - 1))
 	pvFieldsIntern._chipUserBcd(9) = l + k*16
 	For i = fldb.Length - 2 To 1 Step - 2
-		if j <= 0 then exit for
+		if j < 0 then exit for
 		k = Translate.Cmmn_ChrToInt(fldb(i))
 		m = Translate.Cmmn_ChrToInt(fldb(i-1))
 		pvFieldsIntern._chipUserBcd(j) = k + m*16
 		j = j-1
 	Next
-	if (i >= 0) then
+	if (i >= 0) AndAlso (j >= 0) then
 		pvFieldsIntern._chipUserBcd(j) = Translate.Cmmn_ChrToInt(fldb(i))
 		j = j-1
 	End if
@@ -1152,19 +1151,19 @@ Private Sub StructtoDB(ByRef pPtr2 As IntPtr)
 	For i = fldb.Length - 1 To 0 Step - 1
 		If (Translate.Cmmn_IsDigit(fldb(i))) = false Then fldb = fldb.Remove(i,1)
 	Next
-	' With j = 0 the pairing loop never writes, so only two digits fit: the last one with the
-	' sign, and the one before it in byte 0. A third digit is dropped.
+	' With j = 0 the pairing loop writes only byte 0, so three digits fit: the last one with the
+	' sign, and the two before it in byte 0.
 	j = 0
 	k = Translate.Cmmn_ChrToInt(fldb(fldb.Length - 1))
 	pvFieldsIntern._chipCategoryBcd(1) = l + k*16
 	For i = fldb.Length - 2 To 1 Step - 2
-		if j <= 0 then exit for
+		if j < 0 then exit for
 		k = Translate.Cmmn_ChrToInt(fldb(i))
 		m = Translate.Cmmn_ChrToInt(fldb(i-1))
 		pvFieldsIntern._chipCategoryBcd(j) = k + m*16
 		j = j-1
 	Next
-	if (i >= 0) then
+	if (i >= 0) AndAlso (j >= 0) then
 		pvFieldsIntern._chipCategoryBcd(j) = Translate.Cmmn_ChrToInt(fldb(i))
 		j = j-1
 	End if
@@ -1181,13 +1180,13 @@ Private Sub StructtoDB(ByRef pPtr2 As IntPtr)
 	k = Translate.Cmmn_ChrToInt(fldb(fldb.Length - 1))
 	pvFieldsIntern._chipCostBcd(1) = l + k*16
 	For i = fldb.Length - 2 To 1 Step - 2
-		if j <= 0 then exit for
+		if j < 0 then exit for
 		k = Translate.Cmmn_ChrToInt(fldb(i))
 		m = Translate.Cmmn_ChrToInt(fldb(i-1))
 		pvFieldsIntern._chipCostBcd(j) = k + m*16
 		j = j-1
 	Next
-	if (i >= 0) then
+	if (i >= 0) AndAlso (j >= 0) then
 		pvFieldsIntern._chipCostBcd(j) = Translate.Cmmn_ChrToInt(fldb(i))
 		j = j-1
 	End if
@@ -1204,13 +1203,13 @@ Private Sub StructtoDB(ByRef pPtr2 As IntPtr)
 	k = Translate.Cmmn_ChrToInt(fldb(fldb.Length - 1))
 	pvFieldsIntern._chipPriceBcd(1) = l + k*16
 	For i = fldb.Length - 2 To 1 Step - 2
-		if j <= 0 then exit for
+		if j < 0 then exit for
 		k = Translate.Cmmn_ChrToInt(fldb(i))
 		m = Translate.Cmmn_ChrToInt(fldb(i-1))
 		pvFieldsIntern._chipPriceBcd(j) = k + m*16
 		j = j-1
 	Next
-	if (i >= 0) then
+	if (i >= 0) AndAlso (j >= 0) then
 		pvFieldsIntern._chipPriceBcd(j) = Translate.Cmmn_ChrToInt(fldb(i))
 		j = j-1
 	End if
@@ -1227,13 +1226,13 @@ Private Sub StructtoDB(ByRef pPtr2 As IntPtr)
 	k = Translate.Cmmn_ChrToInt(fldb(fldb.Length - 1))
 	pvFieldsIntern._chipSubBcd(2) = l + k*16
 	For i = fldb.Length - 2 To 1 Step - 2
-		if j <= 0 then exit for
+		if j < 0 then exit for
 		k = Translate.Cmmn_ChrToInt(fldb(i))
 		m = Translate.Cmmn_ChrToInt(fldb(i-1))
 		pvFieldsIntern._chipSubBcd(j) = k + m*16
 		j = j-1
 	Next
-	if (i >= 0) then
+	if (i >= 0) AndAlso (j >= 0) then
 		pvFieldsIntern._chipSubBcd(j) = Translate.Cmmn_ChrToInt(fldb(i))
 		j = j-1
 	End if
@@ -1250,13 +1249,13 @@ Private Sub StructtoDB(ByRef pPtr2 As IntPtr)
 	k = Translate.Cmmn_ChrToInt(fldb(fldb.Length - 1))
 	pvFieldsIntern._chipSub2Bcd(2) = l + k*16
 	For i = fldb.Length - 2 To 1 Step - 2
-		if j <= 0 then exit for
+		if j < 0 then exit for
 		k = Translate.Cmmn_ChrToInt(fldb(i))
 		m = Translate.Cmmn_ChrToInt(fldb(i-1))
 		pvFieldsIntern._chipSub2Bcd(j) = k + m*16
 		j = j-1
 	Next
-	if (i >= 0) then
+	if (i >= 0) AndAlso (j >= 0) then
 		pvFieldsIntern._chipSub2Bcd(j) = Translate.Cmmn_ChrToInt(fldb(i))
 		j = j-1
 	End if
@@ -1273,13 +1272,13 @@ Private Sub StructtoDB(ByRef pPtr2 As IntPtr)
 	k = Translate.Cmmn_ChrToInt(fldb(fldb.Length - 1))
 	pvFieldsIntern._chipSub3Bcd(2) = l + k*16
 	For i = fldb.Length - 2 To 1 Step - 2
-		if j <= 0 then exit for
+		if j < 0 then exit for
 		k = Translate.Cmmn_ChrToInt(fldb(i))
 		m = Translate.Cmmn_ChrToInt(fldb(i-1))
 		pvFieldsIntern._chipSub3Bcd(j) = k + m*16
 		j = j-1
 	Next
-	if (i >= 0) then
+	if (i >= 0) AndAlso (j >= 0) then
 		pvFieldsIntern._chipSub3Bcd(j) = Translate.Cmmn_ChrToInt(fldb(i))
 		j = j-1
 	End if
@@ -1296,13 +1295,13 @@ Private Sub StructtoDB(ByRef pPtr2 As IntPtr)
 	k = Translate.Cmmn_ChrToInt(fldb(fldb.Length - 1))
 	pvFieldsIntern._chipBeforeBcd(5) = l + k*16
 	For i = fldb.Length - 2 To 1 Step - 2
-		if j <= 0 then exit for
+		if j < 0 then exit for
 		k = Translate.Cmmn_ChrToInt(fldb(i))
 		m = Translate.Cmmn_ChrToInt(fldb(i-1))
 		pvFieldsIntern._chipBeforeBcd(j) = k + m*16
 		j = j-1
 	Next
-	if (i >= 0) then
+	if (i >= 0) AndAlso (j >= 0) then
 		pvFieldsIntern._chipBeforeBcd(j) = Translate.Cmmn_ChrToInt(fldb(i))
 		j = j-1
 	End if
@@ -1319,13 +1318,13 @@ Private Sub StructtoDB(ByRef pPtr2 As IntPtr)
 	k = Translate.Cmmn_ChrToInt(fldb(fldb.Length - 1))
 	pvFieldsIntern._chipAfterBcd(5) = l + k*16
 	For i = fldb.Length - 2 To 1 Step - 2
-		if j <= 0 then exit for
+		if j < 0 then exit for
 		k = Translate.Cmmn_ChrToInt(fldb(i))
 		m = Translate.Cmmn_ChrToInt(fldb(i-1))
 		pvFieldsIntern._chipAfterBcd(j) = k + m*16
 		j = j-1
 	Next
-	if (i >= 0) then
+	if (i >= 0) AndAlso (j >= 0) then
 		pvFieldsIntern._chipAfterBcd(j) = Translate.Cmmn_ChrToInt(fldb(i))
 		j = j-1
 	End if
@@ -1473,9 +1472,10 @@ Public Overridable Function btrInsert (ByVal Key_nr As KeyName, ByVal ClientId A
 	pPtr1 = Marshal.AllocHGlobal(cInt((pBufferLen)))
 	Dim pKeyBuffer As IntPtr = Marshal.AllocHGlobal(cInt((pbKBL)))
 
+	Dim pStatus As Int16
+	Try
 	' The record image is built from Fields before the call, so set every property first.
 	StructtoDB(pPtr1)
-	Dim pStatus As Int16
 	' Operation 2, insert. The engine fills the key buffer with the new record's key value for
 	' Key_nr.
 	pStatus = Func.BTRCALLID( cInt((2)), pvPB, pPtr1, pBufferLen, pKeyBuffer, cInt((pbKBL)), cInt((cInt((Key_nr)))), ClientId)
@@ -1484,8 +1484,10 @@ Public Overridable Function btrInsert (ByVal Key_nr As KeyName, ByVal ClientId A
 	If cInt((Key_nr)) >= cInt((0)) AndAlso pStatus = cInt((0)) Then
 	KBtoVar(pKeyBuffer,cInt((cInt((Key_nr)))))
 	End If
+	Finally
 	Marshal.FreeHGlobal(pKeyBuffer)
 	Marshal.FreeHGlobal(pPtr1)
+	End Try
 
 	Return pStatus
 
@@ -1497,14 +1499,17 @@ Public Overridable Function btrInsert (ByVal Key_nr As KeyName) As Int16
 	pPtr1 = Marshal.AllocHGlobal(cInt((pBufferLen)))
 	Dim pKeyBuffer As IntPtr = Marshal.AllocHGlobal(cInt((pbKBL)))
 
-	StructtoDB(pPtr1)
 	Dim pStatus As Int16
+	Try
+	StructtoDB(pPtr1)
 	pStatus = Func.BTRCALL( cInt((2)), pvPB, pPtr1, pBufferLen, pKeyBuffer, cInt((pbKBL)), cInt((cInt((Key_nr)))))
 	If cInt((Key_nr)) >= cInt((0)) AndAlso pStatus = cInt((0)) Then
 	KBtoVar(pKeyBuffer,cInt((cInt((Key_nr)))))
 	End If
+	Finally
 	Marshal.FreeHGlobal(pKeyBuffer)
 	Marshal.FreeHGlobal(pPtr1)
+	End Try
 
 	Return pStatus
 
@@ -1517,16 +1522,19 @@ Public Overridable Function btrUpdate (ByVal Key_nr As KeyName, ByVal ClientId A
 	pPtr1 = Marshal.AllocHGlobal(cInt((pBufferLen)))
 	Dim pKeyBuffer As IntPtr = Marshal.AllocHGlobal(cInt((pbKBL)))
 
-	StructtoDB(pPtr1)
 	Dim pStatus As Int16
+	Try
+	StructtoDB(pPtr1)
 	' Operation 3, update. It replaces the record made current by a previous get or step on this
 	' position block. The whole 212-byte image is written, not just changed fields.
 	pStatus = Func.BTRCALLID( cInt((3)), pvPB, pPtr1, pBufferLen, pKeyBuffer, cInt((pbKBL)), cInt((cInt((Key_nr)))), ClientId)
 	If cInt((Key_nr)) >= cInt((0)) AndAlso pStatus = cInt((0)) Then
 	KBtoVar(pKeyBuffer,cInt((cInt((Key_nr)))))
 	End If
+	Finally
 	Marshal.FreeHGlobal(pKeyBuffer)
 	Marshal.FreeHGlobal(pPtr1)
+	End Try
 
 	Return pStatus
 
@@ -1538,14 +1546,17 @@ Public Overridable Function btrUpdate (ByVal Key_nr As KeyName) As Int16
 	pPtr1 = Marshal.AllocHGlobal(cInt((pBufferLen)))
 	Dim pKeyBuffer As IntPtr = Marshal.AllocHGlobal(cInt((pbKBL)))
 
-	StructtoDB(pPtr1)
 	Dim pStatus As Int16
+	Try
+	StructtoDB(pPtr1)
 	pStatus = Func.BTRCALL( cInt((3)), pvPB, pPtr1, pBufferLen, pKeyBuffer, cInt((pbKBL)), cInt((cInt((Key_nr)))))
 	If cInt((Key_nr)) >= cInt((0)) AndAlso pStatus = cInt((0)) Then
 	KBtoVar(pKeyBuffer,cInt((cInt((Key_nr)))))
 	End If
+	Finally
 	Marshal.FreeHGlobal(pKeyBuffer)
 	Marshal.FreeHGlobal(pPtr1)
+	End Try
 
 	Return pStatus
 
