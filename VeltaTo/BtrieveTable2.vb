@@ -882,9 +882,9 @@ Partial Public Class BtrieveTable2
         pvFieldsIntern.ArticleNrBytes(2) = CByte(bts + (bx * 16))
         bc = wbl1.Length - 2
         ' Pairs of digits fill the bytes from right to left, the earlier character in the high
-        ' nibble: the digits "12" become 1*16 + 2, hex 12. The loop stops when byte 0 is reached
+        ' nibble: the digits "12" become 1*16 + 2, hex 12. The loop stops once byte 0 is filled
         ' or fewer than two digits remain.
-        Do While bc > 0 And ix > 0
+        Do While bc > 0 And ix >= 0
             bx = Cmmn_ChrToInt(wbl1.Chars(bc))
             bts = Cmmn_ChrToInt(wbl1.Chars(bc - 1))
             pvFieldsIntern.ArticleNrBytes(ix) = CByte(bx + (bts * 16))
@@ -893,7 +893,7 @@ Partial Public Class BtrieveTable2
         Loop
         ' A single leftover digit goes alone into the low nibble of the next byte. Storing "12" in
         ' this 3-byte column gives 2C in byte 2, 01 in byte 1 and 00 in byte 0.
-        If bc >= 0 Then
+        If bc >= 0 And ix >= 0 Then
             pvFieldsIntern.ArticleNrBytes(ix) = CByte(Cmmn_ChrToInt(wbl1.Chars(bc)))
             ix -= 1
         End If
@@ -918,14 +918,14 @@ Partial Public Class BtrieveTable2
         bx = Cmmn_ChrToInt(wbl1.Chars(wbl1.Length - 1))
         pvFieldsIntern.StockNrBytes(2) = CByte(bts + (bx * 16))
         bc = wbl1.Length - 2
-        Do While bc > 0 And ix > 0
+        Do While bc > 0 And ix >= 0
             bx = Cmmn_ChrToInt(wbl1.Chars(bc))
             bts = Cmmn_ChrToInt(wbl1.Chars(bc - 1))
             pvFieldsIntern.StockNrBytes(ix) = CByte(bx + (bts * 16))
             ix -= 1
             bc -= 2
         Loop
-        If bc >= 0 Then
+        If bc >= 0 And ix >= 0 Then
             pvFieldsIntern.StockNrBytes(ix) = CByte(Cmmn_ChrToInt(wbl1.Chars(bc)))
             ix -= 1
         End If
@@ -955,14 +955,14 @@ Partial Public Class BtrieveTable2
         bx = Cmmn_ChrToInt(wbl1.Chars(wbl1.Length - 1))
         pvFieldsIntern.StockOnHandBytes(6) = CByte(bts + (bx * 16))
         bc = wbl1.Length - 2
-        Do While bc > 0 And ix > 0
+        Do While bc > 0 And ix >= 0
             bx = Cmmn_ChrToInt(wbl1.Chars(bc))
             bts = Cmmn_ChrToInt(wbl1.Chars(bc - 1))
             pvFieldsIntern.StockOnHandBytes(ix) = CByte(bx + (bts * 16))
             ix -= 1
             bc -= 2
         Loop
-        If bc >= 0 Then
+        If bc >= 0 And ix >= 0 Then
             pvFieldsIntern.StockOnHandBytes(ix) = CByte(Cmmn_ChrToInt(wbl1.Chars(bc)))
             ix -= 1
         End If
@@ -985,14 +985,14 @@ Partial Public Class BtrieveTable2
         bx = Cmmn_ChrToInt(wbl1.Chars(wbl1.Length - 1))
         pvFieldsIntern.MinStockBytes(6) = CByte(bts + (bx * 16))
         bc = wbl1.Length - 2
-        Do While bc > 0 And ix > 0
+        Do While bc > 0 And ix >= 0
             bx = Cmmn_ChrToInt(wbl1.Chars(bc))
             bts = Cmmn_ChrToInt(wbl1.Chars(bc - 1))
             pvFieldsIntern.MinStockBytes(ix) = CByte(bx + (bts * 16))
             ix -= 1
             bc -= 2
         Loop
-        If bc >= 0 Then
+        If bc >= 0 And ix >= 0 Then
             pvFieldsIntern.MinStockBytes(ix) = CByte(Cmmn_ChrToInt(wbl1.Chars(bc)))
             ix -= 1
         End If
@@ -1015,14 +1015,14 @@ Partial Public Class BtrieveTable2
         bx = Cmmn_ChrToInt(wbl1.Chars(wbl1.Length - 1))
         pvFieldsIntern.TargetStockBytes(6) = CByte(bts + (bx * 16))
         bc = wbl1.Length - 2
-        Do While bc > 0 And ix > 0
+        Do While bc > 0 And ix >= 0
             bx = Cmmn_ChrToInt(wbl1.Chars(bc))
             bts = Cmmn_ChrToInt(wbl1.Chars(bc - 1))
             pvFieldsIntern.TargetStockBytes(ix) = CByte(bx + (bts * 16))
             ix -= 1
             bc -= 2
         Loop
-        If bc >= 0 Then
+        If bc >= 0 And ix >= 0 Then
             pvFieldsIntern.TargetStockBytes(ix) = CByte(Cmmn_ChrToInt(wbl1.Chars(bc)))
             ix -= 1
         End If
@@ -1045,14 +1045,14 @@ Partial Public Class BtrieveTable2
         bx = Cmmn_ChrToInt(wbl1.Chars(wbl1.Length - 1))
         pvFieldsIntern.MinStockSoBytes(6) = CByte(bts + (bx * 16))
         bc = wbl1.Length - 2
-        Do While bc > 0 And ix > 0
+        Do While bc > 0 And ix >= 0
             bx = Cmmn_ChrToInt(wbl1.Chars(bc))
             bts = Cmmn_ChrToInt(wbl1.Chars(bc - 1))
             pvFieldsIntern.MinStockSoBytes(ix) = CByte(bx + (bts * 16))
             ix -= 1
             bc -= 2
         Loop
-        If bc >= 0 Then
+        If bc >= 0 And ix >= 0 Then
             pvFieldsIntern.MinStockSoBytes(ix) = CByte(Cmmn_ChrToInt(wbl1.Chars(bc)))
             ix -= 1
         End If
@@ -1075,14 +1075,14 @@ Partial Public Class BtrieveTable2
         bx = Cmmn_ChrToInt(wbl1.Chars(wbl1.Length - 1))
         pvFieldsIntern.TargetStockSoBytes(6) = CByte(bts + (bx * 16))
         bc = wbl1.Length - 2
-        Do While bc > 0 And ix > 0
+        Do While bc > 0 And ix >= 0
             bx = Cmmn_ChrToInt(wbl1.Chars(bc))
             bts = Cmmn_ChrToInt(wbl1.Chars(bc - 1))
             pvFieldsIntern.TargetStockSoBytes(ix) = CByte(bx + (bts * 16))
             ix -= 1
             bc -= 2
         Loop
-        If bc >= 0 Then
+        If bc >= 0 And ix >= 0 Then
             pvFieldsIntern.TargetStockSoBytes(ix) = CByte(Cmmn_ChrToInt(wbl1.Chars(bc)))
             ix -= 1
         End If
@@ -1105,14 +1105,14 @@ Partial Public Class BtrieveTable2
         bx = Cmmn_ChrToInt(wbl1.Chars(wbl1.Length - 1))
         pvFieldsIntern.MinStockMoBytes(6) = CByte(bts + (bx * 16))
         bc = wbl1.Length - 2
-        Do While bc > 0 And ix > 0
+        Do While bc > 0 And ix >= 0
             bx = Cmmn_ChrToInt(wbl1.Chars(bc))
             bts = Cmmn_ChrToInt(wbl1.Chars(bc - 1))
             pvFieldsIntern.MinStockMoBytes(ix) = CByte(bx + (bts * 16))
             ix -= 1
             bc -= 2
         Loop
-        If bc >= 0 Then
+        If bc >= 0 And ix >= 0 Then
             pvFieldsIntern.MinStockMoBytes(ix) = CByte(Cmmn_ChrToInt(wbl1.Chars(bc)))
             ix -= 1
         End If
@@ -1135,14 +1135,14 @@ Partial Public Class BtrieveTable2
         bx = Cmmn_ChrToInt(wbl1.Chars(wbl1.Length - 1))
         pvFieldsIntern.TargetStockMoBytes(6) = CByte(bts + (bx * 16))
         bc = wbl1.Length - 2
-        Do While bc > 0 And ix > 0
+        Do While bc > 0 And ix >= 0
             bx = Cmmn_ChrToInt(wbl1.Chars(bc))
             bts = Cmmn_ChrToInt(wbl1.Chars(bc - 1))
             pvFieldsIntern.TargetStockMoBytes(ix) = CByte(bx + (bts * 16))
             ix -= 1
             bc -= 2
         Loop
-        If bc >= 0 Then
+        If bc >= 0 And ix >= 0 Then
             pvFieldsIntern.TargetStockMoBytes(ix) = CByte(Cmmn_ChrToInt(wbl1.Chars(bc)))
             ix -= 1
         End If
@@ -1165,14 +1165,14 @@ Partial Public Class BtrieveTable2
         bx = Cmmn_ChrToInt(wbl1.Chars(wbl1.Length - 1))
         pvFieldsIntern.MinStockDiBytes(6) = CByte(bts + (bx * 16))
         bc = wbl1.Length - 2
-        Do While bc > 0 And ix > 0
+        Do While bc > 0 And ix >= 0
             bx = Cmmn_ChrToInt(wbl1.Chars(bc))
             bts = Cmmn_ChrToInt(wbl1.Chars(bc - 1))
             pvFieldsIntern.MinStockDiBytes(ix) = CByte(bx + (bts * 16))
             ix -= 1
             bc -= 2
         Loop
-        If bc >= 0 Then
+        If bc >= 0 And ix >= 0 Then
             pvFieldsIntern.MinStockDiBytes(ix) = CByte(Cmmn_ChrToInt(wbl1.Chars(bc)))
             ix -= 1
         End If
@@ -1195,14 +1195,14 @@ Partial Public Class BtrieveTable2
         bx = Cmmn_ChrToInt(wbl1.Chars(wbl1.Length - 1))
         pvFieldsIntern.TargetStockDiBytes(6) = CByte(bts + (bx * 16))
         bc = wbl1.Length - 2
-        Do While bc > 0 And ix > 0
+        Do While bc > 0 And ix >= 0
             bx = Cmmn_ChrToInt(wbl1.Chars(bc))
             bts = Cmmn_ChrToInt(wbl1.Chars(bc - 1))
             pvFieldsIntern.TargetStockDiBytes(ix) = CByte(bx + (bts * 16))
             ix -= 1
             bc -= 2
         Loop
-        If bc >= 0 Then
+        If bc >= 0 And ix >= 0 Then
             pvFieldsIntern.TargetStockDiBytes(ix) = CByte(Cmmn_ChrToInt(wbl1.Chars(bc)))
             ix -= 1
         End If
@@ -1225,14 +1225,14 @@ Partial Public Class BtrieveTable2
         bx = Cmmn_ChrToInt(wbl1.Chars(wbl1.Length - 1))
         pvFieldsIntern.MinStockMiBytes(6) = CByte(bts + (bx * 16))
         bc = wbl1.Length - 2
-        Do While bc > 0 And ix > 0
+        Do While bc > 0 And ix >= 0
             bx = Cmmn_ChrToInt(wbl1.Chars(bc))
             bts = Cmmn_ChrToInt(wbl1.Chars(bc - 1))
             pvFieldsIntern.MinStockMiBytes(ix) = CByte(bx + (bts * 16))
             ix -= 1
             bc -= 2
         Loop
-        If bc >= 0 Then
+        If bc >= 0 And ix >= 0 Then
             pvFieldsIntern.MinStockMiBytes(ix) = CByte(Cmmn_ChrToInt(wbl1.Chars(bc)))
             ix -= 1
         End If
@@ -1255,14 +1255,14 @@ Partial Public Class BtrieveTable2
         bx = Cmmn_ChrToInt(wbl1.Chars(wbl1.Length - 1))
         pvFieldsIntern.TargetStockMiBytes(6) = CByte(bts + (bx * 16))
         bc = wbl1.Length - 2
-        Do While bc > 0 And ix > 0
+        Do While bc > 0 And ix >= 0
             bx = Cmmn_ChrToInt(wbl1.Chars(bc))
             bts = Cmmn_ChrToInt(wbl1.Chars(bc - 1))
             pvFieldsIntern.TargetStockMiBytes(ix) = CByte(bx + (bts * 16))
             ix -= 1
             bc -= 2
         Loop
-        If bc >= 0 Then
+        If bc >= 0 And ix >= 0 Then
             pvFieldsIntern.TargetStockMiBytes(ix) = CByte(Cmmn_ChrToInt(wbl1.Chars(bc)))
             ix -= 1
         End If
@@ -1285,14 +1285,14 @@ Partial Public Class BtrieveTable2
         bx = Cmmn_ChrToInt(wbl1.Chars(wbl1.Length - 1))
         pvFieldsIntern.MinStockDoBytes(6) = CByte(bts + (bx * 16))
         bc = wbl1.Length - 2
-        Do While bc > 0 And ix > 0
+        Do While bc > 0 And ix >= 0
             bx = Cmmn_ChrToInt(wbl1.Chars(bc))
             bts = Cmmn_ChrToInt(wbl1.Chars(bc - 1))
             pvFieldsIntern.MinStockDoBytes(ix) = CByte(bx + (bts * 16))
             ix -= 1
             bc -= 2
         Loop
-        If bc >= 0 Then
+        If bc >= 0 And ix >= 0 Then
             pvFieldsIntern.MinStockDoBytes(ix) = CByte(Cmmn_ChrToInt(wbl1.Chars(bc)))
             ix -= 1
         End If
@@ -1315,14 +1315,14 @@ Partial Public Class BtrieveTable2
         bx = Cmmn_ChrToInt(wbl1.Chars(wbl1.Length - 1))
         pvFieldsIntern.TargetStockDoBytes(6) = CByte(bts + (bx * 16))
         bc = wbl1.Length - 2
-        Do While bc > 0 And ix > 0
+        Do While bc > 0 And ix >= 0
             bx = Cmmn_ChrToInt(wbl1.Chars(bc))
             bts = Cmmn_ChrToInt(wbl1.Chars(bc - 1))
             pvFieldsIntern.TargetStockDoBytes(ix) = CByte(bx + (bts * 16))
             ix -= 1
             bc -= 2
         Loop
-        If bc >= 0 Then
+        If bc >= 0 And ix >= 0 Then
             pvFieldsIntern.TargetStockDoBytes(ix) = CByte(Cmmn_ChrToInt(wbl1.Chars(bc)))
             ix -= 1
         End If
@@ -1345,14 +1345,14 @@ Partial Public Class BtrieveTable2
         bx = Cmmn_ChrToInt(wbl1.Chars(wbl1.Length - 1))
         pvFieldsIntern.MinStockFrBytes(6) = CByte(bts + (bx * 16))
         bc = wbl1.Length - 2
-        Do While bc > 0 And ix > 0
+        Do While bc > 0 And ix >= 0
             bx = Cmmn_ChrToInt(wbl1.Chars(bc))
             bts = Cmmn_ChrToInt(wbl1.Chars(bc - 1))
             pvFieldsIntern.MinStockFrBytes(ix) = CByte(bx + (bts * 16))
             ix -= 1
             bc -= 2
         Loop
-        If bc >= 0 Then
+        If bc >= 0 And ix >= 0 Then
             pvFieldsIntern.MinStockFrBytes(ix) = CByte(Cmmn_ChrToInt(wbl1.Chars(bc)))
             ix -= 1
         End If
@@ -1375,14 +1375,14 @@ Partial Public Class BtrieveTable2
         bx = Cmmn_ChrToInt(wbl1.Chars(wbl1.Length - 1))
         pvFieldsIntern.TargetStockFrBytes(6) = CByte(bts + (bx * 16))
         bc = wbl1.Length - 2
-        Do While bc > 0 And ix > 0
+        Do While bc > 0 And ix >= 0
             bx = Cmmn_ChrToInt(wbl1.Chars(bc))
             bts = Cmmn_ChrToInt(wbl1.Chars(bc - 1))
             pvFieldsIntern.TargetStockFrBytes(ix) = CByte(bx + (bts * 16))
             ix -= 1
             bc -= 2
         Loop
-        If bc >= 0 Then
+        If bc >= 0 And ix >= 0 Then
             pvFieldsIntern.TargetStockFrBytes(ix) = CByte(Cmmn_ChrToInt(wbl1.Chars(bc)))
             ix -= 1
         End If
@@ -1405,14 +1405,14 @@ Partial Public Class BtrieveTable2
         bx = Cmmn_ChrToInt(wbl1.Chars(wbl1.Length - 1))
         pvFieldsIntern.MinStockSaBytes(6) = CByte(bts + (bx * 16))
         bc = wbl1.Length - 2
-        Do While bc > 0 And ix > 0
+        Do While bc > 0 And ix >= 0
             bx = Cmmn_ChrToInt(wbl1.Chars(bc))
             bts = Cmmn_ChrToInt(wbl1.Chars(bc - 1))
             pvFieldsIntern.MinStockSaBytes(ix) = CByte(bx + (bts * 16))
             ix -= 1
             bc -= 2
         Loop
-        If bc >= 0 Then
+        If bc >= 0 And ix >= 0 Then
             pvFieldsIntern.MinStockSaBytes(ix) = CByte(Cmmn_ChrToInt(wbl1.Chars(bc)))
             ix -= 1
         End If
@@ -1435,14 +1435,14 @@ Partial Public Class BtrieveTable2
         bx = Cmmn_ChrToInt(wbl1.Chars(wbl1.Length - 1))
         pvFieldsIntern.TargetStockSaBytes(6) = CByte(bts + (bx * 16))
         bc = wbl1.Length - 2
-        Do While bc > 0 And ix > 0
+        Do While bc > 0 And ix >= 0
             bx = Cmmn_ChrToInt(wbl1.Chars(bc))
             bts = Cmmn_ChrToInt(wbl1.Chars(bc - 1))
             pvFieldsIntern.TargetStockSaBytes(ix) = CByte(bx + (bts * 16))
             ix -= 1
             bc -= 2
         Loop
-        If bc >= 0 Then
+        If bc >= 0 And ix >= 0 Then
             pvFieldsIntern.TargetStockSaBytes(ix) = CByte(Cmmn_ChrToInt(wbl1.Chars(bc)))
             ix -= 1
         End If
@@ -1465,14 +1465,14 @@ Partial Public Class BtrieveTable2
         bx = Cmmn_ChrToInt(wbl1.Chars(wbl1.Length - 1))
         pvFieldsIntern.UnitsPerPackBytes(2) = CByte(bts + (bx * 16))
         bc = wbl1.Length - 2
-        Do While bc > 0 And ix > 0
+        Do While bc > 0 And ix >= 0
             bx = Cmmn_ChrToInt(wbl1.Chars(bc))
             bts = Cmmn_ChrToInt(wbl1.Chars(bc - 1))
             pvFieldsIntern.UnitsPerPackBytes(ix) = CByte(bx + (bts * 16))
             ix -= 1
             bc -= 2
         Loop
-        If bc >= 0 Then
+        If bc >= 0 And ix >= 0 Then
             pvFieldsIntern.UnitsPerPackBytes(ix) = CByte(Cmmn_ChrToInt(wbl1.Chars(bc)))
             ix -= 1
         End If
@@ -1495,14 +1495,14 @@ Partial Public Class BtrieveTable2
         bx = Cmmn_ChrToInt(wbl1.Chars(wbl1.Length - 1))
         pvFieldsIntern.OldStockOnHandBytes(6) = CByte(bts + (bx * 16))
         bc = wbl1.Length - 2
-        Do While bc > 0 And ix > 0
+        Do While bc > 0 And ix >= 0
             bx = Cmmn_ChrToInt(wbl1.Chars(bc))
             bts = Cmmn_ChrToInt(wbl1.Chars(bc - 1))
             pvFieldsIntern.OldStockOnHandBytes(ix) = CByte(bx + (bts * 16))
             ix -= 1
             bc -= 2
         Loop
-        If bc >= 0 Then
+        If bc >= 0 And ix >= 0 Then
             pvFieldsIntern.OldStockOnHandBytes(ix) = CByte(Cmmn_ChrToInt(wbl1.Chars(bc)))
             ix -= 1
         End If
@@ -1525,14 +1525,14 @@ Partial Public Class BtrieveTable2
         bx = Cmmn_ChrToInt(wbl1.Chars(wbl1.Length - 1))
         pvFieldsIntern.ActualStockBytes(6) = CByte(bts + (bx * 16))
         bc = wbl1.Length - 2
-        Do While bc > 0 And ix > 0
+        Do While bc > 0 And ix >= 0
             bx = Cmmn_ChrToInt(wbl1.Chars(bc))
             bts = Cmmn_ChrToInt(wbl1.Chars(bc - 1))
             pvFieldsIntern.ActualStockBytes(ix) = CByte(bx + (bts * 16))
             ix -= 1
             bc -= 2
         Loop
-        If bc >= 0 Then
+        If bc >= 0 And ix >= 0 Then
             pvFieldsIntern.ActualStockBytes(ix) = CByte(Cmmn_ChrToInt(wbl1.Chars(bc)))
             ix -= 1
         End If
@@ -1558,14 +1558,14 @@ Partial Public Class BtrieveTable2
         bx = Cmmn_ChrToInt(wbl1.Chars(wbl1.Length - 1))
         pvFieldsIntern.ActualStockDateBytes(3) = CByte(bts + (bx * 16))
         bc = wbl1.Length - 2
-        Do While bc > 0 And ix > 0
+        Do While bc > 0 And ix >= 0
             bx = Cmmn_ChrToInt(wbl1.Chars(bc))
             bts = Cmmn_ChrToInt(wbl1.Chars(bc - 1))
             pvFieldsIntern.ActualStockDateBytes(ix) = CByte(bx + (bts * 16))
             ix -= 1
             bc -= 2
         Loop
-        If bc >= 0 Then
+        If bc >= 0 And ix >= 0 Then
             pvFieldsIntern.ActualStockDateBytes(ix) = CByte(Cmmn_ChrToInt(wbl1.Chars(bc)))
             ix -= 1
         End If
@@ -1588,14 +1588,14 @@ Partial Public Class BtrieveTable2
         bx = Cmmn_ChrToInt(wbl1.Chars(wbl1.Length - 1))
         pvFieldsIntern.StockDifferenceBytes(6) = CByte(bts + (bx * 16))
         bc = wbl1.Length - 2
-        Do While bc > 0 And ix > 0
+        Do While bc > 0 And ix >= 0
             bx = Cmmn_ChrToInt(wbl1.Chars(bc))
             bts = Cmmn_ChrToInt(wbl1.Chars(bc - 1))
             pvFieldsIntern.StockDifferenceBytes(ix) = CByte(bx + (bts * 16))
             ix -= 1
             bc -= 2
         Loop
-        If bc >= 0 Then
+        If bc >= 0 And ix >= 0 Then
             pvFieldsIntern.StockDifferenceBytes(ix) = CByte(Cmmn_ChrToInt(wbl1.Chars(bc)))
             ix -= 1
         End If
