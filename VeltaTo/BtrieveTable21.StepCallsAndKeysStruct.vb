@@ -143,12 +143,13 @@ Partial Public Class BtrieveTable21
     Public Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Int16
         'symbol 0 terminated directory name
         Dim pBuf As IntPtr
-        ' pvDirectory must be set first, or .Length throws. In this file only a successful
+        ' pvDirectory must be set first, or GetBytes throws. In this file only a successful
         ' btrGetDirectory assigns it. One extra byte is allocated for the terminating zero written
         ' below.
-        pBuf = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pBuf, pvDirectory.Length)
-        Cmmn_WriteByte(pBuf, pvDirectory.Length, 0)
+        Dim dirBytes() As Byte = System.Text.Encoding.Default.GetBytes(pvDirectory)
+        pBuf = Marshal.AllocHGlobal(dirBytes.Length + 1)
+        Marshal.Copy(dirBytes, 0, pBuf, dirBytes.Length)
+        Cmmn_WriteByte(pBuf, dirBytes.Length, 0)
         ' Directory operations are not tied to an open file, so no position block or data buffer
         ' is passed. The path travels in the key buffer with its length given as 0.
         btrSetDirectory = BTRCALLID(17, Nothing, IntPtr.Zero, 0, pBuf, 0, 0, ClientId)
@@ -162,11 +163,12 @@ Partial Public Class BtrieveTable21
     Public Overridable Function btrSetDirectory() As Int16
         'symbol 0 terminated directory name
         Dim pBuf As IntPtr
-        ' pvDirectory must already hold a path, or .Length throws. In this file only
+        ' pvDirectory must already hold a path, or GetBytes throws. In this file only
         ' btrGetDirectory sets it. The extra byte is for the closing zero.
-        pBuf = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pBuf, pvDirectory.Length)
-        Cmmn_WriteByte(pBuf, pvDirectory.Length, 0)
+        Dim dirBytes() As Byte = System.Text.Encoding.Default.GetBytes(pvDirectory)
+        pBuf = Marshal.AllocHGlobal(dirBytes.Length + 1)
+        Marshal.Copy(dirBytes, 0, pBuf, dirBytes.Length)
+        Cmmn_WriteByte(pBuf, dirBytes.Length, 0)
         ' No position block or data buffer is passed. The zero-terminated path goes in the key
         ' buffer.
         btrSetDirectory = BTRCALL(17, Nothing, IntPtr.Zero, 0, pBuf, 0, 0)
