@@ -887,9 +887,9 @@ Partial Public Class BtrieveTable22
         vLSgnChr = Cmmn_ChrToInt(vStr(vStr.Length - 1))
         pvFieldsIntern._datumBytes(3) = vHSgnChr + vLSgnChr * &H10
         vLop = vStr.Length - 2
-        ' Pairs of digits fill bytes vPos down to 1, right to left, with the later digit in the
-        ' low nibble. The loop ends on reaching byte 0 or when fewer than two digits remain.
-        While vLop > 0 And vPos > 0
+        ' Pairs of digits fill bytes vPos down to 0, right to left, with the later digit in the
+        ' low nibble. The loop ends after byte 0 or when fewer than two digits remain.
+        While vLop > 0 And vPos >= 0
             vHSgnChr = Cmmn_ChrToInt(vStr(vLop))
             vLSgnChr = Cmmn_ChrToInt(vStr(vLop - 1))
             pvFieldsIntern._datumBytes(vPos) = vHSgnChr + vLSgnChr * &H10
@@ -897,7 +897,7 @@ Partial Public Class BtrieveTable22
             vLop -= 2
         End While
         ' One remaining digit lands in the low nibble of byte vPos, with a zero high nibble.
-        If vLop >= 0 Then
+        If vLop >= 0 And vPos >= 0 Then
             pvFieldsIntern._datumBytes(vPos) = Cmmn_ChrToInt(vStr(vLop))
             vPos -= 1
         End If
@@ -925,14 +925,14 @@ Partial Public Class BtrieveTable22
         vLSgnChr = Cmmn_ChrToInt(vStr(vStr.Length - 1))
         pvFieldsIntern._renrBytes(5) = vHSgnChr + vLSgnChr * &H10
         vLop = vStr.Length - 2
-        While vLop > 0 And vPos > 0
+        While vLop > 0 And vPos >= 0
             vHSgnChr = Cmmn_ChrToInt(vStr(vLop))
             vLSgnChr = Cmmn_ChrToInt(vStr(vLop - 1))
             pvFieldsIntern._renrBytes(vPos) = vHSgnChr + vLSgnChr * &H10
             vPos -= 1
             vLop -= 2
         End While
-        If vLop >= 0 Then
+        If vLop >= 0 And vPos >= 0 Then
             pvFieldsIntern._renrBytes(vPos) = Cmmn_ChrToInt(vStr(vLop))
             vPos -= 1
         End If
@@ -958,14 +958,14 @@ Partial Public Class BtrieveTable22
         vLSgnChr = Cmmn_ChrToInt(vStr(vStr.Length - 1))
         pvFieldsIntern._lineNrBytes(2) = vHSgnChr + vLSgnChr * &H10
         vLop = vStr.Length - 2
-        While vLop > 0 And vPos > 0
+        While vLop > 0 And vPos >= 0
             vHSgnChr = Cmmn_ChrToInt(vStr(vLop))
             vLSgnChr = Cmmn_ChrToInt(vStr(vLop - 1))
             pvFieldsIntern._lineNrBytes(vPos) = vHSgnChr + vLSgnChr * &H10
             vPos -= 1
             vLop -= 2
         End While
-        If vLop >= 0 Then
+        If vLop >= 0 And vPos >= 0 Then
             pvFieldsIntern._lineNrBytes(vPos) = Cmmn_ChrToInt(vStr(vLop))
             vPos -= 1
         End If
@@ -995,14 +995,14 @@ Partial Public Class BtrieveTable22
         vLSgnChr = Cmmn_ChrToInt(vStr(vStr.Length - 1))
         pvFieldsIntern._nettoBytes(4) = vHSgnChr + vLSgnChr * &H10
         vLop = vStr.Length - 2
-        While vLop > 0 And vPos > 0
+        While vLop > 0 And vPos >= 0
             vHSgnChr = Cmmn_ChrToInt(vStr(vLop))
             vLSgnChr = Cmmn_ChrToInt(vStr(vLop - 1))
             pvFieldsIntern._nettoBytes(vPos) = vHSgnChr + vLSgnChr * &H10
             vPos -= 1
             vLop -= 2
         End While
-        If vLop >= 0 Then
+        If vLop >= 0 And vPos >= 0 Then
             pvFieldsIntern._nettoBytes(vPos) = Cmmn_ChrToInt(vStr(vLop))
             vPos -= 1
         End If
@@ -1031,14 +1031,14 @@ Partial Public Class BtrieveTable22
         vLSgnChr = Cmmn_ChrToInt(vStr(vStr.Length - 1))
         pvFieldsIntern._vatPercentBytes(2) = vHSgnChr + vLSgnChr * &H10
         vLop = vStr.Length - 2
-        While vLop > 0 And vPos > 0
+        While vLop > 0 And vPos >= 0
             vHSgnChr = Cmmn_ChrToInt(vStr(vLop))
             vLSgnChr = Cmmn_ChrToInt(vStr(vLop - 1))
             pvFieldsIntern._vatPercentBytes(vPos) = vHSgnChr + vLSgnChr * &H10
             vPos -= 1
             vLop -= 2
         End While
-        If vLop >= 0 Then
+        If vLop >= 0 And vPos >= 0 Then
             pvFieldsIntern._vatPercentBytes(vPos) = Cmmn_ChrToInt(vStr(vLop))
             vPos -= 1
         End If
@@ -1065,14 +1065,14 @@ Partial Public Class BtrieveTable22
         vLSgnChr = Cmmn_ChrToInt(vStr(vStr.Length - 1))
         pvFieldsIntern._vatAmountBytes(4) = vHSgnChr + vLSgnChr * &H10
         vLop = vStr.Length - 2
-        While vLop > 0 And vPos > 0
+        While vLop > 0 And vPos >= 0
             vHSgnChr = Cmmn_ChrToInt(vStr(vLop))
             vLSgnChr = Cmmn_ChrToInt(vStr(vLop - 1))
             pvFieldsIntern._vatAmountBytes(vPos) = vHSgnChr + vLSgnChr * &H10
             vPos -= 1
             vLop -= 2
         End While
-        If vLop >= 0 Then
+        If vLop >= 0 And vPos >= 0 Then
             pvFieldsIntern._vatAmountBytes(vPos) = Cmmn_ChrToInt(vStr(vLop))
             vPos -= 1
         End If
@@ -1099,14 +1099,14 @@ Partial Public Class BtrieveTable22
         vLSgnChr = Cmmn_ChrToInt(vStr(vStr.Length - 1))
         pvFieldsIntern._quotaAmountBytes(4) = vHSgnChr + vLSgnChr * &H10
         vLop = vStr.Length - 2
-        While vLop > 0 And vPos > 0
+        While vLop > 0 And vPos >= 0
             vHSgnChr = Cmmn_ChrToInt(vStr(vLop))
             vLSgnChr = Cmmn_ChrToInt(vStr(vLop - 1))
             pvFieldsIntern._quotaAmountBytes(vPos) = vHSgnChr + vLSgnChr * &H10
             vPos -= 1
             vLop -= 2
         End While
-        If vLop >= 0 Then
+        If vLop >= 0 And vPos >= 0 Then
             pvFieldsIntern._quotaAmountBytes(vPos) = Cmmn_ChrToInt(vStr(vLop))
             vPos -= 1
         End If
@@ -1146,14 +1146,14 @@ Partial Public Class BtrieveTable22
         vLSgnChr = Cmmn_ChrToInt(vStr(vStr.Length - 1))
         pvFieldsIntern._foreignRateBytes(3) = vHSgnChr + vLSgnChr * &H10
         vLop = vStr.Length - 2
-        While vLop > 0 And vPos > 0
+        While vLop > 0 And vPos >= 0
             vHSgnChr = Cmmn_ChrToInt(vStr(vLop))
             vLSgnChr = Cmmn_ChrToInt(vStr(vLop - 1))
             pvFieldsIntern._foreignRateBytes(vPos) = vHSgnChr + vLSgnChr * &H10
             vPos -= 1
             vLop -= 2
         End While
-        If vLop >= 0 Then
+        If vLop >= 0 And vPos >= 0 Then
             pvFieldsIntern._foreignRateBytes(vPos) = Cmmn_ChrToInt(vStr(vLop))
             vPos -= 1
         End If
@@ -1176,20 +1176,20 @@ Partial Public Class BtrieveTable22
             End If
             vLop -= 1
         End While
-        ' vPos starts at 0, so the pair loop never runs. One digit goes to the high nibble of the
-        ' last byte and at most one more to the low nibble of byte 0. Example: 12 packs as 01 2C.
+        ' vPos starts at 0, so the pair loop can fill only byte 0. One digit goes to the high
+        ' nibble of the last byte and at most two more to byte 0. Example: 12 packs as 01 2C.
         vPos = 0
         vLSgnChr = Cmmn_ChrToInt(vStr(vStr.Length - 1))
         pvFieldsIntern._discountCodeBytes(1) = vHSgnChr + vLSgnChr * &H10
         vLop = vStr.Length - 2
-        While vLop > 0 And vPos > 0
+        While vLop > 0 And vPos >= 0
             vHSgnChr = Cmmn_ChrToInt(vStr(vLop))
             vLSgnChr = Cmmn_ChrToInt(vStr(vLop - 1))
             pvFieldsIntern._discountCodeBytes(vPos) = vHSgnChr + vLSgnChr * &H10
             vPos -= 1
             vLop -= 2
         End While
-        If vLop >= 0 Then
+        If vLop >= 0 And vPos >= 0 Then
             pvFieldsIntern._discountCodeBytes(vPos) = Cmmn_ChrToInt(vStr(vLop))
             vPos -= 1
         End If
@@ -1216,14 +1216,14 @@ Partial Public Class BtrieveTable22
         vLSgnChr = Cmmn_ChrToInt(vStr(vStr.Length - 1))
         pvFieldsIntern._currencyAmountBytes(4) = vHSgnChr + vLSgnChr * &H10
         vLop = vStr.Length - 2
-        While vLop > 0 And vPos > 0
+        While vLop > 0 And vPos >= 0
             vHSgnChr = Cmmn_ChrToInt(vStr(vLop))
             vLSgnChr = Cmmn_ChrToInt(vStr(vLop - 1))
             pvFieldsIntern._currencyAmountBytes(vPos) = vHSgnChr + vLSgnChr * &H10
             vPos -= 1
             vLop -= 2
         End While
-        If vLop >= 0 Then
+        If vLop >= 0 And vPos >= 0 Then
             pvFieldsIntern._currencyAmountBytes(vPos) = Cmmn_ChrToInt(vStr(vLop))
             vPos -= 1
         End If
