@@ -205,8 +205,13 @@ Partial Public Class BtrieveTable24
         ' The fields are assigned in the order id, table number, merged marker, room, so
         ' PropertyChanged handlers fire in that order.
         pvFields.fldid = pvFieldsIntern.FieldId
-        pvFields.fldtischnummer = pvFieldsIntern.TableNumber
-        pvFields.fldzusammengelegt = pvFieldsIntern.MergedFlag
+        If pvTrimStrings Then
+            pvFields.fldtischnummer = pvFieldsIntern.TableNumber.Trim
+            pvFields.fldzusammengelegt = pvFieldsIntern.MergedFlag.Trim
+        Else
+            pvFields.fldtischnummer = pvFieldsIntern.TableNumber
+            pvFields.fldzusammengelegt = pvFieldsIntern.MergedFlag
+        End If
         pvFields.fldraum = pvFieldsIntern.RoomNumber
     End Sub
 
