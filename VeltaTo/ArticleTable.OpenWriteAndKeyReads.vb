@@ -115,15 +115,18 @@ Partial Public Class ArticleTable
         ' record.
         Dim KeyBuffer As IntPtr = Marshal.AllocHGlobal(_keyBufferLength)
 
-        StructtoDB(btrDBR)
-        btrInsert = BTRCALLID(B_INSERT, _pageBuffer, btrDBR, btrDBL, KeyBuffer, _keyBufferLength, Key_nr, ClientId)
-        ' The key is copied back into the fields only on success and only for a non-negative key
-        ' number. A negative key number leaves the fields untouched.
-        If Key_nr >= 0S AndAlso btrInsert = 0S Then KBtoVar(KeyBuffer, Key_nr)
+        Try
+            StructtoDB(btrDBR)
+            btrInsert = BTRCALLID(B_INSERT, _pageBuffer, btrDBR, btrDBL, KeyBuffer, _keyBufferLength, Key_nr, ClientId)
+            ' The key is copied back into the fields only on success and only for a non-negative key
+            ' number. A negative key number leaves the fields untouched.
+            If Key_nr >= 0S AndAlso btrInsert = 0S Then KBtoVar(KeyBuffer, Key_nr)
 
-        Marshal.FreeHGlobal(KeyBuffer)
+        Finally
+            Marshal.FreeHGlobal(KeyBuffer)
 
-        Marshal.FreeHGlobal(btrDBR)
+            Marshal.FreeHGlobal(btrDBR)
+        End Try
     End Function
 
     Public Overridable Function btrInsert(ByVal Key_nr As KeyName) As Short
@@ -131,13 +134,16 @@ Partial Public Class ArticleTable
         Dim btrDBR As IntPtr = Marshal.AllocHGlobal(btrDBL)
         Dim KeyBuffer As IntPtr = Marshal.AllocHGlobal(_keyBufferLength)
 
-        StructtoDB(btrDBR)
-        btrInsert = BTRCALL(B_INSERT, _pageBuffer, btrDBR, btrDBL, KeyBuffer, _keyBufferLength, Key_nr)
-        If Key_nr >= 0S AndAlso btrInsert = 0S Then KBtoVar(KeyBuffer, Key_nr)
+        Try
+            StructtoDB(btrDBR)
+            btrInsert = BTRCALL(B_INSERT, _pageBuffer, btrDBR, btrDBL, KeyBuffer, _keyBufferLength, Key_nr)
+            If Key_nr >= 0S AndAlso btrInsert = 0S Then KBtoVar(KeyBuffer, Key_nr)
 
-        Marshal.FreeHGlobal(KeyBuffer)
+        Finally
+            Marshal.FreeHGlobal(KeyBuffer)
 
-        Marshal.FreeHGlobal(btrDBR)
+            Marshal.FreeHGlobal(btrDBR)
+        End Try
     End Function
 
     ''' <summary>
@@ -149,13 +155,16 @@ Partial Public Class ArticleTable
         Dim btrDBR As IntPtr = Marshal.AllocHGlobal(btrDBL)
         Dim KeyBuffer As IntPtr = Marshal.AllocHGlobal(_keyBufferLength)
 
-        StructtoDB(btrDBR)
-        btrUpdate = BTRCALLID(B_UPDATE, _pageBuffer, btrDBR, btrDBL, KeyBuffer, _keyBufferLength, Key_nr, ClientId)
-        If Key_nr >= 0S AndAlso btrUpdate = 0S Then KBtoVar(KeyBuffer, Key_nr)
+        Try
+            StructtoDB(btrDBR)
+            btrUpdate = BTRCALLID(B_UPDATE, _pageBuffer, btrDBR, btrDBL, KeyBuffer, _keyBufferLength, Key_nr, ClientId)
+            If Key_nr >= 0S AndAlso btrUpdate = 0S Then KBtoVar(KeyBuffer, Key_nr)
 
-        Marshal.FreeHGlobal(KeyBuffer)
+        Finally
+            Marshal.FreeHGlobal(KeyBuffer)
 
-        Marshal.FreeHGlobal(btrDBR)
+            Marshal.FreeHGlobal(btrDBR)
+        End Try
     End Function
 
     Public Overridable Function btrUpdate(ByVal Key_nr As KeyName) As Short
@@ -163,13 +172,16 @@ Partial Public Class ArticleTable
         Dim btrDBR As IntPtr = Marshal.AllocHGlobal(btrDBL)
         Dim KeyBuffer As IntPtr = Marshal.AllocHGlobal(_keyBufferLength)
 
-        StructtoDB(btrDBR)
-        btrUpdate = BTRCALL(B_UPDATE, _pageBuffer, btrDBR, btrDBL, KeyBuffer, _keyBufferLength, Key_nr)
-        If Key_nr >= 0S AndAlso btrUpdate = 0S Then KBtoVar(KeyBuffer, Key_nr)
+        Try
+            StructtoDB(btrDBR)
+            btrUpdate = BTRCALL(B_UPDATE, _pageBuffer, btrDBR, btrDBL, KeyBuffer, _keyBufferLength, Key_nr)
+            If Key_nr >= 0S AndAlso btrUpdate = 0S Then KBtoVar(KeyBuffer, Key_nr)
 
-        Marshal.FreeHGlobal(KeyBuffer)
+        Finally
+            Marshal.FreeHGlobal(KeyBuffer)
 
-        Marshal.FreeHGlobal(btrDBR)
+            Marshal.FreeHGlobal(btrDBR)
+        End Try
     End Function
 
     ''' <summary>
