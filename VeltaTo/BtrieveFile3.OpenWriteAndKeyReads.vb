@@ -129,25 +129,28 @@ Partial Public Class BtrieveFile3
         Dim lk As IntPtr
         lk = Runtime.InteropServices.Marshal.AllocHGlobal(CInt(_keyBufferLength))
 
-        ' Record to be added to data record
-        StructtoDB(lData)
+        Try
+            ' Record to be added to data record
+            StructtoDB(lData)
 
-        'BTRCALL(Operation, POS, Data, dataLen, Key, KeyBufferLen, KeyNumber)
-        Dim ret As Short
-        ' The ClientId overloads go through BTRCALLID, the others through BTRCALL. The parameters
-        ' are otherwise identical.
-        ret = lyfunc.BTRCALLID(2, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr, ClientId)
+            'BTRCALL(Operation, POS, Data, dataLen, Key, KeyBufferLen, KeyNumber)
+            Dim ret As Short
+            ' The ClientId overloads go through BTRCALLID, the others through BTRCALL. The parameters
+            ' are otherwise identical.
+            ret = lyfunc.BTRCALLID(2, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr, ClientId)
 
-        ' The key is read back only on success and for a non-negative key number. This keeps the
-        ' key variables at the new record's key, so a following get next or previous rebuilds the
-        ' same key buffer.
-        If Key_nr >= 0 AndAlso ret = 0 Then KBtoVar(lk, Key_nr)
+            ' The key is read back only on success and for a non-negative key number. This keeps the
+            ' key variables at the new record's key, so a following get next or previous rebuilds the
+            ' same key buffer.
+            If Key_nr >= 0 AndAlso ret = 0 Then KBtoVar(lk, Key_nr)
 
-        ' Both buffers are freed only after KBtoVar has read from them.
-        Runtime.InteropServices.Marshal.FreeHGlobal(lk)
-        Runtime.InteropServices.Marshal.FreeHGlobal(lData)
+            btrInsert = ret
+        Finally
+            ' Both buffers are freed only after KBtoVar has read from them.
+            Runtime.InteropServices.Marshal.FreeHGlobal(lk)
+            Runtime.InteropServices.Marshal.FreeHGlobal(lData)
+        End Try
 
-        btrInsert = ret
 
     End Function
     Public Overridable Function btrInsert(ByVal Key_nr As KeyName) As Short
@@ -160,20 +163,23 @@ Partial Public Class BtrieveFile3
         Dim lk As IntPtr
         lk = Runtime.InteropServices.Marshal.AllocHGlobal(CInt(_keyBufferLength))
 
-        ' Record to be added to data record
-        StructtoDB(lData)
+        Try
+            ' Record to be added to data record
+            StructtoDB(lData)
 
-        'BTRCALL(Operation, POS, Data, dataLen, Key, KeyBufferLen, KeyNumber)
-        Dim ret As Short
-        ret = lyfunc.BTRCALL(2, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr)
+            'BTRCALL(Operation, POS, Data, dataLen, Key, KeyBufferLen, KeyNumber)
+            Dim ret As Short
+            ret = lyfunc.BTRCALL(2, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr)
 
-        ' The key is read back only on success and for a non-negative key number.
-        If Key_nr >= 0 AndAlso ret = 0 Then KBtoVar(lk, Key_nr)
+            ' The key is read back only on success and for a non-negative key number.
+            If Key_nr >= 0 AndAlso ret = 0 Then KBtoVar(lk, Key_nr)
 
-        Runtime.InteropServices.Marshal.FreeHGlobal(lk)
-        Runtime.InteropServices.Marshal.FreeHGlobal(lData)
+            btrInsert = ret
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(lk)
+            Runtime.InteropServices.Marshal.FreeHGlobal(lData)
+        End Try
 
-        btrInsert = ret
 
     End Function
     ''' <summary>
@@ -190,20 +196,23 @@ Partial Public Class BtrieveFile3
         Dim lk As IntPtr
         lk = Runtime.InteropServices.Marshal.AllocHGlobal(CInt(_keyBufferLength))
 
-        ' Record to be added to data record
-        StructtoDB(lData)
+        Try
+            ' Record to be added to data record
+            StructtoDB(lData)
 
-        'BTRCALL(Operation, POS, Data, dataLen, Key, KeyBufferLen, KeyNumber)
-        Dim ret As Short
-        ret = lyfunc.BTRCALLID(3, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr, ClientId)
+            'BTRCALL(Operation, POS, Data, dataLen, Key, KeyBufferLen, KeyNumber)
+            Dim ret As Short
+            ret = lyfunc.BTRCALLID(3, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr, ClientId)
 
-        ' On success with a non-negative key number, the key variables follow the updated record.
-        If Key_nr >= 0 AndAlso ret = 0 Then KBtoVar(lk, Key_nr)
+            ' On success with a non-negative key number, the key variables follow the updated record.
+            If Key_nr >= 0 AndAlso ret = 0 Then KBtoVar(lk, Key_nr)
 
-        Runtime.InteropServices.Marshal.FreeHGlobal(lk)
-        Runtime.InteropServices.Marshal.FreeHGlobal(lData)
+            btrUpdate = ret
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(lk)
+            Runtime.InteropServices.Marshal.FreeHGlobal(lData)
+        End Try
 
-        btrUpdate = ret
 
     End Function
     ''' <summary>
@@ -219,19 +228,22 @@ Partial Public Class BtrieveFile3
         Dim lk As IntPtr
         lk = Runtime.InteropServices.Marshal.AllocHGlobal(CInt(_keyBufferLength))
 
-        ' Record to be added to data record
-        StructtoDB(lData)
+        Try
+            ' Record to be added to data record
+            StructtoDB(lData)
 
-        'BTRCALL(Operation, POS, Data, dataLen, Key, KeyBufferLen, KeyNumber)
-        Dim ret As Short
-        ret = lyfunc.BTRCALL(3, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr)
+            'BTRCALL(Operation, POS, Data, dataLen, Key, KeyBufferLen, KeyNumber)
+            Dim ret As Short
+            ret = lyfunc.BTRCALL(3, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr)
 
-        If Key_nr >= 0 AndAlso ret = 0 Then KBtoVar(lk, Key_nr)
+            If Key_nr >= 0 AndAlso ret = 0 Then KBtoVar(lk, Key_nr)
 
-        Runtime.InteropServices.Marshal.FreeHGlobal(lk)
-        Runtime.InteropServices.Marshal.FreeHGlobal(lData)
+            btrUpdate = ret
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(lk)
+            Runtime.InteropServices.Marshal.FreeHGlobal(lData)
+        End Try
 
-        btrUpdate = ret
 
     End Function
     ''' <summary>
