@@ -950,22 +950,28 @@ Partial Public Class BtrieveFile4
 		Dim plDta As Int16 = 100
 		Dim ptrDta As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(plDta)
 		Dim ptrKbf As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(Me.pbKBL)
-		StructtoDB(ptrDta)
-		btrInsert = BTRCALLID(2, pvPB, ptrDta, plDta, ptrKbf, pbKBL, CShort(Key_nr), ClientId)
-		' KBtoVar reads the unmanaged key buffer, so it must stay ahead of the FreeHGlobal calls.
-		If Key_nr >= 0 AndAlso btrInsert = 0 Then KBtoVar(ptrKbf, Key_nr)
-		System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrKbf)
-		System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrDta)
+		Try
+			StructtoDB(ptrDta)
+			btrInsert = BTRCALLID(2, pvPB, ptrDta, plDta, ptrKbf, pbKBL, CShort(Key_nr), ClientId)
+			' KBtoVar reads the unmanaged key buffer, so it must stay ahead of the FreeHGlobal calls.
+			If Key_nr >= 0 AndAlso btrInsert = 0 Then KBtoVar(ptrKbf, Key_nr)
+		Finally
+			System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrKbf)
+			System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrDta)
+		End Try
 	End Function
 	Public Overridable Function btrInsert(ByVal Key_nr As KeyName) As Int16
 		Dim plDta As Int16 = 100
 		Dim ptrDta As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(plDta)
 		Dim ptrKbf As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(Me.pbKBL)
-		StructtoDB(ptrDta)
-		btrInsert = BTRCALL(2, pvPB, ptrDta, plDta, ptrKbf, pbKBL, CShort(Key_nr))
-		If Key_nr >= 0 AndAlso btrInsert = 0 Then KBtoVar(ptrKbf, Key_nr)
-		System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrKbf)
-		System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrDta)
+		Try
+			StructtoDB(ptrDta)
+			btrInsert = BTRCALL(2, pvPB, ptrDta, plDta, ptrKbf, pbKBL, CShort(Key_nr))
+			If Key_nr >= 0 AndAlso btrInsert = 0 Then KBtoVar(ptrKbf, Key_nr)
+		Finally
+			System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrKbf)
+			System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrDta)
+		End Try
 	End Function
 	''' <summary>
 	''' Update rewrites the current record, so a successful Get or Step must have set the position
@@ -975,21 +981,27 @@ Partial Public Class BtrieveFile4
 		Dim plDta As Int16 = 100
 		Dim ptrDta As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(plDta)
 		Dim ptrKbf As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(Me.pbKBL)
-		StructtoDB(ptrDta)
-		btrUpdate = BTRCALLID(3, pvPB, ptrDta, plDta, ptrKbf, pbKBL, CShort(Key_nr), ClientId)
-		If Key_nr >= 0 AndAlso btrUpdate = 0 Then KBtoVar(ptrKbf, Key_nr)
-		System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrKbf)
-		System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrDta)
+		Try
+			StructtoDB(ptrDta)
+			btrUpdate = BTRCALLID(3, pvPB, ptrDta, plDta, ptrKbf, pbKBL, CShort(Key_nr), ClientId)
+			If Key_nr >= 0 AndAlso btrUpdate = 0 Then KBtoVar(ptrKbf, Key_nr)
+		Finally
+			System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrKbf)
+			System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrDta)
+		End Try
 	End Function
 	Public Overridable Function btrUpdate(ByVal Key_nr As KeyName) As Int16
 		Dim plDta As Int16 = 100
 		Dim ptrDta As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(plDta)
 		Dim ptrKbf As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(Me.pbKBL)
-		StructtoDB(ptrDta)
-		btrUpdate = BTRCALL(3, pvPB, ptrDta, plDta, ptrKbf, pbKBL, CShort(Key_nr))
-		If Key_nr >= 0 AndAlso btrUpdate = 0 Then KBtoVar(ptrKbf, Key_nr)
-		System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrKbf)
-		System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrDta)
+		Try
+			StructtoDB(ptrDta)
+			btrUpdate = BTRCALL(3, pvPB, ptrDta, plDta, ptrKbf, pbKBL, CShort(Key_nr))
+			If Key_nr >= 0 AndAlso btrUpdate = 0 Then KBtoVar(ptrKbf, Key_nr)
+		Finally
+			System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrKbf)
+			System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrDta)
+		End Try
 	End Function
 	Public Overridable Function btrDelete(ByVal ClientId As Byte()) As Int16
 		' Deletes the current record set by the last Get or Step.
