@@ -115,21 +115,24 @@ Partial Public Class BtrieveTable16
         nDatLen = 350
         pDataBuffer = Marshal.AllocHGlobal(nDatLen)
         pKeyBuffer = Marshal.AllocHGlobal(KeyBufferLength)
-        ' The record image is built from the fields before the call. The key buffer is not filled,
-        ' because the engine returns the key rather than reading one.
-        StructtoDB(pDataBuffer)
-        nRet = lybtrcom.Func.BTRCALLID(2, PositionBlock, pDataBuffer, nDatLen, pKeyBuffer, KeyBufferLength, Key_nr, ClientId)
-        ' A negative key number skips reading the key buffer back, so the key fields keep their
-        ' previous values.
-        If Key_nr >= 0 Then
-            If nRet = 0 Then
-                KBtoVar(pKeyBuffer, Key_nr)
+        Try
+            ' The record image is built from the fields before the call. The key buffer is not filled,
+            ' because the engine returns the key rather than reading one.
+            StructtoDB(pDataBuffer)
+            nRet = lybtrcom.Func.BTRCALLID(2, PositionBlock, pDataBuffer, nDatLen, pKeyBuffer, KeyBufferLength, Key_nr, ClientId)
+            ' A negative key number skips reading the key buffer back, so the key fields keep their
+            ' previous values.
+            If Key_nr >= 0 Then
+                If nRet = 0 Then
+                    KBtoVar(pKeyBuffer, Key_nr)
+                End If
             End If
-        End If
-        ' Both buffers are freed only after KBtoVar has read from pKeyBuffer. Moving the frees
-        ' earlier would read released memory.
-        Marshal.FreeHGlobal(pKeyBuffer)
-        Marshal.FreeHGlobal(pDataBuffer)
+        Finally
+            ' Both buffers are freed only after KBtoVar has read from pKeyBuffer. Moving the frees
+            ' earlier would read released memory.
+            Marshal.FreeHGlobal(pKeyBuffer)
+            Marshal.FreeHGlobal(pDataBuffer)
+        End Try
         btrInsert = nRet
     End Function
 
@@ -142,15 +145,18 @@ Partial Public Class BtrieveTable16
         nDatLen = 350
         pDataBuffer = Marshal.AllocHGlobal(nDatLen)
         pKeyBuffer = Marshal.AllocHGlobal(KeyBufferLength)
-        StructtoDB(pDataBuffer)
-        nRet = lybtrcom.Func.BTRCALL(2, PositionBlock, pDataBuffer, nDatLen, pKeyBuffer, KeyBufferLength, Key_nr)
-        If Key_nr >= 0 Then
-            If nRet = 0 Then
-                KBtoVar(pKeyBuffer, Key_nr)
+        Try
+            StructtoDB(pDataBuffer)
+            nRet = lybtrcom.Func.BTRCALL(2, PositionBlock, pDataBuffer, nDatLen, pKeyBuffer, KeyBufferLength, Key_nr)
+            If Key_nr >= 0 Then
+                If nRet = 0 Then
+                    KBtoVar(pKeyBuffer, Key_nr)
+                End If
             End If
-        End If
-        Marshal.FreeHGlobal(pKeyBuffer)
-        Marshal.FreeHGlobal(pDataBuffer)
+        Finally
+            Marshal.FreeHGlobal(pKeyBuffer)
+            Marshal.FreeHGlobal(pDataBuffer)
+        End Try
         btrInsert = nRet
     End Function
 
@@ -167,15 +173,18 @@ Partial Public Class BtrieveTable16
         nDatLen = 350
         pDataBuffer = Marshal.AllocHGlobal(nDatLen)
         pKeyBuffer = Marshal.AllocHGlobal(KeyBufferLength)
-        StructtoDB(pDataBuffer)
-        nRet = lybtrcom.Func.BTRCALLID(3, PositionBlock, pDataBuffer, nDatLen, pKeyBuffer, KeyBufferLength, Key_nr, ClientId)
-        If Key_nr >= 0 Then
-            If nRet = 0 Then
-                KBtoVar(pKeyBuffer, Key_nr)
+        Try
+            StructtoDB(pDataBuffer)
+            nRet = lybtrcom.Func.BTRCALLID(3, PositionBlock, pDataBuffer, nDatLen, pKeyBuffer, KeyBufferLength, Key_nr, ClientId)
+            If Key_nr >= 0 Then
+                If nRet = 0 Then
+                    KBtoVar(pKeyBuffer, Key_nr)
+                End If
             End If
-        End If
-        Marshal.FreeHGlobal(pKeyBuffer)
-        Marshal.FreeHGlobal(pDataBuffer)
+        Finally
+            Marshal.FreeHGlobal(pKeyBuffer)
+            Marshal.FreeHGlobal(pDataBuffer)
+        End Try
         btrUpdate = nRet
     End Function
 
@@ -188,15 +197,18 @@ Partial Public Class BtrieveTable16
         nDatLen = 350
         pDataBuffer = Marshal.AllocHGlobal(nDatLen)
         pKeyBuffer = Marshal.AllocHGlobal(KeyBufferLength)
-        StructtoDB(pDataBuffer)
-        nRet = lybtrcom.Func.BTRCALL(3, PositionBlock, pDataBuffer, nDatLen, pKeyBuffer, KeyBufferLength, Key_nr)
-        If Key_nr >= 0 Then
-            If nRet = 0 Then
-                KBtoVar(pKeyBuffer, Key_nr)
+        Try
+            StructtoDB(pDataBuffer)
+            nRet = lybtrcom.Func.BTRCALL(3, PositionBlock, pDataBuffer, nDatLen, pKeyBuffer, KeyBufferLength, Key_nr)
+            If Key_nr >= 0 Then
+                If nRet = 0 Then
+                    KBtoVar(pKeyBuffer, Key_nr)
+                End If
             End If
-        End If
-        Marshal.FreeHGlobal(pKeyBuffer)
-        Marshal.FreeHGlobal(pDataBuffer)
+        Finally
+            Marshal.FreeHGlobal(pKeyBuffer)
+            Marshal.FreeHGlobal(pDataBuffer)
+        End Try
         btrUpdate = nRet
     End Function
 
