@@ -128,19 +128,22 @@ Partial Public Class BtrieveTable21
         ' and the engine writes the key out here.
         lpKeyBufferPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(_keyBufferLength)
 
-        ' This must run before the call, because the data buffer is otherwise uninitialised
-        ' memory.
-        StructtoDB(lpDataBufferPtr)
+        Try
+            ' This must run before the call, because the data buffer is otherwise uninitialised
+            ' memory.
+            StructtoDB(lpDataBufferPtr)
 
-        stat = Global.lybtrcom.Func.BTRCALLID(2, _pageBuffer, lpDataBufferPtr, szDataBufferLen, lpKeyBufferPtr, _keyBufferLength, Key_nr, ClientId)
+            stat = Global.lybtrcom.Func.BTRCALLID(2, _pageBuffer, lpDataBufferPtr, szDataBufferLen, lpKeyBufferPtr, _keyBufferLength, Key_nr, ClientId)
 
-        ' A negative key number skips reading the key buffer back. A failed insert leaves the
-        ' fields as they were.
-        If Key_nr >= 0 AndAlso stat = 0 Then
-            KBtoVar(lpKeyBufferPtr, Key_nr)
-        End If
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(lpKeyBufferPtr)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(lpDataBufferPtr)
+            ' A negative key number skips reading the key buffer back. A failed insert leaves the
+            ' fields as they were.
+            If Key_nr >= 0 AndAlso stat = 0 Then
+                KBtoVar(lpKeyBufferPtr, Key_nr)
+            End If
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(lpKeyBufferPtr)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(lpDataBufferPtr)
+        End Try
 
         btrInsert = stat
     End Function
@@ -155,15 +158,18 @@ Partial Public Class BtrieveTable21
         lpDataBufferPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(szDataBufferLen)
         lpKeyBufferPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(_keyBufferLength)
 
-        StructtoDB(lpDataBufferPtr)
+        Try
+            StructtoDB(lpDataBufferPtr)
 
-        stat = Global.lybtrcom.Func.BTRCALL(2, _pageBuffer, lpDataBufferPtr, szDataBufferLen, lpKeyBufferPtr, _keyBufferLength, Key_nr)
+            stat = Global.lybtrcom.Func.BTRCALL(2, _pageBuffer, lpDataBufferPtr, szDataBufferLen, lpKeyBufferPtr, _keyBufferLength, Key_nr)
 
-        If Key_nr >= 0 AndAlso stat = 0 Then
-            KBtoVar(lpKeyBufferPtr, Key_nr)
-        End If
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(lpKeyBufferPtr)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(lpDataBufferPtr)
+            If Key_nr >= 0 AndAlso stat = 0 Then
+                KBtoVar(lpKeyBufferPtr, Key_nr)
+            End If
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(lpKeyBufferPtr)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(lpDataBufferPtr)
+        End Try
 
         btrInsert = stat
     End Function
@@ -182,14 +188,17 @@ Partial Public Class BtrieveTable21
         lpDataBufferPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(szDataBufferLen)
         lpKeyBufferPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(_keyBufferLength)
 
-        StructtoDB(lpDataBufferPtr)
+        Try
+            StructtoDB(lpDataBufferPtr)
 
-        stat = Global.lybtrcom.Func.BTRCALLID(3, _pageBuffer, lpDataBufferPtr, szDataBufferLen, lpKeyBufferPtr, _keyBufferLength, Key_nr, ClientId)
-        If Key_nr >= 0 AndAlso stat = 0 Then
-            KBtoVar(lpKeyBufferPtr, Key_nr)
-        End If
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(lpKeyBufferPtr)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(lpDataBufferPtr)
+            stat = Global.lybtrcom.Func.BTRCALLID(3, _pageBuffer, lpDataBufferPtr, szDataBufferLen, lpKeyBufferPtr, _keyBufferLength, Key_nr, ClientId)
+            If Key_nr >= 0 AndAlso stat = 0 Then
+                KBtoVar(lpKeyBufferPtr, Key_nr)
+            End If
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(lpKeyBufferPtr)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(lpDataBufferPtr)
+        End Try
 
         btrUpdate = stat
     End Function
@@ -203,14 +212,17 @@ Partial Public Class BtrieveTable21
         lpDataBufferPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(szDataBufferLen)
         lpKeyBufferPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(_keyBufferLength)
 
-        StructtoDB(lpDataBufferPtr)
+        Try
+            StructtoDB(lpDataBufferPtr)
 
-        stat = Global.lybtrcom.Func.BTRCALL(3, _pageBuffer, lpDataBufferPtr, szDataBufferLen, lpKeyBufferPtr, _keyBufferLength, Key_nr)
-        If Key_nr >= 0 AndAlso stat = 0 Then
-            KBtoVar(lpKeyBufferPtr, Key_nr)
-        End If
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(lpKeyBufferPtr)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(lpDataBufferPtr)
+            stat = Global.lybtrcom.Func.BTRCALL(3, _pageBuffer, lpDataBufferPtr, szDataBufferLen, lpKeyBufferPtr, _keyBufferLength, Key_nr)
+            If Key_nr >= 0 AndAlso stat = 0 Then
+                KBtoVar(lpKeyBufferPtr, Key_nr)
+            End If
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(lpKeyBufferPtr)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(lpDataBufferPtr)
+        End Try
 
         btrUpdate = stat
     End Function
