@@ -564,16 +564,19 @@ Partial Public Class BtrieveTable23
         pDB = Runtime.InteropServices.Marshal.AllocHGlobal(lDB)
         Dim pKB As IntPtr
         pKB = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-        Call StructtoDB(pDB)
-        st = lybtrcom.Func.BTRCALLID(2, pvPB, pDB, lDB, pKB, pbKBL, CType(Key_nr, Short), ClientId)
-        ' A negative key number (NoCurrencyChange) skips reading the key buffer back, so Keys
-        ' keeps its earlier value. With Key0 and status 0, Keys takes the key of the inserted
-        ' record.
-        If CType(Key_nr, Short) >= 0 AndAlso st = 0 Then
-            Call KBtoVar(pKB, CType(Key_nr, Short))
-        End If
-        Call Runtime.InteropServices.Marshal.FreeHGlobal(pKB)
-        Call Runtime.InteropServices.Marshal.FreeHGlobal(pDB)
+        Try
+            Call StructtoDB(pDB)
+            st = lybtrcom.Func.BTRCALLID(2, pvPB, pDB, lDB, pKB, pbKBL, CType(Key_nr, Short), ClientId)
+            ' A negative key number (NoCurrencyChange) skips reading the key buffer back, so Keys
+            ' keeps its earlier value. With Key0 and status 0, Keys takes the key of the inserted
+            ' record.
+            If CType(Key_nr, Short) >= 0 AndAlso st = 0 Then
+                Call KBtoVar(pKB, CType(Key_nr, Short))
+            End If
+        Finally
+            Call Runtime.InteropServices.Marshal.FreeHGlobal(pKB)
+            Call Runtime.InteropServices.Marshal.FreeHGlobal(pDB)
+        End Try
         btrInsert = st
     End Function
     Public Overridable Function btrInsert(Key_nr As KeyName) As Short
@@ -583,13 +586,16 @@ Partial Public Class BtrieveTable23
         pDB = Runtime.InteropServices.Marshal.AllocHGlobal(lDB)
         Dim pKB As IntPtr
         pKB = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-        Call StructtoDB(pDB)
-        st = lybtrcom.Func.BTRCALL(2, pvPB, pDB, lDB, pKB, pbKBL, CType(Key_nr, Short))
-        If CType(Key_nr, Short) >= 0 AndAlso st = 0 Then
-            Call KBtoVar(pKB, CType(Key_nr, Short))
-        End If
-        Call Runtime.InteropServices.Marshal.FreeHGlobal(pKB)
-        Call Runtime.InteropServices.Marshal.FreeHGlobal(pDB)
+        Try
+            Call StructtoDB(pDB)
+            st = lybtrcom.Func.BTRCALL(2, pvPB, pDB, lDB, pKB, pbKBL, CType(Key_nr, Short))
+            If CType(Key_nr, Short) >= 0 AndAlso st = 0 Then
+                Call KBtoVar(pKB, CType(Key_nr, Short))
+            End If
+        Finally
+            Call Runtime.InteropServices.Marshal.FreeHGlobal(pKB)
+            Call Runtime.InteropServices.Marshal.FreeHGlobal(pDB)
+        End Try
         btrInsert = st
     End Function
     ''' <summary>
@@ -605,13 +611,16 @@ Partial Public Class BtrieveTable23
         pDB = Runtime.InteropServices.Marshal.AllocHGlobal(lDB)
         Dim pKB As IntPtr
         pKB = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-        Call StructtoDB(pDB)
-        st = lybtrcom.Func.BTRCALLID(3, pvPB, pDB, lDB, pKB, pbKBL, CType(Key_nr, Short), ClientId)
-        If CType(Key_nr, Short) >= 0 AndAlso st = 0 Then
-            Call KBtoVar(pKB, CType(Key_nr, Short))
-        End If
-        Call Runtime.InteropServices.Marshal.FreeHGlobal(pKB)
-        Call Runtime.InteropServices.Marshal.FreeHGlobal(pDB)
+        Try
+            Call StructtoDB(pDB)
+            st = lybtrcom.Func.BTRCALLID(3, pvPB, pDB, lDB, pKB, pbKBL, CType(Key_nr, Short), ClientId)
+            If CType(Key_nr, Short) >= 0 AndAlso st = 0 Then
+                Call KBtoVar(pKB, CType(Key_nr, Short))
+            End If
+        Finally
+            Call Runtime.InteropServices.Marshal.FreeHGlobal(pKB)
+            Call Runtime.InteropServices.Marshal.FreeHGlobal(pDB)
+        End Try
         btrUpdate = st
     End Function
     Public Overridable Function btrUpdate(Key_nr As KeyName) As Short
@@ -622,13 +631,16 @@ Partial Public Class BtrieveTable23
         pDB = Runtime.InteropServices.Marshal.AllocHGlobal(lDB)
         Dim pKB As IntPtr
         pKB = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-        Call StructtoDB(pDB)
-        st = lybtrcom.Func.BTRCALL(3, pvPB, pDB, lDB, pKB, pbKBL, CType(Key_nr, Short))
-        If CType(Key_nr, Short) >= 0 AndAlso st = 0 Then
-            Call KBtoVar(pKB, CType(Key_nr, Short))
-        End If
-        Call Runtime.InteropServices.Marshal.FreeHGlobal(pKB)
-        Call Runtime.InteropServices.Marshal.FreeHGlobal(pDB)
+        Try
+            Call StructtoDB(pDB)
+            st = lybtrcom.Func.BTRCALL(3, pvPB, pDB, lDB, pKB, pbKBL, CType(Key_nr, Short))
+            If CType(Key_nr, Short) >= 0 AndAlso st = 0 Then
+                Call KBtoVar(pKB, CType(Key_nr, Short))
+            End If
+        Finally
+            Call Runtime.InteropServices.Marshal.FreeHGlobal(pKB)
+            Call Runtime.InteropServices.Marshal.FreeHGlobal(pDB)
+        End Try
         btrUpdate = st
     End Function
     ''' <summary>
