@@ -608,29 +608,35 @@ Public Partial Class BtrieveTable25
         Dim lbDataLen As Int16 = 60
         Dim lbDataPtr As IntPtr = Marshal.AllocHGlobal(lbDataLen)
         Dim lbKeyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
-        Call StructtoDB(lbDataPtr)
-        Dim lbStatus As Int16 = BTRCALLID(2, pvPB, lbDataPtr, lbDataLen, lbKeyPtr, pbKBL, CShort(Key_nr), ClientId)
-        ' With NoCurrencyChange (-1), no key is returned, so Keys keeps its old values.
-        If Key_nr >= 0 AndAlso lbStatus = 0 Then
-            Call KBtoVar(lbKeyPtr, CShort(Key_nr))
-        End If
-        Marshal.FreeHGlobal(lbKeyPtr)
-        Marshal.FreeHGlobal(lbDataPtr)
-        Return lbStatus
+        Try
+            Call StructtoDB(lbDataPtr)
+            Dim lbStatus As Int16 = BTRCALLID(2, pvPB, lbDataPtr, lbDataLen, lbKeyPtr, pbKBL, CShort(Key_nr), ClientId)
+            ' With NoCurrencyChange (-1), no key is returned, so Keys keeps its old values.
+            If Key_nr >= 0 AndAlso lbStatus = 0 Then
+                Call KBtoVar(lbKeyPtr, CShort(Key_nr))
+            End If
+            Return lbStatus
+        Finally
+            Marshal.FreeHGlobal(lbKeyPtr)
+            Marshal.FreeHGlobal(lbDataPtr)
+        End Try
     End Function
 
     Public Overridable Function btrInsert(Key_nr As KeyName) As Int16
         Dim lbDataLen As Int16 = 60
         Dim lbDataPtr As IntPtr = Marshal.AllocHGlobal(lbDataLen)
         Dim lbKeyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
-        Call StructtoDB(lbDataPtr)
-        Dim lbStatus As Int16 = BTRCALL(2, pvPB, lbDataPtr, lbDataLen, lbKeyPtr, pbKBL, CShort(Key_nr))
-        If Key_nr >= 0 AndAlso lbStatus = 0 Then
-            Call KBtoVar(lbKeyPtr, CShort(Key_nr))
-        End If
-        Marshal.FreeHGlobal(lbKeyPtr)
-        Marshal.FreeHGlobal(lbDataPtr)
-        Return lbStatus
+        Try
+            Call StructtoDB(lbDataPtr)
+            Dim lbStatus As Int16 = BTRCALL(2, pvPB, lbDataPtr, lbDataLen, lbKeyPtr, pbKBL, CShort(Key_nr))
+            If Key_nr >= 0 AndAlso lbStatus = 0 Then
+                Call KBtoVar(lbKeyPtr, CShort(Key_nr))
+            End If
+            Return lbStatus
+        Finally
+            Marshal.FreeHGlobal(lbKeyPtr)
+            Marshal.FreeHGlobal(lbDataPtr)
+        End Try
     End Function
 
     ''' <summary>
@@ -641,28 +647,34 @@ Public Partial Class BtrieveTable25
         Dim lbDataLen As Int16 = 60
         Dim lbDataPtr As IntPtr = Marshal.AllocHGlobal(lbDataLen)
         Dim lbKeyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
-        Call StructtoDB(lbDataPtr)
-        Dim lbStatus As Int16 = BTRCALLID(3, pvPB, lbDataPtr, lbDataLen, lbKeyPtr, pbKBL, CShort(Key_nr), ClientId)
-        If Key_nr >= 0 AndAlso lbStatus = 0 Then
-            Call KBtoVar(lbKeyPtr, CShort(Key_nr))
-        End If
-        Marshal.FreeHGlobal(lbKeyPtr)
-        Marshal.FreeHGlobal(lbDataPtr)
-        Return lbStatus
+        Try
+            Call StructtoDB(lbDataPtr)
+            Dim lbStatus As Int16 = BTRCALLID(3, pvPB, lbDataPtr, lbDataLen, lbKeyPtr, pbKBL, CShort(Key_nr), ClientId)
+            If Key_nr >= 0 AndAlso lbStatus = 0 Then
+                Call KBtoVar(lbKeyPtr, CShort(Key_nr))
+            End If
+            Return lbStatus
+        Finally
+            Marshal.FreeHGlobal(lbKeyPtr)
+            Marshal.FreeHGlobal(lbDataPtr)
+        End Try
     End Function
 
     Public Overridable Function btrUpdate(Key_nr As KeyName) As Int16
         Dim lbDataLen As Int16 = 60
         Dim lbDataPtr As IntPtr = Marshal.AllocHGlobal(lbDataLen)
         Dim lbKeyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
-        Call StructtoDB(lbDataPtr)
-        Dim lbStatus As Int16 = BTRCALL(3, pvPB, lbDataPtr, lbDataLen, lbKeyPtr, pbKBL, CShort(Key_nr))
-        If Key_nr >= 0 AndAlso lbStatus = 0 Then
-            Call KBtoVar(lbKeyPtr, CShort(Key_nr))
-        End If
-        Marshal.FreeHGlobal(lbKeyPtr)
-        Marshal.FreeHGlobal(lbDataPtr)
-        Return lbStatus
+        Try
+            Call StructtoDB(lbDataPtr)
+            Dim lbStatus As Int16 = BTRCALL(3, pvPB, lbDataPtr, lbDataLen, lbKeyPtr, pbKBL, CShort(Key_nr))
+            If Key_nr >= 0 AndAlso lbStatus = 0 Then
+                Call KBtoVar(lbKeyPtr, CShort(Key_nr))
+            End If
+            Return lbStatus
+        Finally
+            Marshal.FreeHGlobal(lbKeyPtr)
+            Marshal.FreeHGlobal(lbDataPtr)
+        End Try
     End Function
 
     ''' <summary>
