@@ -1578,16 +1578,19 @@ Partial Public Class BtrieveTable26
         sBuff = Marshal.AllocHGlobal(sBLen)
         Dim kBuff As IntPtr
         kBuff = Marshal.AllocHGlobal(pbKBL)
-        ' StructtoDB fills all 107 bytes before the call, so the freshly allocated buffer needs no
-        ' clearing.
-        StructtoDB(sBuff)
-        btrInsert = BTRCALLID(2, pvPB, sBuff, sBLen, kBuff, pbKBL, Key_nr, ClientId)
-        ' With a negative key number no key value is returned, so KBtoVar is skipped.
-        If Key_nr >= 0 Then
-            If btrInsert = 0 Then KBtoVar(kBuff, Key_nr)
-        End If
-        Marshal.FreeHGlobal(kBuff)
-        Marshal.FreeHGlobal(sBuff)
+        Try
+            ' StructtoDB fills all 107 bytes before the call, so the freshly allocated buffer needs no
+            ' clearing.
+            StructtoDB(sBuff)
+            btrInsert = BTRCALLID(2, pvPB, sBuff, sBLen, kBuff, pbKBL, Key_nr, ClientId)
+            ' With a negative key number no key value is returned, so KBtoVar is skipped.
+            If Key_nr >= 0 Then
+                If btrInsert = 0 Then KBtoVar(kBuff, Key_nr)
+            End If
+        Finally
+            Marshal.FreeHGlobal(kBuff)
+            Marshal.FreeHGlobal(sBuff)
+        End Try
     End Function
     Public Overridable Function btrInsert(Key_nr As KeyName) As Short
         Dim sBuff As IntPtr
@@ -1595,13 +1598,16 @@ Partial Public Class BtrieveTable26
         sBuff = Marshal.AllocHGlobal(sBLen)
         Dim kBuff As IntPtr
         kBuff = Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(sBuff)
-        btrInsert = BTRCALL(2, pvPB, sBuff, sBLen, kBuff, pbKBL, Key_nr)
-        If Key_nr >= 0 Then
-            If btrInsert = 0 Then KBtoVar(kBuff, Key_nr)
-        End If
-        Marshal.FreeHGlobal(kBuff)
-        Marshal.FreeHGlobal(sBuff)
+        Try
+            StructtoDB(sBuff)
+            btrInsert = BTRCALL(2, pvPB, sBuff, sBLen, kBuff, pbKBL, Key_nr)
+            If Key_nr >= 0 Then
+                If btrInsert = 0 Then KBtoVar(kBuff, Key_nr)
+            End If
+        Finally
+            Marshal.FreeHGlobal(kBuff)
+            Marshal.FreeHGlobal(sBuff)
+        End Try
     End Function
     ''' <summary>
     ''' Rewrites the record made current by the last successful get or step on pvPB, using every
@@ -1613,13 +1619,16 @@ Partial Public Class BtrieveTable26
         sBuff = Marshal.AllocHGlobal(sBLen)
         Dim kBuff As IntPtr
         kBuff = Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(sBuff)
-        btrUpdate = BTRCALLID(3, pvPB, sBuff, sBLen, kBuff, pbKBL, Key_nr, ClientId)
-        If Key_nr >= 0 Then
-            If btrUpdate = 0 Then KBtoVar(kBuff, Key_nr)
-        End If
-        Marshal.FreeHGlobal(kBuff)
-        Marshal.FreeHGlobal(sBuff)
+        Try
+            StructtoDB(sBuff)
+            btrUpdate = BTRCALLID(3, pvPB, sBuff, sBLen, kBuff, pbKBL, Key_nr, ClientId)
+            If Key_nr >= 0 Then
+                If btrUpdate = 0 Then KBtoVar(kBuff, Key_nr)
+            End If
+        Finally
+            Marshal.FreeHGlobal(kBuff)
+            Marshal.FreeHGlobal(sBuff)
+        End Try
     End Function
     Public Overridable Function btrUpdate(Key_nr As KeyName) As Short
         Dim sBuff As IntPtr
@@ -1627,13 +1636,16 @@ Partial Public Class BtrieveTable26
         sBuff = Marshal.AllocHGlobal(sBLen)
         Dim kBuff As IntPtr
         kBuff = Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(sBuff)
-        btrUpdate = BTRCALL(3, pvPB, sBuff, sBLen, kBuff, pbKBL, Key_nr)
-        If Key_nr >= 0 Then
-            If btrUpdate = 0 Then KBtoVar(kBuff, Key_nr)
-        End If
-        Marshal.FreeHGlobal(kBuff)
-        Marshal.FreeHGlobal(sBuff)
+        Try
+            StructtoDB(sBuff)
+            btrUpdate = BTRCALL(3, pvPB, sBuff, sBLen, kBuff, pbKBL, Key_nr)
+            If Key_nr >= 0 Then
+                If btrUpdate = 0 Then KBtoVar(kBuff, Key_nr)
+            End If
+        Finally
+            Marshal.FreeHGlobal(kBuff)
+            Marshal.FreeHGlobal(sBuff)
+        End Try
     End Function
     ''' <summary>
     ''' Deletes the current record of pvPB. Fields and Keys are left as they were.
