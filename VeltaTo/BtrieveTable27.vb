@@ -1809,16 +1809,19 @@ Partial Public Class BtrieveTable27
         Dim lPtr As IntPtr
 
         lPtr = Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(lkAdr)
-        btrInsert = BTRCALLID(2, pvPB, lkAdr, lLen, lPtr, pbKBL, Key_nr, ClientId)
-        If (Key_nr >= 0) Then
-            If (btrInsert = 0) Then
-                KBtoVar(lPtr, Key_nr)
+        Try
+            StructtoDB(lkAdr)
+            btrInsert = BTRCALLID(2, pvPB, lkAdr, lLen, lPtr, pbKBL, Key_nr, ClientId)
+            If (Key_nr >= 0) Then
+                If (btrInsert = 0) Then
+                    KBtoVar(lPtr, Key_nr)
+                End If
             End If
-        End If
 
-        Marshal.FreeHGlobal(lPtr)
-        Marshal.FreeHGlobal(lkAdr)
+        Finally
+            Marshal.FreeHGlobal(lPtr)
+            Marshal.FreeHGlobal(lkAdr)
+        End Try
     End Function
     Public Overridable Function btrInsert(ByVal Key_nr As KeyName) As Short
         Dim lkAdr As IntPtr, lkBLen As Short, lLen As Short = 107
@@ -1826,16 +1829,19 @@ Partial Public Class BtrieveTable27
         Dim lPtr As IntPtr
 
         lPtr = Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(lkAdr)
-        btrInsert = BTRCALL(2, pvPB, lkAdr, lLen, lPtr, pbKBL, Key_nr)
-        If (Key_nr >= 0) Then
-            If (btrInsert = 0) Then
-                KBtoVar(lPtr, Key_nr)
+        Try
+            StructtoDB(lkAdr)
+            btrInsert = BTRCALL(2, pvPB, lkAdr, lLen, lPtr, pbKBL, Key_nr)
+            If (Key_nr >= 0) Then
+                If (btrInsert = 0) Then
+                    KBtoVar(lPtr, Key_nr)
+                End If
             End If
-        End If
 
-        Marshal.FreeHGlobal(lPtr)
-        Marshal.FreeHGlobal(lkAdr)
+        Finally
+            Marshal.FreeHGlobal(lPtr)
+            Marshal.FreeHGlobal(lkAdr)
+        End Try
     End Function
     ''' <summary>
     ''' Update (operation 3) with the same buffers as insert. It acts on the record at the current
@@ -1847,16 +1853,19 @@ Partial Public Class BtrieveTable27
         Dim lPtr As IntPtr
 
         lPtr = Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(lkAdr)
-        btrUpdate = BTRCALLID(3, pvPB, lkAdr, lLen, lPtr, pbKBL, Key_nr, ClientId)
-        If (Key_nr >= 0) Then
-            If (btrUpdate = 0) Then
-                KBtoVar(lPtr, Key_nr)
+        Try
+            StructtoDB(lkAdr)
+            btrUpdate = BTRCALLID(3, pvPB, lkAdr, lLen, lPtr, pbKBL, Key_nr, ClientId)
+            If (Key_nr >= 0) Then
+                If (btrUpdate = 0) Then
+                    KBtoVar(lPtr, Key_nr)
+                End If
             End If
-        End If
 
-        Marshal.FreeHGlobal(lPtr)
-        Marshal.FreeHGlobal(lkAdr)
+        Finally
+            Marshal.FreeHGlobal(lPtr)
+            Marshal.FreeHGlobal(lkAdr)
+        End Try
     End Function
     Public Overridable Function btrUpdate(ByVal Key_nr As KeyName) As Short
         Dim lkAdr As IntPtr, lkBLen As Short, lLen As Short = 107
@@ -1864,16 +1873,19 @@ Partial Public Class BtrieveTable27
         Dim lPtr As IntPtr
 
         lPtr = Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(lkAdr)
-        btrUpdate = BTRCALL(3, pvPB, lkAdr, lLen, lPtr, pbKBL, Key_nr)
-        If (Key_nr >= 0) Then
-            If (btrUpdate = 0) Then
-                KBtoVar(lPtr, Key_nr)
+        Try
+            StructtoDB(lkAdr)
+            btrUpdate = BTRCALL(3, pvPB, lkAdr, lLen, lPtr, pbKBL, Key_nr)
+            If (Key_nr >= 0) Then
+                If (btrUpdate = 0) Then
+                    KBtoVar(lPtr, Key_nr)
+                End If
             End If
-        End If
 
-        Marshal.FreeHGlobal(lPtr)
-        Marshal.FreeHGlobal(lkAdr)
+        Finally
+            Marshal.FreeHGlobal(lPtr)
+            Marshal.FreeHGlobal(lkAdr)
+        End Try
     End Function
     ''' <summary>
     ''' Deletes the record at the current position (operation 4). No buffers are needed.
