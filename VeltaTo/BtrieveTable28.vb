@@ -2026,13 +2026,16 @@ Partial Public Class BtrieveTable28
 
         pPtr1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pData)
         pPtr2 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-        ' Operation 2 inserts the image StructtoDB builds from Fields. On success the key buffer
-        ' is read back for Key_nr.
-        StructtoDB(pPtr1)
-        btrInsert = lybtrcom.Func.BTRCALLID(2I, pvPB, pPtr1, pData, pPtr2, pbKBL, CShort(Key_nr), ClientId)
-        If CInt(Key_nr) >= 0 AndAlso btrInsert = 0I Then KBtoVar(pPtr2, CShort(Key_nr))
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr2)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr1)
+        Try
+            ' Operation 2 inserts the image StructtoDB builds from Fields. On success the key buffer
+            ' is read back for Key_nr.
+            StructtoDB(pPtr1)
+            btrInsert = lybtrcom.Func.BTRCALLID(2I, pvPB, pPtr1, pData, pPtr2, pbKBL, CShort(Key_nr), ClientId)
+            If CInt(Key_nr) >= 0 AndAlso btrInsert = 0I Then KBtoVar(pPtr2, CShort(Key_nr))
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr2)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr1)
+        End Try
 
     End Function
 
@@ -2045,11 +2048,14 @@ Partial Public Class BtrieveTable28
 
         pPtr1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pData)
         pPtr2 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(pPtr1)
-        btrInsert = lybtrcom.Func.BTRCALL(2I, pvPB, pPtr1, pData, pPtr2, pbKBL, CShort(Key_nr))
-        If CInt(Key_nr) >= 0 AndAlso btrInsert = 0I Then KBtoVar(pPtr2, CShort(Key_nr))
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr2)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr1)
+        Try
+            StructtoDB(pPtr1)
+            btrInsert = lybtrcom.Func.BTRCALL(2I, pvPB, pPtr1, pData, pPtr2, pbKBL, CShort(Key_nr))
+            If CInt(Key_nr) >= 0 AndAlso btrInsert = 0I Then KBtoVar(pPtr2, CShort(Key_nr))
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr2)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr1)
+        End Try
 
     End Function
 
@@ -2061,13 +2067,16 @@ Partial Public Class BtrieveTable28
 
         pPtr1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pData)
         pPtr2 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-        ' Operation 3 rewrites the record at the current position, so a read, step or insert must
-        ' have set that position first.
-        StructtoDB(pPtr1)
-        btrUpdate = lybtrcom.Func.BTRCALLID(3I, pvPB, pPtr1, pData, pPtr2, pbKBL, CShort(Key_nr), ClientId)
-        If CInt(Key_nr) >= 0 AndAlso btrUpdate = 0I Then KBtoVar(pPtr2, CShort(Key_nr))
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr2)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr1)
+        Try
+            ' Operation 3 rewrites the record at the current position, so a read, step or insert must
+            ' have set that position first.
+            StructtoDB(pPtr1)
+            btrUpdate = lybtrcom.Func.BTRCALLID(3I, pvPB, pPtr1, pData, pPtr2, pbKBL, CShort(Key_nr), ClientId)
+            If CInt(Key_nr) >= 0 AndAlso btrUpdate = 0I Then KBtoVar(pPtr2, CShort(Key_nr))
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr2)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr1)
+        End Try
 
     End Function
 
@@ -2079,11 +2088,14 @@ Partial Public Class BtrieveTable28
 
         pPtr1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pData)
         pPtr2 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(pPtr1)
-        btrUpdate = lybtrcom.Func.BTRCALL(3I, pvPB, pPtr1, pData, pPtr2, pbKBL, CShort(Key_nr))
-        If CInt(Key_nr) >= 0 AndAlso btrUpdate = 0I Then KBtoVar(pPtr2, CShort(Key_nr))
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr2)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr1)
+        Try
+            StructtoDB(pPtr1)
+            btrUpdate = lybtrcom.Func.BTRCALL(3I, pvPB, pPtr1, pData, pPtr2, pbKBL, CShort(Key_nr))
+            If CInt(Key_nr) >= 0 AndAlso btrUpdate = 0I Then KBtoVar(pPtr2, CShort(Key_nr))
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr2)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr1)
+        End Try
 
     End Function
 
