@@ -1996,16 +1996,19 @@ Partial Public Class BtrieveTable29
         KBLns = 180 : pData1 = Marshal.AllocHGlobal(KBLns)
         pKeyBuf = Marshal.AllocHGlobal(pbKBL)
 
-        StructtoDB(pData1)
+        Try
+            StructtoDB(pData1)
 
-        bErg = BTRCALLID(CType(2, Short), pvPB, pData1, KBLns, pKeyBuf, pbKBL, CType(Key_nr, Short), ClientId)
+            bErg = BTRCALLID(CType(2, Short), pvPB, pData1, KBLns, pKeyBuf, pbKBL, CType(Key_nr, Short), ClientId)
 
-        ' With NoCurrencyChange, Keys is left as it was.
-        If CType(Key_nr, Short) >= 0 Then
-            If bErg = 0 Then Call KBtoVar(pKeyBuf, CType(Key_nr, Short))
-        End If
-        Marshal.FreeHGlobal(pKeyBuf)
-        Marshal.FreeHGlobal(pData1)
+            ' With NoCurrencyChange, Keys is left as it was.
+            If CType(Key_nr, Short) >= 0 Then
+                If bErg = 0 Then Call KBtoVar(pKeyBuf, CType(Key_nr, Short))
+            End If
+        Finally
+            Marshal.FreeHGlobal(pKeyBuf)
+            Marshal.FreeHGlobal(pData1)
+        End Try
         Return bErg
     End Function
     Public Overridable Function btrInsert(ByVal Key_nr As KeyName) As Short
@@ -2014,15 +2017,18 @@ Partial Public Class BtrieveTable29
         KBLns = 180 : pData1 = Marshal.AllocHGlobal(KBLns)
         pKeyBuf = Marshal.AllocHGlobal(pbKBL)
 
-        StructtoDB(pData1)
+        Try
+            StructtoDB(pData1)
 
-        bErg = BTRCALL(CType(2, Short), pvPB, pData1, KBLns, pKeyBuf, pbKBL, CType(Key_nr, Short))
+            bErg = BTRCALL(CType(2, Short), pvPB, pData1, KBLns, pKeyBuf, pbKBL, CType(Key_nr, Short))
 
-        If CType(Key_nr, Short) >= 0 Then
-            If bErg = 0 Then Call KBtoVar(pKeyBuf, CType(Key_nr, Short))
-        End If
-        Marshal.FreeHGlobal(pKeyBuf)
-        Marshal.FreeHGlobal(pData1)
+            If CType(Key_nr, Short) >= 0 Then
+                If bErg = 0 Then Call KBtoVar(pKeyBuf, CType(Key_nr, Short))
+            End If
+        Finally
+            Marshal.FreeHGlobal(pKeyBuf)
+            Marshal.FreeHGlobal(pData1)
+        End Try
         Return bErg
     End Function
 
@@ -2041,15 +2047,18 @@ Partial Public Class BtrieveTable29
         KBLns = 180 : pData1 = Marshal.AllocHGlobal(KBLns)
         pKeyBuf = Marshal.AllocHGlobal(pbKBL)
 
-        StructtoDB(pData1)
+        Try
+            StructtoDB(pData1)
 
-        bErg = BTRCALLID(CType(3, Short), pvPB, pData1, KBLns, pKeyBuf, pbKBL, CType(Key_nr, Short), ClientId)
+            bErg = BTRCALLID(CType(3, Short), pvPB, pData1, KBLns, pKeyBuf, pbKBL, CType(Key_nr, Short), ClientId)
 
-        ' Both conditions must hold before KBtoVar runs: a key number of 0 or more and a zero
-        ' status.
-        If CType(Key_nr, Short) >= 0 Then If bErg = 0 Then Call KBtoVar(pKeyBuf, CType(Key_nr, Short))
-        Marshal.FreeHGlobal(pKeyBuf)
-        Marshal.FreeHGlobal(pData1)
+            ' Both conditions must hold before KBtoVar runs: a key number of 0 or more and a zero
+            ' status.
+            If CType(Key_nr, Short) >= 0 Then If bErg = 0 Then Call KBtoVar(pKeyBuf, CType(Key_nr, Short))
+        Finally
+            Marshal.FreeHGlobal(pKeyBuf)
+            Marshal.FreeHGlobal(pData1)
+        End Try
         Return bErg
     End Function
     Public Overridable Function btrUpdate(ByVal Key_nr As KeyName) As Short
@@ -2059,13 +2068,16 @@ Partial Public Class BtrieveTable29
         KBLns = 180 : pData1 = Marshal.AllocHGlobal(KBLns)
         pKeyBuf = Marshal.AllocHGlobal(pbKBL)
 
-        StructtoDB(pData1)
+        Try
+            StructtoDB(pData1)
 
-        bErg = BTRCALL(CType(3, Short), pvPB, pData1, KBLns, pKeyBuf, pbKBL, CType(Key_nr, Short))
+            bErg = BTRCALL(CType(3, Short), pvPB, pData1, KBLns, pKeyBuf, pbKBL, CType(Key_nr, Short))
 
-        If CType(Key_nr, Short) >= 0 Then If bErg = 0 Then Call KBtoVar(pKeyBuf, CType(Key_nr, Short))
-        Marshal.FreeHGlobal(pKeyBuf)
-        Marshal.FreeHGlobal(pData1)
+            If CType(Key_nr, Short) >= 0 Then If bErg = 0 Then Call KBtoVar(pKeyBuf, CType(Key_nr, Short))
+        Finally
+            Marshal.FreeHGlobal(pKeyBuf)
+            Marshal.FreeHGlobal(pData1)
+        End Try
         Return bErg
     End Function
 
