@@ -633,27 +633,30 @@ Partial Public Class BtrieveTable3
         gHData = Marshal.AllocHGlobal(iDataLen)
         gHkey = Marshal.AllocHGlobal(Me.pbKBL)
 
-        StructtoDB(gHData)
+        Try
+            StructtoDB(gHData)
 
-        Dim iRet As Short = BTRCALLID(2S _
-                               , Me.pvPB _
-                               , gHData _
-                               , iDataLen _
-                               , gHkey _
-                               , Me.pbKBL _
-                               , CType(Key_nr, Short) _
-                               , ClientId)
-        ' With a negative key number the key buffer is not read back, so Keys keeps its
-        ' earlier value.
-        If (CType(Key_nr, Short) >= 0S) _
-                AndAlso iRet = 0S Then
-            KBtoVar(gHkey, CType(Key_nr, Short))
-        End If
+            Dim iRet As Short = BTRCALLID(2S _
+                                   , Me.pvPB _
+                                   , gHData _
+                                   , iDataLen _
+                                   , gHkey _
+                                   , Me.pbKBL _
+                                   , CType(Key_nr, Short) _
+                                   , ClientId)
+            ' With a negative key number the key buffer is not read back, so Keys keeps its
+            ' earlier value.
+            If (CType(Key_nr, Short) >= 0S) _
+                    AndAlso iRet = 0S Then
+                KBtoVar(gHkey, CType(Key_nr, Short))
+            End If
 
-        Marshal.FreeHGlobal(gHkey)
-        Marshal.FreeHGlobal(gHData)
+            Return iRet
+        Finally
+            Marshal.FreeHGlobal(gHkey)
+            Marshal.FreeHGlobal(gHData)
+        End Try
 
-        Return iRet
     End Function
     Public Overridable Function btrInsert(ByVal Key_nr As KeyName) As Short
 
@@ -664,24 +667,27 @@ Partial Public Class BtrieveTable3
         gHData = Marshal.AllocHGlobal(iDataLen)
         gHkey = Marshal.AllocHGlobal(Me.pbKBL)
 
-        StructtoDB(gHData)
+        Try
+            StructtoDB(gHData)
 
-        Dim iRet As Short = BTRCALL(2S _
-                               , Me.pvPB _
-                               , gHData _
-                               , iDataLen _
-                               , gHkey _
-                               , Me.pbKBL _
-                               , CType(Key_nr, Short))
-        If (CType(Key_nr, Short) >= 0S) _
-                AndAlso iRet = 0S Then
-            KBtoVar(gHkey, CType(Key_nr, Short))
-        End If
+            Dim iRet As Short = BTRCALL(2S _
+                                   , Me.pvPB _
+                                   , gHData _
+                                   , iDataLen _
+                                   , gHkey _
+                                   , Me.pbKBL _
+                                   , CType(Key_nr, Short))
+            If (CType(Key_nr, Short) >= 0S) _
+                    AndAlso iRet = 0S Then
+                KBtoVar(gHkey, CType(Key_nr, Short))
+            End If
 
-        Marshal.FreeHGlobal(gHkey)
-        Marshal.FreeHGlobal(gHData)
+            Return iRet
+        Finally
+            Marshal.FreeHGlobal(gHkey)
+            Marshal.FreeHGlobal(gHData)
+        End Try
 
-        Return iRet
     End Function
 
     ''' <summary>
@@ -698,25 +704,28 @@ Partial Public Class BtrieveTable3
         gHData = Marshal.AllocHGlobal(iDataLen)
         gHkey = Marshal.AllocHGlobal(Me.pbKBL)
 
-        StructtoDB(gHData)
+        Try
+            StructtoDB(gHData)
 
-        Dim iRet As Short = BTRCALLID(3S _
-                               , Me.pvPB _
-                               , gHData _
-                               , iDataLen _
-                               , gHkey _
-                               , Me.pbKBL _
-                               , CType(Key_nr, Short) _
-                               , ClientId)
-        If (CType(Key_nr, Short) >= 0S) _
-                AndAlso iRet = 0S Then
-            KBtoVar(gHkey, CType(Key_nr, Short))
-        End If
+            Dim iRet As Short = BTRCALLID(3S _
+                                   , Me.pvPB _
+                                   , gHData _
+                                   , iDataLen _
+                                   , gHkey _
+                                   , Me.pbKBL _
+                                   , CType(Key_nr, Short) _
+                                   , ClientId)
+            If (CType(Key_nr, Short) >= 0S) _
+                    AndAlso iRet = 0S Then
+                KBtoVar(gHkey, CType(Key_nr, Short))
+            End If
 
-        Marshal.FreeHGlobal(gHkey)
-        Marshal.FreeHGlobal(gHData)
+            Return iRet
+        Finally
+            Marshal.FreeHGlobal(gHkey)
+            Marshal.FreeHGlobal(gHData)
+        End Try
 
-        Return iRet
     End Function
     Public Overridable Function btrUpdate(ByVal Key_nr As KeyName) As Short
 
@@ -727,24 +736,27 @@ Partial Public Class BtrieveTable3
         gHData = Marshal.AllocHGlobal(iDataLen)
         gHkey = Marshal.AllocHGlobal(Me.pbKBL)
 
-        StructtoDB(gHData)
+        Try
+            StructtoDB(gHData)
 
-        Dim iRet As Short = BTRCALL(3S _
-                               , Me.pvPB _
-                               , gHData _
-                               , iDataLen _
-                               , gHkey _
-                               , Me.pbKBL _
-                               , CType(Key_nr, Short))
-        If (CType(Key_nr, Short) >= 0S) _
-                AndAlso iRet = 0S Then
-            KBtoVar(gHkey, CType(Key_nr, Short))
-        End If
+            Dim iRet As Short = BTRCALL(3S _
+                                   , Me.pvPB _
+                                   , gHData _
+                                   , iDataLen _
+                                   , gHkey _
+                                   , Me.pbKBL _
+                                   , CType(Key_nr, Short))
+            If (CType(Key_nr, Short) >= 0S) _
+                    AndAlso iRet = 0S Then
+                KBtoVar(gHkey, CType(Key_nr, Short))
+            End If
 
-        Marshal.FreeHGlobal(gHkey)
-        Marshal.FreeHGlobal(gHData)
+            Return iRet
+        Finally
+            Marshal.FreeHGlobal(gHkey)
+            Marshal.FreeHGlobal(gHData)
+        End Try
 
-        Return iRet
     End Function
 
     ''' <summary>
