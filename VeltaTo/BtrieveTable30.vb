@@ -1879,32 +1879,38 @@ Partial Public Class BtrieveTable30
     Dim pvDLn As Short = 120
     Dim pvDPk As IntPtr = Marshal.AllocHGlobal(pvDLn)
     Dim pvKPt As IntPtr = Marshal.AllocHGlobal(pbKBL)
-    StructtoDB(pvDPk)
-    Dim pvRet As Short
-    pvRet = lybtrcom.Func.BTRCALLID(CType(2, Short), pvPB, pvDPk, pvDLn, pvKPt, pbKBL, CShort(Key_nr), ClientId)
-    ' Only a successful call with a real key number leaves a key buffer worth reading.
-    If Key_nr >= 0 AndAlso pvRet = 0 Then
-      KBtoVar(pvKPt, CShort(Key_nr))
-    End If
-    ' Both buffers come from AllocHGlobal and are not collected by the garbage collector, so each
-    ' one is freed here.
-    Marshal.FreeHGlobal(pvKPt)
-    Marshal.FreeHGlobal(pvDPk)
-    Return pvRet
+    Try
+      StructtoDB(pvDPk)
+      Dim pvRet As Short
+      pvRet = lybtrcom.Func.BTRCALLID(CType(2, Short), pvPB, pvDPk, pvDLn, pvKPt, pbKBL, CShort(Key_nr), ClientId)
+      ' Only a successful call with a real key number leaves a key buffer worth reading.
+      If Key_nr >= 0 AndAlso pvRet = 0 Then
+        KBtoVar(pvKPt, CShort(Key_nr))
+      End If
+      Return pvRet
+    Finally
+      ' Both buffers come from AllocHGlobal and are not collected by the garbage collector, so each
+      ' one is freed here.
+      Marshal.FreeHGlobal(pvKPt)
+      Marshal.FreeHGlobal(pvDPk)
+    End Try
   End Function
   Public Overridable Function btrInsert(ByVal Key_nr As KeyName) As Short
     Dim pvDLn As Short = 120
     Dim pvDPk As IntPtr = Marshal.AllocHGlobal(pvDLn)
     Dim pvKPt As IntPtr = Marshal.AllocHGlobal(pbKBL)
-    StructtoDB(pvDPk)
-    Dim pvRet As Short
-    pvRet = lybtrcom.Func.BTRCALL(CType(2, Short), pvPB, pvDPk, pvDLn, pvKPt, pbKBL, CShort(Key_nr))
-    If Key_nr >= 0 AndAlso pvRet = 0 Then
-      KBtoVar(pvKPt, CShort(Key_nr))
-    End If
-    Marshal.FreeHGlobal(pvKPt)
-    Marshal.FreeHGlobal(pvDPk)
-    Return pvRet
+    Try
+      StructtoDB(pvDPk)
+      Dim pvRet As Short
+      pvRet = lybtrcom.Func.BTRCALL(CType(2, Short), pvPB, pvDPk, pvDLn, pvKPt, pbKBL, CShort(Key_nr))
+      If Key_nr >= 0 AndAlso pvRet = 0 Then
+        KBtoVar(pvKPt, CShort(Key_nr))
+      End If
+      Return pvRet
+    Finally
+      Marshal.FreeHGlobal(pvKPt)
+      Marshal.FreeHGlobal(pvDPk)
+    End Try
   End Function
   ''' <summary>
   ''' Rewrites the record last read through this position block, taking every column from Fields.
@@ -1913,29 +1919,35 @@ Partial Public Class BtrieveTable30
     Dim pvDLn As Short = 120
     Dim pvDPk As IntPtr = Marshal.AllocHGlobal(pvDLn)
     Dim pvKPt As IntPtr = Marshal.AllocHGlobal(pbKBL)
-    StructtoDB(pvDPk)
-    Dim pvRet As Short
-    pvRet = lybtrcom.Func.BTRCALLID(CType(3, Short), pvPB, pvDPk, pvDLn, pvKPt, pbKBL, CShort(Key_nr), ClientId)
-    If Key_nr >= 0 AndAlso pvRet = 0 Then
-      KBtoVar(pvKPt, CShort(Key_nr))
-    End If
-    Marshal.FreeHGlobal(pvKPt)
-    Marshal.FreeHGlobal(pvDPk)
-    Return pvRet
+    Try
+      StructtoDB(pvDPk)
+      Dim pvRet As Short
+      pvRet = lybtrcom.Func.BTRCALLID(CType(3, Short), pvPB, pvDPk, pvDLn, pvKPt, pbKBL, CShort(Key_nr), ClientId)
+      If Key_nr >= 0 AndAlso pvRet = 0 Then
+        KBtoVar(pvKPt, CShort(Key_nr))
+      End If
+      Return pvRet
+    Finally
+      Marshal.FreeHGlobal(pvKPt)
+      Marshal.FreeHGlobal(pvDPk)
+    End Try
   End Function
   Public Overridable Function btrUpdate(ByVal Key_nr As KeyName) As Short
     Dim pvDLn As Short = 120
     Dim pvDPk As IntPtr = Marshal.AllocHGlobal(pvDLn)
     Dim pvKPt As IntPtr = Marshal.AllocHGlobal(pbKBL)
-    StructtoDB(pvDPk)
-    Dim pvRet As Short
-    pvRet = lybtrcom.Func.BTRCALL(CType(3, Short), pvPB, pvDPk, pvDLn, pvKPt, pbKBL, CShort(Key_nr))
-    If Key_nr >= 0 AndAlso pvRet = 0 Then
-      KBtoVar(pvKPt, CShort(Key_nr))
-    End If
-    Marshal.FreeHGlobal(pvKPt)
-    Marshal.FreeHGlobal(pvDPk)
-    Return pvRet
+    Try
+      StructtoDB(pvDPk)
+      Dim pvRet As Short
+      pvRet = lybtrcom.Func.BTRCALL(CType(3, Short), pvPB, pvDPk, pvDLn, pvKPt, pbKBL, CShort(Key_nr))
+      If Key_nr >= 0 AndAlso pvRet = 0 Then
+        KBtoVar(pvKPt, CShort(Key_nr))
+      End If
+      Return pvRet
+    Finally
+      Marshal.FreeHGlobal(pvKPt)
+      Marshal.FreeHGlobal(pvDPk)
+    End Try
   End Function
   ''' <summary>
   ''' Removes the record last read through this position block. No data or key buffer is sent.
