@@ -489,44 +489,50 @@ Partial Public Class BtrieveTable32
 
         Dim hKBV As IntPtr = Marshal.AllocHGlobal(pbKBL)
 
-        StructtoDB(hDB)
+        Try
+            StructtoDB(hDB)
 
-        btrInsert = Func.BTRCALLID(2, _
-                        pvPB, _
-                        hDB, _
-                        hDBL, _
-                        hKBV, _
-                        pbKBL, _
-                        CInt(Key_nr), _
-                        ClientId)
-        If (Key_nr) >= 0 AndAlso _
-               btrInsert = 0 Then
-            KBtoVar(hKBV, CInt(Key_nr))
-        End If
+            btrInsert = Func.BTRCALLID(2, _
+                            pvPB, _
+                            hDB, _
+                            hDBL, _
+                            hKBV, _
+                            pbKBL, _
+                            CInt(Key_nr), _
+                            ClientId)
+            If (Key_nr) >= 0 AndAlso _
+                   btrInsert = 0 Then
+                KBtoVar(hKBV, CInt(Key_nr))
+            End If
 
-        Marshal.FreeHGlobal(hKBV)
-        Marshal.FreeHGlobal(hDB)
+        Finally
+            Marshal.FreeHGlobal(hKBV)
+            Marshal.FreeHGlobal(hDB)
+        End Try
     End Function
     Public Overridable Function btrInsert(ByVal Key_nr As KeyName) _
                                           As Int16
         Dim hDBL As Int16 = 60
         Dim hDB As IntPtr = Marshal.AllocHGlobal(hDBL)
         Dim hKBV As IntPtr = Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(hDB)
-        btrInsert = Func.BTRCALL(2, _
-                        pvPB, _
-                        hDB, _
-                        hDBL, _
-                        hKBV, _
-                        pbKBL, _
-                        CInt(Key_nr))
-        If (Key_nr) >= 0 AndAlso _
-               btrInsert = 0 Then
-            KBtoVar(hKBV, CInt(Key_nr))
-        End If
+        Try
+            StructtoDB(hDB)
+            btrInsert = Func.BTRCALL(2, _
+                            pvPB, _
+                            hDB, _
+                            hDBL, _
+                            hKBV, _
+                            pbKBL, _
+                            CInt(Key_nr))
+            If (Key_nr) >= 0 AndAlso _
+                   btrInsert = 0 Then
+                KBtoVar(hKBV, CInt(Key_nr))
+            End If
 
-        Marshal.FreeHGlobal(hKBV)
-        Marshal.FreeHGlobal(hDB)
+        Finally
+            Marshal.FreeHGlobal(hKBV)
+            Marshal.FreeHGlobal(hDB)
+        End Try
     End Function
 
     ''' <summary>
@@ -538,22 +544,25 @@ Partial Public Class BtrieveTable32
         Dim hDBL As Int16 = 60
         Dim hDB As IntPtr = Marshal.AllocHGlobal(hDBL)
         Dim hKBV As IntPtr = Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(hDB)
-        btrUpdate = Func.BTRCALLID(3, _
-                        pvPB, _
-                        hDB, _
-                        hDBL, _
-                        hKBV, _
-                        pbKBL, _
-                        CInt(Key_nr), _
-                        ClientId)
-        If (Key_nr) >= 0 AndAlso _
-               btrUpdate = 0 Then
-            KBtoVar(hKBV, CInt(Key_nr))
-        End If
+        Try
+            StructtoDB(hDB)
+            btrUpdate = Func.BTRCALLID(3, _
+                            pvPB, _
+                            hDB, _
+                            hDBL, _
+                            hKBV, _
+                            pbKBL, _
+                            CInt(Key_nr), _
+                            ClientId)
+            If (Key_nr) >= 0 AndAlso _
+                   btrUpdate = 0 Then
+                KBtoVar(hKBV, CInt(Key_nr))
+            End If
 
-        Marshal.FreeHGlobal(hKBV)
-        Marshal.FreeHGlobal(hDB)
+        Finally
+            Marshal.FreeHGlobal(hKBV)
+            Marshal.FreeHGlobal(hDB)
+        End Try
 
     End Function
     Public Overridable Function btrUpdate(ByVal Key_nr As KeyName) _
@@ -561,21 +570,24 @@ Partial Public Class BtrieveTable32
         Dim hDBL As Int16 = 60
         Dim hDB As IntPtr = Marshal.AllocHGlobal(hDBL)
         Dim hKBV As IntPtr = Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(hDB)
-        btrUpdate = Func.BTRCALL(3, _
-                        pvPB, _
-                        hDB, _
-                        hDBL, _
-                        hKBV, _
-                        pbKBL, _
-                        CInt(Key_nr))
-        If (Key_nr) >= 0 AndAlso _
-               btrUpdate = 0 Then
-            KBtoVar(hKBV, CInt(Key_nr))
-        End If
+        Try
+            StructtoDB(hDB)
+            btrUpdate = Func.BTRCALL(3, _
+                            pvPB, _
+                            hDB, _
+                            hDBL, _
+                            hKBV, _
+                            pbKBL, _
+                            CInt(Key_nr))
+            If (Key_nr) >= 0 AndAlso _
+                   btrUpdate = 0 Then
+                KBtoVar(hKBV, CInt(Key_nr))
+            End If
 
-        Marshal.FreeHGlobal(hKBV)
-        Marshal.FreeHGlobal(hDB)
+        Finally
+            Marshal.FreeHGlobal(hKBV)
+            Marshal.FreeHGlobal(hDB)
+        End Try
     End Function
 
     ''' <summary>
