@@ -1420,16 +1420,19 @@ Partial Public Class BtrieveTable4
         DBBufferLen = 104
         pvstPos = Marshal.AllocHGlobal ( DBBufferLen )
         Dim pvKey As IntPtr = Marshal.AllocHGlobal ( pbKBL )
-        ' StructToDB must run before the call, because it fills the data buffer the engine reads.
-        StructtoDB( pvstPos )
-        btrInsert = Func.BTRCALLID( 2, pvPB, pvstPos, DBBufferLen, pvKey, pbKBL, CType( Key_nr, Int16 ), ClientId )
-        ' The key is read back only when the call succeeded and the key number is not negative. A
-        ' failed insert leaves Keys as it was.
-        If CType( Key_nr, Int16 ) >= 0 AndAlso btrInsert = 0 Then
-            KBtoVar( pvKey, CType(Key_nr, Int16))
-        End If
-        Marshal.FreeHGlobal( pvKey )
-        Marshal.FreeHGlobal ( pvstPos )
+        Try
+            ' StructToDB must run before the call, because it fills the data buffer the engine reads.
+            StructtoDB( pvstPos )
+            btrInsert = Func.BTRCALLID( 2, pvPB, pvstPos, DBBufferLen, pvKey, pbKBL, CType( Key_nr, Int16 ), ClientId )
+            ' The key is read back only when the call succeeded and the key number is not negative. A
+            ' failed insert leaves Keys as it was.
+            If CType( Key_nr, Int16 ) >= 0 AndAlso btrInsert = 0 Then
+                KBtoVar( pvKey, CType(Key_nr, Int16))
+            End If
+        Finally
+            Marshal.FreeHGlobal( pvKey )
+            Marshal.FreeHGlobal ( pvstPos )
+        End Try
     End Function
     Public Overridable Function btrInsert ( ByVal Key_nr As KeyName ) As Int16
         Dim DBBufferLen As Int16
@@ -1437,13 +1440,16 @@ Partial Public Class BtrieveTable4
         DBBufferLen = 104
         pvstPos = Marshal.AllocHGlobal ( DBBufferLen )
         Dim pvKey As IntPtr = Marshal.AllocHGlobal ( pbKBL )
-        StructtoDB( pvstPos )
-        btrInsert = Func.BTRCALL( 2, pvPB, pvstPos, DBBufferLen, pvKey, pbKBL, CType( Key_nr, Int16 ) )
-        If CType( Key_nr, Int16 ) >= 0 AndAlso btrInsert = 0 Then
-            KBtoVar( pvKey, CType(Key_nr, Int16))
-        End If
-        Marshal.FreeHGlobal( pvKey )
-        Marshal.FreeHGlobal ( pvstPos )
+        Try
+            StructtoDB( pvstPos )
+            btrInsert = Func.BTRCALL( 2, pvPB, pvstPos, DBBufferLen, pvKey, pbKBL, CType( Key_nr, Int16 ) )
+            If CType( Key_nr, Int16 ) >= 0 AndAlso btrInsert = 0 Then
+                KBtoVar( pvKey, CType(Key_nr, Int16))
+            End If
+        Finally
+            Marshal.FreeHGlobal( pvKey )
+            Marshal.FreeHGlobal ( pvstPos )
+        End Try
     End Function
     ''' <summary>
     ''' Rewrites the current record of this position block with Fields. That is the record last read
@@ -1456,14 +1462,17 @@ Partial Public Class BtrieveTable4
         DBBufferLen = 104
         pvstPos = Marshal.AllocHGlobal ( DBBufferLen )
         Dim pvKey As IntPtr = Marshal.AllocHGlobal ( pbKBL )
-        StructtoDB( pvstPos )
-        btrUpdate = Func.BTRCALLID( 3, pvPB, pvstPos, DBBufferLen, pvKey, pbKBL, CType( Key_nr, Int16 ), ClientId )
-        ' As with insert, Keys changes only on success with a non-negative key number.
-        If CType( Key_nr, Int16 ) >= 0 AndAlso btrUpdate = 0 Then
-            KBtoVar( pvKey, CType(Key_nr, Int16))
-        End If
-        Marshal.FreeHGlobal( pvKey )
-        Marshal.FreeHGlobal ( pvstPos )
+        Try
+            StructtoDB( pvstPos )
+            btrUpdate = Func.BTRCALLID( 3, pvPB, pvstPos, DBBufferLen, pvKey, pbKBL, CType( Key_nr, Int16 ), ClientId )
+            ' As with insert, Keys changes only on success with a non-negative key number.
+            If CType( Key_nr, Int16 ) >= 0 AndAlso btrUpdate = 0 Then
+                KBtoVar( pvKey, CType(Key_nr, Int16))
+            End If
+        Finally
+            Marshal.FreeHGlobal( pvKey )
+            Marshal.FreeHGlobal ( pvstPos )
+        End Try
     End Function
     Public Overridable Function btrUpdate ( ByVal Key_nr As KeyName ) As Int16
         Dim DBBufferLen As Int16
@@ -1471,13 +1480,16 @@ Partial Public Class BtrieveTable4
         DBBufferLen = 104
         pvstPos = Marshal.AllocHGlobal ( DBBufferLen )
         Dim pvKey As IntPtr = Marshal.AllocHGlobal ( pbKBL )
-        StructtoDB( pvstPos )
-        btrUpdate = Func.BTRCALL( 3, pvPB, pvstPos, DBBufferLen, pvKey, pbKBL, CType( Key_nr, Int16 ) )
-        If CType( Key_nr, Int16 ) >= 0 AndAlso btrUpdate = 0 Then
-            KBtoVar( pvKey, CType(Key_nr, Int16))
-        End If
-        Marshal.FreeHGlobal( pvKey )
-        Marshal.FreeHGlobal ( pvstPos )
+        Try
+            StructtoDB( pvstPos )
+            btrUpdate = Func.BTRCALL( 3, pvPB, pvstPos, DBBufferLen, pvKey, pbKBL, CType( Key_nr, Int16 ) )
+            If CType( Key_nr, Int16 ) >= 0 AndAlso btrUpdate = 0 Then
+                KBtoVar( pvKey, CType(Key_nr, Int16))
+            End If
+        Finally
+            Marshal.FreeHGlobal( pvKey )
+            Marshal.FreeHGlobal ( pvstPos )
+        End Try
     End Function
     ''' <summary>
     ''' Deletes the current record of this position block. Neither Fields nor Keys is read or
