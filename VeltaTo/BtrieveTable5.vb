@@ -513,12 +513,15 @@ Partial Public Class BtrieveTable5
         pPtr2 = Marshal.AllocHGlobal(CType(pDBL_int, Integer))
 
         Dim pPtr1 As IntPtr = Marshal.AllocHGlobal(CType(pbKBL, Integer)) ' Alloc Key Buffer
-        Call StructtoDB(pPtr2)
-        z_Rtrn = BTRCALLID(2, pvPB, pPtr2, pDBL_int, pPtr1, pbKBL, CType(Key_nr, Short), ClientId)
-        ' NoCurrencyChange (-1) returns no usable key, hence the Key_nr >= 0 test before KBtoVar.
-        If Key_nr >= 0 Then If z_Rtrn = 0 Then Call KBtoVar(pPtr1, CShort(Key_nr)) 'Store Current Key in Current Fields
-        Marshal.FreeHGlobal(pPtr1) 'release pointer
-        Marshal.FreeHGlobal(pPtr2) 'release pointer
+        Try
+            Call StructtoDB(pPtr2)
+            z_Rtrn = BTRCALLID(2, pvPB, pPtr2, pDBL_int, pPtr1, pbKBL, CType(Key_nr, Short), ClientId)
+            ' NoCurrencyChange (-1) returns no usable key, hence the Key_nr >= 0 test before KBtoVar.
+            If Key_nr >= 0 Then If z_Rtrn = 0 Then Call KBtoVar(pPtr1, CShort(Key_nr)) 'Store Current Key in Current Fields
+        Finally
+            Marshal.FreeHGlobal(pPtr1) 'release pointer
+            Marshal.FreeHGlobal(pPtr2) 'release pointer
+        End Try
         btrInsert = z_Rtrn
     End Function
 
@@ -530,11 +533,14 @@ Partial Public Class BtrieveTable5
         pPtr2 = Marshal.AllocHGlobal(CType(pDBL_int, Integer))
 
         Dim pPtr1 As IntPtr = Marshal.AllocHGlobal(CType(pbKBL, Integer)) ' Alloc Key Buffer
-        Call StructtoDB(pPtr2)
-        z_Rtrn = BTRCALL(2, pvPB, pPtr2, pDBL_int, pPtr1, pbKBL, CType(Key_nr, Short))
-        If Key_nr >= 0 Then If z_Rtrn = 0 Then Call KBtoVar(pPtr1, CShort(Key_nr)) 'Store Current Key in Current Fields
-        Marshal.FreeHGlobal(pPtr1) 'release pointer
-        Marshal.FreeHGlobal(pPtr2) 'release pointer
+        Try
+            Call StructtoDB(pPtr2)
+            z_Rtrn = BTRCALL(2, pvPB, pPtr2, pDBL_int, pPtr1, pbKBL, CType(Key_nr, Short))
+            If Key_nr >= 0 Then If z_Rtrn = 0 Then Call KBtoVar(pPtr1, CShort(Key_nr)) 'Store Current Key in Current Fields
+        Finally
+            Marshal.FreeHGlobal(pPtr1) 'release pointer
+            Marshal.FreeHGlobal(pPtr2) 'release pointer
+        End Try
         btrInsert = z_Rtrn
     End Function
 
@@ -549,11 +555,14 @@ Partial Public Class BtrieveTable5
         pPtr2 = Marshal.AllocHGlobal(CType(pDBL_int, Integer))
 
         Dim pPtr1 As IntPtr = Marshal.AllocHGlobal(CType(pbKBL, Integer)) ' Alloc Key Buffer
-        Call StructtoDB(pPtr2)
-        z_Rtrn = BTRCALLID(3, pvPB, pPtr2, pDBL_int, pPtr1, pbKBL, CType(Key_nr, Short), ClientId)
-        If Key_nr >= 0 Then If z_Rtrn = 0 Then Call KBtoVar(pPtr1, CShort(Key_nr)) 'Store Current Key in Current Fields
-        Marshal.FreeHGlobal(pPtr1) 'release pointer
-        Marshal.FreeHGlobal(pPtr2) 'release pointer
+        Try
+            Call StructtoDB(pPtr2)
+            z_Rtrn = BTRCALLID(3, pvPB, pPtr2, pDBL_int, pPtr1, pbKBL, CType(Key_nr, Short), ClientId)
+            If Key_nr >= 0 Then If z_Rtrn = 0 Then Call KBtoVar(pPtr1, CShort(Key_nr)) 'Store Current Key in Current Fields
+        Finally
+            Marshal.FreeHGlobal(pPtr1) 'release pointer
+            Marshal.FreeHGlobal(pPtr2) 'release pointer
+        End Try
         btrUpdate = z_Rtrn
     End Function
 
@@ -564,11 +573,14 @@ Partial Public Class BtrieveTable5
         pPtr2 = Marshal.AllocHGlobal(CType(pDBL_int, Integer))
 
         Dim pPtr1 As IntPtr = Marshal.AllocHGlobal(CType(pbKBL, Integer)) ' Alloc Key Buffer
-        Call StructtoDB(pPtr2)
-        z_Rtrn = BTRCALL(3, pvPB, pPtr2, pDBL_int, pPtr1, pbKBL, CType(Key_nr, Short))
-        If Key_nr >= 0 Then If z_Rtrn = 0 Then Call KBtoVar(pPtr1, CShort(Key_nr)) 'Store Current Key in Current Fields
-        Marshal.FreeHGlobal(pPtr1) 'release pointer
-        Marshal.FreeHGlobal(pPtr2) 'release pointer
+        Try
+            Call StructtoDB(pPtr2)
+            z_Rtrn = BTRCALL(3, pvPB, pPtr2, pDBL_int, pPtr1, pbKBL, CType(Key_nr, Short))
+            If Key_nr >= 0 Then If z_Rtrn = 0 Then Call KBtoVar(pPtr1, CShort(Key_nr)) 'Store Current Key in Current Fields
+        Finally
+            Marshal.FreeHGlobal(pPtr1) 'release pointer
+            Marshal.FreeHGlobal(pPtr2) 'release pointer
+        End Try
         btrUpdate = z_Rtrn
     End Function
 
