@@ -109,21 +109,24 @@ Partial Public Class BtrieveTable6
         Dim KeyBuf As IntPtr
         PosBlock = Marshal.AllocHGlobal(DataLens)
         KeyBuf = Marshal.AllocHGlobal(KeyBufferLength)
-        ' The record must be in the buffer before the call. The key buffer goes out uninitialised
-        ' because the engine fills it.
-        StructtoDB(PosBlock)
-        Dim operation_result As Int16
-        operation_result = (BTRCALLID(2, PositionBlock, PosBlock, DataLens, KeyBuf, KeyBufferLength, Key_nr, ClientId))
-        ' A negative key number leaves the key buffer unread, so only a non-negative key is copied
-        ' back to the variables. It is copied back only on status 0.
-        If (CType(Key_nr, Int32) >= 0) Then
-            If (operation_result = 0) Then
-                KBtoVar(KeyBuf, Key_nr)
+        Try
+            ' The record must be in the buffer before the call. The key buffer goes out uninitialised
+            ' because the engine fills it.
+            StructtoDB(PosBlock)
+            Dim operation_result As Int16
+            operation_result = (BTRCALLID(2, PositionBlock, PosBlock, DataLens, KeyBuf, KeyBufferLength, Key_nr, ClientId))
+            ' A negative key number leaves the key buffer unread, so only a non-negative key is copied
+            ' back to the variables. It is copied back only on status 0.
+            If (CType(Key_nr, Int32) >= 0) Then
+                If (operation_result = 0) Then
+                    KBtoVar(KeyBuf, Key_nr)
+                End If
             End If
-        End If
-        Marshal.FreeHGlobal(KeyBuf)
-        Marshal.FreeHGlobal(PosBlock)
-        Return (operation_result)
+            Return (operation_result)
+        Finally
+            Marshal.FreeHGlobal(KeyBuf)
+            Marshal.FreeHGlobal(PosBlock)
+        End Try
     End Function
 
 
@@ -136,17 +139,20 @@ Partial Public Class BtrieveTable6
         Dim KeyBuf As IntPtr
         PosBlock = Marshal.AllocHGlobal(DataLens)
         KeyBuf = Marshal.AllocHGlobal(KeyBufferLength)
-        StructtoDB(PosBlock)
-        Dim operation_result As Int16
-        operation_result = (BTRCALL(2, PositionBlock, PosBlock, DataLens, KeyBuf, KeyBufferLength, Key_nr))
-        If (CType(Key_nr, Int32) >= 0) Then
-            If (operation_result = 0) Then
-                KBtoVar(KeyBuf, Key_nr)
+        Try
+            StructtoDB(PosBlock)
+            Dim operation_result As Int16
+            operation_result = (BTRCALL(2, PositionBlock, PosBlock, DataLens, KeyBuf, KeyBufferLength, Key_nr))
+            If (CType(Key_nr, Int32) >= 0) Then
+                If (operation_result = 0) Then
+                    KBtoVar(KeyBuf, Key_nr)
+                End If
             End If
-        End If
-        Marshal.FreeHGlobal(KeyBuf)
-        Marshal.FreeHGlobal(PosBlock)
-        Return (operation_result)
+            Return (operation_result)
+        Finally
+            Marshal.FreeHGlobal(KeyBuf)
+            Marshal.FreeHGlobal(PosBlock)
+        End Try
     End Function
 
 
@@ -160,17 +166,20 @@ Partial Public Class BtrieveTable6
         Dim KeyBuf As IntPtr
         PosBlock = Marshal.AllocHGlobal(DataLens)
         KeyBuf = Marshal.AllocHGlobal(KeyBufferLength)
-        StructtoDB(PosBlock)
-        Dim operation_result As Int16
-        operation_result = (BTRCALLID(3, PositionBlock, PosBlock, DataLens, KeyBuf, KeyBufferLength, Key_nr, ClientId))
-        If (CType(Key_nr, Int32) >= 0) Then
-            If (operation_result = 0) Then
-                KBtoVar(KeyBuf, Key_nr)
+        Try
+            StructtoDB(PosBlock)
+            Dim operation_result As Int16
+            operation_result = (BTRCALLID(3, PositionBlock, PosBlock, DataLens, KeyBuf, KeyBufferLength, Key_nr, ClientId))
+            If (CType(Key_nr, Int32) >= 0) Then
+                If (operation_result = 0) Then
+                    KBtoVar(KeyBuf, Key_nr)
+                End If
             End If
-        End If
-        Marshal.FreeHGlobal(KeyBuf)
-        Marshal.FreeHGlobal(PosBlock)
-        Return (operation_result)
+            Return (operation_result)
+        Finally
+            Marshal.FreeHGlobal(KeyBuf)
+            Marshal.FreeHGlobal(PosBlock)
+        End Try
     End Function
 
 
@@ -183,17 +192,20 @@ Partial Public Class BtrieveTable6
         Dim KeyBuf As IntPtr
         PosBlock = Marshal.AllocHGlobal(DataLens)
         KeyBuf = Marshal.AllocHGlobal(KeyBufferLength)
-        StructtoDB(PosBlock)
-        Dim operation_result As Int16
-        operation_result = (BTRCALL(3, PositionBlock, PosBlock, DataLens, KeyBuf, KeyBufferLength, Key_nr))
-        If (CType(Key_nr, Int32) >= 0) Then
-            If (operation_result = 0) Then
-                KBtoVar(KeyBuf, Key_nr)
+        Try
+            StructtoDB(PosBlock)
+            Dim operation_result As Int16
+            operation_result = (BTRCALL(3, PositionBlock, PosBlock, DataLens, KeyBuf, KeyBufferLength, Key_nr))
+            If (CType(Key_nr, Int32) >= 0) Then
+                If (operation_result = 0) Then
+                    KBtoVar(KeyBuf, Key_nr)
+                End If
             End If
-        End If
-        Marshal.FreeHGlobal(KeyBuf)
-        Marshal.FreeHGlobal(PosBlock)
-        Return (operation_result)
+            Return (operation_result)
+        Finally
+            Marshal.FreeHGlobal(KeyBuf)
+            Marshal.FreeHGlobal(PosBlock)
+        End Try
     End Function
 
 
