@@ -776,27 +776,33 @@ Partial Public Class BtrieveTable7
         Dim DataBufLen As Short = 121
         Dim DBufPtr As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(DataBufLen)
         Dim KBufPtr As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(DBufPtr)
-        btrInsert = Func.BTRCALLID(2, pvPB, DBufPtr, DataBufLen, KBufPtr, pbKBL, Key_nr, ClientId)
-        ' A negative key number (NoCurrencyChange) skips reading the key buffer, so Keys keeps its
-        ' old value. Otherwise the inserted record's key is read back, and only on success.
-        If Key_nr >= 0 AndAlso btrInsert = 0 Then
-            KBtoVar(KBufPtr, Key_nr)
-        End If
-        Runtime.InteropServices.Marshal.FreeHGlobal(KBufPtr)
-        Runtime.InteropServices.Marshal.FreeHGlobal(DBufPtr)
+        Try
+            StructtoDB(DBufPtr)
+            btrInsert = Func.BTRCALLID(2, pvPB, DBufPtr, DataBufLen, KBufPtr, pbKBL, Key_nr, ClientId)
+            ' A negative key number (NoCurrencyChange) skips reading the key buffer, so Keys keeps its
+            ' old value. Otherwise the inserted record's key is read back, and only on success.
+            If Key_nr >= 0 AndAlso btrInsert = 0 Then
+                KBtoVar(KBufPtr, Key_nr)
+            End If
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(KBufPtr)
+            Runtime.InteropServices.Marshal.FreeHGlobal(DBufPtr)
+        End Try
     End Function
     Public Overridable Function btrInsert(ByVal Key_nr As KeyName) As Short
         Dim DataBufLen As Short = 121
         Dim DBufPtr As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(DataBufLen)
         Dim KBufPtr As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(DBufPtr)
-        btrInsert = Func.BTRCALL(2, pvPB, DBufPtr, DataBufLen, KBufPtr, pbKBL, Key_nr)
-        If Key_nr >= 0 AndAlso btrInsert = 0 Then
-            KBtoVar(KBufPtr, Key_nr)
-        End If
-        Runtime.InteropServices.Marshal.FreeHGlobal(KBufPtr)
-        Runtime.InteropServices.Marshal.FreeHGlobal(DBufPtr)
+        Try
+            StructtoDB(DBufPtr)
+            btrInsert = Func.BTRCALL(2, pvPB, DBufPtr, DataBufLen, KBufPtr, pbKBL, Key_nr)
+            If Key_nr >= 0 AndAlso btrInsert = 0 Then
+                KBtoVar(KBufPtr, Key_nr)
+            End If
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(KBufPtr)
+            Runtime.InteropServices.Marshal.FreeHGlobal(DBufPtr)
+        End Try
     End Function
 
     ''' <summary>
@@ -808,25 +814,31 @@ Partial Public Class BtrieveTable7
         Dim DataBufLen As Short = 121
         Dim DBufPtr As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(DataBufLen)
         Dim KBufPtr As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(DBufPtr)
-        btrUpdate = Func.BTRCALLID(3, pvPB, DBufPtr, DataBufLen, KBufPtr, pbKBL, Key_nr, ClientId)
-        If Key_nr >= 0 AndAlso btrUpdate = 0 Then
-            KBtoVar(KBufPtr, Key_nr)
-        End If
-        Runtime.InteropServices.Marshal.FreeHGlobal(KBufPtr)
-        Runtime.InteropServices.Marshal.FreeHGlobal(DBufPtr)
+        Try
+            StructtoDB(DBufPtr)
+            btrUpdate = Func.BTRCALLID(3, pvPB, DBufPtr, DataBufLen, KBufPtr, pbKBL, Key_nr, ClientId)
+            If Key_nr >= 0 AndAlso btrUpdate = 0 Then
+                KBtoVar(KBufPtr, Key_nr)
+            End If
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(KBufPtr)
+            Runtime.InteropServices.Marshal.FreeHGlobal(DBufPtr)
+        End Try
     End Function
     Public Overridable Function btrUpdate(ByVal Key_nr As KeyName) As Short
         Dim DataBufLen As Short = 121
         Dim DBufPtr As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(DataBufLen)
         Dim KBufPtr As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(DBufPtr)
-        btrUpdate = Func.BTRCALL(3, pvPB, DBufPtr, DataBufLen, KBufPtr, pbKBL, Key_nr)
-        If Key_nr >= 0 AndAlso btrUpdate = 0 Then
-            KBtoVar(KBufPtr, Key_nr)
-        End If
-        Runtime.InteropServices.Marshal.FreeHGlobal(KBufPtr)
-        Runtime.InteropServices.Marshal.FreeHGlobal(DBufPtr)
+        Try
+            StructtoDB(DBufPtr)
+            btrUpdate = Func.BTRCALL(3, pvPB, DBufPtr, DataBufLen, KBufPtr, pbKBL, Key_nr)
+            If Key_nr >= 0 AndAlso btrUpdate = 0 Then
+                KBtoVar(KBufPtr, Key_nr)
+            End If
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(KBufPtr)
+            Runtime.InteropServices.Marshal.FreeHGlobal(DBufPtr)
+        End Try
     End Function
 
     ''' <summary>
