@@ -665,11 +665,14 @@ Partial Public Class BtrieveTable8
 
 		pPtr1 = Marshal.AllocHGlobal(pDBL)
 		pPtr2 = Marshal.AllocHGlobal(pbKBL)
-		Me.StructtoDB(pPtr1)
-		btrInsert = BTRCALLID(2, Me.pvPB, pPtr1, pDBL, pPtr2, Me.pbKBL, Key_nr, ClientId)
-		If CInt(Key_nr) >= 0 AndAlso btrInsert = 0 Then KBtoVar(pPtr2, Key_nr)
-		Marshal.FreeHGlobal(pPtr2)
-		Marshal.FreeHGlobal(pPtr1)
+		Try
+			Me.StructtoDB(pPtr1)
+			btrInsert = BTRCALLID(2, Me.pvPB, pPtr1, pDBL, pPtr2, Me.pbKBL, Key_nr, ClientId)
+			If CInt(Key_nr) >= 0 AndAlso btrInsert = 0 Then KBtoVar(pPtr2, Key_nr)
+		Finally
+			Marshal.FreeHGlobal(pPtr2)
+			Marshal.FreeHGlobal(pPtr1)
+		End Try
 
 	End Function
 
@@ -680,11 +683,14 @@ Partial Public Class BtrieveTable8
 
 		pPtr1 = Marshal.AllocHGlobal(pDBL)
 		pPtr2 = Marshal.AllocHGlobal(pbKBL)
-		Me.StructtoDB(pPtr1)
-		btrInsert = BTRCALL(2, Me.pvPB, pPtr1, pDBL, pPtr2, Me.pbKBL, Key_nr)
-		If CInt(Key_nr) >= 0 AndAlso btrInsert = 0 Then KBtoVar(pPtr2, Key_nr)
-		Marshal.FreeHGlobal(pPtr2)
-		Marshal.FreeHGlobal(pPtr1)
+		Try
+			Me.StructtoDB(pPtr1)
+			btrInsert = BTRCALL(2, Me.pvPB, pPtr1, pDBL, pPtr2, Me.pbKBL, Key_nr)
+			If CInt(Key_nr) >= 0 AndAlso btrInsert = 0 Then KBtoVar(pPtr2, Key_nr)
+		Finally
+			Marshal.FreeHGlobal(pPtr2)
+			Marshal.FreeHGlobal(pPtr1)
+		End Try
 
 	End Function
 
@@ -702,11 +708,14 @@ Partial Public Class BtrieveTable8
 
 		pPtr1 = Marshal.AllocHGlobal(pDBL)
 		pPtr2 = Marshal.AllocHGlobal(pbKBL)
-		Me.StructtoDB(pPtr1)
-		btrUpdate = BTRCALLID(3, Me.pvPB, pPtr1, pDBL, pPtr2, Me.pbKBL, Key_nr, ClientId)
-		If CInt(Key_nr) >= 0 AndAlso btrUpdate = 0 Then KBtoVar(pPtr2, Key_nr)
-		Marshal.FreeHGlobal(pPtr2)
-		Marshal.FreeHGlobal(pPtr1)
+		Try
+			Me.StructtoDB(pPtr1)
+			btrUpdate = BTRCALLID(3, Me.pvPB, pPtr1, pDBL, pPtr2, Me.pbKBL, Key_nr, ClientId)
+			If CInt(Key_nr) >= 0 AndAlso btrUpdate = 0 Then KBtoVar(pPtr2, Key_nr)
+		Finally
+			Marshal.FreeHGlobal(pPtr2)
+			Marshal.FreeHGlobal(pPtr1)
+		End Try
 
 	End Function
 
@@ -717,11 +726,14 @@ Partial Public Class BtrieveTable8
 
 		pPtr1 = Marshal.AllocHGlobal(pDBL)
 		pPtr2 = Marshal.AllocHGlobal(pbKBL)
-		Me.StructtoDB(pPtr1)
-		btrUpdate = BTRCALL(3, Me.pvPB, pPtr1, pDBL, pPtr2, Me.pbKBL, Key_nr)
-		If CInt(Key_nr) >= 0 AndAlso btrUpdate = 0 Then KBtoVar(pPtr2, Key_nr)
-		Marshal.FreeHGlobal(pPtr2)
-		Marshal.FreeHGlobal(pPtr1)
+		Try
+			Me.StructtoDB(pPtr1)
+			btrUpdate = BTRCALL(3, Me.pvPB, pPtr1, pDBL, pPtr2, Me.pbKBL, Key_nr)
+			If CInt(Key_nr) >= 0 AndAlso btrUpdate = 0 Then KBtoVar(pPtr2, Key_nr)
+		Finally
+			Marshal.FreeHGlobal(pPtr2)
+			Marshal.FreeHGlobal(pPtr1)
+		End Try
 
 	End Function
 
