@@ -1669,15 +1669,18 @@ Partial Public Class BtrieveTable9
         Dim dataLen As Short = 1200
         dataPtr = Marshal.AllocHGlobal(dataLen)
         Dim keyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(dataPtr)
-        Dim status As Short = lybtrcom.Func.BTRCALLID(2, pvPB, dataPtr, dataLen, keyPtr, pbKBL, CShort(Key_nr), ClientId)
-        ' NoCurrencyChange (-1) skips the key read-back, so Keys stays as it was.
-        If Key_nr >= 0 AndAlso status = 0 Then
-            KBtoVar(keyPtr, CShort(Key_nr))
-        End If
-        Marshal.FreeHGlobal(keyPtr)
-        Marshal.FreeHGlobal(dataPtr)
-        btrInsert = status
+        Try
+            StructtoDB(dataPtr)
+            Dim status As Short = lybtrcom.Func.BTRCALLID(2, pvPB, dataPtr, dataLen, keyPtr, pbKBL, CShort(Key_nr), ClientId)
+            ' NoCurrencyChange (-1) skips the key read-back, so Keys stays as it was.
+            If Key_nr >= 0 AndAlso status = 0 Then
+                KBtoVar(keyPtr, CShort(Key_nr))
+            End If
+            btrInsert = status
+        Finally
+            Marshal.FreeHGlobal(keyPtr)
+            Marshal.FreeHGlobal(dataPtr)
+        End Try
     End Function
 
     Public Overridable Function btrInsert(ByVal Key_nr As KeyName) As Short
@@ -1685,14 +1688,17 @@ Partial Public Class BtrieveTable9
         Dim dataLen As Short = 1200
         dataPtr = Marshal.AllocHGlobal(dataLen)
         Dim keyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(dataPtr)
-        Dim status As Short = lybtrcom.Func.BTRCALL(2, pvPB, dataPtr, dataLen, keyPtr, pbKBL, CShort(Key_nr))
-        If Key_nr >= 0 AndAlso status = 0 Then
-            KBtoVar(keyPtr, CShort(Key_nr))
-        End If
-        Marshal.FreeHGlobal(keyPtr)
-        Marshal.FreeHGlobal(dataPtr)
-        btrInsert = status
+        Try
+            StructtoDB(dataPtr)
+            Dim status As Short = lybtrcom.Func.BTRCALL(2, pvPB, dataPtr, dataLen, keyPtr, pbKBL, CShort(Key_nr))
+            If Key_nr >= 0 AndAlso status = 0 Then
+                KBtoVar(keyPtr, CShort(Key_nr))
+            End If
+            btrInsert = status
+        Finally
+            Marshal.FreeHGlobal(keyPtr)
+            Marshal.FreeHGlobal(dataPtr)
+        End Try
     End Function
 
     ''' <summary>
@@ -1704,14 +1710,17 @@ Partial Public Class BtrieveTable9
         Dim dataLen As Short = 1200
         dataPtr = Marshal.AllocHGlobal(dataLen)
         Dim keyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(dataPtr)
-        Dim status As Short = lybtrcom.Func.BTRCALLID(3, pvPB, dataPtr, dataLen, keyPtr, pbKBL, CShort(Key_nr), ClientId)
-        If Key_nr >= 0 AndAlso status = 0 Then
-            KBtoVar(keyPtr, CShort(Key_nr))
-        End If
-        Marshal.FreeHGlobal(keyPtr)
-        Marshal.FreeHGlobal(dataPtr)
-        btrUpdate = status
+        Try
+            StructtoDB(dataPtr)
+            Dim status As Short = lybtrcom.Func.BTRCALLID(3, pvPB, dataPtr, dataLen, keyPtr, pbKBL, CShort(Key_nr), ClientId)
+            If Key_nr >= 0 AndAlso status = 0 Then
+                KBtoVar(keyPtr, CShort(Key_nr))
+            End If
+            btrUpdate = status
+        Finally
+            Marshal.FreeHGlobal(keyPtr)
+            Marshal.FreeHGlobal(dataPtr)
+        End Try
     End Function
 
     Public Overridable Function btrUpdate(ByVal Key_nr As KeyName) As Short
@@ -1719,14 +1728,17 @@ Partial Public Class BtrieveTable9
         Dim dataLen As Short = 1200
         dataPtr = Marshal.AllocHGlobal(dataLen)
         Dim keyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(dataPtr)
-        Dim status As Short = lybtrcom.Func.BTRCALL(3, pvPB, dataPtr, dataLen, keyPtr, pbKBL, CShort(Key_nr))
-        If Key_nr >= 0 AndAlso status = 0 Then
-            KBtoVar(keyPtr, CShort(Key_nr))
-        End If
-        Marshal.FreeHGlobal(keyPtr)
-        Marshal.FreeHGlobal(dataPtr)
-        btrUpdate = status
+        Try
+            StructtoDB(dataPtr)
+            Dim status As Short = lybtrcom.Func.BTRCALL(3, pvPB, dataPtr, dataLen, keyPtr, pbKBL, CShort(Key_nr))
+            If Key_nr >= 0 AndAlso status = 0 Then
+                KBtoVar(keyPtr, CShort(Key_nr))
+            End If
+            btrUpdate = status
+        Finally
+            Marshal.FreeHGlobal(keyPtr)
+            Marshal.FreeHGlobal(dataPtr)
+        End Try
     End Function
 
     ''' <summary>
