@@ -788,15 +788,18 @@ Partial Public Class BtrieveTableAccess
         Dim pvKBuffer As IntPtr
         pvKBuffer = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
-        'File-record structure mapped onto the unmanaged memory 
-        StructtoDB(pvBuffer)
-        ' Same structure as the overload below, but tagged with ClientId through BTRCALLID. Each
-        ' operation has such a pair, and both must be changed together.
-        btrInsert = BTRCALLID(CShort(2), pvPB, pvBuffer, pvBufferL, pvKBuffer, pbKBL, CShort(Key_nr), ClientId)
-        If CInt(Key_nr) >= 0 AndAlso btrInsert = 0 Then KBtoVar(pvKBuffer, CShort(Key_nr))
+        Try
+            'File-record structure mapped onto the unmanaged memory 
+            StructtoDB(pvBuffer)
+            ' Same structure as the overload below, but tagged with ClientId through BTRCALLID. Each
+            ' operation has such a pair, and both must be changed together.
+            btrInsert = BTRCALLID(CShort(2), pvPB, pvBuffer, pvBufferL, pvKBuffer, pbKBL, CShort(Key_nr), ClientId)
+            If CInt(Key_nr) >= 0 AndAlso btrInsert = 0 Then KBtoVar(pvKBuffer, CShort(Key_nr))
 
-        Runtime.InteropServices.Marshal.FreeHGlobal(pvKBuffer)
-        Runtime.InteropServices.Marshal.FreeHGlobal(pvBuffer)
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(pvKBuffer)
+            Runtime.InteropServices.Marshal.FreeHGlobal(pvBuffer)
+        End Try
 
     End Function
     Public Overridable Function btrInsert(ByVal Key_nr As KeyName) As Short
@@ -807,13 +810,16 @@ Partial Public Class BtrieveTableAccess
         Dim pvKBuffer As IntPtr
         pvKBuffer = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
-        'File-record structure mapped onto the unmanaged memory 
-        StructtoDB(pvBuffer)
-        btrInsert = BTRCALL(CShort(2), pvPB, pvBuffer, pvBufferL, pvKBuffer, pbKBL, CShort(Key_nr))
-        If CInt(Key_nr) >= 0 AndAlso btrInsert = 0 Then KBtoVar(pvKBuffer, CShort(Key_nr))
+        Try
+            'File-record structure mapped onto the unmanaged memory 
+            StructtoDB(pvBuffer)
+            btrInsert = BTRCALL(CShort(2), pvPB, pvBuffer, pvBufferL, pvKBuffer, pbKBL, CShort(Key_nr))
+            If CInt(Key_nr) >= 0 AndAlso btrInsert = 0 Then KBtoVar(pvKBuffer, CShort(Key_nr))
 
-        Runtime.InteropServices.Marshal.FreeHGlobal(pvKBuffer)
-        Runtime.InteropServices.Marshal.FreeHGlobal(pvBuffer)
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(pvKBuffer)
+            Runtime.InteropServices.Marshal.FreeHGlobal(pvBuffer)
+        End Try
 
     End Function
 
@@ -828,13 +834,16 @@ Partial Public Class BtrieveTableAccess
         Dim pvKBuffer As IntPtr
         pvKBuffer = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
-        'File-record structure mapped onto the unmanaged memory 
-        StructtoDB(pvBuffer)
-        btrUpdate = BTRCALLID(CShort(3), pvPB, pvBuffer, pvBufferL, pvKBuffer, pbKBL, CShort(Key_nr), ClientId)
-        If CInt(Key_nr) >= 0 AndAlso btrUpdate = 0 Then KBtoVar(pvKBuffer, CShort(Key_nr))
+        Try
+            'File-record structure mapped onto the unmanaged memory 
+            StructtoDB(pvBuffer)
+            btrUpdate = BTRCALLID(CShort(3), pvPB, pvBuffer, pvBufferL, pvKBuffer, pbKBL, CShort(Key_nr), ClientId)
+            If CInt(Key_nr) >= 0 AndAlso btrUpdate = 0 Then KBtoVar(pvKBuffer, CShort(Key_nr))
 
-        Runtime.InteropServices.Marshal.FreeHGlobal(pvKBuffer)
-        Runtime.InteropServices.Marshal.FreeHGlobal(pvBuffer)
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(pvKBuffer)
+            Runtime.InteropServices.Marshal.FreeHGlobal(pvBuffer)
+        End Try
 
     End Function
     Public Overridable Function btrUpdate(ByVal Key_nr As KeyName) As Short
@@ -845,13 +854,16 @@ Partial Public Class BtrieveTableAccess
         Dim pvKBuffer As IntPtr
         pvKBuffer = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
-        'File-record structure mapped onto the unmanaged memory 
-        StructtoDB(pvBuffer)
-        btrUpdate = BTRCALL(CShort(3), pvPB, pvBuffer, pvBufferL, pvKBuffer, pbKBL, CShort(Key_nr))
-        If CInt(Key_nr) >= 0 AndAlso btrUpdate = 0 Then KBtoVar(pvKBuffer, CShort(Key_nr))
+        Try
+            'File-record structure mapped onto the unmanaged memory 
+            StructtoDB(pvBuffer)
+            btrUpdate = BTRCALL(CShort(3), pvPB, pvBuffer, pvBufferL, pvKBuffer, pbKBL, CShort(Key_nr))
+            If CInt(Key_nr) >= 0 AndAlso btrUpdate = 0 Then KBtoVar(pvKBuffer, CShort(Key_nr))
 
-        Runtime.InteropServices.Marshal.FreeHGlobal(pvKBuffer)
-        Runtime.InteropServices.Marshal.FreeHGlobal(pvBuffer)
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(pvKBuffer)
+            Runtime.InteropServices.Marshal.FreeHGlobal(pvBuffer)
+        End Try
 
     End Function
 
