@@ -493,15 +493,18 @@ Partial Public Class CategoryTable
         Dim nBtrv32 As Short
         pKeyPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
-        StructtoDB(pDatPtr)
-        nBtrv32 = lybtrcom.Func.BTRCALLID(&H2I, pvPB, pDatPtr, pDatLen, pKeyPtr, pbKBL, Key_nr, ClientId)
+        Try
+            StructtoDB(pDatPtr)
+            nBtrv32 = lybtrcom.Func.BTRCALLID(&H2I, pvPB, pDatPtr, pDatLen, pKeyPtr, pbKBL, Key_nr, ClientId)
 
-        ' With -1 (no currency change) the key buffer is not decoded and Keys stays as it was.
-        If Key_nr >= 0I Then
-            If nBtrv32 = 0s Then KBtoVar(pKeyPtr, Key_nr)
-        End If
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pKeyPtr)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pDatPtr)
+            ' With -1 (no currency change) the key buffer is not decoded and Keys stays as it was.
+            If Key_nr >= 0I Then
+                If nBtrv32 = 0s Then KBtoVar(pKeyPtr, Key_nr)
+            End If
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pKeyPtr)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pDatPtr)
+        End Try
         btrInsert = nBtrv32
     End Function
     Overridable Function btrInsert(Key_nr As KeyName) As Short
@@ -513,14 +516,17 @@ Partial Public Class CategoryTable
         Dim nBtrv32 As Short
         pKeyPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
-        StructtoDB(pDatPtr)
-        nBtrv32 = lybtrcom.Func.BTRCALL(&H2I, pvPB, pDatPtr, pDatLen, pKeyPtr, pbKBL, Key_nr)
+        Try
+            StructtoDB(pDatPtr)
+            nBtrv32 = lybtrcom.Func.BTRCALL(&H2I, pvPB, pDatPtr, pDatLen, pKeyPtr, pbKBL, Key_nr)
 
-        If Key_nr >= 0I Then
-            If nBtrv32 = 0s Then KBtoVar(pKeyPtr, Key_nr)
-        End If
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pKeyPtr)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pDatPtr)
+            If Key_nr >= 0I Then
+                If nBtrv32 = 0s Then KBtoVar(pKeyPtr, Key_nr)
+            End If
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pKeyPtr)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pDatPtr)
+        End Try
         btrInsert = nBtrv32
     End Function
     ''' <summary>
@@ -536,14 +542,17 @@ Partial Public Class CategoryTable
         Dim nBtrv32 As Short
         pKeyPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
-        StructtoDB(pDatPtr)
-        nBtrv32 = lybtrcom.Func.BTRCALLID(&H3I, pvPB, pDatPtr, pDatLen, pKeyPtr, pbKBL, Key_nr, ClientId)
+        Try
+            StructtoDB(pDatPtr)
+            nBtrv32 = lybtrcom.Func.BTRCALLID(&H3I, pvPB, pDatPtr, pDatLen, pKeyPtr, pbKBL, Key_nr, ClientId)
 
-        If Key_nr >= 0I Then
-            If nBtrv32 = 0s Then KBtoVar(pKeyPtr, Key_nr)
-        End If
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pKeyPtr)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pDatPtr)
+            If Key_nr >= 0I Then
+                If nBtrv32 = 0s Then KBtoVar(pKeyPtr, Key_nr)
+            End If
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pKeyPtr)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pDatPtr)
+        End Try
         btrUpdate = nBtrv32
     End Function
     Overridable Function btrUpdate(Key_nr As KeyName) As Short
@@ -555,14 +564,17 @@ Partial Public Class CategoryTable
         Dim nBtrv32 As Short
         pKeyPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
-        StructtoDB(pDatPtr)
-        nBtrv32 = lybtrcom.Func.BTRCALL(&H3I, pvPB, pDatPtr, pDatLen, pKeyPtr, pbKBL, Key_nr)
+        Try
+            StructtoDB(pDatPtr)
+            nBtrv32 = lybtrcom.Func.BTRCALL(&H3I, pvPB, pDatPtr, pDatLen, pKeyPtr, pbKBL, Key_nr)
 
-        If Key_nr >= 0I Then
-            If nBtrv32 = 0s Then KBtoVar(pKeyPtr, Key_nr)
-        End If
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pKeyPtr)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pDatPtr)
+            If Key_nr >= 0I Then
+                If nBtrv32 = 0s Then KBtoVar(pKeyPtr, Key_nr)
+            End If
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pKeyPtr)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pDatPtr)
+        End Try
         btrUpdate = nBtrv32
     End Function
     ''' <summary>
