@@ -2101,29 +2101,35 @@ Partial Public Class KaarxTable
         Dim dataLen As Int16 = 1000
         Dim dataPtr As IntPtr = Marshal.AllocHGlobal(dataLen)
         Dim keyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(dataPtr)
-        Dim status As Int16 = lybtrcom.Func.BTRCALLID(2, pvPB, dataPtr, dataLen, keyPtr, pbKBL, CShort(Key_nr), ClientId)
-        ' The key buffer is read back only for a real key number; with NoCurrencyChange (-1)
-        ' it is skipped.
-        If Key_nr >= 0 AndAlso status = 0 Then
-            KBtoVar(keyPtr, CShort(Key_nr))
-        End If
-        Marshal.FreeHGlobal(keyPtr)
-        Marshal.FreeHGlobal(dataPtr)
-        Return status
+        Try
+            StructtoDB(dataPtr)
+            Dim status As Int16 = lybtrcom.Func.BTRCALLID(2, pvPB, dataPtr, dataLen, keyPtr, pbKBL, CShort(Key_nr), ClientId)
+            ' The key buffer is read back only for a real key number; with NoCurrencyChange (-1)
+            ' it is skipped.
+            If Key_nr >= 0 AndAlso status = 0 Then
+                KBtoVar(keyPtr, CShort(Key_nr))
+            End If
+            Return status
+        Finally
+            Marshal.FreeHGlobal(keyPtr)
+            Marshal.FreeHGlobal(dataPtr)
+        End Try
     End Function
     Public Overridable Function btrInsert(ByVal Key_nr As KeyName) As Int16
         Dim dataLen As Int16 = 1000
         Dim dataPtr As IntPtr = Marshal.AllocHGlobal(dataLen)
         Dim keyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(dataPtr)
-        Dim status As Int16 = lybtrcom.Func.BTRCALL(2, pvPB, dataPtr, dataLen, keyPtr, pbKBL, CShort(Key_nr))
-        If Key_nr >= 0 AndAlso status = 0 Then
-            KBtoVar(keyPtr, CShort(Key_nr))
-        End If
-        Marshal.FreeHGlobal(keyPtr)
-        Marshal.FreeHGlobal(dataPtr)
-        Return status
+        Try
+            StructtoDB(dataPtr)
+            Dim status As Int16 = lybtrcom.Func.BTRCALL(2, pvPB, dataPtr, dataLen, keyPtr, pbKBL, CShort(Key_nr))
+            If Key_nr >= 0 AndAlso status = 0 Then
+                KBtoVar(keyPtr, CShort(Key_nr))
+            End If
+            Return status
+        Finally
+            Marshal.FreeHGlobal(keyPtr)
+            Marshal.FreeHGlobal(dataPtr)
+        End Try
     End Function
     ''' <summary>
     ''' Same flow as btrInsert with operation 3. It acts on the record the position block
@@ -2133,27 +2139,33 @@ Partial Public Class KaarxTable
         Dim dataLen As Int16 = 1000
         Dim dataPtr As IntPtr = Marshal.AllocHGlobal(dataLen)
         Dim keyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(dataPtr)
-        Dim status As Int16 = lybtrcom.Func.BTRCALLID(3, pvPB, dataPtr, dataLen, keyPtr, pbKBL, CShort(Key_nr), ClientId)
-        If Key_nr >= 0 AndAlso status = 0 Then
-            KBtoVar(keyPtr, CShort(Key_nr))
-        End If
-        Marshal.FreeHGlobal(keyPtr)
-        Marshal.FreeHGlobal(dataPtr)
-        Return status
+        Try
+            StructtoDB(dataPtr)
+            Dim status As Int16 = lybtrcom.Func.BTRCALLID(3, pvPB, dataPtr, dataLen, keyPtr, pbKBL, CShort(Key_nr), ClientId)
+            If Key_nr >= 0 AndAlso status = 0 Then
+                KBtoVar(keyPtr, CShort(Key_nr))
+            End If
+            Return status
+        Finally
+            Marshal.FreeHGlobal(keyPtr)
+            Marshal.FreeHGlobal(dataPtr)
+        End Try
     End Function
     Public Overridable Function btrUpdate(ByVal Key_nr As KeyName) As Int16
         Dim dataLen As Int16 = 1000
         Dim dataPtr As IntPtr = Marshal.AllocHGlobal(dataLen)
         Dim keyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(dataPtr)
-        Dim status As Int16 = lybtrcom.Func.BTRCALL(3, pvPB, dataPtr, dataLen, keyPtr, pbKBL, CShort(Key_nr))
-        If Key_nr >= 0 AndAlso status = 0 Then
-            KBtoVar(keyPtr, CShort(Key_nr))
-        End If
-        Marshal.FreeHGlobal(keyPtr)
-        Marshal.FreeHGlobal(dataPtr)
-        Return status
+        Try
+            StructtoDB(dataPtr)
+            Dim status As Int16 = lybtrcom.Func.BTRCALL(3, pvPB, dataPtr, dataLen, keyPtr, pbKBL, CShort(Key_nr))
+            If Key_nr >= 0 AndAlso status = 0 Then
+                KBtoVar(keyPtr, CShort(Key_nr))
+            End If
+            Return status
+        Finally
+            Marshal.FreeHGlobal(keyPtr)
+            Marshal.FreeHGlobal(dataPtr)
+        End Try
     End Function
     ''' <summary>
     ''' Deletes the current record of the position block, operation 4.
