@@ -2525,17 +2525,20 @@ Partial Public Class KarpTable
         ' Used only as output here; nothing is written into it before the call.
         Dim pvPtr4 As IntPtr = Marshal.AllocHGlobal(pbKBL)     'Key Buffer
 
-        ' StructtoDB must run before the call so that the current pvFields is what gets
-        ' stored.
-        StructtoDB(pvPtr2)
-        pResult = BTRCALLID(2, pvPB, pvPtr2, iDBL, pvPtr4, pbKBL, CShort(Key_nr), ClientId)
-        ' With NoCurrencyChange (-1) the key buffer carries no key, so pvKeys is left as it
-        ' was.
-        If Key_nr >= 0 AndAlso pResult = 0 Then
-            KBtoVar(pvPtr4, CShort(Key_nr))
-        End If
-        Marshal.FreeHGlobal(pvPtr4)
-        Marshal.FreeHGlobal(pvPtr2)
+        Try
+            ' StructtoDB must run before the call so that the current pvFields is what gets
+            ' stored.
+            StructtoDB(pvPtr2)
+            pResult = BTRCALLID(2, pvPB, pvPtr2, iDBL, pvPtr4, pbKBL, CShort(Key_nr), ClientId)
+            ' With NoCurrencyChange (-1) the key buffer carries no key, so pvKeys is left as it
+            ' was.
+            If Key_nr >= 0 AndAlso pResult = 0 Then
+                KBtoVar(pvPtr4, CShort(Key_nr))
+            End If
+        Finally
+            Marshal.FreeHGlobal(pvPtr4)
+            Marshal.FreeHGlobal(pvPtr2)
+        End Try
         btrInsert = pResult
     End Function
 
@@ -2550,13 +2553,16 @@ Partial Public Class KarpTable
         pvPtr2 = Marshal.AllocHGlobal(iDBL)
         Dim pvPtr4 As IntPtr = Marshal.AllocHGlobal(pbKBL)     'Key Buffer
 
-        StructtoDB(pvPtr2)
-        pResult = BTRCALL(2, pvPB, pvPtr2, iDBL, pvPtr4, pbKBL, CShort(Key_nr))
-        If Key_nr >= 0 AndAlso pResult = 0 Then
-            KBtoVar(pvPtr4, CShort(Key_nr))
-        End If
-        Marshal.FreeHGlobal(pvPtr4)
-        Marshal.FreeHGlobal(pvPtr2)
+        Try
+            StructtoDB(pvPtr2)
+            pResult = BTRCALL(2, pvPB, pvPtr2, iDBL, pvPtr4, pbKBL, CShort(Key_nr))
+            If Key_nr >= 0 AndAlso pResult = 0 Then
+                KBtoVar(pvPtr4, CShort(Key_nr))
+            End If
+        Finally
+            Marshal.FreeHGlobal(pvPtr4)
+            Marshal.FreeHGlobal(pvPtr2)
+        End Try
         btrInsert = pResult
     End Function
 
@@ -2573,13 +2579,16 @@ Partial Public Class KarpTable
         pvPtr2 = Marshal.AllocHGlobal(iDBL)
         Dim pvPtr4 As IntPtr = Marshal.AllocHGlobal(pbKBL)     'Key Buffer
 
-        StructtoDB(pvPtr2)
-        pResult = BTRCALLID(3, pvPB, pvPtr2, iDBL, pvPtr4, pbKBL, CShort(Key_nr), ClientId)
-        If Key_nr >= 0 AndAlso pResult = 0 Then
-            KBtoVar(pvPtr4, CShort(Key_nr))
-        End If
-        Marshal.FreeHGlobal(pvPtr4)
-        Marshal.FreeHGlobal(pvPtr2)
+        Try
+            StructtoDB(pvPtr2)
+            pResult = BTRCALLID(3, pvPB, pvPtr2, iDBL, pvPtr4, pbKBL, CShort(Key_nr), ClientId)
+            If Key_nr >= 0 AndAlso pResult = 0 Then
+                KBtoVar(pvPtr4, CShort(Key_nr))
+            End If
+        Finally
+            Marshal.FreeHGlobal(pvPtr4)
+            Marshal.FreeHGlobal(pvPtr2)
+        End Try
         btrUpdate = pResult
     End Function
 
@@ -2594,13 +2603,16 @@ Partial Public Class KarpTable
         pvPtr2 = Marshal.AllocHGlobal(iDBL)
         Dim pvPtr4 As IntPtr = Marshal.AllocHGlobal(pbKBL)     'Key Buffer
 
-        StructtoDB(pvPtr2)
-        pResult = BTRCALL(3, pvPB, pvPtr2, iDBL, pvPtr4, pbKBL, CShort(Key_nr))
-        If Key_nr >= 0 AndAlso pResult = 0 Then
-            KBtoVar(pvPtr4, CShort(Key_nr))
-        End If
-        Marshal.FreeHGlobal(pvPtr4)
-        Marshal.FreeHGlobal(pvPtr2)
+        Try
+            StructtoDB(pvPtr2)
+            pResult = BTRCALL(3, pvPB, pvPtr2, iDBL, pvPtr4, pbKBL, CShort(Key_nr))
+            If Key_nr >= 0 AndAlso pResult = 0 Then
+                KBtoVar(pvPtr4, CShort(Key_nr))
+            End If
+        Finally
+            Marshal.FreeHGlobal(pvPtr4)
+            Marshal.FreeHGlobal(pvPtr2)
+        End Try
         btrUpdate = pResult
     End Function
 
