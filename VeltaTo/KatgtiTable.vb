@@ -701,6 +701,7 @@ Dim pDataBufferLen As Int16 = 50
 pDataBuff = Marshal.AllocHGlobal(pDataBufferLen)
 Dim pKeyBuff As IntPtr
 pKeyBuff = Marshal.AllocHGlobal(pbKBL)
+Try
 StructtoDB(pDataBuff)
 x = Func.BTRCALLID(2, pvPB, pDataBuff, pDataBufferLen, pKeyBuff, pbKBL, CType(Key_nr, Int16), ClientId)
 ' The key is decoded only when the status is 0 and the key number is not negative. Otherwise Keys
@@ -710,8 +711,10 @@ If x = 0 Then
 KBtoVar(pKeyBuff, CType(Key_nr, Int16))
 End If
 End If
+Finally
 Marshal.FreeHGlobal(pKeyBuff)
 Marshal.FreeHGlobal(pDataBuff)
+End Try
 Return CType(x, Short)
 End Function
 
@@ -722,6 +725,7 @@ Dim pDataBufferLen As Int16 = 50
 pDataBuff = Marshal.AllocHGlobal(pDataBufferLen)
 Dim pKeyBuff As IntPtr
 pKeyBuff = Marshal.AllocHGlobal(pbKBL)
+Try
 StructtoDB(pDataBuff)
 x = Func.BTRCALL(2, pvPB, pDataBuff, pDataBufferLen, pKeyBuff, pbKBL, CType(Key_nr, Int16))
 If CInt(Key_nr)  >= 0 Then
@@ -729,8 +733,10 @@ If x = 0 Then
 KBtoVar(pKeyBuff, CType(Key_nr, Int16))
 End If
 End If
+Finally
 Marshal.FreeHGlobal(pKeyBuff)
 Marshal.FreeHGlobal(pDataBuff)
+End Try
 Return CType(x, Short)
 End Function
 
@@ -745,6 +751,7 @@ Dim pDataBufferLen As Int16 = 50
 pDataBuff = Marshal.AllocHGlobal(pDataBufferLen)
 Dim pKeyBuff As IntPtr
 pKeyBuff = Marshal.AllocHGlobal(pbKBL)
+Try
 StructtoDB(pDataBuff)
 x = Func.BTRCALLID(3, pvPB, pDataBuff, pDataBufferLen, pKeyBuff, pbKBL, CType(Key_nr, Int16), ClientId)
 If CInt(Key_nr)  >= 0 Then
@@ -752,8 +759,10 @@ If x = 0 Then
 KBtoVar(pKeyBuff, CType(Key_nr, Int16))
 End If
 End If
+Finally
 Marshal.FreeHGlobal(pKeyBuff)
 Marshal.FreeHGlobal(pDataBuff)
+End Try
 Return CType(x, Short)
 End Function
 
@@ -764,6 +773,7 @@ Dim pDataBufferLen As Int16 = 50
 pDataBuff = Marshal.AllocHGlobal(pDataBufferLen)
 Dim pKeyBuff As IntPtr
 pKeyBuff = Marshal.AllocHGlobal(pbKBL)
+Try
 StructtoDB(pDataBuff)
 x = Func.BTRCALL(3, pvPB, pDataBuff, pDataBufferLen, pKeyBuff, pbKBL, CType(Key_nr, Int16))
 If CInt(Key_nr)  >= 0 Then
@@ -771,8 +781,10 @@ If x = 0 Then
 KBtoVar(pKeyBuff, CType(Key_nr, Int16))
 End If
 End If
+Finally
 Marshal.FreeHGlobal(pKeyBuff)
 Marshal.FreeHGlobal(pDataBuff)
+End Try
 Return CType(x, Short)
 End Function
 
