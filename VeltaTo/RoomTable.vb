@@ -603,17 +603,20 @@ Partial Public Class RoomTable
         pDTAPTR = Marshal.AllocHGlobal(pDTAL)
         pKEYPTR = Marshal.AllocHGlobal(pbKBL)
 
-        Call StructtoDB(pDTAPTR)
+        Try
+            Call StructtoDB(pDTAPTR)
 
-        Dim retval As Short = Func.BTRCALLID(2, pvPB, pDTAPTR, pDTAL, pKEYPTR, pbKBL, Key_nr, ClientId)
-        ' A negative key number (NoCurrencyChange) asks for no key back. In that case there is
-        ' nothing to copy, and Keys is left as it was.
-        If (Key_nr >= 0) AndAlso (retval = 0) Then
-            Call KBtoVar(pKEYPTR, Key_nr)
-        End If
-        Marshal.FreeHGlobal(pKEYPTR)
-        Marshal.FreeHGlobal(pDTAPTR)
-        btrInsert = retval
+            Dim retval As Short = Func.BTRCALLID(2, pvPB, pDTAPTR, pDTAL, pKEYPTR, pbKBL, Key_nr, ClientId)
+            ' A negative key number (NoCurrencyChange) asks for no key back. In that case there is
+            ' nothing to copy, and Keys is left as it was.
+            If (Key_nr >= 0) AndAlso (retval = 0) Then
+                Call KBtoVar(pKEYPTR, Key_nr)
+            End If
+            btrInsert = retval
+        Finally
+            Marshal.FreeHGlobal(pKEYPTR)
+            Marshal.FreeHGlobal(pDTAPTR)
+        End Try
     End Function
 
     Public Overridable Function btrInsert(ByVal Key_nr As KeyName) As Short
@@ -622,15 +625,18 @@ Partial Public Class RoomTable
         pDTAPTR = Marshal.AllocHGlobal(pDTAL)
         pKEYPTR = Marshal.AllocHGlobal(pbKBL)
 
-        Call StructtoDB(pDTAPTR)
+        Try
+            Call StructtoDB(pDTAPTR)
 
-        Dim retval As Short = Func.BTRCALL(2, pvPB, pDTAPTR, pDTAL, pKEYPTR, pbKBL, Key_nr)
-        If (Key_nr >= 0) AndAlso (retval = 0) Then
-            Call KBtoVar(pKEYPTR, Key_nr)
-        End If
-        Marshal.FreeHGlobal(pKEYPTR)
-        Marshal.FreeHGlobal(pDTAPTR)
-        btrInsert = retval
+            Dim retval As Short = Func.BTRCALL(2, pvPB, pDTAPTR, pDTAL, pKEYPTR, pbKBL, Key_nr)
+            If (Key_nr >= 0) AndAlso (retval = 0) Then
+                Call KBtoVar(pKEYPTR, Key_nr)
+            End If
+            btrInsert = retval
+        Finally
+            Marshal.FreeHGlobal(pKEYPTR)
+            Marshal.FreeHGlobal(pDTAPTR)
+        End Try
     End Function
     ''' <summary>
     ''' Update writes Fields over the record at the current position, so a successful get or step on
@@ -643,15 +649,18 @@ Partial Public Class RoomTable
         pDTAPTR = Marshal.AllocHGlobal(pDTAL)
         pKEYPTR = Marshal.AllocHGlobal(pbKBL)
 
-        Call StructtoDB(pDTAPTR)
+        Try
+            Call StructtoDB(pDTAPTR)
 
-        Dim retval As Short = Func.BTRCALLID(3, pvPB, pDTAPTR, pDTAL, pKEYPTR, pbKBL, Key_nr, ClientId)
-        If (Key_nr >= 0) AndAlso (retval = 0) Then
-            Call KBtoVar(pKEYPTR, Key_nr)
-        End If
-        Marshal.FreeHGlobal(pKEYPTR)
-        Marshal.FreeHGlobal(pDTAPTR)
-        btrUpdate = retval
+            Dim retval As Short = Func.BTRCALLID(3, pvPB, pDTAPTR, pDTAL, pKEYPTR, pbKBL, Key_nr, ClientId)
+            If (Key_nr >= 0) AndAlso (retval = 0) Then
+                Call KBtoVar(pKEYPTR, Key_nr)
+            End If
+            btrUpdate = retval
+        Finally
+            Marshal.FreeHGlobal(pKEYPTR)
+            Marshal.FreeHGlobal(pDTAPTR)
+        End Try
     End Function
 
     Public Overridable Function btrUpdate(ByVal Key_nr As KeyName) As Short
@@ -660,15 +669,18 @@ Partial Public Class RoomTable
         pDTAPTR = Marshal.AllocHGlobal(pDTAL)
         pKEYPTR = Marshal.AllocHGlobal(pbKBL)
 
-        Call StructtoDB(pDTAPTR)
+        Try
+            Call StructtoDB(pDTAPTR)
 
-        Dim retval As Short = Func.BTRCALL(3, pvPB, pDTAPTR, pDTAL, pKEYPTR, pbKBL, Key_nr)
-        If (Key_nr >= 0) AndAlso (retval = 0) Then
-            Call KBtoVar(pKEYPTR, Key_nr)
-        End If
-        Marshal.FreeHGlobal(pKEYPTR)
-        Marshal.FreeHGlobal(pDTAPTR)
-        btrUpdate = retval
+            Dim retval As Short = Func.BTRCALL(3, pvPB, pDTAPTR, pDTAL, pKEYPTR, pbKBL, Key_nr)
+            If (Key_nr >= 0) AndAlso (retval = 0) Then
+                Call KBtoVar(pKEYPTR, Key_nr)
+            End If
+            btrUpdate = retval
+        Finally
+            Marshal.FreeHGlobal(pKEYPTR)
+            Marshal.FreeHGlobal(pDTAPTR)
+        End Try
     End Function
 
     ''' <summary>
