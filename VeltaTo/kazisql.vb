@@ -674,18 +674,21 @@ Partial Public Class BtrieveTable31
 		vPtrDB = Marshal.AllocHGlobal(vDBL)
 		Dim vPtrKB As IntPtr
 		vPtrKB = Marshal.AllocHGlobal(pbKBL)
-		StructtoDB(vPtrDB) '498
-		Dim rVal As Int16 = Func.BTRCALLID(2, pvPB, vPtrDB, vDBL, vPtrKB, pbKBL, Key_nr, ClientId)
-		' Only a key number of 0 or more has its returned key decoded; with a negative key number
-		' (NoCurrencyChange) the key buffer is left as allocated.
-		If Key_nr >= 0 Then 'real key
-			If rVal = 0 Then
-				KBtoVar(vPtrKB, Key_nr)
+		Try
+			StructtoDB(vPtrDB) '498
+			Dim rVal As Int16 = Func.BTRCALLID(2, pvPB, vPtrDB, vDBL, vPtrKB, pbKBL, Key_nr, ClientId)
+			' Only a key number of 0 or more has its returned key decoded; with a negative key number
+			' (NoCurrencyChange) the key buffer is left as allocated.
+			If Key_nr >= 0 Then 'real key
+				If rVal = 0 Then
+					KBtoVar(vPtrKB, Key_nr)
+				End If
 			End If
-		End If
-		Marshal.FreeHGlobal(vPtrKB)
-		Marshal.FreeHGlobal(vPtrDB)
-		btrInsert = rVal
+			btrInsert = rVal
+		Finally
+			Marshal.FreeHGlobal(vPtrKB)
+			Marshal.FreeHGlobal(vPtrDB)
+		End Try
 
 	End Function
 	Public Overridable Function btrInsert(ByVal Key_nr As KeyName) As Int16
@@ -695,16 +698,19 @@ Partial Public Class BtrieveTable31
 		vPtrDB = Marshal.AllocHGlobal(vDBL)
 		Dim vPtrKB As IntPtr
 		vPtrKB = Marshal.AllocHGlobal(pbKBL)
-		StructtoDB(vPtrDB) '498
-		Dim rVal As Int16 = Func.BTRCALL(2, pvPB, vPtrDB, vDBL, vPtrKB, pbKBL, Key_nr)
-		If Key_nr >= 0 Then 'real key
-			If rVal = 0 Then
-				KBtoVar(vPtrKB, Key_nr)
+		Try
+			StructtoDB(vPtrDB) '498
+			Dim rVal As Int16 = Func.BTRCALL(2, pvPB, vPtrDB, vDBL, vPtrKB, pbKBL, Key_nr)
+			If Key_nr >= 0 Then 'real key
+				If rVal = 0 Then
+					KBtoVar(vPtrKB, Key_nr)
+				End If
 			End If
-		End If
-		Marshal.FreeHGlobal(vPtrKB)
-		Marshal.FreeHGlobal(vPtrDB)
-		btrInsert = rVal
+			btrInsert = rVal
+		Finally
+			Marshal.FreeHGlobal(vPtrKB)
+			Marshal.FreeHGlobal(vPtrDB)
+		End Try
 
 	End Function
 
@@ -715,16 +721,19 @@ Partial Public Class BtrieveTable31
 		vPtrDB = Marshal.AllocHGlobal(vDBL)
 		Dim vPtrKB As IntPtr
 		vPtrKB = Marshal.AllocHGlobal(pbKBL)
-		StructtoDB(vPtrDB) '498
-		Dim rVal As Int16 = Func.BTRCALLID(3, pvPB, vPtrDB, vDBL, vPtrKB, pbKBL, Key_nr, ClientId)
-		If Key_nr >= 0 Then 'real key
-			If rVal = 0 Then
-				KBtoVar(vPtrKB, Key_nr)
+		Try
+			StructtoDB(vPtrDB) '498
+			Dim rVal As Int16 = Func.BTRCALLID(3, pvPB, vPtrDB, vDBL, vPtrKB, pbKBL, Key_nr, ClientId)
+			If Key_nr >= 0 Then 'real key
+				If rVal = 0 Then
+					KBtoVar(vPtrKB, Key_nr)
+				End If
 			End If
-		End If
-		Marshal.FreeHGlobal(vPtrKB)
-		Marshal.FreeHGlobal(vPtrDB)
-		btrUpdate = rVal
+			btrUpdate = rVal
+		Finally
+			Marshal.FreeHGlobal(vPtrKB)
+			Marshal.FreeHGlobal(vPtrDB)
+		End Try
 
 	End Function
 	Public Overridable Function btrUpdate(ByVal Key_nr As KeyName) As Int16
@@ -734,16 +743,19 @@ Partial Public Class BtrieveTable31
 		vPtrDB = Marshal.AllocHGlobal(vDBL)
 		Dim vPtrKB As IntPtr
 		vPtrKB = Marshal.AllocHGlobal(pbKBL)
-		StructtoDB(vPtrDB) '498
-		Dim rVal As Int16 = Func.BTRCALL(3, pvPB, vPtrDB, vDBL, vPtrKB, pbKBL, Key_nr)
-		If Key_nr >= 0 Then 'real key
-			If rVal = 0 Then
-				KBtoVar(vPtrKB, Key_nr)
+		Try
+			StructtoDB(vPtrDB) '498
+			Dim rVal As Int16 = Func.BTRCALL(3, pvPB, vPtrDB, vDBL, vPtrKB, pbKBL, Key_nr)
+			If Key_nr >= 0 Then 'real key
+				If rVal = 0 Then
+					KBtoVar(vPtrKB, Key_nr)
+				End If
 			End If
-		End If
-		Marshal.FreeHGlobal(vPtrKB)
-		Marshal.FreeHGlobal(vPtrDB)
-		btrUpdate = rVal
+			btrUpdate = rVal
+		Finally
+			Marshal.FreeHGlobal(vPtrKB)
+			Marshal.FreeHGlobal(vPtrDB)
+		End Try
 
 	End Function
 
