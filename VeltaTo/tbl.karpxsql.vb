@@ -763,23 +763,29 @@ Partial Public Class BtrieveTable20
         Dim i As Short = 67 'size of record
         Dim ptr1 As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CType(i, Integer))
         Dim negative As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CType(Me.pbKBL, Integer))
-        Me.StructtoDB(ptr1)
-        Dim j As Short = lybtrcom.Func.BTRCALLID(2, Me.pvPB, ptr1, i, negative, Me.pbKBL, CType(Key_nr, Short), ClientId)
-        If Key_nr >= KeyName.PrimaryKey AndAlso j = 0 Then Me.KBtoVar(negative, CType(Key_nr, Short))
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(negative)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(ptr1)
-        Return j 'return result of insert operation
+        Try
+            Me.StructtoDB(ptr1)
+            Dim j As Short = lybtrcom.Func.BTRCALLID(2, Me.pvPB, ptr1, i, negative, Me.pbKBL, CType(Key_nr, Short), ClientId)
+            If Key_nr >= KeyName.PrimaryKey AndAlso j = 0 Then Me.KBtoVar(negative, CType(Key_nr, Short))
+            Return j 'return result of insert operation
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(negative)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(ptr1)
+        End Try
     End Function
     Public Overridable Function btrInsert(ByVal Key_nr As KeyName) As Short
         Dim i As Short = 67 'size of record
         Dim ptr1 As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CType(i, Integer))
         Dim negative As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CType(Me.pbKBL, Integer))
-        Me.StructtoDB(ptr1)
-        Dim j As Short = lybtrcom.Func.BTRCALL(2, Me.pvPB, ptr1, i, negative, Me.pbKBL, CType(Key_nr, Short))
-        If Key_nr >= KeyName.PrimaryKey AndAlso j = 0 Then Me.KBtoVar(negative, CType(Key_nr, Short))
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(negative)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(ptr1)
-        Return j 'return result of insert operation
+        Try
+            Me.StructtoDB(ptr1)
+            Dim j As Short = lybtrcom.Func.BTRCALL(2, Me.pvPB, ptr1, i, negative, Me.pbKBL, CType(Key_nr, Short))
+            If Key_nr >= KeyName.PrimaryKey AndAlso j = 0 Then Me.KBtoVar(negative, CType(Key_nr, Short))
+            Return j 'return result of insert operation
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(negative)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(ptr1)
+        End Try
     End Function
     ''' <summary>
     ''' Update (operation 3) rewrites the record at the current position, so a successful read of
@@ -789,23 +795,29 @@ Partial Public Class BtrieveTable20
         Dim i As Short = 67 'size of record
         Dim ptr1 As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CType(i, Integer))
         Dim negative As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CType(Me.pbKBL, Integer))
-        Me.StructtoDB(ptr1)
-        Dim j As Short = lybtrcom.Func.BTRCALLID(3, Me.pvPB, ptr1, i, negative, Me.pbKBL, CType(Key_nr, Short), ClientId)
-        If Key_nr >= KeyName.PrimaryKey AndAlso j = 0 Then Me.KBtoVar(negative, CType(Key_nr, Short))
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(negative)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(ptr1)
-        Return j
+        Try
+            Me.StructtoDB(ptr1)
+            Dim j As Short = lybtrcom.Func.BTRCALLID(3, Me.pvPB, ptr1, i, negative, Me.pbKBL, CType(Key_nr, Short), ClientId)
+            If Key_nr >= KeyName.PrimaryKey AndAlso j = 0 Then Me.KBtoVar(negative, CType(Key_nr, Short))
+            Return j
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(negative)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(ptr1)
+        End Try
     End Function
     Public Overridable Function btrUpdate(ByVal Key_nr As KeyName) As Short
         Dim i As Short = 67 'size of record
         Dim ptr1 As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CType(i, Integer))
         Dim negative As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CType(Me.pbKBL, Integer))
-        Me.StructtoDB(ptr1)
-        Dim j As Short = lybtrcom.Func.BTRCALL(3, Me.pvPB, ptr1, i, negative, Me.pbKBL, CType(Key_nr, Short))
-        If Key_nr >= KeyName.PrimaryKey AndAlso j = 0 Then Me.KBtoVar(negative, CType(Key_nr, Short))
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(negative)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(ptr1)
-        Return j
+        Try
+            Me.StructtoDB(ptr1)
+            Dim j As Short = lybtrcom.Func.BTRCALL(3, Me.pvPB, ptr1, i, negative, Me.pbKBL, CType(Key_nr, Short))
+            If Key_nr >= KeyName.PrimaryKey AndAlso j = 0 Then Me.KBtoVar(negative, CType(Key_nr, Short))
+            Return j
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(negative)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(ptr1)
+        End Try
     End Function
     ''' <summary>
     ''' Delete (operation 4) removes the record at the current position and needs no data or key
