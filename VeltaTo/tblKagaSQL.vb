@@ -1743,20 +1743,23 @@ Partial Public Class tblkagasql
         lPtr1 = Runtime.InteropServices.Marshal.AllocHGlobal(lLen1)
         Dim lPtr2 As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
-        ' Must run before the call, because the engine takes the record from lPtr1.
-        StructtoDB(lPtr1)
-        Dim lStat As Short = BTRCALLID(2, pvPB, lPtr1, lLen1, lPtr2, pbKBL, CShort(Key_nr), ClientId)
-        ' With NoCurrencyChange (-1) the key buffer is not read back, and nothing is read back
-        ' when the insert fails.
-        If Key_nr >= 0 AndAlso lStat = 0 Then
-            KBtoVar(lPtr2, CShort(Key_nr))
-        End If
+        Try
+            ' Must run before the call, because the engine takes the record from lPtr1.
+            StructtoDB(lPtr1)
+            Dim lStat As Short = BTRCALLID(2, pvPB, lPtr1, lLen1, lPtr2, pbKBL, CShort(Key_nr), ClientId)
+            ' With NoCurrencyChange (-1) the key buffer is not read back, and nothing is read back
+            ' when the insert fails.
+            If Key_nr >= 0 AndAlso lStat = 0 Then
+                KBtoVar(lPtr2, CShort(Key_nr))
+            End If
 
-        Runtime.InteropServices.Marshal.FreeHGlobal(lPtr2)
+            Return lStat
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(lPtr2)
 
-        Runtime.InteropServices.Marshal.FreeHGlobal(lPtr1)
+            Runtime.InteropServices.Marshal.FreeHGlobal(lPtr1)
+        End Try
 
-        Return lStat
 
     End Function
 
@@ -1770,17 +1773,20 @@ Partial Public Class tblkagasql
         lPtr1 = Runtime.InteropServices.Marshal.AllocHGlobal(lLen1)
         Dim lPtr2 As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
-        StructtoDB(lPtr1)
-        Dim lStat As Short = BTRCALL(2, pvPB, lPtr1, lLen1, lPtr2, pbKBL, CShort(Key_nr))
-        If Key_nr >= 0 AndAlso lStat = 0 Then
-            KBtoVar(lPtr2, CShort(Key_nr))
-        End If
+        Try
+            StructtoDB(lPtr1)
+            Dim lStat As Short = BTRCALL(2, pvPB, lPtr1, lLen1, lPtr2, pbKBL, CShort(Key_nr))
+            If Key_nr >= 0 AndAlso lStat = 0 Then
+                KBtoVar(lPtr2, CShort(Key_nr))
+            End If
 
-        Runtime.InteropServices.Marshal.FreeHGlobal(lPtr2)
+            Return lStat
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(lPtr2)
 
-        Runtime.InteropServices.Marshal.FreeHGlobal(lPtr1)
+            Runtime.InteropServices.Marshal.FreeHGlobal(lPtr1)
+        End Try
 
-        Return lStat
 
     End Function
 
@@ -1797,17 +1803,20 @@ Partial Public Class tblkagasql
         lPtr1 = Runtime.InteropServices.Marshal.AllocHGlobal(lLen1)
         Dim lPtr2 As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
-        StructtoDB(lPtr1)
-        Dim lStat As Short = BTRCALLID(3, pvPB, lPtr1, lLen1, lPtr2, pbKBL, CShort(Key_nr), ClientId)
-        If Key_nr >= 0 AndAlso lStat = 0 Then
-            KBtoVar(lPtr2, CShort(Key_nr))
-        End If
+        Try
+            StructtoDB(lPtr1)
+            Dim lStat As Short = BTRCALLID(3, pvPB, lPtr1, lLen1, lPtr2, pbKBL, CShort(Key_nr), ClientId)
+            If Key_nr >= 0 AndAlso lStat = 0 Then
+                KBtoVar(lPtr2, CShort(Key_nr))
+            End If
 
-        Runtime.InteropServices.Marshal.FreeHGlobal(lPtr2)
+            Return lStat
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(lPtr2)
 
-        Runtime.InteropServices.Marshal.FreeHGlobal(lPtr1)
+            Runtime.InteropServices.Marshal.FreeHGlobal(lPtr1)
+        End Try
 
-        Return lStat
 
     End Function
 
@@ -1821,17 +1830,20 @@ Partial Public Class tblkagasql
         lPtr1 = Runtime.InteropServices.Marshal.AllocHGlobal(lLen1)
         Dim lPtr2 As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
-        StructtoDB(lPtr1)
-        Dim lStat As Short = BTRCALL(3, pvPB, lPtr1, lLen1, lPtr2, pbKBL, CShort(Key_nr))
-        If Key_nr >= 0 AndAlso lStat = 0 Then
-            KBtoVar(lPtr2, CShort(Key_nr))
-        End If
+        Try
+            StructtoDB(lPtr1)
+            Dim lStat As Short = BTRCALL(3, pvPB, lPtr1, lLen1, lPtr2, pbKBL, CShort(Key_nr))
+            If Key_nr >= 0 AndAlso lStat = 0 Then
+                KBtoVar(lPtr2, CShort(Key_nr))
+            End If
 
-        Runtime.InteropServices.Marshal.FreeHGlobal(lPtr2)
+            Return lStat
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(lPtr2)
 
-        Runtime.InteropServices.Marshal.FreeHGlobal(lPtr1)
+            Runtime.InteropServices.Marshal.FreeHGlobal(lPtr1)
+        End Try
 
-        Return lStat
 
     End Function
 
