@@ -845,18 +845,21 @@ Partial Public Class tblkaarscarsql
         lAnzNrToPtr = AllocHGlobal(lAnzNr)
         lKeyBufPtr = AllocHGlobal(pbKBL)
 
-        StructtoDB(lAnzNrToPtr)
-        retval = BTRCALLID _
-        (2S, pvPB, lAnzNrToPtr, _
-        lAnzNr, lKeyBufPtr, pbKBL, Key_nr, ClientId)
+        Try
+            StructtoDB(lAnzNrToPtr)
+            retval = BTRCALLID _
+            (2S, pvPB, lAnzNrToPtr, _
+            lAnzNr, lKeyBufPtr, pbKBL, Key_nr, ClientId)
 
-        'Key valueís ophalen na bewerking
-        If Key_nr >= 0 AndAlso retval = 0 _
-        Then KBtoVar(lKeyBufPtr, Key_nr)
+            'Key valueís ophalen na bewerking
+            If Key_nr >= 0 AndAlso retval = 0 _
+            Then KBtoVar(lKeyBufPtr, Key_nr)
 
-        ' Free resources
-        FreeHGlobal(lKeyBufPtr)
-        FreeHGlobal(lAnzNrToPtr)
+        Finally
+            ' Free resources
+            FreeHGlobal(lKeyBufPtr)
+            FreeHGlobal(lAnzNrToPtr)
+        End Try
 
         btrInsert = retval
     End Function
@@ -871,18 +874,21 @@ Partial Public Class tblkaarscarsql
         lAnzNrToPtr = AllocHGlobal(lAnzNr)
         lKeyBufPtr = AllocHGlobal(pbKBL)
 
-        StructtoDB(lAnzNrToPtr)
-        retval = BTRCALL _
-        (2S, pvPB, lAnzNrToPtr, _
-        lAnzNr, lKeyBufPtr, pbKBL, Key_nr)
+        Try
+            StructtoDB(lAnzNrToPtr)
+            retval = BTRCALL _
+            (2S, pvPB, lAnzNrToPtr, _
+            lAnzNr, lKeyBufPtr, pbKBL, Key_nr)
 
-        'Key valueís ophalen na bewerking
-        If Key_nr >= 0 AndAlso retval = 0 _
-        Then KBtoVar(lKeyBufPtr, Key_nr)
+            'Key valueís ophalen na bewerking
+            If Key_nr >= 0 AndAlso retval = 0 _
+            Then KBtoVar(lKeyBufPtr, Key_nr)
 
-        ' Free resources
-        FreeHGlobal(lKeyBufPtr)
-        FreeHGlobal(lAnzNrToPtr)
+        Finally
+            ' Free resources
+            FreeHGlobal(lKeyBufPtr)
+            FreeHGlobal(lAnzNrToPtr)
+        End Try
 
         btrInsert = retval
     End Function
@@ -902,18 +908,21 @@ Partial Public Class tblkaarscarsql
         lAnzNrToPtr = AllocHGlobal(lAnzNr)
         lKeyBufPtr = AllocHGlobal(pbKBL)
 
-        StructtoDB(lAnzNrToPtr)
-        retval = BTRCALLID _
-        (3S, pvPB, lAnzNrToPtr, _
-        lAnzNr, lKeyBufPtr, pbKBL, Key_nr, ClientId)
+        Try
+            StructtoDB(lAnzNrToPtr)
+            retval = BTRCALLID _
+            (3S, pvPB, lAnzNrToPtr, _
+            lAnzNr, lKeyBufPtr, pbKBL, Key_nr, ClientId)
 
-        'Key valueís ophalen na bewerking
-        If Key_nr >= 0 AndAlso retval = 0 _
-        Then KBtoVar(lKeyBufPtr, Key_nr)
+            'Key valueís ophalen na bewerking
+            If Key_nr >= 0 AndAlso retval = 0 _
+            Then KBtoVar(lKeyBufPtr, Key_nr)
 
-        ' Free resources
-        FreeHGlobal(lKeyBufPtr)
-        FreeHGlobal(lAnzNrToPtr)
+        Finally
+            ' Free resources
+            FreeHGlobal(lKeyBufPtr)
+            FreeHGlobal(lAnzNrToPtr)
+        End Try
 
         btrUpdate = retval
     End Function
@@ -928,18 +937,21 @@ Partial Public Class tblkaarscarsql
         lAnzNrToPtr = AllocHGlobal(lAnzNr)
         lKeyBufPtr = AllocHGlobal(pbKBL)
 
-        StructtoDB(lAnzNrToPtr)
-        retval = BTRCALL _
-        (3S, pvPB, lAnzNrToPtr, _
-        lAnzNr, lKeyBufPtr, pbKBL, Key_nr)
+        Try
+            StructtoDB(lAnzNrToPtr)
+            retval = BTRCALL _
+            (3S, pvPB, lAnzNrToPtr, _
+            lAnzNr, lKeyBufPtr, pbKBL, Key_nr)
 
-        'Key valueís ophalen na bewerking
-        If Key_nr >= 0 AndAlso retval = 0 _
-        Then KBtoVar(lKeyBufPtr, Key_nr)
+            'Key valueís ophalen na bewerking
+            If Key_nr >= 0 AndAlso retval = 0 _
+            Then KBtoVar(lKeyBufPtr, Key_nr)
 
-        ' Free resources
-        FreeHGlobal(lKeyBufPtr)
-        FreeHGlobal(lAnzNrToPtr)
+        Finally
+            ' Free resources
+            FreeHGlobal(lKeyBufPtr)
+            FreeHGlobal(lAnzNrToPtr)
+        End Try
 
         btrUpdate = retval
     End Function
