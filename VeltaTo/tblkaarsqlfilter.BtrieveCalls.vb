@@ -93,13 +93,16 @@ Partial Public Class tblkaarsqlfilter
     ' This key buffer is for the engine to return into, and it is freed without being read.
     Dim dPtr As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
-    StructtoDB(lPtr)
+    Try
+      StructtoDB(lPtr)
 
-    Dim retval As Short = Func.BTRCALLID(2, pvPB, lPtr, lLen, dPtr, pbKBL, Key_nr, ClientId)
-    System.Runtime.InteropServices.Marshal.FreeHGlobal(dPtr)
-    System.Runtime.InteropServices.Marshal.FreeHGlobal(lPtr)
+      Dim retval As Short = Func.BTRCALLID(2, pvPB, lPtr, lLen, dPtr, pbKBL, Key_nr, ClientId)
+      Return retval
+    Finally
+      System.Runtime.InteropServices.Marshal.FreeHGlobal(dPtr)
+      System.Runtime.InteropServices.Marshal.FreeHGlobal(lPtr)
+    End Try
 
-    Return retval
   End Function
   Public Overridable Function btrInsert(ByVal Key_nr As KeyName) As Int16
     Dim lPtr As IntPtr
@@ -107,13 +110,16 @@ Partial Public Class tblkaarsqlfilter
     lPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CInt(lLen))
     Dim dPtr As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
-    StructtoDB(lPtr)
+    Try
+      StructtoDB(lPtr)
 
-    Dim retval As Short = Func.BTRCALL(2, pvPB, lPtr, lLen, dPtr, pbKBL, Key_nr)
-    System.Runtime.InteropServices.Marshal.FreeHGlobal(dPtr)
-    System.Runtime.InteropServices.Marshal.FreeHGlobal(lPtr)
+      Dim retval As Short = Func.BTRCALL(2, pvPB, lPtr, lLen, dPtr, pbKBL, Key_nr)
+      Return retval
+    Finally
+      System.Runtime.InteropServices.Marshal.FreeHGlobal(dPtr)
+      System.Runtime.InteropServices.Marshal.FreeHGlobal(lPtr)
+    End Try
 
-    Return retval
   End Function
   ''' <summary>
   ''' Operation 3 rewrites the record the position block currently points at with the contents of
@@ -125,13 +131,16 @@ Partial Public Class tblkaarsqlfilter
     lPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CInt(lLen))
     Dim dPtr As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
-    StructtoDB(lPtr)
+    Try
+      StructtoDB(lPtr)
 
-    Dim retval As Short = Func.BTRCALLID(3, pvPB, lPtr, lLen, dPtr, pbKBL, Key_nr, ClientId)
-    System.Runtime.InteropServices.Marshal.FreeHGlobal(dPtr)
-    System.Runtime.InteropServices.Marshal.FreeHGlobal(lPtr)
+      Dim retval As Short = Func.BTRCALLID(3, pvPB, lPtr, lLen, dPtr, pbKBL, Key_nr, ClientId)
+      Return retval
+    Finally
+      System.Runtime.InteropServices.Marshal.FreeHGlobal(dPtr)
+      System.Runtime.InteropServices.Marshal.FreeHGlobal(lPtr)
+    End Try
 
-    Return retval
   End Function
   Public Overridable Function btrUpdate(ByVal Key_nr As KeyName) As Int16
     Dim lPtr As IntPtr
@@ -139,13 +148,16 @@ Partial Public Class tblkaarsqlfilter
     lPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CInt(lLen))
     Dim dPtr As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
-    StructtoDB(lPtr)
+    Try
+      StructtoDB(lPtr)
 
-    Dim retval As Short = Func.BTRCALL(3, pvPB, lPtr, lLen, dPtr, pbKBL, Key_nr)
-    System.Runtime.InteropServices.Marshal.FreeHGlobal(dPtr)
-    System.Runtime.InteropServices.Marshal.FreeHGlobal(lPtr)
+      Dim retval As Short = Func.BTRCALL(3, pvPB, lPtr, lLen, dPtr, pbKBL, Key_nr)
+      Return retval
+    Finally
+      System.Runtime.InteropServices.Marshal.FreeHGlobal(dPtr)
+      System.Runtime.InteropServices.Marshal.FreeHGlobal(lPtr)
+    End Try
 
-    Return retval
   End Function
   ''' <summary>
   ''' Operation 4 deletes the record the position block currently points at.
