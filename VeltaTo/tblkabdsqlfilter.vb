@@ -593,12 +593,15 @@ Partial Public Class tblkabdsqlfilter
 		Dim lg As Short = 1129
 		Dim n1 As IntPtr = Marshal.AllocHGlobal(lg)
 		Dim pvPtr1 As IntPtr = Marshal.AllocHGlobal(pbKBL)
-		StructtoDB(n1)
-		' Operation 2 is Insert. The record built by StructtoDB goes in the data buffer. The key
-		' buffer of pbKBL bytes receives the key value for Key_nr.
-		btrInsert = Func.BTRCALLID(2, pvPB, n1, lg, pvPtr1, pbKBL, CType(Key_nr, Short), ClientId)
-		Marshal.FreeHGlobal(pvPtr1)
-		Marshal.FreeHGlobal(n1)
+		Try
+			StructtoDB(n1)
+			' Operation 2 is Insert. The record built by StructtoDB goes in the data buffer. The key
+			' buffer of pbKBL bytes receives the key value for Key_nr.
+			btrInsert = Func.BTRCALLID(2, pvPB, n1, lg, pvPtr1, pbKBL, CType(Key_nr, Short), ClientId)
+		Finally
+			Marshal.FreeHGlobal(pvPtr1)
+			Marshal.FreeHGlobal(n1)
+		End Try
 	End Function
 	''' <summary>
 	''' Inserts a record into the file.
@@ -612,10 +615,13 @@ Partial Public Class tblkabdsqlfilter
 		Dim lg As Short = 1129
 		Dim n1 As IntPtr = Marshal.AllocHGlobal(lg)
 		Dim pvPtr1 As IntPtr = Marshal.AllocHGlobal(pbKBL)
-		StructtoDB(n1)
-		btrInsert = Func.BTRCALL(2, pvPB, n1, lg, pvPtr1, pbKBL, CType(Key_nr, Short))
-		Marshal.FreeHGlobal(pvPtr1)
-		Marshal.FreeHGlobal(n1)
+		Try
+			StructtoDB(n1)
+			btrInsert = Func.BTRCALL(2, pvPB, n1, lg, pvPtr1, pbKBL, CType(Key_nr, Short))
+		Finally
+			Marshal.FreeHGlobal(pvPtr1)
+			Marshal.FreeHGlobal(n1)
+		End Try
 	End Function
 	''' <summary>
 	''' Updates a record in a file previously positioned.
@@ -632,12 +638,15 @@ Partial Public Class tblkabdsqlfilter
 		Dim lg As Short = 1129
 		Dim n1 As IntPtr = Marshal.AllocHGlobal(lg)
 		Dim pvPtr1 As IntPtr = Marshal.AllocHGlobal(pbKBL)
-		StructtoDB(n1)
-		' Operation 3 is Update. It applies to the record last read through pvPB, so a Get or Step
-		' call must succeed first.
-		btrUpdate = Func.BTRCALLID(3, pvPB, n1, lg, pvPtr1, pbKBL, CType(Key_nr, Short), ClientId)
-		Marshal.FreeHGlobal(pvPtr1)
-		Marshal.FreeHGlobal(n1)
+		Try
+			StructtoDB(n1)
+			' Operation 3 is Update. It applies to the record last read through pvPB, so a Get or Step
+			' call must succeed first.
+			btrUpdate = Func.BTRCALLID(3, pvPB, n1, lg, pvPtr1, pbKBL, CType(Key_nr, Short), ClientId)
+		Finally
+			Marshal.FreeHGlobal(pvPtr1)
+			Marshal.FreeHGlobal(n1)
+		End Try
 	End Function
 	''' <summary>
 	''' Updates a record in a file previously positioned.
@@ -653,10 +662,13 @@ Partial Public Class tblkabdsqlfilter
 		Dim lg As Short = 1129
 		Dim n1 As IntPtr = Marshal.AllocHGlobal(lg)
 		Dim pvPtr1 As IntPtr = Marshal.AllocHGlobal(pbKBL)
-		StructtoDB(n1)
-		btrUpdate = Func.BTRCALL(3, pvPB, n1, lg, pvPtr1, pbKBL, CType(Key_nr, Short))
-		Marshal.FreeHGlobal(pvPtr1)
-		Marshal.FreeHGlobal(n1)
+		Try
+			StructtoDB(n1)
+			btrUpdate = Func.BTRCALL(3, pvPB, n1, lg, pvPtr1, pbKBL, CType(Key_nr, Short))
+		Finally
+			Marshal.FreeHGlobal(pvPtr1)
+			Marshal.FreeHGlobal(n1)
+		End Try
 	End Function
 	''' <summary>
 	''' The currently held record will be deleted from the data file.
