@@ -638,15 +638,18 @@ Partial Public Class tblkabesql
         Dim ptrKB1 As IntPtr
         ptrKB1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
-        StructtoDB(ptrFields2)
-        btrInsert = Lybtrcom.Func.BTRCALLID(2, pvPB, ptrFields2, i2, ptrKB1, pbKBL, Key_nr, ClientId)
+        Try
+            StructtoDB(ptrFields2)
+            btrInsert = Lybtrcom.Func.BTRCALLID(2, pvPB, ptrFields2, i2, ptrKB1, pbKBL, Key_nr, ClientId)
 
-        If Key_nr >= 0 AndAlso btrInsert = 0 Then
-            KBtoVar(ptrKB1, Key_nr)
-        End If
+            If Key_nr >= 0 AndAlso btrInsert = 0 Then
+                KBtoVar(ptrKB1, Key_nr)
+            End If
 
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrKB1)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrFields2)
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrKB1)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrFields2)
+        End Try
 
     End Function
     Public Overloads Overridable Function btrInsert(ByVal Key_nr As KeyName) As Short
@@ -658,15 +661,18 @@ Partial Public Class tblkabesql
         Dim ptrKB1 As IntPtr
         ptrKB1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
-        StructtoDB(ptrFields2)
-        btrInsert = Lybtrcom.Func.BTRCALL(2, pvPB, ptrFields2, i2, ptrKB1, pbKBL, Key_nr)
+        Try
+            StructtoDB(ptrFields2)
+            btrInsert = Lybtrcom.Func.BTRCALL(2, pvPB, ptrFields2, i2, ptrKB1, pbKBL, Key_nr)
 
-        If Key_nr >= 0 AndAlso btrInsert = 0 Then
-            KBtoVar(ptrKB1, Key_nr)
-        End If
+            If Key_nr >= 0 AndAlso btrInsert = 0 Then
+                KBtoVar(ptrKB1, Key_nr)
+            End If
 
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrKB1)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrFields2)
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrKB1)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrFields2)
+        End Try
 
     End Function
 
@@ -688,15 +694,18 @@ Partial Public Class tblkabesql
         Dim ptrKB1 As IntPtr
         ptrKB1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
-        StructtoDB(ptrFields2)
-        btrUpdate = Lybtrcom.Func.BTRCALLID(3, pvPB, ptrFields2, i2, ptrKB1, pbKBL, Key_nr, ClientId)
+        Try
+            StructtoDB(ptrFields2)
+            btrUpdate = Lybtrcom.Func.BTRCALLID(3, pvPB, ptrFields2, i2, ptrKB1, pbKBL, Key_nr, ClientId)
 
-        If Key_nr >= 0 AndAlso btrUpdate = 0 Then
-            KBtoVar(ptrKB1, Key_nr)
-        End If
+            If Key_nr >= 0 AndAlso btrUpdate = 0 Then
+                KBtoVar(ptrKB1, Key_nr)
+            End If
 
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrKB1)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrFields2)
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrKB1)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrFields2)
+        End Try
 
     End Function
     Public Overloads Overridable Function btrUpdate(ByVal Key_nr As KeyName) As Short
@@ -708,15 +717,18 @@ Partial Public Class tblkabesql
         Dim ptrKB1 As IntPtr
         ptrKB1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
-        StructtoDB(ptrFields2)
-        btrUpdate = Lybtrcom.Func.BTRCALL(3, pvPB, ptrFields2, i2, ptrKB1, pbKBL, Key_nr)
+        Try
+            StructtoDB(ptrFields2)
+            btrUpdate = Lybtrcom.Func.BTRCALL(3, pvPB, ptrFields2, i2, ptrKB1, pbKBL, Key_nr)
 
-        If Key_nr >= 0 AndAlso btrUpdate = 0 Then
-            KBtoVar(ptrKB1, Key_nr)
-        End If
+            If Key_nr >= 0 AndAlso btrUpdate = 0 Then
+                KBtoVar(ptrKB1, Key_nr)
+            End If
 
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrKB1)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrFields2)
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrKB1)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrFields2)
+        End Try
 
     End Function
 
