@@ -731,32 +731,38 @@ Partial Public Class tblkacdarsql
         Dim pvDBL As Int16 = 48
         Dim pvPtr2 As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CType(pvDBL, Int32))
         Dim pvPtr4 As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CType(pbKBL, Int32))
-        Call StructtoDB(pvPtr2)
-        Dim pvReturnCode As Short = Func.BTRCALLID(CType(2, Int16), pvPB, pvPtr2, pvDBL, pvPtr4, pbKBL, CType(Key_nr, Int16), ClientId)
-        If (Key_nr >= 0) Then
-            If (pvReturnCode = 0) Then
-                KBtoVar(pvPtr4, CType(Key_nr, Int16))
+        Try
+            Call StructtoDB(pvPtr2)
+            Dim pvReturnCode As Short = Func.BTRCALLID(CType(2, Int16), pvPB, pvPtr2, pvDBL, pvPtr4, pbKBL, CType(Key_nr, Int16), ClientId)
+            If (Key_nr >= 0) Then
+                If (pvReturnCode = 0) Then
+                    KBtoVar(pvPtr4, CType(Key_nr, Int16))
+                End If
             End If
-        End If
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr4)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr2)
-        Return pvReturnCode
+            Return pvReturnCode
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr4)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr2)
+        End Try
     End Function
 
     Public Overridable Function btrInsert(ByVal Key_nr As KeyName) As Short
         Dim pvDBL As Int16 = 48
         Dim pvPtr2 As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CType(pvDBL, Int32))
         Dim pvPtr4 As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CType(pbKBL, Int32))
-        Call StructtoDB(pvPtr2)
-        Dim pvReturnCode As Short = Func.BTRCALL(CType(2, Int16), pvPB, pvPtr2, pvDBL, pvPtr4, pbKBL, CType(Key_nr, Int16))
-        If (Key_nr >= 0) Then
-            If (pvReturnCode = 0) Then
-                KBtoVar(pvPtr4, CType(Key_nr, Int16))
+        Try
+            Call StructtoDB(pvPtr2)
+            Dim pvReturnCode As Short = Func.BTRCALL(CType(2, Int16), pvPB, pvPtr2, pvDBL, pvPtr4, pbKBL, CType(Key_nr, Int16))
+            If (Key_nr >= 0) Then
+                If (pvReturnCode = 0) Then
+                    KBtoVar(pvPtr4, CType(Key_nr, Int16))
+                End If
             End If
-        End If
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr4)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr2)
-        Return pvReturnCode
+            Return pvReturnCode
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr4)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr2)
+        End Try
     End Function
 
     ''' <summary>
@@ -768,32 +774,38 @@ Partial Public Class tblkacdarsql
         Dim pvDBL As Int16 = 48
         Dim pvPtr2 As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CType(pvDBL, Int32))
         Dim pvPtr4 As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CType(pbKBL, Int32))
-        Call StructtoDB(pvPtr2)
-        Dim pvReturnCode As Short = Func.BTRCALLID(CType(3, Int16), pvPB, pvPtr2, pvDBL, pvPtr4, pbKBL, CType(Key_nr, Int16), ClientId)
-        If (Key_nr >= 0) Then
-            If (pvReturnCode = 0) Then
-                KBtoVar(pvPtr4, CType(Key_nr, Int16))
+        Try
+            Call StructtoDB(pvPtr2)
+            Dim pvReturnCode As Short = Func.BTRCALLID(CType(3, Int16), pvPB, pvPtr2, pvDBL, pvPtr4, pbKBL, CType(Key_nr, Int16), ClientId)
+            If (Key_nr >= 0) Then
+                If (pvReturnCode = 0) Then
+                    KBtoVar(pvPtr4, CType(Key_nr, Int16))
+                End If
             End If
-        End If
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr4)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr2)
-        Return pvReturnCode
+            Return pvReturnCode
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr4)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr2)
+        End Try
     End Function
 
     Public Overridable Function btrUpdate(ByVal Key_nr As KeyName) As Short
         Dim pvDBL As Int16 = 48
         Dim pvPtr2 As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CType(pvDBL, Int32))
         Dim pvPtr4 As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CType(pbKBL, Int32))
-        Call StructtoDB(pvPtr2)
-        Dim pvReturnCode As Short = Func.BTRCALL(CType(3, Int16), pvPB, pvPtr2, pvDBL, pvPtr4, pbKBL, CType(Key_nr, Int16))
-        If (Key_nr >= 0) Then
-            If (pvReturnCode = 0) Then
-                KBtoVar(pvPtr4, CType(Key_nr, Int16))
+        Try
+            Call StructtoDB(pvPtr2)
+            Dim pvReturnCode As Short = Func.BTRCALL(CType(3, Int16), pvPB, pvPtr2, pvDBL, pvPtr4, pbKBL, CType(Key_nr, Int16))
+            If (Key_nr >= 0) Then
+                If (pvReturnCode = 0) Then
+                    KBtoVar(pvPtr4, CType(Key_nr, Int16))
+                End If
             End If
-        End If
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr4)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr2)
-        Return pvReturnCode
+            Return pvReturnCode
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr4)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr2)
+        End Try
     End Function
 
     ''' <summary>
