@@ -488,50 +488,62 @@ Public Overridable Function btrInsert(ByVal Key_nr As KeyName, ByVal ClientId() 
         Dim lDta As IntPtr = Marshal.AllocHGlobal(l_lDta)
         Dim lKey As IntPtr = Marshal.AllocHGlobal(pbKBL)
 
-    StructtoDB(lDta)
+    Try
+        StructtoDB(lDta)
 
-    ' lKey is a 255-byte buffer the call may fill. It is not read back and is freed after the
-    ' call.
-    btrInsert = BTRCALLID(2, pvPB, lDta, l_lDta, lKey, pbKBL, CShort(Key_nr), ClientId)
+        ' lKey is a 255-byte buffer the call may fill. It is not read back and is freed after the
+        ' call.
+        btrInsert = BTRCALLID(2, pvPB, lDta, l_lDta, lKey, pbKBL, CShort(Key_nr), ClientId)
 
-    Marshal.FreeHGlobal(lKey)
-        Marshal.FreeHGlobal(lDta)
+    Finally
+        Marshal.FreeHGlobal(lKey)
+            Marshal.FreeHGlobal(lDta)
+    End Try
 End Function
 Public Overridable Function btrInsert(ByVal Key_nr As KeyName) As Int16
     Dim l_lDta As Int16 = 1129
         Dim lDta As IntPtr = Marshal.AllocHGlobal(l_lDta)
         Dim lKey As IntPtr = Marshal.AllocHGlobal(pbKBL)
 
-    StructtoDB(lDta)
+    Try
+        StructtoDB(lDta)
 
-    btrInsert = BTRCALL(2, pvPB, lDta, l_lDta, lKey, pbKBL, CShort(Key_nr))
+        btrInsert = BTRCALL(2, pvPB, lDta, l_lDta, lKey, pbKBL, CShort(Key_nr))
 
-    Marshal.FreeHGlobal(lKey)
-        Marshal.FreeHGlobal(lDta)
+    Finally
+        Marshal.FreeHGlobal(lKey)
+            Marshal.FreeHGlobal(lDta)
+    End Try
 End Function
 Public Overridable Function btrUpdate(ByVal Key_nr As KeyName, ByVal ClientId() As Byte) As Int16
     Dim l_lDta As Int16 = 1129
         Dim lDta As IntPtr = Marshal.AllocHGlobal(l_lDta)
         Dim lKey As IntPtr = Marshal.AllocHGlobal(pbKBL)
 
-    StructtoDB(lDta)
+    Try
+        StructtoDB(lDta)
 
-    btrUpdate = BTRCALLID(3, pvPB, lDta, l_lDta, lKey, pbKBL, CShort(Key_nr), ClientId)
+        btrUpdate = BTRCALLID(3, pvPB, lDta, l_lDta, lKey, pbKBL, CShort(Key_nr), ClientId)
 
-    Marshal.FreeHGlobal(lKey)
-        Marshal.FreeHGlobal(lDta)
+    Finally
+        Marshal.FreeHGlobal(lKey)
+            Marshal.FreeHGlobal(lDta)
+    End Try
 End Function
 Public Overridable Function btrUpdate(ByVal Key_nr As KeyName) As Int16
     Dim l_lDta As Int16 = 1129
         Dim lDta As IntPtr = Marshal.AllocHGlobal(l_lDta)
         Dim lKey As IntPtr = Marshal.AllocHGlobal(pbKBL)
 
-    StructtoDB(lDta)
+    Try
+        StructtoDB(lDta)
 
-    btrUpdate = BTRCALL(3, pvPB, lDta, l_lDta, lKey, pbKBL, CShort(Key_nr))
+        btrUpdate = BTRCALL(3, pvPB, lDta, l_lDta, lKey, pbKBL, CShort(Key_nr))
 
-    Marshal.FreeHGlobal(lKey)
-        Marshal.FreeHGlobal(lDta)
+    Finally
+        Marshal.FreeHGlobal(lKey)
+            Marshal.FreeHGlobal(lDta)
+    End Try
 End Function
 Public Overridable Function btrDelete(ByVal ClientId() As Byte) As Int16
     btrDelete = BTRCALLID(4, pvPB, Nothing, 0, System.IntPtr.Zero, 0, 0, ClientId)
