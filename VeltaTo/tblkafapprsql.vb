@@ -1077,27 +1077,33 @@ Partial Public Class tblkafapprsql
         Dim pDBL As Short = 60 'DatensatzLaenge
         Dim pDBD As IntPtr = Marshal.AllocHGlobal(pDBL) 'DatensatzPointer
         Dim pKBP As IntPtr = Marshal.AllocHGlobal(pbKBL)
-        ' Leaves the packed image in pvFieldsIntern after the call.
-        StructtoDB(pDBD)
-        Dim pStatus = BTRCALLID(2, pvPB, pDBD, pDBL, pKBP, pbKBL, Key_nr, ClientId)
-        '*** Only if valid Key
-        If Key_nr >= 0 AndAlso pStatus = 0 Then KBtoVar(pKBP, Key_nr)
-        Marshal.FreeHGlobal(pKBP)
-        Marshal.FreeHGlobal(pDBD)
-        Return pStatus
+        Try
+            ' Leaves the packed image in pvFieldsIntern after the call.
+            StructtoDB(pDBD)
+            Dim pStatus = BTRCALLID(2, pvPB, pDBD, pDBL, pKBP, pbKBL, Key_nr, ClientId)
+            '*** Only if valid Key
+            If Key_nr >= 0 AndAlso pStatus = 0 Then KBtoVar(pKBP, Key_nr)
+            Return pStatus
+        Finally
+            Marshal.FreeHGlobal(pKBP)
+            Marshal.FreeHGlobal(pDBD)
+        End Try
     End Function
 
     Public Overridable Function btrInsert(ByVal Key_nr As KeyName) As Short
         Dim pDBL As Short = 60 'DatensatzLaenge
         Dim pDBD As IntPtr = Marshal.AllocHGlobal(pDBL) 'DatensatzPointer
         Dim pKBP As IntPtr = Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(pDBD)
-        Dim pStatus = BTRCALL(2, pvPB, pDBD, pDBL, pKBP, pbKBL, Key_nr)
-        '*** Only if valid Key
-        If Key_nr >= 0 AndAlso pStatus = 0 Then KBtoVar(pKBP, Key_nr)
-        Marshal.FreeHGlobal(pKBP)
-        Marshal.FreeHGlobal(pDBD)
-        Return pStatus
+        Try
+            StructtoDB(pDBD)
+            Dim pStatus = BTRCALL(2, pvPB, pDBD, pDBL, pKBP, pbKBL, Key_nr)
+            '*** Only if valid Key
+            If Key_nr >= 0 AndAlso pStatus = 0 Then KBtoVar(pKBP, Key_nr)
+            Return pStatus
+        Finally
+            Marshal.FreeHGlobal(pKBP)
+            Marshal.FreeHGlobal(pDBD)
+        End Try
     End Function
 
     ' *** btrUpdate ***
@@ -1108,26 +1114,32 @@ Partial Public Class tblkafapprsql
         Dim pDBL As Short = 60 'DatensatzLaenge
         Dim pDBD As IntPtr = Marshal.AllocHGlobal(pDBL) 'DatensatzPointer
         Dim pKBP As IntPtr = Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(pDBD)
-        Dim pStatus = BTRCALLID(3, pvPB, pDBD, pDBL, pKBP, pbKBL, Key_nr, ClientId)
-        '*** Only if valid Key
-        If Key_nr >= 0 AndAlso pStatus = 0 Then KBtoVar(pKBP, Key_nr)
-        Marshal.FreeHGlobal(pKBP)
-        Marshal.FreeHGlobal(pDBD)
-        Return pStatus
+        Try
+            StructtoDB(pDBD)
+            Dim pStatus = BTRCALLID(3, pvPB, pDBD, pDBL, pKBP, pbKBL, Key_nr, ClientId)
+            '*** Only if valid Key
+            If Key_nr >= 0 AndAlso pStatus = 0 Then KBtoVar(pKBP, Key_nr)
+            Return pStatus
+        Finally
+            Marshal.FreeHGlobal(pKBP)
+            Marshal.FreeHGlobal(pDBD)
+        End Try
     End Function
 
     Public Overridable Function btrUpdate(ByVal Key_nr As KeyName) As Short
         Dim pDBL As Short = 60 'DatensatzLaenge
         Dim pDBD As IntPtr = Marshal.AllocHGlobal(pDBL) 'DatensatzPointer
         Dim pKBP As IntPtr = Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(pDBD)
-        Dim pStatus = BTRCALL(3, pvPB, pDBD, pDBL, pKBP, pbKBL, Key_nr)
-        '*** Only if valid Key
-        If Key_nr >= 0 AndAlso pStatus = 0 Then KBtoVar(pKBP, Key_nr)
-        Marshal.FreeHGlobal(pKBP)
-        Marshal.FreeHGlobal(pDBD)
-        Return pStatus
+        Try
+            StructtoDB(pDBD)
+            Dim pStatus = BTRCALL(3, pvPB, pDBD, pDBL, pKBP, pbKBL, Key_nr)
+            '*** Only if valid Key
+            If Key_nr >= 0 AndAlso pStatus = 0 Then KBtoVar(pKBP, Key_nr)
+            Return pStatus
+        Finally
+            Marshal.FreeHGlobal(pKBP)
+            Marshal.FreeHGlobal(pDBD)
+        End Try
     End Function
 
     ' *** btrDelete ***
