@@ -1082,22 +1082,28 @@ Partial Public Class tblkafastsql
         Dim myPLen As Int16 = 80
         myPPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(myPLen)
         Dim myKeyB As System.IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(myPPtr)
-        btrInsert = Func.BTRCALLID(2S, pvPB, myPPtr, myPLen, myKeyB, pbKBL, Key_nr, ClientId)
-        If CInt(Key_nr) >= 0 AndAlso btrInsert = 0 Then KBtoVar(myKeyB, Key_nr)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(myKeyB)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(myPPtr)
+        Try
+            StructtoDB(myPPtr)
+            btrInsert = Func.BTRCALLID(2S, pvPB, myPPtr, myPLen, myKeyB, pbKBL, Key_nr, ClientId)
+            If CInt(Key_nr) >= 0 AndAlso btrInsert = 0 Then KBtoVar(myKeyB, Key_nr)
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(myKeyB)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(myPPtr)
+        End Try
     End Function
     Public Overridable Function btrInsert(ByVal Key_nr As KeyName) As Int16
         Dim myPPtr As IntPtr
         Dim myPLen As Int16 = 80
         myPPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(myPLen)
         Dim myKeyB As System.IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(myPPtr)
-        btrInsert = Func.BTRCALL(2S, pvPB, myPPtr, myPLen, myKeyB, pbKBL, Key_nr)
-        If CInt(Key_nr) >= 0 AndAlso btrInsert = 0 Then KBtoVar(myKeyB, Key_nr)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(myKeyB)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(myPPtr)
+        Try
+            StructtoDB(myPPtr)
+            btrInsert = Func.BTRCALL(2S, pvPB, myPPtr, myPLen, myKeyB, pbKBL, Key_nr)
+            If CInt(Key_nr) >= 0 AndAlso btrInsert = 0 Then KBtoVar(myKeyB, Key_nr)
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(myKeyB)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(myPPtr)
+        End Try
     End Function
     ''' <summary>
     ''' Rewrites the record at the current position with Fields, so a successful get or step on
@@ -1109,22 +1115,28 @@ Partial Public Class tblkafastsql
         Dim myPLen As Int16 = 80
         myPPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(myPLen)
         Dim myKeyB As System.IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(myPPtr)
-        btrUpdate = Func.BTRCALLID(3S, pvPB, myPPtr, myPLen, myKeyB, pbKBL, Key_nr, ClientId)
-        If CInt(Key_nr) >= 0 AndAlso btrUpdate = 0 Then KBtoVar(myKeyB, Key_nr)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(myKeyB)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(myPPtr)
+        Try
+            StructtoDB(myPPtr)
+            btrUpdate = Func.BTRCALLID(3S, pvPB, myPPtr, myPLen, myKeyB, pbKBL, Key_nr, ClientId)
+            If CInt(Key_nr) >= 0 AndAlso btrUpdate = 0 Then KBtoVar(myKeyB, Key_nr)
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(myKeyB)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(myPPtr)
+        End Try
     End Function
     Public Overridable Function btrUpdate(ByVal Key_nr As KeyName) As Int16
         Dim myPPtr As IntPtr
         Dim myPLen As Int16 = 80
         myPPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(myPLen)
         Dim myKeyB As System.IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(myPPtr)
-        btrUpdate = Func.BTRCALL(3S, pvPB, myPPtr, myPLen, myKeyB, pbKBL, Key_nr)
-        If CInt(Key_nr) >= 0 AndAlso btrUpdate = 0 Then KBtoVar(myKeyB, Key_nr)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(myKeyB)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(myPPtr)
+        Try
+            StructtoDB(myPPtr)
+            btrUpdate = Func.BTRCALL(3S, pvPB, myPPtr, myPLen, myKeyB, pbKBL, Key_nr)
+            If CInt(Key_nr) >= 0 AndAlso btrUpdate = 0 Then KBtoVar(myKeyB, Key_nr)
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(myKeyB)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(myPPtr)
+        End Try
     End Function
     ''' <summary>
     ''' Deletes the record at the current position; no data or key buffer is passed.
