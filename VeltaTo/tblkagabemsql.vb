@@ -297,13 +297,16 @@ Partial Public Class tblkagabemsql
         Dim pDBA As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pDBL)
         Dim pKBA As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         Dim pStat As Int16
-        StructtoDB(pDBA)
-        pStat = BTRCALLID(2, pvPB, pDBA, pDBL, pKBA, pbKBL, Key_nr, ClientId)
-        ' With Key_nr -1 (NoCurrencyChange) no key comes back, so Keys is refreshed only for a
-        ' real key number and a zero status.
-        If Key_nr >= 0 AndAlso pStat = 0 Then KBtoVar(pKBA, Key_nr)
-        Runtime.InteropServices.Marshal.FreeHGlobal(pKBA)
-        Runtime.InteropServices.Marshal.FreeHGlobal(pDBA)
+        Try
+            StructtoDB(pDBA)
+            pStat = BTRCALLID(2, pvPB, pDBA, pDBL, pKBA, pbKBL, Key_nr, ClientId)
+            ' With Key_nr -1 (NoCurrencyChange) no key comes back, so Keys is refreshed only for a
+            ' real key number and a zero status.
+            If Key_nr >= 0 AndAlso pStat = 0 Then KBtoVar(pKBA, Key_nr)
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(pKBA)
+            Runtime.InteropServices.Marshal.FreeHGlobal(pDBA)
+        End Try
         Return pStat
     End Function
     Public Overridable Function btrInsert(ByVal Key_nr As KeyName) As Int16
@@ -311,11 +314,14 @@ Partial Public Class tblkagabemsql
         Dim pDBA As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pDBL)
         Dim pKBA As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         Dim pStat As Int16
-        StructtoDB(pDBA)
-        pStat = BTRCALL(2, pvPB, pDBA, pDBL, pKBA, pbKBL, Key_nr)
-        If Key_nr >= 0 AndAlso pStat = 0 Then KBtoVar(pKBA, Key_nr)
-        Runtime.InteropServices.Marshal.FreeHGlobal(pKBA)
-        Runtime.InteropServices.Marshal.FreeHGlobal(pDBA)
+        Try
+            StructtoDB(pDBA)
+            pStat = BTRCALL(2, pvPB, pDBA, pDBL, pKBA, pbKBL, Key_nr)
+            If Key_nr >= 0 AndAlso pStat = 0 Then KBtoVar(pKBA, Key_nr)
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(pKBA)
+            Runtime.InteropServices.Marshal.FreeHGlobal(pDBA)
+        End Try
         Return pStat
     End Function
 
@@ -324,13 +330,16 @@ Partial Public Class tblkagabemsql
         Dim pDBA As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pDBL)
         Dim pKBA As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         Dim pStat As Int16
-        StructtoDB(pDBA)
-        ' Update writes Fields over the current record held in pvPB, so a successful read on the
-        ' same instance must precede it.
-        pStat = BTRCALLID(3, pvPB, pDBA, pDBL, pKBA, pbKBL, Key_nr, ClientId)
-        If Key_nr >= 0 AndAlso pStat = 0 Then KBtoVar(pKBA, Key_nr)
-        Runtime.InteropServices.Marshal.FreeHGlobal(pKBA)
-        Runtime.InteropServices.Marshal.FreeHGlobal(pDBA)
+        Try
+            StructtoDB(pDBA)
+            ' Update writes Fields over the current record held in pvPB, so a successful read on the
+            ' same instance must precede it.
+            pStat = BTRCALLID(3, pvPB, pDBA, pDBL, pKBA, pbKBL, Key_nr, ClientId)
+            If Key_nr >= 0 AndAlso pStat = 0 Then KBtoVar(pKBA, Key_nr)
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(pKBA)
+            Runtime.InteropServices.Marshal.FreeHGlobal(pDBA)
+        End Try
         Return pStat
     End Function
     Public Overridable Function btrUpdate(ByVal Key_nr As KeyName) As Int16
@@ -338,11 +347,14 @@ Partial Public Class tblkagabemsql
         Dim pDBA As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pDBL)
         Dim pKBA As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         Dim pStat As Int16
-        StructtoDB(pDBA)
-        pStat = BTRCALL(3, pvPB, pDBA, pDBL, pKBA, pbKBL, Key_nr)
-        If Key_nr >= 0 AndAlso pStat = 0 Then KBtoVar(pKBA, Key_nr)
-        Runtime.InteropServices.Marshal.FreeHGlobal(pKBA)
-        Runtime.InteropServices.Marshal.FreeHGlobal(pDBA)
+        Try
+            StructtoDB(pDBA)
+            pStat = BTRCALL(3, pvPB, pDBA, pDBL, pKBA, pbKBL, Key_nr)
+            If Key_nr >= 0 AndAlso pStat = 0 Then KBtoVar(pKBA, Key_nr)
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(pKBA)
+            Runtime.InteropServices.Marshal.FreeHGlobal(pDBA)
+        End Try
         Return pStat
     End Function
 
