@@ -530,19 +530,22 @@ Partial Public Class tblkagamosql
 
         Dim pvKbPtr As IntPtr = Marshal.AllocHGlobal(CType(pbKBL, Int32))
 
-        StructtoDB(pvDtaPtr)
+        Try
+            StructtoDB(pvDtaPtr)
 
-        ' Operation 2 inserts the record built from pvFields.
-        pvStat = BTRCALLID(2, pvPB, pvDtaPtr, pvDtaL, pvKbPtr, pbKBL, Key_nr, ClientId)
+            ' Operation 2 inserts the record built from pvFields.
+            pvStat = BTRCALLID(2, pvPB, pvDtaPtr, pvDtaL, pvKbPtr, pbKBL, Key_nr, ClientId)
 
-        ' With KeyName.NoCurrencyChange (-1) the key buffer is not read back, so Keys stays as it
-        ' was. Otherwise Keys is refreshed only on status 0.
-        If CType(Key_nr, Integer) >= 0 Then
-            If pvStat = 0 Then KBtoVar(pvKbPtr, Key_nr)
-        End If
+            ' With KeyName.NoCurrencyChange (-1) the key buffer is not read back, so Keys stays as it
+            ' was. Otherwise Keys is refreshed only on status 0.
+            If CType(Key_nr, Integer) >= 0 Then
+                If pvStat = 0 Then KBtoVar(pvKbPtr, Key_nr)
+            End If
 
-        Marshal.FreeHGlobal(pvKbPtr)
-        Marshal.FreeHGlobal(pvDtaPtr)
+        Finally
+            Marshal.FreeHGlobal(pvKbPtr)
+            Marshal.FreeHGlobal(pvDtaPtr)
+        End Try
 
         btrInsert = pvStat
 
@@ -559,16 +562,19 @@ Partial Public Class tblkagamosql
 
         Dim pvKbPtr As IntPtr = Marshal.AllocHGlobal(CType(pbKBL, Int32))
 
-        StructtoDB(pvDtaPtr)
+        Try
+            StructtoDB(pvDtaPtr)
 
-        pvStat = BTRCALL(2, pvPB, pvDtaPtr, pvDtaL, pvKbPtr, pbKBL, Key_nr)
+            pvStat = BTRCALL(2, pvPB, pvDtaPtr, pvDtaL, pvKbPtr, pbKBL, Key_nr)
 
-        If CType(Key_nr, Integer) >= 0 Then
-            If pvStat = 0 Then KBtoVar(pvKbPtr, Key_nr)
-        End If
+            If CType(Key_nr, Integer) >= 0 Then
+                If pvStat = 0 Then KBtoVar(pvKbPtr, Key_nr)
+            End If
 
-        Marshal.FreeHGlobal(pvKbPtr)
-        Marshal.FreeHGlobal(pvDtaPtr)
+        Finally
+            Marshal.FreeHGlobal(pvKbPtr)
+            Marshal.FreeHGlobal(pvDtaPtr)
+        End Try
 
         btrInsert = pvStat
 
@@ -590,18 +596,21 @@ Partial Public Class tblkagamosql
 
         Dim pvKbPtr As IntPtr = Marshal.AllocHGlobal(CType(pbKBL, Int32))
 
-        StructtoDB(pvDtaPtr)
+        Try
+            StructtoDB(pvDtaPtr)
 
-        ' Operation 3 rewrites the record at the current position. A successful get or step must
-        ' have positioned pvPB first.
-        pvStat = BTRCALLID(3, pvPB, pvDtaPtr, pvDtaL, pvKbPtr, pbKBL, Key_nr, ClientId)
+            ' Operation 3 rewrites the record at the current position. A successful get or step must
+            ' have positioned pvPB first.
+            pvStat = BTRCALLID(3, pvPB, pvDtaPtr, pvDtaL, pvKbPtr, pbKBL, Key_nr, ClientId)
 
-        If CType(Key_nr, Integer) >= 0 Then
-            If pvStat = 0 Then KBtoVar(pvKbPtr, Key_nr)
-        End If
+            If CType(Key_nr, Integer) >= 0 Then
+                If pvStat = 0 Then KBtoVar(pvKbPtr, Key_nr)
+            End If
 
-        Marshal.FreeHGlobal(pvKbPtr)
-        Marshal.FreeHGlobal(pvDtaPtr)
+        Finally
+            Marshal.FreeHGlobal(pvKbPtr)
+            Marshal.FreeHGlobal(pvDtaPtr)
+        End Try
 
         btrUpdate = pvStat
 
@@ -618,16 +627,19 @@ Partial Public Class tblkagamosql
 
         Dim pvKbPtr As IntPtr = Marshal.AllocHGlobal(CType(pbKBL, Int32))
 
-        StructtoDB(pvDtaPtr)
+        Try
+            StructtoDB(pvDtaPtr)
 
-        pvStat = BTRCALL(3, pvPB, pvDtaPtr, pvDtaL, pvKbPtr, pbKBL, Key_nr)
+            pvStat = BTRCALL(3, pvPB, pvDtaPtr, pvDtaL, pvKbPtr, pbKBL, Key_nr)
 
-        If CType(Key_nr, Integer) >= 0 Then
-            If pvStat = 0 Then KBtoVar(pvKbPtr, Key_nr)
-        End If
+            If CType(Key_nr, Integer) >= 0 Then
+                If pvStat = 0 Then KBtoVar(pvKbPtr, Key_nr)
+            End If
 
-        Marshal.FreeHGlobal(pvKbPtr)
-        Marshal.FreeHGlobal(pvDtaPtr)
+        Finally
+            Marshal.FreeHGlobal(pvKbPtr)
+            Marshal.FreeHGlobal(pvDtaPtr)
+        End Try
 
         btrUpdate = pvStat
 
