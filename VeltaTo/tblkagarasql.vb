@@ -725,21 +725,24 @@ Partial Public Class tblkagarasql
         Dim pvKBPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Dim pvResult As Short
 
-        StructtoDB(pvDBPtr)
+        Try
+            StructtoDB(pvDBPtr)
 
-        ' Operation 2 is Insert. The engine fills the key buffer with the key value of the new
-        ' record.
-        pvResult = Lybtrcom.Func.BTRCALLID(2,
-                                   pvPB, pvDBPtr, pvDBLen, pvKBPtr, pbKBL, Key_nr, ClientId)
+            ' Operation 2 is Insert. The engine fills the key buffer with the key value of the new
+            ' record.
+            pvResult = Lybtrcom.Func.BTRCALLID(2,
+                                       pvPB, pvDBPtr, pvDBLen, pvKBPtr, pbKBL, Key_nr, ClientId)
 
-        ' KeyName.NoCurrencyChange (-1) inserts without changing the current position, and then no
-        ' key comes back. So Keys is refreshed only for a real key number and status 0.
-        If Key_nr >= 0 AndAlso pvResult = 0 Then
-            KBtoVar(pvKBPtr, Key_nr)
-        End If
+            ' KeyName.NoCurrencyChange (-1) inserts without changing the current position, and then no
+            ' key comes back. So Keys is refreshed only for a real key number and status 0.
+            If Key_nr >= 0 AndAlso pvResult = 0 Then
+                KBtoVar(pvKBPtr, Key_nr)
+            End If
 
-        Marshal.FreeHGlobal(pvKBPtr)
-        Marshal.FreeHGlobal(pvDBPtr)
+        Finally
+            Marshal.FreeHGlobal(pvKBPtr)
+            Marshal.FreeHGlobal(pvDBPtr)
+        End Try
 
         Return pvResult
 
@@ -753,17 +756,20 @@ Partial Public Class tblkagarasql
         Dim pvKBPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Dim pvResult As Short
 
-        StructtoDB(pvDBPtr)
+        Try
+            StructtoDB(pvDBPtr)
 
-        pvResult = Lybtrcom.Func.BTRCALL(2,
-                                   pvPB, pvDBPtr, pvDBLen, pvKBPtr, pbKBL, Key_nr)
+            pvResult = Lybtrcom.Func.BTRCALL(2,
+                                       pvPB, pvDBPtr, pvDBLen, pvKBPtr, pbKBL, Key_nr)
 
-        If Key_nr >= 0 AndAlso pvResult = 0 Then
-            KBtoVar(pvKBPtr, Key_nr)
-        End If
+            If Key_nr >= 0 AndAlso pvResult = 0 Then
+                KBtoVar(pvKBPtr, Key_nr)
+            End If
 
-        Marshal.FreeHGlobal(pvKBPtr)
-        Marshal.FreeHGlobal(pvDBPtr)
+        Finally
+            Marshal.FreeHGlobal(pvKBPtr)
+            Marshal.FreeHGlobal(pvDBPtr)
+        End Try
 
         Return pvResult
 
@@ -777,19 +783,22 @@ Partial Public Class tblkagarasql
         Dim pvKBPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Dim pvResult As Short
 
-        StructtoDB(pvDBPtr)
+        Try
+            StructtoDB(pvDBPtr)
 
-        ' Operation 3 is Update. It rewrites the record at the current position, so a successful
-        ' read must come before it. pvFields is packed in full, so every column is written back.
-        pvResult = Lybtrcom.Func.BTRCALLID(3,
-                                   pvPB, pvDBPtr, pvDBLen, pvKBPtr, pbKBL, Key_nr, ClientId)
+            ' Operation 3 is Update. It rewrites the record at the current position, so a successful
+            ' read must come before it. pvFields is packed in full, so every column is written back.
+            pvResult = Lybtrcom.Func.BTRCALLID(3,
+                                       pvPB, pvDBPtr, pvDBLen, pvKBPtr, pbKBL, Key_nr, ClientId)
 
-        If Key_nr >= 0 AndAlso pvResult = 0 Then
-            KBtoVar(pvKBPtr, Key_nr)
-        End If
+            If Key_nr >= 0 AndAlso pvResult = 0 Then
+                KBtoVar(pvKBPtr, Key_nr)
+            End If
 
-        Marshal.FreeHGlobal(pvKBPtr)
-        Marshal.FreeHGlobal(pvDBPtr)
+        Finally
+            Marshal.FreeHGlobal(pvKBPtr)
+            Marshal.FreeHGlobal(pvDBPtr)
+        End Try
 
         Return pvResult
 
@@ -803,17 +812,20 @@ Partial Public Class tblkagarasql
         Dim pvKBPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Dim pvResult As Short
 
-        StructtoDB(pvDBPtr)
+        Try
+            StructtoDB(pvDBPtr)
 
-        pvResult = Lybtrcom.Func.BTRCALL(3,
-                                   pvPB, pvDBPtr, pvDBLen, pvKBPtr, pbKBL, Key_nr)
+            pvResult = Lybtrcom.Func.BTRCALL(3,
+                                       pvPB, pvDBPtr, pvDBLen, pvKBPtr, pbKBL, Key_nr)
 
-        If Key_nr >= 0 AndAlso pvResult = 0 Then
-            KBtoVar(pvKBPtr, Key_nr)
-        End If
+            If Key_nr >= 0 AndAlso pvResult = 0 Then
+                KBtoVar(pvKBPtr, Key_nr)
+            End If
 
-        Marshal.FreeHGlobal(pvKBPtr)
-        Marshal.FreeHGlobal(pvDBPtr)
+        Finally
+            Marshal.FreeHGlobal(pvKBPtr)
+            Marshal.FreeHGlobal(pvDBPtr)
+        End Try
 
         Return pvResult
 
