@@ -485,21 +485,24 @@ Partial Public Class tblkagasqlanreden
 		' The key buffer receives the key of the inserted record for Key_nr.
 		Dim pKBuffer As IntPtr = Marshal.AllocHGlobal(pbKBL)
 
-		''move structure to dbBuffer
-		StructtoDB(pPtr2)
+		Try
+			''move structure to dbBuffer
+			StructtoDB(pPtr2)
 
-		''Call Database Function
-		Dim RC As Short = BTRCALLID(2, pvPB, pPtr2, pDBL, pKBuffer, pbKBL, Key_nr, ClientId)
-		' A negative Key_nr (NoCurrencyChange) asks for an insert that sets no current key, so
-		' there is nothing to read back. KBtoVar runs only for a key number of 0 or more and only
-		' after success.
-		If Key_nr >= 0 AndAlso RC = 0 Then KBtoVar(pKBuffer, Key_nr)
+			''Call Database Function
+			Dim RC As Short = BTRCALLID(2, pvPB, pPtr2, pDBL, pKBuffer, pbKBL, Key_nr, ClientId)
+			' A negative Key_nr (NoCurrencyChange) asks for an insert that sets no current key, so
+			' there is nothing to read back. KBtoVar runs only for a key number of 0 or more and only
+			' after success.
+			If Key_nr >= 0 AndAlso RC = 0 Then KBtoVar(pKBuffer, Key_nr)
 
-		Marshal.FreeHGlobal(pKBuffer)
-		Marshal.FreeHGlobal(pPtr2)
+			''return the result
+			Return RC
+		Finally
+			Marshal.FreeHGlobal(pKBuffer)
+			Marshal.FreeHGlobal(pPtr2)
+		End Try
 
-		''return the result
-		Return RC
 	End Function
 
 	''beendet das insert für die aktuelle Transactionsposition
@@ -509,19 +512,22 @@ Partial Public Class tblkagasqlanreden
 
 		Dim pKBuffer As IntPtr = Marshal.AllocHGlobal(pbKBL)
 
-		''move structure to dbBuffer
-		StructtoDB(pPtr2)
+		Try
+			''move structure to dbBuffer
+			StructtoDB(pPtr2)
 
-		''Call Database Function
-		Dim RC As Short = BTRCALL(2, pvPB, pPtr2, pDBL, pKBuffer, pbKBL, Key_nr)
-		' This works as in the ClientId overload: key values are read back only for a non-negative
-		' Key_nr and RC 0.
-		If Key_nr >= 0 AndAlso RC = 0 Then KBtoVar(pKBuffer, Key_nr)
-		Marshal.FreeHGlobal(pKBuffer)
-		Marshal.FreeHGlobal(pPtr2)
+			''Call Database Function
+			Dim RC As Short = BTRCALL(2, pvPB, pPtr2, pDBL, pKBuffer, pbKBL, Key_nr)
+			' This works as in the ClientId overload: key values are read back only for a non-negative
+			' Key_nr and RC 0.
+			If Key_nr >= 0 AndAlso RC = 0 Then KBtoVar(pKBuffer, Key_nr)
+			''return the result
+			Return RC
+		Finally
+			Marshal.FreeHGlobal(pKBuffer)
+			Marshal.FreeHGlobal(pPtr2)
+		End Try
 
-		''return the result
-		Return RC
 	End Function
 
 	''beendet den Update für die aktuelle Transactionsposition
@@ -531,20 +537,23 @@ Partial Public Class tblkagasqlanreden
 
 		Dim pKBuffer As IntPtr = Marshal.AllocHGlobal(pbKBL)
 
-		''move structure to dbBuffer
-		StructtoDB(pPtr2)
+		Try
+			''move structure to dbBuffer
+			StructtoDB(pPtr2)
 
-		''Call Database Function
-		Dim RC As Short = BTRCALLID(3, pvPB, pPtr2, pDBL, pKBuffer, pbKBL, Key_nr, ClientId)
-		' Update writes over the record at the current position of pvPB, so a successful get
-		' through this instance must come first. A negative Key_nr skips reading the key back.
-		If Key_nr >= 0 AndAlso RC = 0 Then KBtoVar(pKBuffer, Key_nr)
+			''Call Database Function
+			Dim RC As Short = BTRCALLID(3, pvPB, pPtr2, pDBL, pKBuffer, pbKBL, Key_nr, ClientId)
+			' Update writes over the record at the current position of pvPB, so a successful get
+			' through this instance must come first. A negative Key_nr skips reading the key back.
+			If Key_nr >= 0 AndAlso RC = 0 Then KBtoVar(pKBuffer, Key_nr)
 
-		Marshal.FreeHGlobal(pKBuffer)
-		Marshal.FreeHGlobal(pPtr2)
+			''return the result
+			Return RC
+		Finally
+			Marshal.FreeHGlobal(pKBuffer)
+			Marshal.FreeHGlobal(pPtr2)
+		End Try
 
-		''return the result
-		Return RC
 	End Function
 
 	''beendet den Update für die aktuelle Transactionsposition
@@ -554,20 +563,23 @@ Partial Public Class tblkagasqlanreden
 
 		Dim pKBuffer As IntPtr = Marshal.AllocHGlobal(pbKBL)
 
-		''move structure to dbBuffer
-		StructtoDB(pPtr2)
+		Try
+			''move structure to dbBuffer
+			StructtoDB(pPtr2)
 
-		''Call Database Function
-		Dim RC As Short = BTRCALL(3, pvPB, pPtr2, pDBL, pKBuffer, pbKBL, Key_nr)
-		' This works as in the ClientId overload; the record written is built from Fields by
-		' StructtoDB.
-		If Key_nr >= 0 AndAlso RC = 0 Then KBtoVar(pKBuffer, Key_nr)
+			''Call Database Function
+			Dim RC As Short = BTRCALL(3, pvPB, pPtr2, pDBL, pKBuffer, pbKBL, Key_nr)
+			' This works as in the ClientId overload; the record written is built from Fields by
+			' StructtoDB.
+			If Key_nr >= 0 AndAlso RC = 0 Then KBtoVar(pKBuffer, Key_nr)
 
-		Marshal.FreeHGlobal(pKBuffer)
-		Marshal.FreeHGlobal(pPtr2)
+			''return the result
+			Return RC
+		Finally
+			Marshal.FreeHGlobal(pKBuffer)
+			Marshal.FreeHGlobal(pPtr2)
+		End Try
 
-		''return the result
-		Return RC
 	End Function
 
 	''btrDelete a record for the last Transaction Position
