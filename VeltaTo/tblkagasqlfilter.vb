@@ -478,13 +478,16 @@ Partial Public Class tblkagasqlfilter
         Dim pvBufPtr As IntPtr = Marshal.AllocHGlobal(pvBufSize)
         Dim pvKeyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Dim pvRet As Int16
-        ' StructtoDB fills the 1129-byte buffer from Fields. The key buffer is handed to the
-        ' engine but freed unread. With KeyName.NoCurrencyChange the insert leaves the current
-        ' position as it was.
-        StructtoDB(pvBufPtr)
-        pvRet = btrCallId(2, pvPB, pvBufPtr, pvBufSize, pvKeyPtr, pbKBL, Key_nr, ClientId)
-        Marshal.FreeHGlobal(pvKeyPtr)
-        Marshal.FreeHGlobal(pvBufPtr)
+        Try
+            ' StructtoDB fills the 1129-byte buffer from Fields. The key buffer is handed to the
+            ' engine but freed unread. With KeyName.NoCurrencyChange the insert leaves the current
+            ' position as it was.
+            StructtoDB(pvBufPtr)
+            pvRet = btrCallId(2, pvPB, pvBufPtr, pvBufSize, pvKeyPtr, pbKBL, Key_nr, ClientId)
+        Finally
+            Marshal.FreeHGlobal(pvKeyPtr)
+            Marshal.FreeHGlobal(pvBufPtr)
+        End Try
         Return pvRet
     End Function
     Public Overridable Function btrInsert(Key_nr As KeyName) As Int16
@@ -492,10 +495,13 @@ Partial Public Class tblkagasqlfilter
         Dim pvBufPtr As IntPtr = Marshal.AllocHGlobal(pvBufSize)
         Dim pvKeyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Dim pvRet As Int16
-        StructtoDB(pvBufPtr)
-        pvRet = btrCall(2, pvPB, pvBufPtr, pvBufSize, pvKeyPtr, pbKBL, Key_nr)
-        Marshal.FreeHGlobal(pvKeyPtr)
-        Marshal.FreeHGlobal(pvBufPtr)
+        Try
+            StructtoDB(pvBufPtr)
+            pvRet = btrCall(2, pvPB, pvBufPtr, pvBufSize, pvKeyPtr, pbKBL, Key_nr)
+        Finally
+            Marshal.FreeHGlobal(pvKeyPtr)
+            Marshal.FreeHGlobal(pvBufPtr)
+        End Try
         Return pvRet
     End Function
     Public Overridable Function btrUpdate(Key_nr As KeyName, ClientId() As Byte) As Int16
@@ -503,10 +509,13 @@ Partial Public Class tblkagasqlfilter
         Dim pvBufPtr As IntPtr = Marshal.AllocHGlobal(pvBufSize)
         Dim pvKeyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Dim pvRet As Int16
-        StructtoDB(pvBufPtr)
-        pvRet = btrCallId(3, pvPB, pvBufPtr, pvBufSize, pvKeyPtr, pbKBL, Key_nr, ClientId)
-        Marshal.FreeHGlobal(pvKeyPtr)
-        Marshal.FreeHGlobal(pvBufPtr)
+        Try
+            StructtoDB(pvBufPtr)
+            pvRet = btrCallId(3, pvPB, pvBufPtr, pvBufSize, pvKeyPtr, pbKBL, Key_nr, ClientId)
+        Finally
+            Marshal.FreeHGlobal(pvKeyPtr)
+            Marshal.FreeHGlobal(pvBufPtr)
+        End Try
         Return pvRet
     End Function
     Public Overridable Function btrUpdate(Key_nr As KeyName) As Int16
@@ -514,13 +523,16 @@ Partial Public Class tblkagasqlfilter
         Dim pvBufPtr As IntPtr = Marshal.AllocHGlobal(pvBufSize)
         Dim pvKeyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Dim pvRet As Int16
-        ' Update rewrites the record that is current in the position block, so a successful read
-        ' or step must come first. Every field of Fields is written, so all of them must hold the
-        ' intended values.
-        StructtoDB(pvBufPtr)
-        pvRet = btrCall(3, pvPB, pvBufPtr, pvBufSize, pvKeyPtr, pbKBL, Key_nr)
-        Marshal.FreeHGlobal(pvKeyPtr)
-        Marshal.FreeHGlobal(pvBufPtr)
+        Try
+            ' Update rewrites the record that is current in the position block, so a successful read
+            ' or step must come first. Every field of Fields is written, so all of them must hold the
+            ' intended values.
+            StructtoDB(pvBufPtr)
+            pvRet = btrCall(3, pvPB, pvBufPtr, pvBufSize, pvKeyPtr, pbKBL, Key_nr)
+        Finally
+            Marshal.FreeHGlobal(pvKeyPtr)
+            Marshal.FreeHGlobal(pvBufPtr)
+        End Try
         Return pvRet
     End Function
     Public Overridable Function btrDelete(ClientId() As Byte) As Int16
