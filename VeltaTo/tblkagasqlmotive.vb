@@ -475,18 +475,21 @@ Partial Public Class tblkagasqlmotive
         pPosBlock = System.Runtime.InteropServices.Marshal.AllocHGlobal(pDtaBufLen1)
         pKeybufPtr1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
-        StructtoDB(pPosBlock)
-        pKbLen1 = pbKBL
-        ' Operation 2.
-        Dim pOut As Int16 = lybtrcom.Func.BTRCALLID(2, pvPB, pPosBlock, pDtaBufLen1, pKeybufPtr1, pKbLen1, Key_nr, ClientId)
-        ' With NoCurrencyChange the engine returns no key, so Keys is left as it was. Otherwise
-        ' Keys takes the inserted record's key, but only on status 0.
-        If (Key_nr >= 0) Then
-            If (pOut = 0) Then KBtoVar(pKeybufPtr1, Key_nr)
-        End If
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pKeybufPtr1)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pPosBlock)
-        Return pOut
+        Try
+            StructtoDB(pPosBlock)
+            pKbLen1 = pbKBL
+            ' Operation 2.
+            Dim pOut As Int16 = lybtrcom.Func.BTRCALLID(2, pvPB, pPosBlock, pDtaBufLen1, pKeybufPtr1, pKbLen1, Key_nr, ClientId)
+            ' With NoCurrencyChange the engine returns no key, so Keys is left as it was. Otherwise
+            ' Keys takes the inserted record's key, but only on status 0.
+            If (Key_nr >= 0) Then
+                If (pOut = 0) Then KBtoVar(pKeybufPtr1, Key_nr)
+            End If
+            Return pOut
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pKeybufPtr1)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pPosBlock)
+        End Try
     End Function
 
     Public Overridable Function btrInsert(ByVal Key_nr As KeyName) As Int16
@@ -497,15 +500,18 @@ Partial Public Class tblkagasqlmotive
         pPosBlock = System.Runtime.InteropServices.Marshal.AllocHGlobal(pDtaBufLen1)
         pKeybufPtr1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
-        StructtoDB(pPosBlock)
-        pKbLen1 = pbKBL
-        Dim pOut As Int16 = lybtrcom.Func.BTRCALL(2, pvPB, pPosBlock, pDtaBufLen1, pKeybufPtr1, pKbLen1, Key_nr)
-        If (Key_nr >= 0) Then
-            If (pOut = 0) Then KBtoVar(pKeybufPtr1, Key_nr)
-        End If
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pKeybufPtr1)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pPosBlock)
-        Return pOut
+        Try
+            StructtoDB(pPosBlock)
+            pKbLen1 = pbKBL
+            Dim pOut As Int16 = lybtrcom.Func.BTRCALL(2, pvPB, pPosBlock, pDtaBufLen1, pKeybufPtr1, pKbLen1, Key_nr)
+            If (Key_nr >= 0) Then
+                If (pOut = 0) Then KBtoVar(pKeybufPtr1, Key_nr)
+            End If
+            Return pOut
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pKeybufPtr1)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pPosBlock)
+        End Try
     End Function
 
     ''' <summary>
@@ -520,16 +526,19 @@ Partial Public Class tblkagasqlmotive
         pPosBlock = System.Runtime.InteropServices.Marshal.AllocHGlobal(pDtaBufLen1)
         pKeybufPtr1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
-        StructtoDB(pPosBlock)
-        pKbLen1 = pbKBL
-        ' Operation 3.
-        Dim pOut As Int16 = lybtrcom.Func.BTRCALLID(3, pvPB, pPosBlock, pDtaBufLen1, pKeybufPtr1, pKbLen1, Key_nr, ClientId)
-        If (Key_nr >= 0) Then
-            If (pOut = 0) Then KBtoVar(pKeybufPtr1, Key_nr)
-        End If
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pKeybufPtr1)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pPosBlock)
-        Return pOut
+        Try
+            StructtoDB(pPosBlock)
+            pKbLen1 = pbKBL
+            ' Operation 3.
+            Dim pOut As Int16 = lybtrcom.Func.BTRCALLID(3, pvPB, pPosBlock, pDtaBufLen1, pKeybufPtr1, pKbLen1, Key_nr, ClientId)
+            If (Key_nr >= 0) Then
+                If (pOut = 0) Then KBtoVar(pKeybufPtr1, Key_nr)
+            End If
+            Return pOut
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pKeybufPtr1)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pPosBlock)
+        End Try
     End Function
 
     Public Overridable Function btrUpdate(ByVal Key_nr As KeyName) As Int16
@@ -540,15 +549,18 @@ Partial Public Class tblkagasqlmotive
         pPosBlock = System.Runtime.InteropServices.Marshal.AllocHGlobal(pDtaBufLen1)
         pKeybufPtr1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
-        StructtoDB(pPosBlock)
-        pKbLen1 = pbKBL
-        Dim pOut As Int16 = lybtrcom.Func.BTRCALL(3, pvPB, pPosBlock, pDtaBufLen1, pKeybufPtr1, pKbLen1, Key_nr)
-        If (Key_nr >= 0) Then
-            If (pOut = 0) Then KBtoVar(pKeybufPtr1, Key_nr)
-        End If
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pKeybufPtr1)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pPosBlock)
-        Return pOut
+        Try
+            StructtoDB(pPosBlock)
+            pKbLen1 = pbKBL
+            Dim pOut As Int16 = lybtrcom.Func.BTRCALL(3, pvPB, pPosBlock, pDtaBufLen1, pKeybufPtr1, pKbLen1, Key_nr)
+            If (Key_nr >= 0) Then
+                If (pOut = 0) Then KBtoVar(pKeybufPtr1, Key_nr)
+            End If
+            Return pOut
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pKeybufPtr1)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pPosBlock)
+        End Try
     End Function
 
     ''' <summary>
