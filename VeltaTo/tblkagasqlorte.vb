@@ -453,15 +453,18 @@ Partial Public Class tblkagasqlorte
         lPtr1 = Marshal.AllocHGlobal(lDataLen)
         Dim lPtr11 As IntPtr
         lPtr11 = Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(lPtr1)
-        btrInsert = BTRCALLID(2, pvPB, lPtr1, lDataLen, lPtr11, pbKBL, CType(Key_nr, Short), ClientId)
-        ' With NoCurrencyChange (-1) the engine does not return a key, so Keys keeps the value it
-        ' had before the call. Keys is also left unchanged on any non-zero status.
-        If CType(Key_nr, Short) >= 0 AndAlso btrInsert = 0 Then
-            KBtoVar(lPtr11, Key_nr)
-        End If
-        Marshal.FreeHGlobal(lPtr11)
-        Marshal.FreeHGlobal(lPtr1)
+        Try
+            StructtoDB(lPtr1)
+            btrInsert = BTRCALLID(2, pvPB, lPtr1, lDataLen, lPtr11, pbKBL, CType(Key_nr, Short), ClientId)
+            ' With NoCurrencyChange (-1) the engine does not return a key, so Keys keeps the value it
+            ' had before the call. Keys is also left unchanged on any non-zero status.
+            If CType(Key_nr, Short) >= 0 AndAlso btrInsert = 0 Then
+                KBtoVar(lPtr11, Key_nr)
+            End If
+        Finally
+            Marshal.FreeHGlobal(lPtr11)
+            Marshal.FreeHGlobal(lPtr1)
+        End Try
     End Function
 
     Public Overridable Function btrInsert(ByVal Key_nr As KeyName) As Short
@@ -470,13 +473,16 @@ Partial Public Class tblkagasqlorte
         lPtr1 = Marshal.AllocHGlobal(lDataLen)
         Dim lPtr11 As IntPtr
         lPtr11 = Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(lPtr1)
-        btrInsert = BTRCALL(2, pvPB, lPtr1, lDataLen, lPtr11, pbKBL, CType(Key_nr, Short))
-        If CType(Key_nr, Short) >= 0 AndAlso btrInsert = 0 Then
-            KBtoVar(lPtr11, Key_nr)
-        End If
-        Marshal.FreeHGlobal(lPtr11)
-        Marshal.FreeHGlobal(lPtr1)
+        Try
+            StructtoDB(lPtr1)
+            btrInsert = BTRCALL(2, pvPB, lPtr1, lDataLen, lPtr11, pbKBL, CType(Key_nr, Short))
+            If CType(Key_nr, Short) >= 0 AndAlso btrInsert = 0 Then
+                KBtoVar(lPtr11, Key_nr)
+            End If
+        Finally
+            Marshal.FreeHGlobal(lPtr11)
+            Marshal.FreeHGlobal(lPtr1)
+        End Try
     End Function
 
     ''' <summary>
@@ -490,13 +496,16 @@ Partial Public Class tblkagasqlorte
         lPtr1 = Marshal.AllocHGlobal(lDataLen)
         Dim lPtr11 As IntPtr
         lPtr11 = Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(lPtr1)
-        btrUpdate = BTRCALLID(3, pvPB, lPtr1, lDataLen, lPtr11, pbKBL, CType(Key_nr, Short), ClientId)
-        If CType(Key_nr, Short) >= 0 AndAlso btrUpdate = 0 Then
-            KBtoVar(lPtr11, Key_nr)
-        End If
-        Marshal.FreeHGlobal(lPtr11)
-        Marshal.FreeHGlobal(lPtr1)
+        Try
+            StructtoDB(lPtr1)
+            btrUpdate = BTRCALLID(3, pvPB, lPtr1, lDataLen, lPtr11, pbKBL, CType(Key_nr, Short), ClientId)
+            If CType(Key_nr, Short) >= 0 AndAlso btrUpdate = 0 Then
+                KBtoVar(lPtr11, Key_nr)
+            End If
+        Finally
+            Marshal.FreeHGlobal(lPtr11)
+            Marshal.FreeHGlobal(lPtr1)
+        End Try
     End Function
 
     Public Overridable Function btrUpdate(ByVal Key_nr As KeyName) As Short
@@ -505,13 +514,16 @@ Partial Public Class tblkagasqlorte
         lPtr1 = Marshal.AllocHGlobal(lDataLen)
         Dim lPtr11 As IntPtr
         lPtr11 = Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(lPtr1)
-        btrUpdate = BTRCALL(3, pvPB, lPtr1, lDataLen, lPtr11, pbKBL, CType(Key_nr, Short))
-        If CType(Key_nr, Short) >= 0 AndAlso btrUpdate = 0 Then
-            KBtoVar(lPtr11, Key_nr)
-        End If
-        Marshal.FreeHGlobal(lPtr11)
-        Marshal.FreeHGlobal(lPtr1)
+        Try
+            StructtoDB(lPtr1)
+            btrUpdate = BTRCALL(3, pvPB, lPtr1, lDataLen, lPtr11, pbKBL, CType(Key_nr, Short))
+            If CType(Key_nr, Short) >= 0 AndAlso btrUpdate = 0 Then
+                KBtoVar(lPtr11, Key_nr)
+            End If
+        Finally
+            Marshal.FreeHGlobal(lPtr11)
+            Marshal.FreeHGlobal(lPtr1)
+        End Try
     End Function
 
     ''' <summary>
