@@ -432,25 +432,28 @@ Partial Public Class tblkagasqlstaaten
 		pvPtr1 = Runtime.InteropServices.Marshal.AllocHGlobal(pvPtr1L)
 		Dim pvKyPtr1 As IntPtr
 		pvKyPtr1 = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-		StructtoDB(pvPtr1)
-		Dim pvSt As Int16 = Func.BTRCALLID( _
-			2, _
-			pvPB, _
-			pvPtr1, _
-			pvPtr1L, _
-			pvKyPtr1, _
-			pbKBL, _
-			CType(Key_nr, Int16), _
-			ClientId _
-		)
-		' KeyName.NoCurrencyChange (-1) is passed straight to the engine as the key number. In
-		' that case the returned key buffer is not copied back into Keys.
-		If CType(Key_nr, Int32) >= 0 AndAlso pvSt = 0 Then
-			KBtoVar(pvKyPtr1, CType(Key_nr, Int16))
-		End If
-		Runtime.InteropServices.Marshal.FreeHGlobal(pvKyPtr1)
-		Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr1)
-		Return pvSt
+		Try
+			StructtoDB(pvPtr1)
+			Dim pvSt As Int16 = Func.BTRCALLID( _
+				2, _
+				pvPB, _
+				pvPtr1, _
+				pvPtr1L, _
+				pvKyPtr1, _
+				pbKBL, _
+				CType(Key_nr, Int16), _
+				ClientId _
+			)
+			' KeyName.NoCurrencyChange (-1) is passed straight to the engine as the key number. In
+			' that case the returned key buffer is not copied back into Keys.
+			If CType(Key_nr, Int32) >= 0 AndAlso pvSt = 0 Then
+				KBtoVar(pvKyPtr1, CType(Key_nr, Int16))
+			End If
+			Return pvSt
+		Finally
+			Runtime.InteropServices.Marshal.FreeHGlobal(pvKyPtr1)
+			Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr1)
+		End Try
 	End Function
 	Public Overridable Function btrInsert( _
 	ByVal Key_nr As KeyName _
@@ -461,22 +464,25 @@ Partial Public Class tblkagasqlstaaten
 		pvPtr1 = Runtime.InteropServices.Marshal.AllocHGlobal(pvPtr1L)
 		Dim pvKyPtr1 As IntPtr
 		pvKyPtr1 = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-		StructtoDB(pvPtr1)
-		Dim pvSt As Int16 = Func.BTRCALL(
-			2,
-			pvPB,
-			pvPtr1,
-			pvPtr1L,
-			pvKyPtr1,
-			pbKBL,
-			CType(Key_nr, Int16)
-		)
-		If CType(Key_nr, Int32) >= 0 AndAlso pvSt = 0 Then
-			KBtoVar(pvKyPtr1, CType(Key_nr, Int16))
-		End If
-		Runtime.InteropServices.Marshal.FreeHGlobal(pvKyPtr1)
-		Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr1)
-		Return pvSt
+		Try
+			StructtoDB(pvPtr1)
+			Dim pvSt As Int16 = Func.BTRCALL(
+				2,
+				pvPB,
+				pvPtr1,
+				pvPtr1L,
+				pvKyPtr1,
+				pbKBL,
+				CType(Key_nr, Int16)
+			)
+			If CType(Key_nr, Int32) >= 0 AndAlso pvSt = 0 Then
+				KBtoVar(pvKyPtr1, CType(Key_nr, Int16))
+			End If
+			Return pvSt
+		Finally
+			Runtime.InteropServices.Marshal.FreeHGlobal(pvKyPtr1)
+			Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr1)
+		End Try
 	End Function
 	#End Region
 	#Region "btrUpdate"
@@ -490,25 +496,28 @@ Partial Public Class tblkagasqlstaaten
 		pvPtr1 = Runtime.InteropServices.Marshal.AllocHGlobal(pvPtr1L)
 		Dim pvKyPtr1 As IntPtr
 		pvKyPtr1 = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-		StructtoDB(pvPtr1)
-		' Update writes the current field values over the record last read through this position
-		' block. The same NoCurrencyChange rule applies as for insert.
-		Dim pvSt As Int16 = Func.BTRCALLID( _
-			3, _
-			pvPB, _
-			pvPtr1, _
-			pvPtr1L, _
-			pvKyPtr1, _
-			pbKBL, _
-			CType(Key_nr, Int16), _
-			ClientId _
-		)
-		If CType(Key_nr, Int32) >= 0 AndAlso pvSt = 0 Then
-			KBtoVar(pvKyPtr1, CType(Key_nr, Int16))
-		End If
-		Runtime.InteropServices.Marshal.FreeHGlobal(pvKyPtr1)
-		Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr1)
-		Return pvSt
+		Try
+			StructtoDB(pvPtr1)
+			' Update writes the current field values over the record last read through this position
+			' block. The same NoCurrencyChange rule applies as for insert.
+			Dim pvSt As Int16 = Func.BTRCALLID( _
+				3, _
+				pvPB, _
+				pvPtr1, _
+				pvPtr1L, _
+				pvKyPtr1, _
+				pbKBL, _
+				CType(Key_nr, Int16), _
+				ClientId _
+			)
+			If CType(Key_nr, Int32) >= 0 AndAlso pvSt = 0 Then
+				KBtoVar(pvKyPtr1, CType(Key_nr, Int16))
+			End If
+			Return pvSt
+		Finally
+			Runtime.InteropServices.Marshal.FreeHGlobal(pvKyPtr1)
+			Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr1)
+		End Try
 	End Function
 	Public Overridable Function btrUpdate( _
 	ByVal Key_nr As KeyName _
@@ -519,22 +528,25 @@ Partial Public Class tblkagasqlstaaten
 		pvPtr1 = Runtime.InteropServices.Marshal.AllocHGlobal(pvPtr1L)
 		Dim pvKyPtr1 As IntPtr
 		pvKyPtr1 = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-		StructtoDB(pvPtr1)
-		Dim pvSt As Int16 = Func.BTRCALL(
-			3,
-			pvPB,
-			pvPtr1,
-			pvPtr1L,
-			pvKyPtr1,
-			pbKBL,
-			CType(Key_nr, Int16)
-		)
-		If CType(Key_nr, Int32) >= 0 AndAlso pvSt = 0 Then
-			KBtoVar(pvKyPtr1, CType(Key_nr, Int16))
-		End If
-		Runtime.InteropServices.Marshal.FreeHGlobal(pvKyPtr1)
-		Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr1)
-		Return pvSt
+		Try
+			StructtoDB(pvPtr1)
+			Dim pvSt As Int16 = Func.BTRCALL(
+				3,
+				pvPB,
+				pvPtr1,
+				pvPtr1L,
+				pvKyPtr1,
+				pbKBL,
+				CType(Key_nr, Int16)
+			)
+			If CType(Key_nr, Int32) >= 0 AndAlso pvSt = 0 Then
+				KBtoVar(pvKyPtr1, CType(Key_nr, Int16))
+			End If
+			Return pvSt
+		Finally
+			Runtime.InteropServices.Marshal.FreeHGlobal(pvKyPtr1)
+			Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr1)
+		End Try
 	End Function
 	#End Region
 	#Region "btrDelete"
