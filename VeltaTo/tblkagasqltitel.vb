@@ -297,57 +297,69 @@ Partial Public Class tblkagasqltitel
 		Dim lDL As Short = 255
 		Dim lDPtr1 As IntPtr = Marshal.AllocHGlobal(lDL)
 		Dim lDPtr2 As IntPtr = Marshal.AllocHGlobal(pbKBL)
-		StructtoDB(lDPtr1)
-		Dim lStatus As Short = BTRCALLID(2, pvPB, lDPtr1, lDL, lDPtr2, pbKBL, Key_nr, ClientId)
-		' Only with a real key number does the engine return a key in the buffer. NoCurrencyChange
-		' (-1) leaves Keys as it was.
-		If Key_nr >= 0 AndAlso lStatus = 0 Then
-			KBtoVar(lDPtr2, Key_nr)
-		End If
-		Marshal.FreeHGlobal(lDPtr2)
-		Marshal.FreeHGlobal(lDPtr1)
-		Return lStatus
+		Try
+			StructtoDB(lDPtr1)
+			Dim lStatus As Short = BTRCALLID(2, pvPB, lDPtr1, lDL, lDPtr2, pbKBL, Key_nr, ClientId)
+			' Only with a real key number does the engine return a key in the buffer. NoCurrencyChange
+			' (-1) leaves Keys as it was.
+			If Key_nr >= 0 AndAlso lStatus = 0 Then
+				KBtoVar(lDPtr2, Key_nr)
+			End If
+			Return lStatus
+		Finally
+			Marshal.FreeHGlobal(lDPtr2)
+			Marshal.FreeHGlobal(lDPtr1)
+		End Try
 	End Function
 	Public Overridable Function btrInsert(Key_nr As KeyName) As Short
 		Dim lDL As Short = 255
 		Dim lDPtr1 As IntPtr = Marshal.AllocHGlobal(lDL)
 		Dim lDPtr2 As IntPtr = Marshal.AllocHGlobal(pbKBL)
-		StructtoDB(lDPtr1)
-		Dim lStatus As Short = BTRCALL(2, pvPB, lDPtr1, lDL, lDPtr2, pbKBL, Key_nr)
-		If Key_nr >= 0 AndAlso lStatus = 0 Then
-			KBtoVar(lDPtr2, Key_nr)
-		End If
-		Marshal.FreeHGlobal(lDPtr2)
-		Marshal.FreeHGlobal(lDPtr1)
-		Return lStatus
+		Try
+			StructtoDB(lDPtr1)
+			Dim lStatus As Short = BTRCALL(2, pvPB, lDPtr1, lDL, lDPtr2, pbKBL, Key_nr)
+			If Key_nr >= 0 AndAlso lStatus = 0 Then
+				KBtoVar(lDPtr2, Key_nr)
+			End If
+			Return lStatus
+		Finally
+			Marshal.FreeHGlobal(lDPtr2)
+			Marshal.FreeHGlobal(lDPtr1)
+		End Try
 	End Function
 	Public Overridable Function btrUpdate(Key_nr As KeyName, ClientId() As Byte) As Short
 		Dim lDL As Short = 255
 		Dim lDPtr1 As IntPtr = Marshal.AllocHGlobal(lDL)
 		Dim lDPtr2 As IntPtr = Marshal.AllocHGlobal(pbKBL)
-		' Update and Delete act on the current record, so a successful retrieval on this instance
-		' must come before them.
-		StructtoDB(lDPtr1)
-		Dim lStatus As Short = BTRCALLID(3, pvPB, lDPtr1, lDL, lDPtr2, pbKBL, Key_nr, ClientId)
-		If Key_nr >= 0 AndAlso lStatus = 0 Then
-			KBtoVar(lDPtr2, Key_nr)
-		End If
-		Marshal.FreeHGlobal(lDPtr2)
-		Marshal.FreeHGlobal(lDPtr1)
-		Return lStatus
+		Try
+			' Update and Delete act on the current record, so a successful retrieval on this instance
+			' must come before them.
+			StructtoDB(lDPtr1)
+			Dim lStatus As Short = BTRCALLID(3, pvPB, lDPtr1, lDL, lDPtr2, pbKBL, Key_nr, ClientId)
+			If Key_nr >= 0 AndAlso lStatus = 0 Then
+				KBtoVar(lDPtr2, Key_nr)
+			End If
+			Return lStatus
+		Finally
+			Marshal.FreeHGlobal(lDPtr2)
+			Marshal.FreeHGlobal(lDPtr1)
+		End Try
 	End Function
 	Public Overridable Function btrUpdate(Key_nr As KeyName) As Short
 		Dim lDL As Short = 255
 		Dim lDPtr1 As IntPtr = Marshal.AllocHGlobal(lDL)
 		Dim lDPtr2 As IntPtr = Marshal.AllocHGlobal(pbKBL)
-		StructtoDB(lDPtr1)
-		Dim lStatus As Short = BTRCALL(3, pvPB, lDPtr1, lDL, lDPtr2, pbKBL, Key_nr)
-		If Key_nr >= 0 AndAlso lStatus = 0 Then
-			KBtoVar(lDPtr2, Key_nr)
-		End If
-		Marshal.FreeHGlobal(lDPtr2)
-		Marshal.FreeHGlobal(lDPtr1)
-		Return lStatus
+		Try
+			StructtoDB(lDPtr1)
+			Dim lStatus As Short = BTRCALL(3, pvPB, lDPtr1, lDL, lDPtr2, pbKBL, Key_nr)
+			If Key_nr >= 0 AndAlso lStatus = 0 Then
+				KBtoVar(lDPtr2, Key_nr)
+			End If
+			Return lStatus
+		Finally
+			Marshal.FreeHGlobal(lDPtr2)
+			Marshal.FreeHGlobal(lDPtr1)
+		End Try
 	End Function
 	''' <summary>
 	''' Removes the record last retrieved through this position block. No record buffer or key is
