@@ -747,18 +747,21 @@ Partial Public Class tblkakabssql
         Dim pDBL As Short = 50S
         lPtr = Marshal.AllocHGlobal(CInt(pDBL))
         Dim KeyBuffer As IntPtr = Marshal.AllocHGlobal(CInt(pbKBL))
-        '   <<< btrInsert --> Store
-        StructtoDB(lPtr)
-        ' The engine returns the key of the new record for Key_nr in KeyBuffer, so a full
-        ' pbKBL-sized buffer is supplied even on insert.
-        Dim tmpret As Short = BTRCALLID(2S, pvPB, lPtr, pDBL, KeyBuffer, pbKBL, _
-                    CShort(Key_nr), ClientId)
-        If Key_nr >= 0 AndAlso tmpret = 0S Then
-            KBtoVar(KeyBuffer, CShort(Key_nr))
-        End If
-        Marshal.FreeHGlobal(KeyBuffer)
-        Marshal.FreeHGlobal(lPtr)
-        btrInsert = tmpret
+        Try
+            '   <<< btrInsert --> Store
+            StructtoDB(lPtr)
+            ' The engine returns the key of the new record for Key_nr in KeyBuffer, so a full
+            ' pbKBL-sized buffer is supplied even on insert.
+            Dim tmpret As Short = BTRCALLID(2S, pvPB, lPtr, pDBL, KeyBuffer, pbKBL, _
+                        CShort(Key_nr), ClientId)
+            If Key_nr >= 0 AndAlso tmpret = 0S Then
+                KBtoVar(KeyBuffer, CShort(Key_nr))
+            End If
+            btrInsert = tmpret
+        Finally
+            Marshal.FreeHGlobal(KeyBuffer)
+            Marshal.FreeHGlobal(lPtr)
+        End Try
     End Function
 
     Public Overridable Function btrInsert(ByVal Key_nr As tblkakabssql.KeyName) As Short
@@ -767,14 +770,17 @@ Partial Public Class tblkakabssql
         Dim pDBL As Short = 50S
         lPtr = Marshal.AllocHGlobal(CInt(pDBL))
         Dim KeyBuffer As IntPtr = Marshal.AllocHGlobal(CInt(pbKBL))
-        StructtoDB(lPtr)
-        Dim tmpret As Short = BTRCALL(2S, pvPB, lPtr, pDBL, KeyBuffer, pbKBL, CShort(Key_nr))
-        If Key_nr >= 0 AndAlso tmpret = 0S Then
-            KBtoVar(KeyBuffer, CShort(Key_nr))
-        End If
-        Marshal.FreeHGlobal(KeyBuffer)
-        Marshal.FreeHGlobal(lPtr)
-        btrInsert = tmpret
+        Try
+            StructtoDB(lPtr)
+            Dim tmpret As Short = BTRCALL(2S, pvPB, lPtr, pDBL, KeyBuffer, pbKBL, CShort(Key_nr))
+            If Key_nr >= 0 AndAlso tmpret = 0S Then
+                KBtoVar(KeyBuffer, CShort(Key_nr))
+            End If
+            btrInsert = tmpret
+        Finally
+            Marshal.FreeHGlobal(KeyBuffer)
+            Marshal.FreeHGlobal(lPtr)
+        End Try
 
     End Function
 
@@ -787,15 +793,18 @@ Partial Public Class tblkakabssql
         Dim pDBL As Short = 50S
         lPtr = Marshal.AllocHGlobal(CInt(pDBL))
         Dim KeyBuffer As IntPtr = Marshal.AllocHGlobal(CInt(pbKBL))
-        StructtoDB(lPtr)
-        Dim tmpret As Short = BTRCALLID(3S, pvPB, lPtr, pDBL, KeyBuffer, pbKBL, _
-                    CShort(Key_nr), ClientId)
-        If Key_nr >= 0 AndAlso tmpret = 0S Then
-            KBtoVar(KeyBuffer, CShort(Key_nr))
-        End If
-        Marshal.FreeHGlobal(KeyBuffer)
-        Marshal.FreeHGlobal(lPtr)
-        btrUpdate = tmpret
+        Try
+            StructtoDB(lPtr)
+            Dim tmpret As Short = BTRCALLID(3S, pvPB, lPtr, pDBL, KeyBuffer, pbKBL, _
+                        CShort(Key_nr), ClientId)
+            If Key_nr >= 0 AndAlso tmpret = 0S Then
+                KBtoVar(KeyBuffer, CShort(Key_nr))
+            End If
+            btrUpdate = tmpret
+        Finally
+            Marshal.FreeHGlobal(KeyBuffer)
+            Marshal.FreeHGlobal(lPtr)
+        End Try
     End Function
 
     Public Overridable Function btrUpdate(ByVal Key_nr As tblkakabssql.KeyName) As Short
@@ -804,14 +813,17 @@ Partial Public Class tblkakabssql
         Dim pDBL As Short = 50S
         lPtr = Marshal.AllocHGlobal(CInt(pDBL))
         Dim KeyBuffer As IntPtr = Marshal.AllocHGlobal(CInt(pbKBL))
-        StructtoDB(lPtr)
-        Dim tmpret As Short = BTRCALL(3S, pvPB, lPtr, pDBL, KeyBuffer, pbKBL, CShort(Key_nr))
-        If Key_nr >= 0 AndAlso tmpret = 0S Then
-            KBtoVar(KeyBuffer, CShort(Key_nr))
-        End If
-        Marshal.FreeHGlobal(KeyBuffer)
-        Marshal.FreeHGlobal(lPtr)
-        btrUpdate = tmpret
+        Try
+            StructtoDB(lPtr)
+            Dim tmpret As Short = BTRCALL(3S, pvPB, lPtr, pDBL, KeyBuffer, pbKBL, CShort(Key_nr))
+            If Key_nr >= 0 AndAlso tmpret = 0S Then
+                KBtoVar(KeyBuffer, CShort(Key_nr))
+            End If
+            btrUpdate = tmpret
+        Finally
+            Marshal.FreeHGlobal(KeyBuffer)
+            Marshal.FreeHGlobal(lPtr)
+        End Try
 
     End Function
 
