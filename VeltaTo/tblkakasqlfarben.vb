@@ -2277,14 +2277,17 @@ Partial Public Class tblkakasqlfarben
         DataPtr = Marshal.AllocHGlobal(DataLen)
         ' The key buffer goes in unfilled. The engine writes the new record's key into it.
         Dim KeyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(DataPtr)
-        Dim Status As Short = BTRCALLID(2, pvPB, DataPtr, DataLen, KeyPtr, pbKBL, CShort(Key_nr), ClientId)
-        ' With NoCurrencyChange (-1) the engine returns no key, so Keys is refreshed only for key0
-        ' after a successful insert.
-        If Key_nr >= 0 AndAlso Status = 0 Then KBtoVar(KeyPtr, CShort(Key_nr))
-        Marshal.FreeHGlobal(KeyPtr)
-        Marshal.FreeHGlobal(DataPtr)
-        Return Status
+        Try
+            StructtoDB(DataPtr)
+            Dim Status As Short = BTRCALLID(2, pvPB, DataPtr, DataLen, KeyPtr, pbKBL, CShort(Key_nr), ClientId)
+            ' With NoCurrencyChange (-1) the engine returns no key, so Keys is refreshed only for key0
+            ' after a successful insert.
+            If Key_nr >= 0 AndAlso Status = 0 Then KBtoVar(KeyPtr, CShort(Key_nr))
+            Return Status
+        Finally
+            Marshal.FreeHGlobal(KeyPtr)
+            Marshal.FreeHGlobal(DataPtr)
+        End Try
     End Function
 
     Public Overridable Function btrInsert(ByVal Key_nr As KeyName) As Short
@@ -2292,12 +2295,15 @@ Partial Public Class tblkakasqlfarben
         Dim DataLen As Short = 118
         DataPtr = Marshal.AllocHGlobal(DataLen)
         Dim KeyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(DataPtr)
-        Dim Status As Short = BTRCALL(2, pvPB, DataPtr, DataLen, KeyPtr, pbKBL, CShort(Key_nr))
-        If Key_nr >= 0 AndAlso Status = 0 Then KBtoVar(KeyPtr, CShort(Key_nr))
-        Marshal.FreeHGlobal(KeyPtr)
-        Marshal.FreeHGlobal(DataPtr)
-        Return Status
+        Try
+            StructtoDB(DataPtr)
+            Dim Status As Short = BTRCALL(2, pvPB, DataPtr, DataLen, KeyPtr, pbKBL, CShort(Key_nr))
+            If Key_nr >= 0 AndAlso Status = 0 Then KBtoVar(KeyPtr, CShort(Key_nr))
+            Return Status
+        Finally
+            Marshal.FreeHGlobal(KeyPtr)
+            Marshal.FreeHGlobal(DataPtr)
+        End Try
     End Function
 
     ''' <summary>
@@ -2309,12 +2315,15 @@ Partial Public Class tblkakasqlfarben
         Dim DataLen As Short = 118
         DataPtr = Marshal.AllocHGlobal(DataLen)
         Dim KeyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(DataPtr)
-        Dim Status As Short = BTRCALLID(3, pvPB, DataPtr, DataLen, KeyPtr, pbKBL, CShort(Key_nr), ClientId)
-        If Key_nr >= 0 AndAlso Status = 0 Then KBtoVar(KeyPtr, CShort(Key_nr))
-        Marshal.FreeHGlobal(KeyPtr)
-        Marshal.FreeHGlobal(DataPtr)
-        Return Status
+        Try
+            StructtoDB(DataPtr)
+            Dim Status As Short = BTRCALLID(3, pvPB, DataPtr, DataLen, KeyPtr, pbKBL, CShort(Key_nr), ClientId)
+            If Key_nr >= 0 AndAlso Status = 0 Then KBtoVar(KeyPtr, CShort(Key_nr))
+            Return Status
+        Finally
+            Marshal.FreeHGlobal(KeyPtr)
+            Marshal.FreeHGlobal(DataPtr)
+        End Try
     End Function
 
     Public Overridable Function btrUpdate(ByVal Key_nr As KeyName) As Short
@@ -2322,12 +2331,15 @@ Partial Public Class tblkakasqlfarben
         Dim DataLen As Short = 118
         DataPtr = Marshal.AllocHGlobal(DataLen)
         Dim KeyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(DataPtr)
-        Dim Status As Short = BTRCALL(3, pvPB, DataPtr, DataLen, KeyPtr, pbKBL, CShort(Key_nr))
-        If Key_nr >= 0 AndAlso Status = 0 Then KBtoVar(KeyPtr, CShort(Key_nr))
-        Marshal.FreeHGlobal(KeyPtr)
-        Marshal.FreeHGlobal(DataPtr)
-        Return Status
+        Try
+            StructtoDB(DataPtr)
+            Dim Status As Short = BTRCALL(3, pvPB, DataPtr, DataLen, KeyPtr, pbKBL, CShort(Key_nr))
+            If Key_nr >= 0 AndAlso Status = 0 Then KBtoVar(KeyPtr, CShort(Key_nr))
+            Return Status
+        Finally
+            Marshal.FreeHGlobal(KeyPtr)
+            Marshal.FreeHGlobal(DataPtr)
+        End Try
     End Function
 
     ''' <summary>
