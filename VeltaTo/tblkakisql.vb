@@ -393,24 +393,30 @@ Partial Public Class tblkakisql
         ' The engine writes the inserted record's key into this buffer, so it is allocated even
         ' though StructtoDB fills only the data buffer.
         Dim KeyBuffer As IntPtr = Marshal.AllocHGlobal(CType(pbKBL, Integer))
-        StructtoDB(DataBuffer)
-        Dim Retval As Short = lybtrcom.Func.BTRCALLID(2, pvPB, DataBuffer, DataLen, KeyBuffer, pbKBL, CType(Key_nr, Short), ClientId)
-        If Key_nr >= 0 AndAlso Retval = 0 Then KBtoVar(KeyBuffer, CType(Key_nr, Short))
-        Marshal.FreeHGlobal(KeyBuffer)
-        Marshal.FreeHGlobal(DataBuffer)
-        Return Retval
+        Try
+            StructtoDB(DataBuffer)
+            Dim Retval As Short = lybtrcom.Func.BTRCALLID(2, pvPB, DataBuffer, DataLen, KeyBuffer, pbKBL, CType(Key_nr, Short), ClientId)
+            If Key_nr >= 0 AndAlso Retval = 0 Then KBtoVar(KeyBuffer, CType(Key_nr, Short))
+            Return Retval
+        Finally
+            Marshal.FreeHGlobal(KeyBuffer)
+            Marshal.FreeHGlobal(DataBuffer)
+        End Try
     End Function
     Public Overridable Function btrInsert(ByVal Key_nr As KeyName) As Short
         Dim DataBuffer As IntPtr
         Dim DataLen As Short = 70
         DataBuffer = Marshal.AllocHGlobal(DataLen)
         Dim KeyBuffer As IntPtr = Marshal.AllocHGlobal(CType(pbKBL, Integer))
-        StructtoDB(DataBuffer)
-        Dim Retval As Short = lybtrcom.Func.BTRCALL(2, pvPB, DataBuffer, DataLen, KeyBuffer, pbKBL, CType(Key_nr, Short))
-        If Key_nr >= 0 AndAlso Retval = 0 Then KBtoVar(KeyBuffer, CType(Key_nr, Short))
-        Marshal.FreeHGlobal(KeyBuffer)
-        Marshal.FreeHGlobal(DataBuffer)
-        Return Retval
+        Try
+            StructtoDB(DataBuffer)
+            Dim Retval As Short = lybtrcom.Func.BTRCALL(2, pvPB, DataBuffer, DataLen, KeyBuffer, pbKBL, CType(Key_nr, Short))
+            If Key_nr >= 0 AndAlso Retval = 0 Then KBtoVar(KeyBuffer, CType(Key_nr, Short))
+            Return Retval
+        Finally
+            Marshal.FreeHGlobal(KeyBuffer)
+            Marshal.FreeHGlobal(DataBuffer)
+        End Try
     End Function
 
 
@@ -426,24 +432,30 @@ Partial Public Class tblkakisql
         Dim DataLen As Short = 70
         DataBuffer = Marshal.AllocHGlobal(DataLen)
         Dim KeyBuffer As IntPtr = Marshal.AllocHGlobal(CType(pbKBL, Integer))
-        StructtoDB(DataBuffer)
-        Dim Retval As Short = lybtrcom.Func.BTRCALLID(3, pvPB, DataBuffer, DataLen, KeyBuffer, pbKBL, CType(Key_nr, Short), ClientId)
-        If Key_nr >= 0 AndAlso Retval = 0 Then KBtoVar(KeyBuffer, CType(Key_nr, Short))
-        Marshal.FreeHGlobal(KeyBuffer)
-        Marshal.FreeHGlobal(DataBuffer)
-        Return Retval
+        Try
+            StructtoDB(DataBuffer)
+            Dim Retval As Short = lybtrcom.Func.BTRCALLID(3, pvPB, DataBuffer, DataLen, KeyBuffer, pbKBL, CType(Key_nr, Short), ClientId)
+            If Key_nr >= 0 AndAlso Retval = 0 Then KBtoVar(KeyBuffer, CType(Key_nr, Short))
+            Return Retval
+        Finally
+            Marshal.FreeHGlobal(KeyBuffer)
+            Marshal.FreeHGlobal(DataBuffer)
+        End Try
     End Function
     Public Overridable Function btrUpdate(ByVal Key_nr As KeyName) As Short
         Dim DataBuffer As IntPtr
         Dim DataLen As Short = 70
         DataBuffer = Marshal.AllocHGlobal(DataLen)
         Dim KeyBuffer As IntPtr = Marshal.AllocHGlobal(CType(pbKBL, Integer))
-        StructtoDB(DataBuffer)
-        Dim Retval As Short = lybtrcom.Func.BTRCALL(3, pvPB, DataBuffer, DataLen, KeyBuffer, pbKBL, CType(Key_nr, Short))
-        If Key_nr >= 0 AndAlso Retval = 0 Then KBtoVar(KeyBuffer, CType(Key_nr, Short))
-        Marshal.FreeHGlobal(KeyBuffer)
-        Marshal.FreeHGlobal(DataBuffer)
-        Return Retval
+        Try
+            StructtoDB(DataBuffer)
+            Dim Retval As Short = lybtrcom.Func.BTRCALL(3, pvPB, DataBuffer, DataLen, KeyBuffer, pbKBL, CType(Key_nr, Short))
+            If Key_nr >= 0 AndAlso Retval = 0 Then KBtoVar(KeyBuffer, CType(Key_nr, Short))
+            Return Retval
+        Finally
+            Marshal.FreeHGlobal(KeyBuffer)
+            Marshal.FreeHGlobal(DataBuffer)
+        End Try
     End Function
 
 
