@@ -598,14 +598,17 @@ Partial Public Class tblkalasql
         Dim retCode As Int16
         pPtr2 = System.Runtime.InteropServices.Marshal.AllocHGlobal(lDBL)
         pPtr3 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(pPtr2)
-        retCode = BTRCALLID(2, pvPB, pPtr2, lDBL, pPtr3, pbKBL, Key_nr, ClientId)
-        ' Decoded only on status 0; otherwise Keys keeps its old value.
-        If (Key_nr >= 0) AndAlso (retCode = 0) Then
-            KBtoVar(pPtr3, Key_nr)
-        End If
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr3)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr2)
+        Try
+            StructtoDB(pPtr2)
+            retCode = BTRCALLID(2, pvPB, pPtr2, lDBL, pPtr3, pbKBL, Key_nr, ClientId)
+            ' Decoded only on status 0; otherwise Keys keeps its old value.
+            If (Key_nr >= 0) AndAlso (retCode = 0) Then
+                KBtoVar(pPtr3, Key_nr)
+            End If
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr3)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr2)
+        End Try
         btrInsert = retCode
     End Function
     Public Overridable Function btrInsert(ByVal Key_nr As KeyName) As Int16
@@ -614,13 +617,16 @@ Partial Public Class tblkalasql
         Dim retCode As Int16
         pPtr2 = System.Runtime.InteropServices.Marshal.AllocHGlobal(lDBL)
         pPtr3 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(pPtr2)
-        retCode = BTRCALL(2, pvPB, pPtr2, lDBL, pPtr3, pbKBL, Key_nr)
-        If (Key_nr >= 0) AndAlso (retCode = 0) Then
-            KBtoVar(pPtr3, Key_nr)
-        End If
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr3)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr2)
+        Try
+            StructtoDB(pPtr2)
+            retCode = BTRCALL(2, pvPB, pPtr2, lDBL, pPtr3, pbKBL, Key_nr)
+            If (Key_nr >= 0) AndAlso (retCode = 0) Then
+                KBtoVar(pPtr3, Key_nr)
+            End If
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr3)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr2)
+        End Try
         btrInsert = retCode
     End Function
 
@@ -635,13 +641,16 @@ Partial Public Class tblkalasql
         'Do some work....
         pPtr2 = System.Runtime.InteropServices.Marshal.AllocHGlobal(lDBL)
         pPtr3 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(pPtr2)
-        retCode = BTRCALLID(3, pvPB, pPtr2, lDBL, pPtr3, pbKBL, Key_nr, ClientId)
-        If (Key_nr >= 0) AndAlso (retCode = 0) Then
-            KBtoVar(pPtr3, Key_nr)
-        End If
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr3)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr2)
+        Try
+            StructtoDB(pPtr2)
+            retCode = BTRCALLID(3, pvPB, pPtr2, lDBL, pPtr3, pbKBL, Key_nr, ClientId)
+            If (Key_nr >= 0) AndAlso (retCode = 0) Then
+                KBtoVar(pPtr3, Key_nr)
+            End If
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr3)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr2)
+        End Try
         btrUpdate = retCode
     End Function
     Public Overridable Function btrUpdate(ByVal Key_nr As KeyName) As Int16
@@ -651,13 +660,16 @@ Partial Public Class tblkalasql
         'Do some work....
         pPtr2 = System.Runtime.InteropServices.Marshal.AllocHGlobal(lDBL)
         pPtr3 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(pPtr2)
-        retCode = BTRCALL(3, pvPB, pPtr2, lDBL, pPtr3, pbKBL, Key_nr)
-        If (Key_nr >= 0) AndAlso (retCode = 0) Then
-            KBtoVar(pPtr3, Key_nr)
-        End If
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr3)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr2)
+        Try
+            StructtoDB(pPtr2)
+            retCode = BTRCALL(3, pvPB, pPtr2, lDBL, pPtr3, pbKBL, Key_nr)
+            If (Key_nr >= 0) AndAlso (retCode = 0) Then
+                KBtoVar(pPtr3, Key_nr)
+            End If
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr3)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr2)
+        End Try
         btrUpdate = retCode
     End Function
 
