@@ -1296,12 +1296,15 @@ Partial Public Class tblkalisql
         pvPtrD = Runtime.InteropServices.Marshal.AllocHGlobal(pvLenD)
         Dim pvPtrK As IntPtr
         pvPtrK = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(pvPtrD)
-        btrInsert = Func.BTRCALLID(2S, pvPB, pvPtrD, pvLenD, pvPtrK, pbKBL, Key_nr, ClientId)
-        If (Key_nr >= 0 AndAlso btrInsert = 0) Then _
-            KBtoVar(pvPtrK, Key_nr)
-        Runtime.InteropServices.Marshal.FreeHGlobal(pvPtrK)
-        Runtime.InteropServices.Marshal.FreeHGlobal(pvPtrD)
+        Try
+            StructtoDB(pvPtrD)
+            btrInsert = Func.BTRCALLID(2S, pvPB, pvPtrD, pvLenD, pvPtrK, pbKBL, Key_nr, ClientId)
+            If (Key_nr >= 0 AndAlso btrInsert = 0) Then _
+                KBtoVar(pvPtrK, Key_nr)
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(pvPtrK)
+            Runtime.InteropServices.Marshal.FreeHGlobal(pvPtrD)
+        End Try
     End Function
 
     Public Overridable Function btrInsert(ByVal Key_nr As KeyName) As Short
@@ -1312,12 +1315,15 @@ Partial Public Class tblkalisql
         pvPtrD = Runtime.InteropServices.Marshal.AllocHGlobal(pvLenD)
         Dim pvPtrK As IntPtr
         pvPtrK = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(pvPtrD)
-        btrInsert = Func.BTRCALL(2S, pvPB, pvPtrD, pvLenD, pvPtrK, pbKBL, Key_nr)
-        If (Key_nr >= 0 AndAlso btrInsert = 0) Then _
-            KBtoVar(pvPtrK, Key_nr)
-        Runtime.InteropServices.Marshal.FreeHGlobal(pvPtrK)
-        Runtime.InteropServices.Marshal.FreeHGlobal(pvPtrD)
+        Try
+            StructtoDB(pvPtrD)
+            btrInsert = Func.BTRCALL(2S, pvPB, pvPtrD, pvLenD, pvPtrK, pbKBL, Key_nr)
+            If (Key_nr >= 0 AndAlso btrInsert = 0) Then _
+                KBtoVar(pvPtrK, Key_nr)
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(pvPtrK)
+            Runtime.InteropServices.Marshal.FreeHGlobal(pvPtrD)
+        End Try
     End Function
 
     ''' <summary>
@@ -1330,12 +1336,15 @@ Partial Public Class tblkalisql
         pvPtrD = Runtime.InteropServices.Marshal.AllocHGlobal(pvLenD)
         Dim pvPtrK As IntPtr
         pvPtrK = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(pvPtrD)
-        btrUpdate = Func.BTRCALLID(3S, pvPB, pvPtrD, pvLenD, pvPtrK, pbKBL, Key_nr, ClientId)
-        If (Key_nr >= 0 AndAlso btrUpdate = 0) Then _
-            KBtoVar(pvPtrK, Key_nr)
-        Runtime.InteropServices.Marshal.FreeHGlobal(pvPtrK)
-        Runtime.InteropServices.Marshal.FreeHGlobal(pvPtrD)
+        Try
+            StructtoDB(pvPtrD)
+            btrUpdate = Func.BTRCALLID(3S, pvPB, pvPtrD, pvLenD, pvPtrK, pbKBL, Key_nr, ClientId)
+            If (Key_nr >= 0 AndAlso btrUpdate = 0) Then _
+                KBtoVar(pvPtrK, Key_nr)
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(pvPtrK)
+            Runtime.InteropServices.Marshal.FreeHGlobal(pvPtrD)
+        End Try
     End Function
 
     Public Overridable Function btrUpdate(ByVal Key_nr As KeyName) As Short
@@ -1344,12 +1353,15 @@ Partial Public Class tblkalisql
         pvPtrD = Runtime.InteropServices.Marshal.AllocHGlobal(pvLenD)
         Dim pvPtrK As IntPtr
         pvPtrK = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(pvPtrD)
-        btrUpdate = Func.BTRCALL(3S, pvPB, pvPtrD, pvLenD, pvPtrK, pbKBL, Key_nr)
-        If (Key_nr >= 0 AndAlso btrUpdate = 0) Then _
-            KBtoVar(pvPtrK, Key_nr)
-        Runtime.InteropServices.Marshal.FreeHGlobal(pvPtrK)
-        Runtime.InteropServices.Marshal.FreeHGlobal(pvPtrD)
+        Try
+            StructtoDB(pvPtrD)
+            btrUpdate = Func.BTRCALL(3S, pvPB, pvPtrD, pvLenD, pvPtrK, pbKBL, Key_nr)
+            If (Key_nr >= 0 AndAlso btrUpdate = 0) Then _
+                KBtoVar(pvPtrK, Key_nr)
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(pvPtrK)
+            Runtime.InteropServices.Marshal.FreeHGlobal(pvPtrD)
+        End Try
     End Function
 
     ''' <summary>
