@@ -372,41 +372,53 @@ Partial Public Class tblkalisqlfilter
     Dim lRecLen As Short = 1129
     Dim lScptr = Runtime.InteropServices.Marshal.AllocHGlobal(lRecLen)
     Dim lKeyBuf = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-    Call StructtoDB(lScptr)
-    ' Operation 2 inserts the record. The engine returns the key value in lKeyBuf, which is freed
-    ' unread.
-    btrInsert = lybtrcom.Func.BTRCALLID(2, pvPB, lScptr, lRecLen, lKeyBuf, pbKBL, CType(Key_nr, Short), ClientId)
-    Runtime.InteropServices.Marshal.FreeHGlobal(lKeyBuf)
-    Runtime.InteropServices.Marshal.FreeHGlobal(lScptr)
+    Try
+      Call StructtoDB(lScptr)
+      ' Operation 2 inserts the record. The engine returns the key value in lKeyBuf, which is freed
+      ' unread.
+      btrInsert = lybtrcom.Func.BTRCALLID(2, pvPB, lScptr, lRecLen, lKeyBuf, pbKBL, CType(Key_nr, Short), ClientId)
+    Finally
+      Runtime.InteropServices.Marshal.FreeHGlobal(lKeyBuf)
+      Runtime.InteropServices.Marshal.FreeHGlobal(lScptr)
+    End Try
   End Function
   Public Overridable Function btrInsert(ByVal Key_nr As KeyName) As Short
     Dim lRecLen As Short = 1129
     Dim lScptr = Runtime.InteropServices.Marshal.AllocHGlobal(lRecLen)
     Dim lKeyBuf = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-    Call StructtoDB(lScptr)
-    btrInsert = lybtrcom.Func.BTRCALL(2, pvPB, lScptr, lRecLen, lKeyBuf, pbKBL, CType(Key_nr, Short))
-    Runtime.InteropServices.Marshal.FreeHGlobal(lKeyBuf)
-    Runtime.InteropServices.Marshal.FreeHGlobal(lScptr)
+    Try
+      Call StructtoDB(lScptr)
+      btrInsert = lybtrcom.Func.BTRCALL(2, pvPB, lScptr, lRecLen, lKeyBuf, pbKBL, CType(Key_nr, Short))
+    Finally
+      Runtime.InteropServices.Marshal.FreeHGlobal(lKeyBuf)
+      Runtime.InteropServices.Marshal.FreeHGlobal(lScptr)
+    End Try
   End Function
   Public Overridable Function btrUpdate(ByVal Key_nr As KeyName, ByVal ClientId() As Byte) As Short
     Dim lRecLen As Short = 1129
     Dim lScptr = Runtime.InteropServices.Marshal.AllocHGlobal(lRecLen)
     Dim lKeyBuf = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-    Call StructtoDB(lScptr)
-    ' Operation 3 replaces the record at the current position, so a get or step must come before
-    ' it.
-    btrUpdate = lybtrcom.Func.BTRCALLID(3, pvPB, lScptr, lRecLen, lKeyBuf, pbKBL, CType(Key_nr, Short), ClientId)
-    Runtime.InteropServices.Marshal.FreeHGlobal(lKeyBuf)
-    Runtime.InteropServices.Marshal.FreeHGlobal(lScptr)
+    Try
+      Call StructtoDB(lScptr)
+      ' Operation 3 replaces the record at the current position, so a get or step must come before
+      ' it.
+      btrUpdate = lybtrcom.Func.BTRCALLID(3, pvPB, lScptr, lRecLen, lKeyBuf, pbKBL, CType(Key_nr, Short), ClientId)
+    Finally
+      Runtime.InteropServices.Marshal.FreeHGlobal(lKeyBuf)
+      Runtime.InteropServices.Marshal.FreeHGlobal(lScptr)
+    End Try
   End Function
   Public Overridable Function btrUpdate(ByVal Key_nr As KeyName) As Short
     Dim lRecLen As Short = 1129
     Dim lScptr = Runtime.InteropServices.Marshal.AllocHGlobal(lRecLen)
     Dim lKeyBuf = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-    Call StructtoDB(lScptr)
-    btrUpdate = lybtrcom.Func.BTRCALL(3, pvPB, lScptr, lRecLen, lKeyBuf, pbKBL, CType(Key_nr, Short))
-    Runtime.InteropServices.Marshal.FreeHGlobal(lKeyBuf)
-    Runtime.InteropServices.Marshal.FreeHGlobal(lScptr)
+    Try
+      Call StructtoDB(lScptr)
+      btrUpdate = lybtrcom.Func.BTRCALL(3, pvPB, lScptr, lRecLen, lKeyBuf, pbKBL, CType(Key_nr, Short))
+    Finally
+      Runtime.InteropServices.Marshal.FreeHGlobal(lKeyBuf)
+      Runtime.InteropServices.Marshal.FreeHGlobal(lScptr)
+    End Try
   End Function
   Public Overridable Function btrDelete(ByVal ClientId() As Byte) As Short
     ' Operation 4 deletes the record at the current position and needs no data or key buffer.
