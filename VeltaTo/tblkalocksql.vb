@@ -434,14 +434,17 @@ Partial Public Class tblkalocksql
 		Dim pvDataLen As Int16 = 498
 		Dim pvDatPtr As IntPtr = Marshal.AllocHGlobal(pvDataLen)
 		Dim pvKeyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
-		StructtoDB(pvDatPtr)
-		Dim pvStatus As Int16 = BTRCALLID(2, pvPB, pvDatPtr, pvDataLen, pvKeyPtr, pbKBL, Key_nr, ClientId)
-		' With NoCurrencyChange (-1) no key comes back. The key buffer is read back only for key 0
-		' or 1, and only on success.
-		If Key_nr >= 0 AndAlso pvStatus = 0 Then KBtoVar(pvKeyPtr, Key_nr)
-		Marshal.FreeHGlobal(pvKeyPtr)
-		Marshal.FreeHGlobal(pvDatPtr)
-		Return pvStatus
+		Try
+			StructtoDB(pvDatPtr)
+			Dim pvStatus As Int16 = BTRCALLID(2, pvPB, pvDatPtr, pvDataLen, pvKeyPtr, pbKBL, Key_nr, ClientId)
+			' With NoCurrencyChange (-1) no key comes back. The key buffer is read back only for key 0
+			' or 1, and only on success.
+			If Key_nr >= 0 AndAlso pvStatus = 0 Then KBtoVar(pvKeyPtr, Key_nr)
+			Return pvStatus
+		Finally
+			Marshal.FreeHGlobal(pvKeyPtr)
+			Marshal.FreeHGlobal(pvDatPtr)
+		End Try
 	End Function
 
 	''' <summary>
@@ -454,12 +457,15 @@ Partial Public Class tblkalocksql
 		Dim pvDataLen As Int16 = 498
 		Dim pvDatPtr As IntPtr = Marshal.AllocHGlobal(pvDataLen)
 		Dim pvKeyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
-		StructtoDB(pvDatPtr)
-		Dim pvStatus As Int16 = BTRCALL(2, pvPB, pvDatPtr, pvDataLen, pvKeyPtr, pbKBL, Key_nr)
-		If Key_nr >= 0 AndAlso pvStatus = 0 Then KBtoVar(pvKeyPtr, Key_nr)
-		Marshal.FreeHGlobal(pvKeyPtr)
-		Marshal.FreeHGlobal(pvDatPtr)
-		Return pvStatus
+		Try
+			StructtoDB(pvDatPtr)
+			Dim pvStatus As Int16 = BTRCALL(2, pvPB, pvDatPtr, pvDataLen, pvKeyPtr, pbKBL, Key_nr)
+			If Key_nr >= 0 AndAlso pvStatus = 0 Then KBtoVar(pvKeyPtr, Key_nr)
+			Return pvStatus
+		Finally
+			Marshal.FreeHGlobal(pvKeyPtr)
+			Marshal.FreeHGlobal(pvDatPtr)
+		End Try
 	End Function
 
 	''' <summary>
@@ -472,14 +478,17 @@ Partial Public Class tblkalocksql
 		Dim pvDataLen As Int16 = 498
 		Dim pvDatPtr As IntPtr = Marshal.AllocHGlobal(pvDataLen)
 		Dim pvKeyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
-		StructtoDB(pvDatPtr)
-		' Update rewrites the record that pvPB currently points at, so a successful read must come
-		' first.
-		Dim pvStatus As Int16 = BTRCALLID(3, pvPB, pvDatPtr, pvDataLen, pvKeyPtr, pbKBL, Key_nr, ClientId)
-		If Key_nr >= 0 AndAlso pvStatus = 0 Then KBtoVar(pvKeyPtr, Key_nr)
-		Marshal.FreeHGlobal(pvKeyPtr)
-		Marshal.FreeHGlobal(pvDatPtr)
-		Return pvStatus
+		Try
+			StructtoDB(pvDatPtr)
+			' Update rewrites the record that pvPB currently points at, so a successful read must come
+			' first.
+			Dim pvStatus As Int16 = BTRCALLID(3, pvPB, pvDatPtr, pvDataLen, pvKeyPtr, pbKBL, Key_nr, ClientId)
+			If Key_nr >= 0 AndAlso pvStatus = 0 Then KBtoVar(pvKeyPtr, Key_nr)
+			Return pvStatus
+		Finally
+			Marshal.FreeHGlobal(pvKeyPtr)
+			Marshal.FreeHGlobal(pvDatPtr)
+		End Try
 	End Function
 
 	''' <summary>
@@ -492,12 +501,15 @@ Partial Public Class tblkalocksql
 		Dim pvDataLen As Int16 = 498
 		Dim pvDatPtr As IntPtr = Marshal.AllocHGlobal(pvDataLen)
 		Dim pvKeyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
-		StructtoDB(pvDatPtr)
-		Dim pvStatus As Int16 = BTRCALL(3, pvPB, pvDatPtr, pvDataLen, pvKeyPtr, pbKBL, Key_nr)
-		If Key_nr >= 0 AndAlso pvStatus = 0 Then KBtoVar(pvKeyPtr, Key_nr)
-		Marshal.FreeHGlobal(pvKeyPtr)
-		Marshal.FreeHGlobal(pvDatPtr)
-		Return pvStatus
+		Try
+			StructtoDB(pvDatPtr)
+			Dim pvStatus As Int16 = BTRCALL(3, pvPB, pvDatPtr, pvDataLen, pvKeyPtr, pbKBL, Key_nr)
+			If Key_nr >= 0 AndAlso pvStatus = 0 Then KBtoVar(pvKeyPtr, Key_nr)
+			Return pvStatus
+		Finally
+			Marshal.FreeHGlobal(pvKeyPtr)
+			Marshal.FreeHGlobal(pvDatPtr)
+		End Try
 	End Function
 
 	''' <summary>
