@@ -2372,18 +2372,21 @@ Partial Public Class tblkaprbosql
         Dim intPtr1 As IntPtr
         intPtr1 = Runtime.InteropServices.Marshal.AllocHGlobal(DataLen)
         Dim apKeyBuffer As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-        ' StructtoDB must run before the call, because the data buffer holds nothing useful
-        ' until then.
-        StructtoDB(intPtr1)
-        ' DataLen of 268 equals the record size fixed by FieldsClass_priv.
-        lErg = Func.BTRCALLID(2, pvPB, intPtr1, DataLen, apKeyBuffer, pbKBL, CType(Key_nr, Int16), ClientId)
-        If Key_nr >= 0 Then
-            If lErg = 0 Then
-                KBtoVar(apKeyBuffer, CType(Key_nr, Int16))
+        Try
+            ' StructtoDB must run before the call, because the data buffer holds nothing useful
+            ' until then.
+            StructtoDB(intPtr1)
+            ' DataLen of 268 equals the record size fixed by FieldsClass_priv.
+            lErg = Func.BTRCALLID(2, pvPB, intPtr1, DataLen, apKeyBuffer, pbKBL, CType(Key_nr, Int16), ClientId)
+            If Key_nr >= 0 Then
+                If lErg = 0 Then
+                    KBtoVar(apKeyBuffer, CType(Key_nr, Int16))
+                End If
             End If
-        End If
-        Runtime.InteropServices.Marshal.FreeHGlobal(apKeyBuffer)
-        Runtime.InteropServices.Marshal.FreeHGlobal(intPtr1)
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(apKeyBuffer)
+            Runtime.InteropServices.Marshal.FreeHGlobal(intPtr1)
+        End Try
         btrInsert = lErg
     End Function
     Public Overridable Function btrInsert(ByVal Key_nr As KeyName) As Int16
@@ -2392,15 +2395,18 @@ Partial Public Class tblkaprbosql
         Dim intPtr1 As IntPtr
         intPtr1 = Runtime.InteropServices.Marshal.AllocHGlobal(DataLen)
         Dim apKeyBuffer As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(intPtr1)
-        lErg = Func.BTRCALL(2, pvPB, intPtr1, DataLen, apKeyBuffer, pbKBL, CType(Key_nr, Int16))
-        If Key_nr >= 0 Then
-            If lErg = 0 Then
-                KBtoVar(apKeyBuffer, CType(Key_nr, Int16))
+        Try
+            StructtoDB(intPtr1)
+            lErg = Func.BTRCALL(2, pvPB, intPtr1, DataLen, apKeyBuffer, pbKBL, CType(Key_nr, Int16))
+            If Key_nr >= 0 Then
+                If lErg = 0 Then
+                    KBtoVar(apKeyBuffer, CType(Key_nr, Int16))
+                End If
             End If
-        End If
-        Runtime.InteropServices.Marshal.FreeHGlobal(apKeyBuffer)
-        Runtime.InteropServices.Marshal.FreeHGlobal(intPtr1)
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(apKeyBuffer)
+            Runtime.InteropServices.Marshal.FreeHGlobal(intPtr1)
+        End Try
         btrInsert = lErg
     End Function
 #End Region
@@ -2416,17 +2422,20 @@ Partial Public Class tblkaprbosql
         Dim intPtr1 As IntPtr
         intPtr1 = Runtime.InteropServices.Marshal.AllocHGlobal(DataLen)
         Dim apKeyBuffer As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-        ' Every field of pvFields is written. A value that was never read or set goes out as
-        ' its default, 0 or spaces.
-        StructtoDB(intPtr1)
-        lErg = Func.BTRCALLID(3, pvPB, intPtr1, DataLen, apKeyBuffer, pbKBL, CType(Key_nr, Int16), ClientId)
-        If Key_nr >= 0 Then
-            If lErg = 0 Then
-                KBtoVar(apKeyBuffer, CType(Key_nr, Int16))
+        Try
+            ' Every field of pvFields is written. A value that was never read or set goes out as
+            ' its default, 0 or spaces.
+            StructtoDB(intPtr1)
+            lErg = Func.BTRCALLID(3, pvPB, intPtr1, DataLen, apKeyBuffer, pbKBL, CType(Key_nr, Int16), ClientId)
+            If Key_nr >= 0 Then
+                If lErg = 0 Then
+                    KBtoVar(apKeyBuffer, CType(Key_nr, Int16))
+                End If
             End If
-        End If
-        Runtime.InteropServices.Marshal.FreeHGlobal(apKeyBuffer)
-        Runtime.InteropServices.Marshal.FreeHGlobal(intPtr1)
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(apKeyBuffer)
+            Runtime.InteropServices.Marshal.FreeHGlobal(intPtr1)
+        End Try
         btrUpdate = lErg
     End Function
     Public Overridable Function btrUpdate(ByVal Key_nr As KeyName) As Int16
@@ -2435,15 +2444,18 @@ Partial Public Class tblkaprbosql
         Dim intPtr1 As IntPtr
         intPtr1 = Runtime.InteropServices.Marshal.AllocHGlobal(DataLen)
         Dim apKeyBuffer As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(intPtr1)
-        lErg = Func.BTRCALL(3, pvPB, intPtr1, DataLen, apKeyBuffer, pbKBL, CType(Key_nr, Int16))
-        If Key_nr >= 0 Then
-            If lErg = 0 Then
-                KBtoVar(apKeyBuffer, CType(Key_nr, Int16))
+        Try
+            StructtoDB(intPtr1)
+            lErg = Func.BTRCALL(3, pvPB, intPtr1, DataLen, apKeyBuffer, pbKBL, CType(Key_nr, Int16))
+            If Key_nr >= 0 Then
+                If lErg = 0 Then
+                    KBtoVar(apKeyBuffer, CType(Key_nr, Int16))
+                End If
             End If
-        End If
-        Runtime.InteropServices.Marshal.FreeHGlobal(apKeyBuffer)
-        Runtime.InteropServices.Marshal.FreeHGlobal(intPtr1)
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(apKeyBuffer)
+            Runtime.InteropServices.Marshal.FreeHGlobal(intPtr1)
+        End Try
         btrUpdate = lErg
     End Function
 #End Region
