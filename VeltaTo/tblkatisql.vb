@@ -3162,32 +3162,38 @@ Partial Public Class tblkatisql
         Dim BufferLen As Short = 251
         Dim pBuffer As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(BufferLen)
         Dim pKeyBuffer As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(Me.pbKBL)
-        StructtoDB(pBuffer)
+        Try
+            StructtoDB(pBuffer)
 
-        Dim FuncRet As Short = BTRCALLID(2, Me.pvPB, pBuffer, BufferLen, pKeyBuffer, Me.pbKBL, CType(Key_nr, Short), ClientId)
+            Dim FuncRet As Short = BTRCALLID(2, Me.pvPB, pBuffer, BufferLen, pKeyBuffer, Me.pbKBL, CType(Key_nr, Short), ClientId)
 
-        If Key_nr >= 0 AndAlso FuncRet = 0 Then
-            KBtoVar(pKeyBuffer, CType(Key_nr, Short))
-        End If
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pKeyBuffer)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pBuffer)
-        Return FuncRet
+            If Key_nr >= 0 AndAlso FuncRet = 0 Then
+                KBtoVar(pKeyBuffer, CType(Key_nr, Short))
+            End If
+            Return FuncRet
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pKeyBuffer)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pBuffer)
+        End Try
     End Function
 
     Public Overridable Function btrInsert(ByVal Key_nr As KeyName) As Short
         Dim BufferLen As Short = 251
         Dim pBuffer As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(BufferLen)
         Dim pKeyBuffer As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(Me.pbKBL)
-        StructtoDB(pBuffer)
+        Try
+            StructtoDB(pBuffer)
 
-        Dim FuncRet As Short = BTRCALL(2, Me.pvPB, pBuffer, BufferLen, pKeyBuffer, Me.pbKBL, CType(Key_nr, Short))
+            Dim FuncRet As Short = BTRCALL(2, Me.pvPB, pBuffer, BufferLen, pKeyBuffer, Me.pbKBL, CType(Key_nr, Short))
 
-        If Key_nr >= 0 AndAlso FuncRet = 0 Then
-            KBtoVar(pKeyBuffer, CType(Key_nr, Short))
-        End If
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pKeyBuffer)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pBuffer)
-        Return FuncRet
+            If Key_nr >= 0 AndAlso FuncRet = 0 Then
+                KBtoVar(pKeyBuffer, CType(Key_nr, Short))
+            End If
+            Return FuncRet
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pKeyBuffer)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pBuffer)
+        End Try
     End Function
 
     ''' <summary>
@@ -3198,32 +3204,38 @@ Partial Public Class tblkatisql
         Dim BufferLen As Short = 251
         Dim pBuffer As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(BufferLen)
         Dim pKeyBuffer As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(Me.pbKBL)
-        StructtoDB(pBuffer)
+        Try
+            StructtoDB(pBuffer)
 
-        Dim FuncRet As Short = BTRCALLID(3, Me.pvPB, pBuffer, BufferLen, pKeyBuffer, Me.pbKBL, CType(Key_nr, Short), ClientId)
+            Dim FuncRet As Short = BTRCALLID(3, Me.pvPB, pBuffer, BufferLen, pKeyBuffer, Me.pbKBL, CType(Key_nr, Short), ClientId)
 
-        If Key_nr >= 0 AndAlso FuncRet = 0 Then
-            KBtoVar(pKeyBuffer, CType(Key_nr, Short))
-        End If
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pKeyBuffer)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pBuffer)
-        Return FuncRet
+            If Key_nr >= 0 AndAlso FuncRet = 0 Then
+                KBtoVar(pKeyBuffer, CType(Key_nr, Short))
+            End If
+            Return FuncRet
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pKeyBuffer)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pBuffer)
+        End Try
     End Function
 
     Public Overridable Function btrUpdate(ByVal Key_nr As KeyName) As Short
         Dim BufferLen As Short = 251
         Dim pBuffer As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(BufferLen)
         Dim pKeyBuffer As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(Me.pbKBL)
-        StructtoDB(pBuffer)
+        Try
+            StructtoDB(pBuffer)
 
-        Dim FuncRet As Short = BTRCALL(3, Me.pvPB, pBuffer, BufferLen, pKeyBuffer, Me.pbKBL, CType(Key_nr, Short))
+            Dim FuncRet As Short = BTRCALL(3, Me.pvPB, pBuffer, BufferLen, pKeyBuffer, Me.pbKBL, CType(Key_nr, Short))
 
-        If Key_nr >= 0 AndAlso FuncRet = 0 Then
-            KBtoVar(pKeyBuffer, CType(Key_nr, Short))
-        End If
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pKeyBuffer)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pBuffer)
-        Return FuncRet
+            If Key_nr >= 0 AndAlso FuncRet = 0 Then
+                KBtoVar(pKeyBuffer, CType(Key_nr, Short))
+            End If
+            Return FuncRet
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pKeyBuffer)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pBuffer)
+        End Try
     End Function
 
     ''' <summary>
