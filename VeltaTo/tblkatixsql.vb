@@ -885,15 +885,18 @@ Partial Public Class tblkatixsql
         pDBL = 31
         pData2 = Marshal.AllocHGlobal(pDBL)
         pKeyBuf = Marshal.AllocHGlobal(CType(pbKBL, Int32))
-        StructtoDB(pData2)
-        btrInsert = BTRCALLID(2, pvPB, pData2, pDBL, pKeyBuf, pbKBL, CType(Key_nr, Int16), ClientId)
-        If CType(Key_nr, Int16) >= 0 Then
-            If btrInsert = 0 Then
-                KBtoVar(pKeyBuf, CType(Key_nr, Int16))
+        Try
+            StructtoDB(pData2)
+            btrInsert = BTRCALLID(2, pvPB, pData2, pDBL, pKeyBuf, pbKBL, CType(Key_nr, Int16), ClientId)
+            If CType(Key_nr, Int16) >= 0 Then
+                If btrInsert = 0 Then
+                    KBtoVar(pKeyBuf, CType(Key_nr, Int16))
+                End If
             End If
-        End If
-        Marshal.FreeHGlobal(pKeyBuf)
-        Marshal.FreeHGlobal(pData2)
+        Finally
+            Marshal.FreeHGlobal(pKeyBuf)
+            Marshal.FreeHGlobal(pData2)
+        End Try
     End Function
 
     Public Overridable Function btrInsert(ByVal Key_nr As KeyName) As Int16
@@ -903,15 +906,18 @@ Partial Public Class tblkatixsql
         pDBL = 31
         pData2 = Marshal.AllocHGlobal(pDBL)
         pKeyBuf = Marshal.AllocHGlobal(CType(pbKBL, Int32))
-        StructtoDB(pData2)
-        btrInsert = BTRCALL(2, pvPB, pData2, pDBL, pKeyBuf, pbKBL, CType(Key_nr, Int16))
-        If CType(Key_nr, Int16) >= 0 Then
-            If btrInsert = 0 Then
-                KBtoVar(pKeyBuf, CType(Key_nr, Int16))
+        Try
+            StructtoDB(pData2)
+            btrInsert = BTRCALL(2, pvPB, pData2, pDBL, pKeyBuf, pbKBL, CType(Key_nr, Int16))
+            If CType(Key_nr, Int16) >= 0 Then
+                If btrInsert = 0 Then
+                    KBtoVar(pKeyBuf, CType(Key_nr, Int16))
+                End If
             End If
-        End If
-        Marshal.FreeHGlobal(pKeyBuf)
-        Marshal.FreeHGlobal(pData2)
+        Finally
+            Marshal.FreeHGlobal(pKeyBuf)
+            Marshal.FreeHGlobal(pData2)
+        End Try
     End Function
 
     ''' <summary>
@@ -925,15 +931,18 @@ Partial Public Class tblkatixsql
         pDBL = 31
         pData2 = Marshal.AllocHGlobal(pDBL)
         pKeyBuf = Marshal.AllocHGlobal(CType(pbKBL, Int32))
-        StructtoDB(pData2)
-        btrUpdate = BTRCALLID(3, pvPB, pData2, pDBL, pKeyBuf, pbKBL, CType(Key_nr, Int16), ClientId)
-        If CType(Key_nr, Int16) >= 0 Then
-            If btrUpdate = 0 Then
-                KBtoVar(pKeyBuf, CType(Key_nr, Int16))
+        Try
+            StructtoDB(pData2)
+            btrUpdate = BTRCALLID(3, pvPB, pData2, pDBL, pKeyBuf, pbKBL, CType(Key_nr, Int16), ClientId)
+            If CType(Key_nr, Int16) >= 0 Then
+                If btrUpdate = 0 Then
+                    KBtoVar(pKeyBuf, CType(Key_nr, Int16))
+                End If
             End If
-        End If
-        Marshal.FreeHGlobal(pKeyBuf)
-        Marshal.FreeHGlobal(pData2)
+        Finally
+            Marshal.FreeHGlobal(pKeyBuf)
+            Marshal.FreeHGlobal(pData2)
+        End Try
     End Function
 
     Public Overridable Function btrUpdate(ByVal Key_nr As KeyName) As Int16
@@ -943,15 +952,18 @@ Partial Public Class tblkatixsql
         pDBL = 31
         pData2 = Marshal.AllocHGlobal(pDBL)
         pKeyBuf = Marshal.AllocHGlobal(CType(pbKBL, Int32))
-        StructtoDB(pData2)
-        btrUpdate = BTRCALL(3, pvPB, pData2, pDBL, pKeyBuf, pbKBL, CType(Key_nr, Int16))
-        If CType(Key_nr, Int16) >= 0 Then
-            If btrUpdate = 0 Then
-                KBtoVar(pKeyBuf, CType(Key_nr, Int16))
+        Try
+            StructtoDB(pData2)
+            btrUpdate = BTRCALL(3, pvPB, pData2, pDBL, pKeyBuf, pbKBL, CType(Key_nr, Int16))
+            If CType(Key_nr, Int16) >= 0 Then
+                If btrUpdate = 0 Then
+                    KBtoVar(pKeyBuf, CType(Key_nr, Int16))
+                End If
             End If
-        End If
-        Marshal.FreeHGlobal(pKeyBuf)
-        Marshal.FreeHGlobal(pData2)
+        Finally
+            Marshal.FreeHGlobal(pKeyBuf)
+            Marshal.FreeHGlobal(pData2)
+        End Try
     End Function
 
     ''' <summary>
