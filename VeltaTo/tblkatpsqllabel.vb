@@ -415,28 +415,34 @@ Partial Public Class tblkatpsqllabel
         Dim DB_Lng As Short = 77
         Dim pvPtr As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(DB_Lng)
         Dim pvPtr2 As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-        Me.StructtoDB(pvPtr)
-        btrInsert = lybtrcom.Func.BTRCALLID(2, Me.pvPB, pvPtr, DB_Lng, pvPtr2, pbKBL, Key_nr, ClientId)
-        ' NoCurrencyChange is -1, so this test alone decides whether the key buffer holds a value
-        ' worth reading.
-        If (Key_nr >= KeyName.Key0) AndAlso (btrInsert = 0) Then
-            Me.KBtoVar(pvPtr2, Key_nr)
-        End If
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr2)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr)
+        Try
+            Me.StructtoDB(pvPtr)
+            btrInsert = lybtrcom.Func.BTRCALLID(2, Me.pvPB, pvPtr, DB_Lng, pvPtr2, pbKBL, Key_nr, ClientId)
+            ' NoCurrencyChange is -1, so this test alone decides whether the key buffer holds a value
+            ' worth reading.
+            If (Key_nr >= KeyName.Key0) AndAlso (btrInsert = 0) Then
+                Me.KBtoVar(pvPtr2, Key_nr)
+            End If
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr2)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr)
+        End Try
     End Function
 
     Public Overridable Function btrInsert(ByVal Key_nr As KeyName) As Short
         Dim DB_Lng As Short = 77
         Dim pvPtr As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(DB_Lng)
         Dim pvPtr2 As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-        Me.StructtoDB(pvPtr)
-        btrInsert = lybtrcom.Func.BTRCALL(2, Me.pvPB, pvPtr, DB_Lng, pvPtr2, pbKBL, Key_nr)
-        If (Key_nr >= KeyName.Key0) AndAlso (btrInsert = 0) Then
-            Me.KBtoVar(pvPtr2, Key_nr)
-        End If
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr2)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr)
+        Try
+            Me.StructtoDB(pvPtr)
+            btrInsert = lybtrcom.Func.BTRCALL(2, Me.pvPB, pvPtr, DB_Lng, pvPtr2, pbKBL, Key_nr)
+            If (Key_nr >= KeyName.Key0) AndAlso (btrInsert = 0) Then
+                Me.KBtoVar(pvPtr2, Key_nr)
+            End If
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr2)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr)
+        End Try
     End Function
 
     ''' <summary>
@@ -447,26 +453,32 @@ Partial Public Class tblkatpsqllabel
         Dim DB_Lng As Short = 77
         Dim pvPtr As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(DB_Lng)
         Dim pvPtr2 As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-        Me.StructtoDB(pvPtr)
-        btrUpdate = lybtrcom.Func.BTRCALLID(3, Me.pvPB, pvPtr, DB_Lng, pvPtr2, pbKBL, Key_nr, ClientId)
-        If (Key_nr >= KeyName.Key0) AndAlso (btrUpdate = 0) Then
-            Me.KBtoVar(pvPtr2, Key_nr)
-        End If
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr2)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr)
+        Try
+            Me.StructtoDB(pvPtr)
+            btrUpdate = lybtrcom.Func.BTRCALLID(3, Me.pvPB, pvPtr, DB_Lng, pvPtr2, pbKBL, Key_nr, ClientId)
+            If (Key_nr >= KeyName.Key0) AndAlso (btrUpdate = 0) Then
+                Me.KBtoVar(pvPtr2, Key_nr)
+            End If
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr2)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr)
+        End Try
     End Function
 
     Public Overridable Function btrUpdate(ByVal Key_nr As KeyName) As Short
         Dim DB_Lng As Short = 77
         Dim pvPtr As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(DB_Lng)
         Dim pvPtr2 As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-        Me.StructtoDB(pvPtr)
-        btrUpdate = lybtrcom.Func.BTRCALL(3, Me.pvPB, pvPtr, DB_Lng, pvPtr2, pbKBL, Key_nr)
-        If (Key_nr >= KeyName.Key0) AndAlso (btrUpdate = 0) Then
-            Me.KBtoVar(pvPtr2, Key_nr)
-        End If
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr2)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr)
+        Try
+            Me.StructtoDB(pvPtr)
+            btrUpdate = lybtrcom.Func.BTRCALL(3, Me.pvPB, pvPtr, DB_Lng, pvPtr2, pbKBL, Key_nr)
+            If (Key_nr >= KeyName.Key0) AndAlso (btrUpdate = 0) Then
+                Me.KBtoVar(pvPtr2, Key_nr)
+            End If
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr2)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr)
+        End Try
     End Function
 
     ''' <summary>
