@@ -554,15 +554,18 @@ Partial Public Class tblkatpsqltipl
         pPtr1 = Marshal.AllocHGlobal(150)
         pPtr2 = Marshal.AllocHGlobal(pbKBL)
 
-        StructtoDB(pPtr1)
+        Try
+            StructtoDB(pPtr1)
 
-        btrInsert = lybtrcom.Func.BTRCALLID(2, pvPB, pPtr1, pPTM, pPtr2, pbKBL, CShort(Key_nr), ClientId)
+            btrInsert = lybtrcom.Func.BTRCALLID(2, pvPB, pPtr1, pPTM, pPtr2, pbKBL, CShort(Key_nr), ClientId)
 
-        ' `Not x <> 0` holds only when the status is 0.
-        If Key_nr >= 0 AndAlso Not btrInsert <> 0 Then KBtoVar(pPtr2, CShort(Key_nr))
+            ' `Not x <> 0` holds only when the status is 0.
+            If Key_nr >= 0 AndAlso Not btrInsert <> 0 Then KBtoVar(pPtr2, CShort(Key_nr))
 
-        Marshal.FreeHGlobal(pPtr2)
-        Marshal.FreeHGlobal(pPtr1)
+        Finally
+            Marshal.FreeHGlobal(pPtr2)
+            Marshal.FreeHGlobal(pPtr1)
+        End Try
 
     End Function
 
@@ -575,14 +578,17 @@ Partial Public Class tblkatpsqltipl
         pPtr1 = Marshal.AllocHGlobal(150)
         pPtr2 = Marshal.AllocHGlobal(pbKBL)
 
-        StructtoDB(pPtr1)
+        Try
+            StructtoDB(pPtr1)
 
-        btrInsert = lybtrcom.Func.BTRCALL(2, pvPB, pPtr1, pPTM, pPtr2, pbKBL, CShort(Key_nr))
+            btrInsert = lybtrcom.Func.BTRCALL(2, pvPB, pPtr1, pPTM, pPtr2, pbKBL, CShort(Key_nr))
 
-        If Key_nr >= 0 AndAlso Not btrInsert <> 0 Then KBtoVar(pPtr2, CShort(Key_nr))
+            If Key_nr >= 0 AndAlso Not btrInsert <> 0 Then KBtoVar(pPtr2, CShort(Key_nr))
 
-        Marshal.FreeHGlobal(pPtr2)
-        Marshal.FreeHGlobal(pPtr1)
+        Finally
+            Marshal.FreeHGlobal(pPtr2)
+            Marshal.FreeHGlobal(pPtr1)
+        End Try
 
     End Function
 
@@ -600,14 +606,17 @@ Partial Public Class tblkatpsqltipl
         pPtr1 = Marshal.AllocHGlobal(150)
         pPtr2 = Marshal.AllocHGlobal(pbKBL)
 
-        StructtoDB(pPtr1)
+        Try
+            StructtoDB(pPtr1)
 
-        btrUpdate = lybtrcom.Func.BTRCALLID(3, pvPB, pPtr1, pPTM, pPtr2, pbKBL, CShort(Key_nr), ClientId)
+            btrUpdate = lybtrcom.Func.BTRCALLID(3, pvPB, pPtr1, pPTM, pPtr2, pbKBL, CShort(Key_nr), ClientId)
 
-        If Key_nr >= 0 AndAlso Not btrUpdate <> 0 Then KBtoVar(pPtr2, CShort(Key_nr))
+            If Key_nr >= 0 AndAlso Not btrUpdate <> 0 Then KBtoVar(pPtr2, CShort(Key_nr))
 
-        Marshal.FreeHGlobal(pPtr2)
-        Marshal.FreeHGlobal(pPtr1)
+        Finally
+            Marshal.FreeHGlobal(pPtr2)
+            Marshal.FreeHGlobal(pPtr1)
+        End Try
 
     End Function
 
@@ -620,14 +629,17 @@ Partial Public Class tblkatpsqltipl
         pPtr1 = Marshal.AllocHGlobal(150)
         pPtr2 = Marshal.AllocHGlobal(pbKBL)
 
-        StructtoDB(pPtr1)
+        Try
+            StructtoDB(pPtr1)
 
-        btrUpdate = lybtrcom.Func.BTRCALL(3, pvPB, pPtr1, pPTM, pPtr2, pbKBL, CShort(Key_nr))
+            btrUpdate = lybtrcom.Func.BTRCALL(3, pvPB, pPtr1, pPTM, pPtr2, pbKBL, CShort(Key_nr))
 
-        If Key_nr >= 0 AndAlso Not btrUpdate <> 0 Then KBtoVar(pPtr2, CShort(Key_nr))
+            If Key_nr >= 0 AndAlso Not btrUpdate <> 0 Then KBtoVar(pPtr2, CShort(Key_nr))
 
-        Marshal.FreeHGlobal(pPtr2)
-        Marshal.FreeHGlobal(pPtr1)
+        Finally
+            Marshal.FreeHGlobal(pPtr2)
+            Marshal.FreeHGlobal(pPtr1)
+        End Try
 
     End Function
 
