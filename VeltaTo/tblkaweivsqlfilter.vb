@@ -997,24 +997,27 @@ Partial Public Class tblkaweivsqlfilter
         Dim lDL As Int16 = 667
         Dim lDB As IntPtr = Marshal.AllocHGlobal(lDL)
         Dim lKB As IntPtr = Marshal.AllocHGlobal(pbKBL)
-        ' The buffer is built from Fields before the call, and the engine stores the whole record.
-        StructtoDB(lDB)
-        ' Operation 2 is Insert. On success the engine returns the value of key Key_nr in the key
-        ' buffer.
-        btrInsert = BTRCALLID(2,
-                              pvPB,
-                              lDB,
-                              lDL,
-                              lKB,
-                              pbKBL,
-                              Key_nr,
-                              ClientId)
-        If Key_nr >= 0 AndAlso btrInsert = 0 Then
-            KBtoVar(lKB,
-                    Key_nr)
-        End If
-        Marshal.FreeHGlobal(lKB)
-        Marshal.FreeHGlobal(lDB)
+        Try
+            ' The buffer is built from Fields before the call, and the engine stores the whole record.
+            StructtoDB(lDB)
+            ' Operation 2 is Insert. On success the engine returns the value of key Key_nr in the key
+            ' buffer.
+            btrInsert = BTRCALLID(2,
+                                  pvPB,
+                                  lDB,
+                                  lDL,
+                                  lKB,
+                                  pbKBL,
+                                  Key_nr,
+                                  ClientId)
+            If Key_nr >= 0 AndAlso btrInsert = 0 Then
+                KBtoVar(lKB,
+                        Key_nr)
+            End If
+        Finally
+            Marshal.FreeHGlobal(lKB)
+            Marshal.FreeHGlobal(lDB)
+        End Try
     End Function
 
     ''' <summary>
@@ -1025,21 +1028,24 @@ Partial Public Class tblkaweivsqlfilter
         Dim lDL As Int16 = 667
         Dim lDB As IntPtr = Marshal.AllocHGlobal(lDL)
         Dim lKB As IntPtr = Marshal.AllocHGlobal(pbKBL)
-        ' Same order as above: the record is built before the insert call.
-        StructtoDB(lDB)
-        btrInsert = BTRCALL(2,
-                            pvPB,
-                            lDB,
-                            lDL,
-                            lKB,
-                            pbKBL,
-                            Key_nr)
-        If Key_nr >= 0 AndAlso btrInsert = 0 Then
-            KBtoVar(lKB,
-                    Key_nr)
-        End If
-        Marshal.FreeHGlobal(lKB)
-        Marshal.FreeHGlobal(lDB)
+        Try
+            ' Same order as above: the record is built before the insert call.
+            StructtoDB(lDB)
+            btrInsert = BTRCALL(2,
+                                pvPB,
+                                lDB,
+                                lDL,
+                                lKB,
+                                pbKBL,
+                                Key_nr)
+            If Key_nr >= 0 AndAlso btrInsert = 0 Then
+                KBtoVar(lKB,
+                        Key_nr)
+            End If
+        Finally
+            Marshal.FreeHGlobal(lKB)
+            Marshal.FreeHGlobal(lDB)
+        End Try
     End Function
 
     ''' <summary>
@@ -1054,24 +1060,27 @@ Partial Public Class tblkaweivsqlfilter
         Dim lDL As Int16 = 667
         Dim lDB As IntPtr = Marshal.AllocHGlobal(lDL)
         Dim lKB As IntPtr = Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(lDB)
-        ' On success the key buffer returns the key value for Key_nr, which KBtoVar copies into
-        ' Keys.
-        btrUpdate = BTRCALLID(3,
-                              pvPB,
-                              lDB,
-                              lDL,
-                              lKB,
-                              pbKBL,
-                              Key_nr,
-                              ClientId)
-        ' Skipped for NoCurrencyChange and on failure, so Keys stays unchanged.
-        If Key_nr >= 0 AndAlso btrUpdate = 0 Then
-            KBtoVar(lKB,
-                    Key_nr)
-        End If
-        Marshal.FreeHGlobal(lKB)
-        Marshal.FreeHGlobal(lDB)
+        Try
+            StructtoDB(lDB)
+            ' On success the key buffer returns the key value for Key_nr, which KBtoVar copies into
+            ' Keys.
+            btrUpdate = BTRCALLID(3,
+                                  pvPB,
+                                  lDB,
+                                  lDL,
+                                  lKB,
+                                  pbKBL,
+                                  Key_nr,
+                                  ClientId)
+            ' Skipped for NoCurrencyChange and on failure, so Keys stays unchanged.
+            If Key_nr >= 0 AndAlso btrUpdate = 0 Then
+                KBtoVar(lKB,
+                        Key_nr)
+            End If
+        Finally
+            Marshal.FreeHGlobal(lKB)
+            Marshal.FreeHGlobal(lDB)
+        End Try
     End Function
 
     ''' <summary>
@@ -1082,20 +1091,23 @@ Partial Public Class tblkaweivsqlfilter
         Dim lDL As Int16 = 667
         Dim lDB As IntPtr = Marshal.AllocHGlobal(lDL)
         Dim lKB As IntPtr = Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(lDB)
-        btrUpdate = BTRCALL(3,
-                            pvPB,
-                            lDB,
-                            lDL,
-                            lKB,
-                            pbKBL,
-                            Key_nr)
-        If Key_nr >= 0 AndAlso btrUpdate = 0 Then
-            KBtoVar(lKB,
-                    Key_nr)
-        End If
-        Marshal.FreeHGlobal(lKB)
-        Marshal.FreeHGlobal(lDB)
+        Try
+            StructtoDB(lDB)
+            btrUpdate = BTRCALL(3,
+                                pvPB,
+                                lDB,
+                                lDL,
+                                lKB,
+                                pbKBL,
+                                Key_nr)
+            If Key_nr >= 0 AndAlso btrUpdate = 0 Then
+                KBtoVar(lKB,
+                        Key_nr)
+            End If
+        Finally
+            Marshal.FreeHGlobal(lKB)
+            Marshal.FreeHGlobal(lDB)
+        End Try
     End Function
 
     ''' <summary>
