@@ -423,13 +423,16 @@ Partial Public Class tblkawgsqlfilter
         Dim pDataLen As Short = 1129
         Dim pData As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pDataLen)
         Dim pKey As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(pData)
+        Try
+            StructtoDB(pData)
 
-        ' The engine returns the new record's key value in pKey; it is not read back before being
-        ' freed. Key_nr NoCurrencyChange inserts without changing the current position.
-        btrInsert = Func.BTRCALLID(BTRFunctions.tInsert, pvPB, pData, pDataLen, pKey, pbKBL, CShort(Key_nr), ClientId)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pKey)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pData)
+            ' The engine returns the new record's key value in pKey; it is not read back before being
+            ' freed. Key_nr NoCurrencyChange inserts without changing the current position.
+            btrInsert = Func.BTRCALLID(BTRFunctions.tInsert, pvPB, pData, pDataLen, pKey, pbKBL, CShort(Key_nr), ClientId)
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pKey)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pData)
+        End Try
     End Function
 
 
@@ -437,11 +440,14 @@ Partial Public Class tblkawgsqlfilter
         Dim pDataLen As Short = 1129
         Dim pData As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pDataLen)
         Dim pKey As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(pData)
+        Try
+            StructtoDB(pData)
 
-        btrInsert = Func.BTRCALL(BTRFunctions.tInsert, pvPB, pData, pDataLen, pKey, pbKBL, CShort(Key_nr))
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pKey)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pData)
+            btrInsert = Func.BTRCALL(BTRFunctions.tInsert, pvPB, pData, pDataLen, pKey, pbKBL, CShort(Key_nr))
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pKey)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pData)
+        End Try
     End Function
 
 
@@ -449,13 +455,16 @@ Partial Public Class tblkawgsqlfilter
         Dim pDataLen As Short = 1129
         Dim pData As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pDataLen)
         Dim pKey As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(pData)
-        ' Update applies to the record made current by the last successful read on this position
-        ' block. Every field is written from Fields, so load the record first, or stored values
-        ' are replaced by whatever Fields holds.
-        btrUpdate = Func.BTRCALLID(BTRFunctions.tUpdate, pvPB, pData, pDataLen, pKey, pbKBL, CShort(Key_nr), ClientId)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pKey)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pData)
+        Try
+            StructtoDB(pData)
+            ' Update applies to the record made current by the last successful read on this position
+            ' block. Every field is written from Fields, so load the record first, or stored values
+            ' are replaced by whatever Fields holds.
+            btrUpdate = Func.BTRCALLID(BTRFunctions.tUpdate, pvPB, pData, pDataLen, pKey, pbKBL, CShort(Key_nr), ClientId)
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pKey)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pData)
+        End Try
     End Function
 
 
@@ -463,10 +472,13 @@ Partial Public Class tblkawgsqlfilter
         Dim pDataLen As Short = 1129
         Dim pData As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pDataLen)
         Dim pKey As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(pData)
-        btrUpdate = Func.BTRCALL(BTRFunctions.tUpdate, pvPB, pData, pDataLen, pKey, pbKBL, CShort(Key_nr))
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pKey)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(pData)
+        Try
+            StructtoDB(pData)
+            btrUpdate = Func.BTRCALL(BTRFunctions.tUpdate, pvPB, pData, pDataLen, pKey, pbKBL, CShort(Key_nr))
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pKey)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(pData)
+        End Try
     End Function
 
 
