@@ -497,12 +497,15 @@ Partial Public Class tblkazasqlfilter
 
 		pvDataPtr = Marshal.AllocHGlobal(pvDBL)
 		pvKeyPtr = Marshal.AllocHGlobal(pbKBL)
-		' The record is built in unmanaged memory from Fields just before the call and freed right
-		' after it.
-		StructtoDB(pvDataPtr)
-		btrInsert = BTRCALLID(2, pvPB, pvDataPtr, pvDBL, pvKeyPtr, pbKBL, Key_nr, ClientId)
-		Marshal.FreeHGlobal(pvKeyPtr)
-		Marshal.FreeHGlobal(pvDataPtr)
+		Try
+			' The record is built in unmanaged memory from Fields just before the call and freed right
+			' after it.
+			StructtoDB(pvDataPtr)
+			btrInsert = BTRCALLID(2, pvPB, pvDataPtr, pvDBL, pvKeyPtr, pbKBL, Key_nr, ClientId)
+		Finally
+			Marshal.FreeHGlobal(pvKeyPtr)
+			Marshal.FreeHGlobal(pvDataPtr)
+		End Try
 	
 	End Function
 	Public Overridable Function btrInsert(ByVal Key_nr As KeyName) As Short
@@ -512,10 +515,13 @@ Partial Public Class tblkazasqlfilter
 
 		pvDataPtr = Marshal.AllocHGlobal(pvDBL)
 		pvKeyPtr = Marshal.AllocHGlobal(pbKBL)
-		StructtoDB(pvDataPtr)
-		btrInsert = BTRCALL(2, pvPB, pvDataPtr, pvDBL, pvKeyPtr, pbKBL, Key_nr)
-		Marshal.FreeHGlobal(pvKeyPtr)
-		Marshal.FreeHGlobal(pvDataPtr)
+		Try
+			StructtoDB(pvDataPtr)
+			btrInsert = BTRCALL(2, pvPB, pvDataPtr, pvDBL, pvKeyPtr, pbKBL, Key_nr)
+		Finally
+			Marshal.FreeHGlobal(pvKeyPtr)
+			Marshal.FreeHGlobal(pvDataPtr)
+		End Try
 	
 	End Function
 	Public Overridable Function btrUpdate(ByVal Key_nr As KeyName, ByVal ClientId() As Byte) As Short
@@ -525,10 +531,13 @@ Partial Public Class tblkazasqlfilter
 
 		pvDataPtr = Marshal.AllocHGlobal(pvDBL)
 		pvKeyPtr = Marshal.AllocHGlobal(pbKBL)
-		StructtoDB(pvDataPtr)
-		btrUpdate = BTRCALLID(3, pvPB, pvDataPtr, pvDBL, pvKeyPtr, pbKBL, Key_nr, ClientId)
-		Marshal.FreeHGlobal(pvKeyPtr)
-		Marshal.FreeHGlobal(pvDataPtr)
+		Try
+			StructtoDB(pvDataPtr)
+			btrUpdate = BTRCALLID(3, pvPB, pvDataPtr, pvDBL, pvKeyPtr, pbKBL, Key_nr, ClientId)
+		Finally
+			Marshal.FreeHGlobal(pvKeyPtr)
+			Marshal.FreeHGlobal(pvDataPtr)
+		End Try
 	
 	End Function
 	Public Overridable Function btrUpdate(ByVal Key_nr As KeyName) As Short
@@ -538,10 +547,13 @@ Partial Public Class tblkazasqlfilter
 
 		pvDataPtr = Marshal.AllocHGlobal(pvDBL)
 		pvKeyPtr = Marshal.AllocHGlobal(pbKBL)
-		StructtoDB(pvDataPtr)
-		btrUpdate = BTRCALL(3, pvPB, pvDataPtr, pvDBL, pvKeyPtr, pbKBL, Key_nr)
-		Marshal.FreeHGlobal(pvKeyPtr)
-		Marshal.FreeHGlobal(pvDataPtr)
+		Try
+			StructtoDB(pvDataPtr)
+			btrUpdate = BTRCALL(3, pvPB, pvDataPtr, pvDBL, pvKeyPtr, pbKBL, Key_nr)
+		Finally
+			Marshal.FreeHGlobal(pvKeyPtr)
+			Marshal.FreeHGlobal(pvDataPtr)
+		End Try
 	
 	End Function
 	Public Overridable Function btrDelete(ByVal ClientId() As Byte) As Short
