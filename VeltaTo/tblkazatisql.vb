@@ -674,15 +674,18 @@ Partial Public Class tblkazatisql
         lDtaBfr = System.Runtime.InteropServices.Marshal.AllocHGlobal(lDtaBfrLen)
         Dim lKeyBfr As IntPtr
         lKeyBfr = System.Runtime.InteropServices.Marshal.AllocHGlobal(Me.pbKBL)
-        Me.StructtoDB(lDtaBfr)
-        Dim lRtrnCd As Short
-        lRtrnCd = lybtrcom.Func.BTRCALLID(2, Me.pvPB, lDtaBfr, lDtaBfrLen, lKeyBfr, Me.pbKBL, CType(Key_nr, Short), ClientId)
-        ' With NoCurrencyChange (-1) the engine sets no current key and returns none, so KBtoVar
-        ' is skipped. It is also skipped on any non-zero status.
-        If CType(Key_nr, Integer) >= 0 AndAlso lRtrnCd = 0 Then Me.KBtoVar(lKeyBfr, CType(Key_nr, Short))
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(lKeyBfr)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(lDtaBfr)
-        Return lRtrnCd
+        Try
+            Me.StructtoDB(lDtaBfr)
+            Dim lRtrnCd As Short
+            lRtrnCd = lybtrcom.Func.BTRCALLID(2, Me.pvPB, lDtaBfr, lDtaBfrLen, lKeyBfr, Me.pbKBL, CType(Key_nr, Short), ClientId)
+            ' With NoCurrencyChange (-1) the engine sets no current key and returns none, so KBtoVar
+            ' is skipped. It is also skipped on any non-zero status.
+            If CType(Key_nr, Integer) >= 0 AndAlso lRtrnCd = 0 Then Me.KBtoVar(lKeyBfr, CType(Key_nr, Short))
+            Return lRtrnCd
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(lKeyBfr)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(lDtaBfr)
+        End Try
     End Function
 
     Public Overridable Function btrInsert(ByVal Key_nr As KeyName) As Short
@@ -691,13 +694,16 @@ Partial Public Class tblkazatisql
         lDtaBfr = System.Runtime.InteropServices.Marshal.AllocHGlobal(lDtaBfrLen)
         Dim lKeyBfr As IntPtr
         lKeyBfr = System.Runtime.InteropServices.Marshal.AllocHGlobal(Me.pbKBL)
-        Me.StructtoDB(lDtaBfr)
-        Dim lRtrnCd As Short
-        lRtrnCd = lybtrcom.Func.BTRCALL(2, Me.pvPB, lDtaBfr, lDtaBfrLen, lKeyBfr, Me.pbKBL, CType(Key_nr, Short))
-        If CType(Key_nr, Integer) >= 0 AndAlso lRtrnCd = 0 Then Me.KBtoVar(lKeyBfr, CType(Key_nr, Short))
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(lKeyBfr)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(lDtaBfr)
-        Return lRtrnCd
+        Try
+            Me.StructtoDB(lDtaBfr)
+            Dim lRtrnCd As Short
+            lRtrnCd = lybtrcom.Func.BTRCALL(2, Me.pvPB, lDtaBfr, lDtaBfrLen, lKeyBfr, Me.pbKBL, CType(Key_nr, Short))
+            If CType(Key_nr, Integer) >= 0 AndAlso lRtrnCd = 0 Then Me.KBtoVar(lKeyBfr, CType(Key_nr, Short))
+            Return lRtrnCd
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(lKeyBfr)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(lDtaBfr)
+        End Try
     End Function
 
     ''' <summary>
@@ -710,13 +716,16 @@ Partial Public Class tblkazatisql
         lDtaBfr = System.Runtime.InteropServices.Marshal.AllocHGlobal(lDtaBfrLen)
         Dim lKeyBfr As IntPtr
         lKeyBfr = System.Runtime.InteropServices.Marshal.AllocHGlobal(Me.pbKBL)
-        Me.StructtoDB(lDtaBfr)
-        Dim lRtrnCd As Short
-        lRtrnCd = lybtrcom.Func.BTRCALLID(3, Me.pvPB, lDtaBfr, lDtaBfrLen, lKeyBfr, Me.pbKBL, CType(Key_nr, Short), ClientId)
-        If CType(Key_nr, Integer) >= 0 AndAlso lRtrnCd = 0 Then Me.KBtoVar(lKeyBfr, CType(Key_nr, Short))
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(lKeyBfr)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(lDtaBfr)
-        Return lRtrnCd
+        Try
+            Me.StructtoDB(lDtaBfr)
+            Dim lRtrnCd As Short
+            lRtrnCd = lybtrcom.Func.BTRCALLID(3, Me.pvPB, lDtaBfr, lDtaBfrLen, lKeyBfr, Me.pbKBL, CType(Key_nr, Short), ClientId)
+            If CType(Key_nr, Integer) >= 0 AndAlso lRtrnCd = 0 Then Me.KBtoVar(lKeyBfr, CType(Key_nr, Short))
+            Return lRtrnCd
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(lKeyBfr)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(lDtaBfr)
+        End Try
     End Function
 
     Public Overridable Function btrUpdate(ByVal Key_nr As KeyName) As Short
@@ -725,13 +734,16 @@ Partial Public Class tblkazatisql
         lDtaBfr = System.Runtime.InteropServices.Marshal.AllocHGlobal(lDtaBfrLen)
         Dim lKeyBfr As IntPtr
         lKeyBfr = System.Runtime.InteropServices.Marshal.AllocHGlobal(Me.pbKBL)
-        Me.StructtoDB(lDtaBfr)
-        Dim lRtrnCd As Short
-        lRtrnCd = lybtrcom.Func.BTRCALL(3, Me.pvPB, lDtaBfr, lDtaBfrLen, lKeyBfr, Me.pbKBL, CType(Key_nr, Short))
-        If CType(Key_nr, Integer) >= 0 AndAlso lRtrnCd = 0 Then Me.KBtoVar(lKeyBfr, CType(Key_nr, Short))
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(lKeyBfr)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(lDtaBfr)
-        Return lRtrnCd
+        Try
+            Me.StructtoDB(lDtaBfr)
+            Dim lRtrnCd As Short
+            lRtrnCd = lybtrcom.Func.BTRCALL(3, Me.pvPB, lDtaBfr, lDtaBfrLen, lKeyBfr, Me.pbKBL, CType(Key_nr, Short))
+            If CType(Key_nr, Integer) >= 0 AndAlso lRtrnCd = 0 Then Me.KBtoVar(lKeyBfr, CType(Key_nr, Short))
+            Return lRtrnCd
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(lKeyBfr)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(lDtaBfr)
+        End Try
     End Function
 
     ''' <summary>
