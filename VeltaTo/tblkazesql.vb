@@ -713,13 +713,16 @@ Partial Public Class tblkazesql
         Dim i2Ak As Short = 100
         i1Ak = Marshal.AllocHGlobal(i2Ak)
         Dim pp4 As IntPtr = Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(i1Ak)
-        pct = BTRCALLID(2, pvPB, i1Ak, i2Ak, pp4, pbKBL, Key_nr, ClientId)
-        ' A negative Key_nr such as NoCurrencyChange skips reading the key buffer back into
-        ' Keys.
-        If Key_nr >= 0 AndAlso pct = 0 Then KBtoVar(pp4, Key_nr)
-        Marshal.FreeHGlobal(pp4)
-        Marshal.FreeHGlobal(i1Ak)
+        Try
+            StructtoDB(i1Ak)
+            pct = BTRCALLID(2, pvPB, i1Ak, i2Ak, pp4, pbKBL, Key_nr, ClientId)
+            ' A negative Key_nr such as NoCurrencyChange skips reading the key buffer back into
+            ' Keys.
+            If Key_nr >= 0 AndAlso pct = 0 Then KBtoVar(pp4, Key_nr)
+        Finally
+            Marshal.FreeHGlobal(pp4)
+            Marshal.FreeHGlobal(i1Ak)
+        End Try
         btrInsert = pct
     End Function
     Public Overridable Function btrInsert(ByVal Key_nr As KeyName) As Short
@@ -728,11 +731,14 @@ Partial Public Class tblkazesql
         Dim i2Ak As Short = 100
         i1Ak = Marshal.AllocHGlobal(i2Ak)
         Dim pp4 As IntPtr = Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(i1Ak)
-        pct = lybtrcom.Func.BTRCALL(2, pvPB, i1Ak, i2Ak, pp4, pbKBL, Key_nr)
-        If Key_nr >= 0 AndAlso pct = 0 Then KBtoVar(pp4, Key_nr)
-        Marshal.FreeHGlobal(pp4)
-        Marshal.FreeHGlobal(i1Ak)
+        Try
+            StructtoDB(i1Ak)
+            pct = lybtrcom.Func.BTRCALL(2, pvPB, i1Ak, i2Ak, pp4, pbKBL, Key_nr)
+            If Key_nr >= 0 AndAlso pct = 0 Then KBtoVar(pp4, Key_nr)
+        Finally
+            Marshal.FreeHGlobal(pp4)
+            Marshal.FreeHGlobal(i1Ak)
+        End Try
         btrInsert = pct
     End Function
     ''' <summary>
@@ -745,11 +751,14 @@ Partial Public Class tblkazesql
         Dim i2Ak As Short = 100
         i1Ak = Marshal.AllocHGlobal(i2Ak)
         Dim pp4 As IntPtr = Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(i1Ak)
-        pct = BTRCALLID(3, pvPB, i1Ak, i2Ak, pp4, pbKBL, Key_nr, ClientId)
-        If Key_nr >= 0 AndAlso pct = 0 Then KBtoVar(pp4, Key_nr)
-        Marshal.FreeHGlobal(pp4)
-        Marshal.FreeHGlobal(i1Ak)
+        Try
+            StructtoDB(i1Ak)
+            pct = BTRCALLID(3, pvPB, i1Ak, i2Ak, pp4, pbKBL, Key_nr, ClientId)
+            If Key_nr >= 0 AndAlso pct = 0 Then KBtoVar(pp4, Key_nr)
+        Finally
+            Marshal.FreeHGlobal(pp4)
+            Marshal.FreeHGlobal(i1Ak)
+        End Try
         btrUpdate = pct
     End Function
     Public Overridable Function btrUpdate(ByVal Key_nr As KeyName) As Short
@@ -758,11 +767,14 @@ Partial Public Class tblkazesql
         Dim i2Ak As Short = 100
         i1Ak = Marshal.AllocHGlobal(i2Ak)
         Dim pp4 As IntPtr = Marshal.AllocHGlobal(pbKBL)
-        StructtoDB(i1Ak)
-        pct = lybtrcom.Func.BTRCALL(3, pvPB, i1Ak, i2Ak, pp4, pbKBL, Key_nr)
-        If Key_nr >= 0 AndAlso pct = 0 Then KBtoVar(pp4, Key_nr)
-        Marshal.FreeHGlobal(pp4)
-        Marshal.FreeHGlobal(i1Ak)
+        Try
+            StructtoDB(i1Ak)
+            pct = lybtrcom.Func.BTRCALL(3, pvPB, i1Ak, i2Ak, pp4, pbKBL, Key_nr)
+            If Key_nr >= 0 AndAlso pct = 0 Then KBtoVar(pp4, Key_nr)
+        Finally
+            Marshal.FreeHGlobal(pp4)
+            Marshal.FreeHGlobal(i1Ak)
+        End Try
         btrUpdate = pct
     End Function
     ''' <summary>
