@@ -2209,20 +2209,23 @@ Partial Public Class tblzenlavio
         l_bf1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(l_s1)
         l_bf2 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
-        ' Encodes the current pvFields. The key buffer is not filled beforehand; it only receives
-        ' the key the engine returns.
-        StructtoDB(l_bf1)
+        Try
+            ' Encodes the current pvFields. The key buffer is not filled beforehand; it only receives
+            ' the key the engine returns.
+            StructtoDB(l_bf1)
 
-        l_s2 = lybtrcom.Func.BTRCALLID(2, pvPB, l_bf1, l_s1, l_bf2, pbKBL, CType(Key_nr, Short), ClientId)
+            l_s2 = lybtrcom.Func.BTRCALLID(2, pvPB, l_bf1, l_s1, l_bf2, pbKBL, CType(Key_nr, Short), ClientId)
 
-        ' With key number -1 (NoCurrencyChange) no key comes back, so Keys stays as it was. A
-        ' failed call also leaves Keys untouched.
-        If Key_nr >= 0 Then
-            If l_s2 = 0 Then KBtoVar(l_bf2, CShort(Key_nr))
-        End If
+            ' With key number -1 (NoCurrencyChange) no key comes back, so Keys stays as it was. A
+            ' failed call also leaves Keys untouched.
+            If Key_nr >= 0 Then
+                If l_s2 = 0 Then KBtoVar(l_bf2, CShort(Key_nr))
+            End If
 
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(l_bf2)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(l_bf1)
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(l_bf2)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(l_bf1)
+        End Try
 
         btrInsert = l_s2
     End Function
@@ -2235,15 +2238,18 @@ Partial Public Class tblzenlavio
         l_bf1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(l_s1)
         l_bf2 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
-        StructtoDB(l_bf1)
+        Try
+            StructtoDB(l_bf1)
 
-        l_s2 = lybtrcom.Func.BTRCALL(2, pvPB, l_bf1, l_s1, l_bf2, pbKBL, CType(Key_nr, Short))
-        If Key_nr >= 0 Then
-            If l_s2 = 0 Then KBtoVar(l_bf2, CShort(Key_nr))
-        End If
+            l_s2 = lybtrcom.Func.BTRCALL(2, pvPB, l_bf1, l_s1, l_bf2, pbKBL, CType(Key_nr, Short))
+            If Key_nr >= 0 Then
+                If l_s2 = 0 Then KBtoVar(l_bf2, CShort(Key_nr))
+            End If
 
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(l_bf2)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(l_bf1)
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(l_bf2)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(l_bf1)
+        End Try
 
         btrInsert = l_s2
     End Function
@@ -2264,15 +2270,18 @@ Partial Public Class tblzenlavio
         l_bf1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(l_s1)
         l_bf2 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
-        StructtoDB(l_bf1)
+        Try
+            StructtoDB(l_bf1)
 
-        l_s2 = lybtrcom.Func.BTRCALLID(3, pvPB, l_bf1, l_s1, l_bf2, pbKBL, CType(Key_nr, Short), ClientId)
-        If Key_nr >= 0 Then
-            If l_s2 = 0 Then KBtoVar(l_bf2, CShort(Key_nr))
-        End If
+            l_s2 = lybtrcom.Func.BTRCALLID(3, pvPB, l_bf1, l_s1, l_bf2, pbKBL, CType(Key_nr, Short), ClientId)
+            If Key_nr >= 0 Then
+                If l_s2 = 0 Then KBtoVar(l_bf2, CShort(Key_nr))
+            End If
 
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(l_bf2)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(l_bf1)
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(l_bf2)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(l_bf1)
+        End Try
 
         btrUpdate = l_s2
     End Function
@@ -2285,15 +2294,18 @@ Partial Public Class tblzenlavio
         l_bf1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(l_s1)
         l_bf2 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
-        StructtoDB(l_bf1)
+        Try
+            StructtoDB(l_bf1)
 
-        l_s2 = lybtrcom.Func.BTRCALL(3, pvPB, l_bf1, l_s1, l_bf2, pbKBL, CType(Key_nr, Short))
-        If Key_nr >= 0 Then
-            If l_s2 = 0 Then KBtoVar(l_bf2, CShort(Key_nr))
-        End If
+            l_s2 = lybtrcom.Func.BTRCALL(3, pvPB, l_bf1, l_s1, l_bf2, pbKBL, CType(Key_nr, Short))
+            If Key_nr >= 0 Then
+                If l_s2 = 0 Then KBtoVar(l_bf2, CShort(Key_nr))
+            End If
 
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(l_bf2)
-        System.Runtime.InteropServices.Marshal.FreeHGlobal(l_bf1)
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(l_bf2)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(l_bf1)
+        End Try
 
         btrUpdate = l_s2
     End Function
