@@ -2488,21 +2488,24 @@ Partial Public Class tblzenlaviofilter
         Dim vKeyBuff As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Dim vRet As Short
 
-        ' Fields is packed into the data buffer before the call, so values set on Fields are what
-        ' gets written.
-        StructtoDB(vDtaPtr)
-        ' Insert is operation 2. The key buffer receives the key of the new record, which KBtoVar
-        ' copies when Key_nr is 0.
-        vRet = BTRCALLID(2, pvPB, vDtaPtr, vStructLgt, vKeyBuff, pbKBL, Key_nr, ClientId)
-        ' With NoCurrencyChange (-1), the engine returns no key and does not move the current
-        ' position, so there is nothing to copy into Keys. Keys is also left unchanged on any
-        ' non-zero status.
-        If Key_nr >= 0 AndAlso vRet = 0 Then
-            KBtoVar(vKeyBuff, Key_nr)
-        End If
+        Try
+            ' Fields is packed into the data buffer before the call, so values set on Fields are what
+            ' gets written.
+            StructtoDB(vDtaPtr)
+            ' Insert is operation 2. The key buffer receives the key of the new record, which KBtoVar
+            ' copies when Key_nr is 0.
+            vRet = BTRCALLID(2, pvPB, vDtaPtr, vStructLgt, vKeyBuff, pbKBL, Key_nr, ClientId)
+            ' With NoCurrencyChange (-1), the engine returns no key and does not move the current
+            ' position, so there is nothing to copy into Keys. Keys is also left unchanged on any
+            ' non-zero status.
+            If Key_nr >= 0 AndAlso vRet = 0 Then
+                KBtoVar(vKeyBuff, Key_nr)
+            End If
 
-        Marshal.FreeHGlobal(vKeyBuff)
-        Marshal.FreeHGlobal(vDtaPtr)
+        Finally
+            Marshal.FreeHGlobal(vKeyBuff)
+            Marshal.FreeHGlobal(vDtaPtr)
+        End Try
 
         Return vRet
     End Function
@@ -2515,15 +2518,18 @@ Partial Public Class tblzenlaviofilter
         Dim vKeyBuff As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Dim vRet As Short
 
-        StructtoDB(vDtaPtr)
-        vRet = BTRCALL(2, pvPB, vDtaPtr, vStructLgt, vKeyBuff, pbKBL, Key_nr)
-        ' Keys is refreshed only for a real key number and only on status 0.
-        If Key_nr >= 0 AndAlso vRet = 0 Then
-            KBtoVar(vKeyBuff, Key_nr)
-        End If
+        Try
+            StructtoDB(vDtaPtr)
+            vRet = BTRCALL(2, pvPB, vDtaPtr, vStructLgt, vKeyBuff, pbKBL, Key_nr)
+            ' Keys is refreshed only for a real key number and only on status 0.
+            If Key_nr >= 0 AndAlso vRet = 0 Then
+                KBtoVar(vKeyBuff, Key_nr)
+            End If
 
-        Marshal.FreeHGlobal(vKeyBuff)
-        Marshal.FreeHGlobal(vDtaPtr)
+        Finally
+            Marshal.FreeHGlobal(vKeyBuff)
+            Marshal.FreeHGlobal(vDtaPtr)
+        End Try
 
         Return vRet
     End Function
@@ -2536,17 +2542,20 @@ Partial Public Class tblzenlaviofilter
         Dim vKeyBuff As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Dim vRet As Short
 
-        StructtoDB(vDtaPtr)
-        ' Update (operation 3) rewrites the current record, so a successful read or step on this
-        ' instance must come first.
-        vRet = BTRCALLID(3, pvPB, vDtaPtr, vStructLgt, vKeyBuff, pbKBL, Key_nr, ClientId)
-        ' On status 0 with key 0, the key of the updated record is copied back into Keys.
-        If Key_nr >= 0 AndAlso vRet = 0 Then
-            KBtoVar(vKeyBuff, Key_nr)
-        End If
+        Try
+            StructtoDB(vDtaPtr)
+            ' Update (operation 3) rewrites the current record, so a successful read or step on this
+            ' instance must come first.
+            vRet = BTRCALLID(3, pvPB, vDtaPtr, vStructLgt, vKeyBuff, pbKBL, Key_nr, ClientId)
+            ' On status 0 with key 0, the key of the updated record is copied back into Keys.
+            If Key_nr >= 0 AndAlso vRet = 0 Then
+                KBtoVar(vKeyBuff, Key_nr)
+            End If
 
-        Marshal.FreeHGlobal(vKeyBuff)
-        Marshal.FreeHGlobal(vDtaPtr)
+        Finally
+            Marshal.FreeHGlobal(vKeyBuff)
+            Marshal.FreeHGlobal(vDtaPtr)
+        End Try
 
         Return vRet
     End Function
@@ -2559,14 +2568,17 @@ Partial Public Class tblzenlaviofilter
         Dim vKeyBuff As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Dim vRet As Short
 
-        StructtoDB(vDtaPtr)
-        vRet = BTRCALL(3, pvPB, vDtaPtr, vStructLgt, vKeyBuff, pbKBL, Key_nr)
-        If Key_nr >= 0 AndAlso vRet = 0 Then
-            KBtoVar(vKeyBuff, Key_nr)
-        End If
+        Try
+            StructtoDB(vDtaPtr)
+            vRet = BTRCALL(3, pvPB, vDtaPtr, vStructLgt, vKeyBuff, pbKBL, Key_nr)
+            If Key_nr >= 0 AndAlso vRet = 0 Then
+                KBtoVar(vKeyBuff, Key_nr)
+            End If
 
-        Marshal.FreeHGlobal(vKeyBuff)
-        Marshal.FreeHGlobal(vDtaPtr)
+        Finally
+            Marshal.FreeHGlobal(vKeyBuff)
+            Marshal.FreeHGlobal(vDtaPtr)
+        End Try
 
         Return vRet
     End Function
