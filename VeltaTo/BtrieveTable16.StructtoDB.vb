@@ -50,10 +50,9 @@ Partial Public Class BtrieveTable16
         ' Each pass packs two digits into byte i, digit j-1 in the high nibble and digit j in the
         ' low nibble. It then moves one byte left and two digits left.
         For j = strConvert.Length - 2 To 1 Step -2
-            ' Byte 0 is never filled by this loop; it is left for a single leftover digit or for
-            ' the zero fill. If the loop stops here, j still holds the index of the first digit
-            ' not yet packed.
-            If i <= 0 Then Exit For
+            ' The loop stops once byte 0 has been filled. If it stops here, j still holds the
+            ' index of the first digit not yet packed.
+            If i < 0 Then Exit For
             nibble1 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
             nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j - 1))
             ' For 12345 this writes &H34 to byte 2, then &H12 to byte 1.
@@ -62,9 +61,9 @@ Partial Public Class BtrieveTable16
         Next
         ' After a full run VB leaves j one step past its last value. So j is 0 when one digit is
         ' left over and -1 when none is. After an Exit For, j still points at an unpacked digit.
-        ' In both cases that digit goes alone into the low nibble of byte i. Any digits to its
-        ' left are dropped without error, so the field silently keeps only the low-order digits.
-        If j >= 0 Then
+        ' If a byte is left, that digit goes alone into the low nibble of byte i. Digits that find
+        ' no byte are dropped without error, so the field silently keeps only the low-order digits.
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.RecordKey(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -121,13 +120,13 @@ Partial Public Class BtrieveTable16
         nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
         pvFieldsIntern.RecordCode(2) = CByte(komma + (nibble2 * 16))
         For j = strConvert.Length - 2 To 1 Step -2
-            If i <= 0 Then Exit For
+            If i < 0 Then Exit For
             nibble1 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
             nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j - 1))
             pvFieldsIntern.RecordCode(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.RecordCode(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -150,13 +149,13 @@ Partial Public Class BtrieveTable16
         nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
         pvFieldsIntern.RecordDate(5) = CByte(komma + (nibble2 * 16))
         For j = strConvert.Length - 2 To 1 Step -2
-            If i <= 0 Then Exit For
+            If i < 0 Then Exit For
             nibble1 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
             nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j - 1))
             pvFieldsIntern.RecordDate(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.RecordDate(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -164,8 +163,8 @@ Partial Public Class BtrieveTable16
             pvFieldsIntern.RecordDate(i) = &H0
         Next
 
-        ' RecordSeries is two bytes. With i = 0 the pair loop exits on its first pass, so byte 0
-        ' only ever gets a single digit or zero.
+        ' RecordSeries is two bytes. With i = 0 the pair loop fills only byte 0, so three digits
+        ' fit.
         strConvert = pvFields.fldlkart1.ToString("F0")
         If strConvert.Chars(0) = "-" Then
             komma = &HD
@@ -180,13 +179,13 @@ Partial Public Class BtrieveTable16
         nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
         pvFieldsIntern.RecordSeries(1) = CByte(komma + (nibble2 * 16))
         For j = strConvert.Length - 2 To 1 Step -2
-            If i <= 0 Then Exit For
+            If i < 0 Then Exit For
             nibble1 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
             nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j - 1))
             pvFieldsIntern.RecordSeries(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.RecordSeries(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -209,13 +208,13 @@ Partial Public Class BtrieveTable16
         nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
         pvFieldsIntern.RecordMarker(2) = CByte(komma + (nibble2 * 16))
         For j = strConvert.Length - 2 To 1 Step -2
-            If i <= 0 Then Exit For
+            If i < 0 Then Exit For
             nibble1 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
             nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j - 1))
             pvFieldsIntern.RecordMarker(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.RecordMarker(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -238,13 +237,13 @@ Partial Public Class BtrieveTable16
         nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
         pvFieldsIntern.RecordCounter(3) = CByte(komma + (nibble2 * 16))
         For j = strConvert.Length - 2 To 1 Step -2
-            If i <= 0 Then Exit For
+            If i < 0 Then Exit For
             nibble1 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
             nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j - 1))
             pvFieldsIntern.RecordCounter(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.RecordCounter(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -267,13 +266,13 @@ Partial Public Class BtrieveTable16
         nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
         pvFieldsIntern.RecordStamp(5) = CByte(komma + (nibble2 * 16))
         For j = strConvert.Length - 2 To 1 Step -2
-            If i <= 0 Then Exit For
+            If i < 0 Then Exit For
             nibble1 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
             nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j - 1))
             pvFieldsIntern.RecordStamp(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.RecordStamp(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -296,13 +295,13 @@ Partial Public Class BtrieveTable16
         nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
         pvFieldsIntern.RecordSlot(1) = CByte(komma + (nibble2 * 16))
         For j = strConvert.Length - 2 To 1 Step -2
-            If i <= 0 Then Exit For
+            If i < 0 Then Exit For
             nibble1 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
             nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j - 1))
             pvFieldsIntern.RecordSlot(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.RecordSlot(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -325,13 +324,13 @@ Partial Public Class BtrieveTable16
         nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
         pvFieldsIntern.RecordBatch(2) = CByte(komma + (nibble2 * 16))
         For j = strConvert.Length - 2 To 1 Step -2
-            If i <= 0 Then Exit For
+            If i < 0 Then Exit For
             nibble1 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
             nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j - 1))
             pvFieldsIntern.RecordBatch(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.RecordBatch(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -354,13 +353,13 @@ Partial Public Class BtrieveTable16
         nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
         pvFieldsIntern.RecordRevision(3) = CByte(komma + (nibble2 * 16))
         For j = strConvert.Length - 2 To 1 Step -2
-            If i <= 0 Then Exit For
+            If i < 0 Then Exit For
             nibble1 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
             nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j - 1))
             pvFieldsIntern.RecordRevision(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.RecordRevision(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -383,13 +382,13 @@ Partial Public Class BtrieveTable16
         nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
         pvFieldsIntern.RecordTimestamp(5) = CByte(komma + (nibble2 * 16))
         For j = strConvert.Length - 2 To 1 Step -2
-            If i <= 0 Then Exit For
+            If i < 0 Then Exit For
             nibble1 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
             nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j - 1))
             pvFieldsIntern.RecordTimestamp(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.RecordTimestamp(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -412,13 +411,13 @@ Partial Public Class BtrieveTable16
         nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
         pvFieldsIntern.RecordIndex(2) = CByte(komma + (nibble2 * 16))
         For j = strConvert.Length - 2 To 1 Step -2
-            If i <= 0 Then Exit For
+            If i < 0 Then Exit For
             nibble1 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
             nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j - 1))
             pvFieldsIntern.RecordIndex(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.RecordIndex(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -441,13 +440,13 @@ Partial Public Class BtrieveTable16
         nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
         pvFieldsIntern.RecordCategory(1) = CByte(komma + (nibble2 * 16))
         For j = strConvert.Length - 2 To 1 Step -2
-            If i <= 0 Then Exit For
+            If i < 0 Then Exit For
             nibble1 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
             nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j - 1))
             pvFieldsIntern.RecordCategory(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.RecordCategory(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -470,13 +469,13 @@ Partial Public Class BtrieveTable16
         nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
         pvFieldsIntern.RecordTotal(3) = CByte(komma + (nibble2 * 16))
         For j = strConvert.Length - 2 To 1 Step -2
-            If i <= 0 Then Exit For
+            If i < 0 Then Exit For
             nibble1 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
             nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j - 1))
             pvFieldsIntern.RecordTotal(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.RecordTotal(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -528,13 +527,13 @@ Partial Public Class BtrieveTable16
         nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
         pvFieldsIntern.RecordReserve(5) = CByte(komma + (nibble2 * 16))
         For j = strConvert.Length - 2 To 1 Step -2
-            If i <= 0 Then Exit For
+            If i < 0 Then Exit For
             nibble1 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
             nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j - 1))
             pvFieldsIntern.RecordReserve(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.RecordReserve(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -560,13 +559,13 @@ Partial Public Class BtrieveTable16
         nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
         pvFieldsIntern.WsnrPart(1) = CByte(komma + (nibble2 * 16))
         For j = strConvert.Length - 2 To 1 Step -2
-            If i <= 0 Then Exit For
+            If i < 0 Then Exit For
             nibble1 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
             nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j - 1))
             pvFieldsIntern.WsnrPart(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.WsnrPart(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -603,13 +602,13 @@ Partial Public Class BtrieveTable16
         nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
         pvFieldsIntern.UmvonCode(1) = CByte(komma + (nibble2 * 16))
         For j = strConvert.Length - 2 To 1 Step -2
-            If i <= 0 Then Exit For
+            If i < 0 Then Exit For
             nibble1 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
             nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j - 1))
             pvFieldsIntern.UmvonCode(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.UmvonCode(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -633,13 +632,13 @@ Partial Public Class BtrieveTable16
         nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
         pvFieldsIntern.UmbisCode(1) = CByte(komma + (nibble2 * 16))
         For j = strConvert.Length - 2 To 1 Step -2
-            If i <= 0 Then Exit For
+            If i < 0 Then Exit For
             nibble1 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
             nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j - 1))
             pvFieldsIntern.UmbisCode(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.UmbisCode(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -671,13 +670,13 @@ Partial Public Class BtrieveTable16
         nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
         pvFieldsIntern.UhrzPart(2) = CByte(komma + (nibble2 * 16))
         For j = strConvert.Length - 2 To 1 Step -2
-            If i <= 0 Then Exit For
+            If i < 0 Then Exit For
             nibble1 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
             nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j - 1))
             pvFieldsIntern.UhrzPart(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.UhrzPart(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -738,13 +737,13 @@ Partial Public Class BtrieveTable16
         nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
         pvFieldsIntern.EkbetragPart(4) = CByte(komma + (nibble2 * 16))
         For j = strConvert.Length - 2 To 1 Step -2
-            If i <= 0 Then Exit For
+            If i < 0 Then Exit For
             nibble1 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
             nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j - 1))
             pvFieldsIntern.EkbetragPart(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.EkbetragPart(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -768,13 +767,13 @@ Partial Public Class BtrieveTable16
         nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
         pvFieldsIntern.VkarnrPart(2) = CByte(komma + (nibble2 * 16))
         For j = strConvert.Length - 2 To 1 Step -2
-            If i <= 0 Then Exit For
+            If i < 0 Then Exit For
             nibble1 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
             nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j - 1))
             pvFieldsIntern.VkarnrPart(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.VkarnrPart(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -803,13 +802,13 @@ Partial Public Class BtrieveTable16
         nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
         pvFieldsIntern.VkmengePart(3) = CByte(komma + (nibble2 * 16))
         For j = strConvert.Length - 2 To 1 Step -2
-            If i <= 0 Then Exit For
+            If i < 0 Then Exit For
             nibble1 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
             nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j - 1))
             pvFieldsIntern.VkmengePart(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.VkmengePart(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -833,13 +832,13 @@ Partial Public Class BtrieveTable16
         nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
         pvFieldsIntern.WebelegPart(5) = CByte(komma + (nibble2 * 16))
         For j = strConvert.Length - 2 To 1 Step -2
-            If i <= 0 Then Exit For
+            If i < 0 Then Exit For
             nibble1 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
             nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j - 1))
             pvFieldsIntern.WebelegPart(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.WebelegPart(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -897,13 +896,13 @@ Partial Public Class BtrieveTable16
         nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
         pvFieldsIntern.EkinhaltPart(4) = CByte(komma + (nibble2 * 16))
         For j = strConvert.Length - 2 To 1 Step -2
-            If i <= 0 Then Exit For
+            If i < 0 Then Exit For
             nibble1 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
             nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j - 1))
             pvFieldsIntern.EkinhaltPart(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.EkinhaltPart(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -931,13 +930,13 @@ Partial Public Class BtrieveTable16
         nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
         pvFieldsIntern.EkeinhProGebindePart(2) = CByte(komma + (nibble2 * 16))
         For j = strConvert.Length - 2 To 1 Step -2
-            If i <= 0 Then Exit For
+            If i < 0 Then Exit For
             nibble1 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
             nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j - 1))
             pvFieldsIntern.EkeinhProGebindePart(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.EkeinhProGebindePart(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -969,13 +968,13 @@ Partial Public Class BtrieveTable16
         nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
         pvFieldsIntern.BestAltGebindePart(2) = CByte(komma + (nibble2 * 16))
         For j = strConvert.Length - 2 To 1 Step -2
-            If i <= 0 Then Exit For
+            If i < 0 Then Exit For
             nibble1 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
             nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j - 1))
             pvFieldsIntern.BestAltGebindePart(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.BestAltGebindePart(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -999,13 +998,13 @@ Partial Public Class BtrieveTable16
         nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
         pvFieldsIntern.BestAltGanzePart(3) = CByte(komma + (nibble2 * 16))
         For j = strConvert.Length - 2 To 1 Step -2
-            If i <= 0 Then Exit For
+            If i < 0 Then Exit For
             nibble1 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
             nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j - 1))
             pvFieldsIntern.BestAltGanzePart(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.BestAltGanzePart(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -1029,13 +1028,13 @@ Partial Public Class BtrieveTable16
         nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
         pvFieldsIntern.BestAltOffenPart(3) = CByte(komma + (nibble2 * 16))
         For j = strConvert.Length - 2 To 1 Step -2
-            If i <= 0 Then Exit For
+            If i < 0 Then Exit For
             nibble1 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
             nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j - 1))
             pvFieldsIntern.BestAltOffenPart(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.BestAltOffenPart(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -1059,13 +1058,13 @@ Partial Public Class BtrieveTable16
         nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
         pvFieldsIntern.BestAltInklePart(6) = CByte(komma + (nibble2 * 16))
         For j = strConvert.Length - 2 To 1 Step -2
-            If i <= 0 Then Exit For
+            If i < 0 Then Exit For
             nibble1 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
             nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j - 1))
             pvFieldsIntern.BestAltInklePart(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.BestAltInklePart(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -1089,13 +1088,13 @@ Partial Public Class BtrieveTable16
         nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
         pvFieldsIntern.BestVeraendGebPart(2) = CByte(komma + (nibble2 * 16))
         For j = strConvert.Length - 2 To 1 Step -2
-            If i <= 0 Then Exit For
+            If i < 0 Then Exit For
             nibble1 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
             nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j - 1))
             pvFieldsIntern.BestVeraendGebPart(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.BestVeraendGebPart(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -1119,13 +1118,13 @@ Partial Public Class BtrieveTable16
         nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
         pvFieldsIntern.BestVeraendGanzePart(3) = CByte(komma + (nibble2 * 16))
         For j = strConvert.Length - 2 To 1 Step -2
-            If i <= 0 Then Exit For
+            If i < 0 Then Exit For
             nibble1 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
             nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j - 1))
             pvFieldsIntern.BestVeraendGanzePart(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.BestVeraendGanzePart(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -1149,13 +1148,13 @@ Partial Public Class BtrieveTable16
         nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
         pvFieldsIntern.BestVeraendOffenPart(3) = CByte(komma + (nibble2 * 16))
         For j = strConvert.Length - 2 To 1 Step -2
-            If i <= 0 Then Exit For
+            If i < 0 Then Exit For
             nibble1 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
             nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j - 1))
             pvFieldsIntern.BestVeraendOffenPart(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.BestVeraendOffenPart(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -1179,13 +1178,13 @@ Partial Public Class BtrieveTable16
         nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
         pvFieldsIntern.BestVeraendInklePart(6) = CByte(komma + (nibble2 * 16))
         For j = strConvert.Length - 2 To 1 Step -2
-            If i <= 0 Then Exit For
+            If i < 0 Then Exit For
             nibble1 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
             nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j - 1))
             pvFieldsIntern.BestVeraendInklePart(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.BestVeraendInklePart(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -1209,13 +1208,13 @@ Partial Public Class BtrieveTable16
         nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
         pvFieldsIntern.BestNeuGebindePart(2) = CByte(komma + (nibble2 * 16))
         For j = strConvert.Length - 2 To 1 Step -2
-            If i <= 0 Then Exit For
+            If i < 0 Then Exit For
             nibble1 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
             nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j - 1))
             pvFieldsIntern.BestNeuGebindePart(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.BestNeuGebindePart(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -1239,13 +1238,13 @@ Partial Public Class BtrieveTable16
         nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
         pvFieldsIntern.BestNeuGanzePart(3) = CByte(komma + (nibble2 * 16))
         For j = strConvert.Length - 2 To 1 Step -2
-            If i <= 0 Then Exit For
+            If i < 0 Then Exit For
             nibble1 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
             nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j - 1))
             pvFieldsIntern.BestNeuGanzePart(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.BestNeuGanzePart(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -1269,13 +1268,13 @@ Partial Public Class BtrieveTable16
         nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
         pvFieldsIntern.BestNeuOffenPart(3) = CByte(komma + (nibble2 * 16))
         For j = strConvert.Length - 2 To 1 Step -2
-            If i <= 0 Then Exit For
+            If i < 0 Then Exit For
             nibble1 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
             nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j - 1))
             pvFieldsIntern.BestNeuOffenPart(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.BestNeuOffenPart(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -1299,13 +1298,13 @@ Partial Public Class BtrieveTable16
         nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
         pvFieldsIntern.BestNeuInklePart(6) = CByte(komma + (nibble2 * 16))
         For j = strConvert.Length - 2 To 1 Step -2
-            If i <= 0 Then Exit For
+            If i < 0 Then Exit For
             nibble1 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
             nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j - 1))
             pvFieldsIntern.BestNeuInklePart(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.BestNeuInklePart(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -1331,13 +1330,13 @@ Partial Public Class BtrieveTable16
         nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
         pvFieldsIntern.BestAltInanteilPart(6) = CByte(komma + (nibble2 * 16))
         For j = strConvert.Length - 2 To 1 Step -2
-            If i <= 0 Then Exit For
+            If i < 0 Then Exit For
             nibble1 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
             nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j - 1))
             pvFieldsIntern.BestAltInanteilPart(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.BestAltInanteilPart(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -1361,13 +1360,13 @@ Partial Public Class BtrieveTable16
         nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
         pvFieldsIntern.BestVeraendInantPart(6) = CByte(komma + (nibble2 * 16))
         For j = strConvert.Length - 2 To 1 Step -2
-            If i <= 0 Then Exit For
+            If i < 0 Then Exit For
             nibble1 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
             nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j - 1))
             pvFieldsIntern.BestVeraendInantPart(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.BestVeraendInantPart(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
@@ -1391,13 +1390,13 @@ Partial Public Class BtrieveTable16
         nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
         pvFieldsIntern.BestNeuInanteilPart(6) = CByte(komma + (nibble2 * 16))
         For j = strConvert.Length - 2 To 1 Step -2
-            If i <= 0 Then Exit For
+            If i < 0 Then Exit For
             nibble1 = Translate.Cmmn_ChrToInt(strConvert.Chars(j))
             nibble2 = Translate.Cmmn_ChrToInt(strConvert.Chars(j - 1))
             pvFieldsIntern.BestNeuInanteilPart(i) = CByte(nibble1 + (nibble2 * 16))
             i -= 1
         Next
-        If j >= 0 Then
+        If j >= 0 AndAlso i >= 0 Then
             pvFieldsIntern.BestNeuInanteilPart(i) = CByte(Translate.Cmmn_ChrToInt(strConvert.Chars(j)))
             i -= 1
         End If
