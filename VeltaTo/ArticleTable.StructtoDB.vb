@@ -49,10 +49,9 @@ Partial Public Class ArticleTable
             End If
         Next ii
 
-        ' Header is written at indexes 0 to 2: the sign byte at 2, one digit pair at 1, and a
-        ' single digit in the low nibble of 0. At most four digits are kept, and higher digits are
-        ' not written. Example: 123 gives 00 12 3C, -123 gives 00 12 3D, and 12345 gives 02 34 5C
-        ' with the leading 1 left out.
+        ' Header is written at indexes 0 to 2: the sign byte at 2, then digit pairs at 1 and 0.
+        ' At most five digits are kept, and higher digits are not written. Example: 123 gives
+        ' 00 12 3C, -123 gives 00 12 3D, and 12345 gives 12 34 5C.
         i = 1
         intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(strtmp.Length - 1))
         ' The lowest digit goes into the high nibble and the sign into the low nibble. With digits
@@ -61,9 +60,9 @@ Partial Public Class ArticleTable
 
         ii = strtmp.Length - 2
         ' Each pass packs two digits into one byte: the left digit in the high nibble, the right
-        ' digit in the low nibble. ii > 0 ensures both characters exist. i > 0 stops before index
-        ' 0, which only ever receives the single digit written below.
-        While ii > 0 And i > 0
+        ' digit in the low nibble. ii > 0 ensures both characters exist. i >= 0 lets index 0
+        ' receive a pair as well.
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.Header(i) = CType(intadd + intread * 16, Byte)
@@ -71,10 +70,9 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        ' This is reached with ii = 0 when one odd digit is left over. It is also reached with ii
-        ' >= 1 when the pair loop stopped because i hit 0. In both cases only the digit at ii is
-        ' written, with a zero high nibble, and any digits to its left are not written at all.
-        If ii >= 0 Then
+        ' This writes when ii = 0, one odd digit left over, and a byte is still free. The digit
+        ' goes in with a zero high nibble. Digits that find no byte are not written at all.
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.Header(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -107,13 +105,13 @@ Partial Public Class ArticleTable
             End If
         Next ii
 
-        ' Same three-byte layout as Header, four digits at most. Example: 7 gives 00 00 7C.
+        ' Same three-byte layout as Header, five digits at most. Example: 7 gives 00 00 7C.
         i = 1
         intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(strtmp.Length - 1))
         pvFieldsIntern.ReservedCode028(2) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.ReservedCode028(i) = CType(intadd + intread * 16, Byte)
@@ -121,7 +119,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.ReservedCode028(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -145,15 +143,15 @@ Partial Public Class ArticleTable
             End If
         Next ii
 
-        ' ReservedCode031 is written at indexes 0 to 6: the sign byte at 6, five digit pairs at 5
-        ' down to 1, and one digit at 0. At most twelve digits are kept, and a thirteenth leading
-        ' digit would not be written. Example: 123456789012 gives 01 23 45 67 89 01 2C.
+        ' ReservedCode031 is written at indexes 0 to 6: the sign byte at 6 and six digit pairs at
+        ' 5 down to 0. At most thirteen digits are kept. Example: 123456789012 gives
+        ' 01 23 45 67 89 01 2C.
         i = 5
         intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(strtmp.Length - 1))
         pvFieldsIntern.ReservedCode031(6) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.ReservedCode031(i) = CType(intadd + intread * 16, Byte)
@@ -161,7 +159,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.ReservedCode031(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -185,14 +183,14 @@ Partial Public Class ArticleTable
             End If
         Next ii
 
-        ' Same seven-byte layout as AREAN_A, twelve digits at most. A value of 0 gives 00 00 00 00
+        ' Same seven-byte layout as AREAN_A, thirteen digits at most. A value of 0 gives 00 00 00 00
         ' 00 00 0C, because the zero fill covers indexes 5 down to 0.
         i = 5
         intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(strtmp.Length - 1))
         pvFieldsIntern.ReservedCode038(6) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.ReservedCode038(i) = CType(intadd + intread * 16, Byte)
@@ -200,7 +198,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.ReservedCode038(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -231,7 +229,7 @@ Partial Public Class ArticleTable
         pvFieldsIntern.ReservedCode045(6) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.ReservedCode045(i) = CType(intadd + intread * 16, Byte)
@@ -239,7 +237,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.ReservedCode045(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -263,13 +261,13 @@ Partial Public Class ArticleTable
             End If
         Next ii
 
-        ' Same seven-byte, twelve-digit layout as AREAN_A.
+        ' Same seven-byte, thirteen-digit layout as AREAN_A.
         i = 5
         intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(strtmp.Length - 1))
         pvFieldsIntern.ReservedCode052(6) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.ReservedCode052(i) = CType(intadd + intread * 16, Byte)
@@ -277,7 +275,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.ReservedCode052(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -301,13 +299,13 @@ Partial Public Class ArticleTable
             End If
         Next ii
 
-        ' Same seven-byte, twelve-digit layout as AREAN_A.
+        ' Same seven-byte, thirteen-digit layout as AREAN_A.
         i = 5
         intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(strtmp.Length - 1))
         pvFieldsIntern.ReservedCode059(6) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.ReservedCode059(i) = CType(intadd + intread * 16, Byte)
@@ -315,7 +313,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.ReservedCode059(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -387,15 +385,15 @@ Partial Public Class ArticleTable
             End If
         Next ii
 
-        ' Line2Value is written at indexes 0 and 1 only: the sign byte at 1 and a single digit at
-        ' 0. Because i starts at 0 the pair loop never runs, so at most two digits are kept.
-        ' Example: 42 gives 04 2C, 5 gives 00 5C, and 123 gives 02 3C.
+        ' Line2Value is written at indexes 0 and 1 only: the sign byte at 1 and a pair or a single
+        ' digit at 0. Because i starts at 0 the pair loop runs at most once, so at most three
+        ' digits are kept. Example: 42 gives 04 2C, 5 gives 00 5C, and 123 gives 12 3C.
         i = 0
         intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(strtmp.Length - 1))
         pvFieldsIntern.Line2Value(1) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.Line2Value(i) = CType(intadd + intread * 16, Byte)
@@ -403,7 +401,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.Line2Value(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -429,13 +427,13 @@ Partial Public Class ArticleTable
             End If
         Next ii
 
-        ' Same two-byte layout as Line2Value: at most two digits, sign at index 1.
+        ' Same two-byte layout as Line2Value: at most three digits, sign at index 1.
         i = 0
         intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(strtmp.Length - 1))
         pvFieldsIntern.Line3Value(1) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.Line3Value(i) = CType(intadd + intread * 16, Byte)
@@ -443,7 +441,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.Line3Value(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -491,14 +489,14 @@ Partial Public Class ArticleTable
             End If
         Next ii
 
-        ' ReceiptSortValue uses two bytes like Line2Value, so only magnitudes 0 to 99 keep every
+        ' ReceiptSortValue uses two bytes like Line2Value, so only magnitudes 0 to 999 keep every
         ' digit.
         i = 0
         intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(strtmp.Length - 1))
         pvFieldsIntern.ReceiptSortValue(1) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.ReceiptSortValue(i) = CType(intadd + intread * 16, Byte)
@@ -506,7 +504,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.ReceiptSortValue(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -535,16 +533,16 @@ Partial Public Class ArticleTable
             End If
         Next ii
 
-        ' CalcPurchaseValue is written at indexes 0 to 4: the sign byte at 4, three digit pairs at
-        ' 3 down to 1, and one digit at 0. That makes eight digits in all, five before the implied
-        ' point, so magnitudes up to 99999.999 keep every digit. Example: 12.5 formats as "12.500"
+        ' CalcPurchaseValue is written at indexes 0 to 4: the sign byte at 4 and four digit pairs
+        ' at 3 down to 0. That makes nine digits in all, six before the implied point, so
+        ' magnitudes up to 999999.999 keep every digit. Example: 12.5 formats as "12.500"
         ' and packs to 00 00 12 50 0C.
         i = 3
         intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(strtmp.Length - 1))
         pvFieldsIntern.CalcPurchaseValue(4) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.CalcPurchaseValue(i) = CType(intadd + intread * 16, Byte)
@@ -552,7 +550,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.CalcPurchaseValue(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -580,15 +578,15 @@ Partial Public Class ArticleTable
             End If
         Next ii
 
-        ' CalcPurchaseAmountValue is written at indexes 0 to 3: six digits with two implied
-        ' decimals, so values up to 9999.99 in magnitude keep every digit. Example: 12.34 formats
+        ' CalcPurchaseAmountValue is written at indexes 0 to 3: seven digits with two implied
+        ' decimals, so values up to 99999.99 in magnitude keep every digit. Example: 12.34 formats
         ' as "12.34" and packs to 00 01 23 4C.
         i = 2
         intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(strtmp.Length - 1))
         pvFieldsIntern.CalcPurchaseAmountValue(3) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.CalcPurchaseAmountValue(i) = CType(intadd + intread * 16, Byte)
@@ -596,7 +594,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.CalcPurchaseAmountValue(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -622,15 +620,15 @@ Partial Public Class ArticleTable
             End If
         Next ii
 
-        ' CalcPurchasePercentValue is written at indexes 0 to 2 with two implied decimals: four
-        ' digits, up to 99.99 in magnitude. Example: 7.5 formats as "7.50" and packs to 00 75 0C,
+        ' CalcPurchasePercentValue is written at indexes 0 to 2 with two implied decimals: five
+        ' digits, up to 999.99 in magnitude. Example: 7.5 formats as "7.50" and packs to 00 75 0C,
         ' and -7.5 gives 00 75 0D.
         i = 1
         intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(strtmp.Length - 1))
         pvFieldsIntern.CalcPurchasePercentValue(2) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.CalcPurchasePercentValue(i) = CType(intadd + intread * 16, Byte)
@@ -638,7 +636,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.CalcPurchasePercentValue(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -669,14 +667,14 @@ Partial Public Class ArticleTable
             End If
         Next ii
 
-        ' BlockTimeFromValue is written at indexes 0 to 2: four digits, no decimals. Example: 1430
+        ' BlockTimeFromValue is written at indexes 0 to 2: five digits, no decimals. Example: 1430
         ' gives 01 43 0C.
         i = 1
         intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(strtmp.Length - 1))
         pvFieldsIntern.BlockTimeFromValue(2) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.BlockTimeFromValue(i) = CType(intadd + intread * 16, Byte)
@@ -684,7 +682,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.BlockTimeFromValue(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -710,13 +708,13 @@ Partial Public Class ArticleTable
             End If
         Next ii
 
-        ' Same four-digit, three-byte layout as ARSPERREUHRZV.
+        ' Same five-digit, three-byte layout as ARSPERREUHRZV.
         i = 1
         intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(strtmp.Length - 1))
         pvFieldsIntern.BlockTimeToValue(2) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.BlockTimeToValue(i) = CType(intadd + intread * 16, Byte)
@@ -724,7 +722,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.BlockTimeToValue(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -755,14 +753,14 @@ Partial Public Class ArticleTable
             End If
         Next ii
 
-        ' Same five-byte, scale-3 layout as ARKALKEKP: up to 99999.999 in magnitude. Example: 0.25
+        ' Same five-byte, scale-3 layout as ARKALKEKP: up to 999999.999 in magnitude. Example: 0.25
         ' formats as "0.250" and packs to 00 00 00 25 0C.
         i = 3
         intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(strtmp.Length - 1))
         pvFieldsIntern.ContentsValue(4) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.ContentsValue(i) = CType(intadd + intread * 16, Byte)
@@ -770,7 +768,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.ContentsValue(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -807,7 +805,7 @@ Partial Public Class ArticleTable
         pvFieldsIntern.ShrinkageValue(4) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.ShrinkageValue(i) = CType(intadd + intread * 16, Byte)
@@ -815,7 +813,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.ShrinkageValue(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -857,7 +855,7 @@ Partial Public Class ArticleTable
         pvFieldsIntern.InventoryTotalWeightValue(4) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.InventoryTotalWeightValue(i) = CType(intadd + intread * 16, Byte)
@@ -865,7 +863,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.InventoryTotalWeightValue(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -897,7 +895,7 @@ Partial Public Class ArticleTable
         pvFieldsIntern.InventoryEmptyWeightValue(4) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.InventoryEmptyWeightValue(i) = CType(intadd + intread * 16, Byte)
@@ -905,7 +903,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.InventoryEmptyWeightValue(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -938,7 +936,7 @@ Partial Public Class ArticleTable
         pvFieldsIntern.InventoryUnitCountValue(4) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.InventoryUnitCountValue(i) = CType(intadd + intread * 16, Byte)
@@ -946,7 +944,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.InventoryUnitCountValue(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -972,14 +970,14 @@ Partial Public Class ArticleTable
             End If
         Next ii
 
-        ' OrderDateValue is written at indexes 0 to 3: six digits, no decimals. Example: 123456
-        ' gives 01 23 45 6C. A seventh leading digit would not be written.
+        ' OrderDateValue is written at indexes 0 to 3: seven digits, no decimals. Example: 123456
+        ' gives 01 23 45 6C, and 1234567 gives 12 34 56 7C.
         i = 2
         intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(strtmp.Length - 1))
         pvFieldsIntern.OrderDateValue(3) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.OrderDateValue(i) = CType(intadd + intread * 16, Byte)
@@ -987,7 +985,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.OrderDateValue(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -1013,13 +1011,13 @@ Partial Public Class ArticleTable
             End If
         Next ii
 
-        ' LastDeliveryValue uses two bytes like Line2Value: at most two digits.
+        ' LastDeliveryValue uses two bytes like Line2Value: at most three digits.
         i = 0
         intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(strtmp.Length - 1))
         pvFieldsIntern.LastDeliveryValue(1) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.LastDeliveryValue(i) = CType(intadd + intread * 16, Byte)
@@ -1027,7 +1025,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.LastDeliveryValue(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -1053,14 +1051,14 @@ Partial Public Class ArticleTable
             End If
         Next ii
 
-        ' ScaleTareValue is written at indexes 0 to 2: at most four digits, whole numbers only
+        ' ScaleTareValue is written at indexes 0 to 2: at most five digits, whole numbers only
         ' after "F0".
         i = 1
         intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(strtmp.Length - 1))
         pvFieldsIntern.ScaleTareValue(2) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.ScaleTareValue(i) = CType(intadd + intread * 16, Byte)
@@ -1068,7 +1066,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.ScaleTareValue(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -1108,7 +1106,7 @@ Partial Public Class ArticleTable
         pvFieldsIntern.PurchaseFlag(0) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.PurchaseFlag(i) = CType(intadd + intread * 16, Byte)
@@ -1117,7 +1115,7 @@ Partial Public Class ArticleTable
         End While
 
         ' For a single-digit value ii is -1 here, so this write is skipped.
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.PurchaseFlag(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -1149,7 +1147,7 @@ Partial Public Class ArticleTable
         pvFieldsIntern.Neutral1Flag(0) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.Neutral1Flag(i) = CType(intadd + intread * 16, Byte)
@@ -1157,7 +1155,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.Neutral1Flag(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -1189,7 +1187,7 @@ Partial Public Class ArticleTable
         pvFieldsIntern.Neutral2Flag(0) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.Neutral2Flag(i) = CType(intadd + intread * 16, Byte)
@@ -1197,7 +1195,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.Neutral2Flag(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -1229,7 +1227,7 @@ Partial Public Class ArticleTable
         pvFieldsIntern.MenuOrderFlag(0) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.MenuOrderFlag(i) = CType(intadd + intread * 16, Byte)
@@ -1237,7 +1235,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.MenuOrderFlag(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -1269,7 +1267,7 @@ Partial Public Class ArticleTable
         pvFieldsIntern.SideFlag(0) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.SideFlag(i) = CType(intadd + intread * 16, Byte)
@@ -1277,7 +1275,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.SideFlag(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -1309,7 +1307,7 @@ Partial Public Class ArticleTable
         pvFieldsIntern.BusReceiptFlag(0) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.BusReceiptFlag(i) = CType(intadd + intread * 16, Byte)
@@ -1317,7 +1315,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.BusReceiptFlag(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -1349,7 +1347,7 @@ Partial Public Class ArticleTable
         pvFieldsIntern.ColorFlag(0) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.ColorFlag(i) = CType(intadd + intread * 16, Byte)
@@ -1357,7 +1355,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.ColorFlag(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -1389,7 +1387,7 @@ Partial Public Class ArticleTable
         pvFieldsIntern.PrefixKeyFlag(0) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.PrefixKeyFlag(i) = CType(intadd + intread * 16, Byte)
@@ -1397,7 +1395,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.PrefixKeyFlag(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -1429,7 +1427,7 @@ Partial Public Class ArticleTable
         pvFieldsIntern.QuantityAfterFlag(0) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.QuantityAfterFlag(i) = CType(intadd + intread * 16, Byte)
@@ -1437,7 +1435,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.QuantityAfterFlag(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -1469,7 +1467,7 @@ Partial Public Class ArticleTable
         pvFieldsIntern.EkvDisplayFlag(0) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.EkvDisplayFlag(i) = CType(intadd + intread * 16, Byte)
@@ -1477,7 +1475,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.EkvDisplayFlag(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -1509,7 +1507,7 @@ Partial Public Class ArticleTable
         pvFieldsIntern.BlockUntilDayFlag(0) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.BlockUntilDayFlag(i) = CType(intadd + intread * 16, Byte)
@@ -1517,7 +1515,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.BlockUntilDayFlag(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -1549,7 +1547,7 @@ Partial Public Class ArticleTable
         pvFieldsIntern.CreditFlag(0) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.CreditFlag(i) = CType(intadd + intread * 16, Byte)
@@ -1557,7 +1555,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.CreditFlag(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -1589,7 +1587,7 @@ Partial Public Class ArticleTable
         pvFieldsIntern.ReceiptCreditFlag(0) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.ReceiptCreditFlag(i) = CType(intadd + intread * 16, Byte)
@@ -1597,7 +1595,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.ReceiptCreditFlag(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -1629,7 +1627,7 @@ Partial Public Class ArticleTable
         pvFieldsIntern.SctiFlag(0) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.SctiFlag(i) = CType(intadd + intread * 16, Byte)
@@ -1637,7 +1635,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.SctiFlag(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -1669,7 +1667,7 @@ Partial Public Class ArticleTable
         pvFieldsIntern.PriceAfterReceiptFlag(0) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.PriceAfterReceiptFlag(i) = CType(intadd + intread * 16, Byte)
@@ -1677,7 +1675,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.PriceAfterReceiptFlag(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -1709,7 +1707,7 @@ Partial Public Class ArticleTable
         pvFieldsIntern.PriceZeroDeliveredFlag(0) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.PriceZeroDeliveredFlag(i) = CType(intadd + intread * 16, Byte)
@@ -1717,7 +1715,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.PriceZeroDeliveredFlag(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -1749,7 +1747,7 @@ Partial Public Class ArticleTable
         pvFieldsIntern.PriceZeroInvoiceFlag(0) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.PriceZeroInvoiceFlag(i) = CType(intadd + intread * 16, Byte)
@@ -1757,7 +1755,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.PriceZeroInvoiceFlag(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -1789,7 +1787,7 @@ Partial Public Class ArticleTable
         pvFieldsIntern.KeAbrFlag(0) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.KeAbrFlag(i) = CType(intadd + intread * 16, Byte)
@@ -1797,7 +1795,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.KeAbrFlag(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -1829,7 +1827,7 @@ Partial Public Class ArticleTable
         pvFieldsIntern.MinusFlag(0) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.MinusFlag(i) = CType(intadd + intread * 16, Byte)
@@ -1837,7 +1835,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.MinusFlag(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -1869,7 +1867,7 @@ Partial Public Class ArticleTable
         pvFieldsIntern.InventoryGramUsageFlag(0) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.InventoryGramUsageFlag(i) = CType(intadd + intread * 16, Byte)
@@ -1877,7 +1875,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.InventoryGramUsageFlag(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -1909,7 +1907,7 @@ Partial Public Class ArticleTable
         pvFieldsIntern.ScaleArticleFlag(0) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.ScaleArticleFlag(i) = CType(intadd + intread * 16, Byte)
@@ -1917,7 +1915,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.ScaleArticleFlag(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -1949,7 +1947,7 @@ Partial Public Class ArticleTable
         pvFieldsIntern.BlockOrderFlag(0) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.BlockOrderFlag(i) = CType(intadd + intread * 16, Byte)
@@ -1957,7 +1955,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.BlockOrderFlag(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -1989,7 +1987,7 @@ Partial Public Class ArticleTable
         pvFieldsIntern.DiscountEligibleFlag(0) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.DiscountEligibleFlag(i) = CType(intadd + intread * 16, Byte)
@@ -1997,7 +1995,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.DiscountEligibleFlag(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -2029,7 +2027,7 @@ Partial Public Class ArticleTable
         pvFieldsIntern.PrintLabelFlag(0) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.PrintLabelFlag(i) = CType(intadd + intread * 16, Byte)
@@ -2037,7 +2035,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.PrintLabelFlag(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -2069,7 +2067,7 @@ Partial Public Class ArticleTable
         pvFieldsIntern.BookedFlag(0) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.BookedFlag(i) = CType(intadd + intread * 16, Byte)
@@ -2077,7 +2075,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.BookedFlag(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -2103,13 +2101,13 @@ Partial Public Class ArticleTable
             End If
         Next ii
 
-        ' FixedSideMaxQuantityValue uses two bytes: at most two digits. Example: 5 gives 00 5C.
+        ' FixedSideMaxQuantityValue uses two bytes: at most three digits. Example: 5 gives 00 5C.
         i = 0
         intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(strtmp.Length - 1))
         pvFieldsIntern.FixedSideMaxQuantityValue(1) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.FixedSideMaxQuantityValue(i) = CType(intadd + intread * 16, Byte)
@@ -2117,7 +2115,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.FixedSideMaxQuantityValue(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -2149,7 +2147,7 @@ Partial Public Class ArticleTable
         pvFieldsIntern.ExportMarketingFlag(0) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.ExportMarketingFlag(i) = CType(intadd + intread * 16, Byte)
@@ -2157,7 +2155,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.ExportMarketingFlag(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -2184,13 +2182,13 @@ Partial Public Class ArticleTable
         Next ii
 
         ' PriceDeductionPercentValue uses two bytes and "F0", so whole numbers with magnitudes 0
-        ' to 99 keep every digit. Example: 15 gives 01 5C.
+        ' to 999 keep every digit. Example: 15 gives 01 5C.
         i = 0
         intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(strtmp.Length - 1))
         pvFieldsIntern.PriceDeductionPercentValue(1) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.PriceDeductionPercentValue(i) = CType(intadd + intread * 16, Byte)
@@ -2198,7 +2196,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.PriceDeductionPercentValue(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If
@@ -2230,7 +2228,7 @@ Partial Public Class ArticleTable
         pvFieldsIntern.PriceDeductionLevelFlag(0) = CType(bytSign + intread * 16, Byte)
 
         ii = strtmp.Length - 2
-        While ii > 0 And i > 0
+        While ii > 0 And i >= 0
             intadd = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii))
             intread = lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii - 1))
             pvFieldsIntern.PriceDeductionLevelFlag(i) = CType(intadd + intread * 16, Byte)
@@ -2238,7 +2236,7 @@ Partial Public Class ArticleTable
             ii = ii - 2
         End While
 
-        If ii >= 0 Then
+        If ii >= 0 And i >= 0 Then
             pvFieldsIntern.PriceDeductionLevelFlag(i) = CType(lybtrcom.Translate.Cmmn_ChrToInt(strtmp.Chars(ii)), Byte)
             i = i - 1
         End If

@@ -524,8 +524,7 @@ Partial Public Class BtrieveTable28
         If (SLen = 13) Then pvFields.DocumentNumber = Decimal.Negate(pvFields.DocumentNumber)
 
         SBuild = New StringBuilder(4)
-        ' Four bytes give seven digits: 01 23 45 6C reads as 0123456, which is 123456. The encoder
-        ' always leaves the first of the seven digits zero.
+        ' Four bytes give seven digits: 01 23 45 6C reads as 0123456, which is 123456.
         SLen = CInt((pvFieldsIntern.DatumBytes(3) And 240) / 16)
         SBuild.Insert(0, SLen)
         For I32 = 2 To 4

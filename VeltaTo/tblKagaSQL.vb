@@ -1180,7 +1180,7 @@ Partial Public Class tblkagasql
         pvFieldsIntern.CardNumberChars = pvFields.fldgasqlkartennr.PadRight(18).ToCharArray()
 
         pvFieldsIntern.z_894_gasqlkarteauf_nullable = Convert.ToByte(0)
-        ' Same capacity as fldgasqlverrechnet: up to 999999.99 is written whole.
+        ' Same capacity as fldgasqlverrechnet: up to 9999999.99 is written whole.
         lStr = pvFields.fldgasqlkarteauf.ToString("F2")
 
         If lStr(0) = "-" Then

@@ -2503,7 +2503,7 @@ Partial Public Class tblkatisql
                 pvStBld.Remove(l3, 1)
             End If
         Next l3
-        ' 2 bytes: 0 to 99, as for tibonsort.
+        ' 2 bytes: 0 to 999, as for tibonsort.
         l5 = 0
         l6 = (Cmmn_ChrToInt(pvStBld.Chars(pvStBld.Length - 1)))
         Me.pvFieldsIntern.GoodsGroupPacked(1) = CType(l8 + (l6 * (&H10)), Byte)
@@ -2567,7 +2567,7 @@ Partial Public Class tblkatisql
                 pvStBld.Remove(l3, 1)
             End If
         Next l3
-        ' 2 bytes: 0 to 99, as for tibonsort.
+        ' 2 bytes: 0 to 999, as for tibonsort.
         l5 = 0
         l6 = (Cmmn_ChrToInt(pvStBld.Chars(pvStBld.Length - 1)))
         Me.pvFieldsIntern.VatCodePacked(1) = CType(l8 + (l6 * (&H10)), Byte)

@@ -631,7 +631,7 @@ Partial Public Class tblkatixsql
         For A1 = A1 To 0 Step -1
             pvFieldsIntern.PositionBytes(A1) = 0
         Next
-        ' Same three-byte layout as the position, so line numbers round-trip up to 9999.
+        ' Same three-byte layout as the position, so line numbers round-trip up to 99999.
         temp1 = pvFields.fldtixzeilennr.ToString("F0")
         If temp1.Chars(0) = "-" Then negvz = 13 Else negvz = 12
         For x = temp1.Length - 1 To 0 Step -1
