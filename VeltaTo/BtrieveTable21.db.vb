@@ -48,20 +48,20 @@ Partial Public Class BtrieveTable21
         val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(f.Length - 1))
         pvFieldsIntern.DatumRaw(3) = sg + val1 * 16
         ' i points at the next digit still to pack, from the right. Each pass puts digit i in the
-        ' low nibble and digit i-1 in the high nibble. The loop never writes byte 0, so byte 0
-        ' only ever gets one digit in its low nibble: four bytes hold at most six digits.
+        ' low nibble and digit i-1 in the high nibble. The loop runs down to byte 0, so four
+        ' bytes hold at most seven digits.
         i = f.Length - 2
-        Do While i > 0 And Length > 0
+        Do While i > 0 And Length >= 0
             tmp = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i - 1))
             pvFieldsIntern.DatumRaw(Length) = tmp + val1 * &H10S
             Length = Length - 1
             i = i - 2
         Loop
-        ' A single digit is left over when the digit count is even, or when the loop ran out of
-        ' bytes. In the second case all higher digits are dropped without notice: 1234567 is
-        ' stored as 02 34 56 7C, which reads back as 234567.
-        If i >= 0 Then
+        ' A single digit is left over when the digit count is even; it is written only while a
+        ' byte is left. Digits beyond the field are dropped without notice: 1234567 is stored as
+        ' 12 34 56 7C.
+        If i >= 0 And Length >= 0 Then
             pvFieldsIntern.DatumRaw(Length) = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             Length = Length - 1
         End If
@@ -72,7 +72,7 @@ Partial Public Class BtrieveTable21
             pvFieldsIntern.DatumRaw(Length) = 0
         Next Length
 
-        ' Invoice number: six bytes, up to ten digits. A negative example: -42 leaves "42" after
+        ' Invoice number: six bytes, up to eleven digits. A negative example: -42 leaves "42" after
         ' the filter and is stored as 00 00 00 00 04 2D.
         f = pvFields.InvoiceNumber.ToString("F0")
         If f.Chars(0) = "-" Then
@@ -90,14 +90,14 @@ Partial Public Class BtrieveTable21
         val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(f.Length - 1))
         pvFieldsIntern.RenrRaw(5) = sg + val1 * 16
         i = f.Length - 2
-        Do While i > 0 And Length > 0
+        Do While i > 0 And Length >= 0
             tmp = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i - 1))
             pvFieldsIntern.RenrRaw(Length) = tmp + val1 * &H10S
             Length = Length - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And Length >= 0 Then
             pvFieldsIntern.RenrRaw(Length) = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             Length = Length - 1
         End If
@@ -106,7 +106,7 @@ Partial Public Class BtrieveTable21
             pvFieldsIntern.RenrRaw(Length) = 0
         Next Length
 
-        ' Four bytes and six digits, same layout as the first field.
+        ' Four bytes and seven digits, same layout as the first field.
         f = pvFields.fldrzadatum.ToString("F0")
         If f.Chars(0) = "-" Then
             sg = &HD
@@ -123,14 +123,14 @@ Partial Public Class BtrieveTable21
         val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(f.Length - 1))
         pvFieldsIntern.AdatumRaw(3) = sg + val1 * 16
         i = f.Length - 2
-        Do While i > 0 And Length > 0
+        Do While i > 0 And Length >= 0
             tmp = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i - 1))
             pvFieldsIntern.AdatumRaw(Length) = tmp + val1 * &H10S
             Length = Length - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And Length >= 0 Then
             pvFieldsIntern.AdatumRaw(Length) = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             Length = Length - 1
         End If
@@ -139,7 +139,7 @@ Partial Public Class BtrieveTable21
             pvFieldsIntern.AdatumRaw(Length) = 0
         Next Length
 
-        ' Six bytes, ten digits. The first four fields take 4 + 6 + 4 + 6 = 20 bytes, the number
+        ' Six bytes, eleven digits. The first four fields take 4 + 6 + 4 + 6 = 20 bytes, the number
         ' in the first _nullable member name below.
         f = pvFields.ReferenceNumber.ToString("F0")
         If f.Chars(0) = "-" Then
@@ -157,14 +157,14 @@ Partial Public Class BtrieveTable21
         val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(f.Length - 1))
         pvFieldsIntern.AlfnrRaw(5) = sg + val1 * 16
         i = f.Length - 2
-        Do While i > 0 And Length > 0
+        Do While i > 0 And Length >= 0
             tmp = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i - 1))
             pvFieldsIntern.AlfnrRaw(Length) = tmp + val1 * &H10S
             Length = Length - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And Length >= 0 Then
             pvFieldsIntern.AlfnrRaw(Length) = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             Length = Length - 1
         End If
@@ -224,7 +224,7 @@ Partial Public Class BtrieveTable21
 
         pvFieldsIntern.z_596_rzzinrmitkomma_nullable = 0
         ' F1 keeps one decimal, which the filter turns into an implied decimal. For example, 3.5
-        ' becomes "35" and is stored as 00 03 5C. Three bytes hold four digits, three of them
+        ' becomes "35" and is stored as 00 03 5C. Three bytes hold five digits, four of them
         ' before the implied point.
         f = pvFields.InterestRate.ToString("F1")
         If f.Chars(0) = "-" Then
@@ -242,14 +242,14 @@ Partial Public Class BtrieveTable21
         val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(f.Length - 1))
         pvFieldsIntern.ZinrmitkommaRaw(2) = sg + val1 * 16
         i = f.Length - 2
-        Do While i > 0 And Length > 0
+        Do While i > 0 And Length >= 0
             tmp = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i - 1))
             pvFieldsIntern.ZinrmitkommaRaw(Length) = tmp + val1 * &H10S
             Length = Length - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And Length >= 0 Then
             pvFieldsIntern.ZinrmitkommaRaw(Length) = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             Length = Length - 1
         End If
@@ -259,7 +259,7 @@ Partial Public Class BtrieveTable21
         Next Length
 
         pvFieldsIntern.z_600_rzzisaldo_nullable = 0
-        ' F2 gives two implied decimals in five bytes, eight digits in all. Example: -1234.5
+        ' F2 gives two implied decimals in five bytes, nine digits in all. Example: -1234.5
         ' formats as "-1234.50" and is stored as 00 01 23 45 0D.
         f = pvFields.fldrzzisaldo.ToString("F2")
         If f.Chars(0) = "-" Then
@@ -277,14 +277,14 @@ Partial Public Class BtrieveTable21
         val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(f.Length - 1))
         pvFieldsIntern.ZisaldoRaw(4) = sg + val1 * 16
         i = f.Length - 2
-        Do While i > 0 And Length > 0
+        Do While i > 0 And Length >= 0
             tmp = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i - 1))
             pvFieldsIntern.ZisaldoRaw(Length) = tmp + val1 * &H10S
             Length = Length - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And Length >= 0 Then
             pvFieldsIntern.ZisaldoRaw(Length) = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             Length = Length - 1
         End If
@@ -294,7 +294,7 @@ Partial Public Class BtrieveTable21
         Next Length
 
         pvFieldsIntern.z_606_rzzibelegnr_nullable = 0
-        ' Four bytes, six digits.
+        ' Four bytes, seven digits.
         f = pvFields.InterestDocumentNo.ToString("F0")
         If f.Chars(0) = "-" Then
             sg = &HD
@@ -311,14 +311,14 @@ Partial Public Class BtrieveTable21
         val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(f.Length - 1))
         pvFieldsIntern.ZibelegnrRaw(3) = sg + val1 * 16
         i = f.Length - 2
-        Do While i > 0 And Length > 0
+        Do While i > 0 And Length >= 0
             tmp = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i - 1))
             pvFieldsIntern.ZibelegnrRaw(Length) = tmp + val1 * &H10S
             Length = Length - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And Length >= 0 Then
             pvFieldsIntern.ZibelegnrRaw(Length) = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             Length = Length - 1
         End If
@@ -373,18 +373,18 @@ Partial Public Class BtrieveTable21
         Length = -1
         ' Single-byte field. Length starts at -1, so neither the pairing loop nor the zero fill
         ' runs, and the one byte holds the sign and one digit. A value with two or more digits
-        ' reaches the leftover step with Length at -1 and throws IndexOutOfRangeException.
+        ' skips the leftover step, Length being -1, so only its last digit is kept.
         val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(f.Length - 1))
         pvFieldsIntern.RundungsdiffvorhRaw(0) = sg + val1 * 16
         i = f.Length - 2
-        Do While i > 0 And Length > 0
+        Do While i > 0 And Length >= 0
             tmp = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i - 1))
             pvFieldsIntern.RundungsdiffvorhRaw(Length) = tmp + val1 * &H10S
             Length = Length - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And Length >= 0 Then
             pvFieldsIntern.RundungsdiffvorhRaw(Length) = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             Length = Length - 1
         End If
@@ -412,14 +412,14 @@ Partial Public Class BtrieveTable21
         val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(f.Length - 1))
         pvFieldsIntern.StornoRaw(0) = sg + val1 * 16
         i = f.Length - 2
-        Do While i > 0 And Length > 0
+        Do While i > 0 And Length >= 0
             tmp = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i - 1))
             pvFieldsIntern.StornoRaw(Length) = tmp + val1 * &H10S
             Length = Length - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And Length >= 0 Then
             pvFieldsIntern.StornoRaw(Length) = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             Length = Length - 1
         End If
@@ -446,14 +446,14 @@ Partial Public Class BtrieveTable21
         val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(f.Length - 1))
         pvFieldsIntern.NotbaRaw(0) = sg + val1 * 16
         i = f.Length - 2
-        Do While i > 0 And Length > 0
+        Do While i > 0 And Length >= 0
             tmp = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i - 1))
             pvFieldsIntern.NotbaRaw(Length) = tmp + val1 * &H10S
             Length = Length - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And Length >= 0 Then
             pvFieldsIntern.NotbaRaw(Length) = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             Length = Length - 1
         End If
@@ -480,14 +480,14 @@ Partial Public Class BtrieveTable21
         val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(f.Length - 1))
         pvFieldsIntern.BaohnemwstRaw(0) = sg + val1 * 16
         i = f.Length - 2
-        Do While i > 0 And Length > 0
+        Do While i > 0 And Length >= 0
             tmp = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i - 1))
             pvFieldsIntern.BaohnemwstRaw(Length) = tmp + val1 * &H10S
             Length = Length - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And Length >= 0 Then
             pvFieldsIntern.BaohnemwstRaw(Length) = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             Length = Length - 1
         End If
@@ -514,14 +514,14 @@ Partial Public Class BtrieveTable21
         val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(f.Length - 1))
         pvFieldsIntern.FibuverbuchtRaw(0) = sg + val1 * 16
         i = f.Length - 2
-        Do While i > 0 And Length > 0
+        Do While i > 0 And Length >= 0
             tmp = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i - 1))
             pvFieldsIntern.FibuverbuchtRaw(Length) = tmp + val1 * &H10S
             Length = Length - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And Length >= 0 Then
             pvFieldsIntern.FibuverbuchtRaw(Length) = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             Length = Length - 1
         End If
@@ -551,18 +551,18 @@ Partial Public Class BtrieveTable21
         Next i
         'SignDigit
         Length = 2
-        ' Four bytes, six digits, same as the first field.
+        ' Four bytes, seven digits, same as the first field.
         val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(f.Length - 1))
         pvFieldsIntern.ZahlungsdatumRaw(3) = sg + val1 * 16
         i = f.Length - 2
-        Do While i > 0 And Length > 0
+        Do While i > 0 And Length >= 0
             tmp = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i - 1))
             pvFieldsIntern.ZahlungsdatumRaw(Length) = tmp + val1 * &H10S
             Length = Length - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And Length >= 0 Then
             pvFieldsIntern.ZahlungsdatumRaw(Length) = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             Length = Length - 1
         End If
@@ -585,18 +585,18 @@ Partial Public Class BtrieveTable21
         Next i
         'SignDigit
         Length = 1
-        ' Three bytes, four digits.
+        ' Three bytes, five digits.
         val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(f.Length - 1))
         pvFieldsIntern.AnzgRaw(2) = sg + val1 * 16
         i = f.Length - 2
-        Do While i > 0 And Length > 0
+        Do While i > 0 And Length >= 0
             tmp = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i - 1))
             pvFieldsIntern.AnzgRaw(Length) = tmp + val1 * &H10S
             Length = Length - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And Length >= 0 Then
             pvFieldsIntern.AnzgRaw(Length) = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             Length = Length - 1
         End If
@@ -619,18 +619,18 @@ Partial Public Class BtrieveTable21
         Next i
         'SignDigit
         Length = 3
-        ' Five bytes, eight digits.
+        ' Five bytes, nine digits.
         val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(f.Length - 1))
         pvFieldsIntern.GakontoRaw(4) = sg + val1 * 16
         i = f.Length - 2
-        Do While i > 0 And Length > 0
+        Do While i > 0 And Length >= 0
             tmp = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i - 1))
             pvFieldsIntern.GakontoRaw(Length) = tmp + val1 * &H10S
             Length = Length - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And Length >= 0 Then
             pvFieldsIntern.GakontoRaw(Length) = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             Length = Length - 1
         End If
@@ -653,20 +653,20 @@ Partial Public Class BtrieveTable21
         Next i
         'SignDigit
         Length = 0
-        ' Two-byte field. Length starts at 0, so the loop never runs. Byte 1 takes the last digit
-        ' and the sign, and byte 0 the digit before it. Only two digits fit and higher ones are
-        ' dropped, so 123 is stored as 02 3C.
+        ' Two-byte field. Length starts at 0, so the loop runs at most once. Byte 1 takes the last
+        ' digit and the sign, and byte 0 the digits before it. Three digits fit and higher ones are
+        ' dropped, so 123 is stored as 12 3C.
         val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(f.Length - 1))
         pvFieldsIntern.WsnrRaw(1) = sg + val1 * 16
         i = f.Length - 2
-        Do While i > 0 And Length > 0
+        Do While i > 0 And Length >= 0
             tmp = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i - 1))
             pvFieldsIntern.WsnrRaw(Length) = tmp + val1 * &H10S
             Length = Length - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And Length >= 0 Then
             pvFieldsIntern.WsnrRaw(Length) = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             Length = Length - 1
         End If
@@ -686,7 +686,7 @@ Partial Public Class BtrieveTable21
 
         pvFieldsIntern.z_846_rztinr_nullable = 0
         ' F2 again, two implied decimals: 123.45 is packed as the digits 12345. Nine bytes hold
-        ' sixteen digits.
+        ' seventeen digits.
         f = pvFields.TransactionNo.ToString("F2")
         If f.Chars(0) = "-" Then
             sg = &HD
@@ -703,14 +703,14 @@ Partial Public Class BtrieveTable21
         val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(f.Length - 1))
         pvFieldsIntern.TinrRaw(8) = sg + val1 * 16
         i = f.Length - 2
-        Do While i > 0 And Length > 0
+        Do While i > 0 And Length >= 0
             tmp = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i - 1))
             pvFieldsIntern.TinrRaw(Length) = tmp + val1 * &H10S
             Length = Length - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And Length >= 0 Then
             pvFieldsIntern.TinrRaw(Length) = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             Length = Length - 1
         End If
@@ -737,14 +737,14 @@ Partial Public Class BtrieveTable21
         val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(f.Length - 1))
         pvFieldsIntern.TinrvorumbuinternRaw(8) = sg + val1 * 16
         i = f.Length - 2
-        Do While i > 0 And Length > 0
+        Do While i > 0 And Length >= 0
             tmp = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i - 1))
             pvFieldsIntern.TinrvorumbuinternRaw(Length) = tmp + val1 * &H10S
             Length = Length - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And Length >= 0 Then
             pvFieldsIntern.TinrvorumbuinternRaw(Length) = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             Length = Length - 1
         End If
@@ -766,7 +766,7 @@ Partial Public Class BtrieveTable21
         pvFieldsIntern.ChipuniqueidRaw = pvFields.ChipUniqueId.PadRight(18).ToCharArray
 
         pvFieldsIntern.z_954_rzchipbenutzernr_nullable = 0
-        ' Ten bytes, eighteen digits.
+        ' Ten bytes, nineteen digits.
         f = pvFields.ChipUserNo.ToString("F0")
         If f.Chars(0) = "-" Then
             sg = &HD
@@ -783,14 +783,14 @@ Partial Public Class BtrieveTable21
         val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(f.Length - 1))
         pvFieldsIntern.ChipbenutzernrRaw(9) = sg + val1 * 16
         i = f.Length - 2
-        Do While i > 0 And Length > 0
+        Do While i > 0 And Length >= 0
             tmp = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i - 1))
             pvFieldsIntern.ChipbenutzernrRaw(Length) = tmp + val1 * &H10S
             Length = Length - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And Length >= 0 Then
             pvFieldsIntern.ChipbenutzernrRaw(Length) = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             Length = Length - 1
         End If
@@ -813,18 +813,18 @@ Partial Public Class BtrieveTable21
         Next i
         'SignDigit
         Length = 0
-        ' Two bytes, at most two digits, as for WsnrRaw.
+        ' Two bytes, at most three digits, as for WsnrRaw.
         val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(f.Length - 1))
         pvFieldsIntern.ChipbenutzerkatRaw(1) = sg + val1 * 16
         i = f.Length - 2
-        Do While i > 0 And Length > 0
+        Do While i > 0 And Length >= 0
             tmp = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i - 1))
             pvFieldsIntern.ChipbenutzerkatRaw(Length) = tmp + val1 * &H10S
             Length = Length - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And Length >= 0 Then
             pvFieldsIntern.ChipbenutzerkatRaw(Length) = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             Length = Length - 1
         End If
@@ -847,18 +847,18 @@ Partial Public Class BtrieveTable21
         Next i
         'SignDigit
         Length = 0
-        ' Two bytes, at most two digits.
+        ' Two bytes, at most three digits.
         val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(f.Length - 1))
         pvFieldsIntern.ChipkostenstnrRaw(1) = sg + val1 * 16
         i = f.Length - 2
-        Do While i > 0 And Length > 0
+        Do While i > 0 And Length >= 0
             tmp = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i - 1))
             pvFieldsIntern.ChipkostenstnrRaw(Length) = tmp + val1 * &H10S
             Length = Length - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And Length >= 0 Then
             pvFieldsIntern.ChipkostenstnrRaw(Length) = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             Length = Length - 1
         End If
@@ -881,18 +881,18 @@ Partial Public Class BtrieveTable21
         Next i
         'SignDigit
         Length = 0
-        ' Two bytes, at most two digits.
+        ' Two bytes, at most three digits.
         val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(f.Length - 1))
         pvFieldsIntern.ChippreiskatRaw(1) = sg + val1 * 16
         i = f.Length - 2
-        Do While i > 0 And Length > 0
+        Do While i > 0 And Length >= 0
             tmp = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i - 1))
             pvFieldsIntern.ChippreiskatRaw(Length) = tmp + val1 * &H10S
             Length = Length - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And Length >= 0 Then
             pvFieldsIntern.ChippreiskatRaw(Length) = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             Length = Length - 1
         End If
@@ -915,18 +915,18 @@ Partial Public Class BtrieveTable21
         Next i
         'SignDigit
         Length = 1
-        ' Three bytes, four digits; the next two fields use the same size.
+        ' Three bytes, five digits; the next two fields use the same size.
         val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(f.Length - 1))
         pvFieldsIntern.ChipsubRaw(2) = sg + val1 * 16
         i = f.Length - 2
-        Do While i > 0 And Length > 0
+        Do While i > 0 And Length >= 0
             tmp = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i - 1))
             pvFieldsIntern.ChipsubRaw(Length) = tmp + val1 * &H10S
             Length = Length - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And Length >= 0 Then
             pvFieldsIntern.ChipsubRaw(Length) = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             Length = Length - 1
         End If
@@ -952,14 +952,14 @@ Partial Public Class BtrieveTable21
         val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(f.Length - 1))
         pvFieldsIntern.Chipsub2Raw(2) = sg + val1 * 16
         i = f.Length - 2
-        Do While i > 0 And Length > 0
+        Do While i > 0 And Length >= 0
             tmp = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i - 1))
             pvFieldsIntern.Chipsub2Raw(Length) = tmp + val1 * &H10S
             Length = Length - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And Length >= 0 Then
             pvFieldsIntern.Chipsub2Raw(Length) = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             Length = Length - 1
         End If
@@ -985,14 +985,14 @@ Partial Public Class BtrieveTable21
         val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(f.Length - 1))
         pvFieldsIntern.Chipsub3Raw(2) = sg + val1 * 16
         i = f.Length - 2
-        Do While i > 0 And Length > 0
+        Do While i > 0 And Length >= 0
             tmp = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i - 1))
             pvFieldsIntern.Chipsub3Raw(Length) = tmp + val1 * &H10S
             Length = Length - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And Length >= 0 Then
             pvFieldsIntern.Chipsub3Raw(Length) = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             Length = Length - 1
         End If
@@ -1002,7 +1002,7 @@ Partial Public Class BtrieveTable21
         Next Length
 
         pvFieldsIntern.z_986_rzchipbetrvor_nullable = 0
-        ' F3 gives three implied decimals in six bytes, ten digits in all, so at most seven remain
+        ' F3 gives three implied decimals in six bytes, eleven digits in all, so at most eight remain
         ' for the integer part. Example: 12.5 becomes "12.500" and is packed as 12500.
         f = pvFields.ChipAmountBefore.ToString("F3")
         If f.Chars(0) = "-" Then
@@ -1020,14 +1020,14 @@ Partial Public Class BtrieveTable21
         val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(f.Length - 1))
         pvFieldsIntern.ChipbetrvorRaw(5) = sg + val1 * 16
         i = f.Length - 2
-        Do While i > 0 And Length > 0
+        Do While i > 0 And Length >= 0
             tmp = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i - 1))
             pvFieldsIntern.ChipbetrvorRaw(Length) = tmp + val1 * &H10S
             Length = Length - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And Length >= 0 Then
             pvFieldsIntern.ChipbetrvorRaw(Length) = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             Length = Length - 1
         End If
@@ -1054,14 +1054,14 @@ Partial Public Class BtrieveTable21
         val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(f.Length - 1))
         pvFieldsIntern.ChipbetrnachRaw(5) = sg + val1 * 16
         i = f.Length - 2
-        Do While i > 0 And Length > 0
+        Do While i > 0 And Length >= 0
             tmp = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i - 1))
             pvFieldsIntern.ChipbetrnachRaw(Length) = tmp + val1 * &H10S
             Length = Length - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And Length >= 0 Then
             pvFieldsIntern.ChipbetrnachRaw(Length) = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             Length = Length - 1
         End If
@@ -1088,14 +1088,14 @@ Partial Public Class BtrieveTable21
         val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(f.Length - 1))
         pvFieldsIntern.ChipabbuchungsartRaw(0) = sg + val1 * 16
         i = f.Length - 2
-        Do While i > 0 And Length > 0
+        Do While i > 0 And Length >= 0
             tmp = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i - 1))
             pvFieldsIntern.ChipabbuchungsartRaw(Length) = tmp + val1 * &H10S
             Length = Length - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And Length >= 0 Then
             pvFieldsIntern.ChipabbuchungsartRaw(Length) = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             Length = Length - 1
         End If
@@ -1118,18 +1118,18 @@ Partial Public Class BtrieveTable21
         Next i
         'SignDigit
         Length = 2
-        ' Four bytes, six digits; the next two fields use the same size.
+        ' Four bytes, seven digits; the next two fields use the same size.
         val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(f.Length - 1))
         pvFieldsIntern.AnzrepositionenRaw(3) = sg + val1 * 16
         i = f.Length - 2
-        Do While i > 0 And Length > 0
+        Do While i > 0 And Length >= 0
             tmp = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i - 1))
             pvFieldsIntern.AnzrepositionenRaw(Length) = tmp + val1 * &H10S
             Length = Length - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And Length >= 0 Then
             pvFieldsIntern.AnzrepositionenRaw(Length) = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             Length = Length - 1
         End If
@@ -1155,14 +1155,14 @@ Partial Public Class BtrieveTable21
         val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(f.Length - 1))
         pvFieldsIntern.AnzreposkuecheRaw(3) = sg + val1 * 16
         i = f.Length - 2
-        Do While i > 0 And Length > 0
+        Do While i > 0 And Length >= 0
             tmp = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i - 1))
             pvFieldsIntern.AnzreposkuecheRaw(Length) = tmp + val1 * &H10S
             Length = Length - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And Length >= 0 Then
             pvFieldsIntern.AnzreposkuecheRaw(Length) = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             Length = Length - 1
         End If
@@ -1188,14 +1188,14 @@ Partial Public Class BtrieveTable21
         val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(f.Length - 1))
         pvFieldsIntern.AnzreposgetraenkeRaw(3) = sg + val1 * 16
         i = f.Length - 2
-        Do While i > 0 And Length > 0
+        Do While i > 0 And Length >= 0
             tmp = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i - 1))
             pvFieldsIntern.AnzreposgetraenkeRaw(Length) = tmp + val1 * &H10S
             Length = Length - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And Length >= 0 Then
             pvFieldsIntern.AnzreposgetraenkeRaw(Length) = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             Length = Length - 1
         End If
@@ -1222,14 +1222,14 @@ Partial Public Class BtrieveTable21
         val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(f.Length - 1))
         pvFieldsIntern.ExportmarketingRaw(0) = sg + val1 * 16
         i = f.Length - 2
-        Do While i > 0 And Length > 0
+        Do While i > 0 And Length >= 0
             tmp = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             val1 = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i - 1))
             pvFieldsIntern.ExportmarketingRaw(Length) = tmp + val1 * &H10S
             Length = Length - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And Length >= 0 Then
             pvFieldsIntern.ExportmarketingRaw(Length) = lybtrcom.Translate.Cmmn_ChrToInt(f.Chars(i))
             Length = Length - 1
         End If
