@@ -1039,14 +1039,14 @@ Partial Public Class BtrieveTable26
         ' 3 with a positive sign gives &H3C.
         pvFieldsIntern.BenrPacked(1) = lwSignByte + (lwValByte * 16)
         lvStrPos = lwValNumStr.Length - 2
-        Do While lvStrPos > 0 And lvLenLoop > 0
+        Do While lvStrPos > 0 And lvLenLoop >= 0
             myInt16 = Cmmn_ChrToInt(lwValNumStr(lvStrPos))
             lwValByte = Cmmn_ChrToInt(lwValNumStr(lvStrPos - 1))
             pvFieldsIntern.BenrPacked(lvLenLoop) = myInt16 + (lwValByte * 16)
             lvLenLoop -= 1
             lvStrPos -= 2
         Loop
-        If lvStrPos >= 0 Then
+        If lvStrPos >= 0 And lvLenLoop >= 0 Then
             pvFieldsIntern.BenrPacked(lvLenLoop) = Cmmn_ChrToInt(lwValNumStr(lvStrPos))
             lvLenLoop -= 1
         End If
@@ -1073,14 +1073,14 @@ Partial Public Class BtrieveTable26
         lwValByte = Cmmn_ChrToInt(lwValNumStr(lwValNumStr.Length - 1))
         pvFieldsIntern.DatumPacked(3) = lwSignByte + (lwValByte * 16)
         lvStrPos = lwValNumStr.Length - 2
-        Do While lvStrPos > 0 And lvLenLoop > 0
+        Do While lvStrPos > 0 And lvLenLoop >= 0
             myInt16 = Cmmn_ChrToInt(lwValNumStr(lvStrPos))
             lwValByte = Cmmn_ChrToInt(lwValNumStr(lvStrPos - 1))
             pvFieldsIntern.DatumPacked(lvLenLoop) = myInt16 + (lwValByte * 16)
             lvLenLoop -= 1
             lvStrPos -= 2
         Loop
-        If lvStrPos >= 0 Then
+        If lvStrPos >= 0 And lvLenLoop >= 0 Then
             pvFieldsIntern.DatumPacked(lvLenLoop) = Cmmn_ChrToInt(lwValNumStr(lvStrPos))
             lvLenLoop -= 1
         End If
@@ -1107,14 +1107,14 @@ Partial Public Class BtrieveTable26
         lwValByte = Cmmn_ChrToInt(lwValNumStr(lwValNumStr.Length - 1))
         pvFieldsIntern.BelegnrPacked(5) = lwSignByte + (lwValByte * 16)
         lvStrPos = lwValNumStr.Length - 2
-        Do While lvStrPos > 0 And lvLenLoop > 0
+        Do While lvStrPos > 0 And lvLenLoop >= 0
             myInt16 = Cmmn_ChrToInt(lwValNumStr(lvStrPos))
             lwValByte = Cmmn_ChrToInt(lwValNumStr(lvStrPos - 1))
             pvFieldsIntern.BelegnrPacked(lvLenLoop) = myInt16 + (lwValByte * 16)
             lvLenLoop -= 1
             lvStrPos -= 2
         Loop
-        If lvStrPos >= 0 Then
+        If lvStrPos >= 0 And lvLenLoop >= 0 Then
             pvFieldsIntern.BelegnrPacked(lvLenLoop) = Cmmn_ChrToInt(lwValNumStr(lvStrPos))
             lvLenLoop -= 1
         End If
@@ -1138,14 +1138,14 @@ Partial Public Class BtrieveTable26
         lwValByte = Cmmn_ChrToInt(lwValNumStr(lwValNumStr.Length - 1))
         pvFieldsIntern.ArnrPacked(2) = lwSignByte + (lwValByte * 16)
         lvStrPos = lwValNumStr.Length - 2
-        Do While lvStrPos > 0 And lvLenLoop > 0
+        Do While lvStrPos > 0 And lvLenLoop >= 0
             myInt16 = Cmmn_ChrToInt(lwValNumStr(lvStrPos))
             lwValByte = Cmmn_ChrToInt(lwValNumStr(lvStrPos - 1))
             pvFieldsIntern.ArnrPacked(lvLenLoop) = myInt16 + (lwValByte * 16)
             lvLenLoop -= 1
             lvStrPos -= 2
         Loop
-        If lvStrPos >= 0 Then
+        If lvStrPos >= 0 And lvLenLoop >= 0 Then
             pvFieldsIntern.ArnrPacked(lvLenLoop) = Cmmn_ChrToInt(lwValNumStr(lvStrPos))
             lvLenLoop -= 1
         End If
@@ -1169,14 +1169,14 @@ Partial Public Class BtrieveTable26
         lwValByte = Cmmn_ChrToInt(lwValNumStr(lwValNumStr.Length - 1))
         pvFieldsIntern.Benr1Packed(1) = lwSignByte + (lwValByte * 16)
         lvStrPos = lwValNumStr.Length - 2
-        Do While lvStrPos > 0 And lvLenLoop > 0
+        Do While lvStrPos > 0 And lvLenLoop >= 0
             myInt16 = Cmmn_ChrToInt(lwValNumStr(lvStrPos))
             lwValByte = Cmmn_ChrToInt(lwValNumStr(lvStrPos - 1))
             pvFieldsIntern.Benr1Packed(lvLenLoop) = myInt16 + (lwValByte * 16)
             lvLenLoop -= 1
             lvStrPos -= 2
         Loop
-        If lvStrPos >= 0 Then
+        If lvStrPos >= 0 And lvLenLoop >= 0 Then
             pvFieldsIntern.Benr1Packed(lvLenLoop) = Cmmn_ChrToInt(lwValNumStr(lvStrPos))
             lvLenLoop -= 1
         End If
@@ -1203,14 +1203,14 @@ Partial Public Class BtrieveTable26
         lwValByte = Cmmn_ChrToInt(lwValNumStr(lwValNumStr.Length - 1))
         pvFieldsIntern.Arnr1Packed(2) = lwSignByte + (lwValByte * 16)
         lvStrPos = lwValNumStr.Length - 2
-        Do While lvStrPos > 0 And lvLenLoop > 0
+        Do While lvStrPos > 0 And lvLenLoop >= 0
             myInt16 = Cmmn_ChrToInt(lwValNumStr(lvStrPos))
             lwValByte = Cmmn_ChrToInt(lwValNumStr(lvStrPos - 1))
             pvFieldsIntern.Arnr1Packed(lvLenLoop) = myInt16 + (lwValByte * 16)
             lvLenLoop -= 1
             lvStrPos -= 2
         Loop
-        If lvStrPos >= 0 Then
+        If lvStrPos >= 0 And lvLenLoop >= 0 Then
             pvFieldsIntern.Arnr1Packed(lvLenLoop) = Cmmn_ChrToInt(lwValNumStr(lvStrPos))
             lvLenLoop -= 1
         End If
@@ -1234,14 +1234,14 @@ Partial Public Class BtrieveTable26
         lwValByte = Cmmn_ChrToInt(lwValNumStr(lwValNumStr.Length - 1))
         pvFieldsIntern.Datum1Packed(3) = lwSignByte + (lwValByte * 16)
         lvStrPos = lwValNumStr.Length - 2
-        Do While lvStrPos > 0 And lvLenLoop > 0
+        Do While lvStrPos > 0 And lvLenLoop >= 0
             myInt16 = Cmmn_ChrToInt(lwValNumStr(lvStrPos))
             lwValByte = Cmmn_ChrToInt(lwValNumStr(lvStrPos - 1))
             pvFieldsIntern.Datum1Packed(lvLenLoop) = myInt16 + (lwValByte * 16)
             lvLenLoop -= 1
             lvStrPos -= 2
         Loop
-        If lvStrPos >= 0 Then
+        If lvStrPos >= 0 And lvLenLoop >= 0 Then
             pvFieldsIntern.Datum1Packed(lvLenLoop) = Cmmn_ChrToInt(lwValNumStr(lvStrPos))
             lvLenLoop -= 1
         End If
@@ -1266,14 +1266,14 @@ Partial Public Class BtrieveTable26
         lwValByte = Cmmn_ChrToInt(lwValNumStr(lwValNumStr.Length - 1))
         pvFieldsIntern.LinrPacked(1) = lwSignByte + (lwValByte * 16)
         lvStrPos = lwValNumStr.Length - 2
-        Do While lvStrPos > 0 And lvLenLoop > 0
+        Do While lvStrPos > 0 And lvLenLoop >= 0
             myInt16 = Cmmn_ChrToInt(lwValNumStr(lvStrPos))
             lwValByte = Cmmn_ChrToInt(lwValNumStr(lvStrPos - 1))
             pvFieldsIntern.LinrPacked(lvLenLoop) = myInt16 + (lwValByte * 16)
             lvLenLoop -= 1
             lvStrPos -= 2
         Loop
-        If lvStrPos >= 0 Then
+        If lvStrPos >= 0 And lvLenLoop >= 0 Then
             pvFieldsIntern.LinrPacked(lvLenLoop) = Cmmn_ChrToInt(lwValNumStr(lvStrPos))
             lvLenLoop -= 1
         End If
@@ -1301,14 +1301,14 @@ Partial Public Class BtrieveTable26
         lwValByte = Cmmn_ChrToInt(lwValNumStr(lwValNumStr.Length - 1))
         pvFieldsIntern.MengeinantPacked(4) = lwSignByte + (lwValByte * 16)
         lvStrPos = lwValNumStr.Length - 2
-        Do While lvStrPos > 0 And lvLenLoop > 0
+        Do While lvStrPos > 0 And lvLenLoop >= 0
             myInt16 = Cmmn_ChrToInt(lwValNumStr(lvStrPos))
             lwValByte = Cmmn_ChrToInt(lwValNumStr(lvStrPos - 1))
             pvFieldsIntern.MengeinantPacked(lvLenLoop) = myInt16 + (lwValByte * 16)
             lvLenLoop -= 1
             lvStrPos -= 2
         Loop
-        If lvStrPos >= 0 Then
+        If lvStrPos >= 0 And lvLenLoop >= 0 Then
             pvFieldsIntern.MengeinantPacked(lvLenLoop) = Cmmn_ChrToInt(lwValNumStr(lvStrPos))
             lvLenLoop -= 1
         End If
@@ -1335,14 +1335,14 @@ Partial Public Class BtrieveTable26
         lwValByte = Cmmn_ChrToInt(lwValNumStr(lwValNumStr.Length - 1))
         pvFieldsIntern.NettoPacked(5) = lwSignByte + (lwValByte * 16)
         lvStrPos = lwValNumStr.Length - 2
-        Do While lvStrPos > 0 And lvLenLoop > 0
+        Do While lvStrPos > 0 And lvLenLoop >= 0
             myInt16 = Cmmn_ChrToInt(lwValNumStr(lvStrPos))
             lwValByte = Cmmn_ChrToInt(lwValNumStr(lvStrPos - 1))
             pvFieldsIntern.NettoPacked(lvLenLoop) = myInt16 + (lwValByte * 16)
             lvLenLoop -= 1
             lvStrPos -= 2
         Loop
-        If lvStrPos >= 0 Then
+        If lvStrPos >= 0 And lvLenLoop >= 0 Then
             pvFieldsIntern.NettoPacked(lvLenLoop) = Cmmn_ChrToInt(lwValNumStr(lvStrPos))
             lvLenLoop -= 1
         End If
@@ -1369,14 +1369,14 @@ Partial Public Class BtrieveTable26
         lwValByte = Cmmn_ChrToInt(lwValNumStr(lwValNumStr.Length - 1))
         pvFieldsIntern.MwprPacked(2) = lwSignByte + (lwValByte * 16)
         lvStrPos = lwValNumStr.Length - 2
-        Do While lvStrPos > 0 And lvLenLoop > 0
+        Do While lvStrPos > 0 And lvLenLoop >= 0
             myInt16 = Cmmn_ChrToInt(lwValNumStr(lvStrPos))
             lwValByte = Cmmn_ChrToInt(lwValNumStr(lvStrPos - 1))
             pvFieldsIntern.MwprPacked(lvLenLoop) = myInt16 + (lwValByte * 16)
             lvLenLoop -= 1
             lvStrPos -= 2
         Loop
-        If lvStrPos >= 0 Then
+        If lvStrPos >= 0 And lvLenLoop >= 0 Then
             pvFieldsIntern.MwprPacked(lvLenLoop) = Cmmn_ChrToInt(lwValNumStr(lvStrPos))
             lvLenLoop -= 1
         End If
@@ -1402,14 +1402,14 @@ Partial Public Class BtrieveTable26
         lwValByte = Cmmn_ChrToInt(lwValNumStr(lwValNumStr.Length - 1))
         pvFieldsIntern.SteuerPacked(5) = lwSignByte + (lwValByte * 16)
         lvStrPos = lwValNumStr.Length - 2
-        Do While lvStrPos > 0 And lvLenLoop > 0
+        Do While lvStrPos > 0 And lvLenLoop >= 0
             myInt16 = Cmmn_ChrToInt(lwValNumStr(lvStrPos))
             lwValByte = Cmmn_ChrToInt(lwValNumStr(lvStrPos - 1))
             pvFieldsIntern.SteuerPacked(lvLenLoop) = myInt16 + (lwValByte * 16)
             lvLenLoop -= 1
             lvStrPos -= 2
         Loop
-        If lvStrPos >= 0 Then
+        If lvStrPos >= 0 And lvLenLoop >= 0 Then
             pvFieldsIntern.SteuerPacked(lvLenLoop) = Cmmn_ChrToInt(lwValNumStr(lvStrPos))
             lvLenLoop -= 1
         End If
@@ -1432,19 +1432,19 @@ Partial Public Class BtrieveTable26
         Next
         ' With lvLenLoop at -1, the pair loop and the clearing loop below do nothing, and the
         ' single digit travels in the sign byte. Only a one-digit value fits. A value of 10 or
-        ' more leaves a digit aimed at index -1, which throws IndexOutOfRangeException.
+        ' more keeps only its last digit, as the leftover step needs lvLenLoop >= 0.
         lvLenLoop = -1
         lwValByte = Cmmn_ChrToInt(lwValNumStr(lwValNumStr.Length - 1))
         pvFieldsIntern.UebernommenPacked(0) = lwSignByte + (lwValByte * 16)
         lvStrPos = lwValNumStr.Length - 2
-        Do While lvStrPos > 0 And lvLenLoop > 0
+        Do While lvStrPos > 0 And lvLenLoop >= 0
             myInt16 = Cmmn_ChrToInt(lwValNumStr(lvStrPos))
             lwValByte = Cmmn_ChrToInt(lwValNumStr(lvStrPos - 1))
             pvFieldsIntern.UebernommenPacked(lvLenLoop) = myInt16 + (lwValByte * 16)
             lvLenLoop -= 1
             lvStrPos -= 2
         Loop
-        If lvStrPos >= 0 Then
+        If lvStrPos >= 0 And lvLenLoop >= 0 Then
             pvFieldsIntern.UebernommenPacked(lvLenLoop) = Cmmn_ChrToInt(lwValNumStr(lvStrPos))
             lvLenLoop -= 1
         End If
@@ -1469,14 +1469,14 @@ Partial Public Class BtrieveTable26
         lwValByte = Cmmn_ChrToInt(lwValNumStr(lwValNumStr.Length - 1))
         pvFieldsIntern.EtikettePacked(0) = lwSignByte + (lwValByte * 16)
         lvStrPos = lwValNumStr.Length - 2
-        Do While lvStrPos > 0 And lvLenLoop > 0
+        Do While lvStrPos > 0 And lvLenLoop >= 0
             myInt16 = Cmmn_ChrToInt(lwValNumStr(lvStrPos))
             lwValByte = Cmmn_ChrToInt(lwValNumStr(lvStrPos - 1))
             pvFieldsIntern.EtikettePacked(lvLenLoop) = myInt16 + (lwValByte * 16)
             lvLenLoop -= 1
             lvStrPos -= 2
         Loop
-        If lvStrPos >= 0 Then
+        If lvStrPos >= 0 And lvLenLoop >= 0 Then
             pvFieldsIntern.EtikettePacked(lvLenLoop) = Cmmn_ChrToInt(lwValNumStr(lvStrPos))
             lvLenLoop -= 1
         End If
