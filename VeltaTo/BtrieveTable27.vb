@@ -1056,7 +1056,7 @@ Partial Public Class BtrieveTable27
             End If
         Next
         ' lPPt always starts at the field length minus two, the byte just before the sign byte.
-        ' For this two-byte field it is 0, so the loop body below never runs.
+        ' For this two-byte field it is 0, so the loop body below runs at most once, for byte 0.
         lPPt = 0
         'RECHTES Vorzeichen 
         i_ = Cmmn_ChrToInt(hsTr.Chars(hsTr.Length - 1))
@@ -1067,8 +1067,8 @@ Partial Public Class BtrieveTable27
         pvFieldsIntern.EntryNumberPacked(2 - 1) = li + (i_ * 16)
         i = hsTr.Length - 2
         ' Fills bytes right to left, two digits per byte, with the later digit in the low nibble.
-        ' The loop stops once lPPt reaches byte 0 or fewer than two digits are left.
-        Do While (i > 0) And (lPPt > 0)
+        ' The loop stops once byte 0 is filled or fewer than two digits are left.
+        Do While (i > 0) And (lPPt >= 0)
             ei = Cmmn_ChrToInt(hsTr.Chars(i))
             dWrt = ei
             i_ = Cmmn_ChrToInt(hsTr.Chars(i - 1))
@@ -1080,7 +1080,7 @@ Partial Public Class BtrieveTable27
         Loop
         ' The digit at index i when the loop stops is written alone, in the low nibble of the
         ' current byte.
-        If i >= 0 Then
+        If i >= 0 And lPPt >= 0 Then
             dWrt = Cmmn_ChrToInt(hsTr.Chars(i))
             pvFieldsIntern.EntryNumberPacked(lPPt) = dWrt
             lPPt -= 1
@@ -1112,7 +1112,7 @@ Partial Public Class BtrieveTable27
 
         pvFieldsIntern.EntryDatePacked(4 - 1) = li + (i_ * 16)
         i = hsTr.Length - 2
-        Do While (i > 0) And (lPPt > 0)
+        Do While (i > 0) And (lPPt >= 0)
             ei = Cmmn_ChrToInt(hsTr.Chars(i))
             dWrt = ei
             i_ = Cmmn_ChrToInt(hsTr.Chars(i - 1))
@@ -1122,7 +1122,7 @@ Partial Public Class BtrieveTable27
             lPPt -= 1
             i -= 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And lPPt >= 0 Then
             dWrt = Cmmn_ChrToInt(hsTr.Chars(i))
             pvFieldsIntern.EntryDatePacked(lPPt) = dWrt
             lPPt -= 1
@@ -1154,7 +1154,7 @@ Partial Public Class BtrieveTable27
 
         pvFieldsIntern.VoucherNumberPacked(6 - 1) = li + (i_ * 16)
         i = hsTr.Length - 2
-        Do While (i > 0) And (lPPt > 0)
+        Do While (i > 0) And (lPPt >= 0)
             ei = Cmmn_ChrToInt(hsTr.Chars(i))
             dWrt = ei
             i_ = Cmmn_ChrToInt(hsTr.Chars(i - 1))
@@ -1164,7 +1164,7 @@ Partial Public Class BtrieveTable27
             lPPt -= 1
             i -= 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And lPPt >= 0 Then
             dWrt = Cmmn_ChrToInt(hsTr.Chars(i))
             pvFieldsIntern.VoucherNumberPacked(lPPt) = dWrt
             lPPt -= 1
@@ -1193,7 +1193,7 @@ Partial Public Class BtrieveTable27
 
         pvFieldsIntern.ArticleNumberPacked(3 - 1) = li + (i_ * 16)
         i = hsTr.Length - 2
-        Do While (i > 0) And (lPPt > 0)
+        Do While (i > 0) And (lPPt >= 0)
             ei = Cmmn_ChrToInt(hsTr.Chars(i))
             dWrt = ei
             i_ = Cmmn_ChrToInt(hsTr.Chars(i - 1))
@@ -1203,7 +1203,7 @@ Partial Public Class BtrieveTable27
             lPPt -= 1
             i -= 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And lPPt >= 0 Then
             dWrt = Cmmn_ChrToInt(hsTr.Chars(i))
             pvFieldsIntern.ArticleNumberPacked(lPPt) = dWrt
             lPPt -= 1
@@ -1232,7 +1232,7 @@ Partial Public Class BtrieveTable27
 
         pvFieldsIntern.SecondaryEntryNumberPacked(2 - 1) = li + (i_ * 16)
         i = hsTr.Length - 2
-        Do While (i > 0) And (lPPt > 0)
+        Do While (i > 0) And (lPPt >= 0)
             ei = Cmmn_ChrToInt(hsTr.Chars(i))
             dWrt = ei
             i_ = Cmmn_ChrToInt(hsTr.Chars(i - 1))
@@ -1242,7 +1242,7 @@ Partial Public Class BtrieveTable27
             lPPt -= 1
             i -= 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And lPPt >= 0 Then
             dWrt = Cmmn_ChrToInt(hsTr.Chars(i))
             pvFieldsIntern.SecondaryEntryNumberPacked(lPPt) = dWrt
             lPPt -= 1
@@ -1274,7 +1274,7 @@ Partial Public Class BtrieveTable27
 
         pvFieldsIntern.SecondaryArticleNumberPacked(3 - 1) = li + (i_ * 16)
         i = hsTr.Length - 2
-        Do While (i > 0) And (lPPt > 0)
+        Do While (i > 0) And (lPPt >= 0)
             ei = Cmmn_ChrToInt(hsTr.Chars(i))
             dWrt = ei
             i_ = Cmmn_ChrToInt(hsTr.Chars(i - 1))
@@ -1284,7 +1284,7 @@ Partial Public Class BtrieveTable27
             lPPt -= 1
             i -= 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And lPPt >= 0 Then
             dWrt = Cmmn_ChrToInt(hsTr.Chars(i))
             pvFieldsIntern.SecondaryArticleNumberPacked(lPPt) = dWrt
             lPPt -= 1
@@ -1313,7 +1313,7 @@ Partial Public Class BtrieveTable27
 
         pvFieldsIntern.SecondaryEntryDatePacked(4 - 1) = li + (i_ * 16)
         i = hsTr.Length - 2
-        Do While (i > 0) And (lPPt > 0)
+        Do While (i > 0) And (lPPt >= 0)
             ei = Cmmn_ChrToInt(hsTr.Chars(i))
             dWrt = ei
             i_ = Cmmn_ChrToInt(hsTr.Chars(i - 1))
@@ -1323,7 +1323,7 @@ Partial Public Class BtrieveTable27
             lPPt -= 1
             i -= 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And lPPt >= 0 Then
             dWrt = Cmmn_ChrToInt(hsTr.Chars(i))
             pvFieldsIntern.SecondaryEntryDatePacked(lPPt) = dWrt
             lPPt -= 1
@@ -1356,7 +1356,7 @@ Partial Public Class BtrieveTable27
 
         pvFieldsIntern.LineNumberPacked(2 - 1) = li + (i_ * 16)
         i = hsTr.Length - 2
-        Do While (i > 0) And (lPPt > 0)
+        Do While (i > 0) And (lPPt >= 0)
             ei = Cmmn_ChrToInt(hsTr.Chars(i))
             dWrt = ei
             i_ = Cmmn_ChrToInt(hsTr.Chars(i - 1))
@@ -1366,7 +1366,7 @@ Partial Public Class BtrieveTable27
             lPPt -= 1
             i -= 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And lPPt >= 0 Then
             dWrt = Cmmn_ChrToInt(hsTr.Chars(i))
             pvFieldsIntern.LineNumberPacked(lPPt) = dWrt
             lPPt -= 1
@@ -1402,7 +1402,7 @@ Partial Public Class BtrieveTable27
 
         pvFieldsIntern.QuantityPacked(5 - 1) = li + (i_ * 16)
         i = hsTr.Length - 2
-        Do While (i > 0) And (lPPt > 0)
+        Do While (i > 0) And (lPPt >= 0)
             ei = Cmmn_ChrToInt(hsTr.Chars(i))
             dWrt = ei
             i_ = Cmmn_ChrToInt(hsTr.Chars(i - 1))
@@ -1412,7 +1412,7 @@ Partial Public Class BtrieveTable27
             lPPt -= 1
             i -= 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And lPPt >= 0 Then
             dWrt = Cmmn_ChrToInt(hsTr.Chars(i))
             pvFieldsIntern.QuantityPacked(lPPt) = dWrt
             lPPt -= 1
@@ -1445,7 +1445,7 @@ Partial Public Class BtrieveTable27
 
         pvFieldsIntern.NetAmountPacked(6 - 1) = li + (i_ * 16)
         i = hsTr.Length - 2
-        Do While (i > 0) And (lPPt > 0)
+        Do While (i > 0) And (lPPt >= 0)
             ei = Cmmn_ChrToInt(hsTr.Chars(i))
             dWrt = ei
             i_ = Cmmn_ChrToInt(hsTr.Chars(i - 1))
@@ -1455,7 +1455,7 @@ Partial Public Class BtrieveTable27
             lPPt -= 1
             i -= 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And lPPt >= 0 Then
             dWrt = Cmmn_ChrToInt(hsTr.Chars(i))
             pvFieldsIntern.NetAmountPacked(lPPt) = dWrt
             lPPt -= 1
@@ -1488,7 +1488,7 @@ Partial Public Class BtrieveTable27
 
         pvFieldsIntern.VatRatePacked(3 - 1) = li + (i_ * 16)
         i = hsTr.Length - 2
-        Do While (i > 0) And (lPPt > 0)
+        Do While (i > 0) And (lPPt >= 0)
             ei = Cmmn_ChrToInt(hsTr.Chars(i))
             dWrt = ei
             i_ = Cmmn_ChrToInt(hsTr.Chars(i - 1))
@@ -1498,7 +1498,7 @@ Partial Public Class BtrieveTable27
             lPPt -= 1
             i -= 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And lPPt >= 0 Then
             dWrt = Cmmn_ChrToInt(hsTr.Chars(i))
             pvFieldsIntern.VatRatePacked(lPPt) = dWrt
             lPPt -= 1
@@ -1529,7 +1529,7 @@ Partial Public Class BtrieveTable27
 
         pvFieldsIntern.TaxAmountPacked(6 - 1) = li + (i_ * 16)
         i = hsTr.Length - 2
-        Do While (i > 0) And (lPPt > 0)
+        Do While (i > 0) And (lPPt >= 0)
             ei = Cmmn_ChrToInt(hsTr.Chars(i))
             dWrt = ei
             i_ = Cmmn_ChrToInt(hsTr.Chars(i - 1))
@@ -1539,7 +1539,7 @@ Partial Public Class BtrieveTable27
             lPPt -= 1
             i -= 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And lPPt >= 0 Then
             dWrt = Cmmn_ChrToInt(hsTr.Chars(i))
             pvFieldsIntern.TaxAmountPacked(lPPt) = dWrt
             lPPt -= 1
@@ -1572,7 +1572,7 @@ Partial Public Class BtrieveTable27
 
         pvFieldsIntern.TransferredFlagPacked(1 - 1) = li + (i_ * 16)
         i = hsTr.Length - 2
-        Do While (i > 0) And (lPPt > 0)
+        Do While (i > 0) And (lPPt >= 0)
             ei = Cmmn_ChrToInt(hsTr.Chars(i))
             dWrt = ei
             i_ = Cmmn_ChrToInt(hsTr.Chars(i - 1))
@@ -1582,7 +1582,7 @@ Partial Public Class BtrieveTable27
             lPPt -= 1
             i -= 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And lPPt >= 0 Then
             dWrt = Cmmn_ChrToInt(hsTr.Chars(i))
             pvFieldsIntern.TransferredFlagPacked(lPPt) = dWrt
             lPPt -= 1
@@ -1613,7 +1613,7 @@ Partial Public Class BtrieveTable27
 
         pvFieldsIntern.LabelPrintedPacked(1 - 1) = li + (i_ * 16)
         i = hsTr.Length - 2
-        Do While (i > 0) And (lPPt > 0)
+        Do While (i > 0) And (lPPt >= 0)
             ei = Cmmn_ChrToInt(hsTr.Chars(i))
             dWrt = ei
             i_ = Cmmn_ChrToInt(hsTr.Chars(i - 1))
@@ -1623,7 +1623,7 @@ Partial Public Class BtrieveTable27
             lPPt -= 1
             i -= 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And lPPt >= 0 Then
             dWrt = Cmmn_ChrToInt(hsTr.Chars(i))
             pvFieldsIntern.LabelPrintedPacked(lPPt) = dWrt
             lPPt -= 1
