@@ -868,19 +868,19 @@ Partial Public Class BtrieveTable28
             If Not (lybtrcom.Translate.Cmmn_IsDigit(SCast(I64))) Then SCast = SCast.Remove(I64, 1)
         Next
         ' p2 is the next byte to fill, counting down from the byte before the sign byte. For a
-        ' two-byte field it starts at 0. The pair loop therefore exits at once, and byte 0
-        ' receives a single digit in its low nibble. The field holds two digits: 42 becomes 04 2C
-        ' and -42 becomes 04 2D. A third digit is not written, so values must lie within -99 to
-        ' 99.
+        ' two-byte field it starts at 0. The pair loop therefore fills at most byte 0, which
+        ' otherwise receives a single digit in its low nibble. The field holds three digits: 42
+        ' becomes 04 2C, -42 becomes 04 2D and 123 becomes 12 3C. A fourth digit is not written,
+        ' so values must lie within -999 to 999.
         p2 = 0
         TQ = lybtrcom.Translate.Cmmn_ChrToInt(SCast(SCast.Length - 1))
         ' The sign byte is written first: the lowest digit goes in the high nibble and P1 in the
         ' low nibble.
         pvFieldsIntern.BenrBytes(1) = CByte(P1 + (TQ * 16))
         ' Each pass packs two digits, the later digit low and the earlier one high. The p2 check
-        ' stops the loop before byte 0, so byte 0 never receives a pair.
+        ' stops the loop once byte 0 is filled.
         For I64 = SCast.Length - 2 To 1 Step -2
-            If p2 <= 0 Then Exit For
+            If p2 < 0 Then Exit For
             TChar = lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64))
             TQ = lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64 - 1))
             pvFieldsIntern.BenrBytes(p2) = CByte(TChar + (TQ * 16))
@@ -889,7 +889,7 @@ Partial Public Class BtrieveTable28
         ' If digits are left after the pair loop, one more digit goes into the low nibble of byte
         ' p2, and that byte's high nibble stays zero. After a normal exit I64 is 0 or -1, which
         ' decides whether that digit exists.
-        If I64 >= 0 Then
+        If I64 >= 0 AndAlso p2 >= 0 Then
             pvFieldsIntern.BenrBytes(p2) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64)))
             p2 -= 1
         End If
@@ -906,20 +906,20 @@ Partial Public Class BtrieveTable28
         For I64 = p2 To 0 Step -1
             If Not (lybtrcom.Translate.Cmmn_IsDigit(SCast(I64))) Then SCast = SCast.Remove(I64, 1)
         Next
-        ' Four-byte field. Bytes 2 and 1 get digit pairs and byte 0 gets one digit, six digits in
-        ' all. 123456 becomes 01 23 45 6C. A seventh, higher digit is not written, so values must
-        ' lie within -999999 to 999999.
+        ' Four-byte field. Bytes 2 to 0 get digit pairs, seven digits in all. 123456 becomes
+        ' 01 23 45 6C. An eighth, higher digit is not written, so values must lie within -9999999
+        ' to 9999999.
         p2 = 2
         TQ = lybtrcom.Translate.Cmmn_ChrToInt(SCast(SCast.Length - 1))
         pvFieldsIntern.DatumBytes(3) = CByte(P1 + (TQ * 16))
         For I64 = SCast.Length - 2 To 1 Step -2
-            If p2 <= 0 Then Exit For
+            If p2 < 0 Then Exit For
             TChar = lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64))
             TQ = lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64 - 1))
             pvFieldsIntern.DatumBytes(p2) = CByte(TChar + (TQ * 16))
             p2 -= 1
         Next
-        If I64 >= 0 Then
+        If I64 >= 0 AndAlso p2 >= 0 Then
             pvFieldsIntern.DatumBytes(p2) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64)))
             p2 -= 1
         End If
@@ -937,19 +937,19 @@ Partial Public Class BtrieveTable28
         For I64 = p2 To 0 Step -1
             If Not (lybtrcom.Translate.Cmmn_IsDigit(SCast(I64))) Then SCast = SCast.Remove(I64, 1)
         Next
-        ' Six-byte field. Bytes 4 to 1 get pairs and byte 0 gets one digit, ten digits in all.
+        ' Six-byte field. Bytes 4 to 0 get pairs, eleven digits in all.
         ' Higher digits are not written.
         p2 = 4
         TQ = lybtrcom.Translate.Cmmn_ChrToInt(SCast(SCast.Length - 1))
         pvFieldsIntern.BelegnrBytes(5) = CByte(P1 + (TQ * 16))
         For I64 = SCast.Length - 2 To 1 Step -2
-            If p2 <= 0 Then Exit For
+            If p2 < 0 Then Exit For
             TChar = lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64))
             TQ = lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64 - 1))
             pvFieldsIntern.BelegnrBytes(p2) = CByte(TChar + (TQ * 16))
             p2 -= 1
         Next
-        If I64 >= 0 Then
+        If I64 >= 0 AndAlso p2 >= 0 Then
             pvFieldsIntern.BelegnrBytes(p2) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64)))
             p2 -= 1
         End If
@@ -957,7 +957,7 @@ Partial Public Class BtrieveTable28
             pvFieldsIntern.BelegnrBytes(I64) = 0
         Next
 
-        ' Same two-digit layout as DocumentNumber: -99 to 99.
+        ' Same three-digit layout as DocumentNumber: -999 to 999.
         SCast = pvFields.DocumentNumber2.ToString("F0")
         If SCast(0) = "-"c Then P1 = 13 Else P1 = 12
         p2 = SCast.Length - 1
@@ -968,13 +968,13 @@ Partial Public Class BtrieveTable28
         TQ = lybtrcom.Translate.Cmmn_ChrToInt(SCast(SCast.Length - 1))
         pvFieldsIntern.Benr1Bytes(1) = CByte(P1 + (TQ * 16))
         For I64 = SCast.Length - 2 To 1 Step -2
-            If p2 <= 0 Then Exit For
+            If p2 < 0 Then Exit For
             TChar = lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64))
             TQ = lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64 - 1))
             pvFieldsIntern.Benr1Bytes(p2) = CByte(TChar + (TQ * 16))
             p2 -= 1
         Next
-        If I64 >= 0 Then
+        If I64 >= 0 AndAlso p2 >= 0 Then
             pvFieldsIntern.Benr1Bytes(p2) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64)))
             p2 -= 1
         End If
@@ -982,7 +982,7 @@ Partial Public Class BtrieveTable28
             pvFieldsIntern.Benr1Bytes(I64) = 0
         Next
 
-        ' Same two-digit layout: -99 to 99.
+        ' Same three-digit layout: -999 to 999.
         SCast = pvFields.LineNumber.ToString("F0")
         If SCast(0) = "-"c Then P1 = 13 Else P1 = 12
         p2 = SCast.Length - 1
@@ -993,13 +993,13 @@ Partial Public Class BtrieveTable28
         TQ = lybtrcom.Translate.Cmmn_ChrToInt(SCast(SCast.Length - 1))
         pvFieldsIntern.LinrBytes(1) = CByte(P1 + (TQ * 16))
         For I64 = SCast.Length - 2 To 1 Step -2
-            If p2 <= 0 Then Exit For
+            If p2 < 0 Then Exit For
             TChar = lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64))
             TQ = lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64 - 1))
             pvFieldsIntern.LinrBytes(p2) = CByte(TChar + (TQ * 16))
             p2 -= 1
         Next
-        If I64 >= 0 Then
+        If I64 >= 0 AndAlso p2 >= 0 Then
             pvFieldsIntern.LinrBytes(p2) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64)))
             p2 -= 1
         End If
@@ -1007,7 +1007,7 @@ Partial Public Class BtrieveTable28
             pvFieldsIntern.LinrBytes(I64) = 0
         Next
 
-        ' Same six-digit layout as DocumentDate.
+        ' Same seven-digit layout as DocumentDate.
         SCast = pvFields.DocumentDate2.ToString("F0")
         If SCast(0) = "-"c Then P1 = 13 Else P1 = 12
         p2 = SCast.Length - 1
@@ -1018,13 +1018,13 @@ Partial Public Class BtrieveTable28
         TQ = lybtrcom.Translate.Cmmn_ChrToInt(SCast(SCast.Length - 1))
         pvFieldsIntern.Datum1Bytes(3) = CByte(P1 + (TQ * 16))
         For I64 = SCast.Length - 2 To 1 Step -2
-            If p2 <= 0 Then Exit For
+            If p2 < 0 Then Exit For
             TChar = lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64))
             TQ = lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64 - 1))
             pvFieldsIntern.Datum1Bytes(p2) = CByte(TChar + (TQ * 16))
             p2 -= 1
         Next
-        If I64 >= 0 Then
+        If I64 >= 0 AndAlso p2 >= 0 Then
             pvFieldsIntern.Datum1Bytes(p2) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64)))
             p2 -= 1
         End If
@@ -1041,7 +1041,7 @@ Partial Public Class BtrieveTable28
         pvFieldsIntern.LinameChars = pvFields.fldwzliname.PadRight(25).ToCharArray
 
         pvFieldsIntern.z_047_wzrenr_nullable = 0
-        ' Same ten-digit layout as VoucherNumber.
+        ' Same eleven-digit layout as VoucherNumber.
         SCast = pvFields.InvoiceNumber.ToString("F0")
         If SCast(0) = "-"c Then P1 = 13 Else P1 = 12
         p2 = SCast.Length - 1
@@ -1052,13 +1052,13 @@ Partial Public Class BtrieveTable28
         TQ = lybtrcom.Translate.Cmmn_ChrToInt(SCast(SCast.Length - 1))
         pvFieldsIntern.RenrBytes(5) = CByte(P1 + (TQ * 16))
         For I64 = SCast.Length - 2 To 1 Step -2
-            If p2 <= 0 Then Exit For
+            If p2 < 0 Then Exit For
             TChar = lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64))
             TQ = lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64 - 1))
             pvFieldsIntern.RenrBytes(p2) = CByte(TChar + (TQ * 16))
             p2 -= 1
         Next
-        If I64 >= 0 Then
+        If I64 >= 0 AndAlso p2 >= 0 Then
             pvFieldsIntern.RenrBytes(p2) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64)))
             p2 -= 1
         End If
@@ -1073,7 +1073,7 @@ Partial Public Class BtrieveTable28
         pvFieldsIntern.ZartChars = pvFields.fldwzzart.PadRight(2).ToCharArray
 
         pvFieldsIntern.z_088_wzfaelligkeitsdatum_nullable = 0
-        ' Same six-digit layout as DocumentDate.
+        ' Same seven-digit layout as DocumentDate.
         SCast = pvFields.DueDate.ToString("F0")
         If SCast(0) = "-"c Then P1 = 13 Else P1 = 12
         p2 = SCast.Length - 1
@@ -1084,13 +1084,13 @@ Partial Public Class BtrieveTable28
         TQ = lybtrcom.Translate.Cmmn_ChrToInt(SCast(SCast.Length - 1))
         pvFieldsIntern.FaelligkeitBytes(3) = CByte(P1 + (TQ * 16))
         For I64 = SCast.Length - 2 To 1 Step -2
-            If p2 <= 0 Then Exit For
+            If p2 < 0 Then Exit For
             TChar = lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64))
             TQ = lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64 - 1))
             pvFieldsIntern.FaelligkeitBytes(p2) = CByte(TChar + (TQ * 16))
             p2 -= 1
         Next
-        If I64 >= 0 Then
+        If I64 >= 0 AndAlso p2 >= 0 Then
             pvFieldsIntern.FaelligkeitBytes(p2) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64)))
             p2 -= 1
         End If
@@ -1109,13 +1109,13 @@ Partial Public Class BtrieveTable28
         TQ = lybtrcom.Translate.Cmmn_ChrToInt(SCast(SCast.Length - 1))
         pvFieldsIntern.ZahlungBytes(3) = CByte(P1 + (TQ * 16))
         For I64 = SCast.Length - 2 To 1 Step -2
-            If p2 <= 0 Then Exit For
+            If p2 < 0 Then Exit For
             TChar = lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64))
             TQ = lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64 - 1))
             pvFieldsIntern.ZahlungBytes(p2) = CByte(TChar + (TQ * 16))
             p2 -= 1
         Next
-        If I64 >= 0 Then
+        If I64 >= 0 AndAlso p2 >= 0 Then
             pvFieldsIntern.ZahlungBytes(p2) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64)))
             p2 -= 1
         End If
@@ -1126,8 +1126,8 @@ Partial Public Class BtrieveTable28
         pvFieldsIntern.z_098_wznetto_nullable = 0
         ' Amounts are formatted with three decimals. The separator drops out in the strip loop, so
         ' the value is stored as a whole number of thousandths. For example, 12345.678 gives the
-        ' digits 12345678 and the bytes 00 01 23 45 67 8C. Ten digits are kept, so amounts must
-        ' lie within -9999999.999 to 9999999.999.
+        ' digits 12345678 and the bytes 00 01 23 45 67 8C. Eleven digits are kept, so amounts must
+        ' lie within -99999999.999 to 99999999.999.
         SCast = pvFields.NetAmount.ToString("F3")
         ' A negative amount keeps its sign in the last nibble: -0.5 gives the digits 0500 and the
         ' bytes 00 00 00 00 50 0D.
@@ -1140,13 +1140,13 @@ Partial Public Class BtrieveTable28
         TQ = lybtrcom.Translate.Cmmn_ChrToInt(SCast(SCast.Length - 1))
         pvFieldsIntern.NettoBytes(5) = CByte(P1 + (TQ * 16))
         For I64 = SCast.Length - 2 To 1 Step -2
-            If p2 <= 0 Then Exit For
+            If p2 < 0 Then Exit For
             TChar = lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64))
             TQ = lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64 - 1))
             pvFieldsIntern.NettoBytes(p2) = CByte(TChar + (TQ * 16))
             p2 -= 1
         Next
-        If I64 >= 0 Then
+        If I64 >= 0 AndAlso p2 >= 0 Then
             pvFieldsIntern.NettoBytes(p2) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64)))
             p2 -= 1
         End If
@@ -1166,13 +1166,13 @@ Partial Public Class BtrieveTable28
         TQ = lybtrcom.Translate.Cmmn_ChrToInt(SCast(SCast.Length - 1))
         pvFieldsIntern.SteuerBytes(5) = CByte(P1 + (TQ * 16))
         For I64 = SCast.Length - 2 To 1 Step -2
-            If p2 <= 0 Then Exit For
+            If p2 < 0 Then Exit For
             TChar = lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64))
             TQ = lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64 - 1))
             pvFieldsIntern.SteuerBytes(p2) = CByte(TChar + (TQ * 16))
             p2 -= 1
         Next
-        If I64 >= 0 Then
+        If I64 >= 0 AndAlso p2 >= 0 Then
             pvFieldsIntern.SteuerBytes(p2) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64)))
             p2 -= 1
         End If
@@ -1192,13 +1192,13 @@ Partial Public Class BtrieveTable28
         TQ = lybtrcom.Translate.Cmmn_ChrToInt(SCast(SCast.Length - 1))
         pvFieldsIntern.BruttoBytes(5) = CByte(P1 + (TQ * 16))
         For I64 = SCast.Length - 2 To 1 Step -2
-            If p2 <= 0 Then Exit For
+            If p2 < 0 Then Exit For
             TChar = lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64))
             TQ = lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64 - 1))
             pvFieldsIntern.BruttoBytes(p2) = CByte(TChar + (TQ * 16))
             p2 -= 1
         Next
-        If I64 >= 0 Then
+        If I64 >= 0 AndAlso p2 >= 0 Then
             pvFieldsIntern.BruttoBytes(p2) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64)))
             p2 -= 1
         End If
@@ -1220,13 +1220,13 @@ Partial Public Class BtrieveTable28
         TQ = lybtrcom.Translate.Cmmn_ChrToInt(SCast(SCast.Length - 1))
         pvFieldsIntern.BezahltBytes(0) = CByte(P1 + (TQ * 16))
         For I64 = SCast.Length - 2 To 1 Step -2
-            If p2 <= 0 Then Exit For
+            If p2 < 0 Then Exit For
             TChar = lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64))
             TQ = lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64 - 1))
             pvFieldsIntern.BezahltBytes(p2) = CByte(TChar + (TQ * 16))
             p2 -= 1
         Next
-        If I64 >= 0 Then
+        If I64 >= 0 AndAlso p2 >= 0 Then
             pvFieldsIntern.BezahltBytes(p2) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64)))
             p2 -= 1
         End If
@@ -1235,7 +1235,7 @@ Partial Public Class BtrieveTable28
         Next
 
         pvFieldsIntern.z_121_wzkassendatum_nullable = 0
-        ' Same six-digit layout as DocumentDate.
+        ' Same seven-digit layout as DocumentDate.
         SCast = pvFields.fldwzkassendatum.ToString("F0")
         If SCast(0) = "-"c Then P1 = 13 Else P1 = 12
         p2 = SCast.Length - 1
@@ -1246,13 +1246,13 @@ Partial Public Class BtrieveTable28
         TQ = lybtrcom.Translate.Cmmn_ChrToInt(SCast(SCast.Length - 1))
         pvFieldsIntern.KassendatumBytes(3) = CByte(P1 + (TQ * 16))
         For I64 = SCast.Length - 2 To 1 Step -2
-            If p2 <= 0 Then Exit For
+            If p2 < 0 Then Exit For
             TChar = lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64))
             TQ = lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64 - 1))
             pvFieldsIntern.KassendatumBytes(p2) = CByte(TChar + (TQ * 16))
             p2 -= 1
         Next
-        If I64 >= 0 Then
+        If I64 >= 0 AndAlso p2 >= 0 Then
             pvFieldsIntern.KassendatumBytes(p2) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64)))
             p2 -= 1
         End If
@@ -1261,7 +1261,7 @@ Partial Public Class BtrieveTable28
         Next
 
         pvFieldsIntern.z_126_wzlaumbuvonbetr_nullable = 0
-        ' Same two-digit layout: -99 to 99.
+        ' Same three-digit layout: -999 to 999.
         SCast = pvFields.fldwzlaumbuvonbetr.ToString("F0")
         If SCast(0) = "-"c Then P1 = 13 Else P1 = 12
         p2 = SCast.Length - 1
@@ -1272,13 +1272,13 @@ Partial Public Class BtrieveTable28
         TQ = lybtrcom.Translate.Cmmn_ChrToInt(SCast(SCast.Length - 1))
         pvFieldsIntern.LaumbuvonBytes(1) = CByte(P1 + (TQ * 16))
         For I64 = SCast.Length - 2 To 1 Step -2
-            If p2 <= 0 Then Exit For
+            If p2 < 0 Then Exit For
             TChar = lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64))
             TQ = lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64 - 1))
             pvFieldsIntern.LaumbuvonBytes(p2) = CByte(TChar + (TQ * 16))
             p2 -= 1
         Next
-        If I64 >= 0 Then
+        If I64 >= 0 AndAlso p2 >= 0 Then
             pvFieldsIntern.LaumbuvonBytes(p2) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64)))
             p2 -= 1
         End If
@@ -1287,7 +1287,7 @@ Partial Public Class BtrieveTable28
         Next
 
         pvFieldsIntern.z_129_wzlaumbuaufbetr_nullable = 0
-        ' Same two-digit layout: -99 to 99.
+        ' Same three-digit layout: -999 to 999.
         SCast = pvFields.TransferToAmount.ToString("F0")
         If SCast(0) = "-"c Then P1 = 13 Else P1 = 12
         p2 = SCast.Length - 1
@@ -1298,13 +1298,13 @@ Partial Public Class BtrieveTable28
         TQ = lybtrcom.Translate.Cmmn_ChrToInt(SCast(SCast.Length - 1))
         pvFieldsIntern.LaumbuaufBytes(1) = CByte(P1 + (TQ * 16))
         For I64 = SCast.Length - 2 To 1 Step -2
-            If p2 <= 0 Then Exit For
+            If p2 < 0 Then Exit For
             TChar = lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64))
             TQ = lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64 - 1))
             pvFieldsIntern.LaumbuaufBytes(p2) = CByte(TChar + (TQ * 16))
             p2 -= 1
         Next
-        If I64 >= 0 Then
+        If I64 >= 0 AndAlso p2 >= 0 Then
             pvFieldsIntern.LaumbuaufBytes(p2) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64)))
             p2 -= 1
         End If
@@ -1316,7 +1316,7 @@ Partial Public Class BtrieveTable28
         pvFieldsIntern.LanrxChars = pvFields.LanRef.PadRight(2).ToCharArray
 
         pvFieldsIntern.z_135_wzwsnr_nullable = 0
-        ' Same two-digit layout: -99 to 99.
+        ' Same three-digit layout: -999 to 999.
         SCast = pvFields.WsNumber.ToString("F0")
         If SCast(0) = "-"c Then P1 = 13 Else P1 = 12
         p2 = SCast.Length - 1
@@ -1327,13 +1327,13 @@ Partial Public Class BtrieveTable28
         TQ = lybtrcom.Translate.Cmmn_ChrToInt(SCast(SCast.Length - 1))
         pvFieldsIntern.WsnrBytes(1) = CByte(P1 + (TQ * 16))
         For I64 = SCast.Length - 2 To 1 Step -2
-            If p2 <= 0 Then Exit For
+            If p2 < 0 Then Exit For
             TChar = lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64))
             TQ = lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64 - 1))
             pvFieldsIntern.WsnrBytes(p2) = CByte(TChar + (TQ * 16))
             p2 -= 1
         Next
-        If I64 >= 0 Then
+        If I64 >= 0 AndAlso p2 >= 0 Then
             pvFieldsIntern.WsnrBytes(p2) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64)))
             p2 -= 1
         End If
@@ -1342,7 +1342,7 @@ Partial Public Class BtrieveTable28
         Next
 
         pvFieldsIntern.z_138_wzumgebuchtaufbetr_nullable = 0
-        ' Same two-digit layout: -99 to 99.
+        ' Same three-digit layout: -999 to 999.
         SCast = pvFields.RebookAmount.ToString("F0")
         If SCast(0) = "-"c Then P1 = 13 Else P1 = 12
         p2 = SCast.Length - 1
@@ -1353,13 +1353,13 @@ Partial Public Class BtrieveTable28
         TQ = lybtrcom.Translate.Cmmn_ChrToInt(SCast(SCast.Length - 1))
         pvFieldsIntern.UmgebuchtBytes(1) = CByte(P1 + (TQ * 16))
         For I64 = SCast.Length - 2 To 1 Step -2
-            If p2 <= 0 Then Exit For
+            If p2 < 0 Then Exit For
             TChar = lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64))
             TQ = lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64 - 1))
             pvFieldsIntern.UmgebuchtBytes(p2) = CByte(TChar + (TQ * 16))
             p2 -= 1
         Next
-        If I64 >= 0 Then
+        If I64 >= 0 AndAlso p2 >= 0 Then
             pvFieldsIntern.UmgebuchtBytes(p2) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64)))
             p2 -= 1
         End If
@@ -1379,13 +1379,13 @@ Partial Public Class BtrieveTable28
         TQ = lybtrcom.Translate.Cmmn_ChrToInt(SCast(SCast.Length - 1))
         pvFieldsIntern.GedrucktBytes(0) = CByte(P1 + (TQ * 16))
         For I64 = SCast.Length - 2 To 1 Step -2
-            If p2 <= 0 Then Exit For
+            If p2 < 0 Then Exit For
             TChar = lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64))
             TQ = lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64 - 1))
             pvFieldsIntern.GedrucktBytes(p2) = CByte(TChar + (TQ * 16))
             p2 -= 1
         Next
-        If I64 >= 0 Then
+        If I64 >= 0 AndAlso p2 >= 0 Then
             pvFieldsIntern.GedrucktBytes(p2) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(SCast(I64)))
             p2 -= 1
         End If
