@@ -274,14 +274,14 @@ Partial Public Class BtrieveTable3
         iValue = Cmmn_ChrToInt(istr(istr.Length - 1))
         Me.pvFieldsIntern.PackedTransactionNumber(1) = CType(CType(iVorz, Integer) + (CType(iValue, Integer) * 16), Byte)
         jcount = istr.Length - 2
-        Do While (jcount > 0) And (ptmp > 0)
+        Do While (jcount > 0) And (ptmp >= 0)
             itmp = Cmmn_ChrToInt(istr(jcount))
             iValue = Cmmn_ChrToInt(istr(jcount - 1))
             Me.pvFieldsIntern.PackedTransactionNumber(ptmp) = CType(CType(itmp, Integer) + (CType(iValue, Integer) * 16), Byte)
             ptmp -= 1
             jcount -= 2
         Loop
-        If jcount >= 0 Then
+        If jcount >= 0 And ptmp >= 0 Then
             Me.pvFieldsIntern.PackedTransactionNumber(ptmp) = CType(Cmmn_ChrToInt(istr(jcount)), Byte)
             ptmp -= 1
         End If
