@@ -296,7 +296,7 @@ Partial Public Class BtrieveTable32
         hCnt16 = hS2.Length - 2
         ' Packs the remaining digits two per byte, right to left, into the bytes below. For 1234
         ' the pair "23" becomes byte 1 = &H23.
-        Do While hCnt16 > 0 And hCnt163 > 0
+        Do While hCnt16 > 0 And hCnt163 >= 0
             hIVal = Translate.Cmmn_ChrToInt(hS2(hCnt16))
             hdGT = Translate.Cmmn_ChrToInt(hS2(hCnt16 - 1))
             pvFieldsIntern.PrimaryAmountBytes(hCnt163) = hIVal + (hdGT * &H10)
@@ -307,7 +307,7 @@ Partial Public Class BtrieveTable32
 
         ' A digit left over after the pairs goes alone into the low nibble of the next byte down.
         ' For 1234 the "1" makes byte 0 = &H01, so the stored bytes are 01 23 4C.
-        If hCnt16 >= 0 Then
+        If hCnt16 >= 0 And hCnt163 >= 0 Then
             pvFieldsIntern.PrimaryAmountBytes(hCnt163) = Translate.Cmmn_ChrToInt(hS2(hCnt16))
             hCnt163 -= 1
         End If
@@ -335,7 +335,7 @@ Partial Public Class BtrieveTable32
         hIVal = Translate.Cmmn_ChrToInt(hS2((hS2.Length) - 1))
         pvFieldsIntern.SecondaryAmountBytes(7) = hSign + (hIVal * &H10)
         hCnt16 = (hS2.Length) - 2
-        Do While hCnt16 > 0 And hCnt163 > 0
+        Do While hCnt16 > 0 And hCnt163 >= 0
             hIVal = Translate.Cmmn_ChrToInt(hS2(hCnt16))
             hdGT = Translate.Cmmn_ChrToInt(hS2(hCnt16 - 1))
             pvFieldsIntern.SecondaryAmountBytes(hCnt163) = hIVal + (hdGT * &H10)
@@ -344,7 +344,7 @@ Partial Public Class BtrieveTable32
             hCnt16 = hCnt16 - 2
         Loop
 
-        If hCnt16 >= 0 Then
+        If hCnt16 >= 0 And hCnt163 >= 0 Then
             pvFieldsIntern.SecondaryAmountBytes(hCnt163) = Translate.Cmmn_ChrToInt(hS2(hCnt16))
             hCnt163 -= 1
         End If
