@@ -305,7 +305,7 @@ Partial Public Class BtrieveTable5
         z_pos = z_str.Length - 2
         ' Packs the next two digits into byte 1, higher digit in the high nibble. Example 1234:
         ' byte 2 = 4C, byte 1 = 23, after which z_pos and z_cast are both 0.
-        While z_pos > 0 And z_cast > 0
+        While z_pos > 0 And z_cast >= 0
             z_low = Cmmn_ChrToInt(z_str(z_pos))
             z_high = Cmmn_ChrToInt(z_str(z_pos - 1))
             pvFieldsIntern.LineNumberBytes(z_cast) = z_low + z_high * 16
@@ -315,7 +315,7 @@ Partial Public Class BtrieveTable5
 
         ' A single remaining digit goes into the low nibble of the next byte. For 1234, byte 0
         ' becomes 01, giving 01 23 4C, which DBtoStruct reads as "01234".
-        If z_pos >= 0 Then
+        If z_pos >= 0 And z_cast >= 0 Then
             pvFieldsIntern.LineNumberBytes(z_cast) = Cmmn_ChrToInt(z_str(z_pos))
             z_cast -= 1
         End If
@@ -351,9 +351,9 @@ Partial Public Class BtrieveTable5
             End If
         Next
 
-        ' Starting at byte 0 means the pair loop below never runs. Byte 1 takes the lowest digit
-        ' and the sign, and byte 0 takes only the next digit, in its low nibble. Example: 12 gives
-        ' byte 1 = 2C and byte 0 = 01, which DBtoStruct reads back as "012", i.e. 12.
+        ' Starting at byte 0 means the pair loop below fills at most byte 0. Byte 1 takes the
+        ' lowest digit and the sign, and byte 0 the digits before it. Example: 12 gives byte 1 = 2C
+        ' and byte 0 = 01, which DBtoStruct reads back as "012", i.e. 12; 123 gives 12 3C.
         z_cast = 0
 
         z_high = Cmmn_ChrToInt(z_str(z_str.Length - 1))
@@ -361,7 +361,7 @@ Partial Public Class BtrieveTable5
         pvFieldsIntern.DiscountScaleBytes(1) = z_sign + z_high * 16
 
         z_pos = z_str.Length - 2
-        While z_pos > 0 And z_cast > 0
+        While z_pos > 0 And z_cast >= 0
             z_low = Cmmn_ChrToInt(z_str(z_pos))
             z_high = Cmmn_ChrToInt(z_str(z_pos - 1))
             pvFieldsIntern.DiscountScaleBytes(z_cast) = z_low + z_high * 16
@@ -369,7 +369,7 @@ Partial Public Class BtrieveTable5
             z_pos -= 2
         End While
 
-        If z_pos >= 0 Then
+        If z_pos >= 0 And z_cast >= 0 Then
             pvFieldsIntern.DiscountScaleBytes(z_cast) = Cmmn_ChrToInt(z_str(z_pos))
             z_cast -= 1
         End If
