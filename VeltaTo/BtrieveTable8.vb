@@ -499,7 +499,7 @@ Partial Public Class BtrieveTable8
 		i3 = Cmmn_ChrToInt(S_Data_Build_002(S_Data_Build_002.Length - 1))
 		pvFieldsIntern._articleCodeBytes(1) = i5 + (i3 * 16)
 		i1 = S_Data_Build_002.Length - 2
-		Do While i1 > 0 And i > 0
+		Do While i1 > 0 And i >= 0
 			i4 = Cmmn_ChrToInt(S_Data_Build_002(i1))
 			i3 = Cmmn_ChrToInt(S_Data_Build_002(i1 - 1))
 			pvFieldsIntern._articleCodeBytes(i) = i4 + (i3 * 16)
@@ -508,7 +508,7 @@ Partial Public Class BtrieveTable8
 		Loop
 		' If one digit is left at index i1, it becomes byte 0 on its own. If none is left, as with
 		' a single-digit value, the loop below sets byte 0 to zero.
-		If i1 >= 0 Then
+		If i1 >= 0 And i >= 0 Then
 			pvFieldsIntern._articleCodeBytes(i) = Cmmn_ChrToInt(S_Data_Build_002(i1))
 			i -= 1
 		End If
@@ -529,14 +529,14 @@ Partial Public Class BtrieveTable8
 		i3 = Cmmn_ChrToInt(S_Data_Build_002(S_Data_Build_002.Length - 1))
 		pvFieldsIntern._numberBytes(1) = i5 + (i3 * 16)
 		i1 = S_Data_Build_002.Length - 2
-		Do While i1 > 0 And i > 0
+		Do While i1 > 0 And i >= 0
 			i4 = Cmmn_ChrToInt(S_Data_Build_002(i1))
 			i3 = Cmmn_ChrToInt(S_Data_Build_002(i1 - 1))
 			pvFieldsIntern._numberBytes(i) = i4 + (i3 * 16)
 			i -= 1
 			i1 -= 2
 		Loop
-		If i1 >= 0 Then
+		If i1 >= 0 And i >= 0 Then
 			pvFieldsIntern._numberBytes(i) = Cmmn_ChrToInt(S_Data_Build_002(i1))
 			i -= 1
 		End If
