@@ -379,16 +379,16 @@ Partial Public Class CategoryTable
         pValTeil = lybtrcom.Translate.Cmmn_ChrToInt(pDecStr(pDecStr.Length - 1))
         pvFieldsIntern._rawGroupNumber(1) = CByte(pValVz + pValTeil * &H10)
         x4StrInd = pDecStr.Length - 2
-        While x4StrInd > 0 And x4ByteInd > 0
+        While x4StrInd > 0 And x4ByteInd >= 0
             pValRest = lybtrcom.Translate.Cmmn_ChrToInt(pDecStr(x4StrInd))
             pValTeil = lybtrcom.Translate.Cmmn_ChrToInt(pDecStr(x4StrInd - 1))
             pvFieldsIntern._rawGroupNumber(x4ByteInd) = CByte(pValRest + pValTeil * &H10)
             x4ByteInd -= 1
             x4StrInd -= 2
         End While
-        ' With two or more digits, the digit before the last fills byte 0 on its own. So 45 is
-        ' stored as 0x04 0x5C and -45 as 0x04 0x5D.
-        If x4StrInd >= 0 Then
+        ' With exactly two digits, the digit before the last fills byte 0 on its own. So 45 is
+        ' stored as 0x04 0x5C and -45 as 0x04 0x5D; 123 gets a pair in byte 0, 0x12 0x3C.
+        If x4StrInd >= 0 And x4ByteInd >= 0 Then
             pvFieldsIntern._rawGroupNumber(x4ByteInd) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(pDecStr(x4StrInd)))
             x4ByteInd -= 1
         End If
