@@ -980,15 +980,15 @@ Partial Public Class BtrieveTable30
     pvFieldsIntern._articleTypeBcd(0) = CByte(pvSign + pvHi * 16)
     pvBstLoop = pvStr.Length - 2
     ' Fills whole bytes right to left, two digits each. It stops when one digit or none is left,
-    ' or when byte 0 is reached.
-    Do While pvBstLoop > 0 And pvPrcLoop > 0
+    ' or once byte 0 is filled.
+    Do While pvBstLoop > 0 And pvPrcLoop >= 0
       pvLoLoHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop))
       pvHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop - 1))
       pvFieldsIntern._articleTypeBcd(pvPrcLoop) = CByte(pvLoLoHi + pvHi * 16)
       pvPrcLoop -= 1 : pvBstLoop -= 2
     Loop
     ' An odd leftover digit goes alone into the low nibble of the next byte to the left.
-    If (pvBstLoop >= 0) Then
+    If (pvBstLoop >= 0) And (pvPrcLoop >= 0) Then
       pvFieldsIntern._articleTypeBcd(pvPrcLoop) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop)))
       pvPrcLoop -= 1
     End If
@@ -1019,13 +1019,13 @@ Partial Public Class BtrieveTable30
     pvHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvStr.Length - 1))
     pvFieldsIntern._totalAmountBcd(3) = CByte(pvSign + pvHi * 16)
     pvBstLoop = pvStr.Length - 2
-    Do While pvBstLoop > 0 And pvPrcLoop > 0
+    Do While pvBstLoop > 0 And pvPrcLoop >= 0
       pvLoLoHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop))
       pvHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop - 1))
       pvFieldsIntern._totalAmountBcd(pvPrcLoop) = CByte(pvLoLoHi + pvHi * 16)
       pvPrcLoop -= 1 : pvBstLoop -= 2
     Loop
-    If (pvBstLoop >= 0) Then
+    If (pvBstLoop >= 0) And (pvPrcLoop >= 0) Then
       pvFieldsIntern._totalAmountBcd(pvPrcLoop) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop)))
       pvPrcLoop -= 1
     End If
@@ -1051,13 +1051,13 @@ Partial Public Class BtrieveTable30
     pvHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvStr.Length - 1))
     pvFieldsIntern._sortOrderBcd(1) = CByte(pvSign + pvHi * 16)
     pvBstLoop = pvStr.Length - 2
-    Do While pvBstLoop > 0 And pvPrcLoop > 0
+    Do While pvBstLoop > 0 And pvPrcLoop >= 0
       pvLoLoHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop))
       pvHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop - 1))
       pvFieldsIntern._sortOrderBcd(pvPrcLoop) = CByte(pvLoLoHi + pvHi * 16)
       pvPrcLoop -= 1 : pvBstLoop -= 2
     Loop
-    If (pvBstLoop >= 0) Then
+    If (pvBstLoop >= 0) And (pvPrcLoop >= 0) Then
       pvFieldsIntern._sortOrderBcd(pvPrcLoop) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop)))
       pvPrcLoop -= 1
     End If
@@ -1082,13 +1082,13 @@ Partial Public Class BtrieveTable30
     pvHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvStr.Length - 1))
     pvFieldsIntern._formTemplateBcd(0) = CByte(pvSign + pvHi * 16)
     pvBstLoop = pvStr.Length - 2
-    Do While pvBstLoop > 0 And pvPrcLoop > 0
+    Do While pvBstLoop > 0 And pvPrcLoop >= 0
       pvLoLoHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop))
       pvHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop - 1))
       pvFieldsIntern._formTemplateBcd(pvPrcLoop) = CByte(pvLoLoHi + pvHi * 16)
       pvPrcLoop -= 1 : pvBstLoop -= 2
     Loop
-    If (pvBstLoop >= 0) Then
+    If (pvBstLoop >= 0) And (pvPrcLoop >= 0) Then
       pvFieldsIntern._formTemplateBcd(pvPrcLoop) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop)))
       pvPrcLoop -= 1
     End If
@@ -1113,13 +1113,13 @@ Partial Public Class BtrieveTable30
     pvHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvStr.Length - 1))
     pvFieldsIntern._duplicateCountBcd(0) = CByte(pvSign + pvHi * 16)
     pvBstLoop = pvStr.Length - 2
-    Do While pvBstLoop > 0 And pvPrcLoop > 0
+    Do While pvBstLoop > 0 And pvPrcLoop >= 0
       pvLoLoHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop))
       pvHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop - 1))
       pvFieldsIntern._duplicateCountBcd(pvPrcLoop) = CByte(pvLoLoHi + pvHi * 16)
       pvPrcLoop -= 1 : pvBstLoop -= 2
     Loop
-    If (pvBstLoop >= 0) Then
+    If (pvBstLoop >= 0) And (pvPrcLoop >= 0) Then
       pvFieldsIntern._duplicateCountBcd(pvPrcLoop) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop)))
       pvPrcLoop -= 1
     End If
@@ -1144,13 +1144,13 @@ Partial Public Class BtrieveTable30
     pvHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvStr.Length - 1))
     pvFieldsIntern._duplicateFormBcd(0) = CByte(pvSign + pvHi * 16)
     pvBstLoop = pvStr.Length - 2
-    Do While pvBstLoop > 0 And pvPrcLoop > 0
+    Do While pvBstLoop > 0 And pvPrcLoop >= 0
       pvLoLoHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop))
       pvHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop - 1))
       pvFieldsIntern._duplicateFormBcd(pvPrcLoop) = CByte(pvLoLoHi + pvHi * 16)
       pvPrcLoop -= 1 : pvBstLoop -= 2
     Loop
-    If (pvBstLoop >= 0) Then
+    If (pvBstLoop >= 0) And (pvPrcLoop >= 0) Then
       pvFieldsIntern._duplicateFormBcd(pvPrcLoop) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop)))
       pvPrcLoop -= 1
     End If
@@ -1177,13 +1177,13 @@ Partial Public Class BtrieveTable30
     pvHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvStr.Length - 1))
     pvFieldsIntern._discountBcd(2) = CByte(pvSign + pvHi * 16)
     pvBstLoop = pvStr.Length - 2
-    Do While pvBstLoop > 0 And pvPrcLoop > 0
+    Do While pvBstLoop > 0 And pvPrcLoop >= 0
       pvLoLoHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop))
       pvHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop - 1))
       pvFieldsIntern._discountBcd(pvPrcLoop) = CByte(pvLoLoHi + pvHi * 16)
       pvPrcLoop -= 1 : pvBstLoop -= 2
     Loop
-    If (pvBstLoop >= 0) Then
+    If (pvBstLoop >= 0) And (pvPrcLoop >= 0) Then
       pvFieldsIntern._discountBcd(pvPrcLoop) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop)))
       pvPrcLoop -= 1
     End If
@@ -1208,13 +1208,13 @@ Partial Public Class BtrieveTable30
     pvHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvStr.Length - 1))
     pvFieldsIntern._surchargeBcd(2) = CByte(pvSign + pvHi * 16)
     pvBstLoop = pvStr.Length - 2
-    Do While pvBstLoop > 0 And pvPrcLoop > 0
+    Do While pvBstLoop > 0 And pvPrcLoop >= 0
       pvLoLoHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop))
       pvHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop - 1))
       pvFieldsIntern._surchargeBcd(pvPrcLoop) = CByte(pvLoLoHi + pvHi * 16)
       pvPrcLoop -= 1 : pvBstLoop -= 2
     Loop
-    If (pvBstLoop >= 0) Then
+    If (pvBstLoop >= 0) And (pvPrcLoop >= 0) Then
       pvFieldsIntern._surchargeBcd(pvPrcLoop) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop)))
       pvPrcLoop -= 1
     End If
@@ -1241,13 +1241,13 @@ Partial Public Class BtrieveTable30
     pvHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvStr.Length - 1))
     pvFieldsIntern._hotelAmountBcd(2) = CByte(pvSign + pvHi * 16)
     pvBstLoop = pvStr.Length - 2
-    Do While pvBstLoop > 0 And pvPrcLoop > 0
+    Do While pvBstLoop > 0 And pvPrcLoop >= 0
       pvLoLoHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop))
       pvHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop - 1))
       pvFieldsIntern._hotelAmountBcd(pvPrcLoop) = CByte(pvLoLoHi + pvHi * 16)
       pvPrcLoop -= 1 : pvBstLoop -= 2
     Loop
-    If (pvBstLoop >= 0) Then
+    If (pvBstLoop >= 0) And (pvPrcLoop >= 0) Then
       pvFieldsIntern._hotelAmountBcd(pvPrcLoop) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop)))
       pvPrcLoop -= 1
     End If
@@ -1272,13 +1272,13 @@ Partial Public Class BtrieveTable30
     pvHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvStr.Length - 1))
     pvFieldsIntern._accountBcd(2) = CByte(pvSign + pvHi * 16)
     pvBstLoop = pvStr.Length - 2
-    Do While pvBstLoop > 0 And pvPrcLoop > 0
+    Do While pvBstLoop > 0 And pvPrcLoop >= 0
       pvLoLoHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop))
       pvHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop - 1))
       pvFieldsIntern._accountBcd(pvPrcLoop) = CByte(pvLoLoHi + pvHi * 16)
       pvPrcLoop -= 1 : pvBstLoop -= 2
     Loop
-    If (pvBstLoop >= 0) Then
+    If (pvBstLoop >= 0) And (pvPrcLoop >= 0) Then
       pvFieldsIntern._accountBcd(pvPrcLoop) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop)))
       pvPrcLoop -= 1
     End If
@@ -1303,13 +1303,13 @@ Partial Public Class BtrieveTable30
     pvHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvStr.Length - 1))
     pvFieldsIntern._loadAmountBcd(0) = CByte(pvSign + pvHi * 16)
     pvBstLoop = pvStr.Length - 2
-    Do While pvBstLoop > 0 And pvPrcLoop > 0
+    Do While pvBstLoop > 0 And pvPrcLoop >= 0
       pvLoLoHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop))
       pvHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop - 1))
       pvFieldsIntern._loadAmountBcd(pvPrcLoop) = CByte(pvLoLoHi + pvHi * 16)
       pvPrcLoop -= 1 : pvBstLoop -= 2
     Loop
-    If (pvBstLoop >= 0) Then
+    If (pvBstLoop >= 0) And (pvPrcLoop >= 0) Then
       pvFieldsIntern._loadAmountBcd(pvPrcLoop) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop)))
       pvPrcLoop -= 1
     End If
@@ -1334,13 +1334,13 @@ Partial Public Class BtrieveTable30
     pvHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvStr.Length - 1))
     pvFieldsIntern._turnoverSignBcd(0) = CByte(pvSign + pvHi * 16)
     pvBstLoop = pvStr.Length - 2
-    Do While pvBstLoop > 0 And pvPrcLoop > 0
+    Do While pvBstLoop > 0 And pvPrcLoop >= 0
       pvLoLoHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop))
       pvHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop - 1))
       pvFieldsIntern._turnoverSignBcd(pvPrcLoop) = CByte(pvLoLoHi + pvHi * 16)
       pvPrcLoop -= 1 : pvBstLoop -= 2
     Loop
-    If (pvBstLoop >= 0) Then
+    If (pvBstLoop >= 0) And (pvPrcLoop >= 0) Then
       pvFieldsIntern._turnoverSignBcd(pvPrcLoop) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop)))
       pvPrcLoop -= 1
     End If
@@ -1365,13 +1365,13 @@ Partial Public Class BtrieveTable30
     pvHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvStr.Length - 1))
     pvFieldsIntern._turnoverSignChipBcd(0) = CByte(pvSign + pvHi * 16)
     pvBstLoop = pvStr.Length - 2
-    Do While pvBstLoop > 0 And pvPrcLoop > 0
+    Do While pvBstLoop > 0 And pvPrcLoop >= 0
       pvLoLoHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop))
       pvHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop - 1))
       pvFieldsIntern._turnoverSignChipBcd(pvPrcLoop) = CByte(pvLoLoHi + pvHi * 16)
       pvPrcLoop -= 1 : pvBstLoop -= 2
     Loop
-    If (pvBstLoop >= 0) Then
+    If (pvBstLoop >= 0) And (pvPrcLoop >= 0) Then
       pvFieldsIntern._turnoverSignChipBcd(pvPrcLoop) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop)))
       pvPrcLoop -= 1
     End If
@@ -1396,13 +1396,13 @@ Partial Public Class BtrieveTable30
     pvHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvStr.Length - 1))
     pvFieldsIntern._turnoverCalcDisplayBcd(0) = CByte(pvSign + pvHi * 16)
     pvBstLoop = pvStr.Length - 2
-    Do While pvBstLoop > 0 And pvPrcLoop > 0
+    Do While pvBstLoop > 0 And pvPrcLoop >= 0
       pvLoLoHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop))
       pvHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop - 1))
       pvFieldsIntern._turnoverCalcDisplayBcd(pvPrcLoop) = CByte(pvLoLoHi + pvHi * 16)
       pvPrcLoop -= 1 : pvBstLoop -= 2
     Loop
-    If (pvBstLoop >= 0) Then
+    If (pvBstLoop >= 0) And (pvPrcLoop >= 0) Then
       pvFieldsIntern._turnoverCalcDisplayBcd(pvPrcLoop) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop)))
       pvPrcLoop -= 1
     End If
@@ -1427,13 +1427,13 @@ Partial Public Class BtrieveTable30
     pvHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvStr.Length - 1))
     pvFieldsIntern._individualChargeBcd(0) = CByte(pvSign + pvHi * 16)
     pvBstLoop = pvStr.Length - 2
-    Do While pvBstLoop > 0 And pvPrcLoop > 0
+    Do While pvBstLoop > 0 And pvPrcLoop >= 0
       pvLoLoHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop))
       pvHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop - 1))
       pvFieldsIntern._individualChargeBcd(pvPrcLoop) = CByte(pvLoLoHi + pvHi * 16)
       pvPrcLoop -= 1 : pvBstLoop -= 2
     Loop
-    If (pvBstLoop >= 0) Then
+    If (pvBstLoop >= 0) And (pvPrcLoop >= 0) Then
       pvFieldsIntern._individualChargeBcd(pvPrcLoop) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop)))
       pvPrcLoop -= 1
     End If
@@ -1458,13 +1458,13 @@ Partial Public Class BtrieveTable30
     pvHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvStr.Length - 1))
     pvFieldsIntern._totalCountBcd(0) = CByte(pvSign + pvHi * 16)
     pvBstLoop = pvStr.Length - 2
-    Do While pvBstLoop > 0 And pvPrcLoop > 0
+    Do While pvBstLoop > 0 And pvPrcLoop >= 0
       pvLoLoHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop))
       pvHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop - 1))
       pvFieldsIntern._totalCountBcd(pvPrcLoop) = CByte(pvLoLoHi + pvHi * 16)
       pvPrcLoop -= 1 : pvBstLoop -= 2
     Loop
-    If (pvBstLoop >= 0) Then
+    If (pvBstLoop >= 0) And (pvPrcLoop >= 0) Then
       pvFieldsIntern._totalCountBcd(pvPrcLoop) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop)))
       pvPrcLoop -= 1
     End If
@@ -1489,13 +1489,13 @@ Partial Public Class BtrieveTable30
     pvHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvStr.Length - 1))
     pvFieldsIntern._adOverviewBcd(0) = CByte(pvSign + pvHi * 16)
     pvBstLoop = pvStr.Length - 2
-    Do While pvBstLoop > 0 And pvPrcLoop > 0
+    Do While pvBstLoop > 0 And pvPrcLoop >= 0
       pvLoLoHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop))
       pvHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop - 1))
       pvFieldsIntern._adOverviewBcd(pvPrcLoop) = CByte(pvLoLoHi + pvHi * 16)
       pvPrcLoop -= 1 : pvBstLoop -= 2
     Loop
-    If (pvBstLoop >= 0) Then
+    If (pvBstLoop >= 0) And (pvPrcLoop >= 0) Then
       pvFieldsIntern._adOverviewBcd(pvPrcLoop) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop)))
       pvPrcLoop -= 1
     End If
@@ -1520,13 +1520,13 @@ Partial Public Class BtrieveTable30
     pvHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvStr.Length - 1))
     pvFieldsIntern._openItemsBcd(0) = CByte(pvSign + pvHi * 16)
     pvBstLoop = pvStr.Length - 2
-    Do While pvBstLoop > 0 And pvPrcLoop > 0
+    Do While pvBstLoop > 0 And pvPrcLoop >= 0
       pvLoLoHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop))
       pvHi = lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop - 1))
       pvFieldsIntern._openItemsBcd(pvPrcLoop) = CByte(pvLoLoHi + pvHi * 16)
       pvPrcLoop -= 1 : pvBstLoop -= 2
     Loop
-    If (pvBstLoop >= 0) Then
+    If (pvBstLoop >= 0) And (pvPrcLoop >= 0) Then
       pvFieldsIntern._openItemsBcd(pvPrcLoop) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(pvStr.Chars(pvBstLoop)))
       pvPrcLoop -= 1
     End If
