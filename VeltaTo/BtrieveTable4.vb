@@ -961,7 +961,7 @@ Partial Public Class BtrieveTable4
             End If
         Next
         ' pvZähler starts one below the index of the last byte. For this 2-byte field that is 0,
-        ' so the pair loop never runs and at most one further digit is written, into byte 0.
+        ' so the pair loop runs at most once, and at most two further digits go into byte 0.
         ' Worked example: 45 gives byte 1 = 12 + 5 * 16 = 0x5C and byte 0 = 0x04, while -45 gives
         ' 0x5D and 0x04.
         pvZähler = 0
@@ -970,7 +970,7 @@ Partial Public Class BtrieveTable4
         ' nibble.
         pvFieldsIntern.TransactionNumberBytes(1) = CType( pVTemp + (pvZähler2 * 16), Byte )
         i2 = pvZ.Length-2
-        Do While i2 > 0 And pvZähler > 0
+        Do While i2 > 0 And pvZähler >= 0
             pvVZ = Cmmn_ChrToInt(pvZ.Chars(i2))
             pvZähler2 = Cmmn_ChrToInt(pvZ.Chars(i2-1))
             pvFieldsIntern.TransactionNumberBytes(pvZähler) = CType(pvVZ + (pvZähler2 * 16), Byte)
@@ -979,7 +979,7 @@ Partial Public Class BtrieveTable4
         Loop
         ' A single leftover digit fills the low nibble of the next byte on its own, with a zero
         ' high nibble.
-        If i2 >= 0 Then
+        If i2 >= 0 And pvZähler >= 0 Then
             pvFieldsIntern.TransactionNumberBytes(pvZähler) = CType(Cmmn_ChrToInt(pvZ(i2)), Byte)
             pvZähler -= 1
         End If
@@ -1001,16 +1001,16 @@ Partial Public Class BtrieveTable4
         pvZähler2 = Cmmn_ChrToInt(pvZ(pvZ.Length-1))
         pvFieldsIntern.LineNumberBytes(2) = CType( pVTemp + (pvZähler2 * 16), Byte )
         i2 = pvZ.Length-2
-        ' With pvZähler starting at 1, this loop writes at most one digit pair, into byte 1. Byte
-        ' 0 is left to the single-digit step or to the zero fill.
-        Do While i2 > 0 And pvZähler > 0
+        ' With pvZähler starting at 1, this loop writes at most two digit pairs, into bytes 1 and
+        ' 0. Otherwise byte 0 is left to the single-digit step or to the zero fill.
+        Do While i2 > 0 And pvZähler >= 0
             pvVZ = Cmmn_ChrToInt(pvZ.Chars(i2))
             pvZähler2 = Cmmn_ChrToInt(pvZ.Chars(i2-1))
             pvFieldsIntern.LineNumberBytes(pvZähler) = CType(pvVZ + (pvZähler2 * 16), Byte)
             pvZähler -= 1
             i2 -= 2
         Loop
-        If i2 >= 0 Then
+        If i2 >= 0 And pvZähler >= 0 Then
             pvFieldsIntern.LineNumberBytes(pvZähler) = CType(Cmmn_ChrToInt(pvZ(i2)), Byte)
             pvZähler -= 1
         End If
@@ -1030,14 +1030,14 @@ Partial Public Class BtrieveTable4
         pvZähler2 = Cmmn_ChrToInt(pvZ(pvZ.Length-1))
         pvFieldsIntern.BarNumberBytes(2) = CType( pVTemp + (pvZähler2 * 16), Byte )
         i2 = pvZ.Length-2
-        Do While i2 > 0 And pvZähler > 0
+        Do While i2 > 0 And pvZähler >= 0
             pvVZ = Cmmn_ChrToInt(pvZ.Chars(i2))
             pvZähler2 = Cmmn_ChrToInt(pvZ.Chars(i2-1))
             pvFieldsIntern.BarNumberBytes(pvZähler) = CType(pvVZ + (pvZähler2 * 16), Byte)
             pvZähler -= 1
             i2 -= 2
         Loop
-        If i2 >= 0 Then
+        If i2 >= 0 And pvZähler >= 0 Then
             pvFieldsIntern.BarNumberBytes(pvZähler) = CType(Cmmn_ChrToInt(pvZ(i2)), Byte)
             pvZähler -= 1
         End If
@@ -1056,14 +1056,14 @@ Partial Public Class BtrieveTable4
         pvZähler2 = Cmmn_ChrToInt(pvZ(pvZ.Length-1))
         pvFieldsIntern.CashRegisterBytes(2) = CType( pVTemp + (pvZähler2 * 16), Byte )
         i2 = pvZ.Length-2
-        Do While i2 > 0 And pvZähler > 0
+        Do While i2 > 0 And pvZähler >= 0
             pvVZ = Cmmn_ChrToInt(pvZ.Chars(i2))
             pvZähler2 = Cmmn_ChrToInt(pvZ.Chars(i2-1))
             pvFieldsIntern.CashRegisterBytes(pvZähler) = CType(pvVZ + (pvZähler2 * 16), Byte)
             pvZähler -= 1
             i2 -= 2
         Loop
-        If i2 >= 0 Then
+        If i2 >= 0 And pvZähler >= 0 Then
             pvFieldsIntern.CashRegisterBytes(pvZähler) = CType(Cmmn_ChrToInt(pvZ(i2)), Byte)
             pvZähler -= 1
         End If
@@ -1082,14 +1082,14 @@ Partial Public Class BtrieveTable4
         pvZähler2 = Cmmn_ChrToInt(pvZ(pvZ.Length-1))
         pvFieldsIntern.FollowUpBytes1(2) = CType( pVTemp + (pvZähler2 * 16), Byte )
         i2 = pvZ.Length-2
-        Do While i2 > 0 And pvZähler > 0
+        Do While i2 > 0 And pvZähler >= 0
             pvVZ = Cmmn_ChrToInt(pvZ.Chars(i2))
             pvZähler2 = Cmmn_ChrToInt(pvZ.Chars(i2-1))
             pvFieldsIntern.FollowUpBytes1(pvZähler) = CType(pvVZ + (pvZähler2 * 16), Byte)
             pvZähler -= 1
             i2 -= 2
         Loop
-        If i2 >= 0 Then
+        If i2 >= 0 And pvZähler >= 0 Then
             pvFieldsIntern.FollowUpBytes1(pvZähler) = CType(Cmmn_ChrToInt(pvZ(i2)), Byte)
             pvZähler -= 1
         End If
@@ -1108,14 +1108,14 @@ Partial Public Class BtrieveTable4
         pvZähler2 = Cmmn_ChrToInt(pvZ(pvZ.Length-1))
         pvFieldsIntern.FollowUpBytes2(2) = CType( pVTemp + (pvZähler2 * 16), Byte )
         i2 = pvZ.Length-2
-        Do While i2 > 0 And pvZähler > 0
+        Do While i2 > 0 And pvZähler >= 0
             pvVZ = Cmmn_ChrToInt(pvZ.Chars(i2))
             pvZähler2 = Cmmn_ChrToInt(pvZ.Chars(i2-1))
             pvFieldsIntern.FollowUpBytes2(pvZähler) = CType(pvVZ + (pvZähler2 * 16), Byte)
             pvZähler -= 1
             i2 -= 2
         Loop
-        If i2 >= 0 Then
+        If i2 >= 0 And pvZähler >= 0 Then
             pvFieldsIntern.FollowUpBytes2(pvZähler) = CType(Cmmn_ChrToInt(pvZ(i2)), Byte)
             pvZähler -= 1
         End If
@@ -1134,14 +1134,14 @@ Partial Public Class BtrieveTable4
         pvZähler2 = Cmmn_ChrToInt(pvZ(pvZ.Length-1))
         pvFieldsIntern.FollowUpBytes3(2) = CType( pVTemp + (pvZähler2 * 16), Byte )
         i2 = pvZ.Length-2
-        Do While i2 > 0 And pvZähler > 0
+        Do While i2 > 0 And pvZähler >= 0
             pvVZ = Cmmn_ChrToInt(pvZ.Chars(i2))
             pvZähler2 = Cmmn_ChrToInt(pvZ.Chars(i2-1))
             pvFieldsIntern.FollowUpBytes3(pvZähler) = CType(pvVZ + (pvZähler2 * 16), Byte)
             pvZähler -= 1
             i2 -= 2
         Loop
-        If i2 >= 0 Then
+        If i2 >= 0 And pvZähler >= 0 Then
             pvFieldsIntern.FollowUpBytes3(pvZähler) = CType(Cmmn_ChrToInt(pvZ(i2)), Byte)
             pvZähler -= 1
         End If
@@ -1160,14 +1160,14 @@ Partial Public Class BtrieveTable4
         pvZähler2 = Cmmn_ChrToInt(pvZ(pvZ.Length-1))
         pvFieldsIntern.FollowUpBytes4(2) = CType( pVTemp + (pvZähler2 * 16), Byte )
         i2 = pvZ.Length-2
-        Do While i2 > 0 And pvZähler > 0
+        Do While i2 > 0 And pvZähler >= 0
             pvVZ = Cmmn_ChrToInt(pvZ.Chars(i2))
             pvZähler2 = Cmmn_ChrToInt(pvZ.Chars(i2-1))
             pvFieldsIntern.FollowUpBytes4(pvZähler) = CType(pvVZ + (pvZähler2 * 16), Byte)
             pvZähler -= 1
             i2 -= 2
         Loop
-        If i2 >= 0 Then
+        If i2 >= 0 And pvZähler >= 0 Then
             pvFieldsIntern.FollowUpBytes4(pvZähler) = CType(Cmmn_ChrToInt(pvZ(i2)), Byte)
             pvZähler -= 1
         End If
@@ -1186,14 +1186,14 @@ Partial Public Class BtrieveTable4
         pvZähler2 = Cmmn_ChrToInt(pvZ(pvZ.Length-1))
         pvFieldsIntern.FollowUpBytes5(2) = CType( pVTemp + (pvZähler2 * 16), Byte )
         i2 = pvZ.Length-2
-        Do While i2 > 0 And pvZähler > 0
+        Do While i2 > 0 And pvZähler >= 0
             pvVZ = Cmmn_ChrToInt(pvZ.Chars(i2))
             pvZähler2 = Cmmn_ChrToInt(pvZ.Chars(i2-1))
             pvFieldsIntern.FollowUpBytes5(pvZähler) = CType(pvVZ + (pvZähler2 * 16), Byte)
             pvZähler -= 1
             i2 -= 2
         Loop
-        If i2 >= 0 Then
+        If i2 >= 0 And pvZähler >= 0 Then
             pvFieldsIntern.FollowUpBytes5(pvZähler) = CType(Cmmn_ChrToInt(pvZ(i2)), Byte)
             pvZähler -= 1
         End If
@@ -1212,14 +1212,14 @@ Partial Public Class BtrieveTable4
         pvZähler2 = Cmmn_ChrToInt(pvZ(pvZ.Length-1))
         pvFieldsIntern.FollowUpBytes6(2) = CType( pVTemp + (pvZähler2 * 16), Byte )
         i2 = pvZ.Length-2
-        Do While i2 > 0 And pvZähler > 0
+        Do While i2 > 0 And pvZähler >= 0
             pvVZ = Cmmn_ChrToInt(pvZ.Chars(i2))
             pvZähler2 = Cmmn_ChrToInt(pvZ.Chars(i2-1))
             pvFieldsIntern.FollowUpBytes6(pvZähler) = CType(pvVZ + (pvZähler2 * 16), Byte)
             pvZähler -= 1
             i2 -= 2
         Loop
-        If i2 >= 0 Then
+        If i2 >= 0 And pvZähler >= 0 Then
             pvFieldsIntern.FollowUpBytes6(pvZähler) = CType(Cmmn_ChrToInt(pvZ(i2)), Byte)
             pvZähler -= 1
         End If
@@ -1238,14 +1238,14 @@ Partial Public Class BtrieveTable4
         pvZähler2 = Cmmn_ChrToInt(pvZ(pvZ.Length-1))
         pvFieldsIntern.FollowUpBytes7(2) = CType( pVTemp + (pvZähler2 * 16), Byte )
         i2 = pvZ.Length-2
-        Do While i2 > 0 And pvZähler > 0
+        Do While i2 > 0 And pvZähler >= 0
             pvVZ = Cmmn_ChrToInt(pvZ.Chars(i2))
             pvZähler2 = Cmmn_ChrToInt(pvZ.Chars(i2-1))
             pvFieldsIntern.FollowUpBytes7(pvZähler) = CType(pvVZ + (pvZähler2 * 16), Byte)
             pvZähler -= 1
             i2 -= 2
         Loop
-        If i2 >= 0 Then
+        If i2 >= 0 And pvZähler >= 0 Then
             pvFieldsIntern.FollowUpBytes7(pvZähler) = CType(Cmmn_ChrToInt(pvZ(i2)), Byte)
             pvZähler -= 1
         End If
@@ -1264,14 +1264,14 @@ Partial Public Class BtrieveTable4
         pvZähler2 = Cmmn_ChrToInt(pvZ(pvZ.Length-1))
         pvFieldsIntern.FollowUpBytes8(2) = CType( pVTemp + (pvZähler2 * 16), Byte )
         i2 = pvZ.Length-2
-        Do While i2 > 0 And pvZähler > 0
+        Do While i2 > 0 And pvZähler >= 0
             pvVZ = Cmmn_ChrToInt(pvZ.Chars(i2))
             pvZähler2 = Cmmn_ChrToInt(pvZ.Chars(i2-1))
             pvFieldsIntern.FollowUpBytes8(pvZähler) = CType(pvVZ + (pvZähler2 * 16), Byte)
             pvZähler -= 1
             i2 -= 2
         Loop
-        If i2 >= 0 Then
+        If i2 >= 0 And pvZähler >= 0 Then
             pvFieldsIntern.FollowUpBytes8(pvZähler) = CType(Cmmn_ChrToInt(pvZ(i2)), Byte)
             pvZähler -= 1
         End If
@@ -1290,14 +1290,14 @@ Partial Public Class BtrieveTable4
         pvZähler2 = Cmmn_ChrToInt(pvZ(pvZ.Length-1))
         pvFieldsIntern.FollowUpBytes9(2) = CType( pVTemp + (pvZähler2 * 16), Byte )
         i2 = pvZ.Length-2
-        Do While i2 > 0 And pvZähler > 0
+        Do While i2 > 0 And pvZähler >= 0
             pvVZ = Cmmn_ChrToInt(pvZ.Chars(i2))
             pvZähler2 = Cmmn_ChrToInt(pvZ.Chars(i2-1))
             pvFieldsIntern.FollowUpBytes9(pvZähler) = CType(pvVZ + (pvZähler2 * 16), Byte)
             pvZähler -= 1
             i2 -= 2
         Loop
-        If i2 >= 0 Then
+        If i2 >= 0 And pvZähler >= 0 Then
             pvFieldsIntern.FollowUpBytes9(pvZähler) = CType(Cmmn_ChrToInt(pvZ(i2)), Byte)
             pvZähler -= 1
         End If
@@ -1316,14 +1316,14 @@ Partial Public Class BtrieveTable4
         pvZähler2 = Cmmn_ChrToInt(pvZ(pvZ.Length-1))
         pvFieldsIntern.FollowUpBytes10(2) = CType( pVTemp + (pvZähler2 * 16), Byte )
         i2 = pvZ.Length-2
-        Do While i2 > 0 And pvZähler > 0
+        Do While i2 > 0 And pvZähler >= 0
             pvVZ = Cmmn_ChrToInt(pvZ.Chars(i2))
             pvZähler2 = Cmmn_ChrToInt(pvZ.Chars(i2-1))
             pvFieldsIntern.FollowUpBytes10(pvZähler) = CType(pvVZ + (pvZähler2 * 16), Byte)
             pvZähler -= 1
             i2 -= 2
         Loop
-        If i2 >= 0 Then
+        If i2 >= 0 And pvZähler >= 0 Then
             pvFieldsIntern.FollowUpBytes10(pvZähler) = CType(Cmmn_ChrToInt(pvZ(i2)), Byte)
             pvZähler -= 1
         End If
