@@ -577,13 +577,13 @@ Partial Public Class BtrieveTable7
         ' For a one-digit value Z starts at -1, so neither the pair loop nor the leftover step
         ' runs. Zero is stored as 0x0C in byte 4, with the bytes before it zeroed.
         Z = A.Length - 2
-        Do While Z > 0 And Y > 0
+        Do While Z > 0 And Y >= 0
             D = Cmmn_ChrToInt(A(Z))
             B = Cmmn_ChrToInt(A(Z - 1))
             pvFieldsIntern._categoryNumberPacked(Y) = D + (B * 16)
             Y -= 1 : Z -= 2
         Loop
-        If Z >= 0 Then
+        If Z >= 0 And Y >= 0 Then
             pvFieldsIntern._categoryNumberPacked(Y) = Cmmn_ChrToInt(A(Z))
             Y -= 1
         End If
@@ -616,13 +616,13 @@ Partial Public Class BtrieveTable7
         B = Cmmn_ChrToInt(A(A.Length - 1))
         pvFieldsIntern._priceCategoryPacked(3) = S + (B * 16)
         Z = A.Length - 2
-        Do While Z > 0 And Y > 0
+        Do While Z > 0 And Y >= 0
             D = Cmmn_ChrToInt(A(Z))
             B = Cmmn_ChrToInt(A(Z - 1))
             pvFieldsIntern._priceCategoryPacked(Y) = D + (B * 16)
             Y -= 1 : Z -= 2
         Loop
-        If Z >= 0 Then
+        If Z >= 0 And Y >= 0 Then
             pvFieldsIntern._priceCategoryPacked(Y) = Cmmn_ChrToInt(A(Z))
             Y -= 1
         End If
@@ -647,13 +647,13 @@ Partial Public Class BtrieveTable7
         B = Cmmn_ChrToInt(A(A.Length - 1))
         pvFieldsIntern._userCategoryPacked(3) = S + (B * 16)
         Z = A.Length - 2
-        Do While Z > 0 And Y > 0
+        Do While Z > 0 And Y >= 0
             D = Cmmn_ChrToInt(A(Z))
             B = Cmmn_ChrToInt(A(Z - 1))
             pvFieldsIntern._userCategoryPacked(Y) = D + (B * 16)
             Y -= 1 : Z -= 2
         Loop
-        If Z >= 0 Then
+        If Z >= 0 And Y >= 0 Then
             pvFieldsIntern._userCategoryPacked(Y) = Cmmn_ChrToInt(A(Z))
             Y -= 1
         End If
@@ -678,13 +678,13 @@ Partial Public Class BtrieveTable7
         B = Cmmn_ChrToInt(A(A.Length - 1))
         pvFieldsIntern._costCenterPacked(3) = S + (B * 16)
         Z = A.Length - 2
-        Do While Z > 0 And Y > 0
+        Do While Z > 0 And Y >= 0
             D = Cmmn_ChrToInt(A(Z))
             B = Cmmn_ChrToInt(A(Z - 1))
             pvFieldsIntern._costCenterPacked(Y) = D + (B * 16)
             Y -= 1 : Z -= 2
         Loop
-        If Z >= 0 Then
+        If Z >= 0 And Y >= 0 Then
             pvFieldsIntern._costCenterPacked(Y) = Cmmn_ChrToInt(A(Z))
             Y -= 1
         End If
