@@ -1121,14 +1121,14 @@ Partial Public Class BtrieveTable9
         highDigit = lybtrcom.Translate.Cmmn_ChrToInt(numText(numText.Length - 1))
         pvFieldsIntern.WsNrPacked(1) = CByte(signNibble + highDigit * 16)
         i = numText.Length - 2
-        Do While i > 0 And pos > 0
+        Do While i > 0 And pos >= 0
             lowDigit = lybtrcom.Translate.Cmmn_ChrToInt(numText(i))
             highDigit = lybtrcom.Translate.Cmmn_ChrToInt(numText(i - 1))
             pvFieldsIntern.WsNrPacked(pos) = CByte(lowDigit + highDigit * 16)
             pos -= 1
             i -= 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And pos >= 0 Then
             pvFieldsIntern.WsNrPacked(pos) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(numText(i)))
             pos -= 1
         End If
@@ -1153,14 +1153,14 @@ Partial Public Class BtrieveTable9
         highDigit = lybtrcom.Translate.Cmmn_ChrToInt(numText(numText.Length - 1))
         pvFieldsIntern.NrPacked(1) = CByte(signNibble + highDigit * 16)
         i = numText.Length - 2
-        Do While i > 0 And pos > 0
+        Do While i > 0 And pos >= 0
             lowDigit = lybtrcom.Translate.Cmmn_ChrToInt(numText(i))
             highDigit = lybtrcom.Translate.Cmmn_ChrToInt(numText(i - 1))
             pvFieldsIntern.NrPacked(pos) = CByte(lowDigit + highDigit * 16)
             pos -= 1
             i -= 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And pos >= 0 Then
             pvFieldsIntern.NrPacked(pos) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(numText(i)))
             pos -= 1
         End If
@@ -1185,14 +1185,14 @@ Partial Public Class BtrieveTable9
         highDigit = lybtrcom.Translate.Cmmn_ChrToInt(numText(numText.Length - 1))
         pvFieldsIntern.LineNrPacked(2) = CByte(signNibble + highDigit * 16)
         i = numText.Length - 2
-        Do While i > 0 And pos > 0
+        Do While i > 0 And pos >= 0
             lowDigit = lybtrcom.Translate.Cmmn_ChrToInt(numText(i))
             highDigit = lybtrcom.Translate.Cmmn_ChrToInt(numText(i - 1))
             pvFieldsIntern.LineNrPacked(pos) = CByte(lowDigit + highDigit * 16)
             pos -= 1
             i -= 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And pos >= 0 Then
             pvFieldsIntern.LineNrPacked(pos) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(numText(i)))
             pos -= 1
         End If
@@ -1255,20 +1255,20 @@ Partial Public Class BtrieveTable9
             End If
         Next
         ' One-byte field, so pos starts at -1 and only the sign byte is written. A single digit
-        ' fits. A two-digit value leaves i at 0, the If below then indexes position -1, and
-        ' IndexOutOfRangeException is raised.
+        ' fits. A two-digit value leaves i at 0, but the If below needs pos >= 0, so only the last
+        ' digit is kept.
         pos = -1
         highDigit = lybtrcom.Translate.Cmmn_ChrToInt(numText(numText.Length - 1))
         pvFieldsIntern.BoCopiesPacked(0) = CByte(signNibble + highDigit * 16)
         i = numText.Length - 2
-        Do While i > 0 And pos > 0
+        Do While i > 0 And pos >= 0
             lowDigit = lybtrcom.Translate.Cmmn_ChrToInt(numText(i))
             highDigit = lybtrcom.Translate.Cmmn_ChrToInt(numText(i - 1))
             pvFieldsIntern.BoCopiesPacked(pos) = CByte(lowDigit + highDigit * 16)
             pos -= 1
             i -= 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And pos >= 0 Then
             pvFieldsIntern.BoCopiesPacked(pos) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(numText(i)))
             pos -= 1
         End If
@@ -1297,14 +1297,14 @@ Partial Public Class BtrieveTable9
         highDigit = lybtrcom.Translate.Cmmn_ChrToInt(numText(numText.Length - 1))
         pvFieldsIntern.KaDispPacked(1) = CByte(signNibble + highDigit * 16)
         i = numText.Length - 2
-        Do While i > 0 And pos > 0
+        Do While i > 0 And pos >= 0
             lowDigit = lybtrcom.Translate.Cmmn_ChrToInt(numText(i))
             highDigit = lybtrcom.Translate.Cmmn_ChrToInt(numText(i - 1))
             pvFieldsIntern.KaDispPacked(pos) = CByte(lowDigit + highDigit * 16)
             pos -= 1
             i -= 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And pos >= 0 Then
             pvFieldsIntern.KaDispPacked(pos) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(numText(i)))
             pos -= 1
         End If
@@ -1334,14 +1334,14 @@ Partial Public Class BtrieveTable9
         highDigit = lybtrcom.Translate.Cmmn_ChrToInt(numText(numText.Length - 1))
         pvFieldsIntern.BoUnitQtyPacked(0) = CByte(signNibble + highDigit * 16)
         i = numText.Length - 2
-        Do While i > 0 And pos > 0
+        Do While i > 0 And pos >= 0
             lowDigit = lybtrcom.Translate.Cmmn_ChrToInt(numText(i))
             highDigit = lybtrcom.Translate.Cmmn_ChrToInt(numText(i - 1))
             pvFieldsIntern.BoUnitQtyPacked(pos) = CByte(lowDigit + highDigit * 16)
             pos -= 1
             i -= 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And pos >= 0 Then
             pvFieldsIntern.BoUnitQtyPacked(pos) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(numText(i)))
             pos -= 1
         End If
@@ -1365,14 +1365,14 @@ Partial Public Class BtrieveTable9
         highDigit = lybtrcom.Translate.Cmmn_ChrToInt(numText(numText.Length - 1))
         pvFieldsIntern.BoCollectQtyPacked(0) = CByte(signNibble + highDigit * 16)
         i = numText.Length - 2
-        Do While i > 0 And pos > 0
+        Do While i > 0 And pos >= 0
             lowDigit = lybtrcom.Translate.Cmmn_ChrToInt(numText(i))
             highDigit = lybtrcom.Translate.Cmmn_ChrToInt(numText(i - 1))
             pvFieldsIntern.BoCollectQtyPacked(pos) = CByte(lowDigit + highDigit * 16)
             pos -= 1
             i -= 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And pos >= 0 Then
             pvFieldsIntern.BoCollectQtyPacked(pos) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(numText(i)))
             pos -= 1
         End If
@@ -1396,14 +1396,14 @@ Partial Public Class BtrieveTable9
         highDigit = lybtrcom.Translate.Cmmn_ChrToInt(numText(numText.Length - 1))
         pvFieldsIntern.BoCollectQtyAllPacked(0) = CByte(signNibble + highDigit * 16)
         i = numText.Length - 2
-        Do While i > 0 And pos > 0
+        Do While i > 0 And pos >= 0
             lowDigit = lybtrcom.Translate.Cmmn_ChrToInt(numText(i))
             highDigit = lybtrcom.Translate.Cmmn_ChrToInt(numText(i - 1))
             pvFieldsIntern.BoCollectQtyAllPacked(pos) = CByte(lowDigit + highDigit * 16)
             pos -= 1
             i -= 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And pos >= 0 Then
             pvFieldsIntern.BoCollectQtyAllPacked(pos) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(numText(i)))
             pos -= 1
         End If
@@ -1430,14 +1430,14 @@ Partial Public Class BtrieveTable9
         highDigit = lybtrcom.Translate.Cmmn_ChrToInt(numText(numText.Length - 1))
         pvFieldsIntern.BoNumSwitchPacked(0) = CByte(signNibble + highDigit * 16)
         i = numText.Length - 2
-        Do While i > 0 And pos > 0
+        Do While i > 0 And pos >= 0
             lowDigit = lybtrcom.Translate.Cmmn_ChrToInt(numText(i))
             highDigit = lybtrcom.Translate.Cmmn_ChrToInt(numText(i - 1))
             pvFieldsIntern.BoNumSwitchPacked(pos) = CByte(lowDigit + highDigit * 16)
             pos -= 1
             i -= 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And pos >= 0 Then
             pvFieldsIntern.BoNumSwitchPacked(pos) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(numText(i)))
             pos -= 1
         End If
@@ -1461,14 +1461,14 @@ Partial Public Class BtrieveTable9
         highDigit = lybtrcom.Translate.Cmmn_ChrToInt(numText(numText.Length - 1))
         pvFieldsIntern.Ab1000Packed(0) = CByte(signNibble + highDigit * 16)
         i = numText.Length - 2
-        Do While i > 0 And pos > 0
+        Do While i > 0 And pos >= 0
             lowDigit = lybtrcom.Translate.Cmmn_ChrToInt(numText(i))
             highDigit = lybtrcom.Translate.Cmmn_ChrToInt(numText(i - 1))
             pvFieldsIntern.Ab1000Packed(pos) = CByte(lowDigit + highDigit * 16)
             pos -= 1
             i -= 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And pos >= 0 Then
             pvFieldsIntern.Ab1000Packed(pos) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(numText(i)))
             pos -= 1
         End If
@@ -1519,14 +1519,14 @@ Partial Public Class BtrieveTable9
         highDigit = lybtrcom.Translate.Cmmn_ChrToInt(numText(numText.Length - 1))
         pvFieldsIntern.TerminalJournalPacked(0) = CByte(signNibble + highDigit * 16)
         i = numText.Length - 2
-        Do While i > 0 And pos > 0
+        Do While i > 0 And pos >= 0
             lowDigit = lybtrcom.Translate.Cmmn_ChrToInt(numText(i))
             highDigit = lybtrcom.Translate.Cmmn_ChrToInt(numText(i - 1))
             pvFieldsIntern.TerminalJournalPacked(pos) = CByte(lowDigit + highDigit * 16)
             pos -= 1
             i -= 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And pos >= 0 Then
             pvFieldsIntern.TerminalJournalPacked(pos) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(numText(i)))
             pos -= 1
         End If
@@ -1550,14 +1550,14 @@ Partial Public Class BtrieveTable9
         highDigit = lybtrcom.Translate.Cmmn_ChrToInt(numText(numText.Length - 1))
         pvFieldsIntern.CcPrintWidthPacked(1) = CByte(signNibble + highDigit * 16)
         i = numText.Length - 2
-        Do While i > 0 And pos > 0
+        Do While i > 0 And pos >= 0
             lowDigit = lybtrcom.Translate.Cmmn_ChrToInt(numText(i))
             highDigit = lybtrcom.Translate.Cmmn_ChrToInt(numText(i - 1))
             pvFieldsIntern.CcPrintWidthPacked(pos) = CByte(lowDigit + highDigit * 16)
             pos -= 1
             i -= 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And pos >= 0 Then
             pvFieldsIntern.CcPrintWidthPacked(pos) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(numText(i)))
             pos -= 1
         End If
