@@ -568,18 +568,17 @@ Partial Public Class BtrieveTableAccess
         pvFieldsIntern.LineNumberBcd(2) = CByte(pvSign + (pvDig * &H10))
         pvIx2 = pvS.Length - 2
         ' Walks the digit string from right to left, two digits at a time, filling bytes from
-        ' pvNrD down to byte 1. The later digit of each pair goes to the low nibble. This loop
-        ' never fills byte 0.
-        Do While pvIx2 > 0 And pvNrD > 0
+        ' pvNrD down to byte 0. The later digit of each pair goes to the low nibble.
+        Do While pvIx2 > 0 And pvNrD >= 0
             pvHiNiPos = Cmmn_ChrToInt(pvS(pvIx2))
             pvLoNiPos = Cmmn_ChrToInt(pvS(pvIx2 - 1))
             pvFieldsIntern.LineNumberBcd(pvNrD) = CByte(pvHiNiPos + (pvLoNiPos * &H10))
             pvNrD -= 1
             pvIx2 -= 2
         Loop
-        ' The byte where the loop stopped takes at most one remaining digit, in its low nibble.
-        ' Any digits to the left of it are not written.
-        If pvIx2 >= 0 Then
+        ' The byte where the loop stopped, if any is left, takes one remaining digit, in its low
+        ' nibble. Digits that find no byte are not written.
+        If pvIx2 >= 0 And pvNrD >= 0 Then
             pvFieldsIntern.LineNumberBcd(pvNrD) = CByte(Cmmn_ChrToInt(pvS(pvIx2)))
             pvNrD -= 1
         End If
@@ -599,20 +598,20 @@ Partial Public Class BtrieveTableAccess
             If Cmmn_IsDigit(pvS(pvIx1)) = False Then pvS = pvS.Remove(pvIx1, 1)
         Next
 
-        ' Starts at byte 6 because byte 7 holds the last digit and the sign. Bytes 6 to 1 take two
-        ' digits each and byte 0 takes one, so at most 14 digits are written.
+        ' Starts at byte 6 because byte 7 holds the last digit and the sign. Bytes 6 to 0 take two
+        ' digits each, so at most 15 digits are written.
         pvNrD = 6
         pvDig = Cmmn_ChrToInt(pvS(pvS.Length - 1))
         pvFieldsIntern.ValidFromBcd(7) = CByte(pvSign + (pvDig * &H10))
         pvIx2 = pvS.Length - 2
-        Do While pvIx2 > 0 And pvNrD > 0
+        Do While pvIx2 > 0 And pvNrD >= 0
             pvHiNiPos = Cmmn_ChrToInt(pvS(pvIx2))
             pvLoNiPos = Cmmn_ChrToInt(pvS(pvIx2 - 1))
             pvFieldsIntern.ValidFromBcd(pvNrD) = CByte(pvHiNiPos + (pvLoNiPos * &H10))
             pvNrD -= 1
             pvIx2 -= 2
         Loop
-        If pvIx2 >= 0 Then
+        If pvIx2 >= 0 And pvNrD >= 0 Then
             pvFieldsIntern.ValidFromBcd(pvNrD) = CByte(Cmmn_ChrToInt(pvS(pvIx2)))
             pvNrD -= 1
         End If
@@ -633,14 +632,14 @@ Partial Public Class BtrieveTableAccess
         pvDig = Cmmn_ChrToInt(pvS(pvS.Length - 1))
         pvFieldsIntern.ValidToBcd(7) = CByte(pvSign + (pvDig * &H10))
         pvIx2 = pvS.Length - 2
-        Do While pvIx2 > 0 And pvNrD > 0
+        Do While pvIx2 > 0 And pvNrD >= 0
             pvHiNiPos = Cmmn_ChrToInt(pvS(pvIx2))
             pvLoNiPos = Cmmn_ChrToInt(pvS(pvIx2 - 1))
             pvFieldsIntern.ValidToBcd(pvNrD) = CByte(pvHiNiPos + (pvLoNiPos * &H10))
             pvNrD -= 1
             pvIx2 -= 2
         Loop
-        If pvIx2 >= 0 Then
+        If pvIx2 >= 0 And pvNrD >= 0 Then
             pvFieldsIntern.ValidToBcd(pvNrD) = CByte(Cmmn_ChrToInt(pvS(pvIx2)))
             pvNrD -= 1
         End If
@@ -662,14 +661,14 @@ Partial Public Class BtrieveTableAccess
         pvDig = Cmmn_ChrToInt(pvS(pvS.Length - 1))
         pvFieldsIntern.PriceLevelBcd(0) = CByte(pvSign + (pvDig * &H10))
         pvIx2 = pvS.Length - 2
-        Do While pvIx2 > 0 And pvNrD > 0
+        Do While pvIx2 > 0 And pvNrD >= 0
             pvHiNiPos = Cmmn_ChrToInt(pvS(pvIx2))
             pvLoNiPos = Cmmn_ChrToInt(pvS(pvIx2 - 1))
             pvFieldsIntern.PriceLevelBcd(pvNrD) = CByte(pvHiNiPos + (pvLoNiPos * &H10))
             pvNrD -= 1
             pvIx2 -= 2
         Loop
-        If pvIx2 >= 0 Then
+        If pvIx2 >= 0 And pvNrD >= 0 Then
             pvFieldsIntern.PriceLevelBcd(pvNrD) = CByte(Cmmn_ChrToInt(pvS(pvIx2)))
             pvNrD -= 1
         End If
