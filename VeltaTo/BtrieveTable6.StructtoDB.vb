@@ -81,9 +81,9 @@ Partial Public Class BtrieveTable6
                     tmpsrt = tmpsrt.Remove(b, 1)
                 End If
             Next b
-            ' Four-byte field. Byte 3 takes the last digit and the sign. Bytes 2 and 1 take two
-            ' digits each from the pair loop. Byte 0 takes at most one digit, in its low nibble,
-            ' from the leftover step. That leaves room for six digits, 99999.9 with the implied
+            ' Four-byte field. Byte 3 takes the last digit and the sign. Bytes 2 to 0 take two
+            ' digits each from the pair loop, or byte 0 one digit, in its low nibble, from the
+            ' leftover step. That leaves room for seven digits, 999999.9 with the implied
             ' decimal. Digits further left are not written.
             bytepos = 2
             ' For 12.5 the digits are "125", so ndigit is 5.
@@ -94,9 +94,8 @@ Partial Public Class BtrieveTable6
             ' b starts at the second digit from the right, because the rightmost one is already in
             ' the sign byte.
             b = tmpsrt.Length - 2
-            ' Stops when fewer than two digits remain (b is 0 or -1) or when only byte 0 is left.
-            ' The pair loop never writes byte 0.
-            Do While b > 0 And bytepos > 0
+            ' Stops when fewer than two digits remain (b is 0 or -1) or once byte 0 is written.
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 ' The more significant digit goes in the high nibble. For "125" this writes 2 + 1
@@ -106,9 +105,8 @@ Partial Public Class BtrieveTable6
                 b -= 2
             Loop
             ' Places one remaining digit alone in the low nibble, with a zero high nibble. This
-            ' happens when the digit count is even, or when the pair loop stopped at byte 0 with
-            ' digits still left.
-            If b >= 0 Then
+            ' happens when the digit count is even and a byte is still free.
+            If b >= 0 And bytepos >= 0 Then
                 .ZinrValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -140,14 +138,14 @@ Partial Public Class BtrieveTable6
             ' 7 becomes 12 + 7 * 16 = 124, hex 7C. -7 becomes hex 7D, and 0 becomes hex 0C.
             .AbgerechnetValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .AbgerechnetValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .AbgerechnetValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -173,22 +171,22 @@ Partial Public Class BtrieveTable6
                     tmpsrt = tmpsrt.Remove(b, 1)
                 End If
             Next b
-            ' bytepos 0, so the pair loop never runs. Byte 1 takes the last digit and the sign,
-            ' and byte 0 takes at most one digit, so only two digits are written (-99 to 99). For
+            ' bytepos 0, so the pair loop runs at most once. Byte 1 takes the last digit and the
+            ' sign, and byte 0 at most two digits, so three digits are written (-999 to 999). For
             ' 42, byte 1 is 2 * 16 + 12 = hex 2C and byte 0 is 4. For 5, byte 1 is hex 5C and byte
             ' 0 is cleared to 0.
             bytepos = 0
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .BonsteuerungnrValue(1) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .BonsteuerungnrValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .BonsteuerungnrValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -215,14 +213,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .MwstreValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .MwstreValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .MwstreValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -248,14 +246,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .ZeitValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .ZeitValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .ZeitValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -284,14 +282,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .Funkt2standardValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .Funkt2standardValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .Funkt2standardValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -312,19 +310,20 @@ Partial Public Class BtrieveTable6
                     tmpsrt = tmpsrt.Remove(b, 1)
                 End If
             Next b
-            ' Two bytes as for BonControlNumber: only two digits of Stock are written (-99 to 99).
+            ' Two bytes as for BonControlNumber: only three digits of Stock are written (-999 to
+            ' 999).
             bytepos = 0
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .BestandValue(1) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .BestandValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .BestandValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -350,14 +349,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .Fassungaufla0Value(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .Fassungaufla0Value(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .Fassungaufla0Value(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -383,14 +382,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .LabestnichtaendValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .LabestnichtaendValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .LabestnichtaendValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -416,14 +415,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .UmbulavorgabeValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .UmbulavorgabeValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .UmbulavorgabeValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -444,20 +443,20 @@ Partial Public Class BtrieveTable6
                     tmpsrt = tmpsrt.Remove(b, 1)
                 End If
             Next b
-            ' Two bytes as for BonControlNumber: TransferDefaultV is limited to two digits (-99 to
-            ' 99).
+            ' Two bytes as for BonControlNumber: TransferDefaultV is limited to three digits (-999 to
+            ' 999).
             bytepos = 0
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .UmbulavorgabevValue(1) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .UmbulavorgabevValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .UmbulavorgabevValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -478,20 +477,20 @@ Partial Public Class BtrieveTable6
                     tmpsrt = tmpsrt.Remove(b, 1)
                 End If
             Next b
-            ' Two bytes as for BonControlNumber: TransferDefaultN is limited to two digits (-99 to
-            ' 99).
+            ' Two bytes as for BonControlNumber: TransferDefaultN is limited to three digits (-999 to
+            ' 999).
             bytepos = 0
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .UmbulavorgabenValue(1) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .UmbulavorgabenValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .UmbulavorgabenValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -521,14 +520,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .BsValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .BsValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .BsValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -554,14 +553,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .PeValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .PeValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .PeValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -587,14 +586,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .EvValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .EvValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .EvValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -620,14 +619,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .KuValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .KuValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .KuValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -653,14 +652,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .AiValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .AiValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .AiValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -686,14 +685,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .BrValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .BrValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .BrValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -719,14 +718,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .ScValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .ScValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .ScValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -752,14 +751,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .VwValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .VwValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .VwValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -786,14 +785,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .BedentgeltValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .BedentgeltValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .BedentgeltValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -815,21 +814,21 @@ Partial Public Class BtrieveTable6
                     tmpsrt = tmpsrt.Remove(b, 1)
                 End If
             Next b
-            ' Eight-byte field. Byte 7 holds the last digit and the sign, bytes 6 down to 1 take
-            ' twelve digits in pairs, and byte 0 takes at most one. That gives fourteen digits in
-            ' total. For 123, byte 7 is hex 3C, byte 6 is hex 12, and bytes 5 to 0 are cleared.
+            ' Eight-byte field. Byte 7 holds the last digit and the sign, bytes 6 down to 0 take
+            ' fourteen digits in pairs. That gives fifteen digits in total. For 123, byte 7 is hex
+            ' 3C, byte 6 is hex 12, and bytes 5 to 0 are cleared.
             bytepos = 6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .TinrsaValue(7) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .TinrsaValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .TinrsaValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -850,20 +849,19 @@ Partial Public Class BtrieveTable6
                     tmpsrt = tmpsrt.Remove(b, 1)
                 End If
             Next b
-            ' Same eight-byte layout as TicketRoomSa: up to fourteen digits of TicketRoomDefault,
-            ' with byte 0 holding at most one.
+            ' Same eight-byte layout as TicketRoomSa: up to fifteen digits of TicketRoomDefault.
             bytepos = 6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .VorgabetinrValue(7) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .VorgabetinrValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .VorgabetinrValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -885,19 +883,19 @@ Partial Public Class BtrieveTable6
                 End If
             Next b
             ' Four bytes as for RoomNumber, but with F0 there is no implied decimal.
-            ' PersonnelNumber keeps six digits, up to 999999.
+            ' PersonnelNumber keeps seven digits, up to 9999999.
             bytepos = 2
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .PersonalnrValue(3) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .PersonalnrValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .PersonalnrValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -923,14 +921,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .LadenrValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .LadenrValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .LadenrValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -957,14 +955,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .MinusValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .MinusValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .MinusValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -990,14 +988,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .RabattartValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .RabattartValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .RabattartValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -1029,14 +1027,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .Ketteumsatz0Value(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .Ketteumsatz0Value(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .Ketteumsatz0Value(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -1062,14 +1060,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .TiverschiebenValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .TiverschiebenValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .TiverschiebenValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -1095,14 +1093,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .TigestaltungValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .TigestaltungValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .TigestaltungValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -1128,14 +1126,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .RaumgestaltungValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .RaumgestaltungValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .RaumgestaltungValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -1156,20 +1154,20 @@ Partial Public Class BtrieveTable6
                     tmpsrt = tmpsrt.Remove(b, 1)
                 End If
             Next b
-            ' Two bytes as for BonControlNumber: RoomNumberDefault keeps two digits (-99 to 99).
+            ' Two bytes as for BonControlNumber: RoomNumberDefault keeps three digits (-999 to 999).
             ' RoomNumber itself uses four bytes and one decimal.
             bytepos = 0
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .VorgaberaumnrValue(1) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .VorgaberaumnrValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .VorgaberaumnrValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -1195,14 +1193,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .MitzistartenValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .MitzistartenValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .MitzistartenValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -1228,14 +1226,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .StammgaanzeigenValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .StammgaanzeigenValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .StammgaanzeigenValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -1261,14 +1259,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .AutotizuordnungValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .AutotizuordnungValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .AutotizuordnungValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -1294,14 +1292,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .MitbeltistartenValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .MitbeltistartenValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .MitbeltistartenValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -1327,14 +1325,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .ScreenshotValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .ScreenshotValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .ScreenshotValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -1360,14 +1358,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .TireservierungValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .TireservierungValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .TireservierungValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -1393,14 +1391,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .RekorraendernzaValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .RekorraendernzaValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .RekorraendernzaValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -1426,14 +1424,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .RekorraendheuteValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .RekorraendheuteValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .RekorraendheuteValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -1459,14 +1457,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .RekorransfruehValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .RekorransfruehValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .RekorransfruehValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -1492,14 +1490,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .RekorransheuteValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .RekorransheuteValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .RekorransheuteValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -1525,14 +1523,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .RekorrrgstornoValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .RekorrrgstornoValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .RekorrrgstornoValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -1558,14 +1556,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .SperrestoumbuValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .SperrestoumbuValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .SperrestoumbuValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -1591,14 +1589,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .UmbutimitbonValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .UmbutimitbonValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .UmbutimitbonValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -1624,14 +1622,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .UmbutiValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .UmbutiValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .UmbutiValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -1657,14 +1655,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .UmbuziValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .UmbuziValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .UmbuziValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -1690,14 +1688,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .UmbuaufsatiValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .UmbuaufsatiValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .UmbuaufsatiValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -1723,14 +1721,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .TiuebergabeValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .TiuebergabeValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .TiuebergabeValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -1756,14 +1754,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .TiuebernahmeValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .TiuebernahmeValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .TiuebernahmeValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -1789,14 +1787,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .FassungValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .FassungValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .FassungValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -1822,14 +1820,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .WareneingangValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .WareneingangValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .WareneingangValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -1855,14 +1853,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .UmbulagerValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .UmbulagerValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .UmbulagerValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -1888,14 +1886,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .RechnungValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .RechnungValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .RechnungValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -1921,14 +1919,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .ZwrechnungValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .ZwrechnungValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .ZwrechnungValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -1955,14 +1953,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .AbrsatischValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .AbrsatischValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .AbrsatischValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -1988,14 +1986,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .ZwbonsbValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .ZwbonsbValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .ZwbonsbValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -2021,14 +2019,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .MaisonValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .MaisonValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .MaisonValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -2054,14 +2052,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .NureigenetiValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .NureigenetiValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .NureigenetiValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -2087,14 +2085,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .AlletiabrechnenValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .AlletiabrechnenValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .AlletiabrechnenValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -2120,14 +2118,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .KartenwechselValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .KartenwechselValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .KartenwechselValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -2153,14 +2151,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .SofortkorrValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .SofortkorrValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .SofortkorrValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -2186,14 +2184,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .BelegtetidruckValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .BelegtetidruckValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .BelegtetidruckValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -2219,14 +2217,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .KarteiValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .KarteiValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .KarteiValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -2252,14 +2250,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .AdruebersichtValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .AdruebersichtValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .AdruebersichtValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -2285,14 +2283,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .UmsatzabfrageValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .UmsatzabfrageValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .UmsatzabfrageValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -2318,14 +2316,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .AnzahlungValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .AnzahlungValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .AnzahlungValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -2351,14 +2349,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .MenuebestuebernValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .MenuebestuebernValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .MenuebestuebernValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -2384,14 +2382,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .CcjournValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .CcjournValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .CcjournValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -2417,14 +2415,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .PgmValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .PgmValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .PgmValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -2450,14 +2448,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .PreisaenderungValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .PreisaenderungValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .PreisaenderungValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -2483,14 +2481,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .SchankanabmeldValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .SchankanabmeldValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .SchankanabmeldValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -2516,14 +2514,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .SchanktimodeValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .SchanktimodeValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .SchanktimodeValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -2549,14 +2547,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .ChipaufValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .ChipaufValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .ChipaufValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -2582,14 +2580,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .ChiploeValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .ChiploeValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .ChiploeValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -2615,14 +2613,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .ChipdatValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .ChipdatValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .ChipdatValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -2648,14 +2646,14 @@ Partial Public Class BtrieveTable6
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .IstbestandValue(0) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .IstbestandValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .IstbestandValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
@@ -2684,22 +2682,22 @@ Partial Public Class BtrieveTable6
                     tmpsrt = tmpsrt.Remove(b, 1)
                 End If
             Next b
-            ' Five-byte field. Byte 4 holds the last digit and the sign, bytes 3 to 1 take six
-            ' digits in pairs, and byte 0 takes at most one: eight digits, up to 999999.99. For
+            ' Five-byte field. Byte 4 holds the last digit and the sign, bytes 3 to 0 take eight
+            ' digits in pairs: nine digits, up to 9999999.99. For
             ' 12.34, byte 4 is 12 + 4 * 16 = hex 4C, byte 3 is hex 23, and byte 2 is 1, giving 00
             ' 00 01 23 4C.
             bytepos = 3
             ndigit = Cmmn_ChrToInt(tmpsrt(tmpsrt.Length - 1))
             .BarkassiertValue(4) = CByte(stel + ndigit * 16)
             b = tmpsrt.Length - 2
-            Do While b > 0 And bytepos > 0
+            Do While b > 0 And bytepos >= 0
                 hchar = Cmmn_ChrToInt(tmpsrt(b))
                 nchar = Cmmn_ChrToInt(tmpsrt(b - 1))
                 .BarkassiertValue(bytepos) = CByte(hchar + nchar * 16)
                 bytepos -= 1
                 b -= 2
             Loop
-            If b >= 0 Then
+            If b >= 0 And bytepos >= 0 Then
                 .BarkassiertValue(bytepos) = CByte(Cmmn_ChrToInt(tmpsrt(b)))
                 bytepos -= 1
             End If
