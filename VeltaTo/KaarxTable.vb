@@ -1214,7 +1214,7 @@ Partial Public Class KaarxTable
         ' Example for 1234 in this three-byte field: the sign byte becomes 4C, this loop
         ' writes 23 into byte 1, and the step below puts the remaining 1 into byte 0, giving
         ' 01 23 4C.
-        Do While pos > 0 And idx > 0
+        Do While pos > 0 And idx >= 0
             lo = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos))
             hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos - 1))
             pvFieldsIntern.ArxNumberBytes(idx) = CByte(lo + hi * 16)
@@ -1223,7 +1223,7 @@ Partial Public Class KaarxTable
         Loop
         ' A leftover single digit goes into the low nibble of the next byte, and its high
         ' nibble stays zero.
-        If pos >= 0 Then
+        If pos >= 0 And idx >= 0 Then
             pvFieldsIntern.ArxNumberBytes(idx) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(txt(pos)))
             idx -= 1
         End If
@@ -1247,14 +1247,14 @@ Partial Public Class KaarxTable
         hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(txt.Length - 1))
         pvFieldsIntern.ArxLineNumberBytes(2) = CByte(sign + hi * 16)
         pos = txt.Length - 2
-        Do While pos > 0 And idx > 0
+        Do While pos > 0 And idx >= 0
             lo = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos))
             hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos - 1))
             pvFieldsIntern.ArxLineNumberBytes(idx) = CByte(lo + hi * 16)
             idx -= 1
             pos -= 2
         Loop
-        If pos >= 0 Then
+        If pos >= 0 And idx >= 0 Then
             pvFieldsIntern.ArxLineNumberBytes(idx) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(txt(pos)))
             idx -= 1
         End If
@@ -1279,14 +1279,14 @@ Partial Public Class KaarxTable
         hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(txt.Length - 1))
         pvFieldsIntern.FollowQuantityBytes(2) = CByte(sign + hi * 16)
         pos = txt.Length - 2
-        Do While pos > 0 And idx > 0
+        Do While pos > 0 And idx >= 0
             lo = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos))
             hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos - 1))
             pvFieldsIntern.FollowQuantityBytes(idx) = CByte(lo + hi * 16)
             idx -= 1
             pos -= 2
         Loop
-        If pos >= 0 Then
+        If pos >= 0 And idx >= 0 Then
             pvFieldsIntern.FollowQuantityBytes(idx) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(txt(pos)))
             idx -= 1
         End If
@@ -1309,14 +1309,14 @@ Partial Public Class KaarxTable
         hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(txt.Length - 1))
         pvFieldsIntern.FollowArticleNumberBytes(2) = CByte(sign + hi * 16)
         pos = txt.Length - 2
-        Do While pos > 0 And idx > 0
+        Do While pos > 0 And idx >= 0
             lo = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos))
             hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos - 1))
             pvFieldsIntern.FollowArticleNumberBytes(idx) = CByte(lo + hi * 16)
             idx -= 1
             pos -= 2
         Loop
-        If pos >= 0 Then
+        If pos >= 0 And idx >= 0 Then
             pvFieldsIntern.FollowArticleNumberBytes(idx) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(txt(pos)))
             idx -= 1
         End If
@@ -1345,14 +1345,14 @@ Partial Public Class KaarxTable
         hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(txt.Length - 1))
         pvFieldsIntern.FollowDraughtAmountBytes(0) = CByte(sign + hi * 16)
         pos = txt.Length - 2
-        Do While pos > 0 And idx > 0
+        Do While pos > 0 And idx >= 0
             lo = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos))
             hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos - 1))
             pvFieldsIntern.FollowDraughtAmountBytes(idx) = CByte(lo + hi * 16)
             idx -= 1
             pos -= 2
         Loop
-        If pos >= 0 Then
+        If pos >= 0 And idx >= 0 Then
             pvFieldsIntern.FollowDraughtAmountBytes(idx) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(txt(pos)))
             idx -= 1
         End If
@@ -1375,14 +1375,14 @@ Partial Public Class KaarxTable
         hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(txt.Length - 1))
         pvFieldsIntern.TapNumberBytes(0) = CByte(sign + hi * 16)
         pos = txt.Length - 2
-        Do While pos > 0 And idx > 0
+        Do While pos > 0 And idx >= 0
             lo = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos))
             hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos - 1))
             pvFieldsIntern.TapNumberBytes(idx) = CByte(lo + hi * 16)
             idx -= 1
             pos -= 2
         Loop
-        If pos >= 0 Then
+        If pos >= 0 And idx >= 0 Then
             pvFieldsIntern.TapNumberBytes(idx) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(txt(pos)))
             idx -= 1
         End If
@@ -1405,14 +1405,14 @@ Partial Public Class KaarxTable
         hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(txt.Length - 1))
         pvFieldsIntern.BonTerminalBytes(0) = CByte(sign + hi * 16)
         pos = txt.Length - 2
-        Do While pos > 0 And idx > 0
+        Do While pos > 0 And idx >= 0
             lo = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos))
             hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos - 1))
             pvFieldsIntern.BonTerminalBytes(idx) = CByte(lo + hi * 16)
             idx -= 1
             pos -= 2
         Loop
-        If pos >= 0 Then
+        If pos >= 0 And idx >= 0 Then
             pvFieldsIntern.BonTerminalBytes(idx) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(txt(pos)))
             idx -= 1
         End If
@@ -1435,14 +1435,14 @@ Partial Public Class KaarxTable
         hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(txt.Length - 1))
         pvFieldsIntern.EqualQuantityBytes(2) = CByte(sign + hi * 16)
         pos = txt.Length - 2
-        Do While pos > 0 And idx > 0
+        Do While pos > 0 And idx >= 0
             lo = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos))
             hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos - 1))
             pvFieldsIntern.EqualQuantityBytes(idx) = CByte(lo + hi * 16)
             idx -= 1
             pos -= 2
         Loop
-        If pos >= 0 Then
+        If pos >= 0 And idx >= 0 Then
             pvFieldsIntern.EqualQuantityBytes(idx) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(txt(pos)))
             idx -= 1
         End If
@@ -1465,14 +1465,14 @@ Partial Public Class KaarxTable
         hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(txt.Length - 1))
         pvFieldsIntern.EqualArticleNumberBytes(2) = CByte(sign + hi * 16)
         pos = txt.Length - 2
-        Do While pos > 0 And idx > 0
+        Do While pos > 0 And idx >= 0
             lo = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos))
             hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos - 1))
             pvFieldsIntern.EqualArticleNumberBytes(idx) = CByte(lo + hi * 16)
             idx -= 1
             pos -= 2
         Loop
-        If pos >= 0 Then
+        If pos >= 0 And idx >= 0 Then
             pvFieldsIntern.EqualArticleNumberBytes(idx) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(txt(pos)))
             idx -= 1
         End If
@@ -1491,20 +1491,20 @@ Partial Public Class KaarxTable
                 txt = txt.Remove(pos, 1)
             End If
         Next
-        ' With idx at 0 the pair loop never runs. A two-byte field gets its last digit in the
-        ' sign byte and at most one more digit, alone, in byte 0.
+        ' With idx at 0 the pair loop runs at most once. A two-byte field gets its last digit in
+        ' the sign byte and at most two more digits in byte 0.
         idx = 0
         hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(txt.Length - 1))
         pvFieldsIntern.FlatRateGroupBytes(1) = CByte(sign + hi * 16)
         pos = txt.Length - 2
-        Do While pos > 0 And idx > 0
+        Do While pos > 0 And idx >= 0
             lo = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos))
             hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos - 1))
             pvFieldsIntern.FlatRateGroupBytes(idx) = CByte(lo + hi * 16)
             idx -= 1
             pos -= 2
         Loop
-        If pos >= 0 Then
+        If pos >= 0 And idx >= 0 Then
             pvFieldsIntern.FlatRateGroupBytes(idx) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(txt(pos)))
             idx -= 1
         End If
@@ -1531,14 +1531,14 @@ Partial Public Class KaarxTable
         hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(txt.Length - 1))
         pvFieldsIntern.FlatRatePercentBytes(3) = CByte(sign + hi * 16)
         pos = txt.Length - 2
-        Do While pos > 0 And idx > 0
+        Do While pos > 0 And idx >= 0
             lo = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos))
             hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos - 1))
             pvFieldsIntern.FlatRatePercentBytes(idx) = CByte(lo + hi * 16)
             idx -= 1
             pos -= 2
         Loop
-        If pos >= 0 Then
+        If pos >= 0 And idx >= 0 Then
             pvFieldsIntern.FlatRatePercentBytes(idx) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(txt(pos)))
             idx -= 1
         End If
@@ -1561,14 +1561,14 @@ Partial Public Class KaarxTable
         hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(txt.Length - 1))
         pvFieldsIntern.AttachmentArticleBytes(2) = CByte(sign + hi * 16)
         pos = txt.Length - 2
-        Do While pos > 0 And idx > 0
+        Do While pos > 0 And idx >= 0
             lo = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos))
             hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos - 1))
             pvFieldsIntern.AttachmentArticleBytes(idx) = CByte(lo + hi * 16)
             idx -= 1
             pos -= 2
         Loop
-        If pos >= 0 Then
+        If pos >= 0 And idx >= 0 Then
             pvFieldsIntern.AttachmentArticleBytes(idx) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(txt(pos)))
             idx -= 1
         End If
@@ -1593,14 +1593,14 @@ Partial Public Class KaarxTable
         hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(txt.Length - 1))
         pvFieldsIntern.PreviousArticleBytes(2) = CByte(sign + hi * 16)
         pos = txt.Length - 2
-        Do While pos > 0 And idx > 0
+        Do While pos > 0 And idx >= 0
             lo = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos))
             hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos - 1))
             pvFieldsIntern.PreviousArticleBytes(idx) = CByte(lo + hi * 16)
             idx -= 1
             pos -= 2
         Loop
-        If pos >= 0 Then
+        If pos >= 0 And idx >= 0 Then
             pvFieldsIntern.PreviousArticleBytes(idx) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(txt(pos)))
             idx -= 1
         End If
@@ -1623,14 +1623,14 @@ Partial Public Class KaarxTable
         hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(txt.Length - 1))
         pvFieldsIntern.NextArticleBytes(2) = CByte(sign + hi * 16)
         pos = txt.Length - 2
-        Do While pos > 0 And idx > 0
+        Do While pos > 0 And idx >= 0
             lo = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos))
             hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos - 1))
             pvFieldsIntern.NextArticleBytes(idx) = CByte(lo + hi * 16)
             idx -= 1
             pos -= 2
         Loop
-        If pos >= 0 Then
+        If pos >= 0 And idx >= 0 Then
             pvFieldsIntern.NextArticleBytes(idx) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(txt(pos)))
             idx -= 1
         End If
@@ -1653,14 +1653,14 @@ Partial Public Class KaarxTable
         hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(txt.Length - 1))
         pvFieldsIntern.ProductGroupBytes(1) = CByte(sign + hi * 16)
         pos = txt.Length - 2
-        Do While pos > 0 And idx > 0
+        Do While pos > 0 And idx >= 0
             lo = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos))
             hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos - 1))
             pvFieldsIntern.ProductGroupBytes(idx) = CByte(lo + hi * 16)
             idx -= 1
             pos -= 2
         Loop
-        If pos >= 0 Then
+        If pos >= 0 And idx >= 0 Then
             pvFieldsIntern.ProductGroupBytes(idx) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(txt(pos)))
             idx -= 1
         End If
@@ -1685,14 +1685,14 @@ Partial Public Class KaarxTable
         hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(txt.Length - 1))
         pvFieldsIntern.ExportToFileBytes(1) = CByte(sign + hi * 16)
         pos = txt.Length - 2
-        Do While pos > 0 And idx > 0
+        Do While pos > 0 And idx >= 0
             lo = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos))
             hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos - 1))
             pvFieldsIntern.ExportToFileBytes(idx) = CByte(lo + hi * 16)
             idx -= 1
             pos -= 2
         Loop
-        If pos >= 0 Then
+        If pos >= 0 And idx >= 0 Then
             pvFieldsIntern.ExportToFileBytes(idx) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(txt(pos)))
             idx -= 1
         End If
@@ -1715,14 +1715,14 @@ Partial Public Class KaarxTable
         hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(txt.Length - 1))
         pvFieldsIntern.DateFromBytes(3) = CByte(sign + hi * 16)
         pos = txt.Length - 2
-        Do While pos > 0 And idx > 0
+        Do While pos > 0 And idx >= 0
             lo = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos))
             hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos - 1))
             pvFieldsIntern.DateFromBytes(idx) = CByte(lo + hi * 16)
             idx -= 1
             pos -= 2
         Loop
-        If pos >= 0 Then
+        If pos >= 0 And idx >= 0 Then
             pvFieldsIntern.DateFromBytes(idx) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(txt(pos)))
             idx -= 1
         End If
@@ -1745,14 +1745,14 @@ Partial Public Class KaarxTable
         hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(txt.Length - 1))
         pvFieldsIntern.DateToBytes(3) = CByte(sign + hi * 16)
         pos = txt.Length - 2
-        Do While pos > 0 And idx > 0
+        Do While pos > 0 And idx >= 0
             lo = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos))
             hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos - 1))
             pvFieldsIntern.DateToBytes(idx) = CByte(lo + hi * 16)
             idx -= 1
             pos -= 2
         Loop
-        If pos >= 0 Then
+        If pos >= 0 And idx >= 0 Then
             pvFieldsIntern.DateToBytes(idx) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(txt(pos)))
             idx -= 1
         End If
@@ -1775,14 +1775,14 @@ Partial Public Class KaarxTable
         hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(txt.Length - 1))
         pvFieldsIntern.TimeFromBytes(2) = CByte(sign + hi * 16)
         pos = txt.Length - 2
-        Do While pos > 0 And idx > 0
+        Do While pos > 0 And idx >= 0
             lo = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos))
             hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos - 1))
             pvFieldsIntern.TimeFromBytes(idx) = CByte(lo + hi * 16)
             idx -= 1
             pos -= 2
         Loop
-        If pos >= 0 Then
+        If pos >= 0 And idx >= 0 Then
             pvFieldsIntern.TimeFromBytes(idx) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(txt(pos)))
             idx -= 1
         End If
@@ -1805,14 +1805,14 @@ Partial Public Class KaarxTable
         hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(txt.Length - 1))
         pvFieldsIntern.TimeToBytes(2) = CByte(sign + hi * 16)
         pos = txt.Length - 2
-        Do While pos > 0 And idx > 0
+        Do While pos > 0 And idx >= 0
             lo = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos))
             hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos - 1))
             pvFieldsIntern.TimeToBytes(idx) = CByte(lo + hi * 16)
             idx -= 1
             pos -= 2
         Loop
-        If pos >= 0 Then
+        If pos >= 0 And idx >= 0 Then
             pvFieldsIntern.TimeToBytes(idx) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(txt(pos)))
             idx -= 1
         End If
@@ -1835,14 +1835,14 @@ Partial Public Class KaarxTable
         hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(txt.Length - 1))
         pvFieldsIntern.WeekDayBytes(0) = CByte(sign + hi * 16)
         pos = txt.Length - 2
-        Do While pos > 0 And idx > 0
+        Do While pos > 0 And idx >= 0
             lo = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos))
             hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos - 1))
             pvFieldsIntern.WeekDayBytes(idx) = CByte(lo + hi * 16)
             idx -= 1
             pos -= 2
         Loop
-        If pos >= 0 Then
+        If pos >= 0 And idx >= 0 Then
             pvFieldsIntern.WeekDayBytes(idx) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(txt(pos)))
             idx -= 1
         End If
@@ -1865,14 +1865,14 @@ Partial Public Class KaarxTable
         hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(txt.Length - 1))
         pvFieldsIntern.PrintNumberBytes(0) = CByte(sign + hi * 16)
         pos = txt.Length - 2
-        Do While pos > 0 And idx > 0
+        Do While pos > 0 And idx >= 0
             lo = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos))
             hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos - 1))
             pvFieldsIntern.PrintNumberBytes(idx) = CByte(lo + hi * 16)
             idx -= 1
             pos -= 2
         Loop
-        If pos >= 0 Then
+        If pos >= 0 And idx >= 0 Then
             pvFieldsIntern.PrintNumberBytes(idx) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(txt(pos)))
             idx -= 1
         End If
@@ -1895,14 +1895,14 @@ Partial Public Class KaarxTable
         hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(txt.Length - 1))
         pvFieldsIntern.LineNumberBytes(1) = CByte(sign + hi * 16)
         pos = txt.Length - 2
-        Do While pos > 0 And idx > 0
+        Do While pos > 0 And idx >= 0
             lo = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos))
             hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos - 1))
             pvFieldsIntern.LineNumberBytes(idx) = CByte(lo + hi * 16)
             idx -= 1
             pos -= 2
         Loop
-        If pos >= 0 Then
+        If pos >= 0 And idx >= 0 Then
             pvFieldsIntern.LineNumberBytes(idx) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(txt(pos)))
             idx -= 1
         End If
@@ -1926,14 +1926,14 @@ Partial Public Class KaarxTable
         hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(txt.Length - 1))
         pvFieldsIntern.ListPriceBytes(4) = CByte(sign + hi * 16)
         pos = txt.Length - 2
-        Do While pos > 0 And idx > 0
+        Do While pos > 0 And idx >= 0
             lo = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos))
             hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos - 1))
             pvFieldsIntern.ListPriceBytes(idx) = CByte(lo + hi * 16)
             idx -= 1
             pos -= 2
         Loop
-        If pos >= 0 Then
+        If pos >= 0 And idx >= 0 Then
             pvFieldsIntern.ListPriceBytes(idx) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(txt(pos)))
             idx -= 1
         End If
@@ -1958,14 +1958,14 @@ Partial Public Class KaarxTable
         hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(txt.Length - 1))
         pvFieldsIntern.RecipeArticleBytes(2) = CByte(sign + hi * 16)
         pos = txt.Length - 2
-        Do While pos > 0 And idx > 0
+        Do While pos > 0 And idx >= 0
             lo = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos))
             hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos - 1))
             pvFieldsIntern.RecipeArticleBytes(idx) = CByte(lo + hi * 16)
             idx -= 1
             pos -= 2
         Loop
-        If pos >= 0 Then
+        If pos >= 0 And idx >= 0 Then
             pvFieldsIntern.RecipeArticleBytes(idx) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(txt(pos)))
             idx -= 1
         End If
@@ -1990,14 +1990,14 @@ Partial Public Class KaarxTable
         hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(txt.Length - 1))
         pvFieldsIntern.RecipeQuantityBytes(3) = CByte(sign + hi * 16)
         pos = txt.Length - 2
-        Do While pos > 0 And idx > 0
+        Do While pos > 0 And idx >= 0
             lo = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos))
             hi = lybtrcom.Translate.Cmmn_ChrToInt(txt(pos - 1))
             pvFieldsIntern.RecipeQuantityBytes(idx) = CByte(lo + hi * 16)
             idx -= 1
             pos -= 2
         Loop
-        If pos >= 0 Then
+        If pos >= 0 And idx >= 0 Then
             pvFieldsIntern.RecipeQuantityBytes(idx) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(txt(pos)))
             idx -= 1
         End If
