@@ -1325,7 +1325,7 @@ Partial Public Class KarpTable
         ' Each pass packs two digits, with the earlier digit in the high nibble. It then moves
         ' one byte and two characters to the left. nChar > 0 makes sure a pair is still
         ' available.
-        Do While nChar > 0 And nByte > 0
+        Do While nChar > 0 And nByte >= 0
             nCharValR = Cmmn_ChrToInt(sChar.Chars(nChar))
             nCharValL = Cmmn_ChrToInt(sChar.Chars(nChar - 1))
             pvFieldsIntern.DateBytes(nByte) = CByte(nCharValR + nCharValL * 16)
@@ -1336,7 +1336,7 @@ Partial Public Class KarpTable
         ' zeroes bytes nByte down to 0. pvFieldsIntern still holds the previous record's
         ' bytes, so without that loop a shorter number would keep that record's leading
         ' digits.
-        If nChar >= 0 Then
+        If nChar >= 0 And nByte >= 0 Then
             pvFieldsIntern.DateBytes(nByte) = CByte(Cmmn_ChrToInt(sChar.Chars(nChar)))
             nByte -= 1
         End If
@@ -1363,14 +1363,14 @@ Partial Public Class KarpTable
         pvFieldsIntern.NumberBytes(5) = CByte(nSign + nCharValL * 16)
 
         nChar = sChar.Length - 2
-        Do While nChar > 0 And nByte > 0
+        Do While nChar > 0 And nByte >= 0
             nCharValR = Cmmn_ChrToInt(sChar.Chars(nChar))
             nCharValL = Cmmn_ChrToInt(sChar.Chars(nChar - 1))
             pvFieldsIntern.NumberBytes(nByte) = CByte(nCharValR + nCharValL * 16)
             nByte -= 1
             nChar -= 2
         Loop
-        If nChar >= 0 Then
+        If nChar >= 0 And nByte >= 0 Then
             pvFieldsIntern.NumberBytes(nByte) = CByte(Cmmn_ChrToInt(sChar.Chars(nChar)))
             nByte -= 1
         End If
@@ -1412,14 +1412,14 @@ Partial Public Class KarpTable
         pvFieldsIntern.LineDateBytes(3) = CByte(nSign + nCharValL * 16)
 
         nChar = sChar.Length - 2
-        Do While nChar > 0 And nByte > 0
+        Do While nChar > 0 And nByte >= 0
             nCharValR = Cmmn_ChrToInt(sChar.Chars(nChar))
             nCharValL = Cmmn_ChrToInt(sChar.Chars(nChar - 1))
             pvFieldsIntern.LineDateBytes(nByte) = CByte(nCharValR + nCharValL * 16)
             nByte -= 1
             nChar -= 2
         Loop
-        If nChar >= 0 Then
+        If nChar >= 0 And nByte >= 0 Then
             pvFieldsIntern.LineDateBytes(nByte) = CByte(Cmmn_ChrToInt(sChar.Chars(nChar)))
             nByte -= 1
         End If
@@ -1447,14 +1447,14 @@ Partial Public Class KarpTable
         pvFieldsIntern.ArticleNumberBytes(6) = CByte(nSign + nCharValL * 16)
 
         nChar = sChar.Length - 2
-        Do While nChar > 0 And nByte > 0
+        Do While nChar > 0 And nByte >= 0
             nCharValR = Cmmn_ChrToInt(sChar.Chars(nChar))
             nCharValL = Cmmn_ChrToInt(sChar.Chars(nChar - 1))
             pvFieldsIntern.ArticleNumberBytes(nByte) = CByte(nCharValR + nCharValL * 16)
             nByte -= 1
             nChar -= 2
         Loop
-        If nChar >= 0 Then
+        If nChar >= 0 And nByte >= 0 Then
             pvFieldsIntern.ArticleNumberBytes(nByte) = CByte(Cmmn_ChrToInt(sChar.Chars(nChar)))
             nByte -= 1
         End If
@@ -1482,14 +1482,14 @@ Partial Public Class KarpTable
         pvFieldsIntern.MainArticleNumberBytes(6) = CByte(nSign + nCharValL * 16)
 
         nChar = sChar.Length - 2
-        Do While nChar > 0 And nByte > 0
+        Do While nChar > 0 And nByte >= 0
             nCharValR = Cmmn_ChrToInt(sChar.Chars(nChar))
             nCharValL = Cmmn_ChrToInt(sChar.Chars(nChar - 1))
             pvFieldsIntern.MainArticleNumberBytes(nByte) = CByte(nCharValR + nCharValL * 16)
             nByte -= 1
             nChar -= 2
         Loop
-        If nChar >= 0 Then
+        If nChar >= 0 And nByte >= 0 Then
             pvFieldsIntern.MainArticleNumberBytes(nByte) = CByte(Cmmn_ChrToInt(sChar.Chars(nChar)))
             nByte -= 1
         End If
@@ -1517,14 +1517,14 @@ Partial Public Class KarpTable
         pvFieldsIntern.EanBytes(6) = CByte(nSign + nCharValL * 16)
 
         nChar = sChar.Length - 2
-        Do While nChar > 0 And nByte > 0
+        Do While nChar > 0 And nByte >= 0
             nCharValR = Cmmn_ChrToInt(sChar.Chars(nChar))
             nCharValL = Cmmn_ChrToInt(sChar.Chars(nChar - 1))
             pvFieldsIntern.EanBytes(nByte) = CByte(nCharValR + nCharValL * 16)
             nByte -= 1
             nChar -= 2
         Loop
-        If nChar >= 0 Then
+        If nChar >= 0 And nByte >= 0 Then
             pvFieldsIntern.EanBytes(nByte) = CByte(Cmmn_ChrToInt(sChar.Chars(nChar)))
             nByte -= 1
         End If
@@ -1546,21 +1546,21 @@ Partial Public Class KarpTable
             If Not Cmmn_IsDigit(sChar.Chars(nChar)) Then sChar = sChar.Remove(nChar, 1)
         Next
 
-        ' 2-byte field: start at 0. The pair loop never runs, and the digit before the last
-        ' goes alone into byte 0. For example, 12 becomes 01 2C.
+        ' 2-byte field: start at 0. The pair loop fills at most byte 0; otherwise the digit before
+        ' the last goes alone into byte 0. For example, 12 becomes 01 2C and 123 becomes 12 3C.
         nByte = 0
         nCharValL = Cmmn_ChrToInt(sChar.Chars(sChar.Length - 1))
         pvFieldsIntern.GroupNumberBytes(1) = CByte(nSign + nCharValL * 16)
 
         nChar = sChar.Length - 2
-        Do While nChar > 0 And nByte > 0
+        Do While nChar > 0 And nByte >= 0
             nCharValR = Cmmn_ChrToInt(sChar.Chars(nChar))
             nCharValL = Cmmn_ChrToInt(sChar.Chars(nChar - 1))
             pvFieldsIntern.GroupNumberBytes(nByte) = CByte(nCharValR + nCharValL * 16)
             nByte -= 1
             nChar -= 2
         Loop
-        If nChar >= 0 Then
+        If nChar >= 0 And nByte >= 0 Then
             pvFieldsIntern.GroupNumberBytes(nByte) = CByte(Cmmn_ChrToInt(sChar.Chars(nChar)))
             nByte -= 1
         End If
@@ -1605,14 +1605,14 @@ Partial Public Class KarpTable
         pvFieldsIntern.QuantityBytes(3) = CByte(nSign + nCharValL * 16)
 
         nChar = sChar.Length - 2
-        Do While nChar > 0 And nByte > 0
+        Do While nChar > 0 And nByte >= 0
             nCharValR = Cmmn_ChrToInt(sChar.Chars(nChar))
             nCharValL = Cmmn_ChrToInt(sChar.Chars(nChar - 1))
             pvFieldsIntern.QuantityBytes(nByte) = CByte(nCharValR + nCharValL * 16)
             nByte -= 1
             nChar -= 2
         Loop
-        If nChar >= 0 Then
+        If nChar >= 0 And nByte >= 0 Then
             pvFieldsIntern.QuantityBytes(nByte) = CByte(Cmmn_ChrToInt(sChar.Chars(nChar)))
             nByte -= 1
         End If
@@ -1641,14 +1641,14 @@ Partial Public Class KarpTable
         pvFieldsIntern.PriceBytes(3) = CByte(nSign + nCharValL * 16)
 
         nChar = sChar.Length - 2
-        Do While nChar > 0 And nByte > 0
+        Do While nChar > 0 And nByte >= 0
             nCharValR = Cmmn_ChrToInt(sChar.Chars(nChar))
             nCharValL = Cmmn_ChrToInt(sChar.Chars(nChar - 1))
             pvFieldsIntern.PriceBytes(nByte) = CByte(nCharValR + nCharValL * 16)
             nByte -= 1
             nChar -= 2
         Loop
-        If nChar >= 0 Then
+        If nChar >= 0 And nByte >= 0 Then
             pvFieldsIntern.PriceBytes(nByte) = CByte(Cmmn_ChrToInt(sChar.Chars(nChar)))
             nByte -= 1
         End If
@@ -1676,14 +1676,14 @@ Partial Public Class KarpTable
         pvFieldsIntern.Price1Bytes(3) = CByte(nSign + nCharValL * 16)
 
         nChar = sChar.Length - 2
-        Do While nChar > 0 And nByte > 0
+        Do While nChar > 0 And nByte >= 0
             nCharValR = Cmmn_ChrToInt(sChar.Chars(nChar))
             nCharValL = Cmmn_ChrToInt(sChar.Chars(nChar - 1))
             pvFieldsIntern.Price1Bytes(nByte) = CByte(nCharValR + nCharValL * 16)
             nByte -= 1
             nChar -= 2
         Loop
-        If nChar >= 0 Then
+        If nChar >= 0 And nByte >= 0 Then
             pvFieldsIntern.Price1Bytes(nByte) = CByte(Cmmn_ChrToInt(sChar.Chars(nChar)))
             nByte -= 1
         End If
@@ -1712,14 +1712,14 @@ Partial Public Class KarpTable
         pvFieldsIntern.PriceLevelBytes(0) = CByte(nSign + nCharValL * 16)
 
         nChar = sChar.Length - 2
-        Do While nChar > 0 And nByte > 0
+        Do While nChar > 0 And nByte >= 0
             nCharValR = Cmmn_ChrToInt(sChar.Chars(nChar))
             nCharValL = Cmmn_ChrToInt(sChar.Chars(nChar - 1))
             pvFieldsIntern.PriceLevelBytes(nByte) = CByte(nCharValR + nCharValL * 16)
             nByte -= 1
             nChar -= 2
         Loop
-        If nChar >= 0 Then
+        If nChar >= 0 And nByte >= 0 Then
             pvFieldsIntern.PriceLevelBytes(nByte) = CByte(Cmmn_ChrToInt(sChar.Chars(nChar)))
             nByte -= 1
         End If
@@ -1747,14 +1747,14 @@ Partial Public Class KarpTable
         pvFieldsIntern.VatLevelBytes(0) = CByte(nSign + nCharValL * 16)
 
         nChar = sChar.Length - 2
-        Do While nChar > 0 And nByte > 0
+        Do While nChar > 0 And nByte >= 0
             nCharValR = Cmmn_ChrToInt(sChar.Chars(nChar))
             nCharValL = Cmmn_ChrToInt(sChar.Chars(nChar - 1))
             pvFieldsIntern.VatLevelBytes(nByte) = CByte(nCharValR + nCharValL * 16)
             nByte -= 1
             nChar -= 2
         Loop
-        If nChar >= 0 Then
+        If nChar >= 0 And nByte >= 0 Then
             pvFieldsIntern.VatLevelBytes(nByte) = CByte(Cmmn_ChrToInt(sChar.Chars(nChar)))
             nByte -= 1
         End If
@@ -1783,14 +1783,14 @@ Partial Public Class KarpTable
         pvFieldsIntern.VatPriceBytes(2) = CByte(nSign + nCharValL * 16)
 
         nChar = sChar.Length - 2
-        Do While nChar > 0 And nByte > 0
+        Do While nChar > 0 And nByte >= 0
             nCharValR = Cmmn_ChrToInt(sChar.Chars(nChar))
             nCharValL = Cmmn_ChrToInt(sChar.Chars(nChar - 1))
             pvFieldsIntern.VatPriceBytes(nByte) = CByte(nCharValR + nCharValL * 16)
             nByte -= 1
             nChar -= 2
         Loop
-        If nChar >= 0 Then
+        If nChar >= 0 And nByte >= 0 Then
             pvFieldsIntern.VatPriceBytes(nByte) = CByte(Cmmn_ChrToInt(sChar.Chars(nChar)))
             nByte -= 1
         End If
@@ -1818,14 +1818,14 @@ Partial Public Class KarpTable
         pvFieldsIntern.VatCodeBytes(0) = CByte(nSign + nCharValL * 16)
 
         nChar = sChar.Length - 2
-        Do While nChar > 0 And nByte > 0
+        Do While nChar > 0 And nByte >= 0
             nCharValR = Cmmn_ChrToInt(sChar.Chars(nChar))
             nCharValL = Cmmn_ChrToInt(sChar.Chars(nChar - 1))
             pvFieldsIntern.VatCodeBytes(nByte) = CByte(nCharValR + nCharValL * 16)
             nByte -= 1
             nChar -= 2
         Loop
-        If nChar >= 0 Then
+        If nChar >= 0 And nByte >= 0 Then
             pvFieldsIntern.VatCodeBytes(nByte) = CByte(Cmmn_ChrToInt(sChar.Chars(nChar)))
             nByte -= 1
         End If
@@ -1854,14 +1854,14 @@ Partial Public Class KarpTable
         pvFieldsIntern.GrossAmountBytes(4) = CByte(nSign + nCharValL * 16)
 
         nChar = sChar.Length - 2
-        Do While nChar > 0 And nByte > 0
+        Do While nChar > 0 And nByte >= 0
             nCharValR = Cmmn_ChrToInt(sChar.Chars(nChar))
             nCharValL = Cmmn_ChrToInt(sChar.Chars(nChar - 1))
             pvFieldsIntern.GrossAmountBytes(nByte) = CByte(nCharValR + nCharValL * 16)
             nByte -= 1
             nChar -= 2
         Loop
-        If nChar >= 0 Then
+        If nChar >= 0 And nByte >= 0 Then
             pvFieldsIntern.GrossAmountBytes(nByte) = CByte(Cmmn_ChrToInt(sChar.Chars(nChar)))
             nByte -= 1
         End If
@@ -1889,14 +1889,14 @@ Partial Public Class KarpTable
         pvFieldsIntern.GrossAmount1Bytes(4) = CByte(nSign + nCharValL * 16)
 
         nChar = sChar.Length - 2
-        Do While nChar > 0 And nByte > 0
+        Do While nChar > 0 And nByte >= 0
             nCharValR = Cmmn_ChrToInt(sChar.Chars(nChar))
             nCharValL = Cmmn_ChrToInt(sChar.Chars(nChar - 1))
             pvFieldsIntern.GrossAmount1Bytes(nByte) = CByte(nCharValR + nCharValL * 16)
             nByte -= 1
             nChar -= 2
         Loop
-        If nChar >= 0 Then
+        If nChar >= 0 And nByte >= 0 Then
             pvFieldsIntern.GrossAmount1Bytes(nByte) = CByte(Cmmn_ChrToInt(sChar.Chars(nChar)))
             nByte -= 1
         End If
@@ -1928,14 +1928,14 @@ Partial Public Class KarpTable
         pvFieldsIntern.NeutralValueBytes(0) = CByte(nSign + nCharValL * 16)
 
         nChar = sChar.Length - 2
-        Do While nChar > 0 And nByte > 0
+        Do While nChar > 0 And nByte >= 0
             nCharValR = Cmmn_ChrToInt(sChar.Chars(nChar))
             nCharValL = Cmmn_ChrToInt(sChar.Chars(nChar - 1))
             pvFieldsIntern.NeutralValueBytes(nByte) = CByte(nCharValR + nCharValL * 16)
             nByte -= 1
             nChar -= 2
         Loop
-        If nChar >= 0 Then
+        If nChar >= 0 And nByte >= 0 Then
             pvFieldsIntern.NeutralValueBytes(nByte) = CByte(Cmmn_ChrToInt(sChar.Chars(nChar)))
             nByte -= 1
         End If
@@ -1963,14 +1963,14 @@ Partial Public Class KarpTable
         pvFieldsIntern.NeutralValue2Bytes(0) = CByte(nSign + nCharValL * 16)
 
         nChar = sChar.Length - 2
-        Do While nChar > 0 And nByte > 0
+        Do While nChar > 0 And nByte >= 0
             nCharValR = Cmmn_ChrToInt(sChar.Chars(nChar))
             nCharValL = Cmmn_ChrToInt(sChar.Chars(nChar - 1))
             pvFieldsIntern.NeutralValue2Bytes(nByte) = CByte(nCharValR + nCharValL * 16)
             nByte -= 1
             nChar -= 2
         Loop
-        If nChar >= 0 Then
+        If nChar >= 0 And nByte >= 0 Then
             pvFieldsIntern.NeutralValue2Bytes(nByte) = CByte(Cmmn_ChrToInt(sChar.Chars(nChar)))
             nByte -= 1
         End If
@@ -2002,14 +2002,14 @@ Partial Public Class KarpTable
         pvFieldsIntern.DiscountBytes(0) = CByte(nSign + nCharValL * 16)
 
         nChar = sChar.Length - 2
-        Do While nChar > 0 And nByte > 0
+        Do While nChar > 0 And nByte >= 0
             nCharValR = Cmmn_ChrToInt(sChar.Chars(nChar))
             nCharValL = Cmmn_ChrToInt(sChar.Chars(nChar - 1))
             pvFieldsIntern.DiscountBytes(nByte) = CByte(nCharValR + nCharValL * 16)
             nByte -= 1
             nChar -= 2
         Loop
-        If nChar >= 0 Then
+        If nChar >= 0 And nByte >= 0 Then
             pvFieldsIntern.DiscountBytes(nByte) = CByte(Cmmn_ChrToInt(sChar.Chars(nChar)))
             nByte -= 1
         End If
@@ -2037,14 +2037,14 @@ Partial Public Class KarpTable
         pvFieldsIntern.DiscountPercentBytes(2) = CByte(nSign + nCharValL * 16)
 
         nChar = sChar.Length - 2
-        Do While nChar > 0 And nByte > 0
+        Do While nChar > 0 And nByte >= 0
             nCharValR = Cmmn_ChrToInt(sChar.Chars(nChar))
             nCharValL = Cmmn_ChrToInt(sChar.Chars(nChar - 1))
             pvFieldsIntern.DiscountPercentBytes(nByte) = CByte(nCharValR + nCharValL * 16)
             nByte -= 1
             nChar -= 2
         Loop
-        If nChar >= 0 Then
+        If nChar >= 0 And nByte >= 0 Then
             pvFieldsIntern.DiscountPercentBytes(nByte) = CByte(Cmmn_ChrToInt(sChar.Chars(nChar)))
             nByte -= 1
         End If
@@ -2072,14 +2072,14 @@ Partial Public Class KarpTable
         pvFieldsIntern.GramBytes(2) = CByte(nSign + nCharValL * 16)
 
         nChar = sChar.Length - 2
-        Do While nChar > 0 And nByte > 0
+        Do While nChar > 0 And nByte >= 0
             nCharValR = Cmmn_ChrToInt(sChar.Chars(nChar))
             nCharValL = Cmmn_ChrToInt(sChar.Chars(nChar - 1))
             pvFieldsIntern.GramBytes(nByte) = CByte(nCharValR + nCharValL * 16)
             nByte -= 1
             nChar -= 2
         Loop
-        If nChar >= 0 Then
+        If nChar >= 0 And nByte >= 0 Then
             pvFieldsIntern.GramBytes(nByte) = CByte(Cmmn_ChrToInt(sChar.Chars(nChar)))
             nByte -= 1
         End If
@@ -2107,14 +2107,14 @@ Partial Public Class KarpTable
         pvFieldsIntern.TareBytes(2) = CByte(nSign + nCharValL * 16)
 
         nChar = sChar.Length - 2
-        Do While nChar > 0 And nByte > 0
+        Do While nChar > 0 And nByte >= 0
             nCharValR = Cmmn_ChrToInt(sChar.Chars(nChar))
             nCharValL = Cmmn_ChrToInt(sChar.Chars(nChar - 1))
             pvFieldsIntern.TareBytes(nByte) = CByte(nCharValR + nCharValL * 16)
             nByte -= 1
             nChar -= 2
         Loop
-        If nChar >= 0 Then
+        If nChar >= 0 And nByte >= 0 Then
             pvFieldsIntern.TareBytes(nByte) = CByte(Cmmn_ChrToInt(sChar.Chars(nChar)))
             nByte -= 1
         End If
@@ -2142,14 +2142,14 @@ Partial Public Class KarpTable
         pvFieldsIntern.InvoiceDivisorBytes(2) = CByte(nSign + nCharValL * 16)
 
         nChar = sChar.Length - 2
-        Do While nChar > 0 And nByte > 0
+        Do While nChar > 0 And nByte >= 0
             nCharValR = Cmmn_ChrToInt(sChar.Chars(nChar))
             nCharValL = Cmmn_ChrToInt(sChar.Chars(nChar - 1))
             pvFieldsIntern.InvoiceDivisorBytes(nByte) = CByte(nCharValR + nCharValL * 16)
             nByte -= 1
             nChar -= 2
         Loop
-        If nChar >= 0 Then
+        If nChar >= 0 And nByte >= 0 Then
             pvFieldsIntern.InvoiceDivisorBytes(nByte) = CByte(Cmmn_ChrToInt(sChar.Chars(nChar)))
             nByte -= 1
         End If
@@ -2177,14 +2177,14 @@ Partial Public Class KarpTable
         pvFieldsIntern.RoundingDifferenceBytes(0) = CByte(nSign + nCharValL * 16)
 
         nChar = sChar.Length - 2
-        Do While nChar > 0 And nByte > 0
+        Do While nChar > 0 And nByte >= 0
             nCharValR = Cmmn_ChrToInt(sChar.Chars(nChar))
             nCharValL = Cmmn_ChrToInt(sChar.Chars(nChar - 1))
             pvFieldsIntern.RoundingDifferenceBytes(nByte) = CByte(nCharValR + nCharValL * 16)
             nByte -= 1
             nChar -= 2
         Loop
-        If nChar >= 0 Then
+        If nChar >= 0 And nByte >= 0 Then
             pvFieldsIntern.RoundingDifferenceBytes(nByte) = CByte(Cmmn_ChrToInt(sChar.Chars(nChar)))
             nByte -= 1
         End If
@@ -2213,14 +2213,14 @@ Partial Public Class KarpTable
         pvFieldsIntern.TinrBytes(8) = CByte(nSign + nCharValL * 16)
 
         nChar = sChar.Length - 2
-        Do While nChar > 0 And nByte > 0
+        Do While nChar > 0 And nByte >= 0
             nCharValR = Cmmn_ChrToInt(sChar.Chars(nChar))
             nCharValL = Cmmn_ChrToInt(sChar.Chars(nChar - 1))
             pvFieldsIntern.TinrBytes(nByte) = CByte(nCharValR + nCharValL * 16)
             nByte -= 1
             nChar -= 2
         Loop
-        If nChar >= 0 Then
+        If nChar >= 0 And nByte >= 0 Then
             pvFieldsIntern.TinrBytes(nByte) = CByte(Cmmn_ChrToInt(sChar.Chars(nChar)))
             nByte -= 1
         End If
@@ -2248,14 +2248,14 @@ Partial Public Class KarpTable
         pvFieldsIntern.ClockBytes(2) = CByte(nSign + nCharValL * 16)
 
         nChar = sChar.Length - 2
-        Do While nChar > 0 And nByte > 0
+        Do While nChar > 0 And nByte >= 0
             nCharValR = Cmmn_ChrToInt(sChar.Chars(nChar))
             nCharValL = Cmmn_ChrToInt(sChar.Chars(nChar - 1))
             pvFieldsIntern.ClockBytes(nByte) = CByte(nCharValR + nCharValL * 16)
             nByte -= 1
             nChar -= 2
         Loop
-        If nChar >= 0 Then
+        If nChar >= 0 And nByte >= 0 Then
             pvFieldsIntern.ClockBytes(nByte) = CByte(Cmmn_ChrToInt(sChar.Chars(nChar)))
             nByte -= 1
         End If
@@ -2283,14 +2283,14 @@ Partial Public Class KarpTable
         pvFieldsIntern.DeletionDateBytes(3) = CByte(nSign + nCharValL * 16)
 
         nChar = sChar.Length - 2
-        Do While nChar > 0 And nByte > 0
+        Do While nChar > 0 And nByte >= 0
             nCharValR = Cmmn_ChrToInt(sChar.Chars(nChar))
             nCharValL = Cmmn_ChrToInt(sChar.Chars(nChar - 1))
             pvFieldsIntern.DeletionDateBytes(nByte) = CByte(nCharValR + nCharValL * 16)
             nByte -= 1
             nChar -= 2
         Loop
-        If nChar >= 0 Then
+        If nChar >= 0 And nByte >= 0 Then
             pvFieldsIntern.DeletionDateBytes(nByte) = CByte(Cmmn_ChrToInt(sChar.Chars(nChar)))
             nByte -= 1
         End If
@@ -2322,14 +2322,14 @@ Partial Public Class KarpTable
         pvFieldsIntern.DeletionInvoiceNumberBytes(5) = CByte(nSign + nCharValL * 16)
 
         nChar = sChar.Length - 2
-        Do While nChar > 0 And nByte > 0
+        Do While nChar > 0 And nByte >= 0
             nCharValR = Cmmn_ChrToInt(sChar.Chars(nChar))
             nCharValL = Cmmn_ChrToInt(sChar.Chars(nChar - 1))
             pvFieldsIntern.DeletionInvoiceNumberBytes(nByte) = CByte(nCharValR + nCharValL * 16)
             nByte -= 1
             nChar -= 2
         Loop
-        If nChar >= 0 Then
+        If nChar >= 0 And nByte >= 0 Then
             pvFieldsIntern.DeletionInvoiceNumberBytes(nByte) = CByte(Cmmn_ChrToInt(sChar.Chars(nChar)))
             nByte -= 1
         End If
@@ -2357,14 +2357,14 @@ Partial Public Class KarpTable
         pvFieldsIntern.DeletionArticleNumberBytes(6) = CByte(nSign + nCharValL * 16)
 
         nChar = sChar.Length - 2
-        Do While nChar > 0 And nByte > 0
+        Do While nChar > 0 And nByte >= 0
             nCharValR = Cmmn_ChrToInt(sChar.Chars(nChar))
             nCharValL = Cmmn_ChrToInt(sChar.Chars(nChar - 1))
             pvFieldsIntern.DeletionArticleNumberBytes(nByte) = CByte(nCharValR + nCharValL * 16)
             nByte -= 1
             nChar -= 2
         Loop
-        If nChar >= 0 Then
+        If nChar >= 0 And nByte >= 0 Then
             pvFieldsIntern.DeletionArticleNumberBytes(nByte) = CByte(Cmmn_ChrToInt(sChar.Chars(nChar)))
             nByte -= 1
         End If
@@ -2392,14 +2392,14 @@ Partial Public Class KarpTable
         pvFieldsIntern.PauseAvailableBytes(0) = CByte(nSign + nCharValL * 16)
 
         nChar = sChar.Length - 2
-        Do While nChar > 0 And nByte > 0
+        Do While nChar > 0 And nByte >= 0
             nCharValR = Cmmn_ChrToInt(sChar.Chars(nChar))
             nCharValL = Cmmn_ChrToInt(sChar.Chars(nChar - 1))
             pvFieldsIntern.PauseAvailableBytes(nByte) = CByte(nCharValR + nCharValL * 16)
             nByte -= 1
             nChar -= 2
         Loop
-        If nChar >= 0 Then
+        If nChar >= 0 And nByte >= 0 Then
             pvFieldsIntern.PauseAvailableBytes(nByte) = CByte(Cmmn_ChrToInt(sChar.Chars(nChar)))
             nByte -= 1
         End If
