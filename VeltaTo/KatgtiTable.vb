@@ -500,14 +500,14 @@ j = 0
 k = Translate.Cmmn_ChrToInt(val1(val1.Length - 1))
 pvFieldsIntern.TargetInrBytes(1) = CType(tmp + (k * 16), Byte)
 i = (val1.Length - 2)
-While (i > 0) And (j > 0)
+While (i > 0) And (j >= 0)
   Dim Hi As Int32 = Translate.Cmmn_ChrToInt(val1(i))
   Dim Lo As Int32 = Translate.Cmmn_ChrToInt(val1(i - 1))
   pvFieldsIntern.TargetInrBytes(j) = CType(Hi + (Lo * 16), Byte)
   j = j - 1
   i = i - 2
 End While
-If (i >= 0) Then
+If (i >= 0) And (j >= 0) Then
 pvFieldsIntern.TargetInrBytes(j) = CType(Translate.Cmmn_ChrToInt(val1(i)), Byte)
 j = j - 1
 End If
@@ -534,14 +534,14 @@ j = 1
 k = Translate.Cmmn_ChrToInt(val2(val2.Length - 1))
 pvFieldsIntern.TargetLineBytes(2) = CType(tmp + (k * 16), Byte)
 i = (val2.Length - 2)
-While (i > 0) And (j > 0)
+While (i > 0) And (j >= 0)
   Dim Hi As Int32 = Translate.Cmmn_ChrToInt(val2(i))
   Dim Lo As Int32 = Translate.Cmmn_ChrToInt(val2(i - 1))
   pvFieldsIntern.TargetLineBytes(j) = CType(Hi + (Lo * 16), Byte)
   j = j - 1
   i = i - 2
 End While
-If (i >= 0) Then
+If (i >= 0) And (j >= 0) Then
 pvFieldsIntern.TargetLineBytes(j) = CType(Translate.Cmmn_ChrToInt(val2(i)), Byte)
 j = j - 1
 End If
@@ -568,14 +568,14 @@ j = 6
 k = Translate.Cmmn_ChrToInt(val3(val3.Length - 1))
 pvFieldsIntern.TargetInrVBytes(7) = CType(tmp + (k * 16), Byte)
 i = (val3.Length - 2)
-While (i > 0) And (j > 0)
+While (i > 0) And (j >= 0)
   Dim Hi As Int32 = Translate.Cmmn_ChrToInt(val3(i))
   Dim Lo As Int32 = Translate.Cmmn_ChrToInt(val3(i - 1))
   pvFieldsIntern.TargetInrVBytes(j) = CType(Hi + (Lo * 16), Byte)
   j = j - 1
   i = i - 2
 End While
-If (i >= 0) Then
+If (i >= 0) And (j >= 0) Then
 pvFieldsIntern.TargetInrVBytes(j) = CType(Translate.Cmmn_ChrToInt(val3(i)), Byte)
 j = j - 1
 End If
@@ -601,14 +601,14 @@ j = 6
 k = Translate.Cmmn_ChrToInt(val4(val4.Length - 1))
 pvFieldsIntern.TargetInrBBytes(7) = CType(tmp + (k * 16), Byte)
 i = (val4.Length - 2)
-While (i > 0) And (j > 0)
+While (i > 0) And (j >= 0)
   Dim Hi As Int32 = Translate.Cmmn_ChrToInt(val4(i))
   Dim Lo As Int32 = Translate.Cmmn_ChrToInt(val4(i - 1))
   pvFieldsIntern.TargetInrBBytes(j) = CType(Hi + (Lo * 16), Byte)
   j = j - 1
   i = i - 2
 End While
-If (i >= 0) Then
+If (i >= 0) And (j >= 0) Then
 pvFieldsIntern.TargetInrBBytes(j) = CType(Translate.Cmmn_ChrToInt(val4(i)), Byte)
 j = j - 1
 End If
