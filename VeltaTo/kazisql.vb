@@ -430,17 +430,17 @@ Partial Public Class BtrieveTable31
 		pvFieldsIntern.InterestBytes(2) = CUInt(x2 + i2 * 16)
 		i2 = work1.Length - 2
 		' Walks the digit string from the right, two digits per byte, filling from the
-		' second-to-last byte towards the front. The test pos > 0 stops before byte 0, which the
-		' If below fills with a single digit. Example for 1234: byte 1 becomes 23 and byte 0
-		' becomes 01, giving 01 23 4C, the same bytes DBtoStruct reads back as 1234.
-		Do While i2 > 0 And pos > 0
+		' second-to-last byte towards the front. The test pos >= 0 lets byte 0 take a pair too;
+		' a single digit left over is written by the If below. Example for 1234: byte 1 becomes 23
+		' and byte 0 becomes 01, giving 01 23 4C, the same bytes DBtoStruct reads back as 1234.
+		Do While i2 > 0 And pos >= 0
 			Dim ii As Int32 = Translate.Cmmn_ChrToInt(work1(i2))
 			Dim jj As Int32 = Translate.Cmmn_ChrToInt(work1(i2 - 1))
 			pvFieldsIntern.InterestBytes(pos) = CUInt(ii + jj * 16)
 			pos -= 1
 			i2 -= 2
 		Loop
-		If i2 >= 0 Then
+		If i2 >= 0 And pos >= 0 Then
 			pvFieldsIntern.InterestBytes(pos) = Translate.Cmmn_ChrToInt(work1(i2))
 			pos -= 1
 		End If
@@ -474,14 +474,14 @@ Partial Public Class BtrieveTable31
 		i2 = Translate.Cmmn_ChrToInt(work1(work1.Length - 1)) 'rightmost digit
 		pvFieldsIntern.BalanceBytes(8) = CUInt(x2 + i2 * 16)
 		i2 = work1.Length - 2
-		Do While i2 > 0 And pos > 0
+		Do While i2 > 0 And pos >= 0
 			Dim ii As Int32 = Translate.Cmmn_ChrToInt(work1(i2))
 			Dim jj As Int32 = Translate.Cmmn_ChrToInt(work1(i2 - 1))
 			pvFieldsIntern.BalanceBytes(pos) = CUInt(ii + jj * 16)
 			pos -= 1
 			i2 -= 2
 		Loop
-		If i2 >= 0 Then
+		If i2 >= 0 And pos >= 0 Then
 			pvFieldsIntern.BalanceBytes(pos) = Translate.Cmmn_ChrToInt(work1(i2))
 			pos -= 1
 		End If
@@ -506,14 +506,14 @@ Partial Public Class BtrieveTable31
 		i2 = Translate.Cmmn_ChrToInt(work1(work1.Length - 1)) 'rightmost digit
 		pvFieldsIntern.InterestDecimalsBytes(2) = CUInt(x2 + i2 * 16)
 		i2 = work1.Length - 2
-		Do While i2 > 0 And pos > 0
+		Do While i2 > 0 And pos >= 0
 			Dim ii As Int32 = Translate.Cmmn_ChrToInt(work1(i2))
 			Dim jj As Int32 = Translate.Cmmn_ChrToInt(work1(i2 - 1))
 			pvFieldsIntern.InterestDecimalsBytes(pos) = CUInt(ii + jj * 16)
 			pos -= 1
 			i2 -= 2
 		Loop
-		If i2 >= 0 Then
+		If i2 >= 0 And pos >= 0 Then
 			pvFieldsIntern.InterestDecimalsBytes(pos) = Translate.Cmmn_ChrToInt(work1(i2))
 			pos -= 1
 		End If
@@ -536,14 +536,14 @@ Partial Public Class BtrieveTable31
 		i2 = Translate.Cmmn_ChrToInt(work1(work1.Length - 1)) 'rightmost digit
 		pvFieldsIntern.QuantityBytes(3) = CUInt(x2 + i2 * 16)
 		i2 = work1.Length - 2
-		Do While i2 > 0 And pos > 0
+		Do While i2 > 0 And pos >= 0
 			Dim ii As Int32 = Translate.Cmmn_ChrToInt(work1(i2))
 			Dim jj As Int32 = Translate.Cmmn_ChrToInt(work1(i2 - 1))
 			pvFieldsIntern.QuantityBytes(pos) = CUInt(ii + jj * 16)
 			pos -= 1
 			i2 -= 2
 		Loop
-		If i2 >= 0 Then
+		If i2 >= 0 And pos >= 0 Then
 			pvFieldsIntern.QuantityBytes(pos) = Translate.Cmmn_ChrToInt(work1(i2))
 			pos -= 1
 		End If
@@ -566,14 +566,14 @@ Partial Public Class BtrieveTable31
 		i2 = Translate.Cmmn_ChrToInt(work1(work1.Length - 1)) 'rightmost digit
 		pvFieldsIntern.SettlementBytes(3) = CUInt(x2 + i2 * 16)
 		i2 = work1.Length - 2
-		Do While i2 > 0 And pos > 0
+		Do While i2 > 0 And pos >= 0
 			Dim ii As Int32 = Translate.Cmmn_ChrToInt(work1(i2))
 			Dim jj As Int32 = Translate.Cmmn_ChrToInt(work1(i2 - 1))
 			pvFieldsIntern.SettlementBytes(pos) = CUInt(ii + jj * 16)
 			pos -= 1
 			i2 -= 2
 		Loop
-		If i2 >= 0 Then
+		If i2 >= 0 And pos >= 0 Then
 			pvFieldsIntern.SettlementBytes(pos) = Translate.Cmmn_ChrToInt(work1(i2))
 			pos -= 1
 		End If
