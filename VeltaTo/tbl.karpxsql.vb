@@ -539,14 +539,14 @@ Partial Public Class BtrieveTable20
         highDigit = lybtrcom.Translate.Cmmn_ChrToInt(text(text.Length - 1))
         Me.pvFieldsIntern.LineNumberBytes(2) = CByte(signNibble + highDigit * 16)
         index = text.Length - 2
-        Do While index > 0 And position > 0
+        Do While index > 0 And position >= 0
             lowDigit = lybtrcom.Translate.Cmmn_ChrToInt(text(index))
             highDigit = lybtrcom.Translate.Cmmn_ChrToInt(text(index - 1))
             Me.pvFieldsIntern.LineNumberBytes(position) = CByte(lowDigit + highDigit * 16)
             position -= 1
             index -= 2
         Loop
-        If index >= 0 Then
+        If index >= 0 And position >= 0 Then
             Me.pvFieldsIntern.LineNumberBytes(position) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(text(index)))
             position -= 1
         End If
@@ -573,14 +573,14 @@ Partial Public Class BtrieveTable20
         highDigit = lybtrcom.Translate.Cmmn_ChrToInt(text(text.Length - 1))
         Me.pvFieldsIntern.PauNumberBytes(1) = CByte(signNibble + highDigit * 16)
         index = text.Length - 2
-        Do While index > 0 And position > 0
+        Do While index > 0 And position >= 0
             lowDigit = lybtrcom.Translate.Cmmn_ChrToInt(text(index))
             highDigit = lybtrcom.Translate.Cmmn_ChrToInt(text(index - 1))
             Me.pvFieldsIntern.PauNumberBytes(position) = CByte(lowDigit + highDigit * 16)
             position -= 1
             index -= 2
         Loop
-        If index >= 0 Then
+        If index >= 0 And position >= 0 Then
             Me.pvFieldsIntern.PauNumberBytes(position) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(text(index)))
             position -= 1
         End If
@@ -606,14 +606,14 @@ Partial Public Class BtrieveTable20
         highDigit = lybtrcom.Translate.Cmmn_ChrToInt(text(text.Length - 1))
         Me.pvFieldsIntern.PauPercentBytes(3) = CByte(signNibble + highDigit * 16)
         index = text.Length - 2
-        Do While index > 0 And position > 0
+        Do While index > 0 And position >= 0
             lowDigit = lybtrcom.Translate.Cmmn_ChrToInt(text(index))
             highDigit = lybtrcom.Translate.Cmmn_ChrToInt(text(index - 1))
             Me.pvFieldsIntern.PauPercentBytes(position) = CByte(lowDigit + highDigit * 16)
             position -= 1
             index -= 2
         Loop
-        If index >= 0 Then
+        If index >= 0 And position >= 0 Then
             Me.pvFieldsIntern.PauPercentBytes(position) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(text(index)))
             position -= 1
         End If
@@ -639,14 +639,14 @@ Partial Public Class BtrieveTable20
         highDigit = lybtrcom.Translate.Cmmn_ChrToInt(text(text.Length - 1))
         Me.pvFieldsIntern.PauVatCodeBytes(0) = CByte(signNibble + highDigit * 16)
         index = text.Length - 2
-        Do While index > 0 And position > 0
+        Do While index > 0 And position >= 0
             lowDigit = lybtrcom.Translate.Cmmn_ChrToInt(text(index))
             highDigit = lybtrcom.Translate.Cmmn_ChrToInt(text(index - 1))
             Me.pvFieldsIntern.PauVatCodeBytes(position) = CByte(lowDigit + highDigit * 16)
             position -= 1
             index -= 2
         Loop
-        If index >= 0 Then
+        If index >= 0 And position >= 0 Then
             Me.pvFieldsIntern.PauVatCodeBytes(position) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(text(index)))
             position -= 1
         End If
@@ -671,14 +671,14 @@ Partial Public Class BtrieveTable20
         highDigit = lybtrcom.Translate.Cmmn_ChrToInt(text(text.Length - 1))
         Me.pvFieldsIntern.PauVatPriceBytes(2) = CByte(signNibble + highDigit * 16)
         index = text.Length - 2
-        Do While index > 0 And position > 0
+        Do While index > 0 And position >= 0
             lowDigit = lybtrcom.Translate.Cmmn_ChrToInt(text(index))
             highDigit = lybtrcom.Translate.Cmmn_ChrToInt(text(index - 1))
             Me.pvFieldsIntern.PauVatPriceBytes(position) = CByte(lowDigit + highDigit * 16)
             position -= 1
             index -= 2
         Loop
-        If index >= 0 Then
+        If index >= 0 And position >= 0 Then
             Me.pvFieldsIntern.PauVatPriceBytes(position) = CByte(lybtrcom.Translate.Cmmn_ChrToInt(text(index)))
             position -= 1
         End If
