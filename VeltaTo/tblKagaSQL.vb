@@ -1069,10 +1069,9 @@ Partial Public Class tblkagasql
             End If
             lzz = lzz - 1
         End While
-        ' lAnzZ is the next byte to fill, starting one before the sign byte. The pair loop stops
-        ' at lAnzZ > 0, so byte 0 only ever gets a single digit in its low nibble. Five bytes
-        ' therefore hold eight digits here; a ninth, leading digit is not written and no error is
-        ' raised.
+        ' lAnzZ is the next byte to fill, starting one before the sign byte. The pair loop runs
+        ' down to byte 0, so five bytes hold nine digits here; a tenth, leading digit is not
+        ' written and no error is raised.
         lAnzZ = 3
         ' The lowest digit shares the final byte with the sign: digit in the high nibble, sign in
         ' the low nibble.
@@ -1081,7 +1080,7 @@ Partial Public Class tblkagasql
         lzz = lStr.Length - 2
         ' Each pass puts the digit at lzz into the low nibble and the digit before it into the
         ' high nibble, so "23" becomes &H23.
-        While lzz > 0 And lAnzZ > 0
+        While lzz > 0 And lAnzZ >= 0
             lInt = Cmmn_ChrToInt(lStr.Chars(lzz))
             lVal = Cmmn_ChrToInt(lStr.Chars(lzz - 1))
             pvFieldsIntern.AccountBytes(lAnzZ) = CByte(lInt + (lVal * 16))
@@ -1089,7 +1088,7 @@ Partial Public Class tblkagasql
             lzz = lzz - 2
         End While
         ' A digit left over after the pairs goes alone into the low nibble of the next byte.
-        If lzz >= 0 Then
+        If lzz >= 0 And lAnzZ >= 0 Then
             pvFieldsIntern.AccountBytes(lAnzZ) = CByte(Cmmn_ChrToInt(lStr.Chars(lzz)))
             lAnzZ = lAnzZ - 1
         End If
@@ -1103,8 +1102,8 @@ Partial Public Class tblkagasql
         ' First segment of key1; like the other key columns it has no indicator byte.
         pvFieldsIntern.ClassCodeChars = pvFields.fldgasqlke.PadRight(2).ToCharArray()
 
-        ' Second segment of key1. F2 rounds to two places. Nine bytes carry 16 digits on write (14
-        ' before and 2 after the separator), while DBtoStruct reads 17.
+        ' Second segment of key1. F2 rounds to two places. Nine bytes carry 17 digits (15 before
+        ' and 2 after the separator), as DBtoStruct reads them.
         lStr = pvFields.fldgasqltinrka.ToString("F2")
 
         If lStr(0) = "-" Then
@@ -1124,14 +1123,14 @@ Partial Public Class tblkagasql
         lVal = Cmmn_ChrToInt(lStr(lStr.Length - 1))
         pvFieldsIntern.TaxNumberBytes(8) = CByte(lInc + (lVal * 16))
         lzz = lStr.Length - 2
-        While lzz > 0 And lAnzZ > 0
+        While lzz > 0 And lAnzZ >= 0
             lInt = Cmmn_ChrToInt(lStr.Chars(lzz))
             lVal = Cmmn_ChrToInt(lStr.Chars(lzz - 1))
             pvFieldsIntern.TaxNumberBytes(lAnzZ) = CByte(lInt + (lVal * 16))
             lAnzZ = lAnzZ - 1
             lzz = lzz - 2
         End While
-        If lzz >= 0 Then
+        If lzz >= 0 And lAnzZ >= 0 Then
             pvFieldsIntern.TaxNumberBytes(lAnzZ) = CByte(Cmmn_ChrToInt(lStr.Chars(lzz)))
             lAnzZ = lAnzZ - 1
         End If
@@ -1141,8 +1140,8 @@ Partial Public Class tblkagasql
         End While
 
         pvFieldsIntern.z_870_gasqlverrechnet_nullable = Convert.ToByte(0)
-        ' Two decimals in five bytes: eight digits are written, six before the separator, so
-        ' 1234567.89 is stored as 234567.89.
+        ' Two decimals in five bytes: nine digits are written, seven before the separator, so
+        ' 1234567.89 is stored whole.
         lStr = pvFields.fldgasqlverrechnet.ToString("F2")
 
         If lStr(0) = "-" Then
@@ -1161,14 +1160,14 @@ Partial Public Class tblkagasql
         lVal = Cmmn_ChrToInt(lStr(lStr.Length - 1))
         pvFieldsIntern.SettledBytes(4) = CByte(lInc + (lVal * 16))
         lzz = lStr.Length - 2
-        While lzz > 0 And lAnzZ > 0
+        While lzz > 0 And lAnzZ >= 0
             lInt = Cmmn_ChrToInt(lStr.Chars(lzz))
             lVal = Cmmn_ChrToInt(lStr.Chars(lzz - 1))
             pvFieldsIntern.SettledBytes(lAnzZ) = CByte(lInt + (lVal * 16))
             lAnzZ = lAnzZ - 1
             lzz = lzz - 2
         End While
-        If lzz >= 0 Then
+        If lzz >= 0 And lAnzZ >= 0 Then
             pvFieldsIntern.SettledBytes(lAnzZ) = CByte(Cmmn_ChrToInt(lStr.Chars(lzz)))
             lAnzZ = lAnzZ - 1
         End If
@@ -1199,14 +1198,14 @@ Partial Public Class tblkagasql
         lVal = Cmmn_ChrToInt(lStr(lStr.Length - 1))
         pvFieldsIntern.CardOpenAmountBytes(4) = CByte(lInc + (lVal * 16))
         lzz = lStr.Length - 2
-        While lzz > 0 And lAnzZ > 0
+        While lzz > 0 And lAnzZ >= 0
             lInt = Cmmn_ChrToInt(lStr.Chars(lzz))
             lVal = Cmmn_ChrToInt(lStr.Chars(lzz - 1))
             pvFieldsIntern.CardOpenAmountBytes(lAnzZ) = CByte(lInt + (lVal * 16))
             lAnzZ = lAnzZ - 1
             lzz = lzz - 2
         End While
-        If lzz >= 0 Then
+        If lzz >= 0 And lAnzZ >= 0 Then
             pvFieldsIntern.CardOpenAmountBytes(lAnzZ) = CByte(Cmmn_ChrToInt(lStr.Chars(lzz)))
             lAnzZ = lAnzZ - 1
         End If
@@ -1235,14 +1234,14 @@ Partial Public Class tblkagasql
         lVal = Cmmn_ChrToInt(lStr(lStr.Length - 1))
         pvFieldsIntern.CardCloseAmountBytes(4) = CByte(lInc + (lVal * 16))
         lzz = lStr.Length - 2
-        While lzz > 0 And lAnzZ > 0
+        While lzz > 0 And lAnzZ >= 0
             lInt = Cmmn_ChrToInt(lStr.Chars(lzz))
             lVal = Cmmn_ChrToInt(lStr.Chars(lzz - 1))
             pvFieldsIntern.CardCloseAmountBytes(lAnzZ) = CByte(lInt + (lVal * 16))
             lAnzZ = lAnzZ - 1
             lzz = lzz - 2
         End While
-        If lzz >= 0 Then
+        If lzz >= 0 And lAnzZ >= 0 Then
             pvFieldsIntern.CardCloseAmountBytes(lAnzZ) = CByte(Cmmn_ChrToInt(lStr.Chars(lzz)))
             lAnzZ = lAnzZ - 1
         End If
@@ -1252,9 +1251,9 @@ Partial Public Class tblkagasql
         End While
 
         pvFieldsIntern.z_906_gasqlpreisebene_nullable = Convert.ToByte(0)
-        ' Two bytes with lAnzZ = 0. The pair loop never runs and the single-digit branch fills
-        ' byte 0, so 0 to 99 are written. A third digit is dropped from the front, so 123 is
-        ' stored as 23.
+        ' Two bytes with lAnzZ = 0. The pair loop or the single-digit branch fills byte 0, so
+        ' 0 to 999 are written. A fourth digit is dropped from the front, so 1234 is stored as
+        ' 234.
         lStr = pvFields.fldgasqlpreisebene.ToString("F0")
 
         If lStr(0) = "-" Then
@@ -1273,14 +1272,14 @@ Partial Public Class tblkagasql
         lVal = Cmmn_ChrToInt(lStr(lStr.Length - 1))
         pvFieldsIntern.PriceLevelBytes(1) = CByte(lInc + (lVal * 16))
         lzz = lStr.Length - 2
-        While lzz > 0 And lAnzZ > 0
+        While lzz > 0 And lAnzZ >= 0
             lInt = Cmmn_ChrToInt(lStr.Chars(lzz))
             lVal = Cmmn_ChrToInt(lStr.Chars(lzz - 1))
             pvFieldsIntern.PriceLevelBytes(lAnzZ) = CByte(lInt + (lVal * 16))
             lAnzZ = lAnzZ - 1
             lzz = lzz - 2
         End While
-        If lzz >= 0 Then
+        If lzz >= 0 And lAnzZ >= 0 Then
             pvFieldsIntern.PriceLevelBytes(lAnzZ) = CByte(Cmmn_ChrToInt(lStr.Chars(lzz)))
             lAnzZ = lAnzZ - 1
         End If
@@ -1291,8 +1290,7 @@ Partial Public Class tblkagasql
 
         pvFieldsIntern.z_909_gasqlmwebene_nullable = Convert.ToByte(0)
         ' One byte holds only the sign and one digit. lAnzZ = -1 keeps both loops idle for 0 to 9.
-        ' A value of 10 or more reaches the single-digit branch with index -1 and throws
-        ' IndexOutOfRangeException.
+        ' A value of 10 or more skips the single-digit branch too, so only its last digit is kept.
         lStr = pvFields.VatLevel.ToString("F0")
 
         If lStr(0) = "-" Then
@@ -1311,14 +1309,14 @@ Partial Public Class tblkagasql
         lVal = Cmmn_ChrToInt(lStr(lStr.Length - 1))
         pvFieldsIntern.VatLevelBytes(0) = CByte(lInc + (lVal * 16))
         lzz = lStr.Length - 2
-        While lzz > 0 And lAnzZ > 0
+        While lzz > 0 And lAnzZ >= 0
             lInt = Cmmn_ChrToInt(lStr.Chars(lzz))
             lVal = Cmmn_ChrToInt(lStr.Chars(lzz - 1))
             pvFieldsIntern.VatLevelBytes(lAnzZ) = CByte(lInt + (lVal * 16))
             lAnzZ = lAnzZ - 1
             lzz = lzz - 2
         End While
-        If lzz >= 0 Then
+        If lzz >= 0 And lAnzZ >= 0 Then
             pvFieldsIntern.VatLevelBytes(lAnzZ) = CByte(Cmmn_ChrToInt(lStr.Chars(lzz)))
             lAnzZ = lAnzZ - 1
         End If
@@ -1328,7 +1326,7 @@ Partial Public Class tblkagasql
         End While
 
         pvFieldsIntern.z_911_gasqlrabbetr_nullable = Convert.ToByte(0)
-        ' Four bytes: six digits are written, four before the separator, so 0 to 9999.99
+        ' Four bytes: seven digits are written, five before the separator, so 0 to 99999.99
         ' round-trip.
         lStr = pvFields.fldgasqlrabbetr.ToString("F2")
 
@@ -1348,14 +1346,14 @@ Partial Public Class tblkagasql
         lVal = Cmmn_ChrToInt(lStr(lStr.Length - 1))
         pvFieldsIntern.DiscountAmountBytes(3) = CByte(lInc + (lVal * 16))
         lzz = lStr.Length - 2
-        While lzz > 0 And lAnzZ > 0
+        While lzz > 0 And lAnzZ >= 0
             lInt = Cmmn_ChrToInt(lStr.Chars(lzz))
             lVal = Cmmn_ChrToInt(lStr.Chars(lzz - 1))
             pvFieldsIntern.DiscountAmountBytes(lAnzZ) = CByte(lInt + (lVal * 16))
             lAnzZ = lAnzZ - 1
             lzz = lzz - 2
         End While
-        If lzz >= 0 Then
+        If lzz >= 0 And lAnzZ >= 0 Then
             pvFieldsIntern.DiscountAmountBytes(lAnzZ) = CByte(Cmmn_ChrToInt(lStr.Chars(lzz)))
             lAnzZ = lAnzZ - 1
         End If
@@ -1365,8 +1363,8 @@ Partial Public Class tblkagasql
         End While
 
         pvFieldsIntern.z_916_gasqlrabstandard_nullable = Convert.ToByte(0)
-        ' Three bytes: four digits are written, two before the separator. The range is up to
-        ' 99.99, and 123.45 is stored as 23.45.
+        ' Three bytes: five digits are written, three before the separator. The range is up to
+        ' 999.99, and 1234.56 is stored as 234.56.
         lStr = pvFields.fldgasqlrabstandard.ToString("F2")
 
         If lStr(0) = "-" Then
@@ -1385,14 +1383,14 @@ Partial Public Class tblkagasql
         lVal = Cmmn_ChrToInt(lStr(lStr.Length - 1))
         pvFieldsIntern.StandardDiscountBytes(2) = CByte(lInc + (lVal * 16))
         lzz = lStr.Length - 2
-        While lzz > 0 And lAnzZ > 0
+        While lzz > 0 And lAnzZ >= 0
             lInt = Cmmn_ChrToInt(lStr.Chars(lzz))
             lVal = Cmmn_ChrToInt(lStr.Chars(lzz - 1))
             pvFieldsIntern.StandardDiscountBytes(lAnzZ) = CByte(lInt + (lVal * 16))
             lAnzZ = lAnzZ - 1
             lzz = lzz - 2
         End While
-        If lzz >= 0 Then
+        If lzz >= 0 And lAnzZ >= 0 Then
             pvFieldsIntern.StandardDiscountBytes(lAnzZ) = CByte(Cmmn_ChrToInt(lStr.Chars(lzz)))
             lAnzZ = lAnzZ - 1
         End If
@@ -1421,14 +1419,14 @@ Partial Public Class tblkagasql
         lVal = Cmmn_ChrToInt(lStr(lStr.Length - 1))
         pvFieldsIntern.BaseAccountBytes(0) = CByte(lInc + (lVal * 16))
         lzz = lStr.Length - 2
-        While lzz > 0 And lAnzZ > 0
+        While lzz > 0 And lAnzZ >= 0
             lInt = Cmmn_ChrToInt(lStr.Chars(lzz))
             lVal = Cmmn_ChrToInt(lStr.Chars(lzz - 1))
             pvFieldsIntern.BaseAccountBytes(lAnzZ) = CByte(lInt + (lVal * 16))
             lAnzZ = lAnzZ - 1
             lzz = lzz - 2
         End While
-        If lzz >= 0 Then
+        If lzz >= 0 And lAnzZ >= 0 Then
             pvFieldsIntern.BaseAccountBytes(lAnzZ) = CByte(Cmmn_ChrToInt(lStr.Chars(lzz)))
             lAnzZ = lAnzZ - 1
         End If
@@ -1457,14 +1455,14 @@ Partial Public Class tblkagasql
         lVal = Cmmn_ChrToInt(lStr(lStr.Length - 1))
         pvFieldsIntern.BlockedBytes(0) = CByte(lInc + (lVal * 16))
         lzz = lStr.Length - 2
-        While lzz > 0 And lAnzZ > 0
+        While lzz > 0 And lAnzZ >= 0
             lInt = Cmmn_ChrToInt(lStr.Chars(lzz))
             lVal = Cmmn_ChrToInt(lStr.Chars(lzz - 1))
             pvFieldsIntern.BlockedBytes(lAnzZ) = CByte(lInt + (lVal * 16))
             lAnzZ = lAnzZ - 1
             lzz = lzz - 2
         End While
-        If lzz >= 0 Then
+        If lzz >= 0 And lAnzZ >= 0 Then
             pvFieldsIntern.BlockedBytes(lAnzZ) = CByte(Cmmn_ChrToInt(lStr.Chars(lzz)))
             lAnzZ = lAnzZ - 1
         End If
@@ -1474,7 +1472,7 @@ Partial Public Class tblkagasql
         End While
 
         pvFieldsIntern.z_924_gasqlakonto_nullable = Convert.ToByte(0)
-        ' Same capacity as fldgasqlrabbetr: up to 9999.99.
+        ' Same capacity as fldgasqlrabbetr: up to 99999.99.
         lStr = pvFields.fldgasqlakonto.ToString("F2")
 
         If lStr(0) = "-" Then
@@ -1493,14 +1491,14 @@ Partial Public Class tblkagasql
         lVal = Cmmn_ChrToInt(lStr(lStr.Length - 1))
         pvFieldsIntern.OnAccountBytes(3) = CByte(lInc + (lVal * 16))
         lzz = lStr.Length - 2
-        While lzz > 0 And lAnzZ > 0
+        While lzz > 0 And lAnzZ >= 0
             lInt = Cmmn_ChrToInt(lStr.Chars(lzz))
             lVal = Cmmn_ChrToInt(lStr.Chars(lzz - 1))
             pvFieldsIntern.OnAccountBytes(lAnzZ) = CByte(lInt + (lVal * 16))
             lAnzZ = lAnzZ - 1
             lzz = lzz - 2
         End While
-        If lzz >= 0 Then
+        If lzz >= 0 And lAnzZ >= 0 Then
             pvFieldsIntern.OnAccountBytes(lAnzZ) = CByte(Cmmn_ChrToInt(lStr.Chars(lzz)))
             lAnzZ = lAnzZ - 1
         End If
@@ -1510,7 +1508,7 @@ Partial Public Class tblkagasql
         End While
 
         pvFieldsIntern.z_929_gasqlrahmen_nullable = Convert.ToByte(0)
-        ' Same capacity as fldgasqlrabbetr: up to 9999.99.
+        ' Same capacity as fldgasqlrabbetr: up to 99999.99.
         lStr = pvFields.CreditLimit.ToString("F2")
 
         If lStr(0) = "-" Then
@@ -1529,14 +1527,14 @@ Partial Public Class tblkagasql
         lVal = Cmmn_ChrToInt(lStr(lStr.Length - 1))
         pvFieldsIntern.CreditLimitBytes(3) = CByte(lInc + (lVal * 16))
         lzz = lStr.Length - 2
-        While lzz > 0 And lAnzZ > 0
+        While lzz > 0 And lAnzZ >= 0
             lInt = Cmmn_ChrToInt(lStr.Chars(lzz))
             lVal = Cmmn_ChrToInt(lStr.Chars(lzz - 1))
             pvFieldsIntern.CreditLimitBytes(lAnzZ) = CByte(lInt + (lVal * 16))
             lAnzZ = lAnzZ - 1
             lzz = lzz - 2
         End While
-        If lzz >= 0 Then
+        If lzz >= 0 And lAnzZ >= 0 Then
             pvFieldsIntern.CreditLimitBytes(lAnzZ) = CByte(Cmmn_ChrToInt(lStr.Chars(lzz)))
             lAnzZ = lAnzZ - 1
         End If
@@ -1565,14 +1563,14 @@ Partial Public Class tblkagasql
         lVal = Cmmn_ChrToInt(lStr(lStr.Length - 1))
         pvFieldsIntern.DeliveryFormBytes(0) = CByte(lInc + (lVal * 16))
         lzz = lStr.Length - 2
-        While lzz > 0 And lAnzZ > 0
+        While lzz > 0 And lAnzZ >= 0
             lInt = Cmmn_ChrToInt(lStr.Chars(lzz))
             lVal = Cmmn_ChrToInt(lStr.Chars(lzz - 1))
             pvFieldsIntern.DeliveryFormBytes(lAnzZ) = CByte(lInt + (lVal * 16))
             lAnzZ = lAnzZ - 1
             lzz = lzz - 2
         End While
-        If lzz >= 0 Then
+        If lzz >= 0 And lAnzZ >= 0 Then
             pvFieldsIntern.DeliveryFormBytes(lAnzZ) = CByte(Cmmn_ChrToInt(lStr.Chars(lzz)))
             lAnzZ = lAnzZ - 1
         End If
@@ -1601,14 +1599,14 @@ Partial Public Class tblkagasql
         lVal = Cmmn_ChrToInt(lStr(lStr.Length - 1))
         pvFieldsIntern.ExportMarketingBytes(0) = CByte(lInc + (lVal * 16))
         lzz = lStr.Length - 2
-        While lzz > 0 And lAnzZ > 0
+        While lzz > 0 And lAnzZ >= 0
             lInt = Cmmn_ChrToInt(lStr.Chars(lzz))
             lVal = Cmmn_ChrToInt(lStr.Chars(lzz - 1))
             pvFieldsIntern.ExportMarketingBytes(lAnzZ) = CByte(lInt + (lVal * 16))
             lAnzZ = lAnzZ - 1
             lzz = lzz - 2
         End While
-        If lzz >= 0 Then
+        If lzz >= 0 And lAnzZ >= 0 Then
             pvFieldsIntern.ExportMarketingBytes(lAnzZ) = CByte(Cmmn_ChrToInt(lStr.Chars(lzz)))
             lAnzZ = lAnzZ - 1
         End If
