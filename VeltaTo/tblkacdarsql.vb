@@ -549,8 +549,8 @@ Partial Public Class tblkacdarsql
         pvInt1 = pvChrs.Length - 2
         ' The remaining digits are taken in pairs from the right. The lower-order digit fills the
         ' low nibble and the higher-order one the high nibble. The loop needs two digits left
-        ' (pvInt1 > 0) and stops before byte 0 (pvProgr > 0).
-        Do While ((pvInt1 > 0) And (pvProgr > 0))
+        ' (pvInt1 > 0) and stops once byte 0 is filled (pvProgr >= 0).
+        Do While ((pvInt1 > 0) And (pvProgr >= 0))
             pvInt2 = Translate.Cmmn_ChrToInt(pvChrs(pvInt1))
             pvInt1 -= 1
             pvInt3 = Translate.Cmmn_ChrToInt(pvChrs(pvInt1))
@@ -560,7 +560,7 @@ Partial Public Class tblkacdarsql
         Loop
         ' A single leftover digit lands in the low nibble of the current byte, with a zero high
         ' nibble. For example, 1234 in three bytes gives 01 23 4C.
-        If (pvInt1 >= 0) Then
+        If (pvInt1 >= 0) And (pvProgr >= 0) Then
             pvFieldsIntern._cdarNrBytes(pvProgr) = CType(Translate.Cmmn_ChrToInt(pvChrs(pvInt1)), Byte)
             pvProgr -= 1
         End If
@@ -587,7 +587,7 @@ Partial Public Class tblkacdarsql
         pvInt1 = Translate.Cmmn_ChrToInt(pvChrs(pvChrs.Length - 1))
         pvFieldsIntern._cdarLineNrBytes(2) = CType((pvInt3 + (pvInt1 * 16)), Byte)
         pvInt1 = pvChrs.Length - 2
-        Do While ((pvInt1 > 0) And (pvProgr > 0))
+        Do While ((pvInt1 > 0) And (pvProgr >= 0))
             pvInt2 = Translate.Cmmn_ChrToInt(pvChrs(pvInt1))
             pvInt1 -= 1
             pvInt3 = Translate.Cmmn_ChrToInt(pvChrs(pvInt1))
@@ -595,7 +595,7 @@ Partial Public Class tblkacdarsql
             pvFieldsIntern._cdarLineNrBytes(pvProgr) = CType((pvInt2 + (pvInt3 * 16)), Byte)
             pvProgr -= 1
         Loop
-        If (pvInt1 >= 0) Then
+        If (pvInt1 >= 0) And (pvProgr >= 0) Then
             pvFieldsIntern._cdarLineNrBytes(pvProgr) = CType(Translate.Cmmn_ChrToInt(pvChrs(pvInt1)), Byte)
             pvProgr -= 1
         End If
@@ -625,7 +625,7 @@ Partial Public Class tblkacdarsql
         pvInt1 = Translate.Cmmn_ChrToInt(pvChrs(pvChrs.Length - 1))
         pvFieldsIntern._quantityBytes(2) = CType((pvInt3 + (pvInt1 * 16)), Byte)
         pvInt1 = pvChrs.Length - 2
-        Do While ((pvInt1 > 0) And (pvProgr > 0))
+        Do While ((pvInt1 > 0) And (pvProgr >= 0))
             pvInt2 = Translate.Cmmn_ChrToInt(pvChrs(pvInt1))
             pvInt1 -= 1
             pvInt3 = Translate.Cmmn_ChrToInt(pvChrs(pvInt1))
@@ -633,7 +633,7 @@ Partial Public Class tblkacdarsql
             pvFieldsIntern._quantityBytes(pvProgr) = CType((pvInt2 + (pvInt3 * 16)), Byte)
             pvProgr -= 1
         Loop
-        If (pvInt1 >= 0) Then
+        If (pvInt1 >= 0) And (pvProgr >= 0) Then
             pvFieldsIntern._quantityBytes(pvProgr) = CType(Translate.Cmmn_ChrToInt(pvChrs(pvInt1)), Byte)
             pvProgr -= 1
         End If
