@@ -625,9 +625,9 @@ Partial Public Class tblkafapprsql
         Me.pvFieldsIntern._wsNumberBytes(1) = CByte(pInt2 + (a * 16))
         pIndex = pString.Length - 2
         ' Fills whole bytes from right to left, with the earlier digit in the high nibble. For
-        ' this two-byte field index starts at 0, so the body never runs and the leftover step
-        ' below handles the remaining digit.
-        Do While pIndex > 0 And index > 0
+        ' this two-byte field index starts at 0, so the body runs at most once, for byte 0, and
+        ' otherwise the leftover step below handles the remaining digit.
+        Do While pIndex > 0 And index >= 0
             b = Cmmn_ChrToInt(pString(pIndex))
             a = Cmmn_ChrToInt(pString(pIndex - 1))
             Me.pvFieldsIntern._wsNumberBytes(index) = CByte(b + (a * 16))
@@ -637,7 +637,7 @@ Partial Public Class tblkafapprsql
         ' A digit left over after the pairs goes alone into the low nibble of the next byte to the
         ' left, with a zero high nibble. For 45, pIndex is 0, so byte 0 becomes 0x04 and the field
         ' reads 0x04 0x5C.
-        If pIndex >= 0 Then
+        If pIndex >= 0 And index >= 0 Then
             Me.pvFieldsIntern._wsNumberBytes(index) = CByte(Cmmn_ChrToInt(pString(pIndex)))
             index -= 1
         End If
@@ -659,20 +659,20 @@ Partial Public Class tblkafapprsql
                 pString = pString.Remove(pIndex, 1)
             End If
         Next
-        ' Three-byte field: index starts at byte 1, so the pair loop fills byte 1 and the leftover
-        ' step reaches byte 0. For 2345 the bytes are 0x02 0x34 0x5C.
+        ' Three-byte field: index starts at byte 1, so the pair loop fills byte 1 and byte 0, or
+        ' the leftover step reaches byte 0. For 2345 the bytes are 0x02 0x34 0x5C.
         index = 1
         a = Cmmn_ChrToInt(pString(pString.Length - 1))
         Me.pvFieldsIntern._lineNumberBytes(2) = CByte(pInt2 + (a * 16))
         pIndex = pString.Length - 2
-        Do While pIndex > 0 And index > 0
+        Do While pIndex > 0 And index >= 0
             b = Cmmn_ChrToInt(pString(pIndex))
             a = Cmmn_ChrToInt(pString(pIndex - 1))
             Me.pvFieldsIntern._lineNumberBytes(index) = CByte(b + (a * 16))
             index -= 1
             pIndex -= 2
         Loop
-        If pIndex >= 0 Then
+        If pIndex >= 0 And index >= 0 Then
             Me.pvFieldsIntern._lineNumberBytes(index) = CByte(Cmmn_ChrToInt(pString(pIndex)))
             index -= 1
         End If
@@ -698,14 +698,14 @@ Partial Public Class tblkafapprsql
         a = Cmmn_ChrToInt(pString(pString.Length - 1))
         Me.pvFieldsIntern._dateFromBytes(3) = CByte(pInt2 + (a * 16))
         pIndex = pString.Length - 2
-        Do While pIndex > 0 And index > 0
+        Do While pIndex > 0 And index >= 0
             b = Cmmn_ChrToInt(pString(pIndex))
             a = Cmmn_ChrToInt(pString(pIndex - 1))
             Me.pvFieldsIntern._dateFromBytes(index) = CByte(b + (a * 16))
             index -= 1
             pIndex -= 2
         Loop
-        If pIndex >= 0 Then
+        If pIndex >= 0 And index >= 0 Then
             Me.pvFieldsIntern._dateFromBytes(index) = CByte(Cmmn_ChrToInt(pString(pIndex)))
             index -= 1
         End If
@@ -730,14 +730,14 @@ Partial Public Class tblkafapprsql
         a = Cmmn_ChrToInt(pString(pString.Length - 1))
         Me.pvFieldsIntern._dateToBytes(3) = CByte(pInt2 + (a * 16))
         pIndex = pString.Length - 2
-        Do While pIndex > 0 And index > 0
+        Do While pIndex > 0 And index >= 0
             b = Cmmn_ChrToInt(pString(pIndex))
             a = Cmmn_ChrToInt(pString(pIndex - 1))
             Me.pvFieldsIntern._dateToBytes(index) = CByte(b + (a * 16))
             index -= 1
             pIndex -= 2
         Loop
-        If pIndex >= 0 Then
+        If pIndex >= 0 And index >= 0 Then
             Me.pvFieldsIntern._dateToBytes(index) = CByte(Cmmn_ChrToInt(pString(pIndex)))
             index -= 1
         End If
@@ -762,14 +762,14 @@ Partial Public Class tblkafapprsql
         a = Cmmn_ChrToInt(pString(pString.Length - 1))
         Me.pvFieldsIntern._timeFromBytes(2) = CByte(pInt2 + (a * 16))
         pIndex = pString.Length - 2
-        Do While pIndex > 0 And index > 0
+        Do While pIndex > 0 And index >= 0
             b = Cmmn_ChrToInt(pString(pIndex))
             a = Cmmn_ChrToInt(pString(pIndex - 1))
             Me.pvFieldsIntern._timeFromBytes(index) = CByte(b + (a * 16))
             index -= 1
             pIndex -= 2
         Loop
-        If pIndex >= 0 Then
+        If pIndex >= 0 And index >= 0 Then
             Me.pvFieldsIntern._timeFromBytes(index) = CByte(Cmmn_ChrToInt(pString(pIndex)))
             index -= 1
         End If
@@ -794,14 +794,14 @@ Partial Public Class tblkafapprsql
         a = Cmmn_ChrToInt(pString(pString.Length - 1))
         Me.pvFieldsIntern._timeToBytes(2) = CByte(pInt2 + (a * 16))
         pIndex = pString.Length - 2
-        Do While pIndex > 0 And index > 0
+        Do While pIndex > 0 And index >= 0
             b = Cmmn_ChrToInt(pString(pIndex))
             a = Cmmn_ChrToInt(pString(pIndex - 1))
             Me.pvFieldsIntern._timeToBytes(index) = CByte(b + (a * 16))
             index -= 1
             pIndex -= 2
         Loop
-        If pIndex >= 0 Then
+        If pIndex >= 0 And index >= 0 Then
             Me.pvFieldsIntern._timeToBytes(index) = CByte(Cmmn_ChrToInt(pString(pIndex)))
             index -= 1
         End If
@@ -829,14 +829,14 @@ Partial Public Class tblkafapprsql
         a = Cmmn_ChrToInt(pString(pString.Length - 1))
         Me.pvFieldsIntern._preLevelBytes(0) = CByte(pInt2 + (a * 16))
         pIndex = pString.Length - 2
-        Do While pIndex > 0 And index > 0
+        Do While pIndex > 0 And index >= 0
             b = Cmmn_ChrToInt(pString(pIndex))
             a = Cmmn_ChrToInt(pString(pIndex - 1))
             Me.pvFieldsIntern._preLevelBytes(index) = CByte(b + (a * 16))
             index -= 1
             pIndex -= 2
         Loop
-        If pIndex >= 0 Then
+        If pIndex >= 0 And index >= 0 Then
             Me.pvFieldsIntern._preLevelBytes(index) = CByte(Cmmn_ChrToInt(pString(pIndex)))
             index -= 1
         End If
@@ -861,14 +861,14 @@ Partial Public Class tblkafapprsql
         a = Cmmn_ChrToInt(pString(pString.Length - 1))
         Me.pvFieldsIntern._weekdayBytes(0) = CByte(pInt2 + (a * 16))
         pIndex = pString.Length - 2
-        Do While pIndex > 0 And index > 0
+        Do While pIndex > 0 And index >= 0
             b = Cmmn_ChrToInt(pString(pIndex))
             a = Cmmn_ChrToInt(pString(pIndex - 1))
             Me.pvFieldsIntern._weekdayBytes(index) = CByte(b + (a * 16))
             index -= 1
             pIndex -= 2
         Loop
-        If pIndex >= 0 Then
+        If pIndex >= 0 And index >= 0 Then
             Me.pvFieldsIntern._weekdayBytes(index) = CByte(Cmmn_ChrToInt(pString(pIndex)))
             index -= 1
         End If
@@ -899,14 +899,14 @@ Partial Public Class tblkafapprsql
         a = Cmmn_ChrToInt(pString(pString.Length - 1))
         Me.pvFieldsIntern._priorityWsBytes(0) = CByte(pInt2 + (a * 16))
         pIndex = pString.Length - 2
-        Do While pIndex > 0 And index > 0
+        Do While pIndex > 0 And index >= 0
             b = Cmmn_ChrToInt(pString(pIndex))
             a = Cmmn_ChrToInt(pString(pIndex - 1))
             Me.pvFieldsIntern._priorityWsBytes(index) = CByte(b + (a * 16))
             index -= 1
             pIndex -= 2
         Loop
-        If pIndex >= 0 Then
+        If pIndex >= 0 And index >= 0 Then
             Me.pvFieldsIntern._priorityWsBytes(index) = CByte(Cmmn_ChrToInt(pString(pIndex)))
             index -= 1
         End If
@@ -931,14 +931,14 @@ Partial Public Class tblkafapprsql
         a = Cmmn_ChrToInt(pString(pString.Length - 1))
         Me.pvFieldsIntern._priorityBdBytes(0) = CByte(pInt2 + (a * 16))
         pIndex = pString.Length - 2
-        Do While pIndex > 0 And index > 0
+        Do While pIndex > 0 And index >= 0
             b = Cmmn_ChrToInt(pString(pIndex))
             a = Cmmn_ChrToInt(pString(pIndex - 1))
             Me.pvFieldsIntern._priorityBdBytes(index) = CByte(b + (a * 16))
             index -= 1
             pIndex -= 2
         Loop
-        If pIndex >= 0 Then
+        If pIndex >= 0 And index >= 0 Then
             Me.pvFieldsIntern._priorityBdBytes(index) = CByte(Cmmn_ChrToInt(pString(pIndex)))
             index -= 1
         End If
@@ -963,14 +963,14 @@ Partial Public Class tblkafapprsql
         a = Cmmn_ChrToInt(pString(pString.Length - 1))
         Me.pvFieldsIntern._priorityArBytes(0) = CByte(pInt2 + (a * 16))
         pIndex = pString.Length - 2
-        Do While pIndex > 0 And index > 0
+        Do While pIndex > 0 And index >= 0
             b = Cmmn_ChrToInt(pString(pIndex))
             a = Cmmn_ChrToInt(pString(pIndex - 1))
             Me.pvFieldsIntern._priorityArBytes(index) = CByte(b + (a * 16))
             index -= 1
             pIndex -= 2
         Loop
-        If pIndex >= 0 Then
+        If pIndex >= 0 And index >= 0 Then
             Me.pvFieldsIntern._priorityArBytes(index) = CByte(Cmmn_ChrToInt(pString(pIndex)))
             index -= 1
         End If
