@@ -382,7 +382,7 @@ Partial Public Class tblkagamosql
         pvLoLevelByte = pvLoLevelStr.Length - 2
         ' Pairs of digits are packed right to left, with the earlier digit in the high nibble. For
         ' 123 this writes byte 1 = 1 * 16 + 2 = 18 (12) and leaves pvBytePtr at 0.
-        Do While pvLoLevelByte > 0 And pvBytePtr > 0
+        Do While pvLoLevelByte > 0 And pvBytePtr >= 0
             pvLowInt = Cmmn_ChrToInt(pvLoLevelStr.Chars(pvLoLevelByte))
             pvLoLevelInt = Cmmn_ChrToInt(pvLoLevelStr.Chars(pvLoLevelByte - 1))
 
@@ -392,7 +392,7 @@ Partial Public Class tblkagamosql
         Loop
 
         ' A single leftover digit fills only the low nibble of the next byte towards the front.
-        If pvLoLevelByte >= 0 Then
+        If pvLoLevelByte >= 0 And pvBytePtr >= 0 Then
             pvFieldsIntern._lineNumberBcd(pvBytePtr) = CByte(Cmmn_ChrToInt(pvLoLevelStr.Chars(pvLoLevelByte)))
             pvBytePtr -= 1
         End If
