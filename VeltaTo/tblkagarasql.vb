@@ -507,7 +507,7 @@ Partial Public Class tblkagarasql
         idx = pvStr.Length - 2
         ' Takes the digits in pairs from the right. The right digit goes in the low nibble and the
         ' left digit in the high nibble. For 1234, byte 1 becomes 23 and idx moves to 0.
-        Do While idx > 0 And pvIdx > 0
+        Do While idx > 0 And pvIdx >= 0
             pvPack2 = Lybtrcom.Translate.Cmmn_ChrToInt(pvStr(idx))
             pvVal = (Lybtrcom.Translate.Cmmn_ChrToInt(pvStr(idx - 1)))
             pvFieldsIntern._lineNumberBytes(pvIdx) = pvPack2 + pvVal * 16
@@ -516,7 +516,7 @@ Partial Public Class tblkagarasql
         Loop
         ' A single digit left over goes alone into the low nibble of the next byte, so for 1234
         ' byte 0 becomes 01. The result is 01 23 4C, which DBtoStruct reads back as 1234.
-        If idx >= 0 Then
+        If idx >= 0 And pvIdx >= 0 Then
             pvFieldsIntern._lineNumberBytes(pvIdx) = Lybtrcom.Translate.Cmmn_ChrToInt(pvStr(idx))
             pvIdx -= 1
         End If
@@ -541,21 +541,21 @@ Partial Public Class tblkagarasql
             If Lybtrcom.Translate.Cmmn_IsDigit(pvStr(idx)) = True Then Continue For
             pvStr = pvStr.Remove(idx, 1)
         Next
-        ' The discount group has only 2 bytes. Starting at index 0 means the pair loop never runs:
-        ' byte 1 takes the last digit and sign, and byte 0 takes one digit. For 12 this gives 01
-        ' 2C.
+        ' The discount group has only 2 bytes. Starting at index 0 means the pair loop runs at most
+        ' once: byte 1 takes the last digit and sign, and byte 0 takes up to two digits. For 12
+        ' this gives 01 2C, for 123 it gives 12 3C.
         pvIdx = 0
         pvVal = Lybtrcom.Translate.Cmmn_ChrToInt(pvStr(pvStr.Length - 1))
         pvFieldsIntern._discountGroupBytes(1) = pvSign + pvVal * 16
         idx = pvStr.Length - 2
-        Do While idx > 0 And pvIdx > 0
+        Do While idx > 0 And pvIdx >= 0
             pvPack2 = Lybtrcom.Translate.Cmmn_ChrToInt(pvStr(idx))
             pvVal = (Lybtrcom.Translate.Cmmn_ChrToInt(pvStr(idx - 1)))
             pvFieldsIntern._discountGroupBytes(pvIdx) = pvPack2 + pvVal * 16
             pvIdx -= 1
             idx -= 2
         Loop
-        If idx >= 0 Then
+        If idx >= 0 And pvIdx >= 0 Then
             pvFieldsIntern._discountGroupBytes(pvIdx) = Lybtrcom.Translate.Cmmn_ChrToInt(pvStr(idx))
             pvIdx -= 1
         End If
@@ -581,14 +581,14 @@ Partial Public Class tblkagarasql
         pvVal = Lybtrcom.Translate.Cmmn_ChrToInt(pvStr(pvStr.Length - 1))
         pvFieldsIntern._discountBytes(2) = pvSign + pvVal * 16
         idx = pvStr.Length - 2
-        Do While idx > 0 And pvIdx > 0
+        Do While idx > 0 And pvIdx >= 0
             pvPack2 = Lybtrcom.Translate.Cmmn_ChrToInt(pvStr(idx))
             pvVal = (Lybtrcom.Translate.Cmmn_ChrToInt(pvStr(idx - 1)))
             pvFieldsIntern._discountBytes(pvIdx) = pvPack2 + pvVal * 16
             pvIdx -= 1
             idx -= 2
         Loop
-        If idx >= 0 Then
+        If idx >= 0 And pvIdx >= 0 Then
             pvFieldsIntern._discountBytes(pvIdx) = Lybtrcom.Translate.Cmmn_ChrToInt(pvStr(idx))
             pvIdx -= 1
         End If
