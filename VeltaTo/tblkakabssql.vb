@@ -570,14 +570,14 @@ Partial Public Class tblkakabssql
         ' 0 gives 0x00 0x0C.
         pvFieldsIntern.PackedWsNumber(1) = CByte(WertA + (Wert * 16))
         IndxD = LBuilder.Length - 2
-        Do While IndxD > 0 And Index > 0
+        Do While IndxD > 0 And Index >= 0
             Digit = Cmmn_ChrToInt(LBuilder.Chars(IndxD))
             Wert = Cmmn_ChrToInt(LBuilder.Chars(IndxD - 1))
             pvFieldsIntern.PackedWsNumber(Index) = CByte(Digit + (Wert * 16))
             Index = Index - 1
             IndxD = IndxD - 2
         Loop
-        If IndxD >= 0 Then
+        If IndxD >= 0 And Index >= 0 Then
             pvFieldsIntern.PackedWsNumber(Index) = CByte(Cmmn_ChrToInt(LBuilder.Chars(IndxD)))
             Index = Index - 1
         End If
@@ -604,14 +604,14 @@ Partial Public Class tblkakabssql
         Wert = Cmmn_ChrToInt(LBuilder.Chars(LBuilder.Length - 1))
         pvFieldsIntern.PackedNumber(1) = CByte(WertA + (Wert * 16))
         IndxD = LBuilder.Length - 2
-        Do While IndxD > 0 And Index > 0
+        Do While IndxD > 0 And Index >= 0
             Digit = Cmmn_ChrToInt(LBuilder.Chars(IndxD))
             Wert = Cmmn_ChrToInt(LBuilder.Chars(IndxD - 1))
             pvFieldsIntern.PackedNumber(Index) = CByte(Digit + (Wert * 16))
             Index = Index - 1
             IndxD = IndxD - 2
         Loop
-        If IndxD >= 0 Then
+        If IndxD >= 0 And Index >= 0 Then
             pvFieldsIntern.PackedNumber(Index) = CByte(Cmmn_ChrToInt(LBuilder.Chars(IndxD)))
             Index = Index - 1
         End If
