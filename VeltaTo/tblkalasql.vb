@@ -448,8 +448,8 @@ Partial Public Class tblkalasql
     ''' <summary>
     ''' Writes the current Fields as a 498-byte record to pPtr2. The number is stored as packed
     ''' decimal: the last digit goes in the high nibble of byte 1 and the sign in its low nibble (12
-    ''' positive, 13 negative). The digit before the last goes in the low nibble of byte 0. Example:
-    ''' 42 gives bytes 04 2C, -7 gives 00 7D, and 0 gives 00 0C.
+    ''' positive, 13 negative). The one or two digits before the last go into byte 0. Example:
+    ''' 42 gives bytes 04 2C, 123 gives 12 3C, -7 gives 00 7D, and 0 gives 00 0C.
     ''' </summary>
     Private Sub StructtoDB(ByRef pPtr2 As IntPtr)
         Dim i, j As Integer
@@ -469,7 +469,7 @@ Partial Public Class tblkalasql
         ' C + A * 16 is at most 13 + 144 = 157, so it always fits in the byte.
         pvFieldsIntern.NumberBytes(1) = C + (A * 16)
         i = st.Length - 2
-        Do While (i > 0) And (j > 0)
+        Do While (i > 0) And (j >= 0)
             B = Cmmn_ChrToInt(st.Chars(i))
             A = Cmmn_ChrToInt(st.Chars(i - 1))
             pvFieldsIntern.NumberBytes(j) = B + (A * 16)
@@ -478,7 +478,7 @@ Partial Public Class tblkalasql
         Loop
         ' Byte 0 gets a single digit in its low nibble, with a zero high nibble. For a one-digit
         ' number nothing is written here, and the loop below zeroes byte 0 instead.
-        If i >= 0 Then
+        If i >= 0 And j >= 0 Then
             pvFieldsIntern.NumberBytes(j) = Cmmn_ChrToInt(st.Chars(i))
             j -= 1
         End If
