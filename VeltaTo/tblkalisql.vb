@@ -918,9 +918,8 @@ Partial Public Class tblkalisql
         For pvi = pvStr.Length - 2 To 0 Step -2
 
             ' Stops when only one digit is left, since its partner at pvi - 1 would not exist. It
-            ' also stops when pva has reached byte 0, which the single-digit step below then
-            ' writes.
-            If pvi <= 0 Or pva <= 0 Then
+            ' also stops once byte 0 has been filled and pva is below 0.
+            If pvi <= 0 Or pva < 0 Then
                 Exit For
             End If
             Dim pvj, pvx, pvc As Int32
@@ -934,7 +933,7 @@ Partial Public Class tblkalisql
 
         ' A digit left over after the pairs (odd count) goes alone into the low nibble of the next
         ' byte, with its high nibble zero.
-        If pvi >= 0 Then
+        If pvi >= 0 AndAlso pva >= 0 Then
             pvFieldsIntern._numberBytes(pva) = CByte(Translate.Cmmn_ChrToInt(pvStr.Chars(pvi)))
             pva -= 1
 
@@ -998,7 +997,7 @@ Partial Public Class tblkalisql
 
         For pvi = pvStr.Length - 2 To 0 Step -2
 
-            If pvi <= 0 Or pva <= 0 Then
+            If pvi <= 0 Or pva < 0 Then
                 Exit For
             End If
             Dim pvj, pvx, pvc As Int32
@@ -1010,7 +1009,7 @@ Partial Public Class tblkalisql
 
         Next pvi
 
-        If pvi >= 0 Then
+        If pvi >= 0 AndAlso pva >= 0 Then
             pvFieldsIntern._targetBytes(pva) = CByte(Translate.Cmmn_ChrToInt(pvStr.Chars(pvi)))
             pva -= 1
 
@@ -1060,7 +1059,7 @@ Partial Public Class tblkalisql
 
         For pvi = pvStr.Length - 2 To 0 Step -2
 
-            If pvi <= 0 Or pva <= 0 Then
+            If pvi <= 0 Or pva < 0 Then
                 Exit For
             End If
             Dim pvj, pvx, pvc As Int32
@@ -1072,7 +1071,7 @@ Partial Public Class tblkalisql
 
         Next pvi
 
-        If pvi >= 0 Then
+        If pvi >= 0 AndAlso pva >= 0 Then
             pvFieldsIntern._minimumOrderBytes(pva) = CByte(Translate.Cmmn_ChrToInt(pvStr.Chars(pvi)))
             pva -= 1
 
@@ -1108,7 +1107,7 @@ Partial Public Class tblkalisql
 
         For pvi = pvStr.Length - 2 To 0 Step -2
 
-            If pvi <= 0 Or pva <= 0 Then
+            If pvi <= 0 Or pva < 0 Then
                 Exit For
             End If
             Dim pvj, pvx, pvc As Int32
@@ -1120,7 +1119,7 @@ Partial Public Class tblkalisql
 
         Next pvi
 
-        If pvi >= 0 Then
+        If pvi >= 0 AndAlso pva >= 0 Then
             pvFieldsIntern._netAmountBytes(pva) = CByte(Translate.Cmmn_ChrToInt(pvStr.Chars(pvi)))
             pva -= 1
 
@@ -1154,7 +1153,7 @@ Partial Public Class tblkalisql
 
         For pvi = pvStr.Length - 2 To 0 Step -2
 
-            If pvi <= 0 Or pva <= 0 Then
+            If pvi <= 0 Or pva < 0 Then
                 Exit For
             End If
             Dim pvj, pvx, pvc As Int32
@@ -1166,7 +1165,7 @@ Partial Public Class tblkalisql
 
         Next pvi
 
-        If pvi >= 0 Then
+        If pvi >= 0 AndAlso pva >= 0 Then
             pvFieldsIntern._importAmountBytes(pva) = CByte(Translate.Cmmn_ChrToInt(pvStr.Chars(pvi)))
             pva -= 1
 
