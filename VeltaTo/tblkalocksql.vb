@@ -296,7 +296,7 @@ Partial Public Class tblkalocksql
 		' gives 0x2C here and -12 gives 0x2D.
 		pvFieldsIntern.NumberBytes(1) = pvSign + pvValue * 16
 		pvPos = pvStInt.Length - 2
-		Do While pvPos > 0 And pvByteIdx > 0
+		Do While pvPos > 0 And pvByteIdx >= 0
 			pvLowValue = Cmmn_ChrToInt(pvStInt(pvPos))
 			pvValue = Cmmn_ChrToInt(pvStInt(pvPos - 1))
 			pvFieldsIntern.NumberBytes(pvByteIdx) = pvLowValue + pvValue * 16
@@ -305,7 +305,7 @@ Partial Public Class tblkalocksql
 		Loop
 		' With two digits, the first one lands in the low nibble of byte 0. So 12 is stored as
 		' 0x01, 0x2C, which DBtoStruct reads back as "012".
-		If pvPos >= 0 Then
+		If pvPos >= 0 And pvByteIdx >= 0 Then
 			pvFieldsIntern.NumberBytes(pvByteIdx) = Cmmn_ChrToInt(pvStInt(pvPos))
 			pvByteIdx -= 1
 		End If
