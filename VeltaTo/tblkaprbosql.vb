@@ -1550,17 +1550,16 @@ Partial Public Class tblkaprbosql
         Next
         ' ipt starts at the byte just before the sign byte. The last digit has already gone
         ' into the sign byte. Digits are then taken in pairs from the right, the earlier digit
-        ' going into the high nibble. The While stops before byte 0, which gets at most one
-        ' digit, in its low nibble. So these 6 bytes hold at most 10 digits, and any further
-        ' leading digits are dropped without an error. DBtoStruct reads 11 digit positions,
-        ' but the first of them is always 0 after a write from here.
+        ' going into the high nibble. The While runs down to byte 0, so these 6 bytes hold at
+        ' most 11 digits, the 11 digit positions DBtoStruct reads, and any further leading
+        ' digits are dropped without an error.
         ipt = 4
         tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpStr.Length - 1))
         ' The final digit shares the last byte with the sign nibble. For example, digit 4 with
         ' a positive sign gives 4 * 16 + 12 = 76, which is 0x4C.
         pvFieldsIntern._documentNumberBytes(5) = CType(tmpSign + (tmpd0 * 16), Byte)
         tmpi = tmpStr.Length - 2
-        While (tmpi > 0) And (ipt > 0)
+        While (tmpi > 0) And (ipt >= 0)
             tmpd1 = Translate.Cmmn_ChrToInt(tmpStr(tmpi))
             tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpi - 1))
             pvFieldsIntern._documentNumberBytes(ipt) = CType(tmpd1 + (tmpd0 * 16), Byte)
@@ -1569,7 +1568,7 @@ Partial Public Class tblkaprbosql
         End While
         ' An odd digit left over after the pairs goes alone into the low nibble of byte ipt.
         ' Its high nibble stays 0.
-        If tmpi >= 0 Then
+        If tmpi >= 0 And ipt >= 0 Then
             pvFieldsIntern._documentNumberBytes(ipt) = CType(Translate.Cmmn_ChrToInt(tmpStr(tmpi)), Byte)
             ipt -= 1
         End If
@@ -1590,19 +1589,19 @@ Partial Public Class tblkaprbosql
                 tmpStr = tmpStr.Remove(tmpi, 1)
             End If
         Next
-        ' 7 bytes hold at most 12 digits here, under the same packing rule as fldprbobonr.
+        ' 7 bytes hold at most 13 digits here, under the same packing rule as fldprbobonr.
         ipt = 5
         tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpStr.Length - 1))
         pvFieldsIntern._articleNumberBytes(6) = CType(tmpSign + (tmpd0 * 16), Byte)
         tmpi = tmpStr.Length - 2
-        While (tmpi > 0) And (ipt > 0)
+        While (tmpi > 0) And (ipt >= 0)
             tmpd1 = Translate.Cmmn_ChrToInt(tmpStr(tmpi))
             tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpi - 1))
             pvFieldsIntern._articleNumberBytes(ipt) = CType(tmpd1 + (tmpd0 * 16), Byte)
             ipt -= 1
             tmpi -= 2
         End While
-        If tmpi >= 0 Then
+        If tmpi >= 0 And ipt >= 0 Then
             pvFieldsIntern._articleNumberBytes(ipt) = CType(Translate.Cmmn_ChrToInt(tmpStr(tmpi)), Byte)
             ipt -= 1
         End If
@@ -1621,19 +1620,19 @@ Partial Public Class tblkaprbosql
                 tmpStr = tmpStr.Remove(tmpi, 1)
             End If
         Next
-        ' 7 bytes, at most 12 digits, packed like ArticleNumber.
+        ' 7 bytes, at most 13 digits, packed like ArticleNumber.
         ipt = 5
         tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpStr.Length - 1))
         pvFieldsIntern._mainArticleNumberBytes(6) = CType(tmpSign + (tmpd0 * 16), Byte)
         tmpi = tmpStr.Length - 2
-        While (tmpi > 0) And (ipt > 0)
+        While (tmpi > 0) And (ipt >= 0)
             tmpd1 = Translate.Cmmn_ChrToInt(tmpStr(tmpi))
             tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpi - 1))
             pvFieldsIntern._mainArticleNumberBytes(ipt) = CType(tmpd1 + (tmpd0 * 16), Byte)
             ipt -= 1
             tmpi -= 2
         End While
-        If tmpi >= 0 Then
+        If tmpi >= 0 And ipt >= 0 Then
             pvFieldsIntern._mainArticleNumberBytes(ipt) = CType(Translate.Cmmn_ChrToInt(tmpStr(tmpi)), Byte)
             ipt -= 1
         End If
@@ -1645,7 +1644,7 @@ Partial Public Class tblkaprbosql
         pvFieldsIntern._descriptionChars = pvFields.Description.PadRight(60).ToCharArray
         pvFieldsIntern.z_134_prbomenge_nullable = 0
         ' F3 keeps exactly the three decimals that DBtoStruct restores by the position of its
-        ' separator. 4 bytes hold 6 digits, so at most 999.999 is kept. Example: 12.5 becomes
+        ' separator. 4 bytes hold 7 digits, so at most 9999.999 is kept. Example: 12.5 becomes
         ' "12.500", then "12500", then bytes 00 12 50 0C.
         tmpStr = pvFields.fldprbomenge.ToString("F3")
         If tmpStr(0) = "-"c Then
@@ -1662,14 +1661,14 @@ Partial Public Class tblkaprbosql
         tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpStr.Length - 1))
         pvFieldsIntern._quantityBytes(3) = CType(tmpSign + (tmpd0 * 16), Byte)
         tmpi = tmpStr.Length - 2
-        While (tmpi > 0) And (ipt > 0)
+        While (tmpi > 0) And (ipt >= 0)
             tmpd1 = Translate.Cmmn_ChrToInt(tmpStr(tmpi))
             tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpi - 1))
             pvFieldsIntern._quantityBytes(ipt) = CType(tmpd1 + (tmpd0 * 16), Byte)
             ipt -= 1
             tmpi -= 2
         End While
-        If tmpi >= 0 Then
+        If tmpi >= 0 And ipt >= 0 Then
             pvFieldsIntern._quantityBytes(ipt) = CType(Translate.Cmmn_ChrToInt(tmpStr(tmpi)), Byte)
             ipt -= 1
         End If
@@ -1677,7 +1676,7 @@ Partial Public Class tblkaprbosql
             pvFieldsIntern._quantityBytes(ivar) = 0
         Next
         pvFieldsIntern.z_139_prbopreis_nullable = 0
-        ' F2, and 5 bytes hold 8 digits, so at most 999999.99 is kept. Example: 3.99 becomes
+        ' F2, and 5 bytes hold 9 digits, so at most 9999999.99 is kept. Example: 3.99 becomes
         ' "399", then bytes 00 00 00 39 9C.
         tmpStr = pvFields.fldprbopreis.ToString("F2")
         If tmpStr(0) = "-"c Then
@@ -1694,14 +1693,14 @@ Partial Public Class tblkaprbosql
         tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpStr.Length - 1))
         pvFieldsIntern._priceBytes(4) = CType(tmpSign + (tmpd0 * 16), Byte)
         tmpi = tmpStr.Length - 2
-        While (tmpi > 0) And (ipt > 0)
+        While (tmpi > 0) And (ipt >= 0)
             tmpd1 = Translate.Cmmn_ChrToInt(tmpStr(tmpi))
             tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpi - 1))
             pvFieldsIntern._priceBytes(ipt) = CType(tmpd1 + (tmpd0 * 16), Byte)
             ipt -= 1
             tmpi -= 2
         End While
-        If tmpi >= 0 Then
+        If tmpi >= 0 And ipt >= 0 Then
             pvFieldsIntern._priceBytes(ipt) = CType(Translate.Cmmn_ChrToInt(tmpStr(tmpi)), Byte)
             ipt -= 1
         End If
@@ -1709,7 +1708,7 @@ Partial Public Class tblkaprbosql
             pvFieldsIntern._priceBytes(ivar) = 0
         Next
         pvFieldsIntern.z_145_prbopreismit3nachk_nullable = 0
-        ' F3, and 6 bytes hold 10 digits, so at most 9999999.999 is kept.
+        ' F3, and 6 bytes hold 11 digits, so at most 99999999.999 is kept.
         tmpStr = pvFields.fldprbopreismit3nachk.ToString("F3")
         If tmpStr(0) = "-"c Then
             tmpSign = CType(13, Byte)
@@ -1725,14 +1724,14 @@ Partial Public Class tblkaprbosql
         tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpStr.Length - 1))
         pvFieldsIntern._priceThreeDecimalsBytes(5) = CType(tmpSign + (tmpd0 * 16), Byte)
         tmpi = tmpStr.Length - 2
-        While (tmpi > 0) And (ipt > 0)
+        While (tmpi > 0) And (ipt >= 0)
             tmpd1 = Translate.Cmmn_ChrToInt(tmpStr(tmpi))
             tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpi - 1))
             pvFieldsIntern._priceThreeDecimalsBytes(ipt) = CType(tmpd1 + (tmpd0 * 16), Byte)
             ipt -= 1
             tmpi -= 2
         End While
-        If tmpi >= 0 Then
+        If tmpi >= 0 And ipt >= 0 Then
             pvFieldsIntern._priceThreeDecimalsBytes(ipt) = CType(Translate.Cmmn_ChrToInt(tmpStr(tmpi)), Byte)
             ipt -= 1
         End If
@@ -1756,14 +1755,14 @@ Partial Public Class tblkaprbosql
         tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpStr.Length - 1))
         pvFieldsIntern._alternatePriceBytes(5) = CType(tmpSign + (tmpd0 * 16), Byte)
         tmpi = tmpStr.Length - 2
-        While (tmpi > 0) And (ipt > 0)
+        While (tmpi > 0) And (ipt >= 0)
             tmpd1 = Translate.Cmmn_ChrToInt(tmpStr(tmpi))
             tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpi - 1))
             pvFieldsIntern._alternatePriceBytes(ipt) = CType(tmpd1 + (tmpd0 * 16), Byte)
             ipt -= 1
             tmpi -= 2
         End While
-        If tmpi >= 0 Then
+        If tmpi >= 0 And ipt >= 0 Then
             pvFieldsIntern._alternatePriceBytes(ipt) = CType(Translate.Cmmn_ChrToInt(tmpStr(tmpi)), Byte)
             ipt -= 1
         End If
@@ -1787,20 +1786,20 @@ Partial Public Class tblkaprbosql
         Next
         ' One-byte field. ipt = -1 skips both the pair loop and the zeroing loop, so only the
         ' last digit is stored, together with the sign. The value must lie in -9 to 9. With
-        ' two or more digits, tmpi is 0 or more, and the If below writes at index -1, which
-        ' throws IndexOutOfRangeException. For example, 7 is stored as 0x7C and -7 as 0x7D.
+        ' two or more digits, tmpi is 0 or more, but the If below needs ipt >= 0, so the other
+        ' digits are dropped. For example, 7 is stored as 0x7C and -7 as 0x7D.
         ipt = -1
         tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpStr.Length - 1))
         pvFieldsIntern._revenueNeutralBytes(0) = CType(tmpSign + (tmpd0 * 16), Byte)
         tmpi = tmpStr.Length - 2
-        While (tmpi > 0) And (ipt > 0)
+        While (tmpi > 0) And (ipt >= 0)
             tmpd1 = Translate.Cmmn_ChrToInt(tmpStr(tmpi))
             tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpi - 1))
             pvFieldsIntern._revenueNeutralBytes(ipt) = CType(tmpd1 + (tmpd0 * 16), Byte)
             ipt -= 1
             tmpi -= 2
         End While
-        If tmpi >= 0 Then
+        If tmpi >= 0 And ipt >= 0 Then
             pvFieldsIntern._revenueNeutralBytes(ipt) = CType(Translate.Cmmn_ChrToInt(tmpStr(tmpi)), Byte)
             ipt -= 1
         End If
@@ -1828,14 +1827,14 @@ Partial Public Class tblkaprbosql
         tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpStr.Length - 1))
         pvFieldsIntern._discountRateBytes(0) = CType(tmpSign + (tmpd0 * 16), Byte)
         tmpi = tmpStr.Length - 2
-        While (tmpi > 0) And (ipt > 0)
+        While (tmpi > 0) And (ipt >= 0)
             tmpd1 = Translate.Cmmn_ChrToInt(tmpStr(tmpi))
             tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpi - 1))
             pvFieldsIntern._discountRateBytes(ipt) = CType(tmpd1 + (tmpd0 * 16), Byte)
             ipt -= 1
             tmpi -= 2
         End While
-        If tmpi >= 0 Then
+        If tmpi >= 0 And ipt >= 0 Then
             pvFieldsIntern._discountRateBytes(ipt) = CType(Translate.Cmmn_ChrToInt(tmpStr(tmpi)), Byte)
             ipt -= 1
         End If
@@ -1854,19 +1853,19 @@ Partial Public Class tblkaprbosql
                 tmpStr = tmpStr.Remove(tmpi, 1)
             End If
         Next
-        ' 3 bytes hold 4 digits, so at most 9999 is kept.
+        ' 3 bytes hold 5 digits, so at most 99999 is kept.
         ipt = 1
         tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpStr.Length - 1))
         pvFieldsIntern._gramWeightBytes(2) = CType(tmpSign + (tmpd0 * 16), Byte)
         tmpi = tmpStr.Length - 2
-        While (tmpi > 0) And (ipt > 0)
+        While (tmpi > 0) And (ipt >= 0)
             tmpd1 = Translate.Cmmn_ChrToInt(tmpStr(tmpi))
             tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpi - 1))
             pvFieldsIntern._gramWeightBytes(ipt) = CType(tmpd1 + (tmpd0 * 16), Byte)
             ipt -= 1
             tmpi -= 2
         End While
-        If tmpi >= 0 Then
+        If tmpi >= 0 And ipt >= 0 Then
             pvFieldsIntern._gramWeightBytes(ipt) = CType(Translate.Cmmn_ChrToInt(tmpStr(tmpi)), Byte)
             ipt -= 1
         End If
@@ -1885,19 +1884,19 @@ Partial Public Class tblkaprbosql
                 tmpStr = tmpStr.Remove(tmpi, 1)
             End If
         Next
-        ' 3 bytes hold 4 digits, so at most 9999 is kept.
+        ' 3 bytes hold 5 digits, so at most 99999 is kept.
         ipt = 1
         tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpStr.Length - 1))
         pvFieldsIntern._tareWeightBytes(2) = CType(tmpSign + (tmpd0 * 16), Byte)
         tmpi = tmpStr.Length - 2
-        While (tmpi > 0) And (ipt > 0)
+        While (tmpi > 0) And (ipt >= 0)
             tmpd1 = Translate.Cmmn_ChrToInt(tmpStr(tmpi))
             tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpi - 1))
             pvFieldsIntern._tareWeightBytes(ipt) = CType(tmpd1 + (tmpd0 * 16), Byte)
             ipt -= 1
             tmpi -= 2
         End While
-        If tmpi >= 0 Then
+        If tmpi >= 0 And ipt >= 0 Then
             pvFieldsIntern._tareWeightBytes(ipt) = CType(Translate.Cmmn_ChrToInt(tmpStr(tmpi)), Byte)
             ipt -= 1
         End If
@@ -1926,14 +1925,14 @@ Partial Public Class tblkaprbosql
         tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpStr.Length - 1))
         pvFieldsIntern._stockTransferBytes(0) = CType(tmpSign + (tmpd0 * 16), Byte)
         tmpi = tmpStr.Length - 2
-        While (tmpi > 0) And (ipt > 0)
+        While (tmpi > 0) And (ipt >= 0)
             tmpd1 = Translate.Cmmn_ChrToInt(tmpStr(tmpi))
             tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpi - 1))
             pvFieldsIntern._stockTransferBytes(ipt) = CType(tmpd1 + (tmpd0 * 16), Byte)
             ipt -= 1
             tmpi -= 2
         End While
-        If tmpi >= 0 Then
+        If tmpi >= 0 And ipt >= 0 Then
             pvFieldsIntern._stockTransferBytes(ipt) = CType(Translate.Cmmn_ChrToInt(tmpStr(tmpi)), Byte)
             ipt -= 1
         End If
@@ -1957,14 +1956,14 @@ Partial Public Class tblkaprbosql
         tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpStr.Length - 1))
         pvFieldsIntern._unavailableStockBytes(0) = CType(tmpSign + (tmpd0 * 16), Byte)
         tmpi = tmpStr.Length - 2
-        While (tmpi > 0) And (ipt > 0)
+        While (tmpi > 0) And (ipt >= 0)
             tmpd1 = Translate.Cmmn_ChrToInt(tmpStr(tmpi))
             tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpi - 1))
             pvFieldsIntern._unavailableStockBytes(ipt) = CType(tmpd1 + (tmpd0 * 16), Byte)
             ipt -= 1
             tmpi -= 2
         End While
-        If tmpi >= 0 Then
+        If tmpi >= 0 And ipt >= 0 Then
             pvFieldsIntern._unavailableStockBytes(ipt) = CType(Translate.Cmmn_ChrToInt(tmpStr(tmpi)), Byte)
             ipt -= 1
         End If
@@ -1988,14 +1987,14 @@ Partial Public Class tblkaprbosql
         tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpStr.Length - 1))
         pvFieldsIntern._transferUnitsBytes(0) = CType(tmpSign + (tmpd0 * 16), Byte)
         tmpi = tmpStr.Length - 2
-        While (tmpi > 0) And (ipt > 0)
+        While (tmpi > 0) And (ipt >= 0)
             tmpd1 = Translate.Cmmn_ChrToInt(tmpStr(tmpi))
             tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpi - 1))
             pvFieldsIntern._transferUnitsBytes(ipt) = CType(tmpd1 + (tmpd0 * 16), Byte)
             ipt -= 1
             tmpi -= 2
         End While
-        If tmpi >= 0 Then
+        If tmpi >= 0 And ipt >= 0 Then
             pvFieldsIntern._transferUnitsBytes(ipt) = CType(Translate.Cmmn_ChrToInt(tmpStr(tmpi)), Byte)
             ipt -= 1
         End If
@@ -2019,14 +2018,14 @@ Partial Public Class tblkaprbosql
         tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpStr.Length - 1))
         pvFieldsIntern._priceLevelBytes(0) = CType(tmpSign + (tmpd0 * 16), Byte)
         tmpi = tmpStr.Length - 2
-        While (tmpi > 0) And (ipt > 0)
+        While (tmpi > 0) And (ipt >= 0)
             tmpd1 = Translate.Cmmn_ChrToInt(tmpStr(tmpi))
             tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpi - 1))
             pvFieldsIntern._priceLevelBytes(ipt) = CType(tmpd1 + (tmpd0 * 16), Byte)
             ipt -= 1
             tmpi -= 2
         End While
-        If tmpi >= 0 Then
+        If tmpi >= 0 And ipt >= 0 Then
             pvFieldsIntern._priceLevelBytes(ipt) = CType(Translate.Cmmn_ChrToInt(tmpStr(tmpi)), Byte)
             ipt -= 1
         End If
@@ -2050,14 +2049,14 @@ Partial Public Class tblkaprbosql
         tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpStr.Length - 1))
         pvFieldsIntern._vatLevelBytes(0) = CType(tmpSign + (tmpd0 * 16), Byte)
         tmpi = tmpStr.Length - 2
-        While (tmpi > 0) And (ipt > 0)
+        While (tmpi > 0) And (ipt >= 0)
             tmpd1 = Translate.Cmmn_ChrToInt(tmpStr(tmpi))
             tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpi - 1))
             pvFieldsIntern._vatLevelBytes(ipt) = CType(tmpd1 + (tmpd0 * 16), Byte)
             ipt -= 1
             tmpi -= 2
         End While
-        If tmpi >= 0 Then
+        If tmpi >= 0 And ipt >= 0 Then
             pvFieldsIntern._vatLevelBytes(ipt) = CType(Translate.Cmmn_ChrToInt(tmpStr(tmpi)), Byte)
             ipt -= 1
         End If
@@ -2081,14 +2080,14 @@ Partial Public Class tblkaprbosql
         tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpStr.Length - 1))
         pvFieldsIntern._secondRevenueNeutralBytes(0) = CType(tmpSign + (tmpd0 * 16), Byte)
         tmpi = tmpStr.Length - 2
-        While (tmpi > 0) And (ipt > 0)
+        While (tmpi > 0) And (ipt >= 0)
             tmpd1 = Translate.Cmmn_ChrToInt(tmpStr(tmpi))
             tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpi - 1))
             pvFieldsIntern._secondRevenueNeutralBytes(ipt) = CType(tmpd1 + (tmpd0 * 16), Byte)
             ipt -= 1
             tmpi -= 2
         End While
-        If tmpi >= 0 Then
+        If tmpi >= 0 And ipt >= 0 Then
             pvFieldsIntern._secondRevenueNeutralBytes(ipt) = CType(Translate.Cmmn_ChrToInt(tmpStr(tmpi)), Byte)
             ipt -= 1
         End If
@@ -2110,19 +2109,19 @@ Partial Public Class tblkaprbosql
                 tmpStr = tmpStr.Remove(tmpi, 1)
             End If
         Next
-        ' 7 bytes hold at most 12 digits. Any further leading digits are dropped.
+        ' 7 bytes hold at most 13 digits. Any further leading digits are dropped.
         ipt = 5
         tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpStr.Length - 1))
         pvFieldsIntern._eanCodeBytes(6) = CType(tmpSign + (tmpd0 * 16), Byte)
         tmpi = tmpStr.Length - 2
-        While (tmpi > 0) And (ipt > 0)
+        While (tmpi > 0) And (ipt >= 0)
             tmpd1 = Translate.Cmmn_ChrToInt(tmpStr(tmpi))
             tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpi - 1))
             pvFieldsIntern._eanCodeBytes(ipt) = CType(tmpd1 + (tmpd0 * 16), Byte)
             ipt -= 1
             tmpi -= 2
         End While
-        If tmpi >= 0 Then
+        If tmpi >= 0 And ipt >= 0 Then
             pvFieldsIntern._eanCodeBytes(ipt) = CType(Translate.Cmmn_ChrToInt(tmpStr(tmpi)), Byte)
             ipt -= 1
         End If
@@ -2141,21 +2140,20 @@ Partial Public Class tblkaprbosql
                 tmpStr = tmpStr.Remove(tmpi, 1)
             End If
         Next
-        ' ipt = 0, so no pair is packed. Byte 0 takes only the tens digit, which means at most
-        ' 99 is kept and a hundreds digit is dropped: 123 is stored as 0x02 0x3C and reads
-        ' back as 23.
+        ' ipt = 0, so at most one pair is packed, into byte 0. That means at most 999 is kept
+        ' and a thousands digit is dropped: 123 is stored as 0x12 0x3C, 1234 as 0x23 0x4C.
         ipt = 0
         tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpStr.Length - 1))
         pvFieldsIntern._goodsGroupBytes(1) = CType(tmpSign + (tmpd0 * 16), Byte)
         tmpi = tmpStr.Length - 2
-        While (tmpi > 0) And (ipt > 0)
+        While (tmpi > 0) And (ipt >= 0)
             tmpd1 = Translate.Cmmn_ChrToInt(tmpStr(tmpi))
             tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpi - 1))
             pvFieldsIntern._goodsGroupBytes(ipt) = CType(tmpd1 + (tmpd0 * 16), Byte)
             ipt -= 1
             tmpi -= 2
         End While
-        If tmpi >= 0 Then
+        If tmpi >= 0 And ipt >= 0 Then
             pvFieldsIntern._goodsGroupBytes(ipt) = CType(Translate.Cmmn_ChrToInt(tmpStr(tmpi)), Byte)
             ipt -= 1
         End If
@@ -2174,20 +2172,20 @@ Partial Public Class tblkaprbosql
                 tmpStr = tmpStr.Remove(tmpi, 1)
             End If
         Next
-        ' F2, and 3 bytes hold 4 digits, so at most 99.99 is kept. Example: 12.34 becomes
+        ' F2, and 3 bytes hold 5 digits, so at most 999.99 is kept. Example: 12.34 becomes
         ' "1234", then bytes 01 23 4C.
         ipt = 1
         tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpStr.Length - 1))
         pvFieldsIntern._vatPriceBytes(2) = CType(tmpSign + (tmpd0 * 16), Byte)
         tmpi = tmpStr.Length - 2
-        While (tmpi > 0) And (ipt > 0)
+        While (tmpi > 0) And (ipt >= 0)
             tmpd1 = Translate.Cmmn_ChrToInt(tmpStr(tmpi))
             tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpi - 1))
             pvFieldsIntern._vatPriceBytes(ipt) = CType(tmpd1 + (tmpd0 * 16), Byte)
             ipt -= 1
             tmpi -= 2
         End While
-        If tmpi >= 0 Then
+        If tmpi >= 0 And ipt >= 0 Then
             pvFieldsIntern._vatPriceBytes(ipt) = CType(Translate.Cmmn_ChrToInt(tmpStr(tmpi)), Byte)
             ipt -= 1
         End If
@@ -2211,14 +2209,14 @@ Partial Public Class tblkaprbosql
         tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpStr.Length - 1))
         pvFieldsIntern._vatCodeBytes(0) = CType(tmpSign + (tmpd0 * 16), Byte)
         tmpi = tmpStr.Length - 2
-        While (tmpi > 0) And (ipt > 0)
+        While (tmpi > 0) And (ipt >= 0)
             tmpd1 = Translate.Cmmn_ChrToInt(tmpStr(tmpi))
             tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpi - 1))
             pvFieldsIntern._vatCodeBytes(ipt) = CType(tmpd1 + (tmpd0 * 16), Byte)
             ipt -= 1
             tmpi -= 2
         End While
-        If tmpi >= 0 Then
+        If tmpi >= 0 And ipt >= 0 Then
             pvFieldsIntern._vatCodeBytes(ipt) = CType(Translate.Cmmn_ChrToInt(tmpStr(tmpi)), Byte)
             ipt -= 1
         End If
@@ -2242,14 +2240,14 @@ Partial Public Class tblkaprbosql
         tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpStr.Length - 1))
         pvFieldsIntern._palletsAvailableBytes(0) = CType(tmpSign + (tmpd0 * 16), Byte)
         tmpi = tmpStr.Length - 2
-        While (tmpi > 0) And (ipt > 0)
+        While (tmpi > 0) And (ipt >= 0)
             tmpd1 = Translate.Cmmn_ChrToInt(tmpStr(tmpi))
             tmpd0 = Translate.Cmmn_ChrToInt(tmpStr(tmpi - 1))
             pvFieldsIntern._palletsAvailableBytes(ipt) = CType(tmpd1 + (tmpd0 * 16), Byte)
             ipt -= 1
             tmpi -= 2
         End While
-        If tmpi >= 0 Then
+        If tmpi >= 0 And ipt >= 0 Then
             pvFieldsIntern._palletsAvailableBytes(ipt) = CType(Translate.Cmmn_ChrToInt(tmpStr(tmpi)), Byte)
             ipt -= 1
         End If
