@@ -246,7 +246,7 @@ Partial Public Class tblkatisql
         End Property
         Private fldtitinr_priv As Decimal = 0
         ''' <summary>
-        ''' Read from 9 packed bytes with two decimals. Written back with at most 16 digits, 14 of
+        ''' Read from 9 packed bytes with two decimals. Written back with at most 17 digits, 15 of
         ''' them before the decimals.
         ''' </summary>
         Public Property fldtitinr() As Decimal
@@ -262,8 +262,8 @@ Partial Public Class tblkatisql
         End Property
         Private fldtipos_priv As Decimal = 0
         ''' <summary>
-        ''' Read from 3 packed bytes as an integer. Written back with at most 4 digits, so up to
-        ''' 9999 in either sign.
+        ''' Read from 3 packed bytes as an integer. Written back with at most 5 digits, so up to
+        ''' 99999 in either sign.
         ''' </summary>
         Public Property fldtipos() As Decimal
             Get
@@ -425,7 +425,7 @@ Partial Public Class tblkatisql
         End Property
         Private fldtimenge_priv As Decimal = 0
         ''' <summary>
-        ''' Three decimals. Written back with at most 6 digits, so up to 999.999.
+        ''' Three decimals. Written back with at most 7 digits, so up to 9999.999.
         ''' </summary>
         Public Property fldtimenge() As Decimal
             Get
@@ -440,7 +440,7 @@ Partial Public Class tblkatisql
         End Property
         Private fldtipreis_priv As Decimal = 0
         ''' <summary>
-        ''' Two decimals. Written back with at most 6 digits, so up to 9999.99.
+        ''' Two decimals. Written back with at most 7 digits, so up to 99999.99.
         ''' </summary>
         Public Property fldtipreis() As Decimal
             Get
@@ -530,7 +530,7 @@ Partial Public Class tblkatisql
         End Property
         Private fldtibonsort_priv As Decimal = 0
         ''' <summary>
-        ''' Two packed bytes: up to 99.
+        ''' Two packed bytes: up to 999.
         ''' </summary>
         Public Property fldtibonsort() As Decimal
             Get
@@ -689,7 +689,7 @@ Partial Public Class tblkatisql
         End Property
         Private fldtirabattarprozent_priv As Decimal = 0
         ''' <summary>
-        ''' Two decimals in 3 bytes. Written back with at most 4 digits, so up to 99.99.
+        ''' Two decimals in 3 bytes. Written back with at most 5 digits, so up to 999.99.
         ''' </summary>
         Public Property fldtirabattarprozent() As Decimal
             Get
@@ -704,7 +704,7 @@ Partial Public Class tblkatisql
         End Property
         Private fldtiwgnr_priv As Decimal = 0
         ''' <summary>
-        ''' Two packed bytes: up to 99.
+        ''' Two packed bytes: up to 999.
         ''' </summary>
         Public Property GoodsGroupNumber() As Decimal
             Get
@@ -719,7 +719,7 @@ Partial Public Class tblkatisql
         End Property
         Private fldtimwpr_priv As Decimal = 0
         ''' <summary>
-        ''' Two decimals in 3 bytes, up to 99.99, as for the discount.
+        ''' Two decimals in 3 bytes, up to 999.99, as for the discount.
         ''' </summary>
         Public Property VatRate() As Decimal
             Get
@@ -1656,22 +1656,20 @@ Partial Public Class tblkatisql
         ' final digit 5 with a positive sign gives &H5C, with a negative sign &H5D.
         Me.pvFieldsIntern.TinrPacked(8) = CType(l8 + (l6 * (&H10)), Byte)
         l3 = pvStBld.Length - 2  'l3 als source String Index
-        ' Pairs of digits fill the bytes from l5 down to 1. The loop stops before byte 0, which
-        ' only ever gets a single digit in its low nibble, in the branch below. A field of n bytes
-        ' therefore holds at most 2n-2 digits, which is 16 here. Longer values lose their leading
-        ' digits without an error: a 4-byte price of 12345.67 is stored as 00 02 34 ... and reads
-        ' back as 2345.67.
-        While (l3 > 0 And l5 > 0)
+        ' Pairs of digits fill the bytes from l5 down to 0. A field of n bytes therefore holds at
+        ' most 2n-1 digits, which is 17 here. Longer values lose their leading digits without an
+        ' error: a 4-byte price of 123456.78 is stored as 23 45 67 8C and reads back as 23456.78.
+        While (l3 > 0 And l5 >= 0)
             l10 = (Cmmn_ChrToInt(pvStBld.Chars(l3))) 'modulo
             l6 = (Cmmn_ChrToInt(pvStBld.Chars(l3 - 1))) 'division
             Me.pvFieldsIntern.TinrPacked(l5) = l10 + (l6 * (&H10))
             l5 -= 1
             l3 -= 2
         End While
-        ' One digit is left, either from an odd digit count or because the loop ran out of bytes.
-        ' It goes into the low nibble of byte l5, with the high nibble zero. Example: '2345'
+        ' One digit may be left over. While a byte is free, it goes into the low nibble of byte
+        ' l5, with the high nibble zero. Example: '2345'
         ' (23.45 as F2) in 4 bytes gives 00 02 34 5C.
-        If l3 >= 0 Then
+        If l3 >= 0 And l5 >= 0 Then
             ' one nibble left
             Me.pvFieldsIntern.TinrPacked(l5) = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l5 -= 1
@@ -1693,19 +1691,19 @@ Partial Public Class tblkatisql
                 pvStBld.Remove(l3, 1)
             End If
         Next l3
-        ' tipos is 3 bytes: up to 4 digits, 0 to 9999 in either sign.
+        ' tipos is 3 bytes: up to 5 digits, 0 to 99999 in either sign.
         l5 = 1
         l6 = (Cmmn_ChrToInt(pvStBld.Chars(pvStBld.Length - 1)))
         Me.pvFieldsIntern.PosPacked(2) = CType(l8 + (l6 * (&H10)), Byte)
         l3 = pvStBld.Length - 2
-        While (l3 > 0 And l5 > 0)
+        While (l3 > 0 And l5 >= 0)
             l10 = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l6 = (Cmmn_ChrToInt(pvStBld.Chars(l3 - 1)))
             Me.pvFieldsIntern.PosPacked(l5) = l10 + (l6 * (&H10))
             l5 -= 1
             l3 -= 2
         End While
-        If l3 >= 0 Then
+        If l3 >= 0 And l5 >= 0 Then
             Me.pvFieldsIntern.PosPacked(l5) = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l5 -= 1
         End If
@@ -1726,19 +1724,19 @@ Partial Public Class tblkatisql
                 pvStBld.Remove(l3, 1)
             End If
         Next l3
-        ' Same layout as titinr: up to 16 digits, 14 before the two decimals.
+        ' Same layout as titinr: up to 17 digits, 15 before the two decimals.
         l5 = 7
         l6 = (Cmmn_ChrToInt(pvStBld.Chars(pvStBld.Length - 1)))
         Me.pvFieldsIntern.AltTinrPacked(8) = CType(l8 + (l6 * (&H10)), Byte)
         l3 = pvStBld.Length - 2
-        While (l3 > 0 And l5 > 0)
+        While (l3 > 0 And l5 >= 0)
             l10 = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l6 = (Cmmn_ChrToInt(pvStBld.Chars(l3 - 1)))
             Me.pvFieldsIntern.AltTinrPacked(l5) = l10 + (l6 * (&H10))
             l5 -= 1
             l3 -= 2
         End While
-        If l3 >= 0 Then
+        If l3 >= 0 And l5 >= 0 Then
             Me.pvFieldsIntern.AltTinrPacked(l5) = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l5 -= 1
         End If
@@ -1759,19 +1757,19 @@ Partial Public Class tblkatisql
         Next l3
         ' Single-byte field with l5 = -1: only the digit-and-sign byte is written, because the
         ' loop never runs. The value must be a single digit from -9 to 9. With two or more digits,
-        ' the odd-digit branch below writes to index -1 and throws IndexOutOfRangeException.
+        ' the odd-digit branch below is skipped as well, so only the last digit is kept.
         l5 = -1
         l6 = (Cmmn_ChrToInt(pvStBld.Chars(pvStBld.Length - 1)))
         Me.pvFieldsIntern.PrintedPacked(0) = CType(l8 + (l6 * (&H10)), Byte)
         l3 = pvStBld.Length - 2
-        While (l3 > 0 And l5 > 0)
+        While (l3 > 0 And l5 >= 0)
             l10 = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l6 = (Cmmn_ChrToInt(pvStBld.Chars(l3 - 1)))
             Me.pvFieldsIntern.PrintedPacked(l5) = l10 + (l6 * (&H10))
             l5 -= 1
             l3 -= 2
         End While
-        If l3 >= 0 Then
+        If l3 >= 0 And l5 >= 0 Then
             Me.pvFieldsIntern.PrintedPacked(l5) = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l5 -= 1
         End If
@@ -1790,19 +1788,19 @@ Partial Public Class tblkatisql
                 pvStBld.Remove(l3, 1)
             End If
         Next l3
-        ' tiapos: up to 4 digits, as for tipos.
+        ' tiapos: up to 5 digits, as for tipos.
         l5 = 1
         l6 = (Cmmn_ChrToInt(pvStBld.Chars(pvStBld.Length - 1)))
         Me.pvFieldsIntern.AltPosPacked(2) = CType(l8 + (l6 * (&H10)), Byte)
         l3 = pvStBld.Length - 2
-        While (l3 > 0 And l5 > 0)
+        While (l3 > 0 And l5 >= 0)
             l10 = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l6 = (Cmmn_ChrToInt(pvStBld.Chars(l3 - 1)))
             Me.pvFieldsIntern.AltPosPacked(l5) = l10 + (l6 * (&H10))
             l5 -= 1
             l3 -= 2
         End While
-        If l3 >= 0 Then
+        If l3 >= 0 And l5 >= 0 Then
             Me.pvFieldsIntern.AltPosPacked(l5) = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l5 -= 1
         End If
@@ -1834,19 +1832,19 @@ Partial Public Class tblkatisql
                 pvStBld.Remove(l3, 1)
             End If
         Next l3
-        ' 7 bytes: up to 12 digits, integer.
+        ' 7 bytes: up to 13 digits, integer.
         l5 = 5
         l6 = (Cmmn_ChrToInt(pvStBld.Chars(pvStBld.Length - 1)))
         Me.pvFieldsIntern.ArticleNumberPacked(6) = CType(l8 + (l6 * (&H10)), Byte)
         l3 = pvStBld.Length - 2
-        While (l3 > 0 And l5 > 0)
+        While (l3 > 0 And l5 >= 0)
             l10 = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l6 = (Cmmn_ChrToInt(pvStBld.Chars(l3 - 1)))
             Me.pvFieldsIntern.ArticleNumberPacked(l5) = l10 + (l6 * (&H10))
             l5 -= 1
             l3 -= 2
         End While
-        If l3 >= 0 Then
+        If l3 >= 0 And l5 >= 0 Then
             Me.pvFieldsIntern.ArticleNumberPacked(l5) = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l5 -= 1
         End If
@@ -1866,19 +1864,19 @@ Partial Public Class tblkatisql
                 pvStBld.Remove(l3, 1)
             End If
         Next l3
-        ' 7 bytes: up to 12 digits, integer.
+        ' 7 bytes: up to 13 digits, integer.
         l5 = 5
         l6 = (Cmmn_ChrToInt(pvStBld.Chars(pvStBld.Length - 1)))
         Me.pvFieldsIntern.EanPacked(6) = CType(l8 + (l6 * (&H10)), Byte)
         l3 = pvStBld.Length - 2
-        While (l3 > 0 And l5 > 0)
+        While (l3 > 0 And l5 >= 0)
             l10 = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l6 = (Cmmn_ChrToInt(pvStBld.Chars(l3 - 1)))
             Me.pvFieldsIntern.EanPacked(l5) = l10 + (l6 * (&H10))
             l5 -= 1
             l3 -= 2
         End While
-        If l3 >= 0 Then
+        If l3 >= 0 And l5 >= 0 Then
             Me.pvFieldsIntern.EanPacked(l5) = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l5 -= 1
         End If
@@ -1898,19 +1896,19 @@ Partial Public Class tblkatisql
                 pvStBld.Remove(l3, 1)
             End If
         Next l3
-        ' 3 bytes: up to 4 digits.
+        ' 3 bytes: up to 5 digits.
         l5 = 1
         l6 = (Cmmn_ChrToInt(pvStBld.Chars(pvStBld.Length - 1)))
         Me.pvFieldsIntern.MainArticleAttachPacked(2) = CType(l8 + (l6 * (&H10)), Byte)
         l3 = pvStBld.Length - 2
-        While (l3 > 0 And l5 > 0)
+        While (l3 > 0 And l5 >= 0)
             l10 = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l6 = (Cmmn_ChrToInt(pvStBld.Chars(l3 - 1)))
             Me.pvFieldsIntern.MainArticleAttachPacked(l5) = l10 + (l6 * (&H10))
             l5 -= 1
             l3 -= 2
         End While
-        If l3 >= 0 Then
+        If l3 >= 0 And l5 >= 0 Then
             Me.pvFieldsIntern.MainArticleAttachPacked(l5) = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l5 -= 1
         End If
@@ -1930,19 +1928,19 @@ Partial Public Class tblkatisql
                 pvStBld.Remove(l3, 1)
             End If
         Next l3
-        ' 4 bytes: up to 6 digits.
+        ' 4 bytes: up to 7 digits.
         l5 = 2
         l6 = (Cmmn_ChrToInt(pvStBld.Chars(pvStBld.Length - 1)))
         Me.pvFieldsIntern.MainArticlePosPacked(3) = CType(l8 + (l6 * (&H10)), Byte)
         l3 = pvStBld.Length - 2
-        While (l3 > 0 And l5 > 0)
+        While (l3 > 0 And l5 >= 0)
             l10 = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l6 = (Cmmn_ChrToInt(pvStBld.Chars(l3 - 1)))
             Me.pvFieldsIntern.MainArticlePosPacked(l5) = l10 + (l6 * (&H10))
             l5 -= 1
             l3 -= 2
         End While
-        If l3 >= 0 Then
+        If l3 >= 0 And l5 >= 0 Then
             Me.pvFieldsIntern.MainArticlePosPacked(l5) = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l5 -= 1
         End If
@@ -1966,20 +1964,20 @@ Partial Public Class tblkatisql
                 pvStBld.Remove(l3, 1)
             End If
         Next l3
-        ' F3 keeps three decimals, and 4 bytes take up to 6 digits, so at most 999.999. 2.5
+        ' F3 keeps three decimals, and 4 bytes take up to 7 digits, so at most 9999.999. 2.5
         ' becomes '2500' and is stored as 00 02 50 0C.
         l5 = 2
         l6 = (Cmmn_ChrToInt(pvStBld.Chars(pvStBld.Length - 1)))
         Me.pvFieldsIntern.QuantityPacked(3) = CType(l8 + (l6 * (&H10)), Byte)
         l3 = pvStBld.Length - 2
-        While (l3 > 0 And l5 > 0)
+        While (l3 > 0 And l5 >= 0)
             l10 = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l6 = (Cmmn_ChrToInt(pvStBld.Chars(l3 - 1)))
             Me.pvFieldsIntern.QuantityPacked(l5) = l10 + (l6 * (&H10))
             l5 -= 1
             l3 -= 2
         End While
-        If l3 >= 0 Then
+        If l3 >= 0 And l5 >= 0 Then
             Me.pvFieldsIntern.QuantityPacked(l5) = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l5 -= 1
         End If
@@ -1999,19 +1997,19 @@ Partial Public Class tblkatisql
                 pvStBld.Remove(l3, 1)
             End If
         Next l3
-        ' F2 and 4 bytes: at most 9999.99.
+        ' F2 and 4 bytes: at most 99999.99.
         l5 = 2
         l6 = (Cmmn_ChrToInt(pvStBld.Chars(pvStBld.Length - 1)))
         Me.pvFieldsIntern.PricePacked(3) = CType(l8 + (l6 * (&H10)), Byte)
         l3 = pvStBld.Length - 2
-        While (l3 > 0 And l5 > 0)
+        While (l3 > 0 And l5 >= 0)
             l10 = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l6 = (Cmmn_ChrToInt(pvStBld.Chars(l3 - 1)))
             Me.pvFieldsIntern.PricePacked(l5) = l10 + (l6 * (&H10))
             l5 -= 1
             l3 -= 2
         End While
-        If l3 >= 0 Then
+        If l3 >= 0 And l5 >= 0 Then
             Me.pvFieldsIntern.PricePacked(l5) = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l5 -= 1
         End If
@@ -2031,19 +2029,19 @@ Partial Public Class tblkatisql
                 pvStBld.Remove(l3, 1)
             End If
         Next l3
-        ' Same limit as tipreis: at most 9999.99.
+        ' Same limit as tipreis: at most 99999.99.
         l5 = 2
         l6 = (Cmmn_ChrToInt(pvStBld.Chars(pvStBld.Length - 1)))
         Me.pvFieldsIntern.Price1Packed(3) = CType(l8 + (l6 * (&H10)), Byte)
         l3 = pvStBld.Length - 2
-        While (l3 > 0 And l5 > 0)
+        While (l3 > 0 And l5 >= 0)
             l10 = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l6 = (Cmmn_ChrToInt(pvStBld.Chars(l3 - 1)))
             Me.pvFieldsIntern.Price1Packed(l5) = l10 + (l6 * (&H10))
             l5 -= 1
             l3 -= 2
         End While
-        If l3 >= 0 Then
+        If l3 >= 0 And l5 >= 0 Then
             Me.pvFieldsIntern.Price1Packed(l5) = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l5 -= 1
         End If
@@ -2068,14 +2066,14 @@ Partial Public Class tblkatisql
         l6 = (Cmmn_ChrToInt(pvStBld.Chars(pvStBld.Length - 1)))
         Me.pvFieldsIntern.PriceLevelPacked(0) = CType(l8 + (l6 * (&H10)), Byte)
         l3 = pvStBld.Length - 2
-        While (l3 > 0 And l5 > 0)
+        While (l3 > 0 And l5 >= 0)
             l10 = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l6 = (Cmmn_ChrToInt(pvStBld.Chars(l3 - 1)))
             Me.pvFieldsIntern.PriceLevelPacked(l5) = l10 + (l6 * (&H10))
             l5 -= 1
             l3 -= 2
         End While
-        If l3 >= 0 Then
+        If l3 >= 0 And l5 >= 0 Then
             Me.pvFieldsIntern.PriceLevelPacked(l5) = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l5 -= 1
         End If
@@ -2111,19 +2109,20 @@ Partial Public Class tblkatisql
                 pvStBld.Remove(l3, 1)
             End If
         Next l3
-        ' 2 bytes with l5 = 0: the loop never runs and byte 0 takes one digit, so 0 to 99.
+        ' 2 bytes with l5 = 0: the loop runs at most once and byte 0 takes up to two digits, so 0
+        ' to 999.
         l5 = 0
         l6 = (Cmmn_ChrToInt(pvStBld.Chars(pvStBld.Length - 1)))
         Me.pvFieldsIntern.BonSortPacked(1) = CType(l8 + (l6 * (&H10)), Byte)
         l3 = pvStBld.Length - 2
-        While (l3 > 0 And l5 > 0)
+        While (l3 > 0 And l5 >= 0)
             l10 = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l6 = (Cmmn_ChrToInt(pvStBld.Chars(l3 - 1)))
             Me.pvFieldsIntern.BonSortPacked(l5) = l10 + (l6 * (&H10))
             l5 -= 1
             l3 -= 2
         End While
-        If l3 >= 0 Then
+        If l3 >= 0 And l5 >= 0 Then
             Me.pvFieldsIntern.BonSortPacked(l5) = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l5 -= 1
         End If
@@ -2148,14 +2147,14 @@ Partial Public Class tblkatisql
         l6 = (Cmmn_ChrToInt(pvStBld.Chars(pvStBld.Length - 1)))
         Me.pvFieldsIntern.SplitPacked(0) = CType(l8 + (l6 * (&H10)), Byte)
         l3 = pvStBld.Length - 2
-        While (l3 > 0 And l5 > 0)
+        While (l3 > 0 And l5 >= 0)
             l10 = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l6 = (Cmmn_ChrToInt(pvStBld.Chars(l3 - 1)))
             Me.pvFieldsIntern.SplitPacked(l5) = l10 + (l6 * (&H10))
             l5 -= 1
             l3 -= 2
         End While
-        If l3 >= 0 Then
+        If l3 >= 0 And l5 >= 0 Then
             Me.pvFieldsIntern.SplitPacked(l5) = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l5 -= 1
         End If
@@ -2175,19 +2174,19 @@ Partial Public Class tblkatisql
                 pvStBld.Remove(l3, 1)
             End If
         Next l3
-        ' 3 bytes: up to 4 digits.
+        ' 3 bytes: up to 5 digits.
         l5 = 1
         l6 = (Cmmn_ChrToInt(pvStBld.Chars(pvStBld.Length - 1)))
         Me.pvFieldsIntern.InvoiceDivPacked(2) = CType(l8 + (l6 * (&H10)), Byte)
         l3 = pvStBld.Length - 2
-        While (l3 > 0 And l5 > 0)
+        While (l3 > 0 And l5 >= 0)
             l10 = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l6 = (Cmmn_ChrToInt(pvStBld.Chars(l3 - 1)))
             Me.pvFieldsIntern.InvoiceDivPacked(l5) = l10 + (l6 * (&H10))
             l5 -= 1
             l3 -= 2
         End While
-        If l3 >= 0 Then
+        If l3 >= 0 And l5 >= 0 Then
             Me.pvFieldsIntern.InvoiceDivPacked(l5) = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l5 -= 1
         End If
@@ -2212,14 +2211,14 @@ Partial Public Class tblkatisql
         l6 = (Cmmn_ChrToInt(pvStBld.Chars(pvStBld.Length - 1)))
         Me.pvFieldsIntern.NeutralPacked(0) = CType(l8 + (l6 * (&H10)), Byte)
         l3 = pvStBld.Length - 2
-        While (l3 > 0 And l5 > 0)
+        While (l3 > 0 And l5 >= 0)
             l10 = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l6 = (Cmmn_ChrToInt(pvStBld.Chars(l3 - 1)))
             Me.pvFieldsIntern.NeutralPacked(l5) = l10 + (l6 * (&H10))
             l5 -= 1
             l3 -= 2
         End While
-        If l3 >= 0 Then
+        If l3 >= 0 And l5 >= 0 Then
             Me.pvFieldsIntern.NeutralPacked(l5) = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l5 -= 1
         End If
@@ -2244,14 +2243,14 @@ Partial Public Class tblkatisql
         l6 = (Cmmn_ChrToInt(pvStBld.Chars(pvStBld.Length - 1)))
         Me.pvFieldsIntern.Neutral2Packed(0) = CType(l8 + (l6 * (&H10)), Byte)
         l3 = pvStBld.Length - 2
-        While (l3 > 0 And l5 > 0)
+        While (l3 > 0 And l5 >= 0)
             l10 = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l6 = (Cmmn_ChrToInt(pvStBld.Chars(l3 - 1)))
             Me.pvFieldsIntern.Neutral2Packed(l5) = l10 + (l6 * (&H10))
             l5 -= 1
             l3 -= 2
         End While
-        If l3 >= 0 Then
+        If l3 >= 0 And l5 >= 0 Then
             Me.pvFieldsIntern.Neutral2Packed(l5) = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l5 -= 1
         End If
@@ -2279,19 +2278,19 @@ Partial Public Class tblkatisql
                 pvStBld.Remove(l3, 1)
             End If
         Next l3
-        ' 4 bytes: up to 6 digits.
+        ' 4 bytes: up to 7 digits.
         l5 = 2
         l6 = (Cmmn_ChrToInt(pvStBld.Chars(pvStBld.Length - 1)))
         Me.pvFieldsIntern.LineDatePacked(3) = CType(l8 + (l6 * (&H10)), Byte)
         l3 = pvStBld.Length - 2
-        While (l3 > 0 And l5 > 0)
+        While (l3 > 0 And l5 >= 0)
             l10 = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l6 = (Cmmn_ChrToInt(pvStBld.Chars(l3 - 1)))
             Me.pvFieldsIntern.LineDatePacked(l5) = l10 + (l6 * (&H10))
             l5 -= 1
             l3 -= 2
         End While
-        If l3 >= 0 Then
+        If l3 >= 0 And l5 >= 0 Then
             Me.pvFieldsIntern.LineDatePacked(l5) = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l5 -= 1
         End If
@@ -2311,19 +2310,19 @@ Partial Public Class tblkatisql
                 pvStBld.Remove(l3, 1)
             End If
         Next l3
-        ' 3 bytes: up to 4 digits.
+        ' 3 bytes: up to 5 digits.
         l5 = 1
         l6 = (Cmmn_ChrToInt(pvStBld.Chars(pvStBld.Length - 1)))
         Me.pvFieldsIntern.LineTimePacked(2) = CType(l8 + (l6 * (&H10)), Byte)
         l3 = pvStBld.Length - 2
-        While (l3 > 0 And l5 > 0)
+        While (l3 > 0 And l5 >= 0)
             l10 = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l6 = (Cmmn_ChrToInt(pvStBld.Chars(l3 - 1)))
             Me.pvFieldsIntern.LineTimePacked(l5) = l10 + (l6 * (&H10))
             l5 -= 1
             l3 -= 2
         End While
-        If l3 >= 0 Then
+        If l3 >= 0 And l5 >= 0 Then
             Me.pvFieldsIntern.LineTimePacked(l5) = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l5 -= 1
         End If
@@ -2348,14 +2347,14 @@ Partial Public Class tblkatisql
         l6 = (Cmmn_ChrToInt(pvStBld.Chars(pvStBld.Length - 1)))
         Me.pvFieldsIntern.PriceAfterBonPacked(0) = CType(l8 + (l6 * (&H10)), Byte)
         l3 = pvStBld.Length - 2
-        While (l3 > 0 And l5 > 0)
+        While (l3 > 0 And l5 >= 0)
             l10 = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l6 = (Cmmn_ChrToInt(pvStBld.Chars(l3 - 1)))
             Me.pvFieldsIntern.PriceAfterBonPacked(l5) = l10 + (l6 * (&H10))
             l5 -= 1
             l3 -= 2
         End While
-        If l3 >= 0 Then
+        If l3 >= 0 And l5 >= 0 Then
             Me.pvFieldsIntern.PriceAfterBonPacked(l5) = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l5 -= 1
         End If
@@ -2380,14 +2379,14 @@ Partial Public Class tblkatisql
         l6 = (Cmmn_ChrToInt(pvStBld.Chars(pvStBld.Length - 1)))
         Me.pvFieldsIntern.ZeroPricePacked(0) = CType(l8 + (l6 * (&H10)), Byte)
         l3 = pvStBld.Length - 2
-        While (l3 > 0 And l5 > 0)
+        While (l3 > 0 And l5 >= 0)
             l10 = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l6 = (Cmmn_ChrToInt(pvStBld.Chars(l3 - 1)))
             Me.pvFieldsIntern.ZeroPricePacked(l5) = l10 + (l6 * (&H10))
             l5 -= 1
             l3 -= 2
         End While
-        If l3 >= 0 Then
+        If l3 >= 0 And l5 >= 0 Then
             Me.pvFieldsIntern.ZeroPricePacked(l5) = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l5 -= 1
         End If
@@ -2407,19 +2406,19 @@ Partial Public Class tblkatisql
                 pvStBld.Remove(l3, 1)
             End If
         Next l3
-        ' 3 bytes: up to 4 digits.
+        ' 3 bytes: up to 5 digits.
         l5 = 1
         l6 = (Cmmn_ChrToInt(pvStBld.Chars(pvStBld.Length - 1)))
         Me.pvFieldsIntern.TarePacked(2) = CType(l8 + (l6 * (&H10)), Byte)
         l3 = pvStBld.Length - 2
-        While (l3 > 0 And l5 > 0)
+        While (l3 > 0 And l5 >= 0)
             l10 = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l6 = (Cmmn_ChrToInt(pvStBld.Chars(l3 - 1)))
             Me.pvFieldsIntern.TarePacked(l5) = l10 + (l6 * (&H10))
             l5 -= 1
             l3 -= 2
         End While
-        If l3 >= 0 Then
+        If l3 >= 0 And l5 >= 0 Then
             Me.pvFieldsIntern.TarePacked(l5) = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l5 -= 1
         End If
@@ -2439,19 +2438,19 @@ Partial Public Class tblkatisql
                 pvStBld.Remove(l3, 1)
             End If
         Next l3
-        ' 3 bytes: up to 4 digits.
+        ' 3 bytes: up to 5 digits.
         l5 = 1
         l6 = (Cmmn_ChrToInt(pvStBld.Chars(pvStBld.Length - 1)))
         Me.pvFieldsIntern.GramPacked(2) = CType(l8 + (l6 * (&H10)), Byte)
         l3 = pvStBld.Length - 2
-        While (l3 > 0 And l5 > 0)
+        While (l3 > 0 And l5 >= 0)
             l10 = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l6 = (Cmmn_ChrToInt(pvStBld.Chars(l3 - 1)))
             Me.pvFieldsIntern.GramPacked(l5) = l10 + (l6 * (&H10))
             l5 -= 1
             l3 -= 2
         End While
-        If l3 >= 0 Then
+        If l3 >= 0 And l5 >= 0 Then
             Me.pvFieldsIntern.GramPacked(l5) = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l5 -= 1
         End If
@@ -2471,19 +2470,19 @@ Partial Public Class tblkatisql
                 pvStBld.Remove(l3, 1)
             End If
         Next l3
-        ' F2 in 3 bytes: up to 4 digits, so at most 99.99, which is stored as 09 99 9C.
+        ' F2 in 3 bytes: up to 5 digits, so at most 999.99, which is stored as 99 99 9C.
         l5 = 1
         l6 = (Cmmn_ChrToInt(pvStBld.Chars(pvStBld.Length - 1)))
         Me.pvFieldsIntern.DiscountPacked(2) = CType(l8 + (l6 * (&H10)), Byte)
         l3 = pvStBld.Length - 2
-        While (l3 > 0 And l5 > 0)
+        While (l3 > 0 And l5 >= 0)
             l10 = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l6 = (Cmmn_ChrToInt(pvStBld.Chars(l3 - 1)))
             Me.pvFieldsIntern.DiscountPacked(l5) = l10 + (l6 * (&H10))
             l5 -= 1
             l3 -= 2
         End While
-        If l3 >= 0 Then
+        If l3 >= 0 And l5 >= 0 Then
             Me.pvFieldsIntern.DiscountPacked(l5) = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l5 -= 1
         End If
@@ -2508,14 +2507,14 @@ Partial Public Class tblkatisql
         l6 = (Cmmn_ChrToInt(pvStBld.Chars(pvStBld.Length - 1)))
         Me.pvFieldsIntern.GoodsGroupPacked(1) = CType(l8 + (l6 * (&H10)), Byte)
         l3 = pvStBld.Length - 2
-        While (l3 > 0 And l5 > 0)
+        While (l3 > 0 And l5 >= 0)
             l10 = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l6 = (Cmmn_ChrToInt(pvStBld.Chars(l3 - 1)))
             Me.pvFieldsIntern.GoodsGroupPacked(l5) = l10 + (l6 * (&H10))
             l5 -= 1
             l3 -= 2
         End While
-        If l3 >= 0 Then
+        If l3 >= 0 And l5 >= 0 Then
             Me.pvFieldsIntern.GoodsGroupPacked(l5) = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l5 -= 1
         End If
@@ -2535,19 +2534,19 @@ Partial Public Class tblkatisql
                 pvStBld.Remove(l3, 1)
             End If
         Next l3
-        ' F2 in 3 bytes: at most 99.99, as for the discount.
+        ' F2 in 3 bytes: at most 999.99, as for the discount.
         l5 = 1
         l6 = (Cmmn_ChrToInt(pvStBld.Chars(pvStBld.Length - 1)))
         Me.pvFieldsIntern.VatRatePacked(2) = CType(l8 + (l6 * (&H10)), Byte)
         l3 = pvStBld.Length - 2
-        While (l3 > 0 And l5 > 0)
+        While (l3 > 0 And l5 >= 0)
             l10 = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l6 = (Cmmn_ChrToInt(pvStBld.Chars(l3 - 1)))
             Me.pvFieldsIntern.VatRatePacked(l5) = l10 + (l6 * (&H10))
             l5 -= 1
             l3 -= 2
         End While
-        If l3 >= 0 Then
+        If l3 >= 0 And l5 >= 0 Then
             Me.pvFieldsIntern.VatRatePacked(l5) = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l5 -= 1
         End If
@@ -2572,14 +2571,14 @@ Partial Public Class tblkatisql
         l6 = (Cmmn_ChrToInt(pvStBld.Chars(pvStBld.Length - 1)))
         Me.pvFieldsIntern.VatCodePacked(1) = CType(l8 + (l6 * (&H10)), Byte)
         l3 = pvStBld.Length - 2
-        While (l3 > 0 And l5 > 0)
+        While (l3 > 0 And l5 >= 0)
             l10 = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l6 = (Cmmn_ChrToInt(pvStBld.Chars(l3 - 1)))
             Me.pvFieldsIntern.VatCodePacked(l5) = l10 + (l6 * (&H10))
             l5 -= 1
             l3 -= 2
         End While
-        If l3 >= 0 Then
+        If l3 >= 0 And l5 >= 0 Then
             Me.pvFieldsIntern.VatCodePacked(l5) = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l5 -= 1
         End If
@@ -2604,14 +2603,14 @@ Partial Public Class tblkatisql
         l6 = (Cmmn_ChrToInt(pvStBld.Chars(pvStBld.Length - 1)))
         Me.pvFieldsIntern.VatLevelPacked(0) = CType(l8 + (l6 * (&H10)), Byte)
         l3 = pvStBld.Length - 2
-        While (l3 > 0 And l5 > 0)
+        While (l3 > 0 And l5 >= 0)
             l10 = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l6 = (Cmmn_ChrToInt(pvStBld.Chars(l3 - 1)))
             Me.pvFieldsIntern.VatLevelPacked(l5) = l10 + (l6 * (&H10))
             l5 -= 1
             l3 -= 2
         End While
-        If l3 >= 0 Then
+        If l3 >= 0 And l5 >= 0 Then
             Me.pvFieldsIntern.VatLevelPacked(l5) = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l5 -= 1
         End If
@@ -2636,14 +2635,14 @@ Partial Public Class tblkatisql
         l6 = (Cmmn_ChrToInt(pvStBld.Chars(pvStBld.Length - 1)))
         Me.pvFieldsIntern.PackagingPacked(0) = CType(l8 + (l6 * (&H10)), Byte)
         l3 = pvStBld.Length - 2
-        While (l3 > 0 And l5 > 0)
+        While (l3 > 0 And l5 >= 0)
             l10 = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l6 = (Cmmn_ChrToInt(pvStBld.Chars(l3 - 1)))
             Me.pvFieldsIntern.PackagingPacked(l5) = l10 + (l6 * (&H10))
             l5 -= 1
             l3 -= 2
         End While
-        If l3 >= 0 Then
+        If l3 >= 0 And l5 >= 0 Then
             Me.pvFieldsIntern.PackagingPacked(l5) = (Cmmn_ChrToInt(pvStBld.Chars(l3)))
             l5 -= 1
         End If
