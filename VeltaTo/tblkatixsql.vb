@@ -588,11 +588,10 @@ Partial Public Class tblkatixsql
         digit1 = Cmmn_ChrToInt(temp1.Chars(temp1.Length - 1))
         pvFieldsIntern.AmountBytes(8) = negvz + (digit1 * 16)
         x = temp1.Length - 2
-        ' The loop stops at byte 1, because the condition is A1 > 0. Byte 0 only ever gets the
-        ' single digit written after the loop, in its low nibble. The amount therefore stores at
-        ' most 16 digits, so it round-trips up to 14 integer digits. Leading digits beyond that
-        ' are not written.
-        Do While x > 0 And A1 > 0
+        ' The loop runs down to byte 0, because the condition is A1 >= 0. The amount therefore
+        ' stores at most 17 digits, so it round-trips up to 15 integer digits. Leading digits
+        ' beyond that are not written.
+        Do While x > 0 And A1 >= 0
             digit2 = Cmmn_ChrToInt(temp1.Chars(x))
             digit1 = Cmmn_ChrToInt(temp1.Chars(x - 1))
             pvFieldsIntern.AmountBytes(A1) = digit2 + (digit1 * 16)
@@ -600,17 +599,16 @@ Partial Public Class tblkatixsql
             x -= 2
         Loop
         ' With an odd number of digits left, the lone leading digit takes the low nibble of the
-        ' next byte, whose high nibble stays 0. It also covers the case where the loop ran out of
-        ' bytes with digits still left.
-        If x >= 0 Then pvFieldsIntern.AmountBytes(A1) = Cmmn_ChrToInt(temp1.Chars(x)) : A1 -= 1
+        ' next byte, whose high nibble stays 0, if the loop left a byte free.
+        If x >= 0 And A1 >= 0 Then pvFieldsIntern.AmountBytes(A1) = Cmmn_ChrToInt(temp1.Chars(x)) : A1 -= 1
         ' Clears every byte before the leading digits. The buffer from AllocHGlobal is not zeroed,
         ' so each byte has to be set here.
         For A1 = A1 To 0 Step -1
             pvFieldsIntern.AmountBytes(A1) = 0
         Next
-        ' Position has three bytes and no decimals, and F0 rounds any fraction away. Byte 1 takes
-        ' a pair, byte 2 one digit and byte 0 one digit, so positions round-trip up to 9999.
-        ' Reading back yields five digits.
+        ' Position has three bytes and no decimals, and F0 rounds any fraction away. Byte 2 takes
+        ' one digit and bytes 1 and 0 a pair each, so positions round-trip up to 99999, the five
+        ' digits reading back yields.
         temp1 = pvFields.fldtixpos.ToString("F0")
         If temp1.Chars(0) = "-" Then negvz = 13 Else negvz = 12
         For x = temp1.Length - 1 To 0 Step -1
@@ -620,14 +618,14 @@ Partial Public Class tblkatixsql
         digit1 = Cmmn_ChrToInt(temp1.Chars(temp1.Length - 1))
         pvFieldsIntern.PositionBytes(2) = negvz + (digit1 * 16)
         x = temp1.Length - 2
-        Do While x > 0 And A1 > 0
+        Do While x > 0 And A1 >= 0
             digit2 = Cmmn_ChrToInt(temp1.Chars(x))
             digit1 = Cmmn_ChrToInt(temp1.Chars(x - 1))
             pvFieldsIntern.PositionBytes(A1) = digit2 + (digit1 * 16)
             A1 -= 1
             x -= 2
         Loop
-        If x >= 0 Then pvFieldsIntern.PositionBytes(A1) = Cmmn_ChrToInt(temp1.Chars(x)) : A1 -= 1
+        If x >= 0 And A1 >= 0 Then pvFieldsIntern.PositionBytes(A1) = Cmmn_ChrToInt(temp1.Chars(x)) : A1 -= 1
         For A1 = A1 To 0 Step -1
             pvFieldsIntern.PositionBytes(A1) = 0
         Next
@@ -641,23 +639,22 @@ Partial Public Class tblkatixsql
         digit1 = Cmmn_ChrToInt(temp1.Chars(temp1.Length - 1))
         pvFieldsIntern.LineNumberBytes(2) = negvz + (digit1 * 16)
         x = temp1.Length - 2
-        Do While x > 0 And A1 > 0
+        Do While x > 0 And A1 >= 0
             digit2 = Cmmn_ChrToInt(temp1.Chars(x))
             digit1 = Cmmn_ChrToInt(temp1.Chars(x - 1))
             pvFieldsIntern.LineNumberBytes(A1) = digit2 + (digit1 * 16)
             A1 -= 1
             x -= 2
         Loop
-        If x >= 0 Then pvFieldsIntern.LineNumberBytes(A1) = Cmmn_ChrToInt(temp1.Chars(x)) : A1 -= 1
+        If x >= 0 And A1 >= 0 Then pvFieldsIntern.LineNumberBytes(A1) = Cmmn_ChrToInt(temp1.Chars(x)) : A1 -= 1
         For A1 = A1 To 0 Step -1
             pvFieldsIntern.LineNumberBytes(A1) = 0
         Next
         ' A 0 in the null-indicator byte before a nullable field means the field holds a value, so
         ' every write stores the field as not null. DBtoStruct never reads these bytes.
         pvFieldsIntern.z_017_tixpauwgnr_nullable = 0
-        ' The goods group has two bytes and A1 starts at 0, so the pair loop never runs. Only the
-        ' last byte's high nibble and byte 0's low nibble get digits, so groups round-trip up to
-        ' 99. For 123, byte 1 is 0x3C, byte 0 is 0x02, and the 1 is not written.
+        ' The goods group has two bytes and A1 starts at 0, so the pair loop runs at most once,
+        ' for byte 0. Groups round-trip up to 999. For 123, byte 1 is 0x3C and byte 0 is 0x12.
         temp1 = pvFields.GoodsGroupNumber.ToString("F0")
         If temp1.Chars(0) = "-" Then negvz = 13 Else negvz = 12
         For x = temp1.Length - 1 To 0 Step -1
@@ -667,20 +664,20 @@ Partial Public Class tblkatixsql
         digit1 = Cmmn_ChrToInt(temp1.Chars(temp1.Length - 1))
         pvFieldsIntern.GoodsGroupBytes(1) = negvz + (digit1 * 16)
         x = temp1.Length - 2
-        Do While x > 0 And A1 > 0
+        Do While x > 0 And A1 >= 0
             digit2 = Cmmn_ChrToInt(temp1.Chars(x))
             digit1 = Cmmn_ChrToInt(temp1.Chars(x - 1))
             pvFieldsIntern.GoodsGroupBytes(A1) = digit2 + (digit1 * 16)
             A1 -= 1
             x -= 2
         Loop
-        If x >= 0 Then pvFieldsIntern.GoodsGroupBytes(A1) = Cmmn_ChrToInt(temp1.Chars(x)) : A1 -= 1
+        If x >= 0 And A1 >= 0 Then pvFieldsIntern.GoodsGroupBytes(A1) = Cmmn_ChrToInt(temp1.Chars(x)) : A1 -= 1
         For A1 = A1 To 0 Step -1
             pvFieldsIntern.GoodsGroupBytes(A1) = 0
         Next
         pvFieldsIntern.z_020_tixpauprozent_nullable = 0
-        ' F3 gives three implied decimals in four bytes. Six digits are stored, so the rate
-        ' round-trips up to 999.999. Worked example: 19 becomes "19000", stored as 00 19 00 0C.
+        ' F3 gives three implied decimals in four bytes. Seven digits are stored, so the rate
+        ' round-trips up to 9999.999. Worked example: 19 becomes "19000", stored as 00 19 00 0C.
         temp1 = pvFields.fldtixpauprozent.ToString("F3")
         If temp1.Chars(0) = "-" Then negvz = 13 Else negvz = 12
         For x = temp1.Length - 1 To 0 Step -1
@@ -690,14 +687,14 @@ Partial Public Class tblkatixsql
         digit1 = Cmmn_ChrToInt(temp1.Chars(temp1.Length - 1))
         pvFieldsIntern.FlatRatePercentBytes(3) = negvz + (digit1 * 16)
         x = temp1.Length - 2
-        Do While x > 0 And A1 > 0
+        Do While x > 0 And A1 >= 0
             digit2 = Cmmn_ChrToInt(temp1.Chars(x))
             digit1 = Cmmn_ChrToInt(temp1.Chars(x - 1))
             pvFieldsIntern.FlatRatePercentBytes(A1) = digit2 + (digit1 * 16)
             A1 -= 1
             x -= 2
         Loop
-        If x >= 0 Then pvFieldsIntern.FlatRatePercentBytes(A1) = Cmmn_ChrToInt(temp1.Chars(x)) : A1 -= 1
+        If x >= 0 And A1 >= 0 Then pvFieldsIntern.FlatRatePercentBytes(A1) = Cmmn_ChrToInt(temp1.Chars(x)) : A1 -= 1
         For A1 = A1 To 0 Step -1
             pvFieldsIntern.FlatRatePercentBytes(A1) = 0
         Next
@@ -713,20 +710,20 @@ Partial Public Class tblkatixsql
         digit1 = Cmmn_ChrToInt(temp1.Chars(temp1.Length - 1))
         pvFieldsIntern.FlatRateVatCodeBytes(0) = negvz + (digit1 * 16)
         x = temp1.Length - 2
-        Do While x > 0 And A1 > 0
+        Do While x > 0 And A1 >= 0
             digit2 = Cmmn_ChrToInt(temp1.Chars(x))
             digit1 = Cmmn_ChrToInt(temp1.Chars(x - 1))
             pvFieldsIntern.FlatRateVatCodeBytes(A1) = digit2 + (digit1 * 16)
             A1 -= 1
             x -= 2
         Loop
-        If x >= 0 Then pvFieldsIntern.FlatRateVatCodeBytes(A1) = Cmmn_ChrToInt(temp1.Chars(x)) : A1 -= 1
+        If x >= 0 And A1 >= 0 Then pvFieldsIntern.FlatRateVatCodeBytes(A1) = Cmmn_ChrToInt(temp1.Chars(x)) : A1 -= 1
         For A1 = A1 To 0 Step -1
             pvFieldsIntern.FlatRateVatCodeBytes(A1) = 0
         Next
         pvFieldsIntern.z_027_tixpaumwpr_nullable = 0
-        ' Two implied decimals in three bytes, so four digits are stored and the price round-trips
-        ' up to 99.99.
+        ' Two implied decimals in three bytes, so five digits are stored and the price round-trips
+        ' up to 999.99.
         temp1 = pvFields.fldtixpaumwpr.ToString("F2")
         If temp1.Chars(0) = "-" Then negvz = 13 Else negvz = 12
         For x = temp1.Length - 1 To 0 Step -1
@@ -736,14 +733,14 @@ Partial Public Class tblkatixsql
         digit1 = Cmmn_ChrToInt(temp1.Chars(temp1.Length - 1))
         pvFieldsIntern.FlatRateVatPriceBytes(2) = negvz + (digit1 * 16)
         x = temp1.Length - 2
-        Do While x > 0 And A1 > 0
+        Do While x > 0 And A1 >= 0
             digit2 = Cmmn_ChrToInt(temp1.Chars(x))
             digit1 = Cmmn_ChrToInt(temp1.Chars(x - 1))
             pvFieldsIntern.FlatRateVatPriceBytes(A1) = digit2 + (digit1 * 16)
             A1 -= 1
             x -= 2
         Loop
-        If x >= 0 Then pvFieldsIntern.FlatRateVatPriceBytes(A1) = Cmmn_ChrToInt(temp1.Chars(x)) : A1 -= 1
+        If x >= 0 And A1 >= 0 Then pvFieldsIntern.FlatRateVatPriceBytes(A1) = Cmmn_ChrToInt(temp1.Chars(x)) : A1 -= 1
         For A1 = A1 To 0 Step -1
             pvFieldsIntern.FlatRateVatPriceBytes(A1) = 0
         Next
