@@ -491,7 +491,7 @@ Partial Public Class tblkazatisql
         ' The remaining digits are packed in pairs from the right into the preceding bytes. j
         ' counts down from the byte before the sign byte.
         i = lStBld.Length - 2
-        Do While i > 0 And j > 0
+        Do While i > 0 And j >= 0
             lNtg2 = lybtrcom.Translate.Cmmn_ChrToInt(lStBld.Chars(i))
             lNtg = lybtrcom.Translate.Cmmn_ChrToInt(lStBld.Chars(i - 1))
             pvFieldsIntern.LineNumberBcd(j) = CType((lNtg2 + (lNtg * 16)), Byte)
@@ -500,7 +500,7 @@ Partial Public Class tblkazatisql
         Loop
         ' A single leftover digit goes into the low half of the next byte; its high half stays
         ' zero.
-        If i >= 0 Then
+        If i >= 0 And j >= 0 Then
             pvFieldsIntern.LineNumberBcd(j) = CType(lybtrcom.Translate.Cmmn_ChrToInt(lStBld.Chars(i)), Byte)
             j -= 1
         End If
@@ -527,14 +527,14 @@ Partial Public Class tblkazatisql
         lNtg = lybtrcom.Translate.Cmmn_ChrToInt(lStBld.Chars(lStBld.Length - 1))
         pvFieldsIntern.TinVBcd(8) = CType((lVrz + (lNtg * 16)), Byte)
         i = lStBld.Length - 2
-        Do While i > 0 And j > 0
+        Do While i > 0 And j >= 0
             lNtg2 = lybtrcom.Translate.Cmmn_ChrToInt(lStBld.Chars(i))
             lNtg = lybtrcom.Translate.Cmmn_ChrToInt(lStBld.Chars(i - 1))
             pvFieldsIntern.TinVBcd(j) = CType((lNtg2 + (lNtg * 16)), Byte)
             j -= 1
             i -= 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And j >= 0 Then
             pvFieldsIntern.TinVBcd(j) = CType(lybtrcom.Translate.Cmmn_ChrToInt(lStBld.Chars(i)), Byte)
             j -= 1
         End If
@@ -557,14 +557,14 @@ Partial Public Class tblkazatisql
         lNtg = lybtrcom.Translate.Cmmn_ChrToInt(lStBld.Chars(lStBld.Length - 1))
         pvFieldsIntern.TinBBcd(8) = CType((lVrz + (lNtg * 16)), Byte)
         i = lStBld.Length - 2
-        Do While i > 0 And j > 0
+        Do While i > 0 And j >= 0
             lNtg2 = lybtrcom.Translate.Cmmn_ChrToInt(lStBld.Chars(i))
             lNtg = lybtrcom.Translate.Cmmn_ChrToInt(lStBld.Chars(i - 1))
             pvFieldsIntern.TinBBcd(j) = CType((lNtg2 + (lNtg * 16)), Byte)
             j -= 1
             i -= 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And j >= 0 Then
             pvFieldsIntern.TinBBcd(j) = CType(lybtrcom.Translate.Cmmn_ChrToInt(lStBld.Chars(i)), Byte)
             j -= 1
         End If
