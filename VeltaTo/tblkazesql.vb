@@ -512,7 +512,7 @@ Partial Public Class tblkazesql
         i = strng.Length - 2
         ' Works from right to left, two digits per byte. The digit at i goes in the low nibble
         ' and the digit before it goes in the high nibble.
-        While i > 0 And sb > 0
+        While i > 0 And sb >= 0
             tmpi = Cmmn_ChrToInt(strng.Chars(i))
             tmpsb = Cmmn_ChrToInt(strng.Chars(i - 1))
             pvFieldsIntern.ComputerDateBytes(sb) = tmpi + tmpsb * 16
@@ -520,7 +520,7 @@ Partial Public Class tblkazesql
         End While
         ' A single leftover leading digit (i = 0) goes alone into the low nibble of the next
         ' byte, with a zero high nibble. Example: 1234 packs as 00 01 23 4C.
-        If i >= 0 Then
+        If i >= 0 And sb >= 0 Then
             pvFieldsIntern.ComputerDateBytes(sb) = Cmmn_ChrToInt(strng.Chars(i))
             sb -= 1
         End If
@@ -546,13 +546,13 @@ Partial Public Class tblkazesql
         tmpsb = Cmmn_ChrToInt(strng.Chars(strng.Length - 1))
         pvFieldsIntern.SortKeyBytes(5) = isMinus + tmpsb * 16
         i = strng.Length - 2
-        While i > 0 And sb > 0
+        While i > 0 And sb >= 0
             tmpi = Cmmn_ChrToInt(strng.Chars(i))
             tmpsb = Cmmn_ChrToInt(strng.Chars(i - 1))
             pvFieldsIntern.SortKeyBytes(sb) = tmpi + tmpsb * 16
             sb -= 1 : i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And sb >= 0 Then
             pvFieldsIntern.SortKeyBytes(sb) = Cmmn_ChrToInt(strng.Chars(i))
             sb -= 1
         End If
@@ -579,13 +579,13 @@ Partial Public Class tblkazesql
         tmpsb = Cmmn_ChrToInt(strng.Chars(strng.Length - 1))
         pvFieldsIntern.StatusBytes(0) = isMinus + tmpsb * 16
         i = strng.Length - 2
-        While i > 0 And sb > 0
+        While i > 0 And sb >= 0
             tmpi = Cmmn_ChrToInt(strng.Chars(i))
             tmpsb = Cmmn_ChrToInt(strng.Chars(i - 1))
             pvFieldsIntern.StatusBytes(sb) = tmpi + tmpsb * 16
             sb -= 1 : i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And sb >= 0 Then
             pvFieldsIntern.StatusBytes(sb) = Cmmn_ChrToInt(strng.Chars(i))
             sb -= 1
         End If
@@ -608,13 +608,13 @@ Partial Public Class tblkazesql
         tmpsb = Cmmn_ChrToInt(strng.Chars(strng.Length - 1))
         pvFieldsIntern.ClockTimeBytes(2) = isMinus + tmpsb * 16
         i = strng.Length - 2
-        While i > 0 And sb > 0
+        While i > 0 And sb >= 0
             tmpi = Cmmn_ChrToInt(strng.Chars(i))
             tmpsb = Cmmn_ChrToInt(strng.Chars(i - 1))
             pvFieldsIntern.ClockTimeBytes(sb) = tmpi + tmpsb * 16
             sb -= 1 : i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And sb >= 0 Then
             pvFieldsIntern.ClockTimeBytes(sb) = Cmmn_ChrToInt(strng.Chars(i))
             sb -= 1
         End If
