@@ -1262,9 +1262,8 @@ Partial Public Class tblzenlavio
         ' Takes digits two at a time from the right and writes them into bytes l_Pos, l_Pos-1 and
         ' so on. The left digit of each pair goes into the high nibble.
         For l_ii = l_Str.Length - 2 To 1 Step -2
-            ' Tested before the write, so byte 0 never receives a pair; at most it receives one
-            ' digit, from the step below.
-            If 0 >= l_Pos Then
+            ' Tested before the write, so the loop stops once byte 0 has received a pair.
+            If 0 > l_Pos Then
                 Exit For
             End If
             l_n2 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii))
@@ -1278,7 +1277,7 @@ Partial Public Class tblzenlavio
         ' An even digit count ends the pair loop with l_ii at 0, leaving one digit over. That
         ' digit goes into the low nibble of the next byte, with a zero high nibble. 42 gives 2C in
         ' byte 3 and 04 in byte 2. An odd count ends with l_ii at -1 and skips this step.
-        If l_ii >= 0 Then
+        If l_ii >= 0 AndAlso l_Pos >= 0 Then
             pvFieldsIntern._dateBytes(l_Pos) = CByte(Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii)))
             l_Pos = l_Pos - 1
         End If
@@ -1306,7 +1305,7 @@ Partial Public Class tblzenlavio
         l_n1 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_Str.Length - 1))
         pvFieldsIntern._sortKeyBytes(5) = CByte(l_s1 + l_n1 * 16)
         For l_ii = l_Str.Length - 2 To 1 Step -2
-            If 0 >= l_Pos Then
+            If 0 > l_Pos Then
                 Exit For
             End If
             l_n2 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii))
@@ -1314,7 +1313,7 @@ Partial Public Class tblzenlavio
             pvFieldsIntern._sortKeyBytes(l_Pos) = CByte(l_n2 + l_n1 * 16)
             l_Pos = l_Pos - 1
         Next
-        If l_ii >= 0 Then
+        If l_ii >= 0 AndAlso l_Pos >= 0 Then
             pvFieldsIntern._sortKeyBytes(l_Pos) = CByte(Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii)))
             l_Pos = l_Pos - 1
         End If
@@ -1338,7 +1337,7 @@ Partial Public Class tblzenlavio
         l_n1 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_Str.Length - 1))
         pvFieldsIntern._deletionDateBytes(3) = CByte(l_s1 + l_n1 * 16)
         For l_ii = l_Str.Length - 2 To 1 Step -2
-            If 0 >= l_Pos Then
+            If 0 > l_Pos Then
                 Exit For
             End If
             l_n2 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii))
@@ -1346,7 +1345,7 @@ Partial Public Class tblzenlavio
             pvFieldsIntern._deletionDateBytes(l_Pos) = CByte(l_n2 + l_n1 * 16)
             l_Pos = l_Pos - 1
         Next
-        If l_ii >= 0 Then
+        If l_ii >= 0 AndAlso l_Pos >= 0 Then
             pvFieldsIntern._deletionDateBytes(l_Pos) = CByte(Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii)))
             l_Pos = l_Pos - 1
         End If
@@ -1374,7 +1373,7 @@ Partial Public Class tblzenlavio
         l_n1 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_Str.Length - 1))
         pvFieldsIntern._deletionRecordNumberBytes(5) = CByte(l_s1 + l_n1 * 16)
         For l_ii = l_Str.Length - 2 To 1 Step -2
-            If 0 >= l_Pos Then
+            If 0 > l_Pos Then
                 Exit For
             End If
             l_n2 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii))
@@ -1382,7 +1381,7 @@ Partial Public Class tblzenlavio
             pvFieldsIntern._deletionRecordNumberBytes(l_Pos) = CByte(l_n2 + l_n1 * 16)
             l_Pos = l_Pos - 1
         Next
-        If l_ii >= 0 Then
+        If l_ii >= 0 AndAlso l_Pos >= 0 Then
             pvFieldsIntern._deletionRecordNumberBytes(l_Pos) = CByte(Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii)))
             l_Pos = l_Pos - 1
         End If
@@ -1407,7 +1406,7 @@ Partial Public Class tblzenlavio
         l_n1 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_Str.Length - 1))
         pvFieldsIntern._deletionArticleNumberBytes(2) = CByte(l_s1 + l_n1 * 16)
         For l_ii = l_Str.Length - 2 To 1 Step -2
-            If 0 >= l_Pos Then
+            If 0 > l_Pos Then
                 Exit For
             End If
             l_n2 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii))
@@ -1415,7 +1414,7 @@ Partial Public Class tblzenlavio
             pvFieldsIntern._deletionArticleNumberBytes(l_Pos) = CByte(l_n2 + l_n1 * 16)
             l_Pos = l_Pos - 1
         Next
-        If l_ii >= 0 Then
+        If l_ii >= 0 AndAlso l_Pos >= 0 Then
             pvFieldsIntern._deletionArticleNumberBytes(l_Pos) = CByte(Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii)))
             l_Pos = l_Pos - 1
         End If
@@ -1442,7 +1441,7 @@ Partial Public Class tblzenlavio
         l_n1 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_Str.Length - 1))
         pvFieldsIntern._recordTypeBytes(0) = CByte(l_s1 + l_n1 * 16)
         For l_ii = l_Str.Length - 2 To 1 Step -2
-            If 0 >= l_Pos Then
+            If 0 > l_Pos Then
                 Exit For
             End If
             l_n2 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii))
@@ -1450,7 +1449,7 @@ Partial Public Class tblzenlavio
             pvFieldsIntern._recordTypeBytes(l_Pos) = CByte(l_n2 + l_n1 * 16)
             l_Pos = l_Pos - 1
         Next
-        If l_ii >= 0 Then
+        If l_ii >= 0 AndAlso l_Pos >= 0 Then
             pvFieldsIntern._recordTypeBytes(l_Pos) = CByte(Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii)))
             l_Pos = l_Pos - 1
         End If
@@ -1474,7 +1473,7 @@ Partial Public Class tblzenlavio
         l_n1 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_Str.Length - 1))
         pvFieldsIntern._secondDateBytes(3) = CByte(l_s1 + l_n1 * 16)
         For l_ii = l_Str.Length - 2 To 1 Step -2
-            If 0 >= l_Pos Then
+            If 0 > l_Pos Then
                 Exit For
             End If
             l_n2 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii))
@@ -1482,7 +1481,7 @@ Partial Public Class tblzenlavio
             pvFieldsIntern._secondDateBytes(l_Pos) = CByte(l_n2 + l_n1 * 16)
             l_Pos = l_Pos - 1
         Next
-        If l_ii >= 0 Then
+        If l_ii >= 0 AndAlso l_Pos >= 0 Then
             pvFieldsIntern._secondDateBytes(l_Pos) = CByte(Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii)))
             l_Pos = l_Pos - 1
         End If
@@ -1506,7 +1505,7 @@ Partial Public Class tblzenlavio
         l_n1 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_Str.Length - 1))
         pvFieldsIntern._secondSortKeyBytes(5) = CByte(l_s1 + l_n1 * 16)
         For l_ii = l_Str.Length - 2 To 1 Step -2
-            If 0 >= l_Pos Then
+            If 0 > l_Pos Then
                 Exit For
             End If
             l_n2 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii))
@@ -1514,7 +1513,7 @@ Partial Public Class tblzenlavio
             pvFieldsIntern._secondSortKeyBytes(l_Pos) = CByte(l_n2 + l_n1 * 16)
             l_Pos = l_Pos - 1
         Next
-        If l_ii >= 0 Then
+        If l_ii >= 0 AndAlso l_Pos >= 0 Then
             pvFieldsIntern._secondSortKeyBytes(l_Pos) = CByte(Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii)))
             l_Pos = l_Pos - 1
         End If
@@ -1548,7 +1547,7 @@ Partial Public Class tblzenlavio
         l_n1 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_Str.Length - 1))
         pvFieldsIntern._recordKindBytes(1) = CByte(l_s1 + l_n1 * 16)
         For l_ii = l_Str.Length - 2 To 1 Step -2
-            If 0 >= l_Pos Then
+            If 0 > l_Pos Then
                 Exit For
             End If
             l_n2 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii))
@@ -1556,7 +1555,7 @@ Partial Public Class tblzenlavio
             pvFieldsIntern._recordKindBytes(l_Pos) = CByte(l_n2 + l_n1 * 16)
             l_Pos = l_Pos - 1
         Next
-        If l_ii >= 0 Then
+        If l_ii >= 0 AndAlso l_Pos >= 0 Then
             pvFieldsIntern._recordKindBytes(l_Pos) = CByte(Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii)))
             l_Pos = l_Pos - 1
         End If
@@ -1581,7 +1580,7 @@ Partial Public Class tblzenlavio
         l_n1 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_Str.Length - 1))
         pvFieldsIntern._clockBytes(2) = CByte(l_s1 + l_n1 * 16)
         For l_ii = l_Str.Length - 2 To 1 Step -2
-            If 0 >= l_Pos Then
+            If 0 > l_Pos Then
                 Exit For
             End If
             l_n2 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii))
@@ -1589,7 +1588,7 @@ Partial Public Class tblzenlavio
             pvFieldsIntern._clockBytes(l_Pos) = CByte(l_n2 + l_n1 * 16)
             l_Pos = l_Pos - 1
         Next
-        If l_ii >= 0 Then
+        If l_ii >= 0 AndAlso l_Pos >= 0 Then
             pvFieldsIntern._clockBytes(l_Pos) = CByte(Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii)))
             l_Pos = l_Pos - 1
         End If
@@ -1613,7 +1612,7 @@ Partial Public Class tblzenlavio
         l_n1 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_Str.Length - 1))
         pvFieldsIntern._passwordBytes(0) = CByte(l_s1 + l_n1 * 16)
         For l_ii = l_Str.Length - 2 To 1 Step -2
-            If 0 >= l_Pos Then
+            If 0 > l_Pos Then
                 Exit For
             End If
             l_n2 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii))
@@ -1621,7 +1620,7 @@ Partial Public Class tblzenlavio
             pvFieldsIntern._passwordBytes(l_Pos) = CByte(l_n2 + l_n1 * 16)
             l_Pos = l_Pos - 1
         Next
-        If l_ii >= 0 Then
+        If l_ii >= 0 AndAlso l_Pos >= 0 Then
             pvFieldsIntern._passwordBytes(l_Pos) = CByte(Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii)))
             l_Pos = l_Pos - 1
         End If
@@ -1645,7 +1644,7 @@ Partial Public Class tblzenlavio
         l_n1 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_Str.Length - 1))
         pvFieldsIntern._deletedBytes(0) = CByte(l_s1 + l_n1 * 16)
         For l_ii = l_Str.Length - 2 To 1 Step -2
-            If 0 >= l_Pos Then
+            If 0 > l_Pos Then
                 Exit For
             End If
             l_n2 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii))
@@ -1653,7 +1652,7 @@ Partial Public Class tblzenlavio
             pvFieldsIntern._deletedBytes(l_Pos) = CByte(l_n2 + l_n1 * 16)
             l_Pos = l_Pos - 1
         Next
-        If l_ii >= 0 Then
+        If l_ii >= 0 AndAlso l_Pos >= 0 Then
             pvFieldsIntern._deletedBytes(l_Pos) = CByte(Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii)))
             l_Pos = l_Pos - 1
         End If
@@ -1677,7 +1676,7 @@ Partial Public Class tblzenlavio
         l_n1 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_Str.Length - 1))
         pvFieldsIntern._serialNumberBytes(2) = CByte(l_s1 + l_n1 * 16)
         For l_ii = l_Str.Length - 2 To 1 Step -2
-            If 0 >= l_Pos Then
+            If 0 > l_Pos Then
                 Exit For
             End If
             l_n2 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii))
@@ -1685,7 +1684,7 @@ Partial Public Class tblzenlavio
             pvFieldsIntern._serialNumberBytes(l_Pos) = CByte(l_n2 + l_n1 * 16)
             l_Pos = l_Pos - 1
         Next
-        If l_ii >= 0 Then
+        If l_ii >= 0 AndAlso l_Pos >= 0 Then
             pvFieldsIntern._serialNumberBytes(l_Pos) = CByte(Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii)))
             l_Pos = l_Pos - 1
         End If
@@ -1710,7 +1709,7 @@ Partial Public Class tblzenlavio
         l_n1 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_Str.Length - 1))
         pvFieldsIntern._sequenceNumberBytes(4) = CByte(l_s1 + l_n1 * 16)
         For l_ii = l_Str.Length - 2 To 1 Step -2
-            If 0 >= l_Pos Then
+            If 0 > l_Pos Then
                 Exit For
             End If
             l_n2 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii))
@@ -1718,7 +1717,7 @@ Partial Public Class tblzenlavio
             pvFieldsIntern._sequenceNumberBytes(l_Pos) = CByte(l_n2 + l_n1 * 16)
             l_Pos = l_Pos - 1
         Next
-        If l_ii >= 0 Then
+        If l_ii >= 0 AndAlso l_Pos >= 0 Then
             pvFieldsIntern._sequenceNumberBytes(l_Pos) = CByte(Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii)))
             l_Pos = l_Pos - 1
         End If
@@ -1751,7 +1750,7 @@ Partial Public Class tblzenlavio
         l_n1 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_Str.Length - 1))
         pvFieldsIntern._exerciseBytes(0) = CByte(l_s1 + l_n1 * 16)
         For l_ii = l_Str.Length - 2 To 1 Step -2
-            If 0 >= l_Pos Then
+            If 0 > l_Pos Then
                 Exit For
             End If
             l_n2 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii))
@@ -1759,7 +1758,7 @@ Partial Public Class tblzenlavio
             pvFieldsIntern._exerciseBytes(l_Pos) = CByte(l_n2 + l_n1 * 16)
             l_Pos = l_Pos - 1
         Next
-        If l_ii >= 0 Then
+        If l_ii >= 0 AndAlso l_Pos >= 0 Then
             pvFieldsIntern._exerciseBytes(l_Pos) = CByte(Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii)))
             l_Pos = l_Pos - 1
         End If
@@ -1789,7 +1788,7 @@ Partial Public Class tblzenlavio
         l_n1 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_Str.Length - 1))
         pvFieldsIntern._amountBytes(8) = CByte(l_s1 + l_n1 * 16)
         For l_ii = l_Str.Length - 2 To 1 Step -2
-            If 0 >= l_Pos Then
+            If 0 > l_Pos Then
                 Exit For
             End If
             l_n2 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii))
@@ -1797,7 +1796,7 @@ Partial Public Class tblzenlavio
             pvFieldsIntern._amountBytes(l_Pos) = CByte(l_n2 + l_n1 * 16)
             l_Pos = l_Pos - 1
         Next
-        If l_ii >= 0 Then
+        If l_ii >= 0 AndAlso l_Pos >= 0 Then
             pvFieldsIntern._amountBytes(l_Pos) = CByte(Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii)))
             l_Pos = l_Pos - 1
         End If
@@ -1822,7 +1821,7 @@ Partial Public Class tblzenlavio
         l_n1 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_Str.Length - 1))
         pvFieldsIntern._amountBeforeRoundingBytes(8) = CByte(l_s1 + l_n1 * 16)
         For l_ii = l_Str.Length - 2 To 1 Step -2
-            If 0 >= l_Pos Then
+            If 0 > l_Pos Then
                 Exit For
             End If
             l_n2 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii))
@@ -1830,7 +1829,7 @@ Partial Public Class tblzenlavio
             pvFieldsIntern._amountBeforeRoundingBytes(l_Pos) = CByte(l_n2 + l_n1 * 16)
             l_Pos = l_Pos - 1
         Next
-        If l_ii >= 0 Then
+        If l_ii >= 0 AndAlso l_Pos >= 0 Then
             pvFieldsIntern._amountBeforeRoundingBytes(l_Pos) = CByte(Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii)))
             l_Pos = l_Pos - 1
         End If
@@ -1856,7 +1855,7 @@ Partial Public Class tblzenlavio
         l_n1 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_Str.Length - 1))
         pvFieldsIntern._amountIntegerBytes(7) = CByte(l_s1 + l_n1 * 16)
         For l_ii = l_Str.Length - 2 To 1 Step -2
-            If 0 >= l_Pos Then
+            If 0 > l_Pos Then
                 Exit For
             End If
             l_n2 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii))
@@ -1864,7 +1863,7 @@ Partial Public Class tblzenlavio
             pvFieldsIntern._amountIntegerBytes(l_Pos) = CByte(l_n2 + l_n1 * 16)
             l_Pos = l_Pos - 1
         Next
-        If l_ii >= 0 Then
+        If l_ii >= 0 AndAlso l_Pos >= 0 Then
             pvFieldsIntern._amountIntegerBytes(l_Pos) = CByte(Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii)))
             l_Pos = l_Pos - 1
         End If
@@ -1890,7 +1889,7 @@ Partial Public Class tblzenlavio
         l_n1 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_Str.Length - 1))
         pvFieldsIntern._amountFractionBytes(1) = CByte(l_s1 + l_n1 * 16)
         For l_ii = l_Str.Length - 2 To 1 Step -2
-            If 0 >= l_Pos Then
+            If 0 > l_Pos Then
                 Exit For
             End If
             l_n2 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii))
@@ -1898,7 +1897,7 @@ Partial Public Class tblzenlavio
             pvFieldsIntern._amountFractionBytes(l_Pos) = CByte(l_n2 + l_n1 * 16)
             l_Pos = l_Pos - 1
         Next
-        If l_ii >= 0 Then
+        If l_ii >= 0 AndAlso l_Pos >= 0 Then
             pvFieldsIntern._amountFractionBytes(l_Pos) = CByte(Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii)))
             l_Pos = l_Pos - 1
         End If
@@ -1926,7 +1925,7 @@ Partial Public Class tblzenlavio
         l_n1 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_Str.Length - 1))
         pvFieldsIntern._invoiceBytes(5) = CByte(l_s1 + l_n1 * 16)
         For l_ii = l_Str.Length - 2 To 1 Step -2
-            If 0 >= l_Pos Then
+            If 0 > l_Pos Then
                 Exit For
             End If
             l_n2 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii))
@@ -1934,7 +1933,7 @@ Partial Public Class tblzenlavio
             pvFieldsIntern._invoiceBytes(l_Pos) = CByte(l_n2 + l_n1 * 16)
             l_Pos = l_Pos - 1
         Next
-        If l_ii >= 0 Then
+        If l_ii >= 0 AndAlso l_Pos >= 0 Then
             pvFieldsIntern._invoiceBytes(l_Pos) = CByte(Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii)))
             l_Pos = l_Pos - 1
         End If
@@ -1959,7 +1958,7 @@ Partial Public Class tblzenlavio
         l_n1 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_Str.Length - 1))
         pvFieldsIntern._interestBytes(3) = CByte(l_s1 + l_n1 * 16)
         For l_ii = l_Str.Length - 2 To 1 Step -2
-            If 0 >= l_Pos Then
+            If 0 > l_Pos Then
                 Exit For
             End If
             l_n2 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii))
@@ -1967,7 +1966,7 @@ Partial Public Class tblzenlavio
             pvFieldsIntern._interestBytes(l_Pos) = CByte(l_n2 + l_n1 * 16)
             l_Pos = l_Pos - 1
         Next
-        If l_ii >= 0 Then
+        If l_ii >= 0 AndAlso l_Pos >= 0 Then
             pvFieldsIntern._interestBytes(l_Pos) = CByte(Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii)))
             l_Pos = l_Pos - 1
         End If
@@ -1991,7 +1990,7 @@ Partial Public Class tblzenlavio
         l_n1 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_Str.Length - 1))
         pvFieldsIntern._bookingBytes(0) = CByte(l_s1 + l_n1 * 16)
         For l_ii = l_Str.Length - 2 To 1 Step -2
-            If 0 >= l_Pos Then
+            If 0 > l_Pos Then
                 Exit For
             End If
             l_n2 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii))
@@ -1999,7 +1998,7 @@ Partial Public Class tblzenlavio
             pvFieldsIntern._bookingBytes(l_Pos) = CByte(l_n2 + l_n1 * 16)
             l_Pos = l_Pos - 1
         Next
-        If l_ii >= 0 Then
+        If l_ii >= 0 AndAlso l_Pos >= 0 Then
             pvFieldsIntern._bookingBytes(l_Pos) = CByte(Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii)))
             l_Pos = l_Pos - 1
         End If
@@ -2024,7 +2023,7 @@ Partial Public Class tblzenlavio
         l_n1 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_Str.Length - 1))
         pvFieldsIntern._bmfDateBytes(3) = CByte(l_s1 + l_n1 * 16)
         For l_ii = l_Str.Length - 2 To 1 Step -2
-            If 0 >= l_Pos Then
+            If 0 > l_Pos Then
                 Exit For
             End If
             l_n2 = Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii))
@@ -2032,7 +2031,7 @@ Partial Public Class tblzenlavio
             pvFieldsIntern._bmfDateBytes(l_Pos) = CByte(l_n2 + l_n1 * 16)
             l_Pos = l_Pos - 1
         Next
-        If l_ii >= 0 Then
+        If l_ii >= 0 AndAlso l_Pos >= 0 Then
             pvFieldsIntern._bmfDateBytes(l_Pos) = CByte(Translate.Cmmn_ChrToInt(l_Str.Chars(l_ii)))
             l_Pos = l_Pos - 1
         End If
