@@ -812,7 +812,7 @@ Partial Public Class BtrieveTable14
             pvByte1 = pvByte1 - 1
             pvZ1 = pvZ1 - 2
         Loop
-        If pvZ1 >= 0 Then pvFieldsIntern.DisplayPriceBytes(pvByte1) = CByte(Cmmn_ChrToInt(pvStBld.Chars(pvZ1))) : pvByte1 = pvByte1 - 1
+        If pvZ1 >= 0 AndAlso pvByte1 >= 0 Then pvFieldsIntern.DisplayPriceBytes(pvByte1) = CByte(Cmmn_ChrToInt(pvStBld.Chars(pvZ1))) : pvByte1 = pvByte1 - 1
         For pvByte1 = pvByte1 To 0 Step -1
             pvFieldsIntern.DisplayPriceBytes(pvByte1) = 0
         Next
@@ -873,7 +873,7 @@ Partial Public Class BtrieveTable14
             pvByte1 = pvByte1 - 1
             pvZ1 = pvZ1 - 2
         Loop
-        If pvZ1 >= 0 Then pvFieldsIntern.BlockedBytes(pvByte1) = CByte(Cmmn_ChrToInt(pvStBld.Chars(pvZ1))) : pvByte1 = pvByte1 - 1
+        If pvZ1 >= 0 AndAlso pvByte1 >= 0 Then pvFieldsIntern.BlockedBytes(pvByte1) = CByte(Cmmn_ChrToInt(pvStBld.Chars(pvZ1))) : pvByte1 = pvByte1 - 1
         For pvByte1 = pvByte1 To 0 Step -1
             pvFieldsIntern.BlockedBytes(pvByte1) = 0
         Next
