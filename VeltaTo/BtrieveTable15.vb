@@ -716,7 +716,7 @@ Partial Public Class BtrieveTable15
             pIdx -= 1
             pPos -= 2
         Loop
-        If pPos >= 0 Then
+        If pPos >= 0 AndAlso pIdx >= 0 Then
             Me.pvFieldsIntern.StockCardPacked(pIdx) = Cmmn_ChrToInt(pValStr.Chars(pPos))
             pIdx -= 1
         End If
@@ -743,7 +743,7 @@ Partial Public Class BtrieveTable15
             pIdx -= 1
             pPos -= 2
         Loop
-        If pPos >= 0 Then
+        If pPos >= 0 AndAlso pIdx >= 0 Then
             Me.pvFieldsIntern.PurchaseCardPacked(pIdx) = Cmmn_ChrToInt(pValStr.Chars(pPos))
             pIdx -= 1
         End If
@@ -798,7 +798,7 @@ Partial Public Class BtrieveTable15
             pIdx -= 1
             pPos -= 2
         Loop
-        If pPos >= 0 Then
+        If pPos >= 0 AndAlso pIdx >= 0 Then
             Me.pvFieldsIntern.BlockedPacked(pIdx) = Cmmn_ChrToInt(pValStr.Chars(pPos))
             pIdx -= 1
         End If
