@@ -621,7 +621,7 @@ Partial Public Class BtrieveTable17
             v_pbt_i = v_pbt_i - 1
             v_pbt_cvli = v_pbt_cvli - 2
         Loop
-        If v_pbt_cvli >= 0 Then
+        If v_pbt_cvli >= 0 AndAlso v_pbt_i >= 0 Then
             pvFieldsIntern._pauMwstCodeBytes(v_pbt_i) = CByte((Cmmn_ChrToInt(v_pbt_cms.Chars(v_pbt_cvli))))
             v_pbt_i = v_pbt_i - 1
         End If
