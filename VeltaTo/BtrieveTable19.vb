@@ -1337,8 +1337,8 @@ Private Sub StructtoDB(ByRef pPtr2 As IntPtr)
 	For i = fldb.Length - 1 To 0 Step - 1
 		If (Translate.Cmmn_IsDigit(fldb(i))) = false Then fldb = fldb.Remove(i,1)
 	Next
-	' j = -1 because the 1-byte field has no room for pairs. Only values from -9 to 9 fit. A
-	' second digit reaches the leftover step with j = -1 and throws IndexOutOfRangeException.
+	' j = -1 because the 1-byte field has no room for pairs. Only values from -9 to 9 fit. Of a
+	' longer value only the last digit is kept.
 	j = -1
 	k = Translate.Cmmn_ChrToInt(fldb(fldb.Length - 1))
 	pvFieldsIntern._chipDeductBcd(0) = l + k*16
@@ -1349,7 +1349,7 @@ Private Sub StructtoDB(ByRef pPtr2 As IntPtr)
 		pvFieldsIntern._chipDeductBcd(j) = k + m*16
 		j = j-1
 	Next
-	if (i >= 0) then
+	if (i >= 0) AndAlso (j >= 0) then
 		pvFieldsIntern._chipDeductBcd(j) = Translate.Cmmn_ChrToInt(fldb(i))
 		j = j-1
 	End if
@@ -1372,7 +1372,7 @@ Private Sub StructtoDB(ByRef pPtr2 As IntPtr)
 		pvFieldsIntern._sqlTailBcd(j) = k + m*16
 		j = j-1
 	Next
-	if (i >= 0) then
+	if (i >= 0) AndAlso (j >= 0) then
 		pvFieldsIntern._sqlTailBcd(j) = Translate.Cmmn_ChrToInt(fldb(i))
 		j = j-1
 	End if
