@@ -94,4 +94,28 @@ Public Class TischplanTests
         Assert.Equal("FENSTER", frm.TischName)
         Assert.True(frm.bnTischnameInsert)
     End Sub
+
+    <Fact>
+    Public Sub Belegter_runder_Tisch_als_Vorlage_beim_Kopieren_wird_uebergangen()
+        ' drei runde Tische; 31 ist belegt, 32 ist rot
+        For Each t As Integer() In {New Integer() {31, -16744448}, New Integer() {32, -65536}, New Integer() {33, -16744448}}
+            umgebung.Schreiben("INSERT INTO katpsqltipl (ID, Bezeichnung, ButtonX, ButtonY, SizeW, SizeH, ButtonTag, TischFarbe, TischRund, TischFarbe2, TischButton, Raum, " &
+                               "Schriftgroesse, Schriftfarbe, Schriftart, Sichtbar, Tischkomma, Winkel, Tischnummer, Personen) " &
+                               "VALUES (" & t(0) & ", '" & t(0) & "', " & (t(0) - 30) * 150 & ", 200, 75, 75, 'Button " & t(0) & "', " & t(1) & ", 1, " & t(1) & ", 0, 1, 9.75, -16777216, 'Arial', 1, 0, 0, " & t(0) & ", 4)")
+        Next
+        umgebung.Schreiben("INSERT INTO kaketisql (ketisqlke, ketisqltinr, ketisqlname, ketisqldatum, ketisqluhrz, ketisqleroeffvonke, ketisqluebung) VALUES (1, 31, '', 301231, 1200, 1, 0)")
+        Dim frm As frmTischplanPVSW = umgebung.Tischplan()
+        Dim runde As List(Of OvalButton) = Tischplanumgebung.Element(Of Button)(frm, "11").Parent.Controls.OfType(Of OvalButton)().Where(Function(o) o.Visible).ToList()
+
+        Tischplanumgebung.Klick(Tischplanumgebung.Steuerelement(frm, "btnCopyTisch"))
+        For Each nr As String In {"31", "32", "33"}
+            Dim tisch As OvalButton = runde.Single(Function(o) o.text = nr)
+            Tischplanumgebung.Maus(tisch, "OnMouseDown", 30, 30)
+            Tischplanumgebung.Maus(tisch, "OnMouseUp", 30, 30)
+        Next
+
+        ' der belegte Tisch wird keine Vorlage: 32 ist es, und 33 bekommt seine Farbe
+        Assert.False(frm.IsDisposed)
+        Assert.Equal(-65536, CInt(umgebung.Abfrage("SELECT TischFarbe FROM katpsqltipl WHERE ID = 33").Rows(0)(0)))
+    End Sub
 End Class
