@@ -745,16 +745,17 @@ Partial Public Class frmTischplanPVSW
             ' Only Gedreht = 1 adds the rotated label; LP is then built but never added.
             If CInt(cRow.Item("Gedreht")) = 1 Then
 
-                Dim breite As Integer = LP.Width
+                Dim breite As Integer = LP.PreferredWidth
                 Dim hoehe As Integer = LP.Height
 
                 LD = New clsLabeldrehen()
 
                 LD.Text = caption_textRaum
-                ' The rotated label gets a square whose side is the plain label's height after its
-                ' font was set, not SizeW or SizeH.
+                ' The rotated label takes the plain label's height as its width and its preferred
+                ' width as its height, both after its font was set, not SizeW or SizeH. LP is on no
+                ' panel, where Mono leaves the Width of an AutoSize label at 0.
                 LD.Width = hoehe
-                LD.Height = hoehe
+                LD.Height = breite
                 LD.Left = LeftRaum
                 LD.Top = TopRaum
                 LD.Tag = Label_Tag_Raum
