@@ -118,4 +118,13 @@ Public Class TischplanTests
         Assert.False(frm.IsDisposed)
         Assert.Equal(-65536, CInt(umgebung.Abfrage("SELECT TischFarbe FROM katpsqltipl WHERE ID = 33").Rows(0)(0)))
     End Sub
+
+    <Fact>
+    Public Sub Belegter_Teil_eines_Tisches_faerbt_seinen_Tisch()
+        ' Teil ,60 von Tisch 11, vom eigenen Bediener belegt
+        umgebung.Schreiben("INSERT INTO kaketisql (ketisqlke, ketisqltinr, ketisqlname, ketisqldatum, ketisqluhrz, ketisqleroeffvonke, ketisqluebung) VALUES (1, 11.6, '', 301231, 1200, 1, 0)")
+        Dim frm As frmTischplanPVSW = umgebung.Tischplan()
+
+        Assert.Equal(Drawing.Color.Red.ToArgb(), Tischplanumgebung.Element(Of Button)(frm, "11").BackColor.ToArgb())
+    End Sub
 End Class
