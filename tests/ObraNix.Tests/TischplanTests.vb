@@ -127,4 +127,24 @@ Public Class TischplanTests
 
         Assert.Equal(Drawing.Color.Red.ToArgb(), Tischplanumgebung.Element(Of Button)(frm, "11").BackColor.ToArgb())
     End Sub
+
+    <Fact>
+    Public Sub Raum_wird_nicht_auf_eine_vergebene_Nummer_umnummeriert()
+        umgebung.Schreiben("INSERT INTO katpsqlraum (RaumIndex, RaumNummer, RaumBezeichnung, RaumFarbe, RaumSchriftart, SchriftGroesse, SchriftFarbe, Raucher) VALUES (3, 5, 'Bar', -1, 'Arial', 10, -16777216, 0)")
+        Dim frm As frmTischplanPVSW = umgebung.Tischplan()
+        ' die Meldung "schon vergeben" (MessageBox) wird geschlossen
+        Using meldung As New Timer With {.Interval = 50}
+            AddHandler meldung.Tick, Sub()
+                                         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                             If f.GetType().Name = "MessageBoxForm" Then f.Close()
+                                         Next
+                                     End Sub
+            meldung.Start()
+            ' wie frmProperty nach "Übernehmen" der Raumeigenschaften
+            frm.RaumindexAenderungenSpeichern(1, 5)
+        End Using
+
+        Assert.Equal(1, umgebung.Abfrage("SELECT * FROM katpsqlraum WHERE RaumNummer = 5").Rows.Count)
+        Assert.Equal(1, CInt(umgebung.Abfrage("SELECT Raum FROM katpsqltipl WHERE ID = 1").Rows(0)(0)))
+    End Sub
 End Class
