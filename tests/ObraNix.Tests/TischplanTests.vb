@@ -147,4 +147,26 @@ Public Class TischplanTests
         Assert.Equal(1, umgebung.Abfrage("SELECT * FROM katpsqlraum WHERE RaumNummer = 5").Rows.Count)
         Assert.Equal(1, CInt(umgebung.Abfrage("SELECT Raum FROM katpsqltipl WHERE ID = 1").Rows(0)(0)))
     End Sub
+
+    <Fact>
+    Public Sub Belegte_Tische_zeigen_nur_den_Gast_ihres_Zimmers()
+        ' Tisch 11 auf Zimmer 12,5 (Gast Meier), Tisch 12 auf Zimmer 12,6 (kein Gast)
+        umgebung.Schreiben("INSERT INTO kaketisql (ketisqlke, ketisqltinr, ketisqlname, ketisqldatum, ketisqluhrz, ketisqleroeffvonke, ketisqluebung, ketisqlreart) VALUES (1, 11, '', 301231, 1200, 1, 0, '+125')")
+        umgebung.Schreiben("INSERT INTO kaketisql (ketisqlke, ketisqltinr, ketisqlname, ketisqldatum, ketisqluhrz, ketisqleroeffvonke, ketisqluebung, ketisqlreart) VALUES (1, 12, '', 301231, 1200, 1, 0, '+126')")
+        umgebung.Schreiben("INSERT INTO kazisql (zizinr, ziname, zizinrmitnachkomma) VALUES (12, 'Meier', 125)")
+        Dim frm As frmTischplanPVSW = umgebung.Tischplan()
+
+        Tischplanumgebung.Klick(Tischplanumgebung.Steuerelement(frm, "btnZiffernblock"))
+
+        Dim mitMeier As New List(Of String)
+        Dim sammeln As Action(Of Control) = Sub(c)
+                                                For Each k As Control In c.Controls
+                                                    If TypeOf k Is Button AndAlso k.Visible AndAlso k.Text.Contains("Meier") Then mitMeier.Add(k.Text)
+                                                    sammeln(k)
+                                                Next
+                                            End Sub
+        sammeln(frm)
+        Assert.Equal(1, mitMeier.Count)
+        Assert.StartsWith("11", mitMeier(0))
+    End Sub
 End Class
