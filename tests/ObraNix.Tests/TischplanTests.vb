@@ -169,4 +169,18 @@ Public Class TischplanTests
         Assert.Equal(1, mitMeier.Count)
         Assert.StartsWith("11", mitMeier(0))
     End Sub
+
+    <Fact>
+    Public Sub Gedrehter_Text_ist_so_hoch_wie_sein_Text_lang()
+        ' im ersten Raum (CreateLabel) und im zweiten (CreateLabel(pnl))
+        For Each raum As Integer In {1, 2}
+            umgebung.Schreiben("INSERT INTO katpsqllabel (id, bezeichnung, buttonx, buttony, sizew, sizeh, labelfarbe, labelkursiv, labelfett, labeltag, raum, gedreht) VALUES (" & raum & ", 'Eingang Terrasse', 300, 100, 20, 120, -1, 0, 0, 'Text " & raum & "Raum " & raum & "', " & raum & ", 1)")
+        Next
+        Dim frm As frmTischplanPVSW = umgebung.Tischplan()
+
+        For Each raum As Integer In {1, 2}
+            Dim gedreht As clsLabeldrehen = frm.Controls.Find("Text " & raum & "Raum " & raum, True).OfType(Of clsLabeldrehen)().Single()
+            Assert.True(gedreht.Height > 3 * gedreht.Width, gedreht.Width & " x " & gedreht.Height)
+        Next
+    End Sub
 End Class
