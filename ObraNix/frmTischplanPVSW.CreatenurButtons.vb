@@ -121,7 +121,7 @@ Partial Public Class frmTischplanPVSW
                                 ' ausgegrauterButton is only set on this path and is not reset per
                                 ' row. It is only read when istBelegt is True, so a stale value
                                 ' from an earlier row is never used.
-                                ausgegrauterButton = Tischrot_violett(BelegtsteTischNr, TischIstVorgemerkt)
+                                ausgegrauterButton = Tischrot_violett(CInt(Fix(VonTisch)), TischIstVorgemerkt)
                             Else
                                 ausgegrauterButton = Tischrot_violett(CInt(BelegtsteTischNr))
                             End If
