@@ -93,11 +93,10 @@ Partial Public Class frmTischplanPVSW
                     'pruefen ob tisch belegt
                     'pruefen ob sich innerhalb der belegten Tischnummern eine befindet die diesemTisch gehoert
                     For Each BelegtsteTischNr In alBelegte_Tische
-                        ' Both sides go through Double.Parse with the current culture, so every
-                        ' occupied entry and every label that reaches this loop must be numeric. A
-                        ' label such as "A1" throws here whenever the occupied list is not empty.
+                        ' Both sides are parsed with the current culture. Every occupied entry must be
+                        ' numeric; a label that is not, such as "A1" or an empty one, matches no entry.
                         VonTisch = Double.Parse(BelegtsteTischNr)
-                        bisBelegt = Double.Parse(Trim(Tischbeschriftung))
+                        If Not Double.TryParse(Trim(Tischbeschriftung), bisBelegt) Then Exit For
                         ' A table owns its own number and its sub-numbers up to .99. Label "12"
                         ' gives the range 12 to 12.99: occupied "12" matches as the table itself,
                         ' "12.5" matches as reserved (TischIstVorgemerkt), and "13" does not
@@ -162,9 +161,9 @@ Partial Public Class frmTischplanPVSW
                     End If
                     'wenn tisch auch ohne Nr angezeigt werden soll  dann Tischbeschriftung loeschen
                     If Trim(Tischbeschriftung) = "0" Then
-                        ' This must come after the occupancy loop, since Double.Parse would throw
-                        ' on the emptied label. A "0" table can still match occupied number 0
-                        ' before its text is blanked.
+                        ' This must come after the occupancy loop, where the emptied label would
+                        ' match nothing. A "0" table can still match occupied number 0 before its
+                        ' text is blanked.
                         Tischbeschriftung = ""
                     End If
                     'pruefen ob es sich um ein zimmer handelt  die zimmernummer dem tisch()text( eigentlich sollte die hotelnr noch davor
