@@ -499,16 +499,15 @@ Partial Public Class BtrieveFile
         For _cnt = _str.Length - 1 To 0 Step -1
             If Not Cmmn_IsDigit(_str(_cnt)) Then _str = _str.Remove(_cnt, 1)
         Next
-        ' _bl8 starts at the second-to-last byte, and the loop stops once it reaches 0. Byte 0
-        ' therefore gets at most the single digit from the If below. The ten bytes hold 1 + 8*2 +
-        ' 1 = 18 digits on write.
+        ' _bl8 starts at the second-to-last byte, and the loop runs down to byte 0. The ten bytes
+        ' hold 1 + 9*2 = 19 digits, as many as reading returns.
         _bl8 = 8
         _hgh = Cmmn_ChrToInt(_str(_str.Length - 1))
         pvFieldsIntern.CardNumberBytes(9) = _sgn + (_hgh * 16)
         _cnt = _str.Length - 2
         ' Each pass puts _str(_cnt) in the low half and the digit before it in the high half, then
         ' steps two digits left and one byte left.
-        Do While _cnt > 0 And _bl8 > 0
+        Do While _cnt > 0 And _bl8 >= 0
             _low = Cmmn_ChrToInt(_str(_cnt))
             _hgh = Cmmn_ChrToInt(_str(_cnt - 1))
             pvFieldsIntern.CardNumberBytes(_bl8) = _low + (_hgh * 16)
@@ -517,7 +516,7 @@ Partial Public Class BtrieveFile
         Loop
         ' An odd digit left over goes alone into the low half of the next byte, with a zero high
         ' half.
-        If _cnt >= 0 Then
+        If _cnt >= 0 And _bl8 >= 0 Then
             pvFieldsIntern.CardNumberBytes(_bl8) = Cmmn_ChrToInt(_str(_cnt))
             _bl8 -= 1
         End If
@@ -540,19 +539,19 @@ Partial Public Class BtrieveFile
         For _cnt = _str.Length - 1 To 0 Step -1
             If Not Cmmn_IsDigit(_str(_cnt)) Then _str = _str.Remove(_cnt, 1)
         Next
-        ' Five bytes hold 1 + 3*2 + 1 = 8 digits on write, while reading returns nine.
+        ' Five bytes hold 1 + 4*2 = 9 digits, as many as reading returns.
         _bl8 = 3
         _hgh = Cmmn_ChrToInt(_str(_str.Length - 1))
         pvFieldsIntern.ChipGroupNumberBytes(4) = _sgn + (_hgh * 16)
         _cnt = _str.Length - 2
-        Do While _cnt > 0 And _bl8 > 0
+        Do While _cnt > 0 And _bl8 >= 0
             _low = Cmmn_ChrToInt(_str(_cnt))
             _hgh = Cmmn_ChrToInt(_str(_cnt - 1))
             pvFieldsIntern.ChipGroupNumberBytes(_bl8) = _low + (_hgh * 16)
             _bl8 -= 1
             _cnt -= 2
         Loop
-        If _cnt >= 0 Then
+        If _cnt >= 0 And _bl8 >= 0 Then
             pvFieldsIntern.ChipGroupNumberBytes(_bl8) = Cmmn_ChrToInt(_str(_cnt))
             _bl8 -= 1
         End If
@@ -568,19 +567,19 @@ Partial Public Class BtrieveFile
             If Not Cmmn_IsDigit(_str(_cnt)) Then _str = _str.Remove(_cnt, 1)
         Next
         ' In a one-byte field _bl8 starts below zero, so only the last digit goes in beside the
-        ' sign. The value must lie between -9 and 9 to be written.
+        ' sign. Only values from -9 to 9 fit; of a longer value only the last digit is kept.
         _bl8 = -1
         _hgh = Cmmn_ChrToInt(_str(_str.Length - 1))
         pvFieldsIntern.DebitBytes(0) = _sgn + (_hgh * 16)
         _cnt = _str.Length - 2
-        Do While _cnt > 0 And _bl8 > 0
+        Do While _cnt > 0 And _bl8 >= 0
             _low = Cmmn_ChrToInt(_str(_cnt))
             _hgh = Cmmn_ChrToInt(_str(_cnt - 1))
             pvFieldsIntern.DebitBytes(_bl8) = _low + (_hgh * 16)
             _bl8 -= 1
             _cnt -= 2
         Loop
-        If _cnt >= 0 Then
+        If _cnt >= 0 And _bl8 >= 0 Then
             pvFieldsIntern.DebitBytes(_bl8) = Cmmn_ChrToInt(_str(_cnt))
             _bl8 -= 1
         End If
@@ -595,19 +594,19 @@ Partial Public Class BtrieveFile
         For _cnt = _str.Length - 1 To 0 Step -1
             If Not Cmmn_IsDigit(_str(_cnt)) Then _str = _str.Remove(_cnt, 1)
         Next
-        ' One-byte field: the value must lie between -9 and 9.
+        ' One-byte field: of a value outside -9 to 9 only the last digit is kept.
         _bl8 = -1
         _hgh = Cmmn_ChrToInt(_str(_str.Length - 1))
         pvFieldsIntern.BlockedAmountBytes(0) = _sgn + (_hgh * 16)
         _cnt = _str.Length - 2
-        Do While _cnt > 0 And _bl8 > 0
+        Do While _cnt > 0 And _bl8 >= 0
             _low = Cmmn_ChrToInt(_str(_cnt))
             _hgh = Cmmn_ChrToInt(_str(_cnt - 1))
             pvFieldsIntern.BlockedAmountBytes(_bl8) = _low + (_hgh * 16)
             _bl8 -= 1
             _cnt -= 2
         Loop
-        If _cnt >= 0 Then
+        If _cnt >= 0 And _bl8 >= 0 Then
             pvFieldsIntern.BlockedAmountBytes(_bl8) = Cmmn_ChrToInt(_str(_cnt))
             _bl8 -= 1
         End If
@@ -618,7 +617,7 @@ Partial Public Class BtrieveFile
         Loop
         pvFieldsIntern.z_081_cdsaldo_nullable = 0
         ' "F2" rounds to two decimals, and the strip loop removes the separator. So 12.34 is
-        ' packed as the digits 1234. With eight digits on write the balance can reach 999999.99 in
+        ' packed as the digits 1234. With nine digits on write the balance can reach 9999999.99 in
         ' either sign.
         _str = pvFields.Balance.ToString("F2")
         If (_str(0) = "-") Then _sgn = &HD Else _sgn = &HC
@@ -629,14 +628,14 @@ Partial Public Class BtrieveFile
         _hgh = Cmmn_ChrToInt(_str(_str.Length - 1))
         pvFieldsIntern.BalanceBytes(4) = _sgn + (_hgh * 16)
         _cnt = _str.Length - 2
-        Do While _cnt > 0 And _bl8 > 0
+        Do While _cnt > 0 And _bl8 >= 0
             _low = Cmmn_ChrToInt(_str(_cnt))
             _hgh = Cmmn_ChrToInt(_str(_cnt - 1))
             pvFieldsIntern.BalanceBytes(_bl8) = _low + (_hgh * 16)
             _bl8 -= 1
             _cnt -= 2
         Loop
-        If _cnt >= 0 Then
+        If _cnt >= 0 And _bl8 >= 0 Then
             pvFieldsIntern.BalanceBytes(_bl8) = Cmmn_ChrToInt(_str(_cnt))
             _bl8 -= 1
         End If
@@ -653,19 +652,19 @@ Partial Public Class BtrieveFile
         For _cnt = _str.Length - 1 To 0 Step -1
             If Not Cmmn_IsDigit(_str(_cnt)) Then _str = _str.Remove(_cnt, 1)
         Next
-        ' Also 8 digits on write.
+        ' Also 9 digits on write.
         _bl8 = 3
         _hgh = Cmmn_ChrToInt(_str(_str.Length - 1))
         pvFieldsIntern.DateBytes(4) = _sgn + (_hgh * 16)
         _cnt = _str.Length - 2
-        Do While _cnt > 0 And _bl8 > 0
+        Do While _cnt > 0 And _bl8 >= 0
             _low = Cmmn_ChrToInt(_str(_cnt))
             _hgh = Cmmn_ChrToInt(_str(_cnt - 1))
             pvFieldsIntern.DateBytes(_bl8) = _low + (_hgh * 16)
             _bl8 -= 1
             _cnt -= 2
         Loop
-        If _cnt >= 0 Then
+        If _cnt >= 0 And _bl8 >= 0 Then
             pvFieldsIntern.DateBytes(_bl8) = Cmmn_ChrToInt(_str(_cnt))
             _bl8 -= 1
         End If
@@ -680,19 +679,19 @@ Partial Public Class BtrieveFile
         For _cnt = _str.Length - 1 To 0 Step -1
             If Not Cmmn_IsDigit(_str(_cnt)) Then _str = _str.Remove(_cnt, 1)
         Next
-        ' Four bytes hold 1 + 2*2 + 1 = 6 digits on write, while reading returns seven.
+        ' Four bytes hold 1 + 3*2 = 7 digits, as many as reading returns.
         _bl8 = 2
         _hgh = Cmmn_ChrToInt(_str(_str.Length - 1))
         pvFieldsIntern.TimeBytes(3) = _sgn + (_hgh * 16)
         _cnt = _str.Length - 2
-        Do While _cnt > 0 And _bl8 > 0
+        Do While _cnt > 0 And _bl8 >= 0
             _low = Cmmn_ChrToInt(_str(_cnt))
             _hgh = Cmmn_ChrToInt(_str(_cnt - 1))
             pvFieldsIntern.TimeBytes(_bl8) = _low + (_hgh * 16)
             _bl8 -= 1
             _cnt -= 2
         Loop
-        If _cnt >= 0 Then
+        If _cnt >= 0 And _bl8 >= 0 Then
             pvFieldsIntern.TimeBytes(_bl8) = Cmmn_ChrToInt(_str(_cnt))
             _bl8 -= 1
         End If
@@ -707,19 +706,19 @@ Partial Public Class BtrieveFile
         For _cnt = _str.Length - 1 To 0 Step -1
             If Not Cmmn_IsDigit(_str(_cnt)) Then _str = _str.Remove(_cnt, 1)
         Next
-        ' One-byte field: the value must lie between -9 and 9.
+        ' One-byte field: of a value outside -9 to 9 only the last digit is kept.
         _bl8 = -1
         _hgh = Cmmn_ChrToInt(_str(_str.Length - 1))
         pvFieldsIntern.BalanceSettledBytes(0) = _sgn + (_hgh * 16)
         _cnt = _str.Length - 2
-        Do While _cnt > 0 And _bl8 > 0
+        Do While _cnt > 0 And _bl8 >= 0
             _low = Cmmn_ChrToInt(_str(_cnt))
             _hgh = Cmmn_ChrToInt(_str(_cnt - 1))
             pvFieldsIntern.BalanceSettledBytes(_bl8) = _low + (_hgh * 16)
             _bl8 -= 1
             _cnt -= 2
         Loop
-        If _cnt >= 0 Then
+        If _cnt >= 0 And _bl8 >= 0 Then
             pvFieldsIntern.BalanceSettledBytes(_bl8) = Cmmn_ChrToInt(_str(_cnt))
             _bl8 -= 1
         End If
@@ -734,19 +733,19 @@ Partial Public Class BtrieveFile
         For _cnt = _str.Length - 1 To 0 Step -1
             If Not Cmmn_IsDigit(_str(_cnt)) Then _str = _str.Remove(_cnt, 1)
         Next
-        ' Also 6 digits on write.
+        ' Also 7 digits on write.
         _bl8 = 2
         _hgh = Cmmn_ChrToInt(_str(_str.Length - 1))
         pvFieldsIntern.ValidFromBytes(3) = _sgn + (_hgh * 16)
         _cnt = _str.Length - 2
-        Do While _cnt > 0 And _bl8 > 0
+        Do While _cnt > 0 And _bl8 >= 0
             _low = Cmmn_ChrToInt(_str(_cnt))
             _hgh = Cmmn_ChrToInt(_str(_cnt - 1))
             pvFieldsIntern.ValidFromBytes(_bl8) = _low + (_hgh * 16)
             _bl8 -= 1
             _cnt -= 2
         Loop
-        If _cnt >= 0 Then
+        If _cnt >= 0 And _bl8 >= 0 Then
             pvFieldsIntern.ValidFromBytes(_bl8) = Cmmn_ChrToInt(_str(_cnt))
             _bl8 -= 1
         End If
@@ -761,19 +760,19 @@ Partial Public Class BtrieveFile
         For _cnt = _str.Length - 1 To 0 Step -1
             If Not Cmmn_IsDigit(_str(_cnt)) Then _str = _str.Remove(_cnt, 1)
         Next
-        ' Also 6 digits on write.
+        ' Also 7 digits on write.
         _bl8 = 2
         _hgh = Cmmn_ChrToInt(_str(_str.Length - 1))
         pvFieldsIntern.ValidToBytes(3) = _sgn + (_hgh * 16)
         _cnt = _str.Length - 2
-        Do While _cnt > 0 And _bl8 > 0
+        Do While _cnt > 0 And _bl8 >= 0
             _low = Cmmn_ChrToInt(_str(_cnt))
             _hgh = Cmmn_ChrToInt(_str(_cnt - 1))
             pvFieldsIntern.ValidToBytes(_bl8) = _low + (_hgh * 16)
             _bl8 -= 1
             _cnt -= 2
         Loop
-        If _cnt >= 0 Then
+        If _cnt >= 0 And _bl8 >= 0 Then
             pvFieldsIntern.ValidToBytes(_bl8) = Cmmn_ChrToInt(_str(_cnt))
             _bl8 -= 1
         End If
@@ -788,20 +787,20 @@ Partial Public Class BtrieveFile
         For _cnt = _str.Length - 1 To 0 Step -1
             If Not Cmmn_IsDigit(_str(_cnt)) Then _str = _str.Remove(_cnt, 1)
         Next
-        ' Two bytes take the last digit beside the sign plus one digit from the If below, so at
-        ' most 99 is written, while reading returns three digits.
+        ' Two bytes take the last digit beside the sign plus a pair in byte 0, so up to 999 is
+        ' written, as many digits as reading returns.
         _bl8 = 0
         _hgh = Cmmn_ChrToInt(_str(_str.Length - 1))
         pvFieldsIntern.BonusPercentBytes(1) = _sgn + (_hgh * 16)
         _cnt = _str.Length - 2
-        Do While _cnt > 0 And _bl8 > 0
+        Do While _cnt > 0 And _bl8 >= 0
             _low = Cmmn_ChrToInt(_str(_cnt))
             _hgh = Cmmn_ChrToInt(_str(_cnt - 1))
             pvFieldsIntern.BonusPercentBytes(_bl8) = _low + (_hgh * 16)
             _bl8 -= 1
             _cnt -= 2
         Loop
-        If _cnt >= 0 Then
+        If _cnt >= 0 And _bl8 >= 0 Then
             pvFieldsIntern.BonusPercentBytes(_bl8) = Cmmn_ChrToInt(_str(_cnt))
             _bl8 -= 1
         End If
@@ -819,19 +818,19 @@ Partial Public Class BtrieveFile
         For _cnt = _str.Length - 1 To 0 Step -1
             If Not Cmmn_IsDigit(_str(_cnt)) Then _str = _str.Remove(_cnt, 1)
         Next
-        ' One-byte field: the value must lie between -9 and 9.
+        ' One-byte field: of a value outside -9 to 9 only the last digit is kept.
         _bl8 = -1
         _hgh = Cmmn_ChrToInt(_str(_str.Length - 1))
         pvFieldsIntern.ExportMarketingBytes(0) = _sgn + (_hgh * 16)
         _cnt = _str.Length - 2
-        Do While _cnt > 0 And _bl8 > 0
+        Do While _cnt > 0 And _bl8 >= 0
             _low = Cmmn_ChrToInt(_str(_cnt))
             _hgh = Cmmn_ChrToInt(_str(_cnt - 1))
             pvFieldsIntern.ExportMarketingBytes(_bl8) = _low + (_hgh * 16)
             _bl8 -= 1
             _cnt -= 2
         Loop
-        If _cnt >= 0 Then
+        If _cnt >= 0 And _bl8 >= 0 Then
             pvFieldsIntern.ExportMarketingBytes(_bl8) = Cmmn_ChrToInt(_str(_cnt))
             _bl8 -= 1
         End If
