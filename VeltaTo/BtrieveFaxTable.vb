@@ -908,7 +908,7 @@ Partial Public Class BtrieveFaxTable
             _ipos -= 1
             _ub2 -= 2
         Loop
-        If _ub2 >= 0 Then
+        If _ub2 >= 0 And _ipos >= 0 Then
             pvFieldsIntern.TimeLevel1Bcd(_ipos) = Cmmn_ChrToInt(_strtmp.Chars(_ub2))
             _ipos -= 1
         End If
@@ -938,7 +938,7 @@ Partial Public Class BtrieveFaxTable
             _ipos -= 1
             _ub2 -= 2
         Loop
-        If _ub2 >= 0 Then
+        If _ub2 >= 0 And _ipos >= 0 Then
             pvFieldsIntern.TimeLevel2Bcd(_ipos) = Cmmn_ChrToInt(_strtmp.Chars(_ub2))
             _ipos -= 1
         End If
@@ -968,7 +968,7 @@ Partial Public Class BtrieveFaxTable
             _ipos -= 1
             _ub2 -= 2
         Loop
-        If _ub2 >= 0 Then
+        If _ub2 >= 0 And _ipos >= 0 Then
             pvFieldsIntern.TimeLevel3Bcd(_ipos) = Cmmn_ChrToInt(_strtmp.Chars(_ub2))
             _ipos -= 1
         End If
