@@ -714,7 +714,7 @@ Partial Public Class BtrieveTable12
             pos -= 2
         Loop
 
-        If pos >= 0 Then
+        If pos >= 0 And cnt >= 0 Then
             pvFieldsIntern._authorization1Bytes(cnt) = CByte(Translate.Cmmn_ChrToInt(tmpString.Chars(pos)))
             cnt -= 1
         End If
@@ -748,7 +748,7 @@ Partial Public Class BtrieveTable12
             pos -= 2
         Loop
 
-        If pos >= 0 Then
+        If pos >= 0 And cnt >= 0 Then
             pvFieldsIntern._authorization2Bytes(cnt) = CByte(Translate.Cmmn_ChrToInt(tmpString.Chars(pos)))
             cnt -= 1
         End If
@@ -782,7 +782,7 @@ Partial Public Class BtrieveTable12
             pos -= 2
         Loop
 
-        If pos >= 0 Then
+        If pos >= 0 And cnt >= 0 Then
             pvFieldsIntern._authorization3Bytes(cnt) = CByte(Translate.Cmmn_ChrToInt(tmpString.Chars(pos)))
             cnt -= 1
         End If
@@ -816,7 +816,7 @@ Partial Public Class BtrieveTable12
             pos -= 2
         Loop
 
-        If pos >= 0 Then
+        If pos >= 0 And cnt >= 0 Then
             pvFieldsIntern._authorization4Bytes(cnt) = CByte(Translate.Cmmn_ChrToInt(tmpString.Chars(pos)))
             cnt -= 1
         End If
@@ -850,7 +850,7 @@ Partial Public Class BtrieveTable12
             pos -= 2
         Loop
 
-        If pos >= 0 Then
+        If pos >= 0 And cnt >= 0 Then
             pvFieldsIntern._authorization5Bytes(cnt) = CByte(Translate.Cmmn_ChrToInt(tmpString.Chars(pos)))
             cnt -= 1
         End If
@@ -884,7 +884,7 @@ Partial Public Class BtrieveTable12
             pos -= 2
         Loop
 
-        If pos >= 0 Then
+        If pos >= 0 And cnt >= 0 Then
             pvFieldsIntern._authorization6Bytes(cnt) = CByte(Translate.Cmmn_ChrToInt(tmpString.Chars(pos)))
             cnt -= 1
         End If
@@ -918,7 +918,7 @@ Partial Public Class BtrieveTable12
             pos -= 2
         Loop
 
-        If pos >= 0 Then
+        If pos >= 0 And cnt >= 0 Then
             pvFieldsIntern._authorization7Bytes(cnt) = CByte(Translate.Cmmn_ChrToInt(tmpString.Chars(pos)))
             cnt -= 1
         End If
@@ -952,7 +952,7 @@ Partial Public Class BtrieveTable12
             pos -= 2
         Loop
 
-        If pos >= 0 Then
+        If pos >= 0 And cnt >= 0 Then
             pvFieldsIntern._authorization8Bytes(cnt) = CByte(Translate.Cmmn_ChrToInt(tmpString.Chars(pos)))
             cnt -= 1
         End If
@@ -986,7 +986,7 @@ Partial Public Class BtrieveTable12
             pos -= 2
         Loop
 
-        If pos >= 0 Then
+        If pos >= 0 And cnt >= 0 Then
             pvFieldsIntern._authorization9Bytes(cnt) = CByte(Translate.Cmmn_ChrToInt(tmpString.Chars(pos)))
             cnt -= 1
         End If
