@@ -758,9 +758,10 @@ Partial Public Class BtrieveTable13
         For i_01 = eval.Length - 1 To 0 Step -1
             If Not Cmmn_IsDigit(eval(i_01)) Then eval = eval.Remove(i_01, 1)
         Next i_01
-        ' Weekday has to stay within -9 to 9. With bt starting at -1, the pairing loop and the
+        ' Weekday fits -9 to 9. With bt starting at -1, the pairing loop and the
         ' zero fill never run. A single digit leaves i_01 at -1, so only byte 0 with digit and
-        ' sign is written. A second digit would reach the If below and index byte -1.
+        ' sign is written. Of a longer value the If below skips the rest, so only the last digit
+        ' is kept.
         bt = 1 - 2
         eval_hi = Cmmn_ChrToInt(eval(eval.Length - 1))
         pvFieldsIntern.WeekdayBytes(0) = CByte(eval_sgn + eval_hi * 16)
@@ -772,7 +773,7 @@ Partial Public Class BtrieveTable13
             bt -= 1
             i_01 -= 2
         Loop
-        If i_01 >= 0 Then
+        If i_01 >= 0 And bt >= 0 Then
             pvFieldsIntern.WeekdayBytes(bt) = CByte(Cmmn_ChrToInt(eval(i_01)))
             bt -= 1
         End If
@@ -797,7 +798,7 @@ Partial Public Class BtrieveTable13
             bt -= 1
             i_01 -= 2
         Loop
-        If i_01 >= 0 Then
+        If i_01 >= 0 And bt >= 0 Then
             pvFieldsIntern.PreBeneBytes(bt) = CByte(Cmmn_ChrToInt(eval(i_01)))
             bt -= 1
         End If
