@@ -522,7 +522,7 @@ Partial Public Class tblkafastsql
             pvFieldsIntern.Mwpr4Packed(myField) = 0
         Next
         pvFieldsIntern.z_020_fastbsmw_nullable = 0
-        ' F0 rounds to a whole number. After rounding, the value must lie between −9 and 9,
+        ' F0 rounds to a whole number. After rounding, only values between −9 and 9 fit,
         ' because the field is one byte holding one digit and the sign: 7 becomes 7C and −3
         ' becomes 3D.
         mySb4 = pvFields.fldfastbsmw.ToString("F0")
@@ -537,8 +537,8 @@ Partial Public Class tblkafastsql
             End If
         Next
         ' myField starts at −1, so the pair loop exits at once. With one digit, myByte is left
-        ' at −1 and the write after the loop is skipped. With two digits, myByte stays at 0
-        ' and that write uses index −1, which raises IndexOutOfRangeException.
+        ' at −1 and the write after the loop is skipped. With more digits, myField −1 skips
+        ' that write as well, so only the last digit is kept.
         myField = -1
         myReg1 = Translate.Cmmn_ChrToInt(mySb4(mySb4.Length - 1))
         pvFieldsIntern.BsmwPacked(0) = CByte(myReg3 + (myReg1 * 16))
@@ -550,7 +550,7 @@ Partial Public Class tblkafastsql
             pvFieldsIntern.BsmwPacked(myField) = CByte(myReg2 + (myReg1 * 16))
             myField = myField - 1
         Next
-        If (myByte >= 0) Then
+        If (myByte >= 0) AndAlso (myField >= 0) Then
             pvFieldsIntern.BsmwPacked(myField) = CType(Translate.Cmmn_ChrToInt(mySb4(myByte)), Byte)
             myField = myField - 1
         End If
@@ -580,7 +580,7 @@ Partial Public Class tblkafastsql
             pvFieldsIntern.BsbdPacked(myField) = CByte(myReg2 + (myReg1 * 16))
             myField = myField - 1
         Next
-        If (myByte >= 0) Then
+        If (myByte >= 0) AndAlso (myField >= 0) Then
             pvFieldsIntern.BsbdPacked(myField) = CType(Translate.Cmmn_ChrToInt(mySb4(myByte)), Byte)
             myField = myField - 1
         End If
@@ -610,7 +610,7 @@ Partial Public Class tblkafastsql
             pvFieldsIntern.PemwPacked(myField) = CByte(myReg2 + (myReg1 * 16))
             myField = myField - 1
         Next
-        If (myByte >= 0) Then
+        If (myByte >= 0) AndAlso (myField >= 0) Then
             pvFieldsIntern.PemwPacked(myField) = CType(Translate.Cmmn_ChrToInt(mySb4(myByte)), Byte)
             myField = myField - 1
         End If
@@ -640,7 +640,7 @@ Partial Public Class tblkafastsql
             pvFieldsIntern.PebdPacked(myField) = CByte(myReg2 + (myReg1 * 16))
             myField = myField - 1
         Next
-        If (myByte >= 0) Then
+        If (myByte >= 0) AndAlso (myField >= 0) Then
             pvFieldsIntern.PebdPacked(myField) = CType(Translate.Cmmn_ChrToInt(mySb4(myByte)), Byte)
             myField = myField - 1
         End If
@@ -670,7 +670,7 @@ Partial Public Class tblkafastsql
             pvFieldsIntern.EvmwPacked(myField) = CByte(myReg2 + (myReg1 * 16))
             myField = myField - 1
         Next
-        If (myByte >= 0) Then
+        If (myByte >= 0) AndAlso (myField >= 0) Then
             pvFieldsIntern.EvmwPacked(myField) = CType(Translate.Cmmn_ChrToInt(mySb4(myByte)), Byte)
             myField = myField - 1
         End If
@@ -700,7 +700,7 @@ Partial Public Class tblkafastsql
             pvFieldsIntern.EvbdPacked(myField) = CByte(myReg2 + (myReg1 * 16))
             myField = myField - 1
         Next
-        If (myByte >= 0) Then
+        If (myByte >= 0) AndAlso (myField >= 0) Then
             pvFieldsIntern.EvbdPacked(myField) = CType(Translate.Cmmn_ChrToInt(mySb4(myByte)), Byte)
             myField = myField - 1
         End If
@@ -730,7 +730,7 @@ Partial Public Class tblkafastsql
             pvFieldsIntern.KumwPacked(myField) = CByte(myReg2 + (myReg1 * 16))
             myField = myField - 1
         Next
-        If (myByte >= 0) Then
+        If (myByte >= 0) AndAlso (myField >= 0) Then
             pvFieldsIntern.KumwPacked(myField) = CType(Translate.Cmmn_ChrToInt(mySb4(myByte)), Byte)
             myField = myField - 1
         End If
@@ -760,7 +760,7 @@ Partial Public Class tblkafastsql
             pvFieldsIntern.KubdPacked(myField) = CByte(myReg2 + (myReg1 * 16))
             myField = myField - 1
         Next
-        If (myByte >= 0) Then
+        If (myByte >= 0) AndAlso (myField >= 0) Then
             pvFieldsIntern.KubdPacked(myField) = CType(Translate.Cmmn_ChrToInt(mySb4(myByte)), Byte)
             myField = myField - 1
         End If
@@ -790,7 +790,7 @@ Partial Public Class tblkafastsql
             pvFieldsIntern.AimwPacked(myField) = CByte(myReg2 + (myReg1 * 16))
             myField = myField - 1
         Next
-        If (myByte >= 0) Then
+        If (myByte >= 0) AndAlso (myField >= 0) Then
             pvFieldsIntern.AimwPacked(myField) = CType(Translate.Cmmn_ChrToInt(mySb4(myByte)), Byte)
             myField = myField - 1
         End If
@@ -820,7 +820,7 @@ Partial Public Class tblkafastsql
             pvFieldsIntern.AibdPacked(myField) = CByte(myReg2 + (myReg1 * 16))
             myField = myField - 1
         Next
-        If (myByte >= 0) Then
+        If (myByte >= 0) AndAlso (myField >= 0) Then
             pvFieldsIntern.AibdPacked(myField) = CType(Translate.Cmmn_ChrToInt(mySb4(myByte)), Byte)
             myField = myField - 1
         End If
