@@ -1143,9 +1143,9 @@ Partial Public Class tblkakasqlfarben
             m = m - 1
             i = i - 2
         Loop
-        ' Only a single-digit id fits. With two digits, i is 0 here while m is -1, and this index
-        ' throws IndexOutOfRangeException. The storable id range is -9 to 9.
-        If i >= 0 Then
+        ' Only a single-digit id fits. With more digits, m is -1 here, so this step is skipped and
+        ' only the last digit is kept. The storable id range is -9 to 9.
+        If i >= 0 And m >= 0 Then
             pvFieldsIntern.IdPacked(m) = Cmmn_ChrToInt(pvStr(i))
             m = m - 1
         End If
@@ -1168,7 +1168,7 @@ Partial Public Class tblkakasqlfarben
         ' Example 123: array byte 1 = 12 + 3 * 16 = &H3C.
         pvFieldsIntern.SubgroupSpacePacked(1) = pvsign + pa * 16
         ' The magnitude must be at most 999. With four or more digits, i is still 0 or above when
-        ' m reaches -1, and the leftover-digit step below throws IndexOutOfRangeException.
+        ' m reaches -1, so the leftover-digit step below is skipped and the leading digits are lost.
         i = pvStr.Length - 2
         ' Each pass packs two digits, the left one in the high nibble. For 123 this sets array
         ' byte 0 = 2 + 1 * 16 = &H12 and leaves both i and m at -1.
@@ -1181,7 +1181,7 @@ Partial Public Class tblkakasqlfarben
         Loop
         ' An odd leading digit goes into a low nibble under a zero high nibble. Example 45: array
         ' byte 1 = &H5C and array byte 0 = &H04.
-        If i >= 0 Then
+        If i >= 0 And m >= 0 Then
             pvFieldsIntern.SubgroupSpacePacked(m) = Cmmn_ChrToInt(pvStr(i))
             m = m - 1
         End If
@@ -1209,7 +1209,7 @@ Partial Public Class tblkakasqlfarben
             m = m - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And m >= 0 Then
             pvFieldsIntern.Subgroup0Packed(m) = Cmmn_ChrToInt(pvStr(i))
             m = m - 1
         End If
@@ -1235,7 +1235,7 @@ Partial Public Class tblkakasqlfarben
             m = m - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And m >= 0 Then
             pvFieldsIntern.Subgroup1Packed(m) = Cmmn_ChrToInt(pvStr(i))
             m = m - 1
         End If
@@ -1261,7 +1261,7 @@ Partial Public Class tblkakasqlfarben
             m = m - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And m >= 0 Then
             pvFieldsIntern.Subgroup2Packed(m) = Cmmn_ChrToInt(pvStr(i))
             m = m - 1
         End If
@@ -1287,7 +1287,7 @@ Partial Public Class tblkakasqlfarben
             m = m - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And m >= 0 Then
             pvFieldsIntern.Subgroup3Packed(m) = Cmmn_ChrToInt(pvStr(i))
             m = m - 1
         End If
@@ -1313,7 +1313,7 @@ Partial Public Class tblkakasqlfarben
             m = m - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And m >= 0 Then
             pvFieldsIntern.Subgroup4Packed(m) = Cmmn_ChrToInt(pvStr(i))
             m = m - 1
         End If
@@ -1339,7 +1339,7 @@ Partial Public Class tblkakasqlfarben
             m = m - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And m >= 0 Then
             pvFieldsIntern.Subgroup5Packed(m) = Cmmn_ChrToInt(pvStr(i))
             m = m - 1
         End If
@@ -1365,7 +1365,7 @@ Partial Public Class tblkakasqlfarben
             m = m - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And m >= 0 Then
             pvFieldsIntern.Subgroup6Packed(m) = Cmmn_ChrToInt(pvStr(i))
             m = m - 1
         End If
@@ -1391,7 +1391,7 @@ Partial Public Class tblkakasqlfarben
             m = m - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And m >= 0 Then
             pvFieldsIntern.Subgroup7Packed(m) = Cmmn_ChrToInt(pvStr(i))
             m = m - 1
         End If
@@ -1417,7 +1417,7 @@ Partial Public Class tblkakasqlfarben
             m = m - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And m >= 0 Then
             pvFieldsIntern.Subgroup8Packed(m) = Cmmn_ChrToInt(pvStr(i))
             m = m - 1
         End If
@@ -1443,7 +1443,7 @@ Partial Public Class tblkakasqlfarben
             m = m - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And m >= 0 Then
             pvFieldsIntern.Subgroup9Packed(m) = Cmmn_ChrToInt(pvStr(i))
             m = m - 1
         End If
@@ -1469,7 +1469,7 @@ Partial Public Class tblkakasqlfarben
             m = m - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And m >= 0 Then
             pvFieldsIntern.SubgroupAPacked(m) = Cmmn_ChrToInt(pvStr(i))
             m = m - 1
         End If
@@ -1495,7 +1495,7 @@ Partial Public Class tblkakasqlfarben
             m = m - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And m >= 0 Then
             pvFieldsIntern.SubgroupBPacked(m) = Cmmn_ChrToInt(pvStr(i))
             m = m - 1
         End If
@@ -1521,7 +1521,7 @@ Partial Public Class tblkakasqlfarben
             m = m - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And m >= 0 Then
             pvFieldsIntern.SubgroupCPacked(m) = Cmmn_ChrToInt(pvStr(i))
             m = m - 1
         End If
@@ -1547,7 +1547,7 @@ Partial Public Class tblkakasqlfarben
             m = m - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And m >= 0 Then
             pvFieldsIntern.SubgroupDPacked(m) = Cmmn_ChrToInt(pvStr(i))
             m = m - 1
         End If
@@ -1573,7 +1573,7 @@ Partial Public Class tblkakasqlfarben
             m = m - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And m >= 0 Then
             pvFieldsIntern.SubgroupEPacked(m) = Cmmn_ChrToInt(pvStr(i))
             m = m - 1
         End If
@@ -1599,7 +1599,7 @@ Partial Public Class tblkakasqlfarben
             m = m - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And m >= 0 Then
             pvFieldsIntern.SubgroupFPacked(m) = Cmmn_ChrToInt(pvStr(i))
             m = m - 1
         End If
@@ -1625,7 +1625,7 @@ Partial Public Class tblkakasqlfarben
             m = m - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And m >= 0 Then
             pvFieldsIntern.SubgroupGPacked(m) = Cmmn_ChrToInt(pvStr(i))
             m = m - 1
         End If
@@ -1651,7 +1651,7 @@ Partial Public Class tblkakasqlfarben
             m = m - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And m >= 0 Then
             pvFieldsIntern.SubgroupHPacked(m) = Cmmn_ChrToInt(pvStr(i))
             m = m - 1
         End If
@@ -1677,7 +1677,7 @@ Partial Public Class tblkakasqlfarben
             m = m - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And m >= 0 Then
             pvFieldsIntern.SubgroupIPacked(m) = Cmmn_ChrToInt(pvStr(i))
             m = m - 1
         End If
@@ -1703,7 +1703,7 @@ Partial Public Class tblkakasqlfarben
             m = m - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And m >= 0 Then
             pvFieldsIntern.SubgroupJPacked(m) = Cmmn_ChrToInt(pvStr(i))
             m = m - 1
         End If
@@ -1729,7 +1729,7 @@ Partial Public Class tblkakasqlfarben
             m = m - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And m >= 0 Then
             pvFieldsIntern.SubgroupKPacked(m) = Cmmn_ChrToInt(pvStr(i))
             m = m - 1
         End If
@@ -1755,7 +1755,7 @@ Partial Public Class tblkakasqlfarben
             m = m - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And m >= 0 Then
             pvFieldsIntern.SubgroupLPacked(m) = Cmmn_ChrToInt(pvStr(i))
             m = m - 1
         End If
@@ -1781,7 +1781,7 @@ Partial Public Class tblkakasqlfarben
             m = m - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And m >= 0 Then
             pvFieldsIntern.SubgroupMPacked(m) = Cmmn_ChrToInt(pvStr(i))
             m = m - 1
         End If
@@ -1807,7 +1807,7 @@ Partial Public Class tblkakasqlfarben
             m = m - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And m >= 0 Then
             pvFieldsIntern.SubgroupNPacked(m) = Cmmn_ChrToInt(pvStr(i))
             m = m - 1
         End If
@@ -1833,7 +1833,7 @@ Partial Public Class tblkakasqlfarben
             m = m - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And m >= 0 Then
             pvFieldsIntern.SubgroupOPacked(m) = Cmmn_ChrToInt(pvStr(i))
             m = m - 1
         End If
@@ -1859,7 +1859,7 @@ Partial Public Class tblkakasqlfarben
             m = m - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And m >= 0 Then
             pvFieldsIntern.SubgroupPPacked(m) = Cmmn_ChrToInt(pvStr(i))
             m = m - 1
         End If
@@ -1885,7 +1885,7 @@ Partial Public Class tblkakasqlfarben
             m = m - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And m >= 0 Then
             pvFieldsIntern.SubgroupQPacked(m) = Cmmn_ChrToInt(pvStr(i))
             m = m - 1
         End If
@@ -1911,7 +1911,7 @@ Partial Public Class tblkakasqlfarben
             m = m - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And m >= 0 Then
             pvFieldsIntern.SubgroupRPacked(m) = Cmmn_ChrToInt(pvStr(i))
             m = m - 1
         End If
@@ -1937,7 +1937,7 @@ Partial Public Class tblkakasqlfarben
             m = m - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And m >= 0 Then
             pvFieldsIntern.SubgroupSPacked(m) = Cmmn_ChrToInt(pvStr(i))
             m = m - 1
         End If
@@ -1963,7 +1963,7 @@ Partial Public Class tblkakasqlfarben
             m = m - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And m >= 0 Then
             pvFieldsIntern.SubgroupTPacked(m) = Cmmn_ChrToInt(pvStr(i))
             m = m - 1
         End If
@@ -1989,7 +1989,7 @@ Partial Public Class tblkakasqlfarben
             m = m - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And m >= 0 Then
             pvFieldsIntern.SubgroupUPacked(m) = Cmmn_ChrToInt(pvStr(i))
             m = m - 1
         End If
@@ -2015,7 +2015,7 @@ Partial Public Class tblkakasqlfarben
             m = m - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And m >= 0 Then
             pvFieldsIntern.SubgroupVPacked(m) = Cmmn_ChrToInt(pvStr(i))
             m = m - 1
         End If
@@ -2041,7 +2041,7 @@ Partial Public Class tblkakasqlfarben
             m = m - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And m >= 0 Then
             pvFieldsIntern.SubgroupWPacked(m) = Cmmn_ChrToInt(pvStr(i))
             m = m - 1
         End If
@@ -2067,7 +2067,7 @@ Partial Public Class tblkakasqlfarben
             m = m - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And m >= 0 Then
             pvFieldsIntern.SubgroupXPacked(m) = Cmmn_ChrToInt(pvStr(i))
             m = m - 1
         End If
@@ -2093,7 +2093,7 @@ Partial Public Class tblkakasqlfarben
             m = m - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And m >= 0 Then
             pvFieldsIntern.SubgroupYPacked(m) = Cmmn_ChrToInt(pvStr(i))
             m = m - 1
         End If
@@ -2119,7 +2119,7 @@ Partial Public Class tblkakasqlfarben
             m = m - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And m >= 0 Then
             pvFieldsIntern.SubgroupZPacked(m) = Cmmn_ChrToInt(pvStr(i))
             m = m - 1
         End If
@@ -2145,7 +2145,7 @@ Partial Public Class tblkakasqlfarben
             m = m - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And m >= 0 Then
             pvFieldsIntern.CardsPacked(m) = Cmmn_ChrToInt(pvStr(i))
             m = m - 1
         End If
@@ -2171,7 +2171,7 @@ Partial Public Class tblkakasqlfarben
             m = m - 1
             i = i - 2
         Loop
-        If i >= 0 Then
+        If i >= 0 And m >= 0 Then
             pvFieldsIntern.SidesPacked(m) = Cmmn_ChrToInt(pvStr(i))
             m = m - 1
         End If
