@@ -108,7 +108,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapVollbild(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -139,7 +139,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapPasswVorgabe(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -170,7 +170,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapBenr(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -270,7 +270,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapOmrgVorza(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -301,7 +301,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapOmrgNachza(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -332,7 +332,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapGalvoNiaInix(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -367,7 +367,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapOmsammelnNachBon(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -398,7 +398,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapOmbdCodeStellenX(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -433,7 +433,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapSchnelleArbuttons(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -464,7 +464,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapSb(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -495,7 +495,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapPrebene(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -526,7 +526,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapRabattProArtikel(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -557,7 +557,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapRgpflicht(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -588,7 +588,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapRgOhneAusdruck(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -619,7 +619,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapRgFragen(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -650,7 +650,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapHauptmaske(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -681,7 +681,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapZurueckZu(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -712,7 +712,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapAutoBd(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -746,7 +746,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapAltTab(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -777,7 +777,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapBonSort(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -808,7 +808,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapRgSort(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -839,7 +839,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapSofortBon(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -870,7 +870,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapRetrueberspringen(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -901,7 +901,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapKarte(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -945,7 +945,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapTigrStatistik(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -976,7 +976,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapExit1Min(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -1007,7 +1007,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapAutoLoetisch(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -1038,7 +1038,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapLogti(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -1069,7 +1069,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapLogBonierSystem(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -1100,7 +1100,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapBdaBrMitCode(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -1131,7 +1131,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapTelvevex(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -1162,7 +1162,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapTelvevexZi(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -1193,7 +1193,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapVorgabeTinr(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -1287,7 +1287,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapTischGleichZimmer(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -1318,7 +1318,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapAutoTizuordnung(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -1349,7 +1349,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapAutoZitizuordnung(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -1380,7 +1380,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapErlaubterRaumnrn(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -1450,7 +1450,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapBonSteuerung(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -1481,7 +1481,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapBonSteuerungChef(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -1512,7 +1512,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapParkenBeiDrucker(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -1546,7 +1546,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapBeilagenRot(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -1577,7 +1577,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapStornoRot(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -1608,7 +1608,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapCopyDatumKasseOff(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -1671,7 +1671,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapPfadCrw(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -1833,7 +1833,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapDisplay(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -1926,7 +1926,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapDisplayPreisBetr(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -1957,7 +1957,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapChip(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -2050,7 +2050,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapHandyChip(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -2081,7 +2081,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapHandyChipZi(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -2112,7 +2112,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapCc(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -2205,7 +2205,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapWaage(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -2333,7 +2333,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapSchluessel(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -2426,7 +2426,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapManuellAnmelden(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -2457,7 +2457,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapTransfer(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -2586,7 +2586,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapSchankDebitAdd1(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -2617,7 +2617,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapSchankDebitSubtr1(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -2648,7 +2648,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapSchankDebitSubtrV(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -2836,7 +2836,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapSchankTiEingabe(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -2867,7 +2867,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapSchankIsb(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -2898,7 +2898,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapSchankKreditBed(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -2929,7 +2929,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapSchankKreditMenge(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -2960,7 +2960,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapSchankChecksumme(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -2991,7 +2991,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapSchankKasMast(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -3053,7 +3053,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapSchankAnzBon(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -3084,7 +3084,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapSchankAnzBd(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -3146,7 +3146,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapSchankAnzNachk(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -3177,7 +3177,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapSchankWallaMini(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -3208,7 +3208,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapSchankWallaAdd(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -3271,7 +3271,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapSchankWallaWvs(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -3302,7 +3302,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapZiAktualisieren(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -3333,7 +3333,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapFilialVerwTcp(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -3364,7 +3364,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapSchankTisch(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -3427,7 +3427,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapSchankBdAn(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -3458,7 +3458,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapSchankBdAb(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -3489,7 +3489,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapTransferMinimize(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -3520,7 +3520,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapTransferPruefen(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -3551,7 +3551,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapTransferStart(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -3582,7 +3582,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapTransferPause(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -3925,7 +3925,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapLadeAnzImpulse(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -3987,7 +3987,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapElpayClient(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -4049,7 +4049,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapCcip(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -4114,7 +4114,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapSpart(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -4145,7 +4145,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapGutschein(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
@@ -4207,7 +4207,7 @@ Partial Public Class BtrieveTable10
             k -= 1
             i -= 2
         End While
-        If i >= 0 Then
+        If i >= 0 And k >= 0 Then
             pvFieldsIntern.FapFiller(k) = CByte(Cmmn_ChrToInt(s(i)))
             k -= 1
         End If
