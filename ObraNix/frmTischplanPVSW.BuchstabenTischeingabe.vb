@@ -445,7 +445,7 @@ Partial Public Class frmTischplanPVSW
             End If
 
             ' An entry below 1, such as 0.50, is never handed over. The entry is deleted instead.
-            If txtTischeingabe.Text.Substring(0, 2) = "0." Then
+            If txtTischeingabe.Text.StartsWith("0.", StringComparison.Ordinal) Then
                 btnTEloeschen_Click(sender, e)
                 Exit Sub
             End If
@@ -512,7 +512,7 @@ Partial Public Class frmTischplanPVSW
                 Exit Sub
             End If
 
-            If txtTischeingabe.Text.Substring(0, 2) = "0," Then
+            If txtTischeingabe.Text.StartsWith("0,", StringComparison.Ordinal) Then
                 btnTEloeschen_Click(sender, e)
                 Exit Sub
             End If
