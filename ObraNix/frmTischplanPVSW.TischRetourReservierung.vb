@@ -330,7 +330,7 @@ Partial Public Class frmTischplanPVSW
             If txtTischeingabe.Text <> "0.00" Then
                 ' A number with a zero integer part, such as "0.50", is not accepted as a table.
                 ' The input is cleared and the form stays open.
-                If txtTischeingabe.Text.Substring(0, 2) = "0." Then
+                If txtTischeingabe.Text.StartsWith("0.", StringComparison.Ordinal) Then
                     btnTEloeschen_Click(sender, e)
                     Exit Sub
                 End If
@@ -404,7 +404,7 @@ Partial Public Class frmTischplanPVSW
 
             ' This branch mirrors the Swiss branch above with "," as the separator.
             If txtTischeingabe.Text <> "0,00" Then
-                If txtTischeingabe.Text.Substring(0, 2) = "0," Then
+                If txtTischeingabe.Text.StartsWith("0,", StringComparison.Ordinal) Then
                     btnTEloeschen_Click(sender, e)
                     Exit Sub
                 End If
