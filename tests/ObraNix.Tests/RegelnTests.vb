@@ -76,4 +76,18 @@ Public Class RegelnTests
         Assert.Equal(1, CInt(umgebung.Abfrage("SELECT Tischkomma FROM katpsqltipl WHERE ID = 1").Rows(0)(0)))
         Assert.NotNull(Tischplanumgebung.Element(Of Button)(frm, ",10"))
     End Sub
+
+    <Theory>
+    <InlineData("btnTENOK")>
+    <InlineData("btnTEok")>
+    Public Sub Vorgegebene_einstellige_Tischnummer_wird_uebergeben(taste As String)
+        Dim frm As frmTischplanPVSW = umgebung.Tischplan()
+        ' wie der Aufrufer: Tisch 5 vorgeben, dann wird der Plan aktiviert
+        frm.Tischnummer_einstellen("5", True)
+        GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, {EventArgs.Empty})
+
+        Tischplanumgebung.Klick(Tischplanumgebung.Steuerelement(frm, taste))
+
+        Assert.Equal(500L, frm.Tischnummer_GALRETOR_uebergeben())
+    End Sub
 End Class
