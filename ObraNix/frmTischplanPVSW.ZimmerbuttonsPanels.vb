@@ -723,6 +723,8 @@ Partial Public Class frmTischplanPVSW
                     End If
                 Else
                     Me.Controls.Remove(iControl)
+                    alAktPanel.Remove(iControl)
+                    iControl.Dispose()
                     ' Removing a control changes Me.Controls while it is being walked, so each
                     ' removal starts a new scan by recursion; the recursion ends once no paBT
                     ' panel is left.
