@@ -101,11 +101,10 @@ Partial Public Class frmTischplanPVSW
 
         Dim ctlControl As Control
         ' The controls are copied with ToList so that removing a panel does not change the
-        ' collection being walked. Every Panel on the form needs a name of at least four
-        ' characters, or Substring throws.
+        ' collection being walked.
         For Each ctlControl In Me.Controls.Cast(Of Control)().ToList()
             If TypeOf ctlControl Is Panel Then
-                If ctlControl.Name.Substring(0, 4) = "paBT" Then
+                If ctlControl.Name.StartsWith("paBT", StringComparison.Ordinal) Then
                     Me.Controls.Remove(ctlControl)
                     alAktPanel.Remove(DirectCast(ctlControl, Panel))
                     ctlControl.Dispose()
