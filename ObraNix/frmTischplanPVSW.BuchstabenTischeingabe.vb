@@ -204,7 +204,7 @@ Partial Public Class frmTischplanPVSW
                 Continue For
             End If
 
-            If (ctrl.Name.Substring(0, 4) <> "paBT") Then
+            If (Not ctrl.Name.StartsWith("paBT", StringComparison.Ordinal)) Then
                 Continue For
             End If
 
@@ -245,7 +245,7 @@ Partial Public Class frmTischplanPVSW
                 Continue For
             End If
 
-            If (ctrl.Name.Substring(0, 4) <> "paBT") Then
+            If (Not ctrl.Name.StartsWith("paBT", StringComparison.Ordinal)) Then
                 Continue For
             End If
 
