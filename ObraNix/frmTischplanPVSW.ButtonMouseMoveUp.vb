@@ -505,7 +505,7 @@ Partial Public Class frmTischplanPVSW
                     ' whitened, so the next room switch can restore them.
                     For Each ctrl As Control In Me.Controls
                         If TypeOf ctrl Is Button Then
-                            If ctrl.Name.Substring(0, 4) = "Raum" Then
+                            If ctrl.Name.StartsWith("Raum", StringComparison.Ordinal) Then
                                 If CType(ctrl.Tag, Integer) = Aktueller_Raum Then
                                     origRaumBackcolor = ctrl.BackColor
                                     origRaumForecolor = ctrl.ForeColor
@@ -601,7 +601,7 @@ Partial Public Class frmTischplanPVSW
 
                     If TypeOf ctrl Is Button Then
 
-                        If ctrl.Name.Substring(0, 4) = "Raum" Then
+                        If ctrl.Name.StartsWith("Raum", StringComparison.Ordinal) Then
                             If CType(ctrl.Tag, Integer) = origRaumnummer Then
                                 If Not Zimmernrgedrueckt Then
                                     ctrl.BackColor = origRaumBackcolor
@@ -609,7 +609,7 @@ Partial Public Class frmTischplanPVSW
 
                                 End If
                             End If
-                        ElseIf ctrl.Name.Substring(0, 4) = "zimZ" Then
+                        ElseIf ctrl.Name.StartsWith("zimZ", StringComparison.Ordinal) Then
                             ctrl.ForeColor = Color.Black
                             ctrl.BackColor = Color.PaleGreen
                         End If
