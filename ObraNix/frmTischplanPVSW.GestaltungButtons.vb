@@ -422,11 +422,9 @@ Partial Public Class frmTischplanPVSW
                 'Jedes Steuerelement wir den neuen dem Bildschirm angepassten Faktoren X und Y angepasst
                 'Die Werte des Arrays werden als ursprünglichen Daten vom Form geholt um einen "Vermatschungseffekt" zu vermeiden!
                 'Positionen und Größen werden geändert
-                If ctl.Name.Substring(0, 4) = "Butt" Or ctl.Name.Substring(0, 4) = "Zusa" Then
+                If ctl.Name.StartsWith("Butt", StringComparison.Ordinal) Or ctl.Name.StartsWith("Zusa", StringComparison.Ordinal) Then
                     ' Butt and Zusa are the prefixes Runder_Button gives table buttons and extra
-                    ' elements, so those controls keep their current bounds and font here. Any
-                    ' name reaching this test must have at least four characters, or Substring
-                    ' throws.
+                    ' elements, so those controls keep their current bounds and font here.
                     Continue For
                 End If
 
