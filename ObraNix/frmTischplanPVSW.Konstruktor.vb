@@ -467,11 +467,9 @@ Partial Public Class frmTischplanPVSW
                 zimmerabk = "Raum"
             End If
             For Each ctrl In Controls
-                ' Only controls placed directly on the form are searched. Every Button there
-                ' needs a name of at least four characters, or Substring throws and the
-                ' constructor ends in the Catch. Matching buttons need a Tag that CInt can
-                ' convert.
-                If TypeOf ctrl Is Button AndAlso ctrl.Name.Substring(0, 4) = "" + zimmerabk + "" Then
+                ' Only controls placed directly on the form are searched. Matching buttons need
+                ' a Tag that CInt can convert.
+                If TypeOf ctrl Is Button AndAlso ctrl.Name.StartsWith(zimmerabk, StringComparison.Ordinal) Then
                     ' With number 0, the button tagged 1 is shown as pressed, and
                     ' origRaumnummer records 1.
                     If aktuelleZimmerbuttonnummer = 0 Then
