@@ -193,15 +193,13 @@ WeiterMitFelder:
             Dim ctrl As Control
             For Each ctrl In Me.Controls
                 If TypeOf (ctrl) Is Button Then
-                    ' Every Button placed directly on the form needs a name of at least four
-                    ' characters, because Substring(0, 4) throws otherwise. Room buttons also need
-                    ' a Tag that converts with CInt.
-                    If ctrl.Name.Substring(0, 4) = "Raum" Then
+                    ' Room buttons need a Tag that converts with CInt.
+                    If ctrl.Name.StartsWith("Raum", StringComparison.Ordinal) Then
                         If CInt(ctrl.Tag) = RaumNr Then
                             ctrl.BackColor = Color.White
                             ctrl.ForeColor = Color.Black
                         End If
-                    ElseIf ctrl.Name.Substring(0, 4) = "zimZ" Then
+                    ElseIf ctrl.Name.StartsWith("zimZ", StringComparison.Ordinal) Then
                         ctrl.BackColor = Color.PaleGreen
                         ctrl.ForeColor = Color.Black
                     End If
@@ -241,7 +239,7 @@ WeiterMitFelder:
             Dim ctrl As Control
             For Each ctrl In Me.Controls
                 If TypeOf (ctrl) Is Button Then
-                    If ctrl.Name.Substring(0, 4) = "Raum" Then
+                    If ctrl.Name.StartsWith("Raum", StringComparison.Ordinal) Then
                         If CInt(ctrl.Tag) = origRaumnummer Then
                             ctrl.ForeColor = Color.Black
                             ctrl.BackColor = Color.White
