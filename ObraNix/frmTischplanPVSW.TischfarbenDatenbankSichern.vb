@@ -121,9 +121,7 @@ Partial Public Class frmTischplanPVSW
         If origRaumnummer <> 0 Then
             For Each raumButton In Me.Controls
                 If TypeOf raumButton Is Button Then
-                    ' Every Button placed directly on the form needs a name of at least four
-                    ' characters, or Substring throws.
-                    If CStr(raumButton.Name.Substring(0, 4)) = "Raum" Then
+                    If raumButton.Name.StartsWith("Raum", StringComparison.Ordinal) Then
                         If CInt(raumButton.Tag) = origRaumnummer Then
                             ' Colours are reset only when no room number was pressed. The flag is
                             ' cleared afterwards in every case, even when origRaumnummer is 0.
