@@ -144,9 +144,8 @@ Partial Public Class frmTischplanPVSW
 
             For Each btn In Me.Controls
                 If TypeOf btn Is Button Then
-                    ' Every Button on the form needs a name of at least four characters, or
-                    ' Substring throws. Buttons starting with "Raum" need a numeric Tag for CInt.
-                    If btn.Name.Substring(0, 4) = "Raum" Then
+                    ' Buttons starting with "Raum" need a numeric Tag for CInt.
+                    If btn.Name.StartsWith("Raum", StringComparison.Ordinal) Then
                         If CInt(btn.Tag) = origRaumnummer Then
                             btn.ForeColor = Color.Black
                             btn.BackColor = Color.White
@@ -552,7 +551,7 @@ Partial Public Class frmTischplanPVSW
             If TypeOf btn Is Button Then
                 ' Returning to the main room resets every button named with "zimZ" to the normal
                 ' colours. AktuellerPanel must be set before this runs.
-                If btn.Name.Substring(0, 4) = "zimZ" Then
+                If btn.Name.StartsWith("zimZ", StringComparison.Ordinal) Then
                     btn.ForeColor = Color.Black
                     btn.BackColor = Color.PaleGreen
                 End If
