@@ -524,20 +524,19 @@ Partial Public Class frmTischplanPVSW
         aktuellgedrueckterZimmerbutton = vglButtonNumber
         aktuelleZimmerbuttonnummer = aktuellgedrueckterZimmerbutton
         ' origRaumnummer is tested as a number: 0 means no room was selected before, so no colors
-        ' are restored. Every Button placed directly on the form needs a Name of at least four
-        ' characters for Substring(0, 4).
+        ' are restored.
         If origRaumnummer Then
             ''was ist wenn der (vorherige) Raum ein belegter Raum ist!?
             For Each aktRaumobjekt As Control In Me.Controls
                 If TypeOf aktRaumobjekt Is Button Then
-                    If aktRaumobjekt.Name.Substring(0, 4) = "Raum" Then
+                    If aktRaumobjekt.Name.StartsWith("Raum", StringComparison.Ordinal) Then
                         If CType(aktRaumobjekt.Tag, Integer) = origRaumnummer Then
                             If Zimmernrgedrueckt = False Then
                                 aktRaumobjekt.BackColor = origRaumBackcolor
                                 aktRaumobjekt.ForeColor = origRaumForecolor
                             End If
                         End If
-                    ElseIf aktRaumobjekt.Name.Substring(0, 4) = "zimZ" Then
+                    ElseIf aktRaumobjekt.Name.StartsWith("zimZ", StringComparison.Ordinal) Then
                         If CType(aktRaumobjekt.Tag, Integer) = origRaumnummer Then
                             If Zimmernrgedrueckt Then
                                 aktRaumobjekt.BackColor = Color.PaleGreen
