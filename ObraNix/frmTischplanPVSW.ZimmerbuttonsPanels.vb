@@ -691,10 +691,10 @@ Partial Public Class frmTischplanPVSW
         For i As Integer = Me.Controls.Count - 1 To 0 Step -1
             iControl = Me.Controls(i)
             If IsNothing(iControl) Then
-            ElseIf iControl.Name.Substring(0, 4) = "pnlZ" Then
+            ElseIf iControl.Name.StartsWith("pnlZ", StringComparison.Ordinal) Then
                 iControl.Controls.Clear()
                 Me.Controls.Remove(iControl)
-            ElseIf iControl.Name.Substring(0, 4) = "zimZ" Then
+            ElseIf iControl.Name.StartsWith("zimZ", StringComparison.Ordinal) Then
                 Me.Controls.Remove(iControl)
             End If
         Next
@@ -711,7 +711,7 @@ Partial Public Class frmTischplanPVSW
 
         For Each iControl In Me.Controls
             If IsNothing(iControl) Then
-            ElseIf iControl.Name.Substring(0, 4) = "paBT" Then
+            ElseIf iControl.Name.StartsWith("paBT", StringComparison.Ordinal) Then
                 If Wert = False Then
                     ' The text after "paBT" is converted to Integer implicitly under Option Strict
                     ' Off; a suffix that is not a number throws InvalidCastException.
@@ -759,7 +759,7 @@ Partial Public Class frmTischplanPVSW
     Private Sub Zimmerauswahlbutton_sichtbar(ByVal Wert As Boolean, ByVal Plus As Boolean, ByVal Gleich As Boolean)
         Dim iControl As Control
         For Each iControl In Me.Controls
-            If iControl.Name.Substring(0, 4) = "zimZ" Then
+            If iControl.Name.StartsWith("zimZ", StringComparison.Ordinal) Then
                 If Wert = False Then
                     iControl.Visible = False
                     'B 605 neuer Funktionsaufruf
