@@ -607,7 +607,7 @@ Partial Public Class frmTischplanPVSW
                 lstbZimmerzuordnung.Left = pnlTisch.Left
                 ' The list is shifted up by 2 pixels scaled by resolution. With a factor of 1.5
                 ' this is 3 pixels.
-                lstbZimmerzuordnung.Top = pnlTisch.Top - CInt(2.0 * FaktorAufloesungX)
+                lstbZimmerzuordnung.Top = pnlTisch.Top - CInt(2.0 * FaktorAufloesungY)
                 btnSgzu.BackColor = Color.FromArgb(0, 78, 152)
                 btnZizu.BackColor = Color.FromKnownColor(KnownColor.OrangeRed)
                 lstbZimmerzuordnung.Visible = True
@@ -621,7 +621,7 @@ Partial Public Class frmTischplanPVSW
             Me.cmdAbbrechen_Click(sender, e)
             ZimmerListbox_auslesen()
             lstbZimmerzuordnung.Left = pnlTisch.Left
-            lstbZimmerzuordnung.Top = pnlTisch.Top - CInt(2.0 * FaktorAufloesungX)
+            lstbZimmerzuordnung.Top = pnlTisch.Top - CInt(2.0 * FaktorAufloesungY)
             btnZizu.BackColor = Color.FromKnownColor(KnownColor.OrangeRed)
             lstbZimmerzuordnung.Visible = True
             lstbZimmerzuordnung.ClearSelected()
@@ -648,7 +648,7 @@ Partial Public Class frmTischplanPVSW
                 nurStammgaeste_anzeigen = True
                 ZimmerListbox_auslesen()
                 lstbZimmerzuordnung.Left = pnlTisch.Left
-                lstbZimmerzuordnung.Top = pnlTisch.Top - CInt(2.0 * FaktorAufloesungX)
+                lstbZimmerzuordnung.Top = pnlTisch.Top - CInt(2.0 * FaktorAufloesungY)
                 btnZizu.BackColor = Color.FromArgb(0, 78, 152)
                 btnSgzu.BackColor = Color.FromKnownColor(KnownColor.OrangeRed)
                 lstbZimmerzuordnung.Visible = True
@@ -663,7 +663,7 @@ Partial Public Class frmTischplanPVSW
             nurStammgaeste_anzeigen = True
             ZimmerListbox_auslesen()
             lstbZimmerzuordnung.Left = pnlTisch.Left
-            lstbZimmerzuordnung.Top = pnlTisch.Top - CInt(2.0 * FaktorAufloesungX)
+            lstbZimmerzuordnung.Top = pnlTisch.Top - CInt(2.0 * FaktorAufloesungY)
             btnSgzu.BackColor = Color.FromKnownColor(KnownColor.OrangeRed)
             lstbZimmerzuordnung.Visible = True
             lstbZimmerzuordnung.ClearSelected()
