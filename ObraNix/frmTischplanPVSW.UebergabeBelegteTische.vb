@@ -414,7 +414,7 @@ Partial Public Class frmTischplanPVSW
                     If isTicketUeb = True Or isTimeout = True Then
                         bedienerUebereinstimmend = True
                     Else
-                        If (CType(cRow("ketisqleroeffvonke"), String).Trim = aktueller_Bediener.Trim) Or Trim((CType(cRow("ketisqlke"), String)).Trim) = "ZZ" Then
+                        If (cRow("ketisqleroeffvonke").ToString().Trim = aktueller_Bediener.Trim) Or Trim((CType(cRow("ketisqlke"), String)).Trim) = "ZZ" Then
                             bedienerUebereinstimmend = False
                         Else
                             bedienerUebereinstimmend = True
@@ -451,7 +451,7 @@ Partial Public Class frmTischplanPVSW
                         End If
                     Else ' Lust und Konsultation abfangen !
 
-                        If Trim((CType(cRow("ketisqleroeffvonke"), String)).Trim) = aktueller_Bediener.Trim Or Trim((CType(cRow("ketisqlke"), String)).Trim) = "ZZ" Then
+                        If Trim(cRow("ketisqleroeffvonke").ToString().Trim) = aktueller_Bediener.Trim Or Trim((CType(cRow("ketisqlke"), String)).Trim) = "ZZ" Then
                             ' A sub-table with one decimal digit gets a trailing zero, for example
                             ' "12,5" becomes "12,50", so every sub-table shows two decimals.
                             If Length - Decimalseparatorpos < 3 Then
