@@ -90,4 +90,15 @@ Public Class RegelnTests
 
         Assert.Equal(500L, frm.Tischnummer_GALRETOR_uebergeben())
     End Sub
+
+    <Fact>
+    Public Sub Belegter_Tisch_ohne_Eroeffner_wird_gezeigt_und_gelistet()
+        umgebung.Schreiben("INSERT INTO kaketisql (ketisqlke, ketisqltinr, ketisqlname, ketisqldatum, ketisqluhrz, ketisqleroeffvonke, ketisqluebung) VALUES (1, 11, '', 301231, 1200, NULL, 0)")
+        Dim frm As frmTischplanPVSW = umgebung.Tischplan()
+        Assert.NotNull(Tischplanumgebung.Element(Of Button)(frm, "11"))
+
+        Tischplanumgebung.Klick(Tischplanumgebung.Steuerelement(frm, "btnZiffernblock"))
+
+        Assert.NotNull(Tischplanumgebung.Steuerelement(frm, "Tischbelegt 11"))
+    End Sub
 End Class
