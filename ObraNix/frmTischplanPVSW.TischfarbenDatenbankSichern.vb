@@ -202,7 +202,7 @@ Partial Public Class frmTischplanPVSW
         For Each brow In belegteTischeTeilDT.Rows
 
             If Trim(brow("ketisqlke")) = "ZZ" Then
-                If Trim(brow("ketisqleroeffvonke")) = aktueller_Bediener Then
+                If Trim(brow("ketisqleroeffvonke").ToString()) = aktueller_Bediener Then
                     Tischrot_violett = True
                 Else
                     Tischrot_violett = False
@@ -233,7 +233,7 @@ Partial Public Class frmTischplanPVSW
         For Each brow In belegteTischeTeilDT.Rows
 
             If Trim(brow("ketisqlke")) = "ZZ" Then
-                If Trim(brow("ketisqleroeffvonke")) = aktueller_Bediener Then
+                If Trim(brow("ketisqleroeffvonke").ToString()) = aktueller_Bediener Then
                     Tischrot_violett = True
                 Else
                     Tischrot_violett = False
