@@ -637,10 +637,9 @@ Partial Public Class AccountJournalTable
         Dim pOwner As IntPtr
         ' The appended character only reserves space: its byte at lDatPthL - 2 is overwritten with
         ' 0, so the engine sees the path followed by a terminator. Example: a 10-character path
-        ' gives a 12-byte buffer with 0 at byte 10 and byte 11 left unset. The copy assumes
-        ' Encoding.Default yields one byte per character.
+        ' gives a 12-byte buffer with 0 at byte 10 and byte 11 left unset.
         Dim pDatPth As String = pvDataPath & lybtrcom.Translate.Cmmn_GetChar(&H20)
-        Dim lDatPthL As Int16 = pDatPth.Length + 1
+        Dim lDatPthL As Int16 = System.Text.Encoding.Default.GetByteCount(pDatPth) + 1
         Dim pDatPthP As IntPtr = Marshal.AllocHGlobal(lDatPthL)
         ' An owner name of only blanks counts as none: a null pointer and length 0 are passed, and
         ' nothing is freed afterwards.
@@ -669,7 +668,7 @@ Partial Public Class AccountJournalTable
         Dim lTmp As Int16 = 0
         Dim pOwner As IntPtr
         Dim pDatPth As String = pvDataPath & lybtrcom.Translate.Cmmn_GetChar(&H20)
-        Dim lDatPthL As Int16 = pDatPth.Length + 1
+        Dim lDatPthL As Int16 = System.Text.Encoding.Default.GetByteCount(pDatPth) + 1
         Dim pDatPthP As IntPtr = Marshal.AllocHGlobal(lDatPthL)
         If pvOwnerName.Trim.Length = 0 Then
             lTmp = 0
@@ -1290,20 +1289,19 @@ Partial Public Class AccountJournalTable
 
 #Region " SetDirectory "
     Public Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Int16
-        ' The directory is sent as a 0-terminated string, assuming one byte per character. No
-        ' position block is passed.
-        Dim pPtr As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pPtr, pvDirectory.Length)
-        Cmmn_WriteByte(pPtr, pvDirectory.Length, 0)
+        ' The directory is sent as a 0-terminated string. No position block is passed.
+        Dim pPtr As IntPtr = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(pPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         Dim lByte As Int16 = BTRCALLID(17, Nothing, IntPtr.Zero, 0, pPtr, 0, 0, ClientId)
         Marshal.FreeHGlobal(pPtr)
         Return lByte
 
     End Function
     Public Overridable Function btrSetDirectory() As Int16
-        Dim pPtr As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pPtr, pvDirectory.Length)
-        Cmmn_WriteByte(pPtr, pvDirectory.Length, 0)
+        Dim pPtr As IntPtr = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(pPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         Dim lByte As Int16 = BTRCALL(17, Nothing, IntPtr.Zero, 0, pPtr, 0, 0)
         Marshal.FreeHGlobal(pPtr)
         Return lByte
