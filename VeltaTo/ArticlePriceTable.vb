@@ -991,7 +991,7 @@ Partial Public Class ArticlePriceTable
     ' The extra character reserves the byte that is overwritten with zero at pchPLen - 2, so the
     ' whole path is sent zero-terminated.
     sPath = pvDataPath & Cmmn_GetChar(32)
-    pchPLen = sPath.Length + 1
+    pchPLen = Encoding.Default.GetByteCount(sPath) + 1
     pchP = Marshal.AllocHGlobal(pchPLen)
     ' A blank or whitespace-only owner is sent as a null pointer with length 0. Only a non-blank
     ' owner gets a buffer, and only that buffer is freed after the call.
@@ -1026,7 +1026,7 @@ Partial Public Class ArticlePriceTable
     Dim sPath As String
 
     sPath = pvDataPath & Cmmn_GetChar(32)
-    pchPLen = sPath.Length + 1
+    pchPLen = Encoding.Default.GetByteCount(sPath) + 1
     pchP = Marshal.AllocHGlobal(pchPLen)
     If pvOwnerName.Trim.Length = 0 Then
       pchOLen = 0
@@ -1880,9 +1880,9 @@ Partial Public Class ArticlePriceTable
 
     ' Operation 17 uses no position block. The directory is sent as a zero-terminated string in
     ' the key buffer; an empty Directory sends only the terminator.
-    pchB = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-    Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, pchB, pvDirectory.Length)
-    Cmmn_WriteByte(pchB, pvDirectory.Length, CByte(0))
+    pchB = Marshal.AllocHGlobal(Encoding.Default.GetByteCount(pvDirectory) + 1)
+    Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, pchB, Encoding.Default.GetByteCount(pvDirectory))
+    Cmmn_WriteByte(pchB, Encoding.Default.GetByteCount(pvDirectory), CByte(0))
     fnc = BTRCALLID(17, Nothing, IntPtr.Zero, 0, pchB, 0, 0, ClientId)
     Marshal.FreeHGlobal(pchB)
     btrSetDirectory = fnc
@@ -1894,9 +1894,9 @@ Partial Public Class ArticlePriceTable
     Dim pchB As IntPtr
     Dim fnc As Int16
 
-    pchB = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-    Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, pchB, pvDirectory.Length)
-    Cmmn_WriteByte(pchB, pvDirectory.Length, CByte(0))
+    pchB = Marshal.AllocHGlobal(Encoding.Default.GetByteCount(pvDirectory) + 1)
+    Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, pchB, Encoding.Default.GetByteCount(pvDirectory))
+    Cmmn_WriteByte(pchB, Encoding.Default.GetByteCount(pvDirectory), CByte(0))
     fnc = BTRCALL(17, Nothing, IntPtr.Zero, 0, pchB, 0, 0)
     Marshal.FreeHGlobal(pchB)
     btrSetDirectory = fnc
