@@ -22,7 +22,7 @@ Partial Public Class ArticleTable
         Dim KeyBuffer As IntPtr
         ' Room for the path plus the appended character plus one. For example, an 8-character path
         ' gives RegPath 9 characters and KBL 10: 9 bytes are copied and byte 8 becomes 0.
-        Dim KBL As Short = RegPath.Length + 1S
+        Dim KBL As Short = Encoding.Default.GetByteCount(RegPath) + 1S
 
         KeyBuffer = Marshal.AllocHGlobal(KBL)
         ' pvOwnerName must not be Nothing, or Trim throws. A blank or all-space name sends no
@@ -66,7 +66,7 @@ Partial Public Class ArticleTable
         Dim btrFCL As Short
         Dim RegPath As String = pvDataPath & Cmmn_GetChar(32)
         Dim KeyBuffer As IntPtr
-        Dim KBL As Short = RegPath.Length + 1S
+        Dim KBL As Short = Encoding.Default.GetByteCount(RegPath) + 1S
 
         KeyBuffer = Marshal.AllocHGlobal(KBL)
         If pvOwnerName.Trim.Length = 0S Then
