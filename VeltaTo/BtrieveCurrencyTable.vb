@@ -1604,7 +1604,7 @@ Partial Public Class BtrieveCurrencyTable
         ' Buffer size is path length + 2: the path, the placeholder position that becomes the
         ' zero, and one trailing byte that is never written. Example: a 20-character path gets a
         ' 22-byte buffer, with the path in bytes 0-19 and zero in byte 20.
-        lBtrvDataLen = CShort(lDataPath.Length + 1)
+        lBtrvDataLen = CShort(System.Text.Encoding.Default.GetByteCount(lDataPath) + 1)
         lDataPathPtr = Marshal.AllocHGlobal(lBtrvDataLen)
         ' A blank or all-space owner name sends a zero pointer and length 0. Otherwise the name
         ' goes zero-terminated with the length counting the terminator. The test uses the trimmed
@@ -1638,7 +1638,7 @@ Partial Public Class BtrieveCurrencyTable
         Dim lDataPathPtr As IntPtr, lOwnerNamePtr As IntPtr, lBtrRet As Short
         Dim lOpenMode As Short = Mode
 
-        lBtrvDataLen = CShort(lDataPath.Length + 1)
+        lBtrvDataLen = CShort(System.Text.Encoding.Default.GetByteCount(lDataPath) + 1)
         lDataPathPtr = Marshal.AllocHGlobal(lBtrvDataLen)
         If pvOwnerName.Trim.Length = 0 Then
             lOwnerNameLen = 0
@@ -2512,10 +2512,10 @@ Partial Public Class BtrieveCurrencyTable
         Dim lDataPtr As IntPtr
         Dim lBtrRet As Short
 
-        lDataPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
+        lDataPtr = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
 
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, lDataPtr, pvDirectory.Length)
-        Cmmn_WriteByte(lDataPtr, pvDirectory.Length, CByte(0))
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, lDataPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(lDataPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory), CByte(0))
 
         lBtrRet = BTRCALLID(17, Nothing, IntPtr.Zero, Nothing, lDataPtr, Nothing, Nothing, ClientId)
         Marshal.FreeHGlobal(lDataPtr)
@@ -2529,10 +2529,10 @@ Partial Public Class BtrieveCurrencyTable
         Dim lDataPtr As IntPtr
         Dim lBtrRet As Short
 
-        lDataPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
+        lDataPtr = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
 
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, lDataPtr, pvDirectory.Length)
-        Cmmn_WriteByte(lDataPtr, pvDirectory.Length, CByte(0))
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, lDataPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(lDataPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory), CByte(0))
 
         lBtrRet = BTRCALL(17, Nothing, IntPtr.Zero, Nothing, lDataPtr, Nothing, Nothing)
         Marshal.FreeHGlobal(lDataPtr)
