@@ -1053,7 +1053,7 @@ Partial Public Class BtrieveFaxTable
     ''' </summary>
     Public Overridable Function btrOpen(ByVal Mode As OpenModes, ByVal ClientId As Byte()) As Short
         Dim strTmp As String = pvDataPath & Cmmn_GetChar(32)
-        Dim iFL As Short = strTmp.Length + 1
+        Dim iFL As Short = System.Text.Encoding.Default.GetByteCount(strTmp) + 1
         Dim pvPtr As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CInt(iFL))
         Dim ptrOwner As IntPtr
         Dim iOL As Short
@@ -1070,7 +1070,7 @@ Partial Public Class BtrieveFaxTable
             Cmmn_WriteByte(ptrOwner, iOL - 1, 0)
         End If
         Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(strTmp), 0, pvPtr, iFL - 1)
-        ' iFL is the string length plus one, so offset iFL - 2 is the character appended above,
+        ' iFL is the encoded length plus one, so offset iFL - 2 is the character appended above,
         ' and the name sent to the engine ends in a zero byte there. For example, an 8-character
         ' path gives a 9-character string and iFL of 10, and the zero lands at offset 8.
         Cmmn_WriteByte(pvPtr, iFL - 2, 0)
@@ -1082,7 +1082,7 @@ Partial Public Class BtrieveFaxTable
     End Function
     Public Overridable Function btrOpen(ByVal Mode As OpenModes) As Short
         Dim strTmp As String = pvDataPath & Cmmn_GetChar(32)
-        Dim iFL As Short = strTmp.Length + 1
+        Dim iFL As Short = System.Text.Encoding.Default.GetByteCount(strTmp) + 1
         Dim pvPtr As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CInt(iFL))
         Dim ptrOwner As IntPtr
         Dim iOL As Short
@@ -1669,9 +1669,9 @@ Partial Public Class BtrieveFaxTable
     Public Overridable Function btrSetDirectory(ByVal ClientId As Byte()) As Short
         Dim i04 As Short
         Dim readLength As Short = 0
-        Dim pvDirectPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvDirectPtr, pvDirectory.Length)
-        Cmmn_WriteByte(pvDirectPtr, pvDirectory.Length, 0)
+        Dim pvDirectPtr = Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvDirectPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(pvDirectPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         Dim cmdArgument As Integer = 17
         i04 = Func.BTRCALLID(cmdArgument, Nothing, IntPtr.Zero, readLength, pvDirectPtr, 0, 0, ClientId)
         Runtime.InteropServices.Marshal.FreeHGlobal(pvDirectPtr)
@@ -1680,9 +1680,9 @@ Partial Public Class BtrieveFaxTable
     Public Overridable Function btrSetDirectory() As Short
         Dim i04 As Short
         Dim readLength As Short = 0
-        Dim pvDirectPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvDirectPtr, pvDirectory.Length)
-        Cmmn_WriteByte(pvDirectPtr, pvDirectory.Length, 0)
+        Dim pvDirectPtr = Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvDirectPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(pvDirectPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         Dim cmdArgument As Integer = 17
         i04 = Func.BTRCALL(cmdArgument, Nothing, IntPtr.Zero, readLength, pvDirectPtr, 0, 0)
         Runtime.InteropServices.Marshal.FreeHGlobal(pvDirectPtr)
