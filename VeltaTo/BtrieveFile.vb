@@ -853,11 +853,9 @@ Partial Public Class BtrieveFile
         Dim _nln As Int16
         Dim _cnn As Int16
         Dim _pvPtr2 As IntPtr
-        ' The path gets one character appended. _cnn counts one further byte. Byte counts follow
-        ' the string length, so the path must encode to one byte per character in
-        ' Encoding.Default.
+        ' The path gets one character appended. _cnn counts one further byte.
         _pfn = pvDataPath & Cmmn_GetChar(&H20)
-        _cnn = (_pfn.Length + 1)
+        _cnn = (System.Text.Encoding.Default.GetByteCount(_pfn) + 1)
         _pnm = AllocHGlobal(_cnn)
         ' An empty or blank owner passes no buffer and length 0. The owner buffer is freed below
         ' only when it was allocated.
@@ -887,7 +885,7 @@ Partial Public Class BtrieveFile
         Dim _cnn As Int16
         Dim _pvPtr2 As IntPtr
         _pfn = pvDataPath & Cmmn_GetChar(&H20)
-        _cnn = (_pfn.Length + 1)
+        _cnn = (System.Text.Encoding.Default.GetByteCount(_pfn) + 1)
         _pnm = AllocHGlobal(_cnn)
         If pvOwnerName.Trim.Length = 0 Then
             _nln = 0
@@ -1442,19 +1440,18 @@ Partial Public Class BtrieveFile
     End Function
     Public Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Int16
         Dim pPtr As System.IntPtr
-        ' The directory is sent with a terminating zero, so the same one-byte-per-character rule
-        ' as btrOpen applies. An empty Directory sends only the zero.
-        pPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pPtr, pvDirectory.Length)
-        Cmmn_WriteByte(pPtr, pvDirectory.Length, 0)
+        ' The directory is sent with a terminating zero. An empty Directory sends only the zero.
+        pPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(pPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         btrSetDirectory = BTRCALLID(17, Nothing, IntPtr.Zero, 0, pPtr, (0), (0), ClientId)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr)
     End Function
     Public Overridable Function btrSetDirectory() As Int16
         Dim pPtr As System.IntPtr
-        pPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pPtr, pvDirectory.Length)
-        Cmmn_WriteByte(pPtr, pvDirectory.Length, 0)
+        pPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(pPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         btrSetDirectory = BTRCALL(17, Nothing, IntPtr.Zero, 0, pPtr, (0), (0))
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr)
     End Function
