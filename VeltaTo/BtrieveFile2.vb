@@ -302,14 +302,13 @@ Partial Public Class BtrieveFile2
     '=========================================================================================================
 #Region "Standard Open/Close"
     Public Overridable Function btrOpen(ByVal Mode As OpenModes, ByVal ClientId As Byte()) As Short
-        ' One extra character is appended so that pldrive.Length + 1 leaves room for the
-        ' terminator written below. The byte count comes from the character count, so the path
-        ' must use only characters that encode to one byte in Text.Encoding.Default.
+        ' One extra character is appended so that the byte count of pldrive + 1 leaves room for
+        ' the terminator written below.
         Dim pldrive As String = Me.pvDataPath & Cmmn_GetChar(32)
         Dim pPath As IntPtr
-        ' pLen is a Short, so a path of 32767 characters or more makes this conversion throw
+        ' pLen is a Short, so a path of 32767 bytes or more makes this conversion throw
         ' OverflowException before anything is allocated.
-        Dim pLen As Short = CType(pldrive.Length + 1, Short)
+        Dim pLen As Short = CType(Text.Encoding.Default.GetByteCount(pldrive) + 1, Short)
         Dim pOwner As IntPtr
         Dim pOwnerLen As Short
 
@@ -350,7 +349,7 @@ Partial Public Class BtrieveFile2
     Public Overridable Function btrOpen(ByVal Mode As OpenModes) As Short
         Dim pldrive As String = Me.pvDataPath & Cmmn_GetChar(32)
         Dim pPath As IntPtr
-        Dim pLen As Short = CType(pldrive.Length + 1, Short)
+        Dim pLen As Short = CType(Text.Encoding.Default.GetByteCount(pldrive) + 1, Short)
         Dim pOwner As IntPtr
         Dim pOwnerLen As Short
 
@@ -946,12 +945,10 @@ Partial Public Class BtrieveFile2
     End Function
     '------------------ Set Directory
     Public Overridable Function btrSetDirectory(ByVal ClientId As Byte()) As Short
-        ' The byte count is the character count, so the directory must encode to one byte per
-        ' character in the default code page. The extra byte holds the zero terminator written
-        ' below.
-        Dim pKBP As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CType(Me.pvDirectory.Length + 1, Integer))
-        Runtime.InteropServices.Marshal.Copy(Text.Encoding.Default.GetBytes(Me.pvDirectory), 0, pKBP, CType(Me.pvDirectory.Length, Integer))
-        Cmmn_WriteByte(pKBP, Me.pvDirectory.Length, 0S)
+        ' The extra byte holds the zero terminator written below.
+        Dim pKBP As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CType(Text.Encoding.Default.GetByteCount(Me.pvDirectory) + 1, Integer))
+        Runtime.InteropServices.Marshal.Copy(Text.Encoding.Default.GetBytes(Me.pvDirectory), 0, pKBP, CType(Text.Encoding.Default.GetByteCount(Me.pvDirectory), Integer))
+        Cmmn_WriteByte(pKBP, Text.Encoding.Default.GetByteCount(Me.pvDirectory), 0S)
         ' Set Directory does not use a position block, so Nothing is passed instead of pvPB.
         ' The path travels in the key buffer with length 0.
         Dim pstat As Short = BTRCALLID(17S, Nothing, IntPtr.Zero, 0S, pKBP, 0S, 0S, ClientId)
@@ -959,9 +956,9 @@ Partial Public Class BtrieveFile2
         Return pstat
     End Function
     Public Overridable Function btrSetDirectory() As Short
-        Dim pKBP As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CType(Me.pvDirectory.Length + 1, Integer))
-        Runtime.InteropServices.Marshal.Copy(Text.Encoding.Default.GetBytes(Me.pvDirectory), 0, pKBP, CType(Me.pvDirectory.Length, Integer))
-        Cmmn_WriteByte(pKBP, Me.pvDirectory.Length, 0S)
+        Dim pKBP As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CType(Text.Encoding.Default.GetByteCount(Me.pvDirectory) + 1, Integer))
+        Runtime.InteropServices.Marshal.Copy(Text.Encoding.Default.GetBytes(Me.pvDirectory), 0, pKBP, CType(Text.Encoding.Default.GetByteCount(Me.pvDirectory), Integer))
+        Cmmn_WriteByte(pKBP, Text.Encoding.Default.GetByteCount(Me.pvDirectory), 0S)
         Dim pstat As Short = BTRCALL(17S, Nothing, IntPtr.Zero, 0S, pKBP, 0S, 0S)
         Runtime.InteropServices.Marshal.FreeHGlobal(pKBP)
         Return pstat
