@@ -20,7 +20,7 @@ Partial Public Class BtrieveFile3
         Dim lpDB As IntPtr
         Dim lServerLen As Short
         ' For an 8-character path, lServer has 9 characters and lServerLen is 10.
-        lServerLen = lServer.Length + 1
+        lServerLen = System.Text.Encoding.Default.GetByteCount(lServer) + 1
         lpDB = Runtime.InteropServices.Marshal.AllocHGlobal(CInt(lServerLen))
 
         Dim lpOwner As IntPtr
@@ -68,7 +68,7 @@ Partial Public Class BtrieveFile3
 
         Dim lpDB As IntPtr
         Dim lServerLen As Short
-        lServerLen = lServer.Length + 1
+        lServerLen = System.Text.Encoding.Default.GetByteCount(lServer) + 1
         lpDB = Runtime.InteropServices.Marshal.AllocHGlobal(CInt(lServerLen))
 
         Dim lpOwner As IntPtr
