@@ -894,7 +894,7 @@ Partial Public Class BtrieveFile4
 		' name ends right after the path. A 10-character path gives lblNam 12 and puts the zero at
 		' offset 10.
 		Dim pNam As String = pvDataPath & Cmmn_GetChar(32)
-		Dim lblNam As Int16 = pNam.Length + 1
+		Dim lblNam As Int16 = System.Text.Encoding.Default.GetByteCount(pNam) + 1
 		Dim ptrNam As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(lblNam)
 		Dim plOwn As Int16
 		Dim pOwn As IntPtr
@@ -918,7 +918,7 @@ Partial Public Class BtrieveFile4
 	End Function
 	Public Overridable Function btrOpen(ByVal Mode As OpenModes) As Int16
 		Dim pNam As String = pvDataPath & Cmmn_GetChar(32)
-		Dim lblNam As Int16 = pNam.Length + 1
+		Dim lblNam As Int16 = System.Text.Encoding.Default.GetByteCount(pNam) + 1
 		Dim ptrNam As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(lblNam)
 		Dim plOwn As Int16
 		Dim pOwn As IntPtr
@@ -1356,16 +1356,16 @@ Partial Public Class BtrieveFile4
 	''' open file. The directory goes out as a zero-terminated ANSI string.
 	''' </summary>
 	Public Overridable Function btrSetDirectory(ByVal ClientId As Byte()) As Int16
-		Dim ptrDir As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-		System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, ptrDir, pvDirectory.Length)
-		Cmmn_WriteByte(ptrDir, pvDirectory.Length, CByte(0))
+		Dim ptrDir As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+		System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, ptrDir, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+		Cmmn_WriteByte(ptrDir, System.Text.Encoding.Default.GetByteCount(pvDirectory), CByte(0))
 		btrSetDirectory = BTRCALLID(17, Nothing, Nothing, 0, ptrDir, 0, 0, ClientId)
 		System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrDir)
 	End Function
 	Public Overridable Function btrSetDirectory() As Int16
-		Dim ptrDir As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-		System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, ptrDir, pvDirectory.Length)
-		Cmmn_WriteByte(ptrDir, pvDirectory.Length, CByte(0))
+		Dim ptrDir As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+		System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, ptrDir, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+		Cmmn_WriteByte(ptrDir, System.Text.Encoding.Default.GetByteCount(pvDirectory), CByte(0))
 		btrSetDirectory = BTRCALL(17, Nothing, Nothing, 0, ptrDir, 0, 0)
 		System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrDir)
 	End Function
