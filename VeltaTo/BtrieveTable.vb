@@ -687,11 +687,10 @@ Partial Public Class BtrieveTable
 		Dim ownerPtr As IntPtr
 		Dim ownerLen As Short
 		' The appended character only reserves a byte. The 0 written at pathLen - 2 overwrites it,
-		' so the engine sees pvDataPath followed by a terminator. Lengths are counted in
-		' characters, which assumes one byte per character in the ANSI code page.
+		' so the engine sees pvDataPath followed by a terminator.
 		Dim pathStr As String = pvDataPath & Cmmn_GetChar(32)
 		Dim pathPtr As IntPtr
-		Dim pathLen As Short = CShort(pathStr.Length + 1)
+		Dim pathLen As Short = CShort(System.Text.Encoding.Default.GetByteCount(pathStr) + 1)
 		pathPtr = Marshal.AllocHGlobal(pathLen)
 		' A blank or whitespace-only owner name sends a null pointer with length 0 and allocates
 		' nothing. That is why the free below checks ownerLen first.
@@ -720,7 +719,7 @@ Partial Public Class BtrieveTable
 		Dim ownerLen As Short
 		Dim pathStr As String = pvDataPath & Cmmn_GetChar(32)
 		Dim pathPtr As IntPtr
-		Dim pathLen As Short = CShort(pathStr.Length + 1)
+		Dim pathLen As Short = CShort(System.Text.Encoding.Default.GetByteCount(pathStr) + 1)
 		pathPtr = Marshal.AllocHGlobal(pathLen)
 		If pvOwnerName.Trim().Length = 0 Then
 			ownerLen = 0
@@ -1324,12 +1323,12 @@ Partial Public Class BtrieveTable
 
 	''' <summary>
 	''' Sends pvDirectory, 0-terminated, in the key-buffer slot without a position block. An empty
-	''' Directory sends only the terminator. Lengths assume one byte per character, as in btrOpen.
+	''' Directory sends only the terminator.
 	''' </summary>
 	Public Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Short
-		Dim dirPtr As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-		Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, dirPtr, pvDirectory.Length)
-		Cmmn_WriteByte(dirPtr, pvDirectory.Length, 0)
+		Dim dirPtr As IntPtr = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+		Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, dirPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+		Cmmn_WriteByte(dirPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
 		Dim status As Short
 		Dim dataLen As Short = 0
 		status = lybtrcom.Func.BTRCALLID(17, Nothing, IntPtr.Zero, dataLen, dirPtr, 0, 0, ClientId)
@@ -1338,9 +1337,9 @@ Partial Public Class BtrieveTable
 	End Function
 
 	Public Overridable Function btrSetDirectory() As Short
-		Dim dirPtr As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-		Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, dirPtr, pvDirectory.Length)
-		Cmmn_WriteByte(dirPtr, pvDirectory.Length, 0)
+		Dim dirPtr As IntPtr = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+		Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, dirPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+		Cmmn_WriteByte(dirPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
 		Dim status As Short
 		Dim dataLen As Short = 0
 		status = lybtrcom.Func.BTRCALL(17, Nothing, IntPtr.Zero, dataLen, dirPtr, 0, 0)
