@@ -637,7 +637,7 @@ Partial Public Class BtrieveTable11
         ' therefore reaches the engine zero-terminated right after its last character.
         Dim pvDataPathString As String = pvDataPath & lybtrcom.Translate.Cmmn_GetChar(32)
         Dim pvDataPathPtr As IntPtr
-        Dim pvDataPathLen As Int16 = pvDataPathString.Length + 1
+        Dim pvDataPathLen As Int16 = System.Text.Encoding.Default.GetByteCount(pvDataPathString) + 1
 
         pvDataPathPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pvDataPathLen)
         ' An owner name made only of spaces counts as none, so a null pointer with length 0 is
@@ -670,7 +670,7 @@ Partial Public Class BtrieveTable11
         Dim pvOwnerNameLen As Int16
         Dim pvDataPathString As String = pvDataPath & lybtrcom.Translate.Cmmn_GetChar(32)
         Dim pvDataPathPtr As IntPtr
-        Dim pvDataPathLen As Int16 = pvDataPathString.Length + 1
+        Dim pvDataPathLen As Int16 = System.Text.Encoding.Default.GetByteCount(pvDataPathString) + 1
 
         pvDataPathPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pvDataPathLen)
         If (pvOwnerName.Trim.Length = 0) Then
@@ -1411,9 +1411,9 @@ Partial Public Class BtrieveTable11
     Public Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Int16
         Dim pvPTPtr As IntPtr
 
-        pvPTPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvPTPtr, pvDirectory.Length)
-        Call lybtrcom.Translate.Cmmn_WriteByte(pvPTPtr, pvDirectory.Length, 0)
+        pvPTPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvPTPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Call lybtrcom.Translate.Cmmn_WriteByte(pvPTPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         btrSetDirectory = lybtrcom.Func.BTRCALLID(17, Nothing, System.IntPtr.Zero, 0, pvPTPtr, 0, 0, ClientId)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPTPtr)
     End Function
@@ -1421,9 +1421,9 @@ Partial Public Class BtrieveTable11
     Public Overridable Function btrSetDirectory() As Int16
         Dim pvPTPtr As IntPtr
 
-        pvPTPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvPTPtr, pvDirectory.Length)
-        Call lybtrcom.Translate.Cmmn_WriteByte(pvPTPtr, pvDirectory.Length, 0)
+        pvPTPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvPTPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Call lybtrcom.Translate.Cmmn_WriteByte(pvPTPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         btrSetDirectory = lybtrcom.Func.BTRCALL(17, Nothing, System.IntPtr.Zero, 0, pvPTPtr, 0, 0)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPTPtr)
     End Function
