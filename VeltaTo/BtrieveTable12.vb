@@ -1014,7 +1014,7 @@ Partial Public Class BtrieveTable12
         ' pl counts the appended character plus one more byte, so the zero written at pl - 2
         ' replaces that appended character. The engine sees DataPath followed directly by a
         ' terminating zero.
-        Dim pl As Short = tmpPath.Length + 1
+        Dim pl As Short = [Default].GetByteCount(tmpPath) + 1
         pathPtr = Marshal.AllocHGlobal(pl)
         Dim kl As Short
         ' An owner made only of whitespace counts as no owner: a null pointer and length 0 are
@@ -1050,7 +1050,7 @@ Partial Public Class BtrieveTable12
 
         Dim tmpPath As String = pvDataPath & Translate.Cmmn_GetChar(32)
         Dim pathPtr, ownerPtr As IntPtr
-        Dim pl As Short = tmpPath.Length + 1
+        Dim pl As Short = [Default].GetByteCount(tmpPath) + 1
         pathPtr = Marshal.AllocHGlobal(pl)
         Dim kl As Short
         If pvOwnerName.Trim.Length = 0 Then
@@ -1790,9 +1790,9 @@ Partial Public Class BtrieveTable12
     Public Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Short
 
         ' One extra byte holds the terminating zero written below.
-        Dim pBufDir As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy([Default].GetBytes(pvDirectory), 0, pBufDir, pvDirectory.Length)
-        Translate.Cmmn_WriteByte(pBufDir, pvDirectory.Length, 0)
+        Dim pBufDir As IntPtr = Marshal.AllocHGlobal([Default].GetByteCount(pvDirectory) + 1)
+        Marshal.Copy([Default].GetBytes(pvDirectory), 0, pBufDir, [Default].GetByteCount(pvDirectory))
+        Translate.Cmmn_WriteByte(pBufDir, [Default].GetByteCount(pvDirectory), 0)
 
         Dim stat As Short = Func.BTRCALLID(17S, Nothing, IntPtr.Zero, 0S, pBufDir, 0S, 0S, ClientId)
         Marshal.FreeHGlobal(pBufDir)
@@ -1802,9 +1802,9 @@ Partial Public Class BtrieveTable12
 
     Public Overridable Function btrSetDirectory() As Short
 
-        Dim pBufDir As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy([Default].GetBytes(pvDirectory), 0, pBufDir, pvDirectory.Length)
-        Translate.Cmmn_WriteByte(pBufDir, pvDirectory.Length, 0)
+        Dim pBufDir As IntPtr = Marshal.AllocHGlobal([Default].GetByteCount(pvDirectory) + 1)
+        Marshal.Copy([Default].GetBytes(pvDirectory), 0, pBufDir, [Default].GetByteCount(pvDirectory))
+        Translate.Cmmn_WriteByte(pBufDir, [Default].GetByteCount(pvDirectory), 0)
 
         Dim stat As Short = Func.BTRCALL(17S, Nothing, IntPtr.Zero, 0S, pBufDir, 0S, 0S)
         Marshal.FreeHGlobal(pBufDir)
