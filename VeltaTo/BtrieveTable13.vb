@@ -822,11 +822,11 @@ Partial Public Class BtrieveTable13
     Public Overridable Function btrOpen(ByVal Mode As OpenModes, ByVal ClientId() As Byte) As Int16
         Dim tpvOwnerName As IntPtr
         Dim ui16tpvOwnerName As Int16
-        ' One character is appended here, and the terminator written at Length-2 later overwrites
+        ' One character is appended here, and the terminator written at ui16tpvPath - 2 later overwrites
         ' it. The engine therefore receives the path followed by NUL.
         Dim tpvDataPath As String = pvDataPath & Cmmn_GetChar(32)
         Dim tpvPath As IntPtr
-        Dim ui16tpvPath As Int16 = CShort(tpvDataPath.Length + 1)
+        Dim ui16tpvPath As Int16 = CShort(Encoding.Default.GetByteCount(tpvDataPath) + 1)
         tpvPath = Marshal.AllocHGlobal(ui16tpvPath)
         ' An owner name that is empty or only spaces is sent as no buffer with length 0. Otherwise
         ' the name is sent NUL-terminated, with the terminator counted in the length.
@@ -857,7 +857,7 @@ Partial Public Class BtrieveTable13
         Dim ui16tpvOwnerName As Int16
         Dim tpvDataPath As String = pvDataPath & Cmmn_GetChar(32)
         Dim tpvPath As IntPtr
-        Dim ui16tpvPath As Int16 = CShort(tpvDataPath.Length + 1)
+        Dim ui16tpvPath As Int16 = CShort(Encoding.Default.GetByteCount(tpvDataPath) + 1)
         tpvPath = Marshal.AllocHGlobal(ui16tpvPath)
         If pvOwnerName.Trim.Length = 0 Then
             ui16tpvOwnerName = 0
@@ -1461,9 +1461,9 @@ Partial Public Class BtrieveTable13
     ''' block is passed because this call does not act on the open file.
     ''' </summary>
     Public Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Int16
-        Dim tpvDir As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, tpvDir, pvDirectory.Length)
-        Cmmn_WriteByte(tpvDir, pvDirectory.Length, 0)
+        Dim tpvDir As IntPtr = Marshal.AllocHGlobal(Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, tpvDir, Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(tpvDir, Encoding.Default.GetByteCount(pvDirectory), 0)
         Dim iStat As Int16
         iStat = BTRCALLID(17, Nothing, IntPtr.Zero, 0, tpvDir, 0, 0, ClientId)
         Marshal.FreeHGlobal(tpvDir)
@@ -1471,9 +1471,9 @@ Partial Public Class BtrieveTable13
         Return btrSetDirectory
     End Function
     Public Overridable Function btrSetDirectory() As Int16
-        Dim tpvDir As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, tpvDir, pvDirectory.Length)
-        Cmmn_WriteByte(tpvDir, pvDirectory.Length, 0)
+        Dim tpvDir As IntPtr = Marshal.AllocHGlobal(Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, tpvDir, Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(tpvDir, Encoding.Default.GetByteCount(pvDirectory), 0)
         Dim iStat As Int16
         iStat = BTRCALL(17, Nothing, IntPtr.Zero, 0, tpvDir, 0, 0)
         Marshal.FreeHGlobal(tpvDir)
