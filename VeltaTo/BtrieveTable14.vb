@@ -900,7 +900,7 @@ Partial Public Class BtrieveTable14
         ' buffer holds the path followed by a terminator. Example: an 8-char path gives pvKBL 10,
         ' the path in bytes 0–7 and the 0 in byte 8; byte 9 is left unset.
         Dim pvPath As String = pvDataPath & Lybtrcom.Translate.Cmmn_GetChar(32)
-        Dim pvKBL As Short = CShort(pvPath.Length + 1)
+        Dim pvKBL As Short = CShort(System.Text.Encoding.Default.GetByteCount(pvPath) + 1)
         Dim pKeyBuffer As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CInt(pvKBL))
         'Owner
         Dim pvOwBL As Short
@@ -916,8 +916,6 @@ Partial Public Class BtrieveTable14
             Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvOwnerName), 0, pOwnerBuffer, pvOwBL - 1)
             Cmmn_WriteByte(pOwnerBuffer, pvOwBL - 1, CByte(0))
         End If
-        ' The byte count is taken from the char count, so the path must encode to one byte per
-        ' char under Encoding.Default.
         Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvPath), 0, pKeyBuffer, pvKBL - 1)
         Cmmn_WriteByte(pKeyBuffer, pvKBL - 2, CByte(0))
         ' Operation 0 with Mode in the key-number slot. The engine fills pvPB, and every later
@@ -937,7 +935,7 @@ Partial Public Class BtrieveTable14
 
         ' Same buffer layout as the ClientId overload; only the final call differs.
         Dim pvPath As String = pvDataPath & Lybtrcom.Translate.Cmmn_GetChar(32)
-        Dim pvKBL As Short = CShort(pvPath.Length + 1)
+        Dim pvKBL As Short = CShort(System.Text.Encoding.Default.GetByteCount(pvPath) + 1)
         Dim pKeyBuffer As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CInt(pvKBL))
         'Owner
         Dim pvOwBL As Short
@@ -1870,11 +1868,10 @@ Partial Public Class BtrieveTable14
     Public Overridable Function btrSetDirectory(ClientId As Byte()) As Short
 
         ' The buffer holds the directory bytes plus a terminating 0, e.g. 10 chars give 11 bytes.
-        ' The byte count comes from the char count, so the directory must encode to one byte per
-        ' char under Encoding.Default. An empty Directory sends only the 0.
-        Dim pKeyBuffer As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Runtime.InteropServices.Marshal.Copy(Text.Encoding.Default.GetBytes(pvDirectory), 0, pKeyBuffer, pvDirectory.Length)
-        Cmmn_WriteByte(pKeyBuffer, pvDirectory.Length, CByte(0))
+        ' An empty Directory sends only the 0.
+        Dim pKeyBuffer As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Runtime.InteropServices.Marshal.Copy(Text.Encoding.Default.GetBytes(pvDirectory), 0, pKeyBuffer, Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(pKeyBuffer, Text.Encoding.Default.GetByteCount(pvDirectory), CByte(0))
 
         btrSetDirectory = BTRCALLID(17, CType(Nothing, Byte()), IntPtr.Zero, 0, pKeyBuffer, 0, 0, ClientId)
         Runtime.InteropServices.Marshal.FreeHGlobal(pKeyBuffer)
@@ -1886,9 +1883,9 @@ Partial Public Class BtrieveTable14
     Public Overridable Function btrSetDirectory() As Short
 
         ' Same buffer layout as the ClientId overload.
-        Dim pKeyBuffer As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Runtime.InteropServices.Marshal.Copy(Text.Encoding.Default.GetBytes(pvDirectory), 0, pKeyBuffer, pvDirectory.Length)
-        Cmmn_WriteByte(pKeyBuffer, pvDirectory.Length, CByte(0))
+        Dim pKeyBuffer As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Runtime.InteropServices.Marshal.Copy(Text.Encoding.Default.GetBytes(pvDirectory), 0, pKeyBuffer, Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(pKeyBuffer, Text.Encoding.Default.GetByteCount(pvDirectory), CByte(0))
 
         btrSetDirectory = BTRCALL(17, CType(Nothing, Byte()), IntPtr.Zero, 0, pKeyBuffer, 0, 0)
         Runtime.InteropServices.Marshal.FreeHGlobal(pKeyBuffer)
