@@ -830,7 +830,7 @@ Partial Public Class BtrieveTable15
         ' The appended character only reserves a byte. The terminator write below overwrites it,
         ' so the engine receives the path followed by a zero.
         pFLR = Me.pvDataPath & Cmmn_GetChar(32)
-        pFLRLen = pFLR.Length + 1
+        pFLRLen = System.Text.Encoding.Default.GetByteCount(pFLR) + 1
         pFLRPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pFLRLen)
 
         ' A blank or whitespace-only owner name sends a null pointer with length 0, so the file
@@ -850,8 +850,6 @@ Partial Public Class BtrieveTable15
             Cmmn_WriteByte(pOwPtr, pOwLen - 1, 0)
         End If
 
-        ' The path has the same rule: its ANSI byte count must equal its character count for the
-        ' whole path and terminator to land in the buffer.
         Runtime.InteropServices.Marshal.Copy( _
             System.Text.Encoding.Default.GetBytes(pFLR), _
             0, pFLRPtr, pFLRLen - 1)
@@ -882,7 +880,7 @@ Partial Public Class BtrieveTable15
         ' The buffer is built as in the ClientId overload: path, then a zero that overwrites the
         ' reserved character.
         pFLR = Me.pvDataPath & Cmmn_GetChar(32)
-        pFLRLen = pFLR.Length + 1
+        pFLRLen = System.Text.Encoding.Default.GetByteCount(pFLR) + 1
         pFLRPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pFLRLen)
 
         If Me.pvOwnerName.Trim.Length = 0 Then
@@ -1912,15 +1910,13 @@ Partial Public Class BtrieveTable15
         Dim pVal1 As Short
 
         ' One byte extra for the terminating zero.
-        pFLRPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
+        pFLRPtr = Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
 
-        ' Copies one byte per character, so Directory must encode to a single byte per character
-        ' in ANSI.
         Runtime.InteropServices.Marshal.Copy( _
             System.Text.Encoding.Default.GetBytes(pvDirectory), _
-            0, pFLRPtr, pvDirectory.Length)
+            0, pFLRPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
 
-        Cmmn_WriteByte(pFLRPtr, pvDirectory.Length, 0)
+        Cmmn_WriteByte(pFLRPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
 
         ' No position block is passed, since setting the directory refers to no open file.
         pStDirRet = BTRCALLID(17, _
@@ -1938,13 +1934,13 @@ Partial Public Class BtrieveTable15
         Dim pStDirRet As Short
         Dim pVal1 As Short
 
-        pFLRPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
+        pFLRPtr = Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
 
         Runtime.InteropServices.Marshal.Copy( _
             System.Text.Encoding.Default.GetBytes(pvDirectory), _
-            0, pFLRPtr, pvDirectory.Length)
+            0, pFLRPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
 
-        Cmmn_WriteByte(pFLRPtr, pvDirectory.Length, 0)
+        Cmmn_WriteByte(pFLRPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
 
         pStDirRet = BTRCALL(17, _
                                 Nothing, IntPtr.Zero, pVal1, _
