@@ -21,9 +21,7 @@ Partial Public Class BtrieveTable16
         ' 10-character path becomes 11 characters, the buffer is 12 bytes, 11 bytes are copied,
         ' and byte 10 is set to 0.
         sFileName = pvDataPath & lybtrcom.Translate.Cmmn_GetChar(32)
-        ' Lengths here are counted in characters, so the copies rely on Encoding.Default producing
-        ' one byte per character.
-        nFileNamLen = CShort(sFileName.Length + 1)
+        nFileNamLen = CShort(System.Text.Encoding.Default.GetByteCount(sFileName) + 1)
         pFileName = Marshal.AllocHGlobal(nFileNamLen)
         ' A blank owner name is sent as a null pointer with length 0. A non-blank one is sent
         ' untrimmed, including any surrounding spaces.
@@ -66,7 +64,7 @@ Partial Public Class BtrieveTable16
         Dim Tmp As String
 
         sFileName = pvDataPath & lybtrcom.Translate.Cmmn_GetChar(32)
-        nFileNamLen = CShort(sFileName.Length + 1)
+        nFileNamLen = CShort(System.Text.Encoding.Default.GetByteCount(sFileName) + 1)
         pFileName = Marshal.AllocHGlobal(nFileNamLen)
         If pvOwnerName.Trim().Length = 0 Then
             nOwnerLen = 0
