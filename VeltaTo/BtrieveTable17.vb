@@ -672,7 +672,7 @@ Partial Public Class BtrieveTable17
     Public Overridable Function btrOpen(ByVal Mode As OpenModes, ByVal ClientId As Byte()) As Int16
         Dim v_pbtstr As String = pvDataPath & Cmmn_GetChar(32)
         Dim pDataFileName As IntPtr
-        Dim v_pb_fnl As Int16 = CType(v_pbtstr.Length + 1, Int16)
+        Dim v_pb_fnl As Int16 = CType(System.Text.Encoding.Default.GetByteCount(v_pbtstr) + 1, Int16)
         pDataFileName = Marshal.AllocHGlobal(CType(v_pb_fnl, Integer))
         Dim pOwnerName As IntPtr
         Dim v_pb_onl As Int16
@@ -699,7 +699,7 @@ Partial Public Class BtrieveTable17
     Public Overridable Function btrOpen(ByVal Mode As OpenModes) As Int16
         Dim v_pbtstr As String = pvDataPath & Cmmn_GetChar(32)
         Dim pDataFileName As IntPtr
-        Dim v_pb_fnl As Int16 = CType(v_pbtstr.Length + 1, Int16)
+        Dim v_pb_fnl As Int16 = CType(System.Text.Encoding.Default.GetByteCount(v_pbtstr) + 1, Int16)
         pDataFileName = Marshal.AllocHGlobal(CType(v_pb_fnl, Integer))
         Dim pOwnerName As IntPtr
         Dim v_pb_onl As Int16
@@ -1202,16 +1202,16 @@ Partial Public Class BtrieveTable17
     ''' block.
     ''' </summary>
     Public Overridable Function btrSetDirectory(ByVal ClientId As Byte()) As Int16
-        Dim pDirectory As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pDirectory, pvDirectory.Length)
-        Cmmn_WriteByte(pDirectory, pvDirectory.Length, 0)
+        Dim pDirectory As IntPtr = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pDirectory, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(pDirectory, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         btrSetDirectory = BTRCALLID(17, Nothing, IntPtr.Zero, 0, pDirectory, 0, 0, ClientId)
         Marshal.FreeHGlobal(pDirectory)
     End Function
     Public Overridable Function btrSetDirectory() As Int16
-        Dim pDirectory As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pDirectory, pvDirectory.Length)
-        Cmmn_WriteByte(pDirectory, pvDirectory.Length, 0)
+        Dim pDirectory As IntPtr = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pDirectory, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(pDirectory, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         btrSetDirectory = BTRCALL(17, Nothing, IntPtr.Zero, 0, pDirectory, 0, 0)
         Marshal.FreeHGlobal(pDirectory)
     End Function
