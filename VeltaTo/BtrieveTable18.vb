@@ -744,11 +744,11 @@ End Property	'StatInformation
 			ByVal ClientId() As Byte) As Short
 
 	' The appended blank is the byte later overwritten by the terminator, so the whole path is
-	' copied. This assumes one byte per character in the ANSI code page.
+	' copied.
 	Dim pDtPt As String = pvDataPath & Translate.Cmmn_GetChar(32)
 
 	'fileNameLen
-	Dim pLenFName As Short = CShort(pDtPt.Length + 1)
+	Dim pLenFName As Short = CShort(Text.Encoding.Default.GetByteCount(pDtPt) + 1)
 	' The buffer is one byte longer than the copied text, and that last byte is not written.
 	Dim pFName As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pLenFName)
 
@@ -787,7 +787,7 @@ End Property	'StatInformation
 	Dim pDtPt As String = pvDataPath & Translate.Cmmn_GetChar(32)
 
 	'fileNameLen
-	Dim pLenFName As Short = CShort(pDtPt.Length + 1)
+	Dim pLenFName As Short = CShort(Text.Encoding.Default.GetByteCount(pDtPt) + 1)
 	Dim pFName As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pLenFName)
 
 	'ownerNameLen
@@ -1750,16 +1750,16 @@ End Property	'StatInformation
 	End Function	'btrGetStat
 
 	''' <summary>
-	''' Sends Directory as a zero-terminated string. The buffer size assumes one byte per character.
+	''' Sends Directory as a zero-terminated string.
 	''' </summary>
 	Public Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Short
 
 	'fileNameLen
-	Dim pPtr1 As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
+	Dim pPtr1 As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
 
 	Runtime.InteropServices.Marshal.Copy _
-			(Text.Encoding.Default.GetBytes(pvDirectory), 0, pPtr1, pvDirectory.Length)
-	Translate.Cmmn_WriteByte(pPtr1, pvDirectory.Length, 0)
+			(Text.Encoding.Default.GetBytes(pvDirectory), 0, pPtr1, Text.Encoding.Default.GetByteCount(pvDirectory))
+	Translate.Cmmn_WriteByte(pPtr1, Text.Encoding.Default.GetByteCount(pvDirectory), 0)
 
 	' No position block is sent, because this call does not use the open file.
 	Dim pRet As Short = lybtrcom.Func.BTRCALLID(17, Nothing, System.IntPtr.Zero, 0, pPtr1, 0, 0, ClientId)
@@ -1772,11 +1772,11 @@ End Property	'StatInformation
 	Public Overridable Function btrSetDirectory() As Short
 
 	'fileNameLen
-	Dim pPtr1 As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
+	Dim pPtr1 As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
 
 	Runtime.InteropServices.Marshal.Copy _
-			(Text.Encoding.Default.GetBytes(pvDirectory), 0, pPtr1, pvDirectory.Length)
-	Translate.Cmmn_WriteByte(pPtr1, pvDirectory.Length, 0)
+			(Text.Encoding.Default.GetBytes(pvDirectory), 0, pPtr1, Text.Encoding.Default.GetByteCount(pvDirectory))
+	Translate.Cmmn_WriteByte(pPtr1, Text.Encoding.Default.GetByteCount(pvDirectory), 0)
 
 	Dim pRet As Short = lybtrcom.Func.BTRCALL(17, Nothing, System.IntPtr.Zero, 0, pPtr1, 0, 0)
 	Runtime.InteropServices.Marshal.FreeHGlobal(pPtr1)
