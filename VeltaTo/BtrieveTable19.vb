@@ -1395,7 +1395,7 @@ Public Overridable Function btrOpen (ByVal Mode As OpenModes, ByVal ClientId As 
 
 	Dim pFilePath As IntPtr
 	' One byte more than the path including the appended space.
-	Dim pFilePathLen As Int16 = cInt((pDataPath.Length + 1))
+	Dim pFilePathLen As Int16 = cInt((System.Text.Encoding.Default.GetByteCount(pDataPath) + 1))
 	pFilePath = Marshal.AllocHGlobal(cInt((pFilePathLen)))
 
 	If (pvOwnerName.Trim.Length = 0 ) Then
@@ -1431,7 +1431,7 @@ Public Overridable Function btrOpen (ByVal Mode As OpenModes) As Int16
 	Dim pOwnerNameLen As Int16
 
 	Dim pFilePath As IntPtr
-	Dim pFilePathLen As Int16 = cInt((pDataPath.Length + 1))
+	Dim pFilePathLen As Int16 = cInt((System.Text.Encoding.Default.GetByteCount(pDataPath) + 1))
 	pFilePath = Marshal.AllocHGlobal(cInt((pFilePathLen)))
 
 	If (pvOwnerName.Trim.Length = 0 ) Then
@@ -2177,9 +2177,9 @@ End Function
 Public Overridable Function btrSetDirectory (ByVal ClientId As Byte()) As Int16
 	' The directory is sent NUL-terminated in the key buffer. Setting it needs no open file, hence
 	' no position block.
-	Dim pDirectoryName As IntPtr = Marshal.AllocHGlobal(cInt((pvDirectory.Length + 1)))
-	Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory),0,pDirectoryName,pvDirectory.Length)
-	Translate.Cmmn_WriteByte(pDirectoryName,pvDirectory.Length,cInt((&H0)))
+	Dim pDirectoryName As IntPtr = Marshal.AllocHGlobal(cInt((System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)))
+	Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory),0,pDirectoryName,System.Text.Encoding.Default.GetByteCount(pvDirectory))
+	Translate.Cmmn_WriteByte(pDirectoryName,System.Text.Encoding.Default.GetByteCount(pvDirectory),cInt((&H0)))
 	Dim pStatus As Int16
 	pStatus = Func.BTRCALLID(cInt((17)), Nothing, IntPtr.Zero, cInt((0)), pDirectoryName, cInt((0)), cInt((0)), ClientId)
 	Marshal.FreeHGlobal(pDirectoryName)
@@ -2187,9 +2187,9 @@ Public Overridable Function btrSetDirectory (ByVal ClientId As Byte()) As Int16
 End Function
 
 Public Overridable Function btrSetDirectory () As Int16
-	Dim pDirectoryName As IntPtr = Marshal.AllocHGlobal(cInt((pvDirectory.Length + 1)))
-	Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory),0,pDirectoryName,pvDirectory.Length)
-	Translate.Cmmn_WriteByte(pDirectoryName,pvDirectory.Length,cInt((&H0)))
+	Dim pDirectoryName As IntPtr = Marshal.AllocHGlobal(cInt((System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)))
+	Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory),0,pDirectoryName,System.Text.Encoding.Default.GetByteCount(pvDirectory))
+	Translate.Cmmn_WriteByte(pDirectoryName,System.Text.Encoding.Default.GetByteCount(pvDirectory),cInt((&H0)))
 	Dim pStatus As Int16
 	pStatus = Func.BTRCALL(cInt((17)), Nothing, IntPtr.Zero, cInt((0)), pDirectoryName, cInt((0)), cInt((0)))
 	Marshal.FreeHGlobal(pDirectoryName)
