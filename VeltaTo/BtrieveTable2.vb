@@ -1627,7 +1627,7 @@ Partial Public Class BtrieveTable2
         Dim pvLen1 As Short
         Dim iResult As Short
 
-        pvLen1 = CShort(pvDtaPL.Length + 1)
+        pvLen1 = CShort(System.Text.Encoding.Default.GetByteCount(pvDtaPL) + 1)
         lPtr5 = Marshal.AllocHGlobal(pvLen1)
 
         ' An owner made only of blanks counts as none and is sent with length 0. A non-blank owner
@@ -1662,7 +1662,7 @@ Partial Public Class BtrieveTable2
         Dim pvLen1 As Short
         Dim iResult As Short
 
-        pvLen1 = CShort(pvDtaPL.Length + 1)
+        pvLen1 = CShort(System.Text.Encoding.Default.GetByteCount(pvDtaPL) + 1)
         lPtr5 = Marshal.AllocHGlobal(pvLen1)
 
         If pvOwnerName.Trim.Length = 0 Then
@@ -2375,11 +2375,10 @@ Partial Public Class BtrieveTable2
         Dim pvPtrDir As IntPtr
         Dim iResult As Short
 
-        ' Size is character count plus one for the terminator, which holds when each character
-        ' takes one byte in the system ANSI code page.
-        pvPtrDir = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvPtrDir, pvDirectory.Length)
-        Cmmn_WriteByte(pvPtrDir, pvDirectory.Length, 0)
+        ' Size is the byte count plus one for the terminator.
+        pvPtrDir = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvPtrDir, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(pvPtrDir, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         iResult = BTRCALLID(CShort(&H11), CType(Nothing, Byte()), IntPtr.Zero, CShort(0), pvPtrDir, CShort(0), CShort(0), ClientId)
         Marshal.FreeHGlobal(pvPtrDir)
         Return iResult
@@ -2389,9 +2388,9 @@ Partial Public Class BtrieveTable2
         Dim pvPtrDir As IntPtr
         Dim iResult As Short
 
-        pvPtrDir = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvPtrDir, pvDirectory.Length)
-        Cmmn_WriteByte(pvPtrDir, pvDirectory.Length, 0)
+        pvPtrDir = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvPtrDir, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(pvPtrDir, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         iResult = BTRCALL(CShort(&H11), CType(Nothing, Byte()), IntPtr.Zero, CShort(0), pvPtrDir, CShort(0), CShort(0))
         Marshal.FreeHGlobal(pvPtrDir)
         Return iResult
