@@ -22,7 +22,7 @@ Partial Public Class BtrieveTable21
         szDataPath = pvDataPath & Global.lybtrcom.Translate.Cmmn_GetChar(32)
         ' Example: an 8-character path becomes 9 characters, so szDataLen is 10. Nine bytes are
         ' copied and byte 8 is set to zero, so the engine reads exactly the 8 path bytes.
-        szDataLen = szDataPath.Length() + 1
+        szDataLen = System.Text.Encoding.Default.GetByteCount(szDataPath) + 1
         lpszDataPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(szDataLen)
 
         ' The trim is only used for this test. A non-blank name is sent with its surrounding
@@ -41,7 +41,6 @@ Partial Public Class BtrieveTable21
             Global.lybtrcom.Translate.Cmmn_WriteByte(szOwnerPtr, szOwnerLen - 1, 0)
         End If
 
-        ' The same one-byte-per-character rule applies to the path.
         System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(szDataPath), 0, lpszDataPtr, szDataLen - 1)
         Global.lybtrcom.Translate.Cmmn_WriteByte(lpszDataPtr, szDataLen - 2, 0)
 
@@ -72,7 +71,7 @@ Partial Public Class BtrieveTable21
         Dim stat As Short
 
         szDataPath = pvDataPath & Global.lybtrcom.Translate.Cmmn_GetChar(32)
-        szDataLen = szDataPath.Length() + 1
+        szDataLen = System.Text.Encoding.Default.GetByteCount(szDataPath) + 1
         lpszDataPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(szDataLen)
 
         If pvOwnerName.Trim().Length = 0 Then
