@@ -1342,7 +1342,7 @@ Partial Public Class BtrieveTable22
         ' The appended blank is overwritten with the zero terminator after the copy, so the engine
         ' sees the path ending with a 0 byte right after its last character.
         vDatenPfad = pvDataPath & Cmmn_GetChar(32) ' btrv Path must be blankpadded !!!
-        vDatenPfadL = CShort(vDatenPfad.Length + 1)
+        vDatenPfadL = CShort(Text.Encoding.Default.GetByteCount(vDatenPfad) + 1)
         vDatenPfadB = Marshal.AllocHGlobal(vDatenPfadL)
         ' A blank or empty owner name passes no buffer and length 0. Otherwise the name goes
         ' zero-terminated, with the terminator counted in its length. The test trims but the copy
@@ -1382,7 +1382,7 @@ Partial Public Class BtrieveTable22
         Dim vDatenPfadL As Int16
 
         vDatenPfad = pvDataPath + Cmmn_GetChar(32) ' btrv Path must be blankpadded !!!
-        vDatenPfadL = CShort(vDatenPfad.Length + 1)
+        vDatenPfadL = CShort(Text.Encoding.Default.GetByteCount(vDatenPfad) + 1)
         vDatenPfadB = Marshal.AllocHGlobal(vDatenPfadL)
         If pvOwnerName.Trim().Length() = 0 Then
             vOwnerNameL = 0
@@ -2074,7 +2074,7 @@ Partial Public Class BtrieveTable22
         Dim vBtrRes As Int16
         Dim StringLen As Int32
         Dim pointer2 As IntPtr
-        StringLen = pvDirectory.Length
+        StringLen = Text.Encoding.Default.GetByteCount(pvDirectory)
         pointer2 = Marshal.AllocHGlobal(StringLen + 1)
         Marshal.Copy(Text.Encoding.Default.GetBytes(pvDirectory), 0, pointer2, StringLen)
         Cmmn_WriteByte(pointer2, StringLen, 0)
@@ -2086,7 +2086,7 @@ Partial Public Class BtrieveTable22
         Dim vBtrRes As Int16
         Dim StringLen As Int32
         Dim pointer2 As IntPtr
-        StringLen = pvDirectory.Length
+        StringLen = Text.Encoding.Default.GetByteCount(pvDirectory)
         pointer2 = Marshal.AllocHGlobal(StringLen + 1)
         Marshal.Copy(Text.Encoding.Default.GetBytes(pvDirectory), 0, pointer2, StringLen)
         Cmmn_WriteByte(pointer2, StringLen, 0)
