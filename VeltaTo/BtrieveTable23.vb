@@ -486,9 +486,9 @@ Partial Public Class BtrieveTable23
         ' copied and offset 40 becomes 0.
         Dim xDT As String = pvDataPath & lybtrcom.Translate.Cmmn_GetChar(32)
         Dim pDataPath As IntPtr
-        ' A path over 32,766 characters makes the Short conversion throw before any memory is
+        ' A path over 32,766 bytes makes the Short conversion throw before any memory is
         ' allocated.
-        Dim lenDT As Short = CType(xDT.Length + 1, Short)
+        Dim lenDT As Short = CType(System.Text.Encoding.Default.GetByteCount(xDT) + 1, Short)
         pDataPath = Runtime.InteropServices.Marshal.AllocHGlobal(lenDT)
         ' An owner name of only blanks counts as none, and a null pointer with length 0 is sent. A
         ' non-blank name is sent untrimmed and null-terminated, with the terminator counted in
@@ -502,8 +502,6 @@ Partial Public Class BtrieveTable23
             Call Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvOwnerName), 0, pbOwnerName, lenOwnerName - 1)
             Call lybtrcom.Translate.Cmmn_WriteByte(pbOwnerName, CType(lenOwnerName - 1, Integer), 0)
         End If
-        ' The copy length comes from the character count, not the encoded byte count, so the path
-        ' must encode to one byte per character in Encoding.Default.
         Call System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(xDT), 0, pDataPath, lenDT - 1)
         Call lybtrcom.Translate.Cmmn_WriteByte(pDataPath, CType(lenDT - 2, Integer), 0)
         ' The owner name goes in the data buffer and the path in the key buffer, as Btrieve Open
@@ -523,7 +521,7 @@ Partial Public Class BtrieveTable23
         Dim st As Short
         Dim xDT As String = pvDataPath & lybtrcom.Translate.Cmmn_GetChar(32)
         Dim pDataPath As IntPtr
-        Dim lenDT As Short = CType(xDT.Length + 1, Short)
+        Dim lenDT As Short = CType(System.Text.Encoding.Default.GetByteCount(xDT) + 1, Short)
         pDataPath = Runtime.InteropServices.Marshal.AllocHGlobal(lenDT)
         If pvOwnerName.Trim.Length = 0 Then
             lenOwnerName = 0
@@ -1182,12 +1180,11 @@ Partial Public Class BtrieveTable23
     Public Overridable Function btrSetDirectory(ClientId() As Byte) As Short
         'Set Btrieve Data Directory.
         Dim st As Short
-        ' Length + 1 bytes hold the text, copied by character count, followed by a null at offset
-        ' Length. For example, "c:\data" takes 8 bytes with the null at offset 7. The copy assumes
-        ' one byte per character in Encoding.Default.
-        Dim pDB As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Call Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pDB, pvDirectory.Length)
-        Call lybtrcom.Translate.Cmmn_WriteByte(pDB, pvDirectory.Length, 0)
+        ' The encoded text plus one byte hold the text followed by a null. For example, "c:\data"
+        ' takes 8 bytes with the null at offset 7.
+        Dim pDB As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Call Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pDB, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Call lybtrcom.Translate.Cmmn_WriteByte(pDB, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         st = lybtrcom.Func.BTRCALLID(17, Nothing, IntPtr.Zero, 0, pDB, 0, 0, ClientId)
         Call Runtime.InteropServices.Marshal.FreeHGlobal(pDB)
         btrSetDirectory = st
@@ -1195,9 +1192,9 @@ Partial Public Class BtrieveTable23
     Public Overridable Function btrSetDirectory() As Short
         'Set Btrieve Data Directory.
         Dim st As Short
-        Dim pDB As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Call Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pDB, pvDirectory.Length)
-        Call lybtrcom.Translate.Cmmn_WriteByte(pDB, pvDirectory.Length, 0)
+        Dim pDB As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Call Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pDB, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Call lybtrcom.Translate.Cmmn_WriteByte(pDB, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         st = lybtrcom.Func.BTRCALL(17, Nothing, IntPtr.Zero, 0, pDB, 0, 0)
         Call Runtime.InteropServices.Marshal.FreeHGlobal(pDB)
         btrSetDirectory = st
