@@ -229,7 +229,7 @@ Partial Public Class BtrieveTable24
         ' A space is appended to the path, and the null written below takes its place.
         Dim mFileSpec As String = pvDataPath & lybtrcom.Translate.Cmmn_GetChar(&H20)
         Dim FileSpec_AdrsHandle As System.IntPtr = System.IntPtr.Zero
-        Dim lenFileSpec As Short = CShort(mFileSpec.Length + 1)
+        Dim lenFileSpec As Short = CShort(System.Text.ASCIIEncoding.Default.GetByteCount(mFileSpec) + 1)
         Dim OwnerName_AdrsHandle As System.IntPtr
         Dim mOwnerName As Short
         FileSpec_AdrsHandle = System.Runtime.InteropServices.Marshal.AllocHGlobal(lenFileSpec)
@@ -247,8 +247,7 @@ Partial Public Class BtrieveTable24
         End If
 
         ' ASCIIEncoding.Default resolves to Encoding.Default, the system ANSI code page, not
-        ' ASCII. The number of bytes copied is the character count, so every character must encode
-        ' to exactly one byte.
+        ' ASCII.
         System.Runtime.InteropServices.Marshal.Copy(System.Text.ASCIIEncoding.Default.GetBytes(mFileSpec), 0, FileSpec_AdrsHandle, lenFileSpec - 1)
         ' Worked example: a 10-character path gives an 11-character spec and 12 allocated bytes.
         ' Eleven bytes are copied, and the null lands at offset 10, where the space was.
@@ -267,7 +266,7 @@ Partial Public Class BtrieveTable24
     Public Overridable Function btrOpen(ByVal Mode As OpenModes) As Short
         Dim mFileSpec As String = pvDataPath & lybtrcom.Translate.Cmmn_GetChar(&H20)
         Dim FileSpec_AdrsHandle As System.IntPtr = System.IntPtr.Zero
-        Dim lenFileSpec As Short = CShort(mFileSpec.Length + 1)
+        Dim lenFileSpec As Short = CShort(System.Text.ASCIIEncoding.Default.GetByteCount(mFileSpec) + 1)
         Dim OwnerName_AdrsHandle As System.IntPtr
         Dim mOwnerName As Short
         FileSpec_AdrsHandle = System.Runtime.InteropServices.Marshal.AllocHGlobal(lenFileSpec)
@@ -862,11 +861,11 @@ Partial Public Class BtrieveTable24
     End Function
 
     Public Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Short
-        ' The buffer is the directory length plus one byte for the null, so an empty directory
+        ' The buffer is the directory's byte count plus one byte for the null, so an empty directory
         ' sends a single null byte.
-        Dim mKBL_AdrsHandle As System.IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        System.Runtime.InteropServices.Marshal.Copy(System.Text.ASCIIEncoding.Default.GetBytes(pvDirectory), 0, mKBL_AdrsHandle, pvDirectory.Length)
-        lybtrcom.Translate.Cmmn_WriteByte(mKBL_AdrsHandle, pvDirectory.Length, &H0)
+        Dim mKBL_AdrsHandle As System.IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.ASCIIEncoding.Default.GetByteCount(pvDirectory) + 1)
+        System.Runtime.InteropServices.Marshal.Copy(System.Text.ASCIIEncoding.Default.GetBytes(pvDirectory), 0, mKBL_AdrsHandle, System.Text.ASCIIEncoding.Default.GetByteCount(pvDirectory))
+        lybtrcom.Translate.Cmmn_WriteByte(mKBL_AdrsHandle, System.Text.ASCIIEncoding.Default.GetByteCount(pvDirectory), &H0)
         ' No position block is passed, and the key length is 0, so the engine reads the directory
         ' up to the null.
         Dim mReturnCode As Short = lybtrcom.Func.BTRCALLID(17, Nothing, Nothing, 0, mKBL_AdrsHandle, 0, 0, ClientId)
@@ -875,9 +874,9 @@ Partial Public Class BtrieveTable24
     End Function
 
     Public Overridable Function btrSetDirectory() As Short
-        Dim mKBL_AdrsHandle As System.IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        System.Runtime.InteropServices.Marshal.Copy(System.Text.ASCIIEncoding.Default.GetBytes(pvDirectory), 0, mKBL_AdrsHandle, pvDirectory.Length)
-        lybtrcom.Translate.Cmmn_WriteByte(mKBL_AdrsHandle, pvDirectory.Length, &H0)
+        Dim mKBL_AdrsHandle As System.IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.ASCIIEncoding.Default.GetByteCount(pvDirectory) + 1)
+        System.Runtime.InteropServices.Marshal.Copy(System.Text.ASCIIEncoding.Default.GetBytes(pvDirectory), 0, mKBL_AdrsHandle, System.Text.ASCIIEncoding.Default.GetByteCount(pvDirectory))
+        lybtrcom.Translate.Cmmn_WriteByte(mKBL_AdrsHandle, System.Text.ASCIIEncoding.Default.GetByteCount(pvDirectory), &H0)
         Dim mReturnCode As Short = lybtrcom.Func.BTRCALL(17, Nothing, Nothing, 0, mKBL_AdrsHandle, 0, 0)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(mKBL_AdrsHandle)
         btrSetDirectory = mReturnCode
