@@ -541,7 +541,7 @@ Public Partial Class BtrieveTable25
         Dim lbOwnerLen As Int16
         Dim lbPath As String = pvDataPath & Cmmn_GetChar(32)
         Dim lbPathPtr As IntPtr
-        Dim lbPathLen As Int16 = CShort(lbPath.Length + 1)
+        Dim lbPathLen As Int16 = CShort(Encoding.Default.GetByteCount(lbPath) + 1)
         lbPathPtr = Marshal.AllocHGlobal(lbPathLen)
         If pvOwnerName.Trim.Length = 0 Then
             lbOwnerLen = 0
@@ -553,8 +553,7 @@ Public Partial Class BtrieveTable25
             Cmmn_WriteByte(lbOwnerPtr, lbOwnerLen - 1, 0)
         End If
         ' The byte at lbPathLen - 2 is where the appended character sits, so the terminator takes
-        ' its place. Lengths are counted in characters, which assumes Encoding.Default gives one
-        ' byte per character.
+        ' its place.
         Marshal.Copy(Encoding.Default.GetBytes(lbPath), 0, lbPathPtr, lbPathLen - 1)
         Cmmn_WriteByte(lbPathPtr, lbPathLen - 2, 0)
         ' The ClientId overloads go through BTRCALLID, so each client id acts as its own Btrieve
@@ -572,7 +571,7 @@ Public Partial Class BtrieveTable25
         Dim lbOwnerLen As Int16
         Dim lbPath As String = pvDataPath & Cmmn_GetChar(32)
         Dim lbPathPtr As IntPtr
-        Dim lbPathLen As Int16 = CShort(lbPath.Length + 1)
+        Dim lbPathLen As Int16 = CShort(Encoding.Default.GetByteCount(lbPath) + 1)
         lbPathPtr = Marshal.AllocHGlobal(lbPathLen)
         If pvOwnerName.Trim.Length = 0 Then
             lbOwnerLen = 0
@@ -1176,18 +1175,18 @@ Public Partial Class BtrieveTable25
     ''' because no file is involved.
     ''' </summary>
     Public Overridable Function btrSetDirectory(ClientId As Byte()) As Int16
-        Dim lbDirPtr As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, lbDirPtr, pvDirectory.Length)
-        Cmmn_WriteByte(lbDirPtr, pvDirectory.Length, 0)
+        Dim lbDirPtr As IntPtr = Marshal.AllocHGlobal(Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, lbDirPtr, Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(lbDirPtr, Encoding.Default.GetByteCount(pvDirectory), 0)
         Dim lbStatus As Int16 = BTRCALLID(17, Nothing, IntPtr.Zero, 0, lbDirPtr, 0, 0, ClientId)
         Marshal.FreeHGlobal(lbDirPtr)
         Return lbStatus
     End Function
 
     Public Overridable Function btrSetDirectory() As Int16
-        Dim lbDirPtr As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, lbDirPtr, pvDirectory.Length)
-        Cmmn_WriteByte(lbDirPtr, pvDirectory.Length, 0)
+        Dim lbDirPtr As IntPtr = Marshal.AllocHGlobal(Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, lbDirPtr, Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(lbDirPtr, Encoding.Default.GetByteCount(pvDirectory), 0)
         Dim lbStatus As Int16 = BTRCALL(17, Nothing, IntPtr.Zero, 0, lbDirPtr, 0, 0)
         Marshal.FreeHGlobal(lbDirPtr)
         Return lbStatus
