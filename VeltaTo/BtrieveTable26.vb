@@ -1510,7 +1510,7 @@ Partial Public Class BtrieveTable26
         Dim myDataFN As String = pvDataPath & Cmmn_GetChar(32)
         Dim dataPtr As IntPtr
         Dim dataLen As Short
-        dataLen = CShort(myDataFN.Length + 1)
+        dataLen = CShort(System.Text.Encoding.Default.GetByteCount(myDataFN) + 1)
         dataPtr = Marshal.AllocHGlobal(dataLen)
         Dim myOwner As IntPtr
         Dim myOwnerLn As Short
@@ -1540,7 +1540,7 @@ Partial Public Class BtrieveTable26
         Dim myDataFN As String = pvDataPath & Cmmn_GetChar(32)
         Dim dataPtr As IntPtr
         Dim dataLen As Short
-        dataLen = CShort(myDataFN.Length + 1)
+        dataLen = CShort(System.Text.Encoding.Default.GetByteCount(myDataFN) + 1)
         dataPtr = Marshal.AllocHGlobal(dataLen)
         Dim myOwner As IntPtr
         Dim myOwnerLn As Short
@@ -2105,16 +2105,16 @@ Partial Public Class BtrieveTable26
     ''' </summary>
     Public Overridable Function btrSetDirectory(ClientId() As Byte) As Short
         ' One byte more than the path length, to hold the terminating 0.
-        Dim myPathPtr As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, myPathPtr, pvDirectory.Length)
-        Cmmn_WriteByte(myPathPtr, pvDirectory.Length, 0)
+        Dim myPathPtr As IntPtr = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, myPathPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(myPathPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         btrSetDirectory = BTRCALLID(17, Nothing, Nothing, Nothing, myPathPtr, Nothing, Nothing, ClientId)
         Marshal.FreeHGlobal(myPathPtr)
     End Function
     Public Overridable Function btrSetDirectory() As Short
-        Dim myPathPtr As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, myPathPtr, pvDirectory.Length)
-        Cmmn_WriteByte(myPathPtr, pvDirectory.Length, 0)
+        Dim myPathPtr As IntPtr = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, myPathPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(myPathPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         btrSetDirectory = BTRCALL(17, Nothing, Nothing, Nothing, myPathPtr, Nothing, Nothing)
         Marshal.FreeHGlobal(myPathPtr)
     End Function
