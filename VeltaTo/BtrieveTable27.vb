@@ -1737,8 +1737,8 @@ Partial Public Class BtrieveTable27
     End Property
     ''' <summary>
     ''' Open (operation 0): the file name goes in the key buffer, the owner name in the data buffer,
-    ''' and the mode as the key number. Buffer lengths are taken from the strings, so each character
-    ''' must encode to one byte in Encoding.Default.
+    ''' and the mode as the key number. The owner buffer length is taken from the string, so each
+    ''' owner character must encode to one byte in Encoding.Default.
     ''' </summary>
     Public Overridable Function btrOpen(ByVal Mode As OpenModes, ByVal ClientId() As Byte) As Short
         Dim lPth As String = pvDataPath & Cmmn_GetChar(32)
@@ -1747,7 +1747,7 @@ Partial Public Class BtrieveTable27
         ' out the last byte, and the terminator then overwrites the appended character. Example: a
         ' 10-character path gives an 11-character string, a 12-byte buffer, 11 bytes copied and
         ' the 0 at offset 10.
-        Dim lPBl As Short = CType(lPth.Length + 1, Int16)
+        Dim lPBl As Short = CType(lPthBt.Length + 1, Int16)
         Dim lPtr As IntPtr = Marshal.AllocHGlobal(lPBl)
         Dim lOwnBt() As Byte = System.Text.Encoding.Default.GetBytes(pvOwnerName)
         Dim lOBl As Short, lOPt As IntPtr
@@ -1772,7 +1772,7 @@ Partial Public Class BtrieveTable27
     Public Overridable Function btrOpen(ByVal Mode As OpenModes) As Short
         Dim lPth As String = pvDataPath & Cmmn_GetChar(32)
         Dim lPthBt() As Byte = System.Text.Encoding.Default.GetBytes(lPth)
-        Dim lPBl As Short = CType(lPth.Length + 1, Int16)
+        Dim lPBl As Short = CType(lPthBt.Length + 1, Int16)
         Dim lPtr As IntPtr = Marshal.AllocHGlobal(lPBl)
         Dim lOwnBt() As Byte = System.Text.Encoding.Default.GetBytes(pvOwnerName)
         Dim lOBl As Short, lOPt As IntPtr
@@ -2360,21 +2360,20 @@ Partial Public Class BtrieveTable27
         Marshal.FreeHGlobal(lkAdr)
     End Function
     ''' <summary>
-    ''' Set Directory (operation 17) needs no position block. The length comes from the string, so
-    ''' each character must be one byte in Encoding.Default, and the terminator goes right after the
+    ''' Set Directory (operation 17) needs no position block. The terminator goes right after the
     ''' last byte.
     ''' </summary>
     Public Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Short
-        Dim lPtr As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, lPtr, pvDirectory.Length)
-        Cmmn_WriteByte(lPtr, pvDirectory.Length, 0)
+        Dim lPtr As IntPtr = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, lPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(lPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         btrSetDirectory = BTRCALLID(17, Nothing, IntPtr.Zero, 0, lPtr, 0, 0, ClientId)
         Marshal.FreeHGlobal(lPtr)
     End Function
     Public Overridable Function btrSetDirectory() As Short
-        Dim lPtr As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, lPtr, pvDirectory.Length)
-        Cmmn_WriteByte(lPtr, pvDirectory.Length, 0)
+        Dim lPtr As IntPtr = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, lPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(lPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         btrSetDirectory = BTRCALL(17, Nothing, IntPtr.Zero, 0, lPtr, 0, 0)
         Marshal.FreeHGlobal(lPtr)
     End Function
