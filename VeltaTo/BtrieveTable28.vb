@@ -1948,9 +1948,7 @@ Partial Public Class BtrieveTable28
         ' 2 then turns that space into the terminating zero. For a five-character path, six bytes
         ' are copied and byte 5 becomes 0.
         pDataPath = pvDataPath & lybtrcom.Translate.Cmmn_GetChar(32I)
-        ' Lengths count characters, not bytes. The path must therefore use one byte per character
-        ' in the ANSI code page of Encoding.Default.
-        pData = CShort(pDataPath.Length + 1I)
+        pData = CShort(System.Text.Encoding.Default.GetByteCount(pDataPath) + 1I)
         pPtr1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pData)
 
         ' An owner name made only of spaces counts as none: a null pointer and length 0 are
@@ -1985,7 +1983,7 @@ Partial Public Class BtrieveTable28
 
         ' Same path and owner handling as the ClientId overload.
         pDataPath = pvDataPath & lybtrcom.Translate.Cmmn_GetChar(32I)
-        pData = CShort(pDataPath.Length + 1I)
+        pData = CShort(System.Text.Encoding.Default.GetByteCount(pDataPath) + 1I)
         pPtr1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pData)
 
         If pvOwnerName.Trim.Length = 0 Then
@@ -2706,13 +2704,12 @@ Partial Public Class BtrieveTable28
     Public Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Int16
 
         Dim pRet As Int16
-        Dim pDir As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
+        Dim pDir As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
 
-        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pDir, pvDirectory.Length)
-        lybtrcom.Translate.Cmmn_WriteByte(pDir, pvDirectory.Length, CByte(0))
+        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pDir, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        lybtrcom.Translate.Cmmn_WriteByte(pDir, System.Text.Encoding.Default.GetByteCount(pvDirectory), CByte(0))
         ' Operation 17 takes the zero-terminated directory in the key buffer and no position
-        ' block. As in btrOpen, lengths count characters, so the directory must be single-byte in
-        ' the ANSI code page.
+        ' block.
         pRet = lybtrcom.Func.BTRCALLID(17I, Nothing, IntPtr.Zero, 0I, pDir, 0I, 0I, ClientId)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pDir)
         btrSetDirectory = pRet
@@ -2722,10 +2719,10 @@ Partial Public Class BtrieveTable28
     Public Overridable Function btrSetDirectory() As Int16
 
         Dim pRet As Int16
-        Dim pDir As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
+        Dim pDir As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
 
-        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pDir, pvDirectory.Length)
-        lybtrcom.Translate.Cmmn_WriteByte(pDir, pvDirectory.Length, CByte(0))
+        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pDir, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        lybtrcom.Translate.Cmmn_WriteByte(pDir, System.Text.Encoding.Default.GetByteCount(pvDirectory), CByte(0))
         pRet = lybtrcom.Func.BTRCALL(17I, Nothing, IntPtr.Zero, 0I, pDir, 0I, 0I)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pDir)
         btrSetDirectory = pRet
