@@ -1900,7 +1900,7 @@ Partial Public Class BtrieveTable29
         Dim pOwner As IntPtr
         Dim iOwner_length As Short
 
-        iDLLpath_length = CShort(iDLLpath.Length + 1)
+        iDLLpath_length = CShort(System.Text.Encoding.Default.GetByteCount(iDLLpath) + 1)
         pDLLpath = Marshal.AllocHGlobal(iDLLpath_length)
 
         If pvOwnerName.Trim.Length = 0 Then
@@ -1941,7 +1941,7 @@ Partial Public Class BtrieveTable29
         Dim pOwner As IntPtr
         Dim iOwner_length As Short
 
-        iDLLpath_length = CShort(iDLLpath.Length + 1)
+        iDLLpath_length = CShort(System.Text.Encoding.Default.GetByteCount(iDLLpath) + 1)
         pDLLpath = Marshal.AllocHGlobal(iDLLpath_length)
 
         If pvOwnerName.Trim.Length = 0 Then
@@ -2745,10 +2745,10 @@ Partial Public Class BtrieveTable29
         Dim bErg As Short
         Dim pDirectory As IntPtr
 
-        ' Length + 1 bytes: the characters plus the terminator written at index Length.
-        pDirectory = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pDirectory, pvDirectory.Length)
-        Cmmn_WriteByte(pDirectory, pvDirectory.Length, 0)
+        ' The encoded bytes plus the terminator written right after them.
+        pDirectory = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pDirectory, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(pDirectory, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
 
         bErg = BTRCALLID(CType(17, Short), Nothing, IntPtr.Zero, CType(0, Short), pDirectory, CType(0, Short), CType(0, Short), ClientId)
 
@@ -2759,9 +2759,9 @@ Partial Public Class BtrieveTable29
         Dim bErg As Short
         Dim pDirectory As IntPtr
 
-        pDirectory = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pDirectory, pvDirectory.Length)
-        Cmmn_WriteByte(pDirectory, pvDirectory.Length, 0)
+        pDirectory = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pDirectory, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(pDirectory, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
 
         bErg = BTRCALL(CType(17, Short), Nothing, IntPtr.Zero, CType(0, Short), pDirectory, CType(0, Short), CType(0, Short))
 
