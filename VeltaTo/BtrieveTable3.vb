@@ -548,7 +548,7 @@ Partial Public Class BtrieveTable3
         Dim gHOwn As IntPtr
         Dim oDbNamePtr As IntPtr
 
-        iDBChr = DBName.Length + 1S
+        iDBChr = System.Text.Encoding.Default.GetByteCount(DBName) + 1S
         oDbNamePtr = Marshal.AllocHGlobal(iDBChr)
         ' A blank or whitespace-only owner sends no buffer and a length of 0. A non-blank
         ' owner is sent untrimmed, with a trailing zero byte that is counted in its length.
@@ -585,7 +585,7 @@ Partial Public Class BtrieveTable3
         Dim gHOwn As IntPtr
         Dim oDbNamePtr As IntPtr
 
-        iDBChr = DBName.Length + 1S
+        iDBChr = System.Text.Encoding.Default.GetByteCount(DBName) + 1S
         oDbNamePtr = Marshal.AllocHGlobal(iDBChr)
         If Me.pvOwnerName.Trim().Length = 0S Then
             iOwnChr = 0S
@@ -1672,16 +1672,16 @@ Partial Public Class BtrieveTable3
 
     ''' <summary>
     ''' Sends pvDirectory as a zero-terminated ANSI string. An empty Directory sends a one-byte
-    ''' buffer holding only the terminator; a Directory of Nothing throws at Length.
+    ''' buffer holding only the terminator; a Directory of Nothing throws.
     ''' </summary>
     Public Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Short
 
         Dim gHDir As IntPtr
 
         ' The extra byte holds the terminator written two lines below.
-        gHDir = Marshal.AllocHGlobal(Me.pvDirectory.Length + 1)
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(Me.pvDirectory), 0, gHDir, Me.pvDirectory.Length)
-        Cmmn_WriteByte(gHDir, Me.pvDirectory.Length, 0)
+        gHDir = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(Me.pvDirectory) + 1)
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(Me.pvDirectory), 0, gHDir, System.Text.Encoding.Default.GetByteCount(Me.pvDirectory))
+        Cmmn_WriteByte(gHDir, System.Text.Encoding.Default.GetByteCount(Me.pvDirectory), 0)
 
         Dim iRet As Short = BTRCALLID(17S _
                                , Nothing _
@@ -1701,9 +1701,9 @@ Partial Public Class BtrieveTable3
 
         Dim gHDir As IntPtr
 
-        gHDir = Marshal.AllocHGlobal(Me.pvDirectory.Length + 1)
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(Me.pvDirectory), 0, gHDir, Me.pvDirectory.Length)
-        Cmmn_WriteByte(gHDir, Me.pvDirectory.Length, 0)
+        gHDir = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(Me.pvDirectory) + 1)
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(Me.pvDirectory), 0, gHDir, System.Text.Encoding.Default.GetByteCount(Me.pvDirectory))
+        Cmmn_WriteByte(gHDir, System.Text.Encoding.Default.GetByteCount(Me.pvDirectory), 0)
 
         Dim iRet As Short = BTRCALL(17S _
                                , Nothing _
