@@ -1804,8 +1804,8 @@ Partial Public Class BtrieveTable30
     Dim pvFll As String = pvDataPath & lybtrcom.Translate.Cmmn_GetChar(32)
     Dim pvBufHnd, pvDtaPth As IntPtr
     Dim pvOwnLen As Short
-    ' One byte beyond the path and blank. The copy below fills exactly pvFll.Length bytes of it.
-    pvDtaPth = Marshal.AllocHGlobal(pvFll.Length + 1)
+    ' One byte beyond the path and blank. The copy below fills exactly the encoded bytes of pvFll.
+    pvDtaPth = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvFll) + 1)
     ' An empty or all-blank owner sends no buffer and length 0. Otherwise the name goes with a
     ' terminating zero that the length includes, so owner "abc" is sent with length 4.
     If pvOwnerName.Trim.Length = 0 Then
@@ -1818,9 +1818,9 @@ Partial Public Class BtrieveTable30
       Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvOwnerName), 0, pvBufHnd, pvOwnLen - 1)
       lybtrcom.Translate.Cmmn_WriteByte(pvBufHnd, pvOwnLen - 1, 0)
     End If
-    Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvFll), 0, pvDtaPth, pvFll.Length)
-    ' Index Length − 1 is the appended blank, now replaced by the terminator.
-    lybtrcom.Translate.Cmmn_WriteByte(pvDtaPth, pvFll.Length - 1, 0)
+    Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvFll), 0, pvDtaPth, System.Text.Encoding.Default.GetByteCount(pvFll))
+    ' The last copied byte is the appended blank, now replaced by the terminator.
+    lybtrcom.Translate.Cmmn_WriteByte(pvDtaPth, System.Text.Encoding.Default.GetByteCount(pvFll) - 1, 0)
     Dim pvRet As Short
     ' pvPB receives the position block. Every later call on this instance passes the same array,
     ' so one instance works with one open file and one current position. Mode is passed as the key
@@ -1841,7 +1841,7 @@ Partial Public Class BtrieveTable30
     Dim pvFll As String = pvDataPath & lybtrcom.Translate.Cmmn_GetChar(32)
     Dim pvBufHnd, pvDtaPth As IntPtr
     Dim pvOwnLen As Short
-    pvDtaPth = Marshal.AllocHGlobal(pvFll.Length + 1)
+    pvDtaPth = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvFll) + 1)
     If pvOwnerName.Trim.Length = 0 Then
       pvOwnLen = 0 : pvBufHnd = IntPtr.Zero
     Else
@@ -1850,8 +1850,8 @@ Partial Public Class BtrieveTable30
       Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvOwnerName), 0, pvBufHnd, pvOwnLen - 1)
       lybtrcom.Translate.Cmmn_WriteByte(pvBufHnd, pvOwnLen - 1, 0)
     End If
-    Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvFll), 0, pvDtaPth, pvFll.Length)
-    lybtrcom.Translate.Cmmn_WriteByte(pvDtaPth, pvFll.Length - 1, 0)
+    Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvFll), 0, pvDtaPth, System.Text.Encoding.Default.GetByteCount(pvFll))
+    lybtrcom.Translate.Cmmn_WriteByte(pvDtaPth, System.Text.Encoding.Default.GetByteCount(pvFll) - 1, 0)
     Dim pvRet As Short
     pvRet = lybtrcom.Func.BTRCALL(CShort(0), pvPB, pvBufHnd, pvOwnLen, pvDtaPth, pbKBL, CType(Mode, Short))
     If pvOwnLen > 0 Then
@@ -2452,18 +2452,18 @@ Partial Public Class BtrieveTable30
   ''' passed, so no file needs to be open.
   ''' </summary>
   Public Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Short
-    Dim pvBfr As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-    Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvBfr, pvDirectory.Length)
-    ' The terminator goes at index Length, in the extra byte allocated above.
-    lybtrcom.Translate.Cmmn_WriteByte(pvBfr, pvDirectory.Length, 0)
+    Dim pvBfr As IntPtr = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+    Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvBfr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+    ' The terminator goes right after the encoded bytes, in the extra byte allocated above.
+    lybtrcom.Translate.Cmmn_WriteByte(pvBfr, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
     Dim pvRet As Short = lybtrcom.Func.BTRCALLID(17, Nothing, Nothing, 0, pvBfr, 0, 0, ClientId)
     Marshal.FreeHGlobal(pvBfr)
     Return pvRet
   End Function
   Public Overridable Function btrSetDirectory() As Short
-    Dim pvBfr As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-    Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvBfr, pvDirectory.Length)
-    lybtrcom.Translate.Cmmn_WriteByte(pvBfr, pvDirectory.Length, 0)
+    Dim pvBfr As IntPtr = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+    Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvBfr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+    lybtrcom.Translate.Cmmn_WriteByte(pvBfr, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
     Dim pvRet As Short = lybtrcom.Func.BTRCALL(17, Nothing, Nothing, 0, pvBfr, 0, 0)
     Marshal.FreeHGlobal(pvBfr)
     Return pvRet
