@@ -377,7 +377,7 @@ Partial Public Class BtrieveTable32
         Dim hPath As String = pvDataPath & Translate.Cmmn_GetChar(
                                               32 _
                                               )
-        Dim hLen As Int16 = hPath.Length + 1
+        Dim hLen As Int16 = System.Text.Encoding.Default.GetByteCount(hPath) + 1
         Dim hPtr As IntPtr = Marshal.AllocHGlobal(hLen)
         Dim hOLen As Int16
         Dim hOPtr As IntPtr
@@ -419,7 +419,7 @@ Partial Public Class BtrieveTable32
         Dim hPath As String = pvDataPath & Translate.Cmmn_GetChar(
                                               32 _
                                               )
-        Dim hLen As Int16 = hPath.Length + 1
+        Dim hLen As Int16 = System.Text.Encoding.Default.GetByteCount(hPath) + 1
         Dim hPtr As IntPtr = Marshal.AllocHGlobal(hLen)
         Dim hOLen As Int16
         Dim hOPtr As IntPtr
@@ -1403,10 +1403,10 @@ Partial Public Class BtrieveTable32
     ''' a terminating zero.
     ''' </summary>
     Public Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Int16
-        Dim hBuf As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
+        Dim hBuf As IntPtr = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
 
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, hBuf, pvDirectory.Length)
-        Translate.Cmmn_WriteByte(hBuf, pvDirectory.Length, 0)
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, hBuf, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Translate.Cmmn_WriteByte(hBuf, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         btrSetDirectory = Func.BTRCALLID(17, _
                              Nothing, _
                              IntPtr.Zero, _
@@ -1419,10 +1419,10 @@ Partial Public Class BtrieveTable32
     End Function
 
     Public Overridable Function btrSetDirectory() As Int16
-        Dim hBuf As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
+        Dim hBuf As IntPtr = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
 
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, hBuf, pvDirectory.Length)
-        Translate.Cmmn_WriteByte(hBuf, pvDirectory.Length, 0)
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, hBuf, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Translate.Cmmn_WriteByte(hBuf, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         btrSetDirectory = Func.BTRCALL(17, _
                              Nothing, _
                              IntPtr.Zero, _
