@@ -1349,17 +1349,15 @@ Partial Public Class BtrieveTable4
         ' pvDataLen - 2, so the engine sees the path followed by a zero byte.
         Dim pvDataPath As String = Me.pvDataPath & Cmmn_GetChar( 32 )
         Dim pvDataPtr As IntPtr
-        ' The byte count assumes one byte per character. Every path character must therefore be a
-        ' single byte in Encoding.Default.
-        Dim pvDataLen As Int16 = pvDataPath.Length + 1
+        Dim pvDataLen As Int16 = Encoding.Default.GetByteCount(pvDataPath) + 1
         pvDataPtr = Marshal.AllocHGlobal( pvDataLen )
         ' A blank owner becomes a null pointer with length 0, so no owner name is sent.
         If pvOwnerName.Trim.Length = 0 Then
             pvOwnLen = 0
             pvOwnPtr = IntPtr.Zero
         Else
-            ' The extra byte holds the terminating 0 written at pvOwnLen - 1. The same
-            ' one-byte-per-character rule as for the path applies.
+            ' The extra byte holds the terminating 0 written at pvOwnLen - 1. The byte count
+            ' assumes one byte per character.
             pvOwnLen = pvOwnerName.Length + 1
             pvOwnPtr = Marshal.AllocHGlobal( pvOwnLen )
             Marshal.Copy ( Encoding.Default.GetBytes ( pvOwnerName ), 0, pvOwnPtr, pvOwnLen-1 )
@@ -1382,7 +1380,7 @@ Partial Public Class BtrieveTable4
         Dim pvOwnLen As Int16
         Dim pvDataPath As String = Me.pvDataPath & Cmmn_GetChar( 32 )
         Dim pvDataPtr As IntPtr
-        Dim pvDataLen As Int16 = pvDataPath.Length + 1
+        Dim pvDataLen As Int16 = Encoding.Default.GetByteCount(pvDataPath) + 1
         pvDataPtr = Marshal.AllocHGlobal( pvDataLen )
         If pvOwnerName.Trim.Length = 0 Then
             pvOwnLen = 0
@@ -2097,22 +2095,22 @@ Partial Public Class BtrieveTable4
         Marshal.FreeHGlobal ( pvstPos )
     End Function
     ''' <summary>
-    ''' Set Directory (17) sends no position block. Directory is copied one byte per character and
+    ''' Set Directory (17) sends no position block. Directory is copied as its encoded bytes and
     ''' terminated with 0, so an empty Directory sends the terminator alone.
     ''' </summary>
     Public Overridable Function btrSetDirectory ( ByVal ClientId() As Byte ) As Int16
         Dim pvStr As IntPtr
-        pvStr = Marshal.AllocHGlobal( pvDirectory.Length + 1 )
-        Marshal.Copy( Encoding.Default.GetBytes( pvDirectory ), 0, pvStr, pvDirectory.Length )
-        Cmmn_WriteByte( pvStr, pvDirectory.Length, 0 )
+        pvStr = Marshal.AllocHGlobal( Encoding.Default.GetByteCount(pvDirectory) + 1 )
+        Marshal.Copy( Encoding.Default.GetBytes( pvDirectory ), 0, pvStr, Encoding.Default.GetByteCount(pvDirectory) )
+        Cmmn_WriteByte( pvStr, Encoding.Default.GetByteCount(pvDirectory), 0 )
         btrSetDirectory = Func.BTRCALLID( 17, Nothing, IntPtr.Zero, 0, pvStr, 0, 0, ClientId )
         Marshal.FreeHGlobal( pvStr )
     End Function
     Public Overridable Function btrSetDirectory ( ) As Int16
         Dim pvStr As IntPtr
-        pvStr = Marshal.AllocHGlobal( pvDirectory.Length + 1 )
-        Marshal.Copy( Encoding.Default.GetBytes( pvDirectory ), 0, pvStr, pvDirectory.Length )
-        Cmmn_WriteByte( pvStr, pvDirectory.Length, 0 )
+        pvStr = Marshal.AllocHGlobal( Encoding.Default.GetByteCount(pvDirectory) + 1 )
+        Marshal.Copy( Encoding.Default.GetBytes( pvDirectory ), 0, pvStr, Encoding.Default.GetByteCount(pvDirectory) )
+        Cmmn_WriteByte( pvStr, Encoding.Default.GetByteCount(pvDirectory), 0 )
         btrSetDirectory = Func.BTRCALL( 17, Nothing, IntPtr.Zero, 0, pvStr, 0, 0 )
         Marshal.FreeHGlobal( pvStr )
     End Function
