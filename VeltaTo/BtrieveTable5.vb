@@ -434,7 +434,7 @@ Partial Public Class BtrieveTable5
         ' chars), 7 bytes are allocated and byte 5 is set to 0.
         Dim pFile As String = pvDataPath & Cmmn_GetChar(32)
         Dim pFilePTR As IntPtr
-        Dim pFile_Length As Short = pFile.Length + 1
+        Dim pFile_Length As Short = System.Text.Encoding.Default.GetByteCount(pFile) + 1
         pFilePTR = Marshal.AllocHGlobal(CType(pFile_Length, Integer))
 
         ' A blank or whitespace-only owner name counts as none: a zero length and a null pointer
@@ -469,7 +469,7 @@ Partial Public Class BtrieveTable5
         Dim Owner_Length As Short
         Dim pFile As String = pvDataPath & Cmmn_GetChar(32)
         Dim pFilePTR As IntPtr
-        Dim pFile_Length As Short = pFile.Length + 1
+        Dim pFile_Length As Short = System.Text.Encoding.Default.GetByteCount(pFile) + 1
         pFilePTR = Marshal.AllocHGlobal(CType(pFile_Length, Integer))
 
         If pvOwnerName.Trim.Length = 0 Then
@@ -1185,10 +1185,10 @@ Partial Public Class BtrieveTable5
         Dim pHuge As IntPtr
         Dim z_Rtrn As Short
 
-        pHuge = Marshal.AllocHGlobal(CType(pvDirectory.Length + 1, Integer))
+        pHuge = Marshal.AllocHGlobal(CType(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1, Integer))
         ' Confert to ansi byte structure
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pHuge, pvDirectory.Length)
-        Call Cmmn_WriteByte(pHuge, pvDirectory.Length, CType(0, Byte))
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pHuge, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Call Cmmn_WriteByte(pHuge, System.Text.Encoding.Default.GetByteCount(pvDirectory), CType(0, Byte))
 
         z_Rtrn = BTRCALLID(17, Nothing, System.IntPtr.Zero, 0, pHuge, 0, 0, ClientId)
         Marshal.FreeHGlobal(pHuge)
@@ -1200,10 +1200,10 @@ Partial Public Class BtrieveTable5
         Dim pHuge As IntPtr
         Dim z_Rtrn As Short
 
-        pHuge = Marshal.AllocHGlobal(CType(pvDirectory.Length + 1, Integer))
+        pHuge = Marshal.AllocHGlobal(CType(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1, Integer))
         ' Confert to ansi byte structure
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pHuge, pvDirectory.Length)
-        Call Cmmn_WriteByte(pHuge, pvDirectory.Length, CType(0, Byte))
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pHuge, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Call Cmmn_WriteByte(pHuge, System.Text.Encoding.Default.GetByteCount(pvDirectory), CType(0, Byte))
 
         z_Rtrn = BTRCALL(17, Nothing, System.IntPtr.Zero, 0, pHuge, 0, 0)
         Marshal.FreeHGlobal(pHuge)
