@@ -17,7 +17,7 @@ Partial Public Class BtrieveTable6
         Dim tempName As String = pvDataPath & Cmmn_GetChar(32)
         Dim pData As IntPtr
         ' Example: an 8-character path gives a 9-character tempName and a 10-byte buffer.
-        Dim DataLength As Int16 = tempName.Length + 1
+        Dim DataLength As Int16 = System.Text.Encoding.Default.GetByteCount(tempName) + 1
 
         pData = Marshal.AllocHGlobal(DataLength)
 
@@ -58,7 +58,7 @@ Partial Public Class BtrieveTable6
         Dim PosLength As Int16
         Dim tempName As String = pvDataPath & Cmmn_GetChar(32)
         Dim pData As IntPtr
-        Dim DataLength As Int16 = tempName.Length + 1
+        Dim DataLength As Int16 = System.Text.Encoding.Default.GetByteCount(tempName) + 1
 
         pData = Marshal.AllocHGlobal(DataLength)
 
