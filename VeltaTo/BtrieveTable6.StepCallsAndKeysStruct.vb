@@ -108,12 +108,12 @@ Partial Public Class BtrieveTable6
         Dim CmpLen As Int16
         CmpLen = 0
 
-        ' One extra byte holds the zero terminator written at offset Length. For example, a
+        ' One extra byte holds the zero terminator written after the encoded bytes. For example, a
         ' 7-character directory needs 8 bytes with the zero at offset 7. pvDirectory must be set
-        ' before this call, or reading its Length throws.
-        Name = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, Name, pvDirectory.Length)
-        Cmmn_WriteByte(Name, pvDirectory.Length, CByte(0))
+        ' before this call, or encoding it throws.
+        Name = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, Name, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(Name, System.Text.Encoding.Default.GetByteCount(pvDirectory), CByte(0))
 
         ' No position block and no data buffer are passed; the directory travels in the key
         ' buffer.
@@ -129,11 +129,10 @@ Partial Public Class BtrieveTable6
         Dim CmpLen As Int16
         CmpLen = 0
 
-        ' Same layout as the client overload: the name bytes followed by a zero terminator at
-        ' offset Length.
-        Name = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, Name, pvDirectory.Length)
-        Cmmn_WriteByte(Name, pvDirectory.Length, CByte(0))
+        ' Same layout as the client overload: the name bytes followed by a zero terminator.
+        Name = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, Name, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(Name, System.Text.Encoding.Default.GetByteCount(pvDirectory), CByte(0))
 
         btrSetDirectory = BTRCALL(CShort(17), Nothing, System.IntPtr.Zero, CmpLen, Name, 0, 0)
         Marshal.FreeHGlobal(Name)
