@@ -712,7 +712,7 @@ Partial Public Class BtrieveTable7
         Dim TmpCId As String = pvDataPath & Cmmn_GetChar(32)
         Dim OwnerLen As Short
         Dim TmpIntP As IntPtr
-        Dim PathLen As Short = TmpCId.Length + 1
+        Dim PathLen As Short = Text.Encoding.Default.GetByteCount(TmpCId) + 1
         Dim TmpPtr As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(PathLen)
         ' A blank or all-space owner name opens without an owner, sending a null buffer and length
         ' 0. A non-blank name is sent untrimmed and null-terminated, with the terminator counted
@@ -726,8 +726,6 @@ Partial Public Class BtrieveTable7
             Runtime.InteropServices.Marshal.Copy(Text.Encoding.Default.GetBytes(pvOwnerName), 0, TmpIntP, OwnerLen - 1)
             Cmmn_WriteByte(TmpIntP, OwnerLen - 1, 0)
         End If
-        ' Copies exactly one byte per character. This holds only when every character of the path
-        ' has a single-byte form in the ANSI code page.
         Runtime.InteropServices.Marshal.Copy(Text.Encoding.Default.GetBytes(TmpCId), 0, TmpPtr, PathLen - 1)
         Cmmn_WriteByte(TmpPtr, PathLen - 2, 0)
         ' Open takes the open mode in the key-number slot; the negative OpenModes values are the
@@ -740,7 +738,7 @@ Partial Public Class BtrieveTable7
         Dim TmpCId As String = pvDataPath & Cmmn_GetChar(32)
         Dim OwnerLen As Short
         Dim TmpIntP As IntPtr
-        Dim PathLen As Short = TmpCId.Length + 1
+        Dim PathLen As Short = Text.Encoding.Default.GetByteCount(TmpCId) + 1
         Dim TmpPtr As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(PathLen)
         If pvOwnerName.Trim.Length = 0 Then
             OwnerLen = 0
@@ -1332,18 +1330,18 @@ Partial Public Class BtrieveTable7
     End Function
 
     Public Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Short
-        Dim DirPtr As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Runtime.InteropServices.Marshal.Copy(Text.Encoding.Default.GetBytes(pvDirectory), 0, DirPtr, pvDirectory.Length)
-        Cmmn_WriteByte(DirPtr, pvDirectory.Length, 0)
+        Dim DirPtr As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Runtime.InteropServices.Marshal.Copy(Text.Encoding.Default.GetBytes(pvDirectory), 0, DirPtr, Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(DirPtr, Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         ' Set Directory needs no open file, so no position block is sent. pvDirectory is written
-        ' null-terminated into the key buffer, one byte per character.
+        ' null-terminated into the key buffer.
         btrSetDirectory = Func.BTRCALLID(17, Nothing, IntPtr.Zero, 0, DirPtr, 0, 0, ClientId)
         Runtime.InteropServices.Marshal.FreeHGlobal(DirPtr)
     End Function
     Public Overridable Function btrSetDirectory() As Short
-        Dim DirPtr As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Runtime.InteropServices.Marshal.Copy(Text.Encoding.Default.GetBytes(pvDirectory), 0, DirPtr, pvDirectory.Length)
-        Cmmn_WriteByte(DirPtr, pvDirectory.Length, 0)
+        Dim DirPtr As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Runtime.InteropServices.Marshal.Copy(Text.Encoding.Default.GetBytes(pvDirectory), 0, DirPtr, Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(DirPtr, Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         btrSetDirectory = Func.BTRCALL(17, Nothing, IntPtr.Zero, 0, DirPtr, 0, 0)
         Runtime.InteropServices.Marshal.FreeHGlobal(DirPtr)
     End Function
