@@ -574,7 +574,7 @@ Partial Public Class BtrieveTable8
 
 		pOpnm01 = Me.pvDataPath & Cmmn_GetChar(32)
 
-		pOpnm01Len = pOpnm01.Length + 1
+		pOpnm01Len = Encoding.Default.GetByteCount(pOpnm01) + 1
 		pPtr2 = Marshal.AllocHGlobal(pOpnm01Len)
 		' A blank or all-space owner sends no buffer and a length of 0. Otherwise the length
 		' includes the terminator, so an owner of abc sends 4 bytes.
@@ -590,8 +590,8 @@ Partial Public Class BtrieveTable8
 			Cmmn_WriteByte(pPtr1, pOpnm02Len - 1, 0)
 
 		End If
-		' The buffer is one byte longer than the string. Length bytes are copied, then the byte at
-		' Length - 1, the appended character, is overwritten with 0. The engine therefore sees the
+		' The buffer is one byte longer than the encoded string. Its bytes are copied, then the last
+		' one, the appended character, is overwritten with 0. The engine therefore sees the
 		' path followed by a terminator.
 		Marshal.Copy(Encoding.Default.GetBytes(pOpnm01), 0, pPtr2, pOpnm01Len - 1)
 		Cmmn_WriteByte(pPtr2, pOpnm01Len - 2, 0)
@@ -611,7 +611,7 @@ Partial Public Class BtrieveTable8
 
 		pOpnm01 = Me.pvDataPath & Cmmn_GetChar(32)
 
-		pOpnm01Len = pOpnm01.Length + 1
+		pOpnm01Len = Encoding.Default.GetByteCount(pOpnm01) + 1
 		pPtr2 = Marshal.AllocHGlobal(pOpnm01Len)
 		If Me.pvOwnerName.Trim.Length = 0 Then
 			pOpnm02Len = 0
@@ -1446,11 +1446,11 @@ Partial Public Class BtrieveTable8
 		Dim pPtr1 As IntPtr
 
 		' Buffer aanmaken
-		pPtr1 = Marshal.AllocHGlobal(Me.pvDirectory.Length + 1)
+		pPtr1 = Marshal.AllocHGlobal(Encoding.Default.GetByteCount(Me.pvDirectory) + 1)
 
 		' Gegevenselementen in de buffer zetten
-		Marshal.Copy(Encoding.Default.GetBytes(Me.pvDirectory), 0, pPtr1, Me.pvDirectory.Length)
-		Cmmn_WriteByte(pPtr1, Me.pvDirectory.Length, 0)
+		Marshal.Copy(Encoding.Default.GetBytes(Me.pvDirectory), 0, pPtr1, Encoding.Default.GetByteCount(Me.pvDirectory))
+		Cmmn_WriteByte(pPtr1, Encoding.Default.GetByteCount(Me.pvDirectory), 0)
 
 		' De bestandshandler aanroepen
 		btrSetDirectory = BTRCALLID(17, Nothing, IntPtr.Zero, 0, pPtr1, 0, 0, ClientId)
@@ -1464,11 +1464,11 @@ Partial Public Class BtrieveTable8
 		Dim pPtr1 As IntPtr
 
 		' Buffer aanmaken
-		pPtr1 = Marshal.AllocHGlobal(Me.pvDirectory.Length + 1)
+		pPtr1 = Marshal.AllocHGlobal(Encoding.Default.GetByteCount(Me.pvDirectory) + 1)
 
 		' Gegevenselementen in de buffer zetten
-		Marshal.Copy(Encoding.Default.GetBytes(Me.pvDirectory), 0, pPtr1, Me.pvDirectory.Length)
-		Cmmn_WriteByte(pPtr1, Me.pvDirectory.Length, 0)
+		Marshal.Copy(Encoding.Default.GetBytes(Me.pvDirectory), 0, pPtr1, Encoding.Default.GetByteCount(Me.pvDirectory))
+		Cmmn_WriteByte(pPtr1, Encoding.Default.GetByteCount(Me.pvDirectory), 0)
 
 		' De bestandshandler aanroepen
 		btrSetDirectory = BTRCALL(17, Nothing, IntPtr.Zero, 0, pPtr1, 0, 0)
