@@ -1589,7 +1589,7 @@ Partial Public Class BtrieveTable9
         ' byte 10 is then set to 0.
         Dim fullPath As String = pvDataPath & lybtrcom.Translate.Cmmn_GetChar(32)
         Dim pathPtr As IntPtr
-        Dim pathLen As Short = CShort(fullPath.Length + 1)
+        Dim pathLen As Short = CShort(System.Text.Encoding.Default.GetByteCount(fullPath) + 1)
         pathPtr = Marshal.AllocHGlobal(pathLen)
         ' A blank or whitespace-only owner sends no owner name: a null pointer with length 0.
         If pvOwnerName.Trim().Length = 0 Then
@@ -1624,7 +1624,7 @@ Partial Public Class BtrieveTable9
         Dim ownerLen As Short
         Dim fullPath As String = pvDataPath & lybtrcom.Translate.Cmmn_GetChar(32)
         Dim pathPtr As IntPtr
-        Dim pathLen As Short = CShort(fullPath.Length + 1)
+        Dim pathLen As Short = CShort(System.Text.Encoding.Default.GetByteCount(fullPath) + 1)
         pathPtr = Marshal.AllocHGlobal(pathLen)
         If pvOwnerName.Trim().Length = 0 Then
             ownerLen = 0
@@ -2296,13 +2296,12 @@ Partial Public Class BtrieveTable9
 
     ''' <summary>
     ''' Op 17 sends Directory as a zero-terminated string in the key-buffer slot, without a position
-    ''' block. Only Length bytes of the encoded text are copied, so the directory must encode to one
-    ''' byte per character. An empty Directory sends just the terminator.
+    ''' block. An empty Directory sends just the terminator.
     ''' </summary>
     Public Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Short
-        Dim dirPtr As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, dirPtr, pvDirectory.Length)
-        lybtrcom.Translate.Cmmn_WriteByte(dirPtr, pvDirectory.Length, 0)
+        Dim dirPtr As IntPtr = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, dirPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        lybtrcom.Translate.Cmmn_WriteByte(dirPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         Dim status As Short
         Dim dataLen As Short = 0
         status = lybtrcom.Func.BTRCALLID(17, Nothing, IntPtr.Zero, dataLen, dirPtr, 0, 0, ClientId)
@@ -2311,9 +2310,9 @@ Partial Public Class BtrieveTable9
     End Function
 
     Public Overridable Function btrSetDirectory() As Short
-        Dim dirPtr As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, dirPtr, pvDirectory.Length)
-        lybtrcom.Translate.Cmmn_WriteByte(dirPtr, pvDirectory.Length, 0)
+        Dim dirPtr As IntPtr = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, dirPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        lybtrcom.Translate.Cmmn_WriteByte(dirPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         Dim status As Short
         Dim dataLen As Short = 0
         status = lybtrcom.Func.BTRCALL(17, Nothing, IntPtr.Zero, dataLen, dirPtr, 0, 0)
