@@ -703,7 +703,7 @@ Partial Public Class BtrieveTableAccess
         ' The buffer is one byte longer than the string. Example: a path of 8 chars makes pvFSpec
         ' 9 chars and pvFlen 10. Bytes 0-8 are copied, then byte 8, the appended blank, is
         ' overwritten by 0.
-        Dim pvFlen As Short = CShort(pvFSpec.Length + 1)
+        Dim pvFlen As Short = CShort(Encoding.Default.GetByteCount(pvFSpec) + 1)
         pvFnm = Runtime.InteropServices.Marshal.AllocHGlobal(CInt(pvFlen))
 
         ' An empty or blank owner sends no owner buffer and length 0. The release after the call
@@ -738,7 +738,7 @@ Partial Public Class BtrieveTableAccess
         'File name with a trailing blank, which is replaced by the null-char as eot-character
         Dim pvFSpec As String = pvDataPath & Cmmn_GetChar(32)
         Dim pvFnm As IntPtr
-        Dim pvFlen As Short = CShort(pvFSpec.Length + 1)
+        Dim pvFlen As Short = CShort(Encoding.Default.GetByteCount(pvFSpec) + 1)
         pvFnm = Runtime.InteropServices.Marshal.AllocHGlobal(CInt(pvFlen))
 
         If pvOwnerName.Trim.Length = 0 Then
@@ -1486,15 +1486,15 @@ Partial Public Class BtrieveTableAccess
     End Function
 
     ''' <summary>
-    ''' The directory bytes are followed by a terminating 0 at index Length. No position block is
+    ''' The directory bytes are followed by a terminating 0. No position block is
     ''' passed and the data length is 0.
     ''' </summary>
     Public Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Short
 
         Dim pvFName As IntPtr
-        pvFName = Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Runtime.InteropServices.Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, pvFName, pvDirectory.Length)
-        Cmmn_WriteByte(pvFName, pvDirectory.Length, CByte(0)) 'eot
+        pvFName = Runtime.InteropServices.Marshal.AllocHGlobal(Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Runtime.InteropServices.Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, pvFName, Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(pvFName, Encoding.Default.GetByteCount(pvDirectory), CByte(0)) 'eot
 
         Dim pvFNameLen As Short = 0
         btrSetDirectory = BTRCALLID(CShort(17), Nothing, Nothing, pvFNameLen, pvFName, CShort(0), CShort(0), ClientId)
@@ -1505,9 +1505,9 @@ Partial Public Class BtrieveTableAccess
     Public Overridable Function btrSetDirectory() As Short
 
         Dim pvFName As IntPtr
-        pvFName = Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Runtime.InteropServices.Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, pvFName, pvDirectory.Length)
-        Cmmn_WriteByte(pvFName, pvDirectory.Length, CByte(0)) 'eot
+        pvFName = Runtime.InteropServices.Marshal.AllocHGlobal(Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Runtime.InteropServices.Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, pvFName, Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(pvFName, Encoding.Default.GetByteCount(pvDirectory), CByte(0)) 'eot
 
         Dim pvFNameLen As Short = 0
         btrSetDirectory = BTRCALL(CShort(17), Nothing, Nothing, pvFNameLen, pvFName, CShort(0), CShort(0))
