@@ -417,7 +417,7 @@ Partial Public Class CategoryTable
         ' terminating zero below, so the engine sees the path followed directly by 0.
         Dim pFilnam As String = pvDataPath & lybtrcom.Translate.Cmmn_GetChar(32I)
         Dim pDatPtr As IntPtr
-        Dim pFilnamLen As Short = CType(pFilnam.Length + 1I, Short)
+        Dim pFilnamLen As Short = CType(System.Text.Encoding.Default.GetByteCount(pFilnam) + 1I, Short)
         pDatPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pFilnamLen)
         Dim pOwnNamLen As Short
         Dim pOwnNamPtr As IntPtr
@@ -447,7 +447,7 @@ Partial Public Class CategoryTable
     Overridable Function btrOpen(Mode As OpenModes) As Short
         Dim pFilnam As String = pvDataPath & lybtrcom.Translate.Cmmn_GetChar(32I)
         Dim pDatPtr As IntPtr
-        Dim pFilnamLen As Short = CType(pFilnam.Length + 1I, Short)
+        Dim pFilnamLen As Short = CType(System.Text.Encoding.Default.GetByteCount(pFilnam) + 1I, Short)
         pDatPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pFilnamLen)
         Dim pOwnNamLen As Short
         Dim pOwnNamPtr As IntPtr
@@ -1211,17 +1211,17 @@ Partial Public Class CategoryTable
     ''' the key buffer, without a position block.
     ''' </summary>
     Overridable Function btrSetDirectory(ClientId() As Byte) As Short
-        Dim pDir As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pDir, pvDirectory.Length)
-        lybtrcom.Translate.Cmmn_WriteByte(pDir, pvDirectory.Length, &H0I)
+        Dim pDir As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pDir, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        lybtrcom.Translate.Cmmn_WriteByte(pDir, System.Text.Encoding.Default.GetByteCount(pvDirectory), &H0I)
         Dim nBtrv32 As Short = lybtrcom.Func.BTRCALLID(&H11, Nothing, System.IntPtr.Zero, 0s, pDir, 0s, 0s, ClientId)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pDir)
         btrSetDirectory = nBtrv32
     End Function
     Overridable Function btrSetDirectory() As Short
-        Dim pDir As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pDir, pvDirectory.Length)
-        lybtrcom.Translate.Cmmn_WriteByte(pDir, pvDirectory.Length, &H0I)
+        Dim pDir As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pDir, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        lybtrcom.Translate.Cmmn_WriteByte(pDir, System.Text.Encoding.Default.GetByteCount(pvDirectory), &H0I)
         Dim nBtrv32 As Short = lybtrcom.Func.BTRCALL(&H11, Nothing, System.IntPtr.Zero, 0s, pDir, 0s, 0s)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pDir)
         btrSetDirectory = nBtrv32
