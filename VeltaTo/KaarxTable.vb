@@ -2029,7 +2029,7 @@ Partial Public Class KaarxTable
         ' last allocated byte is never written.
         Dim fileName As String = pvDataPath & lybtrcom.Translate.Cmmn_GetChar(32)
         Dim filePtr As IntPtr
-        Dim fileLen As Int16 = CShort(fileName.Length + 1)
+        Dim fileLen As Int16 = CShort(Encoding.Default.GetByteCount(fileName) + 1)
         filePtr = Marshal.AllocHGlobal(fileLen)
         ' An owner made of spaces only counts as none: no buffer is allocated and the length
         ' is 0.
@@ -2059,7 +2059,7 @@ Partial Public Class KaarxTable
         Dim ownerLen As Int16
         Dim fileName As String = pvDataPath & lybtrcom.Translate.Cmmn_GetChar(32)
         Dim filePtr As IntPtr
-        Dim fileLen As Int16 = CShort(fileName.Length + 1)
+        Dim fileLen As Int16 = CShort(Encoding.Default.GetByteCount(fileName) + 1)
         filePtr = Marshal.AllocHGlobal(fileLen)
         If pvOwnerName.Trim().Length = 0 Then
             ownerLen = 0
@@ -2655,18 +2655,18 @@ Partial Public Class KaarxTable
     ''' position block is needed, so Nothing is passed.
     ''' </summary>
     Public Overridable Function btrSetDirectory(ByVal ClientId As Byte()) As Int16
-        Dim dirPtr As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, dirPtr, pvDirectory.Length)
-        lybtrcom.Translate.Cmmn_WriteByte(dirPtr, pvDirectory.Length, 0)
+        Dim dirPtr As IntPtr = Marshal.AllocHGlobal(Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, dirPtr, Encoding.Default.GetByteCount(pvDirectory))
+        lybtrcom.Translate.Cmmn_WriteByte(dirPtr, Encoding.Default.GetByteCount(pvDirectory), 0)
         Dim dataLen As Int16 = 0
         Dim status As Int16 = lybtrcom.Func.BTRCALLID(17, Nothing, IntPtr.Zero, dataLen, dirPtr, 0, 0, ClientId)
         Marshal.FreeHGlobal(dirPtr)
         Return status
     End Function
     Public Overridable Function btrSetDirectory() As Int16
-        Dim dirPtr As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, dirPtr, pvDirectory.Length)
-        lybtrcom.Translate.Cmmn_WriteByte(dirPtr, pvDirectory.Length, 0)
+        Dim dirPtr As IntPtr = Marshal.AllocHGlobal(Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, dirPtr, Encoding.Default.GetByteCount(pvDirectory))
+        lybtrcom.Translate.Cmmn_WriteByte(dirPtr, Encoding.Default.GetByteCount(pvDirectory), 0)
         Dim dataLen As Int16 = 0
         Dim status As Int16 = lybtrcom.Func.BTRCALL(17, Nothing, IntPtr.Zero, dataLen, dirPtr, 0, 0)
         Marshal.FreeHGlobal(dirPtr)
