@@ -2435,7 +2435,7 @@ Partial Public Class KarpTable
         ' iStrLen 30: bytes 0-27 hold the path, byte 28 is zero and byte 29 is never written.
         Dim pvStr As String = pvDataPath & Cmmn_GetChar(32)
         Dim pvPtr3 As IntPtr   'File name
-        Dim iStrLen As Short = CShort(pvStr.Length + 1)
+        Dim iStrLen As Short = CShort(System.Text.Encoding.Default.GetByteCount(pvStr) + 1)
 
         pvPtr3 = Marshal.AllocHGlobal(iStrLen)
         ' A whitespace-only owner counts as none: a null pointer and length 0 are sent.
@@ -2474,7 +2474,7 @@ Partial Public Class KarpTable
         Dim sLenRead As Short
         Dim pvStr As String = pvDataPath & Cmmn_GetChar(32)
         Dim pvPtr3 As IntPtr   'File name
-        Dim iStrLen As Short = CShort(pvStr.Length + 1)
+        Dim iStrLen As Short = CShort(System.Text.Encoding.Default.GetByteCount(pvStr) + 1)
 
         pvPtr3 = Marshal.AllocHGlobal(iStrLen)
         If pvOwnerName.Trim.Length = 0 Then
@@ -3304,12 +3304,10 @@ Partial Public Class KarpTable
     Public Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Short
         ' Operation 17 needs no position block. The directory goes in the key buffer as an
         ' ANSI string with a zero terminator; an empty pvDirectory sends just the terminator.
-        ' The allocation counts characters, so the path must encode to one byte per character
-        ' under Encoding.Default.
-        Dim pvPtr As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)       'Directory name
+        Dim pvPtr As IntPtr = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)       'Directory name
 
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvPtr, pvDirectory.Length)
-        Cmmn_WriteByte(pvPtr, pvDirectory.Length, CByte(0))
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(pvPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory), CByte(0))
 
         btrSetDirectory = BTRCALLID(17, Nothing, IntPtr.Zero, 0, pvPtr, 0, 0, ClientId)
         Marshal.FreeHGlobal(pvPtr)
@@ -3319,10 +3317,10 @@ Partial Public Class KarpTable
     ''' Same as the ClientId overload, without a client id.
     ''' </summary>
     Public Overridable Function btrSetDirectory() As Short
-        Dim pvPtr As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)       'Directory name
+        Dim pvPtr As IntPtr = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)       'Directory name
 
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvPtr, pvDirectory.Length)
-        Cmmn_WriteByte(pvPtr, pvDirectory.Length, CByte(0))
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(pvPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory), CByte(0))
 
         btrSetDirectory = BTRCALL(17, Nothing, IntPtr.Zero, 0, pvPtr, 0, 0)
         Marshal.FreeHGlobal(pvPtr)
