@@ -636,7 +636,7 @@ Dim pOwnerLen As Int16
 ' vTemp has 31 characters, pFnameLen is 32 and the zero lands at offset 30.
 Dim vTemp As String = pvDataPath & Translate.Cmmn_GetChar(32)
 Dim pFname As IntPtr
-Dim pFnameLen As Int16 = CType(vTemp.Length + 1, Int16)
+Dim pFnameLen As Int16 = CType(Encoding.Default.GetByteCount(vTemp) + 1, Int16)
 pFname = Marshal.AllocHGlobal(pFnameLen)
 ' A blank or empty owner name sends no buffer and length 0. Otherwise the name is passed
 ' zero-terminated, with a length that includes the terminator.
@@ -665,7 +665,7 @@ Dim pOwner As IntPtr
 Dim pOwnerLen As Int16
 Dim vTemp As String = pvDataPath & Translate.Cmmn_GetChar(32)
 Dim pFname As IntPtr
-Dim pFnameLen As Int16 = CType(vTemp.Length + 1, Int16)
+Dim pFnameLen As Int16 = CType(Encoding.Default.GetByteCount(vTemp) + 1, Int16)
 pFname = Marshal.AllocHGlobal(pFnameLen)
 If pvOwnerName.Trim.Length = 0 Then
 pOwnerLen = 0
@@ -1305,9 +1305,9 @@ Public Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Int16
 Dim x As Int32
 Dim pDir As IntPtr
 ' pvDirectory is passed zero-terminated. This call uses no position block, hence Nothing.
-pDir = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, pDir, pvDirectory.Length)
-Translate.Cmmn_WriteByte(pDir, pvDirectory.Length, 0)
+pDir = Marshal.AllocHGlobal(Encoding.Default.GetByteCount(pvDirectory) + 1)
+Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, pDir, Encoding.Default.GetByteCount(pvDirectory))
+Translate.Cmmn_WriteByte(pDir, Encoding.Default.GetByteCount(pvDirectory), 0)
 x = Func.BTRCALLID(17, Nothing, IntPtr.Zero, 0, pDir, 0, 0, ClientId)
 Marshal.FreeHGlobal(pDir)
 Return CType(x, Int16)
@@ -1315,9 +1315,9 @@ End Function
 Public Overridable Function btrSetDirectory() As Int16
 Dim x As Int32
 Dim pDir As IntPtr
-pDir = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, pDir, pvDirectory.Length)
-Translate.Cmmn_WriteByte(pDir, pvDirectory.Length, 0)
+pDir = Marshal.AllocHGlobal(Encoding.Default.GetByteCount(pvDirectory) + 1)
+Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, pDir, Encoding.Default.GetByteCount(pvDirectory))
+Translate.Cmmn_WriteByte(pDir, Encoding.Default.GetByteCount(pvDirectory), 0)
 x = Func.BTRCALL(17, Nothing, IntPtr.Zero, 0, pDir, 0, 0)
 Marshal.FreeHGlobal(pDir)
 Return CType(x, Int16)
