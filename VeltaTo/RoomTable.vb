@@ -515,7 +515,7 @@ Partial Public Class RoomTable
 
         Dim FileDescrpt As String = pvDataPath & Cmmn_GetChar(32)
         Dim FilenamePtr As IntPtr
-        Dim FilenameL As Short = FileDescrpt.Length + 1
+        Dim FilenameL As Short = System.Text.Encoding.Default.GetByteCount(FileDescrpt) + 1
         Dim FileOwnerPtr As IntPtr
         Dim FileOwnerL As Short
         FilenamePtr = Marshal.AllocHGlobal(FilenameL)
@@ -554,7 +554,7 @@ Partial Public Class RoomTable
 
         Dim FileDescrpt As String = pvDataPath & Cmmn_GetChar(32)
         Dim FilenamePtr As IntPtr
-        Dim FilenameL As Short = FileDescrpt.Length + 1
+        Dim FilenameL As Short = System.Text.Encoding.Default.GetByteCount(FileDescrpt) + 1
         Dim FileOwnerPtr As IntPtr
         Dim FileOwnerL As Short
         FilenamePtr = Marshal.AllocHGlobal(FilenameL)
@@ -1168,19 +1168,19 @@ Partial Public Class RoomTable
     End Function
 
     Public Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Short
-        ' The directory is sent null-terminated: Length bytes are copied, then 0 is written at
-        ' offset Length. This relies on one byte per character in the default code page.
-        Dim Path As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, Path, pvDirectory.Length)
-        Call Cmmn_WriteByte(Path, pvDirectory.Length, 0)
+        ' The directory is sent null-terminated: its encoded bytes are copied, then 0 is written
+        ' right after them.
+        Dim Path As IntPtr = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, Path, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Call Cmmn_WriteByte(Path, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         btrSetDirectory = Func.BTRCALLID(17, Nothing, IntPtr.Zero, 0, Path, 0, 0, ClientId)
         Marshal.FreeHGlobal(Path)
     End Function
 
     Public Overridable Function btrSetDirectory() As Short
-        Dim Path As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, Path, pvDirectory.Length)
-        Call Cmmn_WriteByte(Path, pvDirectory.Length, 0)
+        Dim Path As IntPtr = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, Path, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Call Cmmn_WriteByte(Path, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         btrSetDirectory = Func.BTRCALL(17, Nothing, IntPtr.Zero, 0, Path, 0, 0)
         Marshal.FreeHGlobal(Path)
     End Function
