@@ -597,10 +597,8 @@ Partial Public Class BtrieveTable31
 
 		' The appended space reserves the byte that the terminator below overwrites. Example: a
 		' 5-char path becomes 6 chars and vKBL is 7; 6 bytes are copied and byte 5 is set to 0.
-		' Lengths are counted in chars, so this relies on Encoding.Default giving one byte per
-		' char.
 		Dim vDataPath As String = pvDataPath & Translate.Cmmn_GetChar(32)
-		Dim vPtrKB As IntPtr, vKBL As Int16 = vDataPath.Length + 1 'last byte must be null terminator
+		Dim vPtrKB As IntPtr, vKBL As Int16 = System.Text.Encoding.Default.GetByteCount(vDataPath) + 1 'last byte must be null terminator
 		vPtrKB = Marshal.AllocHGlobal(vKBL)
 		Dim vPtrKB2 As IntPtr, vKBL2 As Int16
 		' A blank or whitespace-only owner sends no owner buffer at all (null pointer, length 0).
@@ -631,7 +629,7 @@ Partial Public Class BtrieveTable31
 	Public Overridable Function btrOpen(ByVal Mode As OpenModes) As Int16
 
 		Dim vDataPath As String = pvDataPath & Translate.Cmmn_GetChar(32)
-		Dim vPtrKB As IntPtr, vKBL As Int16 = vDataPath.Length + 1 'last byte must be null terminator
+		Dim vPtrKB As IntPtr, vKBL As Int16 = System.Text.Encoding.Default.GetByteCount(vDataPath) + 1 'last byte must be null terminator
 		vPtrKB = Marshal.AllocHGlobal(vKBL)
 		Dim vPtrKB2 As IntPtr, vKBL2 As Int16
 		If pvOwnerName.Trim().Length = 0 Then
@@ -1305,10 +1303,10 @@ Partial Public Class BtrieveTable31
 
 	Public Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Int16
 
-		Dim vKBL As Int16 = pvDirectory.Length + 1 'last byte must be null terminator
+		Dim vKBL As Int16 = System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1 'last byte must be null terminator
 		Dim vPtrKB As IntPtr = Marshal.AllocHGlobal(vKBL)
-		Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, vPtrKB, pvDirectory.Length)
-		Translate.Cmmn_WriteByte(vPtrKB, pvDirectory.Length, 0) 'last byte must be null terminator
+		Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, vPtrKB, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+		Translate.Cmmn_WriteByte(vPtrKB, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0) 'last byte must be null terminator
 		' Set Directory uses no position block and a key length of 0. An empty Directory still
 		' sends a 1-byte buffer holding only the terminator.
 		btrSetDirectory = Func.BTRCALLID(17, Nothing, IntPtr.Zero, 0, vPtrKB, 0, 0, ClientId)
@@ -1317,10 +1315,10 @@ Partial Public Class BtrieveTable31
 	End Function
 	Public Overridable Function btrSetDirectory() As Int16
 
-		Dim vKBL As Int16 = pvDirectory.Length + 1 'last byte must be null terminator
+		Dim vKBL As Int16 = System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1 'last byte must be null terminator
 		Dim vPtrKB As IntPtr = Marshal.AllocHGlobal(vKBL)
-		Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, vPtrKB, pvDirectory.Length)
-		Translate.Cmmn_WriteByte(vPtrKB, pvDirectory.Length, 0) 'last byte must be null terminator
+		Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, vPtrKB, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+		Translate.Cmmn_WriteByte(vPtrKB, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0) 'last byte must be null terminator
 		btrSetDirectory = Func.BTRCALL(17, Nothing, IntPtr.Zero, 0, vPtrKB, 0, 0)
 		Marshal.FreeHGlobal(vPtrKB)
 
