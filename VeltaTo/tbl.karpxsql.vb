@@ -701,9 +701,9 @@ Partial Public Class BtrieveTable20
         ' The appended character only reserves a byte. That byte is overwritten below with the
         ' zero terminator, so the engine sees the path alone.
         Dim strDBFN As String = Me.pvDataPath & lybtrcom.Translate.Cmmn_GetChar(32)
-        Dim dbfn As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CType(strDBFN.Length + 1, Integer))
+        Dim dbfn As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CType(System.Text.Encoding.Default.GetByteCount(strDBFN) + 1, Integer))
         Dim negative As IntPtr
-        Dim lng As Integer = strDBFN.Length + 1
+        Dim lng As Integer = System.Text.Encoding.Default.GetByteCount(strDBFN) + 1
         Dim lngUN As Short
         ' A blank or whitespace owner name opens without an owner, using a null data buffer of
         ' length 0. Otherwise the length counts the zero terminator.
@@ -728,9 +728,9 @@ Partial Public Class BtrieveTable20
     End Function
     Public Overridable Function btrOpen(ByVal Mode As OpenModes) As Short
         Dim strDBFN As String = Me.pvDataPath & lybtrcom.Translate.Cmmn_GetChar(32)
-        Dim dbfn As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CType(strDBFN.Length + 1, Integer))
+        Dim dbfn As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CType(System.Text.Encoding.Default.GetByteCount(strDBFN) + 1, Integer))
         Dim negative As IntPtr
-        Dim lng As Integer = strDBFN.Length + 1
+        Dim lng As Integer = System.Text.Encoding.Default.GetByteCount(strDBFN) + 1
         Dim lngUN As Short
         If Me.pvOwnerName.Trim.Length = 0 Then
             lngUN = 0
@@ -1290,21 +1290,20 @@ Partial Public Class BtrieveTable20
     End Function
     ''' <summary>
     ''' Set Directory (operation 17) uses no position block. The directory goes zero-terminated in
-    ''' the key buffer, and its byte count equals its character count only for a single-byte
-    ''' Encoding.Default.
+    ''' the key buffer.
     ''' </summary>
     Public Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Short
-        Dim negative As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(Me.pvDirectory.Length + 1)
-        Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(Me.pvDirectory), 0, negative, Me.pvDirectory.Length)
-        lybtrcom.Translate.Cmmn_WriteByte(negative, Me.pvDirectory.Length, CType(0, Byte))
+        Dim negative As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(Me.pvDirectory) + 1)
+        Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(Me.pvDirectory), 0, negative, System.Text.Encoding.Default.GetByteCount(Me.pvDirectory))
+        lybtrcom.Translate.Cmmn_WriteByte(negative, System.Text.Encoding.Default.GetByteCount(Me.pvDirectory), CType(0, Byte))
         Dim i As Short = lybtrcom.Func.BTRCALLID(17, Nothing, IntPtr.Zero, 0, negative, 0, 0, ClientId)
         Runtime.InteropServices.Marshal.FreeHGlobal(negative)
         Return i
     End Function
     Public Overridable Function btrSetDirectory() As Short
-        Dim negative As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(Me.pvDirectory.Length + 1)
-        Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(Me.pvDirectory), 0, negative, Me.pvDirectory.Length)
-        lybtrcom.Translate.Cmmn_WriteByte(negative, Me.pvDirectory.Length, CType(0, Byte))
+        Dim negative As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(Me.pvDirectory) + 1)
+        Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(Me.pvDirectory), 0, negative, System.Text.Encoding.Default.GetByteCount(Me.pvDirectory))
+        lybtrcom.Translate.Cmmn_WriteByte(negative, System.Text.Encoding.Default.GetByteCount(Me.pvDirectory), CType(0, Byte))
         Dim i As Short = lybtrcom.Func.BTRCALL(17, Nothing, IntPtr.Zero, 0, negative, 0, 0)
         Runtime.InteropServices.Marshal.FreeHGlobal(negative)
         Return i
