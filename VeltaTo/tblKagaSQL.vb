@@ -1641,9 +1641,7 @@ Partial Public Class tblkagasql
         ' The engine then sees exactly pvDataPath followed by a terminator.
         lStr = pvDataPath & Cmmn_GetChar(32)
         Dim lPtr2 As IntPtr
-        ' Lengths are counted in chars, which assumes Encoding.Default gives one byte per char. A
-        ' character that encodes to more bytes would cut the copied path short.
-        Dim lLen2 As Short = CShort(lStr.Length + 1)
+        Dim lLen2 As Short = CShort(System.Text.Encoding.Default.GetByteCount(lStr) + 1)
 
         lPtr2 = Runtime.InteropServices.Marshal.AllocHGlobal(lLen2)
 
@@ -1687,7 +1685,7 @@ Partial Public Class tblkagasql
 
         lStr = pvDataPath & Cmmn_GetChar(32)
         Dim lPtr2 As IntPtr
-        Dim lLen2 As Short = CShort(lStr.Length + 1)
+        Dim lLen2 As Short = CShort(System.Text.Encoding.Default.GetByteCount(lStr) + 1)
 
         lPtr2 = Runtime.InteropServices.Marshal.AllocHGlobal(lLen2)
 
@@ -2652,16 +2650,16 @@ Partial Public Class tblkagasql
 
     ''' <summary>
     ''' Operation 17 takes the path in the key buffer; the data buffer and position block are not
-    ''' used. It relies on the same one-byte-per-char assumption as btrOpen.
+    ''' used.
     ''' </summary>
     Public Overridable Overloads Function btrSetDirectory(ByVal ClientId() As Byte) As Short
 
-        Dim lPtr As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
+        Dim lPtr As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
         Dim lStat As Short
 
-        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, lPtr, pvDirectory.Length)
+        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, lPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
         ' The buffer is one byte longer than the text to hold this terminator.
-        Cmmn_WriteByte(lPtr, pvDirectory.Length, CByte(0))
+        Cmmn_WriteByte(lPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory), CByte(0))
         lStat = BTRCALLID(17, Nothing, IntPtr.Zero, 0, lPtr, 0, 0, ClientId)
         Runtime.InteropServices.Marshal.FreeHGlobal(lPtr)
 
@@ -2672,11 +2670,11 @@ Partial Public Class tblkagasql
 
     Public Overridable Overloads Function btrSetDirectory() As Short
 
-        Dim lPtr As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
+        Dim lPtr As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
         Dim lStat As Short
 
-        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, lPtr, pvDirectory.Length)
-        Cmmn_WriteByte(lPtr, pvDirectory.Length, CByte(0))
+        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, lPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(lPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory), CByte(0))
         lStat = BTRCALL(17, Nothing, IntPtr.Zero, 0, lPtr, 0, 0)
         Runtime.InteropServices.Marshal.FreeHGlobal(lPtr)
 
