@@ -750,10 +750,9 @@ Partial Public Class tblkaarscarsql
         Dim lOwnerStringPtr As IntPtr
         Dim lOwnerStringLen As Short
         ' The appended character is overwritten by the zero written below, so the engine receives
-        ' pvDataPath ended by a zero byte. Byte counts equal character counts only if every
-        ' character is one byte in the ANSI code page.
+        ' pvDataPath ended by a zero byte.
         Dim lFilePathString As String = pvDataPath & Cmmn_GetChar(32)
-        Dim lFilePathStringLen As Short = lFilePathString.Length + 1
+        Dim lFilePathStringLen As Short = Encoding.Default.GetByteCount(lFilePathString) + 1
         Dim lFilePtr As IntPtr = AllocHGlobal(lFilePathStringLen)
         ' An owner name that is empty or only spaces is sent as none: a null pointer and length 0.
         If pvOwnerName.Trim.Length = 0 Then
@@ -790,7 +789,7 @@ Partial Public Class tblkaarscarsql
         Dim lOwnerStringPtr As IntPtr
         Dim lOwnerStringLen As Short
         Dim lFilePathString As String = pvDataPath & Cmmn_GetChar(32)
-        Dim lFilePathStringLen As Short = lFilePathString.Length + 1
+        Dim lFilePathStringLen As Short = Encoding.Default.GetByteCount(lFilePathString) + 1
         Dim lFilePtr As IntPtr = AllocHGlobal(lFilePathStringLen)
         If pvOwnerName.Trim.Length = 0 Then
             lOwnerStringLen = 0S
@@ -1745,13 +1744,13 @@ Partial Public Class tblkaarscarsql
     End Function
     ''' <summary>
     ''' Operation 17 sets the current directory from pvDirectory, sent with a closing zero. No
-    ''' position block is needed. As in btrOpen, one byte per character is assumed.
+    ''' position block is needed.
     ''' </summary>
     Public Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Short
-        Dim lDIR_Ptr As IntPtr = AllocHGlobal(pvDirectory.Length + 1)
+        Dim lDIR_Ptr As IntPtr = AllocHGlobal(Encoding.Default.GetByteCount(pvDirectory) + 1)
         Copy(Encoding.Default.GetBytes(pvDirectory), 0, lDIR_Ptr, _
-        pvDirectory.Length)
-        Cmmn_WriteByte(lDIR_Ptr, pvDirectory.Length, 0)
+        Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(lDIR_Ptr, Encoding.Default.GetByteCount(pvDirectory), 0)
         btrSetDirectory = _
         BTRCALLID _
         (17S, Nothing, IntPtr.Zero, _
@@ -1762,10 +1761,10 @@ Partial Public Class tblkaarscarsql
     End Function
 
     Public Overridable Function btrSetDirectory() As Short
-        Dim lDIR_Ptr As IntPtr = AllocHGlobal(pvDirectory.Length + 1)
+        Dim lDIR_Ptr As IntPtr = AllocHGlobal(Encoding.Default.GetByteCount(pvDirectory) + 1)
         Copy(Encoding.Default.GetBytes(pvDirectory), 0, lDIR_Ptr, _
-        pvDirectory.Length)
-        Cmmn_WriteByte(lDIR_Ptr, pvDirectory.Length, 0)
+        Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(lDIR_Ptr, Encoding.Default.GetByteCount(pvDirectory), 0)
         btrSetDirectory = _
         BTRCALL _
         (17S, Nothing, IntPtr.Zero, 0S, _
