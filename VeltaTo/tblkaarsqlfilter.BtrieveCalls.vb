@@ -17,7 +17,7 @@ Partial Public Class tblkaarsqlfilter
     ' The name gets one extra character. The zero written at file_len - 2 lands on that character,
     ' so the engine sees pvDataPath followed by a terminator.
     Dim fname As String = pvDataPath & Translate.Cmmn_GetChar(32)
-    file_len = CType(fname.Length + 1, Short)
+    file_len = CType(System.Text.Encoding.Default.GetByteCount(fname) + 1, Short)
     file_ptr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CInt(file_len))
 
     ' A blank or all-space owner name sends no owner buffer at all, with a length of 0.
@@ -50,7 +50,7 @@ Partial Public Class tblkaarsqlfilter
     Dim file_len As Int16
 
     Dim fname As String = pvDataPath & Translate.Cmmn_GetChar(32)
-    file_len = CType(fname.Length + 1, Short)
+    file_len = CType(System.Text.Encoding.Default.GetByteCount(fname) + 1, Short)
     file_ptr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CInt(file_len))
 
     If pvOwnerName.Trim.Length = 0 Then
@@ -173,18 +173,18 @@ Partial Public Class tblkaarsqlfilter
   ''' the call is not tied to an open file.
   ''' </summary>
   Public Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Int16
-    ' One extra byte is allocated for the zero terminator written at index Length.
-    Dim dptr As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CInt(pvDirectory.Length + 1))
-    System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, dptr, pvDirectory.Length)
-    Translate.Cmmn_WriteByte(dptr, pvDirectory.Length, 0)
+    ' One extra byte is allocated for the zero terminator written after the encoded bytes.
+    Dim dptr As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CInt(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1))
+    System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, dptr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+    Translate.Cmmn_WriteByte(dptr, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
     Dim retval As Int16 = Func.BTRCALLID(17, Nothing, IntPtr.Zero, 0, dptr, 0, 0, ClientId)
     System.Runtime.InteropServices.Marshal.FreeHGlobal(dptr)
     Return retval
   End Function
   Public Overridable Function btrSetDirectory() As Int16
-    Dim dptr As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CInt(pvDirectory.Length + 1))
-    System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, dptr, pvDirectory.Length)
-    Translate.Cmmn_WriteByte(dptr, pvDirectory.Length, 0)
+    Dim dptr As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CInt(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1))
+    System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, dptr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+    Translate.Cmmn_WriteByte(dptr, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
     Dim retval As Int16 = Func.BTRCALL(17, Nothing, IntPtr.Zero, 0, dptr, 0, 0)
     System.Runtime.InteropServices.Marshal.FreeHGlobal(dptr)
     Return retval
