@@ -492,7 +492,7 @@ Partial Public Class tblkabdsqlfilter
 		' engine sees therefore ends right after pvDataPath. For example, a 20-character path
 		' gives lg = 22: 21 bytes are copied and the zero goes at offset 20.
 		Dim pvPath As String = pvDataPath & Translate.Cmmn_GetChar(32)
-		Dim lg As Short = CType(pvPath.Length + 1, Short)
+		Dim lg As Short = CType(Encoding.Default.GetByteCount(pvPath) + 1, Short)
 		pvPtr2 = Marshal.AllocHGlobal(lg)
 		' An owner made only of blanks counts as no owner. A non-blank owner is sent untrimmed,
 		' spaces included.
@@ -507,8 +507,6 @@ Partial Public Class tblkabdsqlfilter
 			Marshal.Copy(Encoding.Default.GetBytes(pvOwnerName), 0, pvPtr, lb - 1)
 			Translate.Cmmn_WriteByte(pvPtr, lb - 1, CByte(0))                                        'Terminate the String
 		End If
-		' The copy length is the character count, which assumes one byte per character in
-		' Encoding.Default. A code page that produces more bytes would have its tail cut off.
 		Marshal.Copy(Encoding.Default.GetBytes(pvPath), 0, pvPtr2, lg - 1)
 		Translate.Cmmn_WriteByte(pvPtr2, lg - 2, 0)         'Set termination character, 0 for C .
 
@@ -537,7 +535,7 @@ Partial Public Class tblkabdsqlfilter
 		Dim lb As Short                                                                                  'Length of the owner name.
 		Dim pvPtr2 As IntPtr                                                                             'Puffer for filename
 		Dim pvPath As String = pvDataPath & Translate.Cmmn_GetChar(32)
-		Dim lg As Short = CType(pvPath.Length + 1, Short)
+		Dim lg As Short = CType(Encoding.Default.GetByteCount(pvPath) + 1, Short)
 		pvPtr2 = Marshal.AllocHGlobal(lg)
 		If pvOwnerName.Trim.Length = 0 Then
 			lb = 0                                                                                     'Lenght = 0 if there is no owner.
@@ -690,10 +688,10 @@ Partial Public Class tblkabdsqlfilter
 	''' <param name="ClientId">ClientID for tracking definition.</param>
 	Public Overridable Shadows Function btrSetDirectory(ByVal ClientId() As Byte) As Short
 		' One extra byte holds the terminating zero. An empty Directory gives a one-byte buffer
-		' containing only the terminator. The copy assumes one byte per character, as in btrOpen.
-		Dim pvPtr As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-		Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, pvPtr, pvDirectory.Length)
-		Translate.Cmmn_WriteByte(pvPtr, pvDirectory.Length, CByte(0))
+		' containing only the terminator.
+		Dim pvPtr As IntPtr = Marshal.AllocHGlobal(Encoding.Default.GetByteCount(pvDirectory) + 1)
+		Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, pvPtr, Encoding.Default.GetByteCount(pvDirectory))
+		Translate.Cmmn_WriteByte(pvPtr, Encoding.Default.GetByteCount(pvDirectory), CByte(0))
 		' Operation 17 is Set Directory. It needs no position block, and the path goes in the key
 		' buffer.
 		btrSetDirectory = Func.BTRCALLID(17, Nothing, IntPtr.Zero, 0, pvPtr, 0, 0, ClientId)
@@ -703,9 +701,9 @@ Partial Public Class tblkabdsqlfilter
 	''' Sets the current directory to the value of the Directory property.
 	''' </summary> 
 	Public Overridable Shadows Function btrSetDirectory() As Short
-		Dim pvPtr As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-		Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, pvPtr, pvDirectory.Length)
-		Translate.Cmmn_WriteByte(pvPtr, pvDirectory.Length, CByte(0))
+		Dim pvPtr As IntPtr = Marshal.AllocHGlobal(Encoding.Default.GetByteCount(pvDirectory) + 1)
+		Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, pvPtr, Encoding.Default.GetByteCount(pvDirectory))
+		Translate.Cmmn_WriteByte(pvPtr, Encoding.Default.GetByteCount(pvDirectory), CByte(0))
 		btrSetDirectory = Func.BTRCALL(17, Nothing, IntPtr.Zero, 0, pvPtr, 0, 0)
 		Marshal.FreeHGlobal(pvPtr)
 	End Function
