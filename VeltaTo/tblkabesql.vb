@@ -543,14 +543,14 @@ Partial Public Class tblkabesql
     ''' <summary>
     ''' Opens DataPath with op code 0. The owner name goes in the data buffer, the path in the key
     ''' buffer, and the open mode in the key-number slot. An owner of only whitespace counts as
-    ''' none; a non-empty owner is sent untrimmed. Buffer sizes count characters, so each character
-    ''' must encode to one byte in Encoding.Default for the lengths to hold.
+    ''' none; a non-empty owner is sent untrimmed. The owner buffer size counts characters, so each
+    ''' owner character must encode to one byte in Encoding.Default for the length to hold.
     ''' </summary>
     Public Overloads Overridable Function btrOpen(ByVal Mode As OpenModes, _
                                                     ByVal ClientId() As Byte) As Short
         Dim pp1 As String = pvDataPath & Lybtrcom.Translate.Cmmn_GetChar(32)
         Dim ppp1 As IntPtr
-        Dim i1 As Short = pp1.Length + 1
+        Dim i1 As Short = Text.Encoding.Default.GetByteCount(pp1) + 1
         ppp1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(i1)
         Dim ppp2 As IntPtr
         Dim i2 As Short
@@ -584,7 +584,7 @@ Partial Public Class tblkabesql
     Public Overloads Overridable Function btrOpen(ByVal Mode As OpenModes) As Short
         Dim pp1 As String = pvDataPath & Lybtrcom.Translate.Cmmn_GetChar(32)
         Dim ppp1 As IntPtr
-        Dim i1 As Short = pp1.Length + 1
+        Dim i1 As Short = Text.Encoding.Default.GetByteCount(pp1) + 1
         ppp1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(i1)
         Dim ppp2 As IntPtr
         Dim i2 As Short
@@ -1422,21 +1422,21 @@ Partial Public Class tblkabesql
 #Region "BTR-Call 17"
 
     ''' <summary>
-    ''' Directory is copied into a buffer one byte longer than its length, ending in zero. No
+    ''' Directory is copied into a buffer one byte longer than its encoded bytes, ending in zero. No
     ''' position block is passed.
     ''' </summary>
     Public Overloads Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Short
-        Dim ptrDirectory As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        System.Runtime.InteropServices.Marshal.Copy(Text.Encoding.Default.GetBytes(pvDirectory), 0, ptrDirectory, pvDirectory.Length)
-        Lybtrcom.Translate.Cmmn_WriteByte(ptrDirectory, pvDirectory.Length, 0)
+        Dim ptrDirectory As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        System.Runtime.InteropServices.Marshal.Copy(Text.Encoding.Default.GetBytes(pvDirectory), 0, ptrDirectory, Text.Encoding.Default.GetByteCount(pvDirectory))
+        Lybtrcom.Translate.Cmmn_WriteByte(ptrDirectory, Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         btrSetDirectory = Lybtrcom.Func.BTRCALLID(17, Nothing, IntPtr.Zero, 0, ptrDirectory, 0, 0, ClientId)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrDirectory)
     End Function
 
     Public Overloads Overridable Function btrSetDirectory() As Short
-        Dim ptrDirectory As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        System.Runtime.InteropServices.Marshal.Copy(Text.Encoding.Default.GetBytes(pvDirectory), 0, ptrDirectory, pvDirectory.Length)
-        Lybtrcom.Translate.Cmmn_WriteByte(ptrDirectory, pvDirectory.Length, 0)
+        Dim ptrDirectory As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        System.Runtime.InteropServices.Marshal.Copy(Text.Encoding.Default.GetBytes(pvDirectory), 0, ptrDirectory, Text.Encoding.Default.GetByteCount(pvDirectory))
+        Lybtrcom.Translate.Cmmn_WriteByte(ptrDirectory, Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         btrSetDirectory = Lybtrcom.Func.BTRCALL(17, Nothing, IntPtr.Zero, 0, ptrDirectory, 0, 0)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrDirectory)
     End Function
