@@ -657,11 +657,11 @@ Partial Public Class tblkacdarsql
     Public Overridable Function btrOpen(ByVal Mode As OpenModes, ByVal ClientId() As Byte) As Short
         Dim pvPtr As IntPtr
         Dim pvOwnerLength As Int16
-        ' The zero written further down lands on this appended character, at index Length - 1 of
+        ' The zero written further down lands on this appended character, the last encoded byte of
         ' pvPathStr. The engine therefore sees pvDataPath followed directly by a null.
         Dim pvPathStr As String = (pvDataPath & Translate.Cmmn_GetChar(32))
         Dim pvPtr2 As IntPtr
-        Dim pvPathLength As Int16 = CType((pvPathStr.Length + 1), Int16)
+        Dim pvPathLength As Int16 = CType((System.Text.Encoding.Default.GetByteCount(pvPathStr) + 1), Int16)
         pvPtr2 = System.Runtime.InteropServices.Marshal.AllocHGlobal(CType(pvPathLength, Int32))
         ' A blank or whitespace-only owner sends no data buffer and a length of 0. Otherwise the
         ' untrimmed name is copied, followed by a zero byte.
@@ -690,7 +690,7 @@ Partial Public Class tblkacdarsql
         Dim pvOwnerLength As Int16
         Dim pvPathStr As String = (pvDataPath & Translate.Cmmn_GetChar(32))
         Dim pvPtr2 As IntPtr
-        Dim pvPathLength As Int16 = CType((pvPathStr.Length + 1), Int16)
+        Dim pvPathLength As Int16 = CType((System.Text.Encoding.Default.GetByteCount(pvPathStr) + 1), Int16)
         pvPtr2 = System.Runtime.InteropServices.Marshal.AllocHGlobal(CType(pvPathLength, Int32))
         If (pvOwnerName.Trim.Length = 0) Then
             pvOwnerLength = 0
@@ -1340,9 +1340,9 @@ Partial Public Class tblkacdarsql
     ''' with a trailing zero byte.
     ''' </summary>
     Public Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Short
-        Dim pvDir As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal((pvDirectory.Length + 1))
-        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvDir, pvDirectory.Length)
-        Call Translate.Cmmn_WriteByte(pvDir, pvDirectory.Length, CType(0, Byte))
+        Dim pvDir As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal((System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1))
+        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvDir, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Call Translate.Cmmn_WriteByte(pvDir, System.Text.Encoding.Default.GetByteCount(pvDirectory), CType(0, Byte))
         Dim pvReturnCode As Short
         Dim pvF As Short = CType(17, Int16)
         Dim pvPbuff As IntPtr = IntPtr.Zero
@@ -1353,9 +1353,9 @@ Partial Public Class tblkacdarsql
     End Function
 
     Public Overridable Function btrSetDirectory() As Short
-        Dim pvDir As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal((pvDirectory.Length + 1))
-        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvDir, pvDirectory.Length)
-        Call Translate.Cmmn_WriteByte(pvDir, pvDirectory.Length, CType(0, Byte))
+        Dim pvDir As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal((System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1))
+        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvDir, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Call Translate.Cmmn_WriteByte(pvDir, System.Text.Encoding.Default.GetByteCount(pvDirectory), CType(0, Byte))
         Dim pvReturnCode As Short
         Dim pvF As Short = CType(17, Int16)
         Dim pvPbuff As IntPtr = IntPtr.Zero
