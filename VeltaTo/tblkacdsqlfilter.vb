@@ -422,7 +422,7 @@ Public Overridable Function btrOpen(ByVal Mode As OpenModes, ByVal ClientId() As
     ' copied, and zero is written at index 20.
     Dim l_ODP As String = pvDataPath & Cmmn_GetChar(32)
     Dim lODP As IntPtr
-    Dim l_lODP As Int16 = CShort(l_ODP.Length + 1)
+    Dim l_lODP As Int16 = CShort(System.Text.Encoding.Default.GetByteCount(l_ODP) + 1)
         lODP = Marshal.AllocHGlobal(l_lODP)
 
     ' A blank or whitespace-only owner sends a zero pointer with length 0. Any other owner is sent
@@ -433,7 +433,7 @@ Public Overridable Function btrOpen(ByVal Mode As OpenModes, ByVal ClientId() As
     Else
         l_POwner = CShort(pvOwnerName.Length + 1)
             lOwner = Marshal.AllocHGlobal(l_POwner)
-        ' The byte count comes from the character count. The owner name and path must therefore
+        ' The owner's byte count comes from its character count. The owner name must therefore
         ' map to one byte per character in the system ANSI code page.
         Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvOwnerName), 0, lOwner, l_POwner - 1)
         Cmmn_WriteByte(lOwner, l_POwner - 1, 0)
@@ -455,7 +455,7 @@ Public Overridable Function btrOpen(ByVal Mode As OpenModes) As Int16
 
     Dim l_ODP As String = pvDataPath & Cmmn_GetChar(32)
     Dim lODP As IntPtr
-    Dim l_lODP As Int16 = CShort(l_ODP.Length + 1)
+    Dim l_lODP As Int16 = CShort(System.Text.Encoding.Default.GetByteCount(l_ODP) + 1)
         lODP = Marshal.AllocHGlobal(l_lODP)
 
     If pvOwnerName.Trim.Length = 0 Then
@@ -552,22 +552,21 @@ Public Overridable Function btrDelete() As Int16
     btrDelete = BTRCALL(4, pvPB, Nothing, 0, System.IntPtr.Zero, 0, 0)
 End Function
 ''' <summary>
-''' Sends Directory as a null-terminated string, with no position block. The byte count assumes one
-''' byte per character, as in btrOpen.
+''' Sends Directory as a null-terminated string, with no position block.
 ''' </summary>
 Public Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Int16
-    Dim lpDirectory As IntPtr = Marshal.AllocHGlobal(CInt(pvDirectory.Length + 1))
+    Dim lpDirectory As IntPtr = Marshal.AllocHGlobal(CInt(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1))
 
-    Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, lpDirectory, CInt(pvDirectory.Length))
-    Cmmn_WriteByte(lpDirectory, pvDirectory.Length, 0)
+    Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, lpDirectory, CInt(System.Text.Encoding.Default.GetByteCount(pvDirectory)))
+    Cmmn_WriteByte(lpDirectory, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
     btrSetDirectory = BTRCALLID(17, Nothing, IntPtr.Zero, 0, lpDirectory, 0, 0, ClientId)
     Marshal.FreeHGlobal(lpDirectory)
 End Function
 Public Overridable Function btrSetDirectory() As Int16
-    Dim lpDirectory As IntPtr = Marshal.AllocHGlobal(CInt(pvDirectory.Length + 1))
+    Dim lpDirectory As IntPtr = Marshal.AllocHGlobal(CInt(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1))
 
-    Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, lpDirectory, CInt(pvDirectory.Length))
-    Cmmn_WriteByte(lpDirectory, pvDirectory.Length, 0)
+    Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, lpDirectory, CInt(System.Text.Encoding.Default.GetByteCount(pvDirectory)))
+    Cmmn_WriteByte(lpDirectory, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
     btrSetDirectory = BTRCALL(17, Nothing, IntPtr.Zero, 0, lpDirectory, 0, 0)
     Marshal.FreeHGlobal(lpDirectory)
 End Function
