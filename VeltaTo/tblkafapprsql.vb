@@ -995,9 +995,7 @@ Partial Public Class tblkafapprsql
         ' Operation 0 opens the file. The owner name travels in the data buffer, the path in the
         ' key buffer, and the open mode in the key-number slot.
         Dim pPFileSpec As String = pvDataPath & Cmmn_GetChar(32) 'pvDrv indem pvDataPath schon der Laufwerksbuchstabe inkludiert ist
-        ' Lengths are counted in characters, so the path and the owner name must encode to one
-        ' byte per character under Encoding.Default.
-        Dim pPFileSpecLl As Short = pPFileSpec.Length + 1
+        Dim pPFileSpecLl As Short = System.Text.Encoding.Default.GetByteCount(pPFileSpec) + 1
         Dim pPFileSpecPt As IntPtr = Marshal.AllocHGlobal(pPFileSpecLl)
         Dim pPOwnerNameLl As Short
         Dim pPOwnerNamePt As IntPtr
@@ -1014,7 +1012,7 @@ Partial Public Class tblkafapprsql
             Cmmn_WriteByte(pPOwnerNamePt, (pPOwnerNameLl - 1), 0)
         End If
         Marshal.Copy(System.Text.Encoding.Default.GetBytes(pPFileSpec), 0, pPFileSpecPt, pPFileSpecLl - 1)
-        ' Writes the terminator at index Length - 1, over the character appended to the path. The
+        ' Writes the terminator over the character appended to the path. The
         ' engine therefore receives the path followed by one zero byte.
         Cmmn_WriteByte(pPFileSpecPt, (pPFileSpecLl - 2), 0)
         ' The ClientId overloads call BTRCALLID with the given client ID. Apart from that they
@@ -1028,7 +1026,7 @@ Partial Public Class tblkafapprsql
 
     Public Overridable Function btrOpen(ByVal Mode As OpenModes) As Short
         Dim pPFileSpec As String = pvDataPath & Cmmn_GetChar(32) 'pvDrv indem pvDataPath schon der Laufwerksbuchstabe inkludiert ist
-        Dim pPFileSpecLl As Short = pPFileSpec.Length + 1
+        Dim pPFileSpecLl As Short = System.Text.Encoding.Default.GetByteCount(pPFileSpec) + 1
         Dim pPFileSpecPt As IntPtr = Marshal.AllocHGlobal(pPFileSpecLl)
         Dim pPOwnerNameLl As Short
         Dim pPOwnerNamePt As IntPtr
@@ -1656,11 +1654,10 @@ Partial Public Class tblkafapprsql
 
     Public Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Short
         ' Operation 17 needs no position block. The path goes out as a zero-terminated string in
-        ' the key buffer; an empty Directory sends a single zero byte. Like btrOpen, this counts
-        ' one byte per character.
-        Dim lpStrPath As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, lpStrPath, pvDirectory.Length)
-        Cmmn_WriteByte(lpStrPath, pvDirectory.Length, 0)
+        ' the key buffer; an empty Directory sends a single zero byte.
+        Dim lpStrPath As IntPtr = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, lpStrPath, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(lpStrPath, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         Dim pVal As Short
         Dim pLnr As Short
         pVal = 17
@@ -1675,9 +1672,9 @@ Partial Public Class tblkafapprsql
     End Function
 
     Public Overridable Function btrSetDirectory() As Short
-        Dim lpStrPath As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, lpStrPath, pvDirectory.Length)
-        Cmmn_WriteByte(lpStrPath, pvDirectory.Length, 0)
+        Dim lpStrPath As IntPtr = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, lpStrPath, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(lpStrPath, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         Dim pVal As Short
         Dim pLnr As Short
         pVal = 17
