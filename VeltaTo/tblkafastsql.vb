@@ -1012,9 +1012,7 @@ Partial Public Class tblkafastsql
         ' and byte 10 is then overwritten with the terminating zero.
         Dim myFName As String = pvDataPath & Translate.Cmmn_GetChar(32)
         Dim myPPtr As IntPtr
-        ' Sizes are counted in characters, so the path must encode to one byte per character
-        ' under Encoding.Default for the whole name to reach the buffer.
-        Dim myplen As Int16 = CType(myFName.Length + 1, Int16)
+        Dim myplen As Int16 = CType(System.Text.Encoding.Default.GetByteCount(myFName) + 1, Int16)
         myPPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(myplen)
         ' An owner name of only blanks counts as none, which sends a null data buffer with
         ' length 0. Otherwise the data length includes the terminating zero, for example 6 for
@@ -1042,7 +1040,7 @@ Partial Public Class tblkafastsql
         Dim myKLen As Int16
         Dim myFName As String = pvDataPath & Translate.Cmmn_GetChar(32)
         Dim myPPtr As IntPtr
-        Dim myplen As Int16 = CType(myFName.Length + 1, Int16)
+        Dim myplen As Int16 = CType(System.Text.Encoding.Default.GetByteCount(myFName) + 1, Int16)
         myPPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(myplen)
         If pvOwnerName.Trim.Length = 0 Then
             myKLen = 0
@@ -1605,13 +1603,12 @@ Partial Public Class tblkafastsql
     End Function
     ''' <summary>
     ''' Passes Nothing as the position block, so no open file is needed. The directory goes
-    ''' zero-terminated in the key buffer, which is sized as its character count plus one, so
-    ''' each character must encode to one byte.
+    ''' zero-terminated in the key buffer, which is sized as its byte count plus one.
     ''' </summary>
     Public Overridable Function btrSetDirectory(ByVal ClientId As Byte()) As Int16
-        Dim myKeyB As System.IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, myKeyB, pvDirectory.Length)
-        Translate.Cmmn_WriteByte(myKeyB, pvDirectory.Length, CByte(0))
+        Dim myKeyB As System.IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, myKeyB, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Translate.Cmmn_WriteByte(myKeyB, System.Text.Encoding.Default.GetByteCount(pvDirectory), CByte(0))
         btrSetDirectory = Func.BTRCALLID(17S, Nothing, IntPtr.Zero, 0S, myKeyB, 0S, 0S, ClientId)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(myKeyB)
     End Function
@@ -1619,9 +1616,9 @@ Partial Public Class tblkafastsql
     ''' Same buffer rules as the ClientId overload.
     ''' </summary>
     Public Overridable Function btrSetDirectory() As Int16
-        Dim myKeyB As System.IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, myKeyB, pvDirectory.Length)
-        Translate.Cmmn_WriteByte(myKeyB, pvDirectory.Length, CByte(0))
+        Dim myKeyB As System.IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, myKeyB, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Translate.Cmmn_WriteByte(myKeyB, System.Text.Encoding.Default.GetByteCount(pvDirectory), CByte(0))
         btrSetDirectory = Func.BTRCALL(17S, Nothing, IntPtr.Zero, 0S, myKeyB, 0S, 0S)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(myKeyB)
     End Function
