@@ -230,7 +230,7 @@ Partial Public Class tblkagabemsql
         ' has 11 characters and the buffer is 12 bytes. Eleven bytes are copied, and the zero
         ' written at index 10 replaces the appended blank.
         Dim xFName As String = pvDataPath & Cmmn_GetChar(32)
-        Dim xFLen As Int16 = xFName.Length + 1
+        Dim xFLen As Int16 = Text.Encoding.Default.GetByteCount(xFName) + 1
         Dim xFPtr As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(xFLen)
         Dim xTPtr As IntPtr
         Dim xTLen As Int16
@@ -259,7 +259,7 @@ Partial Public Class tblkagabemsql
     End Function
     Public Overridable Function btrOpen(ByVal Mode As OpenModes) As Int16
         Dim xFName As String = pvDataPath & Cmmn_GetChar(32)
-        Dim xFLen As Int16 = xFName.Length + 1
+        Dim xFLen As Int16 = Text.Encoding.Default.GetByteCount(xFName) + 1
         Dim xFPtr As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(xFLen)
         Dim xTPtr As IntPtr
         Dim xTLen As Int16
@@ -814,9 +814,9 @@ Partial Public Class tblkagabemsql
         Dim pStat As Int16
         ' The directory is sent zero-terminated. An empty Directory sends a one-byte buffer that
         ' holds only the zero.
-        pCWD = Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Runtime.InteropServices.Marshal.Copy(Text.Encoding.Default.GetBytes(pvDirectory), 0, pCWD, pvDirectory.Length)
-        Cmmn_WriteByte(pCWD, pvDirectory.Length, Nothing)
+        pCWD = Runtime.InteropServices.Marshal.AllocHGlobal(Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Runtime.InteropServices.Marshal.Copy(Text.Encoding.Default.GetBytes(pvDirectory), 0, pCWD, Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(pCWD, Text.Encoding.Default.GetByteCount(pvDirectory), Nothing)
         pStat = BTRCALLID(17, Nothing, Nothing, Nothing, pCWD, Nothing, Nothing, ClientId)
         Runtime.InteropServices.Marshal.FreeHGlobal(pCWD)
         Return pStat
@@ -824,9 +824,9 @@ Partial Public Class tblkagabemsql
     Public Overridable Function btrSetDirectory() As Int16
         Dim pCWD As IntPtr
         Dim pStat As Int16
-        pCWD = Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Runtime.InteropServices.Marshal.Copy(Text.Encoding.Default.GetBytes(pvDirectory), 0, pCWD, pvDirectory.Length)
-        Cmmn_WriteByte(pCWD, pvDirectory.Length, Nothing)
+        pCWD = Runtime.InteropServices.Marshal.AllocHGlobal(Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Runtime.InteropServices.Marshal.Copy(Text.Encoding.Default.GetBytes(pvDirectory), 0, pCWD, Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(pCWD, Text.Encoding.Default.GetByteCount(pvDirectory), Nothing)
         pStat = BTRCALL(17, Nothing, Nothing, Nothing, pCWD, Nothing, Nothing)
         Runtime.InteropServices.Marshal.FreeHGlobal(pCWD)
         Return pStat
