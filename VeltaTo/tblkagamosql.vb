@@ -434,7 +434,7 @@ Partial Public Class tblkagamosql
         ' is appended and then overwritten by the terminator at pvSrvL - 2. Example: a
         ' 10-character path gives pvSrvL 12, copies 11 bytes and writes 0 at offset 10.
         pvStr = pvDataPath & Cmmn_GetChar(32) 'Space(1)
-        pvSrvL = CType(pvStr.Length + 1, Int16)
+        pvSrvL = CType(System.Text.Encoding.Default.GetByteCount(pvStr) + 1, Int16)
         pvBytePtr = Marshal.AllocHGlobal(pvSrvL)
 
         ' A blank owner name means no owner, so the data buffer is a null pointer with length 0.
@@ -475,7 +475,7 @@ Partial Public Class tblkagamosql
         Dim pvStat As Int16
 
         pvStr = pvDataPath & Cmmn_GetChar(32) 'Space(1)
-        pvSrvL = CType(pvStr.Length + 1, Int16)
+        pvSrvL = CType(System.Text.Encoding.Default.GetByteCount(pvStr) + 1, Int16)
         pvBytePtr = Marshal.AllocHGlobal(pvSrvL)
 
         If pvOwnerName.Trim.Length = 0 Then
@@ -1494,9 +1494,9 @@ Partial Public Class tblkagamosql
 
         ' Operation 17 takes the directory as a null-terminated string in the key buffer and
         ' passes no position block. An empty Directory sends just the terminator.
-        pvDtaPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvDtaPtr, pvDirectory.Length)
-        Cmmn_WriteByte(pvDtaPtr, pvDirectory.Length, 0)
+        pvDtaPtr = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvDtaPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(pvDtaPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         pvStat = BTRCALLID(17, Nothing, IntPtr.Zero, 0, pvDtaPtr, 0, 0, ClientId)
         Marshal.FreeHGlobal(pvDtaPtr)
         btrSetDirectory = pvStat
@@ -1505,9 +1505,9 @@ Partial Public Class tblkagamosql
         Dim pvDtaPtr As IntPtr
         Dim pvStat As Int16
 
-        pvDtaPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvDtaPtr, pvDirectory.Length)
-        Cmmn_WriteByte(pvDtaPtr, pvDirectory.Length, 0)
+        pvDtaPtr = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvDtaPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(pvDtaPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         pvStat = BTRCALL(17, Nothing, IntPtr.Zero, 0, pvDtaPtr, 0, 0)
         Marshal.FreeHGlobal(pvDtaPtr)
         btrSetDirectory = pvStat
