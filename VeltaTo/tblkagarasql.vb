@@ -615,7 +615,7 @@ Partial Public Class tblkagarasql
         ' below then overwrites that character with 0.
         Dim pvFName As String = pvDataPath & Lybtrcom.Translate.Cmmn_GetChar(32)
         Dim pvFNPtr As IntPtr
-        Dim pvFNLen As Short = pvFName.Length + 1
+        Dim pvFNLen As Short = System.Text.Encoding.Default.GetByteCount(pvFName) + 1
         Dim pvFNPtr2 As IntPtr
         Dim pvFNLen2 As Short
         Dim pvResult As Short
@@ -636,8 +636,7 @@ Partial Public Class tblkagarasql
             Lybtrcom.Translate.Cmmn_WriteByte(pvFNPtr2, pvFNLen2 - 1, 0)
         End If
 
-        ' Lengths are counted in characters, which equals the byte count only under a single-byte
-        ' ANSI code page. For an 8-character path, 9 characters are copied into a 10-byte buffer,
+        ' For an 8-character path, 9 characters are copied into a 10-byte buffer,
         ' and byte 8 is then set to 0.
         Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvFName), 0, pvFNPtr, pvFNLen - 1)
         Lybtrcom.Translate.Cmmn_WriteByte(pvFNPtr, pvFNLen - 2, 0)
@@ -662,7 +661,7 @@ Partial Public Class tblkagarasql
         ' Same as the overload above, but through BTRCALL without a client identifier.
         Dim pvFName As String = pvDataPath & Lybtrcom.Translate.Cmmn_GetChar(32)
         Dim pvFNPtr As IntPtr
-        Dim pvFNLen As Short = pvFName.Length + 1
+        Dim pvFNLen As Short = System.Text.Encoding.Default.GetByteCount(pvFName) + 1
         Dim pvFNPtr2 As IntPtr
         Dim pvFNLen2 As Short
         Dim pvResult As Short
@@ -1637,9 +1636,9 @@ Partial Public Class tblkagarasql
 
         ' The directory goes in the key buffer as a null-terminated ANSI string. It is one byte
         ' longer than the text to hold the terminator.
-        Dim pvFNPtr As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvFNPtr, pvDirectory.Length)
-        Lybtrcom.Translate.Cmmn_WriteByte(pvFNPtr, pvDirectory.Length, 0)
+        Dim pvFNPtr As IntPtr = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvFNPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Lybtrcom.Translate.Cmmn_WriteByte(pvFNPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         Dim pvResult As Short
 
         ' Operation 17 is Set Directory. It does not use the position block, so Nothing is passed.
@@ -1653,9 +1652,9 @@ Partial Public Class tblkagarasql
     End Function
     Public Overridable Function btrSetDirectory() As Short
 
-        Dim pvFNPtr As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvFNPtr, pvDirectory.Length)
-        Lybtrcom.Translate.Cmmn_WriteByte(pvFNPtr, pvDirectory.Length, 0)
+        Dim pvFNPtr As IntPtr = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvFNPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Lybtrcom.Translate.Cmmn_WriteByte(pvFNPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         Dim pvResult As Short
 
         pvResult = Lybtrcom.Func.BTRCALL(17,
