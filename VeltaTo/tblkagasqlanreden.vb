@@ -375,10 +375,8 @@ Partial Public Class tblkagasqlanreden
 		Dim pOwner As IntPtr
 		Dim ol As Int16
 		''copy Filename in Database Buffer
-		dl = pOpenPath.Length + 1
-		' dl counts characters plus one. The byte copy assumes the default ANSI code page gives
-		' one byte per character; otherwise GetBytes returns more bytes than the ones copied and
-		' the path is cut.
+		dl = System.Text.Encoding.Default.GetByteCount(pOpenPath) + 1
+		' dl counts the encoded bytes plus one.
 		pnt = Marshal.AllocHGlobal(dl)
 
 		''copy OwnerName in Database Buffer
@@ -430,7 +428,7 @@ Partial Public Class tblkagasqlanreden
 		Dim pOwner As IntPtr
 		Dim ol As Int16
 		''copy Filename in Database Buffer
-		dl = pOpenPath.Length + 1
+		dl = System.Text.Encoding.Default.GetByteCount(pOpenPath) + 1
 		pnt = Marshal.AllocHGlobal(dl)
 
 		''copy OwnerName in Database Buffer
@@ -1523,12 +1521,11 @@ Partial Public Class tblkagasqlanreden
 
 	''sets the System directory to the pvDirectory String
 	Public Overridable Overloads Function btrSetDirectory(ClientId() As Byte) As Int16
-		' The buffer is pvDirectory.Length + 1 bytes: the text plus a 0 terminator at offset
-		' Length. An empty Directory gives a 1-byte buffer holding only the terminator. The byte
-		' count assumes one byte per character in the default ANSI code page.
-		Dim pPtr2 As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-		Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pPtr2, pvDirectory.Length)
-		Translate.Cmmn_WriteByte(pPtr2, pvDirectory.Length, Nothing)
+		' The buffer holds the encoded text plus a 0 terminator after it. An empty Directory gives
+		' a 1-byte buffer holding only the terminator.
+		Dim pPtr2 As IntPtr = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+		Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pPtr2, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+		Translate.Cmmn_WriteByte(pPtr2, System.Text.Encoding.Default.GetByteCount(pvDirectory), Nothing)
 		Dim RC As Int16
 		' No position block is passed, so this works without an open file. The path travels in the
 		' key buffer.
@@ -1541,11 +1538,10 @@ Partial Public Class tblkagasqlanreden
 
 	''sets the System directory to the pvDirectory String
 	Public Overridable Overloads Function btrSetDirectory() As Int16
-		' The sizing is the same as in the ClientId overload: the text plus one terminator byte,
-		' one byte per character.
-		Dim pPtr2 As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-		Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pPtr2, pvDirectory.Length)
-		Translate.Cmmn_WriteByte(pPtr2, pvDirectory.Length, Nothing)
+		' The sizing is the same as in the ClientId overload: the text plus one terminator byte.
+		Dim pPtr2 As IntPtr = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+		Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pPtr2, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+		Translate.Cmmn_WriteByte(pPtr2, System.Text.Encoding.Default.GetByteCount(pvDirectory), Nothing)
 		Dim RC As Int16
 		RC = BTRCALL(17, Nothing, IntPtr.Zero, 0, pPtr2, 0, 0)
 		Marshal.FreeHGlobal(pPtr2)
