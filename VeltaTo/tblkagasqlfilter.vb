@@ -430,7 +430,7 @@ Partial Public Class tblkagasqlfilter
     End Sub
     Public Overridable Function btrOpen(Mode As OpenModes, ClientId() As Byte) As Int16
         Dim pvPath As String = pvDataPath & Cmmn_GetChar(32)
-        Dim pvBufSize As Int16 = pvPath.Length + 1
+        Dim pvBufSize As Int16 = System.Text.Encoding.Default.GetByteCount(pvPath) + 1
         Dim pvBufPtr As IntPtr = Marshal.AllocHGlobal(pvBufSize)
         Dim pvOwnerSize As Int16
         Dim pvOwner As IntPtr
@@ -443,7 +443,7 @@ Partial Public Class tblkagasqlfilter
         Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvPath), 0, pvBufPtr, pvBufSize - 1)
         ' The zero goes at offset pvBufSize - 2, the last character of pvPath. It replaces the
         ' character appended on the first line, so the engine sees the bare data path with a
-        ' terminator. Both counts assume Encoding.Default gives one byte per character.
+        ' terminator.
         Cmmn_WriteByte(pvBufPtr, pvBufSize - 2, 0)
         ' This call fills the position block, which identifies the open file in every later call
         ' on this instance. One instance therefore serves one open file at a time.
@@ -454,7 +454,7 @@ Partial Public Class tblkagasqlfilter
     End Function
     Public Overridable Function btrOpen(Mode As OpenModes) As Int16
         Dim pvPath As String = pvDataPath & Cmmn_GetChar(32)
-        Dim pvBufSize As Int16 = pvPath.Length + 1
+        Dim pvBufSize As Int16 = System.Text.Encoding.Default.GetByteCount(pvPath) + 1
         Dim pvBufPtr As IntPtr = Marshal.AllocHGlobal(pvBufSize)
         Dim pvOwnerSize As Int16
         Dim pvOwner As IntPtr
@@ -543,25 +543,24 @@ Partial Public Class tblkagasqlfilter
         Return btrCall(4, pvPB, IntPtr.Zero, 0, IntPtr.Zero, 0, 0)
     End Function
     Public Overridable Function btrSetDirectory(ClientId() As Byte) As Int16
-        Dim vPtr As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
+        Dim vPtr As IntPtr = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
         Dim vRet As Int16
 
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, vPtr, pvDirectory.Length)
-        Cmmn_WriteByte(vPtr, pvDirectory.Length, 0)
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, vPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(vPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         ' Set Directory uses no position block, hence Nothing. An empty Directory sends a one-byte
-        ' buffer holding only the terminator. The copy counts characters, so the directory must
-        ' encode to one byte per character in Encoding.Default.
+        ' buffer holding only the terminator.
         vRet = btrCallId(17, Nothing, IntPtr.Zero, 0, vPtr, 0, 0, ClientId)
         Marshal.FreeHGlobal(vPtr)
 
         Return vRet
     End Function
     Public Overridable Function btrSetDirectory() As Int16
-        Dim vPtr As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
+        Dim vPtr As IntPtr = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
         Dim vRet As Int16
 
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, vPtr, pvDirectory.Length)
-        Cmmn_WriteByte(vPtr, pvDirectory.Length, 0)
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, vPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(vPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         vRet = btrCall(17, Nothing, IntPtr.Zero, 0, vPtr, 0, 0)
         Marshal.FreeHGlobal(vPtr)
 
