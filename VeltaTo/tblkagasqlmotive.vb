@@ -401,7 +401,7 @@ Partial Public Class tblkagasqlmotive
         ' The path gets one space appended. The 0 written at pFileSpecLen - 2 then lands on that
         ' space, so the name in the buffer ends with a NUL right after the path.
         Dim pFileSpecStr As String = pvDataPath & lybtrcom.Translate.Cmmn_GetChar(32)
-        Dim pFileSpecLen As Int16 = pFileSpecStr.Length + 1
+        Dim pFileSpecLen As Int16 = System.Text.Encoding.Default.GetByteCount(pFileSpecStr) + 1
         pFileSpecPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pFileSpecLen)
         ' An owner name that is empty or only spaces means no owner. In that case a zero pointer
         ' and length 0 are passed, and the free after the call is skipped because the length is 0.
@@ -432,7 +432,7 @@ Partial Public Class tblkagasqlmotive
         Dim pOwnerSpecPtr As IntPtr
         Dim pOwnerSpecLen As Int16
         Dim pFileSpecStr As String = pvDataPath & lybtrcom.Translate.Cmmn_GetChar(32)
-        Dim pFileSpecLen As Int16 = pFileSpecStr.Length + 1
+        Dim pFileSpecLen As Int16 = System.Text.Encoding.Default.GetByteCount(pFileSpecStr) + 1
         pFileSpecPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pFileSpecLen)
         If (pvOwnerName.Trim.Length = 0) Then
             pOwnerSpecLen = Nothing
@@ -1180,18 +1180,18 @@ Partial Public Class tblkagasqlmotive
     ''' file is needed.
     ''' </summary>
     Public Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Int16
-        Dim mDirPtr As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, mDirPtr, pvDirectory.Length)
-        lybtrcom.Translate.Cmmn_WriteByte(mDirPtr, pvDirectory.Length, 0)
+        Dim mDirPtr As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, mDirPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        lybtrcom.Translate.Cmmn_WriteByte(mDirPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         Dim retval As Int16 = lybtrcom.Func.BTRCALLID(17, Nothing, Nothing, Nothing, mDirPtr, 0, Nothing, ClientId)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(mDirPtr)
         Return retval
     End Function
 
     Public Overridable Function btrSetDirectory() As Int16
-        Dim mDirPtr As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, mDirPtr, pvDirectory.Length)
-        lybtrcom.Translate.Cmmn_WriteByte(mDirPtr, pvDirectory.Length, 0)
+        Dim mDirPtr As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, mDirPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        lybtrcom.Translate.Cmmn_WriteByte(mDirPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         Dim retval As Int16 = lybtrcom.Func.BTRCALL(17, Nothing, Nothing, Nothing, mDirPtr, 0, Nothing)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(mDirPtr)
         Return retval
