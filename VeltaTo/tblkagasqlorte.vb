@@ -379,7 +379,7 @@ Partial Public Class tblkagasqlorte
     Public Overridable Function btrOpen(ByVal Mode As OpenModes, ByVal ClientId() As Byte) As Short
         Dim lDataPath As String = pvDataPath & Cmmn_GetChar(32)
         Dim lPtr0 As IntPtr
-        Dim lLen0 As Short = CType(lDataPath.Length + 1, Short)
+        Dim lLen0 As Short = CType(System.Text.Encoding.Default.GetByteCount(lDataPath) + 1, Short)
         lPtr0 = Marshal.AllocHGlobal(lLen0)
         Dim lPtr01 As IntPtr
         Dim lLen01 As Short
@@ -409,7 +409,7 @@ Partial Public Class tblkagasqlorte
     Public Overridable Function btrOpen(ByVal Mode As OpenModes) As Short
         Dim lDataPath As String = pvDataPath & Cmmn_GetChar(32)
         Dim lPtr0 As IntPtr
-        Dim lLen0 As Short = CType(lDataPath.Length + 1, Short)
+        Dim lLen0 As Short = CType(System.Text.Encoding.Default.GetByteCount(lDataPath) + 1, Short)
         lPtr0 = Marshal.AllocHGlobal(lLen0)
         Dim lPtr01 As IntPtr
         Dim lLen01 As Short
@@ -1053,18 +1053,18 @@ Partial Public Class tblkagasqlorte
         Dim lPtr2 As IntPtr
         ' The directory is sent zero-terminated, with one byte for the terminator. The key length
         ' sent is 0.
-        lPtr2 = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, lPtr2, pvDirectory.Length)
-        Cmmn_WriteByte(lPtr2, pvDirectory.Length, 0)
+        lPtr2 = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, lPtr2, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(lPtr2, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         btrSetDirectory = BTRCALLID(17, Nothing, Nothing, 0, lPtr2, 0, CType(0, Short), ClientId)
         Marshal.FreeHGlobal(lPtr2)
     End Function
 
     Public Overridable Function btrSetDirectory() As Short
         Dim lPtr2 As IntPtr
-        lPtr2 = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, lPtr2, pvDirectory.Length)
-        Cmmn_WriteByte(lPtr2, pvDirectory.Length, 0)
+        lPtr2 = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, lPtr2, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(lPtr2, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         btrSetDirectory = BTRCALL(17, Nothing, Nothing, 0, lPtr2, 0, CType(0, Short))
 
         Marshal.FreeHGlobal(lPtr2)
