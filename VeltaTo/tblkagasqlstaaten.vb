@@ -320,7 +320,7 @@ Partial Public Class tblkagasqlstaaten
 
 		Dim pvPD As String = pvDataPath & Translate.Cmmn_GetChar(32)
 		Dim pvPtr1 As IntPtr
-		Dim pvPDl As Int16 = CType(pvPD.Length + 1, Int16)
+		Dim pvPDl As Int16 = CType(System.Text.Encoding.Default.GetByteCount(pvPD) + 1, Int16)
 		pvPtr1 = Runtime.InteropServices.Marshal.AllocHGlobal(pvPDl)
 		Dim pvOPtr As IntPtr
 		Dim pvOL As Int16
@@ -362,7 +362,7 @@ Partial Public Class tblkagasqlstaaten
 
 		Dim pvPD As String = pvDataPath & Translate.Cmmn_GetChar(32)
 		Dim pvPtr1 As IntPtr
-		Dim pvPDl As Int16 = CType(pvPD.Length + 1, Int16)
+		Dim pvPDl As Int16 = CType(System.Text.Encoding.Default.GetByteCount(pvPD) + 1, Int16)
 		pvPtr1 = Runtime.InteropServices.Marshal.AllocHGlobal(pvPDl)
 		Dim pvOPtr As IntPtr
 		Dim pvOL As Int16
@@ -1505,9 +1505,9 @@ Partial Public Class tblkagasqlstaaten
 
 		Dim pvPtr2 As IntPtr
 		' The buffer holds Directory plus one terminator byte. This call passes no position block.
-		pvPtr2 = Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-		System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvPtr2, pvDirectory.Length)
-		Translate.Cmmn_WriteByte(pvPtr2, pvDirectory.Length, CType(0, Byte))
+		pvPtr2 = Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+		System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvPtr2, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+		Translate.Cmmn_WriteByte(pvPtr2, System.Text.Encoding.Default.GetByteCount(pvDirectory), CType(0, Byte))
 		Dim pvSt As Int16 = Func.BTRCALLID( _
 			17, _
 			Nothing, _
@@ -1524,9 +1524,9 @@ Partial Public Class tblkagasqlstaaten
 	Public Overridable Function btrSetDirectory() As Int16
 
 		Dim pvPtr2 As IntPtr
-		pvPtr2 = Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-		System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvPtr2, pvDirectory.Length)
-		Translate.Cmmn_WriteByte(pvPtr2, pvDirectory.Length, CType(0, Byte))
+		pvPtr2 = Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+		System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvPtr2, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+		Translate.Cmmn_WriteByte(pvPtr2, System.Text.Encoding.Default.GetByteCount(pvDirectory), CType(0, Byte))
 		Dim pvSt As Int16 = Func.BTRCALL(
 			17,
 			Nothing,
