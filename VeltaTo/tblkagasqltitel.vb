@@ -226,7 +226,7 @@ Partial Public Class tblkagasqltitel
 	End Enum
 	Public Overridable Function btrOpen(Mode As OpenModes, ClientId() As Byte) As Short
 		Dim lFilename As String = pvDataPath & Cmmn_GetChar(32)
-		Dim lFilenameLen As Short = CShort(lFilename.Length + 1)
+		Dim lFilenameLen As Short = CShort(System.Text.Encoding.Default.GetByteCount(lFilename) + 1)
 		Dim lFilenamePtr As IntPtr = Marshal.AllocHGlobal(lFilenameLen)
 		Dim lOwnerPtr As IntPtr
 		Dim lOwnerLen As Short
@@ -244,9 +244,7 @@ Partial Public Class tblkagasqltitel
 		Marshal.Copy(System.Text.Encoding.Default.GetBytes(lFilename), 0, lFilenamePtr, lFilenameLen - 1)
 		' The terminator overwrites the character appended to the path, not a byte after it. For a
 		' 10-character path, lFilename has 11 characters and the buffer 12 bytes. Bytes 0-10 are
-		' copied, byte 10 is set to zero and byte 11 is never written. The copy count is a
-		' character count, so each path character must encode to one byte in the default code
-		' page.
+		' copied, byte 10 is set to zero and byte 11 is never written.
 		Cmmn_WriteByte(lFilenamePtr, lFilenameLen - 2, &H0)
 		' The open mode travels as the key number and the file name in the key buffer with length
 		' 255. On success the engine keeps the file's identity in pvPB, which every later call on
@@ -258,7 +256,7 @@ Partial Public Class tblkagasqltitel
 	End Function
 	Public Overridable Function btrOpen(Mode As OpenModes) As Short
 		Dim lFilename As String = pvDataPath & Cmmn_GetChar(32)
-		Dim lFilenameLen As Short = CShort(lFilename.Length + 1)
+		Dim lFilenameLen As Short = CShort(System.Text.Encoding.Default.GetByteCount(lFilename) + 1)
 		Dim lFilenamePtr As IntPtr = Marshal.AllocHGlobal(lFilenameLen)
 		Dim lOwnerPtr As IntPtr
 		Dim lOwnerLen As Short
@@ -804,12 +802,11 @@ Partial Public Class tblkagasqltitel
 	Public Overridable Function btrSetDirectory(ClientId() As Byte) As Short
 		Dim lDPtr1 As IntPtr
 		Dim lDL As Short = 0
-		lDPtr1 = Marshal.AllocHGlobal(pvDirectory.Length+1)
-		Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, lDPtr1, pvDirectory.Length)
-		Cmmn_WriteByte(lDPtr1, pvDirectory.Length, &H0)
+		lDPtr1 = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory)+1)
+		Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, lDPtr1, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+		Cmmn_WriteByte(lDPtr1, System.Text.Encoding.Default.GetByteCount(pvDirectory), &H0)
 		' No position block is involved. The directory travels zero-terminated in the key buffer
-		' with key length 0. An empty Directory sends a single zero byte, and the copy count is a
-		' character count as in btrOpen.
+		' with key length 0. An empty Directory sends a single zero byte.
 		Dim lStatus As Short = BTRCALLID(17, Nothing, System.IntPtr.Zero, lDL, lDPtr1, 0, 0, ClientId)
 		Marshal.FreeHGlobal(lDPtr1)
 		Return lStatus
@@ -817,9 +814,9 @@ Partial Public Class tblkagasqltitel
 	Public Overridable Function btrSetDirectory() As Short
 		Dim lDPtr1 As IntPtr
 		Dim lDL As Short = 0
-		lDPtr1 = Marshal.AllocHGlobal(pvDirectory.Length+1)
-		Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, lDPtr1, pvDirectory.Length)
-		Cmmn_WriteByte(lDPtr1, pvDirectory.Length, &H0)
+		lDPtr1 = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory)+1)
+		Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, lDPtr1, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+		Cmmn_WriteByte(lDPtr1, System.Text.Encoding.Default.GetByteCount(pvDirectory), &H0)
 		Dim lStatus As Short = BTRCALL(17, Nothing, System.IntPtr.Zero, lDL, lDPtr1, 0, 0)
 		Marshal.FreeHGlobal(lDPtr1)
 		Return lStatus
