@@ -646,11 +646,11 @@ Partial Public Class tblkakabssql
         Dim tmpOLen As Short
 
         ' The file name is passed null-terminated. The extra character appended here is copied and
-        ' then overwritten with 0 at tmpKBL - 2, directly after the path. All lengths count
-        ' characters, so the path and the owner must encode to one byte per character in the
-        ' system ANSI code page.
+        ' then overwritten with 0 at tmpKBL - 2, directly after the path. The owner's length counts
+        ' characters, so the owner must encode to one byte per character in the system ANSI code
+        ' page.
         pDataPath = pvDataPath & Cmmn_GetChar(32S)
-        tmpKBL = CShort(pDataPath.Length + 1)
+        tmpKBL = CShort(System.Text.Encoding.Default.GetByteCount(pDataPath) + 1)
         KeyBuffer = Marshal.AllocHGlobal(CInt(tmpKBL))
 
         If pvOwnerName.Trim.Length = 0 Then
@@ -692,7 +692,7 @@ Partial Public Class tblkakabssql
         Dim tmpOLen As Short
 
         pDataPath = pvDataPath & Cmmn_GetChar(32S)
-        tmpKBL = CShort(pDataPath.Length + 1)
+        tmpKBL = CShort(System.Text.Encoding.Default.GetByteCount(pDataPath) + 1)
         KeyBuffer = Marshal.AllocHGlobal(CInt(tmpKBL))
 
         If pvOwnerName.Trim.Length = 0 Then
@@ -1487,16 +1487,15 @@ Partial Public Class tblkakabssql
 
     ''' <summary>
     ''' Sends Directory null-terminated. No position block is passed, because this call does not act
-    ''' on an open file. The length counts characters, so the text must be single-byte in the ANSI
-    ''' code page.
+    ''' on an open file.
     ''' </summary>
     Public Overridable Function btrSetDirectory(ByVal ClientId As Byte()) As Short
 
         Dim KeyBuffer As System.IntPtr
-        KeyBuffer = Marshal.AllocHGlobal(pvDirectory.Length + 1)
+        KeyBuffer = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
         Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, _
-                KeyBuffer, pvDirectory.Length)
-        Cmmn_WriteByte(KeyBuffer, pvDirectory.Length, 0)
+                KeyBuffer, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(KeyBuffer, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
 
         btrSetDirectory = BTRCALLID(17S, Nothing, IntPtr.Zero, 0S, KeyBuffer, _
                                 0S, 0S, ClientId)
@@ -1507,10 +1506,10 @@ Partial Public Class tblkakabssql
     Public Overridable Function btrSetDirectory() As Short
 
         Dim KeyBuffer As System.IntPtr
-        KeyBuffer = Marshal.AllocHGlobal(pvDirectory.Length + 1)
+        KeyBuffer = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
         Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, _
-                KeyBuffer, pvDirectory.Length)
-        Cmmn_WriteByte(KeyBuffer, pvDirectory.Length, 0)
+                KeyBuffer, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(KeyBuffer, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
 
         btrSetDirectory = BTRCALL(17S, Nothing, IntPtr.Zero, 0S, KeyBuffer, _
                                 0S, 0S)
