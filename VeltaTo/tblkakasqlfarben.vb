@@ -2195,9 +2195,7 @@ Partial Public Class tblkakasqlfarben
         ' reads pvDataPath alone.
         Dim FileName As String = pvDataPath & Cmmn_GetChar(32)
         Dim FilePtr As IntPtr
-        ' Lengths count characters, so the path and the owner name must encode to one byte per
-        ' character under Encoding.Default.
-        Dim FileLen As Short = FileName.Length + 1
+        Dim FileLen As Short = Encoding.Default.GetByteCount(FileName) + 1
         FilePtr = Marshal.AllocHGlobal(FileLen)
         ' A blank or all-space owner sends no owner buffer and a length of 0. A non-blank owner is
         ' sent untrimmed, surrounding spaces included.
@@ -2233,7 +2231,7 @@ Partial Public Class tblkakasqlfarben
         Dim OwnerLen As Short
         Dim FileName As String = pvDataPath & Cmmn_GetChar(32)
         Dim FilePtr As IntPtr
-        Dim FileLen As Short = FileName.Length + 1
+        Dim FileLen As Short = Encoding.Default.GetByteCount(FileName) + 1
         FilePtr = Marshal.AllocHGlobal(FileLen)
         If pvOwnerName.Trim().Length = 0 Then
             OwnerLen = 0
@@ -2882,11 +2880,10 @@ Partial Public Class tblkakasqlfarben
     ''' call needs no open file. An empty Directory sends one zero byte.
     ''' </summary>
     Public Overridable Function btrSetDirectory(ByVal ClientId As Byte()) As Short
-        ' One byte beyond the character count leaves room for the terminator. This assumes one
-        ' byte per character, as in btrOpen.
-        Dim DirPtr As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, DirPtr, pvDirectory.Length)
-        Cmmn_WriteByte(DirPtr, pvDirectory.Length, 0)
+        ' One byte beyond the byte count leaves room for the terminator.
+        Dim DirPtr As IntPtr = Marshal.AllocHGlobal(Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, DirPtr, Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(DirPtr, Encoding.Default.GetByteCount(pvDirectory), 0)
         Dim Status As Short
         Dim DataLen As Short = 0
         Status = BTRCALLID(17, Nothing, IntPtr.Zero, DataLen, DirPtr, 0, 0, ClientId)
@@ -2895,9 +2892,9 @@ Partial Public Class tblkakasqlfarben
     End Function
 
     Public Overridable Function btrSetDirectory() As Short
-        Dim DirPtr As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, DirPtr, pvDirectory.Length)
-        Cmmn_WriteByte(DirPtr, pvDirectory.Length, 0)
+        Dim DirPtr As IntPtr = Marshal.AllocHGlobal(Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, DirPtr, Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(DirPtr, Encoding.Default.GetByteCount(pvDirectory), 0)
         Dim Status As Short
         Dim DataLen As Short = 0
         Status = BTRCALL(17, Nothing, IntPtr.Zero, DataLen, DirPtr, 0, 0)
