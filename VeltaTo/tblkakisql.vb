@@ -294,9 +294,7 @@ Partial Public Class tblkakisql
 #Region " btrOpen "
     ''' <summary>
     ''' Opens the file named by DataPath, with Owner as the owner name, and returns the engine
-    ''' status, 0 on success. Mode travels in the key number argument. The path must encode to one
-    ''' byte per character in the system ANSI code page, because byte counts are taken from the
-    ''' character count.
+    ''' status, 0 on success. Mode travels in the key number argument.
     ''' </summary>
     Public Overridable Function btrOpen(ByVal Mode As OpenModes, ByVal ClientId() As Byte) As Short
         ' The trailing blank reserves the byte that becomes the terminator below.
@@ -305,7 +303,7 @@ Partial Public Class tblkakisql
         Dim PathLength As Short
         ' For a 20-character path, LocalData has 21 characters and the buffer 22 bytes. 21 bytes
         ' are copied, and byte 20, the blank, is overwritten with 0.
-        PathLength = CType(LocalData.Length + 1, Short)
+        PathLength = CType(System.Text.Encoding.Default.GetByteCount(LocalData) + 1, Short)
         BufferPath = Marshal.AllocHGlobal(PathLength)
         Dim BufferOwner As IntPtr
         Dim OwnerLength As Short
@@ -340,7 +338,7 @@ Partial Public Class tblkakisql
         Dim LocalData As String = pvDataPath + lybtrcom.Translate.Cmmn_GetChar(32)  ' ad blank
         Dim BufferPath As IntPtr
         Dim PathLength As Short
-        PathLength = CType(LocalData.Length + 1, Short)
+        PathLength = CType(System.Text.Encoding.Default.GetByteCount(LocalData) + 1, Short)
         BufferPath = Marshal.AllocHGlobal(PathLength)
         Dim BufferOwner As IntPtr
         Dim OwnerLength As Short
@@ -1042,23 +1040,22 @@ Partial Public Class tblkakisql
 #Region " btrSetDirectory "
     ''' <summary>
     ''' Sets the current directory from Directory (operation 17). No position block is used, so no
-    ''' file has to be open. The copy length is the character count, so the one-byte-per-character
-    ''' rule of btrOpen applies.
+    ''' file has to be open.
     ''' </summary>
     Public Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Short
         Dim BufferDirectory As IntPtr
-        BufferDirectory = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, BufferDirectory, pvDirectory.Length)
-        lybtrcom.Translate.Cmmn_WriteByte(BufferDirectory, pvDirectory.Length, 0)
+        BufferDirectory = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, BufferDirectory, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        lybtrcom.Translate.Cmmn_WriteByte(BufferDirectory, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         Dim Retval As Short = lybtrcom.Func.BTRCALLID(17, Nothing, IntPtr.Zero, 0, BufferDirectory, 0, 0, ClientId)
         Marshal.FreeHGlobal(BufferDirectory)
         Return Retval
     End Function
     Public Overridable Function btrSetDirectory() As Short
         Dim BufferDirectory As IntPtr
-        BufferDirectory = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, BufferDirectory, pvDirectory.Length)
-        lybtrcom.Translate.Cmmn_WriteByte(BufferDirectory, pvDirectory.Length, 0)
+        BufferDirectory = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, BufferDirectory, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        lybtrcom.Translate.Cmmn_WriteByte(BufferDirectory, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         Dim Retval As Short = lybtrcom.Func.BTRCALL(17, Nothing, IntPtr.Zero, 0, BufferDirectory, 0, 0)
         Marshal.FreeHGlobal(BufferDirectory)
         Return Retval
