@@ -515,7 +515,7 @@ Partial Public Class tblkalasql
         Dim retCode As Int16
 
         'Allocate some memory
-        keyLen = (datafile.Length + 1)
+        keyLen = (System.Text.Encoding.Default.GetByteCount(datafile) + 1)
         pPtr0 = System.Runtime.InteropServices.Marshal.AllocHGlobal(keyLen)
         ' A blank owner name sends a null data buffer of length 0. The release below relies on
         ' dtLen to know whether a buffer was allocated.
@@ -552,7 +552,7 @@ Partial Public Class tblkalasql
         Dim retCode As Int16
 
         'Allocate some memory
-        keyLen = (datafile.Length + 1)
+        keyLen = (System.Text.Encoding.Default.GetByteCount(datafile) + 1)
         pPtr0 = System.Runtime.InteropServices.Marshal.AllocHGlobal(keyLen)
         If (pvOwnerName.Trim.Length = 0) Then
             dtLen = 0
@@ -1258,9 +1258,9 @@ Partial Public Class tblkalasql
     Public Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Int16
         Dim hMem1 As IntPtr
         Dim retcode As Int16
-        hMem1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, hMem1, pvDirectory.Length)
-        Cmmn_WriteByte(hMem1, pvDirectory.Length, 0)
+        hMem1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, hMem1, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(hMem1, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         Dim Pos As Int16 = 0
         retcode = BTRCALLID(17, Nothing, IntPtr.Zero, Pos, hMem1, 0, 0, ClientId)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(hMem1)
@@ -1269,9 +1269,9 @@ Partial Public Class tblkalasql
     Public Overridable Function btrSetDirectory() As Int16
         Dim hMem1 As IntPtr
         Dim retcode As Int16
-        hMem1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, hMem1, pvDirectory.Length)
-        Cmmn_WriteByte(hMem1, pvDirectory.Length, 0)
+        hMem1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, hMem1, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(hMem1, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         Dim Pos As Int16 = 0
         retcode = BTRCALL(17, Nothing, IntPtr.Zero, Pos, hMem1, 0, 0)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(hMem1)
