@@ -1199,7 +1199,7 @@ Partial Public Class tblkalisql
 
 
         Dim pvPtrP As IntPtr
-        Dim pvLenP As Short = pvPP.Length + 1S
+        Dim pvLenP As Short = Encoding.Default.GetByteCount(pvPP) + 1S
         pvPtrP = Runtime.InteropServices.Marshal.AllocHGlobal(pvLenP)
 
         Dim pvPtrO As IntPtr
@@ -1241,7 +1241,7 @@ Partial Public Class tblkalisql
 
 
         Dim pvPtrP As IntPtr
-        Dim pvLenP As Short = pvPP.Length + 1S
+        Dim pvLenP As Short = Encoding.Default.GetByteCount(pvPP) + 1S
         pvPtrP = Runtime.InteropServices.Marshal.AllocHGlobal(pvLenP)
 
         Dim pvPtrO As IntPtr
@@ -1958,18 +1958,18 @@ Partial Public Class tblkalisql
     ''' </summary>
     Public Overridable Function btrSetDirectory(ByVal ClientId As Byte()) As Short
         Dim pvPtr As IntPtr
-        pvPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Runtime.InteropServices.Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, pvPtr, pvDirectory.Length)
-        Translate.Cmmn_WriteByte(pvPtr, pvDirectory.Length, 0)
+        pvPtr = Runtime.InteropServices.Marshal.AllocHGlobal(Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Runtime.InteropServices.Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, pvPtr, Encoding.Default.GetByteCount(pvDirectory))
+        Translate.Cmmn_WriteByte(pvPtr, Encoding.Default.GetByteCount(pvDirectory), 0)
         btrSetDirectory = Func.BTRCALLID(17S, Nothing, System.IntPtr.Zero, 0S, pvPtr, 0S, 0S, ClientId)
         Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr)
     End Function
 
     Public Overridable Function btrSetDirectory() As Short
         Dim pvPtr As IntPtr
-        pvPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Runtime.InteropServices.Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, pvPtr, pvDirectory.Length)
-        Translate.Cmmn_WriteByte(pvPtr, pvDirectory.Length, 0)
+        pvPtr = Runtime.InteropServices.Marshal.AllocHGlobal(Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Runtime.InteropServices.Marshal.Copy(Encoding.Default.GetBytes(pvDirectory), 0, pvPtr, Encoding.Default.GetByteCount(pvDirectory))
+        Translate.Cmmn_WriteByte(pvPtr, Encoding.Default.GetByteCount(pvDirectory), 0)
         btrSetDirectory = Func.BTRCALL(17S, Nothing, System.IntPtr.Zero, 0S, pvPtr, 0S, 0S)
         Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr)
     End Function
