@@ -284,9 +284,7 @@ Partial Public Class tblkalisqlfilter
     ' sees exactly pvDataPath. A 20-character path gives a 21-character string and a 22-byte
     ' buffer; byte 20 becomes zero and byte 21 is never written.
     Dim lFilePath As String = pvDataPath & lybtrcom.Translate.Cmmn_GetChar(32)
-    ' These sizes count characters, so they match the copied bytes only while Encoding.Default
-    ' writes one byte per character.
-    Dim lFilePathLen As Short = CShort(lFilePath.Length + 1) 'pvDataPath MUST be null terminated
+    Dim lFilePathLen As Short = CShort(System.Text.Encoding.Default.GetByteCount(lFilePath) + 1) 'pvDataPath MUST be null terminated
     Dim lScPtrLen As Short
     ' Allocate memory for the full path + NULL \0
     lPathPtr = Runtime.InteropServices.Marshal.AllocHGlobal(lFilePathLen)
@@ -326,7 +324,7 @@ Partial Public Class tblkalisqlfilter
     Dim lScptr As IntPtr
     Dim lPathPtr As IntPtr
     Dim lFilePath As String = pvDataPath & lybtrcom.Translate.Cmmn_GetChar(32)
-    Dim lFilePathLen As Short = CShort(lFilePath.Length + 1) 'pvDataPath MUST be null terminated
+    Dim lFilePathLen As Short = CShort(System.Text.Encoding.Default.GetByteCount(lFilePath) + 1) 'pvDataPath MUST be null terminated
     Dim lScPtrLen As Short
     ' Allocate memory for the full path + NULL \0
     lPathPtr = Runtime.InteropServices.Marshal.AllocHGlobal(lFilePathLen)
@@ -431,14 +429,14 @@ Partial Public Class tblkalisqlfilter
   End Function
   Public Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Short
     ' Allocate memory for the data buffer
-    Dim lScptr = Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
+    Dim lScptr = Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
     ' Copy the full path string to the lScptr memory
     Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), _
       0, _
       lScptr, _
-      pvDirectory.Length)
+      System.Text.Encoding.Default.GetByteCount(pvDirectory))
     ' Insert NULL terminator for C-string support in Visual basic
-    lybtrcom.Translate.Cmmn_WriteByte(lScptr, pvDirectory.Length, 0)
+    lybtrcom.Translate.Cmmn_WriteByte(lScptr, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
     ' Perform BTRCALL to set the current directory
     btrSetDirectory = lybtrcom.Func.BTRCALLID(17, Nothing, _
       IntPtr.Zero, 0, lScptr, 0, 0, ClientId)
@@ -446,14 +444,14 @@ Partial Public Class tblkalisqlfilter
   End Function
   Public Overridable Function btrSetDirectory() As Short
     ' Allocate memory for the data buffer
-    Dim lScptr = Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
+    Dim lScptr = Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
     ' Copy the full path string to the lScptr memory
     Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), _
       0, _
       lScptr, _
-      pvDirectory.Length)
+      System.Text.Encoding.Default.GetByteCount(pvDirectory))
     ' Insert NULL terminator for C-string support in Visual basic
-    lybtrcom.Translate.Cmmn_WriteByte(lScptr, pvDirectory.Length, 0)
+    lybtrcom.Translate.Cmmn_WriteByte(lScptr, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
     ' Perform BTRCALL to set the current directory
     btrSetDirectory = lybtrcom.Func.BTRCALL(17, Nothing, _
       IntPtr.Zero, 0, lScptr, 0, 0)
