@@ -340,10 +340,10 @@ Partial Public Class tblkalocksql
 	''' <remarks>Automatically created by LY_BtrCom</remarks>
 	Public Overridable Function btrOpen(ByVal Mode As OpenModes, ByVal ClientId() As Byte) As Int16
 		' The appended character only reserves a byte. The zero written at pvNameLen - 2 replaces
-		' it, so with a single-byte encoding the path is followed directly by its terminator.
+		' it, so the path is followed directly by its terminator.
 		Dim pvPtrName As String = pvDataPath & Cmmn_GetChar(32)
 		Dim pvDataPtr, pvOwnerPtr As IntPtr
-		Dim pvNameLen As Int16 = pvPtrName.Length + 1
+		Dim pvNameLen As Int16 = System.Text.Encoding.Default.GetByteCount(pvPtrName) + 1
 		pvDataPtr = Marshal.AllocHGlobal(pvNameLen)
 		Dim pvOwnerLen As Int16
 		' A blank owner name sends a null pointer with length 0. Otherwise the untrimmed name is
@@ -381,7 +381,7 @@ Partial Public Class tblkalocksql
 	Public Overridable Function btrOpen(ByVal Mode As OpenModes) As Int16
 		Dim pvPtrName As String = pvDataPath & Cmmn_GetChar(32)
 		Dim pvDataPtr, pvOwnerPtr As IntPtr
-		Dim pvNameLen As Int16 = pvPtrName.Length + 1
+		Dim pvNameLen As Int16 = System.Text.Encoding.Default.GetByteCount(pvPtrName) + 1
 		pvDataPtr = Marshal.AllocHGlobal(pvNameLen)
 		Dim pvOwnerLen As Int16
 		If pvOwnerName.Trim.Length = 0 Then
@@ -1338,11 +1338,10 @@ Partial Public Class tblkalocksql
 	''' <remarks>Automatically created by LY_BtrCom</remarks>
 	Public Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Int16
 		Dim pvDataPtr As IntPtr
-		' One extra byte is reserved for the terminator written below. The copy assumes one byte
-		' per character.
-		pvDataPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-		Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvDataPtr, pvDirectory.Length)
-		Cmmn_WriteByte(pvDataPtr, pvDirectory.Length, &H0)
+		' One extra byte is reserved for the terminator written below.
+		pvDataPtr = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+		Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvDataPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+		Cmmn_WriteByte(pvDataPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory), &H0)
 		' No position block is passed because this call does not act on an open file. The
 		' zero-terminated directory travels in the key buffer, and an empty Directory sends a
 		' single zero byte.
@@ -1358,9 +1357,9 @@ Partial Public Class tblkalocksql
 	''' <remarks>Automatically created by LY_BtrCom</remarks>
 	Public Overridable Function btrSetDirectory() As Int16
 		Dim pvDataPtr As IntPtr
-		pvDataPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-		Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvDataPtr, pvDirectory.Length)
-		Cmmn_WriteByte(pvDataPtr, pvDirectory.Length, &H0)
+		pvDataPtr = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+		Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvDataPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+		Cmmn_WriteByte(pvDataPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory), &H0)
 		Dim pvStatus As Int16 = BTRCALL(17, Nothing, IntPtr.Zero, 0, pvDataPtr, 0, 0)
 		Marshal.FreeHGlobal(pvDataPtr)
 		Return pvStatus
