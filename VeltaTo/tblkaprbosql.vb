@@ -2282,7 +2282,7 @@ Partial Public Class tblkaprbosql
         ' ivPathLength of 42. Then 42 bytes are allocated, 41 are copied, and the zero goes to
         ' index 40.
         ivPath = pvDataPath & Translate.Cmmn_GetChar(32)
-        ivPathLength = CType(ivPath.Length + 1, Int16)
+        ivPathLength = CType(System.Text.Encoding.Default.GetByteCount(ivPath) + 1, Int16)
         intPtr1 = Runtime.InteropServices.Marshal.AllocHGlobal(CType(ivPathLength, Int32))
         ' Trim only decides whether an owner is sent at all. The name itself is sent
         ' untrimmed, so surrounding spaces become part of it.
@@ -2322,7 +2322,7 @@ Partial Public Class tblkaprbosql
         Dim ivPathLength As Int16
         Dim ivPath As String
         ivPath = pvDataPath & Translate.Cmmn_GetChar(32)
-        ivPathLength = CType(ivPath.Length + 1, Int16)
+        ivPathLength = CType(System.Text.Encoding.Default.GetByteCount(ivPath) + 1, Int16)
         intPtr1 = Runtime.InteropServices.Marshal.AllocHGlobal(CType(ivPathLength, Int32))
         If (pvOwnerName.Trim.Length = 0) Then
             ivUserLength = 0
@@ -3026,20 +3026,18 @@ Partial Public Class tblkaprbosql
     ''' </summary>
     Public Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Int16
         Dim lErg As Int16
-        ' Byte count from character count again, so Encoding.Default must give one byte per
-        ' character.
-        Dim intPtr1 As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, intPtr1, pvDirectory.Length)
-        Translate.Cmmn_WriteByte(intPtr1, pvDirectory.Length, 0)
+        Dim intPtr1 As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, intPtr1, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Translate.Cmmn_WriteByte(intPtr1, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         lErg = Func.BTRCALLID(17, Nothing, IntPtr.Zero, 0, intPtr1, 0, 0, ClientId)
         Runtime.InteropServices.Marshal.FreeHGlobal(intPtr1)
         btrSetDirectory = lErg
     End Function
     Public Overridable Function btrSetDirectory() As Int16
         Dim lErg As Int16
-        Dim intPtr1 As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, intPtr1, pvDirectory.Length)
-        Translate.Cmmn_WriteByte(intPtr1, pvDirectory.Length, 0)
+        Dim intPtr1 As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, intPtr1, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Translate.Cmmn_WriteByte(intPtr1, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         lErg = Func.BTRCALL(17, Nothing, IntPtr.Zero, 0, intPtr1, 0, 0)
         Runtime.InteropServices.Marshal.FreeHGlobal(intPtr1)
         btrSetDirectory = lErg
