@@ -3091,7 +3091,7 @@ Partial Public Class tblkatisql
         ' One character is appended and one extra byte allocated. The zero written below lands on
         ' the appended character, so the engine sees the path followed by a zero byte.
         Dim fileSpec As String = Me.pvDataPath & Cmmn_GetChar(&H20)
-        Dim fileSpecLen As Short = CType(fileSpec.Length + 1, Short)
+        Dim fileSpecLen As Short = CType(System.Text.Encoding.Default.GetByteCount(fileSpec) + 1, Short)
         Dim pFileSpec As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(fileSpecLen)
         ' A blank owner sends a null pointer with length 0. Otherwise the length counts the
         ' characters plus the terminating zero, and the bytes are copied by character count.
@@ -3121,7 +3121,7 @@ Partial Public Class tblkatisql
         Dim pOwner As IntPtr
         Dim pOwnerLen As Short
         Dim fileSpec As String = Me.pvDataPath & Cmmn_GetChar(&H20)
-        Dim fileSpecLen As Short = CType(fileSpec.Length + 1, Short)
+        Dim fileSpecLen As Short = CType(System.Text.Encoding.Default.GetByteCount(fileSpec) + 1, Short)
         Dim pFileSpec As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(fileSpecLen)
         If Me.pvOwnerName.Trim.Length = 0 Then
             pOwnerLen = CType(0, Short)
@@ -3776,22 +3776,21 @@ Partial Public Class tblkatisql
 
     ''' <summary>
     ''' Operation 17, without a position block. Directory travels as a zero-terminated ANSI string
-    ''' in the key buffer. The byte count is taken from the character count, so every character must
-    ''' map to a single byte in the default code page.
+    ''' in the key buffer.
     ''' </summary>
     Public Overridable Function btrSetDirectory(ByVal ClientId As Byte()) As Short
-        Dim Buffer As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(Me.pvDirectory.Length + 1)
-        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(Me.pvDirectory), 0, Buffer, Me.pvDirectory.Length)
-        Cmmn_WriteByte(Buffer, Me.pvDirectory.Length, CType(0, Byte))
+        Dim Buffer As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(Me.pvDirectory) + 1)
+        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(Me.pvDirectory), 0, Buffer, System.Text.Encoding.Default.GetByteCount(Me.pvDirectory))
+        Cmmn_WriteByte(Buffer, System.Text.Encoding.Default.GetByteCount(Me.pvDirectory), CType(0, Byte))
         Dim FuncRet As Short = BTRCALLID(CType(17, Short), CType(Nothing, Byte()), IntPtr.Zero, CType(0, Short), Buffer, CType(0, Short), CType(0, Short), ClientId)
 
         System.Runtime.InteropServices.Marshal.FreeHGlobal(Buffer)
         Return FuncRet
     End Function
     Public Overridable Function btrSetDirectory() As Short
-        Dim Buffer As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(Me.pvDirectory.Length + 1)
-        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(Me.pvDirectory), 0, Buffer, Me.pvDirectory.Length)
-        Cmmn_WriteByte(Buffer, Me.pvDirectory.Length, CType(0, Byte))
+        Dim Buffer As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(Me.pvDirectory) + 1)
+        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(Me.pvDirectory), 0, Buffer, System.Text.Encoding.Default.GetByteCount(Me.pvDirectory))
+        Cmmn_WriteByte(Buffer, System.Text.Encoding.Default.GetByteCount(Me.pvDirectory), CType(0, Byte))
         Dim FuncRet As Short = BTRCALL(CType(17, Short), CType(Nothing, Byte()), IntPtr.Zero, CType(0, Short), Buffer, CType(0, Short), CType(0, Short))
 
         System.Runtime.InteropServices.Marshal.FreeHGlobal(Buffer)
