@@ -800,7 +800,7 @@ Partial Public Class tblkatixsql
         ' one byte longer than the string.
         Dim pFileName As String = pvDataPath & Cmmn_GetChar(32)
         Dim pFileNamePtr As IntPtr
-        Dim wFileNameLength As Int16 = pFileName.Length + 1
+        Dim wFileNameLength As Int16 = System.Text.Encoding.Default.GetByteCount(pFileName) + 1
         Dim indx As Int16
         pFileNamePtr = Marshal.AllocHGlobal(CType(wFileNameLength, Int32))
         ' A blank owner name is sent as a null pointer with length 0, not as an empty string.
@@ -810,7 +810,7 @@ Partial Public Class tblkatixsql
         Else
             wOwnerNameLength = pvOwnerName.Length + 1
             pOwnerName = Marshal.AllocHGlobal(CType(wOwnerNameLength, Int32))
-            ' Lengths are counted in characters, so the owner name and path must encode to one
+            ' Lengths are counted in characters, so the owner name must encode to one
             ' byte per character in the system ANSI code page.
             Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvOwnerName), 0, pOwnerName, wOwnerNameLength - 1)
             Cmmn_WriteByte(pOwnerName, wOwnerNameLength - 1, 0)
@@ -834,7 +834,7 @@ Partial Public Class tblkatixsql
         Dim wOwnerNameLength As Int16
         Dim pFileName As String = pvDataPath & Cmmn_GetChar(32)
         Dim pFileNamePtr As IntPtr
-        Dim wFileNameLength As Int16 = pFileName.Length + 1
+        Dim wFileNameLength As Int16 = System.Text.Encoding.Default.GetByteCount(pFileName) + 1
         Dim indx As Int16
         pFileNamePtr = Marshal.AllocHGlobal(CType(wFileNameLength, Int32))
         If pvOwnerName.Trim.Length = 0 Then
@@ -1498,18 +1498,18 @@ Partial Public Class tblkatixsql
     ''' </summary>
     Public Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Int16
         Dim d2 As IntPtr
-        d2 = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, d2, pvDirectory.Length)
-        Cmmn_WriteByte(d2, pvDirectory.Length, 0)
+        d2 = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, d2, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(d2, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         btrSetDirectory = BTRCALLID(17, Nothing, IntPtr.Zero, 0, d2, 0, 0, ClientId)
         Marshal.FreeHGlobal(d2)
     End Function
 
     Public Overridable Function btrSetDirectory() As Int16
         Dim d2 As IntPtr
-        d2 = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, d2, pvDirectory.Length)
-        Cmmn_WriteByte(d2, pvDirectory.Length, 0)
+        d2 = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, d2, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(d2, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         btrSetDirectory = BTRCALL(17, Nothing, IntPtr.Zero, 0, d2, 0, 0)
         Marshal.FreeHGlobal(d2)
     End Function
