@@ -345,7 +345,7 @@ Partial Public Class tblkatpsqllabel
         Dim Filename As String = pvDataPath + lybtrcom.Translate.Cmmn_GetChar(32)
         Dim pvOwnerPtr As IntPtr
         Dim pvOwnerPtrLen As Short
-        Dim pvPtr As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(Filename.Length + 1)
+        Dim pvPtr As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(Filename) + 1)
         ' An owner name of only spaces counts as none, and a null pointer with length 0 goes to
         ' the engine.
         If Me.pvOwnerName.Trim.Length = 0 Then
@@ -359,9 +359,9 @@ Partial Public Class tblkatpsqllabel
             System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(Me.pvOwnerName), 0, pvOwnerPtr, pvOwnerPtrLen - 1)
             lybtrcom.Translate.Cmmn_WriteByte(pvOwnerPtr, pvOwnerPtrLen - 1, 0)
         End If
-        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(Filename), 0, pvPtr, Filename.Length)
-        ' Filename.Length - 1 is the appended character, not part of the path.
-        lybtrcom.Translate.Cmmn_WriteByte(pvPtr, Filename.Length - 1, 0)
+        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(Filename), 0, pvPtr, System.Text.Encoding.Default.GetByteCount(Filename))
+        ' The last copied byte is the appended character, not part of the path.
+        lybtrcom.Translate.Cmmn_WriteByte(pvPtr, System.Text.Encoding.Default.GetByteCount(Filename) - 1, 0)
         ' Operation 0 opens the file, and Mode travels in the key-number slot. The engine fills
         ' the position block in pvPB, which must then be passed unchanged to every later call on
         ' this file.
@@ -376,7 +376,7 @@ Partial Public Class tblkatpsqllabel
         Dim Filename As String = pvDataPath + lybtrcom.Translate.Cmmn_GetChar(32)
         Dim pvOwnerPtr As IntPtr
         Dim pvOwnerPtrLen As Short
-        Dim pvPtr As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(Filename.Length + 1)
+        Dim pvPtr As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(Filename) + 1)
         If Me.pvOwnerName.Trim.Length = 0 Then
             pvOwnerPtrLen = 0
             pvOwnerPtr = System.IntPtr.Zero
@@ -386,8 +386,8 @@ Partial Public Class tblkatpsqllabel
             System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(Me.pvOwnerName), 0, pvOwnerPtr, pvOwnerPtrLen - 1)
             lybtrcom.Translate.Cmmn_WriteByte(pvOwnerPtr, pvOwnerPtrLen - 1, 0)
         End If
-        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(Filename), 0, pvPtr, Filename.Length)
-        lybtrcom.Translate.Cmmn_WriteByte(pvPtr, Filename.Length - 1, 0)
+        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(Filename), 0, pvPtr, System.Text.Encoding.Default.GetByteCount(Filename))
+        lybtrcom.Translate.Cmmn_WriteByte(pvPtr, System.Text.Encoding.Default.GetByteCount(Filename) - 1, 0)
         btrOpen = lybtrcom.Func.BTRCALL(0, Me.pvPB, pvOwnerPtr, pvOwnerPtrLen, pvPtr, 255, Mode)
         If pvOwnerPtrLen > 0 Then
             System.Runtime.InteropServices.Marshal.FreeHGlobal(pvOwnerPtr)
@@ -996,21 +996,21 @@ Partial Public Class tblkatpsqllabel
 
     ''' <summary>
     ''' Operation 17 needs no position block, so Nothing is passed. Here the terminator goes right
-    ''' after the last character, at index Length, because no character is appended as in btrOpen.
+    ''' after the last byte, because no character is appended as in btrOpen.
     ''' An empty Directory sends a lone zero byte.
     ''' </summary>
     Public Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Short
-        Dim pvDirPathPtr As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(Me.pvDirectory), 0, pvDirPathPtr, pvDirectory.Length)
-        lybtrcom.Translate.Cmmn_WriteByte(pvDirPathPtr, pvDirectory.Length, 0)
+        Dim pvDirPathPtr As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(Me.pvDirectory), 0, pvDirPathPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        lybtrcom.Translate.Cmmn_WriteByte(pvDirPathPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         btrSetDirectory = lybtrcom.Func.BTRCALLID(17, Nothing, System.IntPtr.Zero, 0, pvDirPathPtr, 0, 0, ClientId)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pvDirPathPtr)
     End Function
 
     Public Overridable Function btrSetDirectory() As Short
-        Dim pvDirPathPtr As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(Me.pvDirectory), 0, pvDirPathPtr, pvDirectory.Length)
-        lybtrcom.Translate.Cmmn_WriteByte(pvDirPathPtr, pvDirectory.Length, 0)
+        Dim pvDirPathPtr As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(Me.pvDirectory), 0, pvDirPathPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        lybtrcom.Translate.Cmmn_WriteByte(pvDirPathPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         btrSetDirectory = lybtrcom.Func.BTRCALL(17, Nothing, System.IntPtr.Zero, 0, pvDirPathPtr, 0, 0)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pvDirPathPtr)
     End Function
