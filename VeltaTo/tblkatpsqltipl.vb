@@ -462,7 +462,7 @@ Partial Public Class tblkatpsqltipl
         ' lands at index 40.
         Dim fs As String = pvDataPath & lybtrcom.Translate.Cmmn_GetChar(32)
         Dim ptrPath As IntPtr
-        Dim pPathLen As Short = CShort(fs.Length + 1)
+        Dim pPathLen As Short = CShort(System.Text.Encoding.Default.GetByteCount(fs) + 1)
 
         ptrPath = Marshal.AllocHGlobal(pPathLen)
         ' A blank or whitespace-only owner is sent as a null pointer with length 0. Any other
@@ -478,7 +478,6 @@ Partial Public Class tblkatpsqltipl
             lybtrcom.Translate.Cmmn_WriteByte(ptrOwn, pownLen - 1, 0)
         End If
 
-        ' The same one-byte-per-character rule applies to the path.
         Marshal.Copy(System.Text.Encoding.Default.GetBytes(fs), 0, ptrPath, pPathLen - 1)
         lybtrcom.Translate.Cmmn_WriteByte(ptrPath, pPathLen - 2, 0)
 
@@ -498,7 +497,7 @@ Partial Public Class tblkatpsqltipl
         ' that the terminator overwrites.
         Dim fs As String = pvDataPath & lybtrcom.Translate.Cmmn_GetChar(32)
         Dim ptrPath As IntPtr
-        Dim pPathLen As Short = CShort(fs.Length + 1)
+        Dim pPathLen As Short = CShort(System.Text.Encoding.Default.GetByteCount(fs) + 1)
 
         ptrPath = Marshal.AllocHGlobal(pPathLen)
         If pvOwnerName.Trim.Length = 0 Then
@@ -1313,17 +1312,16 @@ Partial Public Class tblkatpsqltipl
 
     ''' <summary>
     ''' Operation 17 takes no position block, and the directory travels in the key buffer as a
-    ''' zero-terminated string. An empty Directory sends a single zero byte. It has the same
-    ''' one-byte-per-character rule as the path in btrOpen.
+    ''' zero-terminated string. An empty Directory sends a single zero byte.
     ''' </summary>
     Public Overridable Function btrSetDirectory(ByVal ClientId As Byte()) As Short
 
         Dim pPtr As IntPtr
 
-        pPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
+        pPtr = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
 
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pPtr, pvDirectory.Length)
-        lybtrcom.Translate.Cmmn_WriteByte(pPtr, pvDirectory.Length, 0)
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        lybtrcom.Translate.Cmmn_WriteByte(pPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
 
         btrSetDirectory = lybtrcom.Func.BTRCALLID(17, Nothing, Nothing, 0, pPtr, 0, 0, ClientId)
 
@@ -1335,10 +1333,10 @@ Partial Public Class tblkatpsqltipl
 
         Dim pPtr As IntPtr
 
-        pPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
+        pPtr = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
 
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pPtr, pvDirectory.Length)
-        lybtrcom.Translate.Cmmn_WriteByte(pPtr, pvDirectory.Length, 0)
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        lybtrcom.Translate.Cmmn_WriteByte(pPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
 
         btrSetDirectory = lybtrcom.Func.BTRCALL(17, Nothing, Nothing, 0, pPtr, 0, 0)
 
