@@ -859,9 +859,7 @@ Partial Public Class tblkaweivsqlfilter
     Public Overridable Function btrOpen(ByVal Mode As OpenModes,
                                         ByVal ClientId() As Byte) As Int16
         Dim lFileName As String = pvDataPath & Cmmn_GetChar(32)
-        ' Byte counts here equal character counts. That holds only while Encoding.Default gives
-        ' one byte per character for this path.
-        Dim lFileNameLen As Int16 = lFileName.Length + 1
+        Dim lFileNameLen As Int16 = Encoding.Default.GetByteCount(lFileName) + 1
         Dim lFileV As IntPtr = Marshal.AllocHGlobal(lFileNameLen)
         Dim lOwnerName As IntPtr
         Dim lOwnerLength As Int16
@@ -915,7 +913,7 @@ Partial Public Class tblkaweivsqlfilter
         ' Same buffer handling as the ClientId overload: the appended character becomes the
         ' terminator.
         Dim lFileName As String = pvDataPath & Cmmn_GetChar(32)
-        Dim lFileNameLen As Int16 = lFileName.Length + 1
+        Dim lFileNameLen As Int16 = Encoding.Default.GetByteCount(lFileName) + 1
         Dim lFileV As IntPtr = Marshal.AllocHGlobal(lFileNameLen)
         Dim lOwnerName As IntPtr
         Dim lOwnerLength As Int16
@@ -2123,14 +2121,14 @@ Partial Public Class tblkaweivsqlfilter
     ''' </summary>
     ''' <returns>Operation success is reflected by the returned value.</returns>
     Public Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Int16
-        ' One byte per character plus the terminator. An empty Directory sends a single zero byte.
-        Dim lDir As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
+        ' The encoded bytes plus the terminator. An empty Directory sends a single zero byte.
+        Dim lDir As IntPtr = Marshal.AllocHGlobal(Encoding.Default.GetByteCount(pvDirectory) + 1)
         Marshal.Copy(Encoding.Default.GetBytes(pvDirectory),
                      0,
                      lDir,
-                     pvDirectory.Length)
+                     Encoding.Default.GetByteCount(pvDirectory))
         Cmmn_WriteByte(lDir,
-                       pvDirectory.Length,
+                       Encoding.Default.GetByteCount(pvDirectory),
                        0)
         ' 17 is Set Directory. It uses no position block, which is why Nothing is passed.
         btrSetDirectory = BTRCALLID(17,
@@ -2149,13 +2147,13 @@ Partial Public Class tblkaweivsqlfilter
     ''' </summary>
     ''' <returns>Operation success is reflected by the returned value.</returns>
     Public Overridable Function btrSetDirectory() As Int16
-        Dim lDir As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
+        Dim lDir As IntPtr = Marshal.AllocHGlobal(Encoding.Default.GetByteCount(pvDirectory) + 1)
         Marshal.Copy(Encoding.Default.GetBytes(pvDirectory),
                      0,
                      lDir,
-                     pvDirectory.Length)
+                     Encoding.Default.GetByteCount(pvDirectory))
         Cmmn_WriteByte(lDir,
-                       pvDirectory.Length,
+                       Encoding.Default.GetByteCount(pvDirectory),
                        0)
         btrSetDirectory = BTRCALL(17,
                                   Nothing,
