@@ -317,7 +317,7 @@ Partial Public Class tblkawgsqlfilter
 
     Public Overridable Function btrOpen(ByVal Mode As OpenModes, ByVal ClientId() As Byte) As Short
         Dim pFilePath As String = pvDataPath & Cmmn_GetChar(32)
-        Dim pFilePathLen As Int16 = CInt(pFilePath.Length + 1)
+        Dim pFilePathLen As Int16 = CInt(System.Text.Encoding.Default.GetByteCount(pFilePath) + 1)
         Dim pFilePath_ptr As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pFilePathLen)
         Dim pOwner As IntPtr
         Dim pOwnerLen As Short
@@ -338,8 +338,6 @@ Partial Public Class tblkawgsqlfilter
             pOwner = IntPtr.Zero
         End If
 
-        ' The buffer is sized in characters, so this relies on Encoding.Default producing one byte
-        ' per character. A multi-byte code page would cut the path short.
         System.Runtime.InteropServices.Marshal.Copy( _
             System.Text.Encoding.Default.GetBytes(pFilePath), _
             0, pFilePath_ptr, pFilePathLen - 1 _
@@ -367,7 +365,7 @@ Partial Public Class tblkawgsqlfilter
 
     Public Overridable Function btrOpen(ByVal Mode As OpenModes) As Short
         Dim pFilePath As String = pvDataPath & Cmmn_GetChar(32)
-        Dim pFilePathLen As Int16 = CInt(pFilePath.Length + 1)
+        Dim pFilePathLen As Int16 = CInt(System.Text.Encoding.Default.GetByteCount(pFilePath) + 1)
         Dim pFilePath_ptr As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pFilePathLen)
         Dim pOwner As IntPtr
         Dim pOwnerLen As Short
@@ -495,12 +493,10 @@ Partial Public Class tblkawgsqlfilter
 
 
     Public Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Short
-        Dim DirPath As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        ' The buffer is sized by character count, so pvDirectory must encode to one byte per
-        ' character under Encoding.Default. An empty directory sends only the terminator, and a
-        ' Directory of Nothing throws.
-        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, DirPath, pvDirectory.Length)
-        Cmmn_WriteByte(DirPath, pvDirectory.Length, 0)
+        Dim DirPath As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        ' An empty directory sends only the terminator, and a Directory of Nothing throws.
+        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, DirPath, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(DirPath, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         Dim dum As Int16 = 0
         ' Directory calls involve no open file, so no position block is passed.
         btrSetDirectory = BTRCALLID(BTRFunctions.tSetDirectory, Nothing, IntPtr.Zero, dum, DirPath, 0, 0, ClientId)
@@ -509,9 +505,9 @@ Partial Public Class tblkawgsqlfilter
 
 
     Public Overridable Function btrSetDirectory() As Short
-        Dim DirPath As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, DirPath, pvDirectory.Length)
-        Cmmn_WriteByte(DirPath, pvDirectory.Length, 0)
+        Dim DirPath As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, DirPath, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(DirPath, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         Dim dum As Int16 = 0
         btrSetDirectory = BTRCALL(BTRFunctions.tSetDirectory, Nothing, IntPtr.Zero, dum, DirPath, 0, 0)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(DirPath)
