@@ -430,7 +430,7 @@ Partial Public Class tblkazasqlfilter
 				' A 10-character path makes an 11-character name and a 12-byte buffer. 11 bytes
 				' are copied, and then a zero is written at offset 10, over the appended
 				' character.
-				Dim pvOpenNameLen As Short = pvOpenName.Length + 1
+				Dim pvOpenNameLen As Short = System.Text.Encoding.Default.GetByteCount(pvOpenName) + 1
 				Dim pvOwnerPtr As IntPtr 
 				Dim pvOwnerLen As Short 
 				pvOpenNamePtr = Marshal.AllocHGlobal(pvOpenNameLen)
@@ -445,8 +445,6 @@ Partial Public Class tblkazasqlfilter
 					Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvOwnerName), 0, pvOwnerPtr, pvOwnerLen - 1)
 					Cmmn_WriteByte(pvOwnerPtr, pvOwnerLen - 1, 0)
 				End If
-				' Lengths count characters but are used as byte counts, so path and owner are
-				' expected in a single-byte ANSI code page.
 				Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvOpenName), 0, pvOpenNamePtr, pvOpenNameLen - 1)
 				Cmmn_WriteByte(pvOpenNamePtr, pvOpenNameLen - 2, 0)
 				' The open mode goes in the key-number argument, which is where Btrieve reads it,
@@ -462,7 +460,7 @@ Partial Public Class tblkazasqlfilter
 	Public Overridable Function btrOpen(ByVal Mode As OpenModes) As Short
 				Dim pvOpenName as String = pvDataPath & Cmmn_GetChar(32)
 				Dim pvOpenNamePtr As IntPtr 
-				Dim pvOpenNameLen As Short = pvOpenName.Length + 1
+				Dim pvOpenNameLen As Short = System.Text.Encoding.Default.GetByteCount(pvOpenName) + 1
 				Dim pvOwnerPtr As IntPtr 
 				Dim pvOwnerLen As Short 
 
@@ -565,17 +563,17 @@ Partial Public Class tblkazasqlfilter
 	Public Overridable Function btrSetDirectory(ByVal ClientId() As Byte) As Short
 		Dim pvDirPtr As IntPtr
 		' An empty Directory still gets a one-byte buffer holding just the terminator.
-		pvDirPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-		Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvDirPtr, pvDirectory.Length)
-		Cmmn_WriteByte(pvDirPtr, pvDirectory.Length, 0)
+		pvDirPtr = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+		Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvDirPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+		Cmmn_WriteByte(pvDirPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
 		btrSetDirectory = BTRCALLID(17, Nothing, IntPtr.Zero, 0, pvDirPtr, 0, 0, ClientId)
 		Marshal.FreeHGlobal(pvDirPtr)
 	End Function
 	Public Overridable Function btrSetDirectory() As Short
 		Dim pvDirPtr As IntPtr
-		pvDirPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
-		Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvDirPtr, pvDirectory.Length)
-		Cmmn_WriteByte(pvDirPtr, pvDirectory.Length, 0)
+		pvDirPtr = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+		Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, pvDirPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+		Cmmn_WriteByte(pvDirPtr, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
 		btrSetDirectory = BTRCALL(17, Nothing, IntPtr.Zero, 0, pvDirPtr, 0, 0)
 		Marshal.FreeHGlobal(pvDirPtr)
 	End Function
