@@ -587,12 +587,10 @@ Partial Public Class tblkazatisql
     ''' </summary>
     Public Overridable Function btrOpen(ByVal Mode As OpenModes, ByVal ClientId As Byte()) As Short
         ' The appended character is overwritten by the zero written at lFilePathLen - 2, so the
-        ' engine sees the path ending in a zero byte. The lengths here count characters, and they
-        ' equal bytes only while every character of the path is a single byte in the system ANSI
-        ' code page.
+        ' engine sees the path ending in a zero byte.
         Dim lFilePath As String = Me.pvDataPath + lybtrcom.Translate.Cmmn_GetChar(32)
         Dim lFilePtr As IntPtr
-        Dim lFilePathLen As Short = CType(lFilePath.Length + 1, Short)
+        Dim lFilePathLen As Short = CType(System.Text.Encoding.Default.GetByteCount(lFilePath) + 1, Short)
         lFilePtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(lFilePathLen)
 
         Dim lOwnerPtr As IntPtr
@@ -626,7 +624,7 @@ Partial Public Class tblkazatisql
     Public Overridable Function btrOpen(ByVal Mode As OpenModes) As Short
         Dim lFilePath As String = Me.pvDataPath + lybtrcom.Translate.Cmmn_GetChar(32)
         Dim lFilePtr As IntPtr
-        Dim lFilePathLen As Short = CType(lFilePath.Length + 1, Short)
+        Dim lFilePathLen As Short = CType(System.Text.Encoding.Default.GetByteCount(lFilePath) + 1, Short)
         lFilePtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(lFilePathLen)
 
         Dim lOwnerPtr As IntPtr
@@ -1323,22 +1321,22 @@ Partial Public Class tblkazatisql
     ''' as a zero-terminated string in the key buffer.
     ''' </summary>
     Public Overridable Function btrSetDirectory(ByVal ClientId As Byte()) As Short
-        Dim lBfrLen As Integer = Me.pvDirectory.Length + 1
+        Dim lBfrLen As Integer = System.Text.Encoding.Default.GetByteCount(Me.pvDirectory) + 1
         Dim lBfrPtr As IntPtr
         lBfrPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(lBfrLen)
-        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(Me.pvDirectory), 0, lBfrPtr, Me.pvDirectory.Length)
-        lybtrcom.Translate.Cmmn_WriteByte(lBfrPtr, Me.pvDirectory.Length, 0)
+        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(Me.pvDirectory), 0, lBfrPtr, System.Text.Encoding.Default.GetByteCount(Me.pvDirectory))
+        lybtrcom.Translate.Cmmn_WriteByte(lBfrPtr, System.Text.Encoding.Default.GetByteCount(Me.pvDirectory), 0)
         Dim lRtrnCd As Short = lybtrcom.Func.BTRCALLID(17, Nothing, IntPtr.Zero, 0, lBfrPtr, 0, 0, ClientId)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(lBfrPtr)
         Return lRtrnCd
     End Function
 
     Public Overridable Function btrSetDirectory() As Short
-        Dim lBfrLen As Integer = Me.pvDirectory.Length + 1
+        Dim lBfrLen As Integer = System.Text.Encoding.Default.GetByteCount(Me.pvDirectory) + 1
         Dim lBfrPtr As IntPtr
         lBfrPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(lBfrLen)
-        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(Me.pvDirectory), 0, lBfrPtr, Me.pvDirectory.Length)
-        lybtrcom.Translate.Cmmn_WriteByte(lBfrPtr, Me.pvDirectory.Length, 0)
+        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(Me.pvDirectory), 0, lBfrPtr, System.Text.Encoding.Default.GetByteCount(Me.pvDirectory))
+        lybtrcom.Translate.Cmmn_WriteByte(lBfrPtr, System.Text.Encoding.Default.GetByteCount(Me.pvDirectory), 0)
         Dim lRtrnCd As Short = lybtrcom.Func.BTRCALL(17, Nothing, IntPtr.Zero, 0, lBfrPtr, 0, 0)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(lBfrPtr)
         Return lRtrnCd
