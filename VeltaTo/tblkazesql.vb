@@ -646,7 +646,7 @@ Partial Public Class tblkazesql
         Dim pARDPstr As IntPtr
         ' One byte more than the extended path. The copy fills the first path-length-plus-one
         ' bytes, and the zero then lands on the appended character.
-        Dim pULDPstr As Short = CShort(dtP$.Length + 1)
+        Dim pULDPstr As Short = CShort(System.Text.Encoding.Default.GetByteCount(dtP$) + 1)
         pARDPstr = Marshal.AllocHGlobal(pULDPstr)
         ' A blank owner name (empty or spaces only) sends a null buffer of length 0. Otherwise
         ' the untrimmed name is sent zero-terminated, with the terminator counted in the
@@ -677,7 +677,7 @@ Partial Public Class tblkazesql
         Dim i2Ak As Short
         Dim dtP$ = Me.pvDataPath & Cmmn_GetChar(32)
         Dim pARDPstr As IntPtr
-        Dim pULDPstr As Short = CShort(dtP$.Length + 1)
+        Dim pULDPstr As Short = CShort(System.Text.Encoding.Default.GetByteCount(dtP$) + 1)
         pARDPstr = Marshal.AllocHGlobal(pULDPstr)
         If Me.pvOwnerName.Trim.Length = 0 Then
             i2Ak = 0
@@ -1232,23 +1232,22 @@ Partial Public Class tblkazesql
 
     ''' <summary>
     ''' Sets the engine's current directory to Directory, sent zero-terminated. Directory must
-    ''' not be Nothing and must encode one byte per character, because the copy length is the
-    ''' string length.
+    ''' not be Nothing.
     ''' </summary>
     Public Overridable Function btrSetDirectory(ClientId As Byte()) As Short
         Dim pct As Short
-        Dim pp2 As IntPtr = Marshal.AllocHGlobal(Me.pvDirectory.Length + 1)
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(Me.pvDirectory), 0, pp2, Me.pvDirectory.Length)
-        Cmmn_WriteByte(pp2, Me.pvDirectory.Length, 0)
+        Dim pp2 As IntPtr = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(Me.pvDirectory) + 1)
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(Me.pvDirectory), 0, pp2, System.Text.Encoding.Default.GetByteCount(Me.pvDirectory))
+        Cmmn_WriteByte(pp2, System.Text.Encoding.Default.GetByteCount(Me.pvDirectory), 0)
         pct = BTRCALLID(17, Nothing, IntPtr.Zero, 0, pp2, 0, 0, ClientId)
         Marshal.FreeHGlobal(pp2)
         btrSetDirectory = pct
     End Function
     Public Overridable Function btrSetDirectory() As Short
         Dim pct As Short
-        Dim pp2 As IntPtr = Marshal.AllocHGlobal(Me.pvDirectory.Length + 1)
-        Marshal.Copy(System.Text.Encoding.Default.GetBytes(Me.pvDirectory), 0, pp2, Me.pvDirectory.Length)
-        Cmmn_WriteByte(pp2, Me.pvDirectory.Length, 0)
+        Dim pp2 As IntPtr = Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(Me.pvDirectory) + 1)
+        Marshal.Copy(System.Text.Encoding.Default.GetBytes(Me.pvDirectory), 0, pp2, System.Text.Encoding.Default.GetByteCount(Me.pvDirectory))
+        Cmmn_WriteByte(pp2, System.Text.Encoding.Default.GetByteCount(Me.pvDirectory), 0)
         pct = lybtrcom.Func.BTRCALL(17, Nothing, IntPtr.Zero, 0, pp2, 0, 0)
         Marshal.FreeHGlobal(pp2)
         btrSetDirectory = pct
