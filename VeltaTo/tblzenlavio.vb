@@ -2113,7 +2113,7 @@ Partial Public Class tblzenlavio
         Dim l_bf As IntPtr
         ' The buffer holds the path plus 2 bytes. For a 10-character path, l_str has 11
         ' characters, l_s3 is 12, and 11 bytes are copied.
-        Dim l_s3 As Short = CType(l_str.Length + 1, Short)
+        Dim l_s3 As Short = CType(System.Text.Encoding.Default.GetByteCount(l_str) + 1, Short)
         Dim l_Owner As IntPtr
 
         Dim l_s4 As Short
@@ -2151,7 +2151,7 @@ Partial Public Class tblzenlavio
 
         Dim l_str As String = pvDataPath & Translate.Cmmn_GetChar(32)
         Dim l_bf As IntPtr
-        Dim l_s3 As Short = CType(l_str.Length + 1, Short)
+        Dim l_s3 As Short = CType(System.Text.Encoding.Default.GetByteCount(l_str) + 1, Short)
         Dim l_Owner As IntPtr
 
         Dim l_s4 As Short
@@ -3140,10 +3140,10 @@ Partial Public Class tblzenlavio
 
         Dim l_s2 As Short
         Dim l_bf2 As IntPtr
-        ' Directory length plus one byte for the terminator written at offset Length.
-        l_bf2 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, l_bf2, pvDirectory.Length)
-        Translate.Cmmn_WriteByte(l_bf2, pvDirectory.Length, 0)
+        ' Encoded directory length plus one byte for the terminator written after it.
+        l_bf2 = System.Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, l_bf2, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Translate.Cmmn_WriteByte(l_bf2, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
 
         l_s2 = lybtrcom.Func.BTRCALLID(17, Nothing, IntPtr.Zero, 0, l_bf2, 0, 0, ClientId)
 
@@ -3156,9 +3156,9 @@ Partial Public Class tblzenlavio
 
         Dim l_s2 As Short
         Dim l_bf2 As IntPtr
-        l_bf2 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pvDirectory.Length + 1)
-        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, l_bf2, pvDirectory.Length)
-        Translate.Cmmn_WriteByte(l_bf2, pvDirectory.Length, 0)
+        l_bf2 = System.Runtime.InteropServices.Marshal.AllocHGlobal(System.Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
+        System.Runtime.InteropServices.Marshal.Copy(System.Text.Encoding.Default.GetBytes(pvDirectory), 0, l_bf2, System.Text.Encoding.Default.GetByteCount(pvDirectory))
+        Translate.Cmmn_WriteByte(l_bf2, System.Text.Encoding.Default.GetByteCount(pvDirectory), 0)
 
         l_s2 = lybtrcom.Func.BTRCALL(17, Nothing, IntPtr.Zero, 0, l_bf2, 0, 0)
 
