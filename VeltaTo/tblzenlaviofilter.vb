@@ -2395,7 +2395,7 @@ Partial Public Class tblzenlaviofilter
         ' Example: a path of 20 characters gives a vData of 21 characters (with the appended
         ' blank) and a vDataLgt of 22. Bytes 0 to 20 receive the path and the blank, and the next
         ' line then overwrites byte 20 with 0.
-        vDataLgt = CShort(vData.Length + 1)
+        vDataLgt = CShort(Text.Encoding.Default.GetByteCount(vData) + 1)
         vDataPtr = Marshal.AllocHGlobal(vDataLgt)
         ' A blank or empty owner name sends no owner buffer and length 0, which opens a file that
         ' has no owner set.
@@ -2435,7 +2435,7 @@ Partial Public Class tblzenlaviofilter
         Dim vOwnerLgt As Short
         Dim vRet As Short
 
-        vDataLgt = CShort(vData.Length + 1)
+        vDataLgt = CShort(Text.Encoding.Default.GetByteCount(vData) + 1)
         vDataPtr = Marshal.AllocHGlobal(vDataLgt)
         If Me.pvOwnerName.Trim.Length = 0 Then
             vOwnerLgt = 0
@@ -3289,10 +3289,10 @@ Partial Public Class tblzenlaviofilter
 
         ' One extra byte for the terminating 0. An empty Directory sends a 1-byte buffer that
         ' holds only 0.
-        Dim vDirPtr As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
+        Dim vDirPtr As IntPtr = Marshal.AllocHGlobal(Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
         Dim vRet As Short
-        Marshal.Copy(Text.Encoding.Default.GetBytes(pvDirectory), 0, vDirPtr, pvDirectory.Length)
-        Cmmn_WriteByte(vDirPtr, pvDirectory.Length, 0)
+        Marshal.Copy(Text.Encoding.Default.GetBytes(pvDirectory), 0, vDirPtr, Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(vDirPtr, Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         ' Set Directory works without a file, so no position block is passed and the path travels
         ' in the key buffer.
         vRet = BTRCALLID(17, Nothing, IntPtr.Zero, 0, vDirPtr, 0, 0, ClientId)
@@ -3304,10 +3304,10 @@ Partial Public Class tblzenlaviofilter
     Public Overridable Function btrSetDirectory() As Short
 #Enable Warning BC42105
 
-        Dim vDirPtr As IntPtr = Marshal.AllocHGlobal(pvDirectory.Length + 1)
+        Dim vDirPtr As IntPtr = Marshal.AllocHGlobal(Text.Encoding.Default.GetByteCount(pvDirectory) + 1)
         Dim vRet As Short
-        Marshal.Copy(Text.Encoding.Default.GetBytes(pvDirectory), 0, vDirPtr, pvDirectory.Length)
-        Cmmn_WriteByte(vDirPtr, pvDirectory.Length, 0)
+        Marshal.Copy(Text.Encoding.Default.GetBytes(pvDirectory), 0, vDirPtr, Text.Encoding.Default.GetByteCount(pvDirectory))
+        Cmmn_WriteByte(vDirPtr, Text.Encoding.Default.GetByteCount(pvDirectory), 0)
         ' No position block is passed. The directory string in the key buffer is all the engine
         ' reads.
         vRet = BTRCALL(17, Nothing, IntPtr.Zero, 0, vDirPtr, 0, 0)
