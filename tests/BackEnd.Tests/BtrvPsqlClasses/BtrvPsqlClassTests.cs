@@ -146,5 +146,35 @@ namespace BackEnd.Tests.BtrvPsqlClasses
                 Assert.Equal(0, artikel.btrClose());
             }
         }
+
+        [Fact]
+        public void VeltaTo_Tabellen_oeffnen_auch_unter_einem_Datenpfad_mit_Umlauten()
+        {
+            // Datenordner mit Umlauten (unter Mono UTF-8: zwei Bytes je Umlaut), groß wie readParam ihn liest
+            string sName = "BU" + Guid.NewGuid().ToString("N").Substring(0, 10).ToUpperInvariant();
+            string sOrdnerU = Path.Combine(Directory.GetCurrentDirectory(), sName);
+            Directory.CreateDirectory(Path.Combine(sOrdnerU, "GÄSTEHÄUSER-MÜHLHÖFE-SÜD"));
+            File.WriteAllText(Path.Combine(sOrdnerU, "PARAM.INI"),
+                "[SYSTEM]\r\nPRSTART=.\\" + sName + "\\\r\n" +
+                "[SQL]\r\nSQLSERVER=localhost\r\nSQLDATENBANK=" + sName + ";.\\" + sName + "\\GÄSTEHÄUSER-MÜHLHÖFE-SÜD\r\n");
+            clsSqlHandler handler = new clsSqlHandler("001", 1, sOrdnerU);
+            try
+            {
+                handler.OpenDatabase(1);
+                Assert.Equal(0, handler.ErrorNumber);
+                new PsqlCommand("INSERT INTO kafasql (fakey, fadatum) VALUES ('FA', 260105)", handler.con).ExecuteNonQuery();
+                BtrvPsqlClass.Initialize(handler);
+
+                Assert.Equal("260105", BtrvPsqlClass.GetTblKafa());
+                ArticleTable artikel = new ArticleTable(handler.DataPath, true);
+                Assert.Equal(0, artikel.btrOpen(ArticleTable.OpenModes.Normal));
+                Assert.Equal(0, artikel.btrClose());
+            }
+            finally
+            {
+                handler.CloseDB_Connection();
+                try { Directory.Delete(sOrdnerU, true); } catch (IOException) { } catch (UnauthorizedAccessException) { }
+            }
+        }
     }
 }
