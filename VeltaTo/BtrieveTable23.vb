@@ -449,12 +449,12 @@ Partial Public Class BtrieveTable23
     Private Sub DBtoStruct(ByRef pPtr1 As IntPtr, pDBL As Short)
         pvFieldsIntern = CType(System.Runtime.InteropServices.Marshal.PtrToStructure(pPtr1, GetType(FieldsClass_priv)), FieldsClass_priv)
         pvFields.fldid = pvFieldsIntern.Id
-        pvFields.fldbezeichnung = pvFieldsIntern.Description
+        pvFields.fldbezeichnung = If(pvTrimStrings, pvFieldsIntern.Description.Trim, pvFieldsIntern.Description)
         pvFields.fldbuttonx = pvFieldsIntern.ButtonX
         pvFields.fldbuttony = pvFieldsIntern.ButtonY
         pvFields.fldbuttonw = pvFieldsIntern.ButtonWidth
         pvFields.fldbuttonh = pvFieldsIntern.ButtonHeight
-        pvFields.fldbuttontag = pvFieldsIntern.ButtonTag
+        pvFields.fldbuttontag = If(pvTrimStrings, pvFieldsIntern.ButtonTag.Trim, pvFieldsIntern.ButtonTag)
         pvFields.fldraum = pvFieldsIntern.RoomNumber
         pvFields.fldsizemode = pvFieldsIntern.SizeMode
     End Sub
