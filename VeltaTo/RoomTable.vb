@@ -469,9 +469,9 @@ Partial Public Class RoomTable
 
         pvFields.fldraumindex = pvFieldsIntern.RoomIndex
         pvFields.fldraumnummer = pvFieldsIntern.RoomNumber
-        pvFields.fldraumbezeichnung = pvFieldsIntern.Designation
+        pvFields.fldraumbezeichnung = If(pvTrimStrings, pvFieldsIntern.Designation.Trim, pvFieldsIntern.Designation)
         pvFields.fldraumfarbe = pvFieldsIntern.Color
-        pvFields.fldraumschriftart = pvFieldsIntern.FontName
+        pvFields.fldraumschriftart = If(pvTrimStrings, pvFieldsIntern.FontName.Trim, pvFieldsIntern.FontName)
         pvFields.FontSize = pvFieldsIntern.FontSize
         pvFields.FontColor = pvFieldsIntern.FontColor
         ' Only bit 0 becomes fldraucher. StructtoDB rebuilds the byte from this flag alone, so any
