@@ -419,17 +419,17 @@ Partial Public Class tblkaarsqlfilter
   Private Sub DBtoStruct(ByRef pPtr1 As IntPtr, ByVal pDBL As Short)
     pvFieldsIntern = CType(System.Runtime.InteropServices.Marshal.PtrToStructure(pPtr1, GetType(FieldsClass_priv)), FieldsClass_priv)
     pvFields.fldfilterid = pvFieldsIntern.FilterId
-    pvFields.fldfiltername = pvFieldsIntern.FilterName
-    pvFields.fldcolname = pvFieldsIntern.ColumnName
-    pvFields.fldcolsort = pvFieldsIntern.ColumnSort
-    pvFields.fldcoloperator = pvFieldsIntern.ColumnOperator
-    pvFields.fldcollogicaloperator = pvFieldsIntern.ColumnLogicalOperator
-    pvFields.fldcolvalue = pvFieldsIntern.ColumnValue
+    pvFields.fldfiltername = If(pvTrimStrings, pvFieldsIntern.FilterName.Trim, pvFieldsIntern.FilterName)
+    pvFields.fldcolname = If(pvTrimStrings, pvFieldsIntern.ColumnName.Trim, pvFieldsIntern.ColumnName)
+    pvFields.fldcolsort = If(pvTrimStrings, pvFieldsIntern.ColumnSort.Trim, pvFieldsIntern.ColumnSort)
+    pvFields.fldcoloperator = If(pvTrimStrings, pvFieldsIntern.ColumnOperator.Trim, pvFieldsIntern.ColumnOperator)
+    pvFields.fldcollogicaloperator = If(pvTrimStrings, pvFieldsIntern.ColumnLogicalOperator.Trim, pvFieldsIntern.ColumnLogicalOperator)
+    pvFields.fldcolvalue = If(pvTrimStrings, pvFieldsIntern.ColumnValue.Trim, pvFieldsIntern.ColumnValue)
     ' And 1 and And 2 each test a single bit, so a StatusFlags value of 3 sets both fldcolhidden
     ' and fldstandard.
     pvFields.fldcolhidden = CBool(pvFieldsIntern.StatusFlags And 1)
     pvFields.fldstandard = CBool(pvFieldsIntern.StatusFlags And 2)
-    pvFields.flddetails = pvFieldsIntern.Details
+    pvFields.flddetails = If(pvTrimStrings, pvFieldsIntern.Details.Trim, pvFieldsIntern.Details)
     pvFields.fldverkauf = CBool(pvFieldsIntern.OptionFlags And 1)
     pvFields.fldkartenfilter = CBool(pvFieldsIntern.OptionFlags And 2)
   End Sub
