@@ -442,12 +442,12 @@ Partial Public Class tblkabdsqlfilter
 		' Values go through the property setters, so listeners on Fields are notified for each
 		' changed field.
 		pvFields.fldfilterid = pvFieldsIntern.FilterId
-		pvFields.fldfiltername = pvFieldsIntern.FilterName
-		pvFields.fldcolname = pvFieldsIntern.ColumnName
-		pvFields.fldcolsort = pvFieldsIntern.ColumnSort
-		pvFields.fldcoloperator = pvFieldsIntern.ColumnOperator
-		pvFields.fldcollogicaloperator = pvFieldsIntern.ColumnLogicalOperator
-		pvFields.fldcolvalue = pvFieldsIntern.ColumnValue
+		pvFields.fldfiltername = If(pvTrimStrings, pvFieldsIntern.FilterName.Trim, pvFieldsIntern.FilterName)
+		pvFields.fldcolname = If(pvTrimStrings, pvFieldsIntern.ColumnName.Trim, pvFieldsIntern.ColumnName)
+		pvFields.fldcolsort = If(pvTrimStrings, pvFieldsIntern.ColumnSort.Trim, pvFieldsIntern.ColumnSort)
+		pvFields.fldcoloperator = If(pvTrimStrings, pvFieldsIntern.ColumnOperator.Trim, pvFieldsIntern.ColumnOperator)
+		pvFields.fldcollogicaloperator = If(pvTrimStrings, pvFieldsIntern.ColumnLogicalOperator.Trim, pvFieldsIntern.ColumnLogicalOperator)
+		pvFields.fldcolvalue = If(pvTrimStrings, pvFieldsIntern.ColumnValue.Trim, pvFieldsIntern.ColumnValue)
 		' Only bits 0 and 1 are read. Any other bits of the flag byte are dropped here and written
 		' back as zero by StructtoDB.
 		pvFields.fldcolhidden = CBool(pvFieldsIntern.Flags And CByte(1))
