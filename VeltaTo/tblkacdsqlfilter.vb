@@ -361,12 +361,12 @@ Private Sub DBtoStruct(ByRef pPtr1 As System.IntPtr, ByVal pDBL As Int16)
     pvFieldsIntern = CType(Marshal.PtrToStructure(pPtr1, GetType(FieldsClass_priv)), FieldsClass_priv)
 
     pvFields.fldfilterid = pvFieldsIntern.a_000
-    pvFields.fldfiltername = pvFieldsIntern.a_004
-    pvFields.fldcolname = pvFieldsIntern.a_030
-    pvFields.fldcolsort = pvFieldsIntern.a_071
-    pvFields.fldcoloperator = pvFieldsIntern.a_122
-    pvFields.fldcollogicaloperator = pvFieldsIntern.a_623
-    pvFields.fldcolvalue = pvFieldsIntern.a_627
+    pvFields.fldfiltername = If(pvTrimStrings, pvFieldsIntern.a_004.Trim, pvFieldsIntern.a_004)
+    pvFields.fldcolname = If(pvTrimStrings, pvFieldsIntern.a_030.Trim, pvFieldsIntern.a_030)
+    pvFields.fldcolsort = If(pvTrimStrings, pvFieldsIntern.a_071.Trim, pvFieldsIntern.a_071)
+    pvFields.fldcoloperator = If(pvTrimStrings, pvFieldsIntern.a_122.Trim, pvFieldsIntern.a_122)
+    pvFields.fldcollogicaloperator = If(pvTrimStrings, pvFieldsIntern.a_623.Trim, pvFieldsIntern.a_623)
+    pvFields.fldcolvalue = If(pvTrimStrings, pvFieldsIntern.a_627.Trim, pvFieldsIntern.a_627)
     ' Worked values: a byte of 3 sets both flags True, 2 sets only fldstandard, and 0 clears both.
     pvFields.fldcolhidden = CBool(pvFieldsIntern.a_1128 And 1)
     pvFields.fldstandard = CBool(pvFieldsIntern.a_1128 And 2)
