@@ -244,12 +244,12 @@ Partial Public Class tblkalisqlfilter
   Private Sub DBtoStruct(ByRef pPtr1 As IntPtr, ByVal pDBL As Short)
     pvFieldsIntern = CType(Marshal.PtrToStructure(pPtr1, GetType(FieldsClass_priv)), FieldsClass_priv)
     pvFields.fldfilterid = pvFieldsIntern.FilterId
-    pvFields.fldfiltername = pvFieldsIntern.FilterName
-    pvFields.fldcolname = pvFieldsIntern.ColumnName
-    pvFields.fldcolsort = pvFieldsIntern.ColumnSort
-    pvFields.fldcoloperator = pvFieldsIntern.ColumnOperator
-    pvFields.fldcollogicaloperator = pvFieldsIntern.LogicalOperator
-    pvFields.fldcolvalue = pvFieldsIntern.ColumnValue
+    pvFields.fldfiltername = If(pvTrimStrings, pvFieldsIntern.FilterName.Trim, pvFieldsIntern.FilterName)
+    pvFields.fldcolname = If(pvTrimStrings, pvFieldsIntern.ColumnName.Trim, pvFieldsIntern.ColumnName)
+    pvFields.fldcolsort = If(pvTrimStrings, pvFieldsIntern.ColumnSort.Trim, pvFieldsIntern.ColumnSort)
+    pvFields.fldcoloperator = If(pvTrimStrings, pvFieldsIntern.ColumnOperator.Trim, pvFieldsIntern.ColumnOperator)
+    pvFields.fldcollogicaloperator = If(pvTrimStrings, pvFieldsIntern.LogicalOperator.Trim, pvFieldsIntern.LogicalOperator)
+    pvFields.fldcolvalue = If(pvTrimStrings, pvFieldsIntern.ColumnValue.Trim, pvFieldsIntern.ColumnValue)
     ' Each flag is read from its own bit; a stored byte of 3 sets both properties.
     pvFields.fldcolhidden = (pvFieldsIntern.Flags And 1) <> 0
     pvFields.fldstandard = (pvFieldsIntern.Flags And 2) <> 0
