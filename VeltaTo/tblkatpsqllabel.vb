@@ -302,7 +302,7 @@ Partial Public Class tblkatpsqllabel
     Private Sub DBtoStruct(ByRef pPtr1 As IntPtr, ByVal pDBL As Short)
         pvFieldsIntern = CType(System.Runtime.InteropServices.Marshal.PtrToStructure(pPtr1, GetType(FieldsClass_priv)), FieldsClass_priv)
         Me.pvFields.fldid = Me.pvFieldsIntern.Id
-        Me.pvFields.fldbezeichnung = Me.pvFieldsIntern.Description
+        Me.pvFields.fldbezeichnung = If(Me.pvTrimStrings, Me.pvFieldsIntern.Description.Trim, Me.pvFieldsIntern.Description)
         Me.pvFields.fldbuttonx = Me.pvFieldsIntern.ButtonX
         Me.pvFields.fldbuttony = Me.pvFieldsIntern.ButtonY
         Me.pvFields.fldsizew = Me.pvFieldsIntern.SizeW
@@ -310,7 +310,7 @@ Partial Public Class tblkatpsqllabel
         Me.pvFields.fldlabelfarbe = Me.pvFieldsIntern.LabelColor
         Me.pvFields.fldlabelkursiv = Me.pvFieldsIntern.LabelItalic
         Me.pvFields.fldlabelfett = Me.pvFieldsIntern.LabelBold
-        Me.pvFields.fldlabeltag = Me.pvFieldsIntern.LabelTag
+        Me.pvFields.fldlabeltag = If(Me.pvTrimStrings, Me.pvFieldsIntern.LabelTag.Trim, Me.pvFieldsIntern.LabelTag)
         Me.pvFields.fldraum = Me.pvFieldsIntern.Room
         Me.pvFields.fldgedreht = Me.pvFieldsIntern.Rotated
     End Sub
