@@ -384,12 +384,12 @@ Partial Public Class tblkatpsqltipl
         pvFieldsIntern = CType(Marshal.PtrToStructure(pPtr1, GetType(FieldsClass_priv)), FieldsClass_priv)
 
         pvFields.fldid = pvFieldsIntern._recordId
-        pvFields.fldbezeichnung = pvFieldsIntern._description
+        pvFields.fldbezeichnung = If(pvTrimStrings, pvFieldsIntern._description.Trim, pvFieldsIntern._description)
         pvFields.fldbuttonx = pvFieldsIntern._buttonX
         pvFields.fldbuttony = pvFieldsIntern._buttonY
         pvFields.fldsizew = pvFieldsIntern._width
         pvFields.fldsizeh = pvFieldsIntern._height
-        pvFields.fldbuttontag = pvFieldsIntern._buttonTag
+        pvFields.fldbuttontag = If(pvTrimStrings, pvFieldsIntern._buttonTag.Trim, pvFieldsIntern._buttonTag)
         pvFields.fldtischfarbe = pvFieldsIntern._tableColor
         pvFields.fldtischrund = pvFieldsIntern._tableRound
         pvFields.fldtischfarbe2 = pvFieldsIntern._tableColor2
@@ -397,7 +397,7 @@ Partial Public Class tblkatpsqltipl
         pvFields.fldraum = pvFieldsIntern._room
         pvFields.FontSize = pvFieldsIntern._fontSize
         pvFields.FontColor = pvFieldsIntern._fontColor
-        pvFields.FontName = pvFieldsIntern._fontName
+        pvFields.FontName = If(pvTrimStrings, pvFieldsIntern._fontName.Trim, pvFieldsIntern._fontName)
         pvFields.fldsichtbar = pvFieldsIntern._visible
         pvFields.fldtischkomma = pvFieldsIntern._tableDecimal
         pvFields.fldwinkel = pvFieldsIntern._angle
