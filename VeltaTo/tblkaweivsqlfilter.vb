@@ -767,15 +767,15 @@ Partial Public Class tblkaweivsqlfilter
         pvFieldsIntern = Marshal.PtrToStructure(pPtr1,
                                                 GetType(FieldsClass_priv))
         pvFields.fldfilterid = pvFieldsIntern._filterId
-        pvFields.fldfiltername = pvFieldsIntern._filterName
-        pvFields.fldlager = pvFieldsIntern._warehouse
+        pvFields.fldfiltername = If(pvTrimStrings, pvFieldsIntern._filterName.Trim, pvFieldsIntern._filterName)
+        pvFields.fldlager = If(pvTrimStrings, pvFieldsIntern._warehouse.Trim, pvFieldsIntern._warehouse)
         ' Bit 0 of _groupFlags carries fldlagergruppiert. >> binds tighter than And, so this reads
         ' as (flags >> 0) And 1, and any non-zero result becomes True.
         pvFields.fldlagergruppiert = pvFieldsIntern._groupFlags >> 0 And 1
-        pvFields.fldartikel = pvFieldsIntern._articleNumber
-        pvFields.fldartikelkz = pvFieldsIntern._articleCode
-        pvFields.MerchandiseGroup = pvFieldsIntern._merchandiseGroup
-        pvFields.fldkarten = pvFieldsIntern._stockCards
+        pvFields.fldartikel = If(pvTrimStrings, pvFieldsIntern._articleNumber.Trim, pvFieldsIntern._articleNumber)
+        pvFields.fldartikelkz = If(pvTrimStrings, pvFieldsIntern._articleCode.Trim, pvFieldsIntern._articleCode)
+        pvFields.MerchandiseGroup = If(pvTrimStrings, pvFieldsIntern._merchandiseGroup.Trim, pvFieldsIntern._merchandiseGroup)
+        pvFields.fldkarten = If(pvTrimStrings, pvFieldsIntern._stockCards.Trim, pvFieldsIntern._stockCards)
         ' _zeroFlags packs four Booleans: bit 0 is fldartikelwert0, bit 1 is fldartikelbestand0,
         ' bit 2 is fldartikelvkpreis0 and bit 3 is fldartikelsollbestand0. A stored 10 (binary
         ' 1010) reads as bits 1 and 3 set.
