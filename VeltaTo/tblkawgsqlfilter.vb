@@ -278,12 +278,12 @@ Partial Public Class tblkawgsqlfilter
             )
 
         pvFields.fldfilterid = pvFieldsIntern.FilterId
-        pvFields.fldfiltername = pvFieldsIntern.FilterName
-        pvFields.fldcolname = pvFieldsIntern.ColumnName
-        pvFields.fldcolsort = pvFieldsIntern.ColumnSort
-        pvFields.fldcoloperator = pvFieldsIntern.ColumnOperator
-        pvFields.fldcollogicaloperator = pvFieldsIntern.ColumnLogicalOperator
-        pvFields.fldcolvalue = pvFieldsIntern.ColumnValue
+        pvFields.fldfiltername = If(pvTrimStrings, pvFieldsIntern.FilterName.Trim, pvFieldsIntern.FilterName)
+        pvFields.fldcolname = If(pvTrimStrings, pvFieldsIntern.ColumnName.Trim, pvFieldsIntern.ColumnName)
+        pvFields.fldcolsort = If(pvTrimStrings, pvFieldsIntern.ColumnSort.Trim, pvFieldsIntern.ColumnSort)
+        pvFields.fldcoloperator = If(pvTrimStrings, pvFieldsIntern.ColumnOperator.Trim, pvFieldsIntern.ColumnOperator)
+        pvFields.fldcollogicaloperator = If(pvTrimStrings, pvFieldsIntern.ColumnLogicalOperator.Trim, pvFieldsIntern.ColumnLogicalOperator)
+        pvFields.fldcolvalue = If(pvTrimStrings, pvFieldsIntern.ColumnValue.Trim, pvFieldsIntern.ColumnValue)
         ' Bit 0 (value 1) is the hidden flag and bit 1 (value 2) is the standard flag; a stored 3
         ' sets both.
         pvFields.fldcolhidden = CBool(pvFieldsIntern.Flags And 1)
