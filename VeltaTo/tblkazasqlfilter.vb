@@ -392,12 +392,12 @@ Partial Public Class tblkazasqlfilter
 		' Values go through the FieldsClass setters, so PropertyChanged fires only for fields that
 		' differ from the previous record.
 		pvFields.fldfilterid = pvFieldsIntern._filterId
-		pvFields.fldfiltername = pvFieldsIntern._filterName
-		pvFields.fldcolname = pvFieldsIntern._columnName
-		pvFields.fldcolsort = pvFieldsIntern._columnSort
-		pvFields.fldcoloperator = pvFieldsIntern._columnOperator
-		pvFields.fldcollogicaloperator = pvFieldsIntern._logicalOperator
-		pvFields.fldcolvalue = pvFieldsIntern._columnValue
+		pvFields.fldfiltername = If(pvTrimStrings, pvFieldsIntern._filterName.Trim, pvFieldsIntern._filterName)
+		pvFields.fldcolname = If(pvTrimStrings, pvFieldsIntern._columnName.Trim, pvFieldsIntern._columnName)
+		pvFields.fldcolsort = If(pvTrimStrings, pvFieldsIntern._columnSort.Trim, pvFieldsIntern._columnSort)
+		pvFields.fldcoloperator = If(pvTrimStrings, pvFieldsIntern._columnOperator.Trim, pvFieldsIntern._columnOperator)
+		pvFields.fldcollogicaloperator = If(pvTrimStrings, pvFieldsIntern._logicalOperator.Trim, pvFieldsIntern._logicalOperator)
+		pvFields.fldcolvalue = If(pvTrimStrings, pvFieldsIntern._columnValue.Trim, pvFieldsIntern._columnValue)
 		pvFields.fldcolhidden = ((pvFieldsIntern._flagsByte And 1) <> 0)
 		pvFields.fldstandard = ((pvFieldsIntern._flagsByte And 2) <> 0)
 	End Sub
