@@ -1943,7 +1943,7 @@ Partial Public Class tblzenlaviofilter
         Dim vTim As Integer
 
         pvFields.fldfilterid = pvFieldsIntern._filterId 'filterid
-        pvFields.fldfiltername = pvFieldsIntern._filterName 'ltext
+        pvFields.fldfiltername = If(pvTrimStrings, pvFieldsIntern._filterName.Trim, pvFieldsIntern._filterName) 'ltext
         ' Element 0 holds the time of day in milliseconds. Mod folds it into one day, and the next
         ' line lifts negative remainders into range, so the result always lies in 0 to 86399999.
         ' For example, -60000 becomes 86340000, which is 23:59. 90000000 becomes 3600000, which is
@@ -1963,51 +1963,51 @@ Partial Public Class tblzenlaviofilter
         ' and other bits are ignored.
         pvFields.fldzeitanfangendedatum = (pvFieldsIntern._useStartEndDate And 1) <> 0 'i8
         pvFields.fldwochentag = pvFieldsIntern._weekday 'i32
-        pvFields.fldbediener = pvFieldsIntern._operator 'ltext
-        pvFields.fldcommis = pvFieldsIntern._commission 'ltext
+        pvFields.fldbediener = If(pvTrimStrings, pvFieldsIntern._operator.Trim, pvFieldsIntern._operator) 'ltext
+        pvFields.fldcommis = If(pvTrimStrings, pvFieldsIntern._commission.Trim, pvFieldsIntern._commission) 'ltext
         pvFields.fldbedinkluebung = (pvFieldsIntern._operatorInclusion And 1) <> 0 'i8
-        pvFields.fldartikel = pvFieldsIntern._article 'ltext
-        pvFields.fldartikelkz = pvFieldsIntern._articleKind 'ltext
+        pvFields.fldartikel = If(pvTrimStrings, pvFieldsIntern._article.Trim, pvFieldsIntern._article) 'ltext
+        pvFields.fldartikelkz = If(pvTrimStrings, pvFieldsIntern._articleKind.Trim, pvFieldsIntern._articleKind) 'ltext
         pvFields.fldartikelkzgrupp = (pvFieldsIntern._articleKindGroup And 1) <> 0 'i8
-        pvFields.MerchandiseGroup = pvFieldsIntern._merchandiseGroup 'ltext
-        pvFields.fldean = pvFieldsIntern._ean 'ltext
-        pvFields.fldtisch = pvFieldsIntern._table 'ltext
-        pvFields.fldtischgruppe = pvFieldsIntern._tableGroup 'ltext
+        pvFields.MerchandiseGroup = If(pvTrimStrings, pvFieldsIntern._merchandiseGroup.Trim, pvFieldsIntern._merchandiseGroup) 'ltext
+        pvFields.fldean = If(pvTrimStrings, pvFieldsIntern._ean.Trim, pvFieldsIntern._ean) 'ltext
+        pvFields.fldtisch = If(pvTrimStrings, pvFieldsIntern._table.Trim, pvFieldsIntern._table) 'ltext
+        pvFields.fldtischgruppe = If(pvTrimStrings, pvFieldsIntern._tableGroup.Trim, pvFieldsIntern._tableGroup) 'ltext
         pvFields.fldtischgruppegrupp = (pvFieldsIntern._tableGroupIsGroup And 1) <> 0 'i8
-        pvFields.ReceiptNumber = pvFieldsIntern._receiptNumber 'ltext
-        pvFields.fldkarte = pvFieldsIntern._card 'ltext
-        pvFields.fldarbeitsstation = pvFieldsIntern._workstation 'ltext
-        pvFields.fldbetrieb = pvFieldsIntern._company 'ltext
-        pvFields.fldlagervon = pvFieldsIntern._storeFrom 'ltext
-        pvFields.fldlagerauf = pvFieldsIntern._storeTo 'ltext
-        pvFields.fldik = pvFieldsIntern._ik 'ltext
+        pvFields.ReceiptNumber = If(pvTrimStrings, pvFieldsIntern._receiptNumber.Trim, pvFieldsIntern._receiptNumber) 'ltext
+        pvFields.fldkarte = If(pvTrimStrings, pvFieldsIntern._card.Trim, pvFieldsIntern._card) 'ltext
+        pvFields.fldarbeitsstation = If(pvTrimStrings, pvFieldsIntern._workstation.Trim, pvFieldsIntern._workstation) 'ltext
+        pvFields.fldbetrieb = If(pvTrimStrings, pvFieldsIntern._company.Trim, pvFieldsIntern._company) 'ltext
+        pvFields.fldlagervon = If(pvTrimStrings, pvFieldsIntern._storeFrom.Trim, pvFieldsIntern._storeFrom) 'ltext
+        pvFields.fldlagerauf = If(pvTrimStrings, pvFieldsIntern._storeTo.Trim, pvFieldsIntern._storeTo) 'ltext
+        pvFields.fldik = If(pvTrimStrings, pvFieldsIntern._ik.Trim, pvFieldsIntern._ik) 'ltext
         pvFields.fldikgrupp = (pvFieldsIntern._ikGroup And 1) <> 0 'i8
-        pvFields.fldpreis = pvFieldsIntern._price 'ltext
-        pvFields.fldpreisebene = pvFieldsIntern._priceLevel 'ltext
-        pvFields.fldkartei = pvFieldsIntern._cardFile 'ltext
-        pvFields.fldzimmer = pvFieldsIntern._room 'ltext
-        pvFields.GuestNumber = pvFieldsIntern._guestNumber 'ltext
-        pvFields.fldstundenintervall = pvFieldsIntern._hourInterval 'ltext
+        pvFields.fldpreis = If(pvTrimStrings, pvFieldsIntern._price.Trim, pvFieldsIntern._price) 'ltext
+        pvFields.fldpreisebene = If(pvTrimStrings, pvFieldsIntern._priceLevel.Trim, pvFieldsIntern._priceLevel) 'ltext
+        pvFields.fldkartei = If(pvTrimStrings, pvFieldsIntern._cardFile.Trim, pvFieldsIntern._cardFile) 'ltext
+        pvFields.fldzimmer = If(pvTrimStrings, pvFieldsIntern._room.Trim, pvFieldsIntern._room) 'ltext
+        pvFields.GuestNumber = If(pvTrimStrings, pvFieldsIntern._guestNumber.Trim, pvFieldsIntern._guestNumber) 'ltext
+        pvFields.fldstundenintervall = If(pvTrimStrings, pvFieldsIntern._hourInterval.Trim, pvFieldsIntern._hourInterval) 'ltext
         pvFields.Selection2Kind = pvFieldsIntern._selection2Kind 'i32
         ' Flags that share a byte are told apart by their masks (1, 2, 4, and so on). Each mask
         ' here must match the mask StructtoDB uses for the same flag.
         pvFields.fldauswahl2zimmergrupp = (pvFieldsIntern._selection2Flags And 1) <> 0 'i8
         pvFields.fldauswahl2sammeltgrupp = (pvFieldsIntern._selection2Flags And 2) <> 0 'i8
-        pvFields.fldauswahl2lager = pvFieldsIntern._selection2Warehouse 'ltext
+        pvFields.fldauswahl2lager = If(pvTrimStrings, pvFieldsIntern._selection2Warehouse.Trim, pvFieldsIntern._selection2Warehouse) 'ltext
         pvFields.fldauswahl2rglsmitrgpos = (pvFieldsIntern._selection2ItemFlags And 1) <> 0 'i8
         pvFields.fldauswahl2rglsmitnamen = (pvFieldsIntern._selection2ItemFlags And 2) <> 0 'i8
         pvFields.fldauswahl2rgposnormal = (pvFieldsIntern._selection2ItemFlags And 4) <> 0 'i8
         pvFields.Selection2ItemLi = (pvFieldsIntern._selection2ItemFlags And 8) <> 0 'i8
         pvFields.Selection2ItemSr = (pvFieldsIntern._selection2ItemFlags And 16) <> 0 'i8
-        pvFields.Selection2BmfPath = pvFieldsIntern._selection2BmfPath 'ltext
-        pvFields.fldzahlungsarten = pvFieldsIntern._paymentTypes 'ltext
-        pvFields.fldchipgruppe = pvFieldsIntern._chipGroup 'ltext
-        pvFields.fldchipbenutzer = pvFieldsIntern._chipUser 'ltext
-        pvFields.fldchippersonalnr = pvFieldsIntern._chipStaffNumber 'ltext
-        pvFields.fldchipseriennr = pvFieldsIntern._chipSerialNumber 'ltext
-        pvFields.fldchippreiskat = pvFieldsIntern._chipPriceCategory 'ltext
-        pvFields.fldchipbenutzerkat = pvFieldsIntern._chipUserCategory 'ltext
-        pvFields.fldchipkostenstelle = pvFieldsIntern._chipCostCenter 'ltext
+        pvFields.Selection2BmfPath = If(pvTrimStrings, pvFieldsIntern._selection2BmfPath.Trim, pvFieldsIntern._selection2BmfPath) 'ltext
+        pvFields.fldzahlungsarten = If(pvTrimStrings, pvFieldsIntern._paymentTypes.Trim, pvFieldsIntern._paymentTypes) 'ltext
+        pvFields.fldchipgruppe = If(pvTrimStrings, pvFieldsIntern._chipGroup.Trim, pvFieldsIntern._chipGroup) 'ltext
+        pvFields.fldchipbenutzer = If(pvTrimStrings, pvFieldsIntern._chipUser.Trim, pvFieldsIntern._chipUser) 'ltext
+        pvFields.fldchippersonalnr = If(pvTrimStrings, pvFieldsIntern._chipStaffNumber.Trim, pvFieldsIntern._chipStaffNumber) 'ltext
+        pvFields.fldchipseriennr = If(pvTrimStrings, pvFieldsIntern._chipSerialNumber.Trim, pvFieldsIntern._chipSerialNumber) 'ltext
+        pvFields.fldchippreiskat = If(pvTrimStrings, pvFieldsIntern._chipPriceCategory.Trim, pvFieldsIntern._chipPriceCategory) 'ltext
+        pvFields.fldchipbenutzerkat = If(pvTrimStrings, pvFieldsIntern._chipUserCategory.Trim, pvFieldsIntern._chipUserCategory) 'ltext
+        pvFields.fldchipkostenstelle = If(pvTrimStrings, pvFieldsIntern._chipCostCenter.Trim, pvFieldsIntern._chipCostCenter) 'ltext
         pvFields.fldchipnuraufwertungen = (pvFieldsIntern._chipFlags And 1) <> 0 'i8
         pvFields.fldchipnurabbuchungen = (pvFieldsIntern._chipFlags And 2) <> 0 'i8
         pvFields.fldchipnurgeloeschte = (pvFieldsIntern._chipFlags And 4) <> 0 'i8
