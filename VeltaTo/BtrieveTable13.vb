@@ -1441,7 +1441,7 @@ Partial Public Class BtrieveTable13
     ''' </summary>
     Public Overridable Function btrGetStat() As Int16
         Dim tpvData As IntPtr
-        Dim iDataLen As Int16 = 34
+        Dim iDataLen As Int16 = Short.MaxValue
         tpvData = Marshal.AllocHGlobal(iDataLen)
         Dim tpvKey As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Dim iStat As Int16 = BTRCALL(15, pvPB, tpvData, iDataLen, tpvKey, pbKBL, -1)
