@@ -2086,7 +2086,7 @@ Partial Public Class BtrieveTable26
     ''' </summary>
     Public Overridable Function btrGetStat() As Short
         Dim sBuff As IntPtr
-        Dim sBLen As Short = 107
+        Dim sBLen As Short = Short.MaxValue
         sBuff = Marshal.AllocHGlobal(sBLen)
         Dim kBuff As IntPtr
         kBuff = Marshal.AllocHGlobal(pbKBL)
