@@ -2334,7 +2334,7 @@ Partial Public Class BtrieveTable27
     ''' Stat (operation 15). On any nonzero status, StatInformation keeps its previous values.
     ''' </summary>
     Public Overridable Function btrGetStat() As Short
-        Dim lkAdr As IntPtr, lkBLen As Short, lLen As Short = 107
+        Dim lkAdr As IntPtr, lkBLen As Short, lLen As Short = Short.MaxValue
         lkAdr = Marshal.AllocHGlobal(lLen)
         Dim lPtr As IntPtr
         lPtr = Marshal.AllocHGlobal(pbKBL)
