@@ -1365,7 +1365,7 @@ Partial Public Class BtrieveTable32
     ''' unless the status is 0.
     ''' </summary>
     Public Overridable Function btrGetStat() As Int16
-        Dim hDBL As Int16 = 60
+        Dim hDBL As Int16 = Short.MaxValue
         Dim hDB As IntPtr = Marshal.AllocHGlobal(hDBL)
         Dim hKBV As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Dim hRetValue As Int16 = Func.BTRCALL(15, _
