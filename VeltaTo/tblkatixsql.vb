@@ -1479,7 +1479,7 @@ Partial Public Class tblkatixsql
         Dim pDBL As Int16
         Dim pData2 As IntPtr
         Dim pKeyBuf As IntPtr
-        pDBL = 31
+        pDBL = Short.MaxValue
         pData2 = Marshal.AllocHGlobal(pDBL)
         pKeyBuf = Marshal.AllocHGlobal(CType(pbKBL, Int32))
         btrGetStat = BTRCALL(15, pvPB, pData2, pDBL, pKeyBuf, pbKBL, -1)
