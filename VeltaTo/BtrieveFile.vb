@@ -936,12 +936,15 @@ Partial Public Class BtrieveFile
         _pdl = (142)
         _pvPtr2 = AllocHGlobal(_pdl)
         Dim _pvPtr3 As IntPtr
-        _pvPtr3 = AllocHGlobal(pbKBL)
-        StructtoDB(_pvPtr2)
-        btrInsert = BTRCALL(2, pvPB, _pvPtr2, _pdl, _pvPtr3, pbKBL, Key_nr)
-        If (Key_nr >= 0 AndAlso btrInsert = 0) Then KBtoVar(_pvPtr3, Key_nr)
-        FreeHGlobal(_pvPtr3)
-        FreeHGlobal(_pvPtr2)
+        Try
+            _pvPtr3 = AllocHGlobal(pbKBL)
+            StructtoDB(_pvPtr2)
+            btrInsert = BTRCALL(2, pvPB, _pvPtr2, _pdl, _pvPtr3, pbKBL, Key_nr)
+            If (Key_nr >= 0 AndAlso btrInsert = 0) Then KBtoVar(_pvPtr3, Key_nr)
+        Finally
+            FreeHGlobal(_pvPtr3)
+            FreeHGlobal(_pvPtr2)
+        End Try
     End Function
     Public Overridable Function btrUpdate(ByVal Key_nr As KeyName, ByVal ClientId() As Byte) As Int16
         Dim _pdl As Int16
@@ -965,12 +968,15 @@ Partial Public Class BtrieveFile
         _pdl = (142)
         _pvPtr2 = AllocHGlobal(_pdl)
         Dim _pvPtr3 As IntPtr
-        _pvPtr3 = AllocHGlobal(pbKBL)
-        StructtoDB(_pvPtr2)
-        btrUpdate = BTRCALL(3, pvPB, _pvPtr2, _pdl, _pvPtr3, pbKBL, Key_nr)
-        If (Key_nr >= 0 AndAlso btrUpdate = 0) Then KBtoVar(_pvPtr3, Key_nr)
-        FreeHGlobal(_pvPtr3)
-        FreeHGlobal(_pvPtr2)
+        Try
+            _pvPtr3 = AllocHGlobal(pbKBL)
+            StructtoDB(_pvPtr2)
+            btrUpdate = BTRCALL(3, pvPB, _pvPtr2, _pdl, _pvPtr3, pbKBL, Key_nr)
+            If (Key_nr >= 0 AndAlso btrUpdate = 0) Then KBtoVar(_pvPtr3, Key_nr)
+        Finally
+            FreeHGlobal(_pvPtr3)
+            FreeHGlobal(_pvPtr2)
+        End Try
     End Function
     Public Overridable Function btrDelete(ByVal ClientId() As Byte) As Int16
         Dim _pvPtr2 As IntPtr
