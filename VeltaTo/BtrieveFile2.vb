@@ -410,14 +410,17 @@ Partial Public Class BtrieveFile2
         Dim pDBL As Short = CType(800, Short)
         Dim pPtr1 As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CType(800S, Integer))
         Dim pKBP As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CType(Me.pbKBL, Integer))
-        StructtoDB(pPtr1)
-        Dim pstat As Short = BTRCALL(2S, pvPB, pPtr1, pDBL, pKBP, pbKBL, Key_nr)
-        If CType(Key_nr, Short) >= 0 AndAlso pstat = 0 Then
-            Me.KBtoVar(pKBP, CType(Key_nr, Short))
-        End If
-        Runtime.InteropServices.Marshal.FreeHGlobal(pKBP)
-        Runtime.InteropServices.Marshal.FreeHGlobal(pPtr1)
-        Return pstat
+        Try
+            StructtoDB(pPtr1)
+            Dim pstat As Short = BTRCALL(2S, pvPB, pPtr1, pDBL, pKBP, pbKBL, Key_nr)
+            If CType(Key_nr, Short) >= 0 AndAlso pstat = 0 Then
+                Me.KBtoVar(pKBP, CType(Key_nr, Short))
+            End If
+            Return pstat
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(pKBP)
+            Runtime.InteropServices.Marshal.FreeHGlobal(pPtr1)
+        End Try
     End Function
     '------------------ Update
     Public Overridable Function btrUpdate(ByVal Key_nr As KeyName, ByVal ClientId As Byte()) As Short
@@ -443,14 +446,17 @@ Partial Public Class BtrieveFile2
         Dim pDBL As Short = CType(800, Short)
         Dim pPtr1 As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CType(800S, Integer))
         Dim pKBP As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CType(Me.pbKBL, Integer))
-        StructtoDB(pPtr1)
-        Dim pstat As Short = BTRCALL(3S, pvPB, pPtr1, pDBL, pKBP, pbKBL, Key_nr)
-        If CType(Key_nr, Short) >= 0 AndAlso pstat = 0 Then
-            Me.KBtoVar(pKBP, CType(Key_nr, Short))
-        End If
-        Runtime.InteropServices.Marshal.FreeHGlobal(pKBP)
-        Runtime.InteropServices.Marshal.FreeHGlobal(pPtr1)
-        Return pstat
+        Try
+            StructtoDB(pPtr1)
+            Dim pstat As Short = BTRCALL(3S, pvPB, pPtr1, pDBL, pKBP, pbKBL, Key_nr)
+            If CType(Key_nr, Short) >= 0 AndAlso pstat = 0 Then
+                Me.KBtoVar(pKBP, CType(Key_nr, Short))
+            End If
+            Return pstat
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(pKBP)
+            Runtime.InteropServices.Marshal.FreeHGlobal(pPtr1)
+        End Try
     End Function
     '------------------ Delete
     Public Overridable Function btrDelete(ByVal ClientId As Byte()) As Short
