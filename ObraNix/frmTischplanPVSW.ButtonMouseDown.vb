@@ -49,9 +49,12 @@ Partial Public Class frmTischplanPVSW
             Dim sFont As String
             Dim lTischnummer As Long
 
-            ' TischKopieren is set before the occupancy and separator checks. The next click
-            ' therefore always goes to the apply branch below, even if this click exits early.
+            ' TischKopieren is set before the separator check. The next click therefore goes to
+            ' the apply branch below, even if this click exits there.
             If TischEinstellungenKopieren = True And TischKopieren = False Then
+                If Tisch_belegt(herkunftTisch) = True Then
+                    Exit Sub
+                End If
                 TischKopieren = True ' Kopieren aktivieren
 
                 ' The source settings live on the shared clsCopyProperty.frmProp. The apply branch
@@ -69,10 +72,6 @@ Partial Public Class frmTischplanPVSW
                 Dim sBuch_TischButton As Integer
 
                 wButton = CType(sender, Button)
-
-                If Tisch_belegt(herkunftTisch) = True Then
-                    Exit Sub
-                End If
 
                 If Tischnr_Zimmerauslesen(CType(herkunftTisch, Long)) <> 0 Then
                     'Zimmerzugeordnet
