@@ -120,6 +120,28 @@ Public Class TischplanTests
     End Sub
 
     <Fact>
+    Public Sub Belegter_eckiger_Tisch_als_Vorlage_beim_Kopieren_wird_uebergangen()
+        ' dazu Tisch 13; 11 ist belegt, 12 ist rot
+        umgebung.Schreiben("INSERT INTO katpsqltipl (ID, Bezeichnung, ButtonX, ButtonY, SizeW, SizeH, ButtonTag, TischFarbe, TischRund, TischFarbe2, TischButton, Raum, " &
+                           "Schriftgroesse, Schriftfarbe, Schriftart, Sichtbar, Tischkomma, Winkel, Tischnummer, Personen) " &
+                           "VALUES (4, '13', 280, 40, 75, 45, 'Button 4', -16744448, 0, -16744448, 1, 1, 9.75, -16777216, 'Arial', 1, 0, 0, 13, 4)")
+        umgebung.Schreiben("UPDATE katpsqltipl SET TischFarbe = -65536, TischFarbe2 = -65536 WHERE ID = 2")
+        umgebung.Schreiben("INSERT INTO kaketisql (ketisqlke, ketisqltinr, ketisqlname, ketisqldatum, ketisqluhrz, ketisqleroeffvonke, ketisqluebung) VALUES (1, 11, '', 301231, 1200, 1, 0)")
+        Dim frm As frmTischplanPVSW = umgebung.Tischplan()
+        Dim tische As List(Of Button) = {"11", "12", "13"}.Select(Function(nr) Tischplanumgebung.Element(Of Button)(frm, nr)).ToList()
+
+        Tischplanumgebung.Klick(Tischplanumgebung.Steuerelement(frm, "btnCopyTisch"))
+        For Each tisch As Button In tische
+            Tischplanumgebung.Maus(tisch, "OnMouseDown", 5, 5)
+            Tischplanumgebung.Maus(tisch, "OnMouseUp", 5, 5)
+        Next
+
+        ' der belegte Tisch wird keine Vorlage: 12 ist es, und 13 bekommt seine Farbe
+        Assert.False(frm.IsDisposed)
+        Assert.Equal(-65536, CInt(umgebung.Abfrage("SELECT TischFarbe FROM katpsqltipl WHERE ID = 4").Rows(0)(0)))
+    End Sub
+
+    <Fact>
     Public Sub Belegter_Teil_eines_Tisches_faerbt_seinen_Tisch()
         ' Teil ,60 von Tisch 11, vom eigenen Bediener belegt
         umgebung.Schreiben("INSERT INTO kaketisql (ketisqlke, ketisqltinr, ketisqlname, ketisqldatum, ketisqluhrz, ketisqleroeffvonke, ketisqluebung) VALUES (1, 11.6, '', 301231, 1200, 1, 0)")
