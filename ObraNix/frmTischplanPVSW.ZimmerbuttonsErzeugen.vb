@@ -676,7 +676,7 @@ Partial Public Class frmTischplanPVSW
                                                     blnStgTisch = False
                                                 End If
                                             End If
-                                            BlnViolett = Tischrot_violett(CInt(allebelegtentische), blnSperreUnterGastzimmer)
+                                            BlnViolett = Tischrot_violett(CInt(Fix(dblSuchErgebnis)), blnSperreUnterGastzimmer)
 
                                         Else
                                             BlnViolett = Tischrot_violett(CInt(allebelegtentische))
@@ -817,7 +817,7 @@ Partial Public Class frmTischplanPVSW
                                 End If
                                 blnAnwesend = True
                                 If blnSperreUnterGastzimmer Then
-                                    BlnViolett = Tischrot_violett(CInt(allebelegtentische), blnSperreUnterGastzimmer)
+                                    BlnViolett = Tischrot_violett(CInt(Fix(dblSuchErgebnis)), blnSperreUnterGastzimmer)
                                 Else
                                     BlnViolett = Tischrot_violett(CInt(allebelegtentische))
                                 End If
