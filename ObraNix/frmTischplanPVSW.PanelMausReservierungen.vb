@@ -685,7 +685,7 @@ no_tischnr:
                     blnEntfernt = True
 
                     If gefundenerTisch Then
-                        isSecondary = Tischrot_violett(CInt(belegterTisch), gefundenerTisch)
+                        isSecondary = Tischrot_violett(CInt(Fix(TischTempVar)), gefundenerTisch)
                     Else
                         isSecondary = Tischrot_violett(CInt(belegterTisch))
                     End If
