@@ -148,6 +148,11 @@ Public Class TischplanTests
         Dim frm As frmTischplanPVSW = umgebung.Tischplan()
 
         Assert.Equal(Drawing.Color.Red.ToArgb(), Tischplanumgebung.Element(Of Button)(frm, "11").BackColor.ToArgb())
+        ' und wieder nach dem Wechsel in den anderen Raum und zurück
+        For Each raum As String In {"Terrasse", "Restaurant"}
+            Tischplanumgebung.Maus(Tischplanumgebung.Element(Of Button)(frm, raum), "OnMouseDown", 5, 5)
+        Next
+        Assert.Equal(Drawing.Color.Red.ToArgb(), Tischplanumgebung.Element(Of Button)(frm, "11").BackColor.ToArgb())
     End Sub
 
     <Fact>
