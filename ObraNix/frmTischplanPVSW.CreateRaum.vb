@@ -189,7 +189,7 @@ Partial Public Class frmTischplanPVSW
         ' gives them; renaming them breaks this cleanup.
         For Each das_Control In Me.Controls
             If TypeOf das_Control Is Button Then
-                Ctrlname = das_Control.Name.Substring(0, 4)
+                Ctrlname = das_Control.Name.Substring(0, Math.Min(4, das_Control.Name.Length))
                 If Ctrlname = "Raum" Then
                     alRaumButtons.Add(das_Control)
                 End If
@@ -318,7 +318,7 @@ Partial Public Class frmTischplanPVSW
 
         For Each das_Control In Me.Controls
             If TypeOf das_Control Is Button Then
-                Ctrlname = das_Control.Name.Substring(0, 4)
+                Ctrlname = das_Control.Name.Substring(0, Math.Min(4, das_Control.Name.Length))
                 If Ctrlname = "Raum" Then ' Name = Raumbutton - Wenn er einen Namen hat, der mit "Raum" beginnt
                     alRaumButtons.Add(das_Control) ' Speichern in einer ArrayListe
                     llRaumbuttons.Add(das_Control)
