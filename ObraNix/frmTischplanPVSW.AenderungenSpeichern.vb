@@ -315,9 +315,8 @@ Partial Public Class frmTischplanPVSW
 
         If origRaumnummer <> 0 Then
             For Each ctl In Me.Controls
-                ' Every Button on the form needs a name of at least four characters, or Substring
-                ' throws. Its Tag must convert to an integer.
-                If TypeOf ctl Is Button AndAlso ctl.Name.Substring(0, 4) = "Raum" AndAlso CInt(ctl.Tag) = origRaumnummer AndAlso Not Zimmernrgedrueckt Then
+                ' A room button's Tag must convert to an integer.
+                If TypeOf ctl Is Button AndAlso ctl.Name.StartsWith("Raum", StringComparison.Ordinal) AndAlso CInt(ctl.Tag) = origRaumnummer AndAlso Not Zimmernrgedrueckt Then
                     ctl.BackColor = Color.White
                     ctl.ForeColor = Color.Black
                 End If
@@ -437,7 +436,7 @@ Partial Public Class frmTischplanPVSW
         ' pressed during this edit.
         If origRaumnummer <> 0 Then
             For Each ctl In Me.Controls
-                If TypeOf ctl Is Button AndAlso ctl.Name.Substring(0, 4) = "Raum" AndAlso CInt(ctl.Tag) = origRaumnummer AndAlso Not Zimmernrgedrueckt Then
+                If TypeOf ctl Is Button AndAlso ctl.Name.StartsWith("Raum", StringComparison.Ordinal) AndAlso CInt(ctl.Tag) = origRaumnummer AndAlso Not Zimmernrgedrueckt Then
                     ctl.BackColor = Color.White
                     ctl.ForeColor = Color.Black
                 End If
