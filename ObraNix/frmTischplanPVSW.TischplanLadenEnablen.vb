@@ -113,9 +113,7 @@ Partial Public Class frmTischplanPVSW
             'für Tischplanladen für die nächsten Räume
             For Each ctr In Me.Controls
                 If TypeOf (ctr) Is Button Then
-                    ' Every button directly on the form needs a name of at least four
-                    ' characters, or Substring throws.
-                    If ctr.Name.Substring(0, 4) = "Raum" Then
+                    If ctr.Name.StartsWith("Raum", StringComparison.Ordinal) Then
                         ' On a reload the original room button gets its first colours back
                         ' unless a room number was pressed. All zimZ buttons go back to green.
                         If CInt(ctr.Tag) = origRaumnummer Then
@@ -125,7 +123,7 @@ Partial Public Class frmTischplanPVSW
                             End If
                         End If
 
-                    ElseIf ctr.Name.Substring(0, 4) = "zimZ" Then
+                    ElseIf ctr.Name.StartsWith("zimZ", StringComparison.Ordinal) Then
                         ctr.ForeColor = Color.Black
                         ctr.BackColor = Color.PaleGreen
                     End If
@@ -507,7 +505,7 @@ vorzeitigAbbruch:
                     If ctr.Name = "" Then
                         ArrayForm.Add(ctr)
                     Else
-                        buttonart = ctr.Name.Substring(0, 4)
+                        buttonart = ctr.Name.Substring(0, Math.Min(4, ctr.Name.Length))
                         If buttonart = "Butt" Or buttonart = "Zusa" Then
                             ArrayForm.Add(ctr)
                         End If
@@ -515,8 +513,7 @@ vorzeitigAbbruch:
                 ElseIf TypeOf (ctr) Is OvalButton Then
                     ArrayForm.Add(ctr)
                 ElseIf TypeOf (ctr) Is Label Then
-                    ' Labels on the panel need names of at least four characters here.
-                    buttonart = ctr.Name.Substring(0, 4)
+                    buttonart = ctr.Name.Substring(0, Math.Min(4, ctr.Name.Length))
                     If buttonart = "Text" Then
                         ArrayForm.Add(ctr)
                     End If
@@ -616,7 +613,7 @@ vorzeitigAbbruch:
                     If ctr.Name = "" Then
                         ArrayForm.Add(ctr)
                     Else
-                        buttonart = ctr.Name.Substring(0, 4)
+                        buttonart = ctr.Name.Substring(0, Math.Min(4, ctr.Name.Length))
                         If buttonart = "Butt" Or buttonart = "Zusa" Then
                             ArrayForm.Add(ctr)
                         End If
@@ -624,7 +621,7 @@ vorzeitigAbbruch:
                 ElseIf TypeOf (ctr) Is OvalButton Then
                     ArrayForm.Add(ctr)
                 ElseIf TypeOf (ctr) Is Label Then
-                    buttonart = ctr.Name.Substring(0, 4)
+                    buttonart = ctr.Name.Substring(0, Math.Min(4, ctr.Name.Length))
                     If buttonart = "Text" Then
                         ArrayForm.Add(ctr)
                     End If
@@ -657,7 +654,7 @@ vorzeitigAbbruch:
                 If ctr.Name = "" Then
                     Continue For
                 Else
-                    buttonart = ctr.Name.Substring(0, 4)
+                    buttonart = ctr.Name.Substring(0, Math.Min(4, ctr.Name.Length))
                     If buttonart = "Butt" Then
                         ArrayForm.Add(ctr)
                     End If
@@ -666,7 +663,7 @@ vorzeitigAbbruch:
                 If ctr.Name = "" Then
                     Continue For
                 Else
-                    buttonart = ctr.Name.Substring(0, 4)
+                    buttonart = ctr.Name.Substring(0, Math.Min(4, ctr.Name.Length))
                     If buttonart = "Butt" Then
                         ArrayForm.Add(ctr)
                     End If
@@ -691,7 +688,7 @@ vorzeitigAbbruch:
                 If ctr.Name = "" Then
                     Continue For
                 Else
-                    buttonart = ctr.Name.Substring(0, 4)
+                    buttonart = ctr.Name.Substring(0, Math.Min(4, ctr.Name.Length))
                     If buttonart = "Raum" Then
                         ArrayForm.Add(ctr)
                     End If
@@ -714,7 +711,7 @@ vorzeitigAbbruch:
                 If ctr.Name = "" Then
                     Continue For
                 Else
-                    buttonart = ctr.Name.Substring(0, 4)
+                    buttonart = ctr.Name.Substring(0, Math.Min(4, ctr.Name.Length))
                     If buttonart = "zimZ" Then
                         ArrayForm.Add(ctr)
                     End If
@@ -740,7 +737,7 @@ vorzeitigAbbruch:
                 If ctr.Name = "" Then
                     Continue For
                 End If
-                buttonart = ctr.Name.Substring(0, 4)
+                buttonart = ctr.Name.Substring(0, Math.Min(4, ctr.Name.Length))
                 If buttonart = "Zusa" Then
                     ctr.Enabled = False
                 Else
@@ -750,7 +747,7 @@ vorzeitigAbbruch:
                 If ctr.Name = "" Then
                     Continue For
                 End If
-                buttonart = ctr.Name.Substring(0, 4)
+                buttonart = ctr.Name.Substring(0, Math.Min(4, ctr.Name.Length))
                 If buttonart = "Zusa" Then
                     ctr.Enabled = False
                 Else
@@ -774,7 +771,7 @@ vorzeitigAbbruch:
                 If ctr.Name = "" Then
                     Continue For
                 End If
-                buttonart = ctr.Name.Substring(0, 4)
+                buttonart = ctr.Name.Substring(0, Math.Min(4, ctr.Name.Length))
                 If buttonart = "Zusa" Then
                     ctr.Enabled = False
                 Else
@@ -784,7 +781,7 @@ vorzeitigAbbruch:
                 If ctr.Name = "" Then
                     Continue For
                 End If
-                buttonart = ctr.Name.Substring(0, 4)
+                buttonart = ctr.Name.Substring(0, Math.Min(4, ctr.Name.Length))
                 If buttonart = "Zusa" Then
                     ctr.Enabled = False
                 Else
