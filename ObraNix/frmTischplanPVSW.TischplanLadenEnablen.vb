@@ -720,6 +720,7 @@ vorzeitigAbbruch:
         Next
         For Each ctr In ArrayForm
             Me.Controls.Remove(ctr)
+            ctr.Dispose()
         Next
     End Sub
 
