@@ -864,6 +864,7 @@ Partial Public Class frmTischplanPVSW
         ' Alle vorhandene Buttons löschen
         For Each ctrl In ctrlarray
             aktPl.Controls.Remove(ctrl)
+            ctrl.Dispose()
         Next
 
     End Sub
