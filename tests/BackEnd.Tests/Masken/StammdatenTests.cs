@@ -107,7 +107,10 @@ namespace BackEnd.Tests.Masken
             object nachAnlegen = null, nachAendern = null;
             bedienung.Bei<formKAWGSQL>(f => Klicken(f, "uBtnNeu"))
                 .Bei<StammdatenDetails>(f => Eingeben(f, "Nr=3;Bezeichnung=Bier;MwStKz=1"));
-            Oben<formKAWGSQL>(f => { nachAnlegen = Wert("SELECT wgbez FROM kawgsql WHERE wgnr = 3"); ZeileWaehlen(f, 0); Klicken(f, "uBtnAendern"); })
+            // erst wenn die Maske nach dem Speichern neu gelesen hat: sie steht schon oben, während
+            // ShowDialog des Detaildialogs noch zurückkehrt
+            bedienung.Bei(f => f is formKAWGSQL && f == Application.OpenForms.Cast<Form>().LastOrDefault(x => x.Visible) && ((UltraGrid)Privat(f, "ultraGrid1")).Rows.Count == 1,
+                f => { nachAnlegen = Wert("SELECT wgbez FROM kawgsql WHERE wgnr = 3"); ZeileWaehlen(f, 0); Klicken(f, "uBtnAendern"); })
                 .Bei<StammdatenDetails>(f => Eingeben(f, "Bezeichnung=Fassbier"));
             Oben<formKAWGSQL>(f => { nachAendern = Wert("SELECT wgbez FROM kawgsql WHERE wgnr = 3"); ZeileWaehlen(f, 0); Klicken(f, "uBtnLoeschen"); })
                 .Meldung("löschen?");
