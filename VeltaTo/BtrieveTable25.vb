@@ -1238,17 +1238,19 @@ Public Partial Class BtrieveTable25
 
     ''' <summary>
     ''' The 4-byte position is copied into the start of the data buffer, where Get Direct reads it
-    ''' before the buffer is overwritten with the record. No key buffer is passed, so Keys is left
-    ''' as it was.
+    ''' before the buffer is overwritten with the record. The key buffer receives the key, but Keys
+    ''' is left as it was.
     ''' </summary>
     Public Overridable Function btrGetDirectRecord(Key_nr As KeyName, Position As IntPtr, Lock_Bias As RecordLocks, ClientId As Byte()) As Int16
         Dim lbDataLen As Int16 = 60
         Dim lbDataPtr As IntPtr = Marshal.AllocHGlobal(lbDataLen)
+        Dim lbKeyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt32(lbDataPtr, 0, Cmmn_ReadInt32(Position, 0))
-        Dim lbStatus As Int16 = BTRCALLID(CShort(Lock_Bias + 23), pvPB, lbDataPtr, lbDataLen, IntPtr.Zero, 0, CShort(Key_nr), ClientId)
+        Dim lbStatus As Int16 = BTRCALLID(CShort(Lock_Bias + 23), pvPB, lbDataPtr, lbDataLen, lbKeyPtr, pbKBL, CShort(Key_nr), ClientId)
         If lbStatus = 0 Then
             Call DBtoStruct(lbDataPtr, lbDataLen)
         End If
+        Marshal.FreeHGlobal(lbKeyPtr)
         Marshal.FreeHGlobal(lbDataPtr)
         Return lbStatus
     End Function
@@ -1256,11 +1258,13 @@ Public Partial Class BtrieveTable25
     Public Overridable Function btrGetDirectRecord(Key_nr As KeyName, Position As IntPtr, Lock_Bias As RecordLocks) As Int16
         Dim lbDataLen As Int16 = 60
         Dim lbDataPtr As IntPtr = Marshal.AllocHGlobal(lbDataLen)
+        Dim lbKeyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt32(lbDataPtr, 0, Cmmn_ReadInt32(Position, 0))
-        Dim lbStatus As Int16 = BTRCALL(CShort(Lock_Bias + 23), pvPB, lbDataPtr, lbDataLen, IntPtr.Zero, 0, CShort(Key_nr))
+        Dim lbStatus As Int16 = BTRCALL(CShort(Lock_Bias + 23), pvPB, lbDataPtr, lbDataLen, lbKeyPtr, pbKBL, CShort(Key_nr))
         If lbStatus = 0 Then
             Call DBtoStruct(lbDataPtr, lbDataLen)
         End If
+        Marshal.FreeHGlobal(lbKeyPtr)
         Marshal.FreeHGlobal(lbDataPtr)
         Return lbStatus
     End Function
@@ -1465,16 +1469,18 @@ Public Partial Class BtrieveTable25
 
     ''' <summary>
     ''' The percentage travels in the first 2 bytes of the data buffer, and the record then
-    ''' overwrites it. No key buffer is passed, so Keys is left as it was.
+    ''' overwrites it. The key buffer receives the key, but Keys is left as it was.
     ''' </summary>
     Public Overridable Function btrGetByPercentage(Key_nr As KeyName, Percentage As Int16, Lock_Bias As RecordLocks, ClientId As Byte()) As Int16
         Dim lbDataLen As Int16 = 60
         Dim lbDataPtr As IntPtr = Marshal.AllocHGlobal(lbDataLen)
+        Dim lbKeyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt16(lbDataPtr, 0, Percentage)
-        Dim lbStatus As Int16 = BTRCALLID(CShort(Lock_Bias + 44), pvPB, lbDataPtr, lbDataLen, IntPtr.Zero, 0, CShort(Key_nr), ClientId)
+        Dim lbStatus As Int16 = BTRCALLID(CShort(Lock_Bias + 44), pvPB, lbDataPtr, lbDataLen, lbKeyPtr, pbKBL, CShort(Key_nr), ClientId)
         If lbStatus = 0 Then
             Call DBtoStruct(lbDataPtr, lbDataLen)
         End If
+        Marshal.FreeHGlobal(lbKeyPtr)
         Marshal.FreeHGlobal(lbDataPtr)
         Return lbStatus
     End Function
@@ -1482,11 +1488,13 @@ Public Partial Class BtrieveTable25
     Public Overridable Function btrGetByPercentage(Key_nr As KeyName, Percentage As Int16, Lock_Bias As RecordLocks) As Int16
         Dim lbDataLen As Int16 = 60
         Dim lbDataPtr As IntPtr = Marshal.AllocHGlobal(lbDataLen)
+        Dim lbKeyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt16(lbDataPtr, 0, Percentage)
-        Dim lbStatus As Int16 = BTRCALL(CShort(Lock_Bias + 44), pvPB, lbDataPtr, lbDataLen, IntPtr.Zero, 0, CShort(Key_nr))
+        Dim lbStatus As Int16 = BTRCALL(CShort(Lock_Bias + 44), pvPB, lbDataPtr, lbDataLen, lbKeyPtr, pbKBL, CShort(Key_nr))
         If lbStatus = 0 Then
             Call DBtoStruct(lbDataPtr, lbDataLen)
         End If
+        Marshal.FreeHGlobal(lbKeyPtr)
         Marshal.FreeHGlobal(lbDataPtr)
         Return lbStatus
     End Function
