@@ -744,9 +744,9 @@ Partial Public Class tblzenlaviofilter
         ''' </summary>
         <MarshalAs(UnmanagedType.ByValTStr, sizeconst:=26)>
         Friend _filterName As String
-        <MarshalAs(UnmanagedType.ByValArray, sizeconst:=2, ArraySubType:=UnmanagedType.I2)>
+        <MarshalAs(UnmanagedType.ByValArray, sizeconst:=2, ArraySubType:=UnmanagedType.I4)>
         Friend _timeFromArray() As Integer
-        <MarshalAs(UnmanagedType.ByValArray, sizeconst:=2, ArraySubType:=UnmanagedType.I2)>
+        <MarshalAs(UnmanagedType.ByValArray, sizeconst:=2, ArraySubType:=UnmanagedType.I4)>
         Friend _timeToArray() As Integer
         Friend _useStartEndDate As Byte
         Friend _weekday As Integer
