@@ -440,7 +440,7 @@ Partial Public Class tblkaweivsqlfilter
         ''' Two slots: index 0 is milliseconds since midnight and index 1 is days since GL_1900. The
         ''' array has to exist with two elements before StructtoDB runs.
         ''' </summary>
-        <MarshalAs(UnmanagedType.ByValArray, SizeConst:=2, ArraySubType:=UnmanagedType.I2)> Friend _stockDate() As Int32
+        <MarshalAs(UnmanagedType.ByValArray, SizeConst:=2, ArraySubType:=UnmanagedType.I4)> Friend _stockDate() As Int32
         Friend _outputSort As Int32
         Friend _outputSortDescending As Int32
 
