@@ -1361,14 +1361,16 @@ Partial Public Class AccountJournalTable
     Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks, ByVal ClientId() As Byte) As Int16
         Dim lTmp As Int16 = 266
         Dim pPtr As IntPtr = Marshal.AllocHGlobal(lTmp)
+        Dim pPtr2 As IntPtr = Marshal.AllocHGlobal(pbKBL)
         ' The engine reads the 4-byte position from the start of the data buffer and then
         ' overwrites the buffer with the record, so the position is copied in before the call.
         ' Position must point to at least 4 readable bytes.
         Cmmn_WriteInt32(pPtr, 0, Cmmn_ReadInt32(Position, 0))
-        Dim lByte As Int16 = BTRCALLID(23 + Lock_Bias, pvPB, pPtr, lTmp, IntPtr.Zero, 0, Key_nr, ClientId)
+        Dim lByte As Int16 = BTRCALLID(23 + Lock_Bias, pvPB, pPtr, lTmp, pPtr2, pbKBL, Key_nr, ClientId)
         If lByte = 0 Then
             DBtoStruct(pPtr, lTmp)
         End If
+        Marshal.FreeHGlobal(pPtr2)
         Marshal.FreeHGlobal(pPtr)
         Return lByte
 
@@ -1376,11 +1378,13 @@ Partial Public Class AccountJournalTable
     Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks) As Int16
         Dim lTmp As Int16 = 266
         Dim pPtr As IntPtr = Marshal.AllocHGlobal(lTmp)
+        Dim pPtr2 As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt32(pPtr, 0, Cmmn_ReadInt32(Position, 0))
-        Dim lByte As Int16 = BTRCALL(23 + Lock_Bias, pvPB, pPtr, lTmp, IntPtr.Zero, 0, Key_nr)
+        Dim lByte As Int16 = BTRCALL(23 + Lock_Bias, pvPB, pPtr, lTmp, pPtr2, pbKBL, Key_nr)
         If lByte = 0 Then
             DBtoStruct(pPtr, lTmp)
         End If
+        Marshal.FreeHGlobal(pPtr2)
         Marshal.FreeHGlobal(pPtr)
         Return lByte
 
@@ -1612,13 +1616,15 @@ Partial Public Class AccountJournalTable
     Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Int16, ByVal Lock_Bias As RecordLocks, ByVal ClientId() As Byte) As Int16
         Dim lTmp As Int16 = 266
         Dim pPtr As IntPtr = Marshal.AllocHGlobal(lTmp)
+        Dim pPtr2 As IntPtr = Marshal.AllocHGlobal(pbKBL)
         ' The percentage goes in the first 2 bytes of the data buffer, in hundredths of a percent:
         ' 5000 is the middle, 10000 the end. The engine then replaces the buffer with the record.
         Cmmn_WriteInt16(pPtr, 0, Percentage)
-        Dim lByte As Int16 = BTRCALLID(44 + Lock_Bias, pvPB, pPtr, lTmp, IntPtr.Zero, 0, Key_nr, ClientId)
+        Dim lByte As Int16 = BTRCALLID(44 + Lock_Bias, pvPB, pPtr, lTmp, pPtr2, pbKBL, Key_nr, ClientId)
         If lByte = 0 Then
             DBtoStruct(pPtr, lTmp)
         End If
+        Marshal.FreeHGlobal(pPtr2)
         Marshal.FreeHGlobal(pPtr)
         Return lByte
 
@@ -1626,11 +1632,13 @@ Partial Public Class AccountJournalTable
     Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Int16, ByVal Lock_Bias As RecordLocks) As Int16
         Dim lTmp As Int16 = 266
         Dim pPtr As IntPtr = Marshal.AllocHGlobal(lTmp)
+        Dim pPtr2 As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt16(pPtr, 0, Percentage)
-        Dim lByte As Int16 = BTRCALL(44 + Lock_Bias, pvPB, pPtr, lTmp, IntPtr.Zero, 0, Key_nr)
+        Dim lByte As Int16 = BTRCALL(44 + Lock_Bias, pvPB, pPtr, lTmp, pPtr2, pbKBL, Key_nr)
         If lByte = 0 Then
             DBtoStruct(pPtr, lTmp)
         End If
+        Marshal.FreeHGlobal(pPtr2)
         Marshal.FreeHGlobal(pPtr)
         Return lByte
 
