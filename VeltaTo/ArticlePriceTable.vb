@@ -1961,13 +1961,16 @@ Partial Public Class ArticlePriceTable
     Dim fnc As Int16
 
     pchB = Marshal.AllocHGlobal(iBLen)
+    Dim pchK As IntPtr
+    pchK = Marshal.AllocHGlobal(pbKBL)
     ' The position travels in the first 4 bytes of the data buffer, which the engine then
     ' overwrites with the record. Keys are not refreshed by this read.
     Cmmn_WriteInt32(pchB, 0, Cmmn_ReadInt32(Position, 0))
-    fnc = CShort(BTRCALLID(CShort(CShort(Lock_Bias) + 23), pvPB, pchB, iBLen, IntPtr.Zero, 0, CInt(Key_nr), ClientId))
+    fnc = CShort(BTRCALLID(CShort(CShort(Lock_Bias) + 23), pvPB, pchB, iBLen, pchK, pbKBL, CInt(Key_nr), ClientId))
     If fnc = 0 Then
       DBtoStruct(pchB, iBLen)
     End If
+    Marshal.FreeHGlobal(pchK)
     Marshal.FreeHGlobal(pchB)
     btrGetDirectRecord = fnc
 
@@ -1980,11 +1983,14 @@ Partial Public Class ArticlePriceTable
     Dim fnc As Int16
 
     pchB = Marshal.AllocHGlobal(iBLen)
+    Dim pchK As IntPtr
+    pchK = Marshal.AllocHGlobal(pbKBL)
     Cmmn_WriteInt32(pchB, 0, Cmmn_ReadInt32(Position, 0))
-    fnc = CShort(BTRCALL(CShort(CShort(Lock_Bias) + 23), pvPB, pchB, iBLen, IntPtr.Zero, 0, CInt(Key_nr)))
+    fnc = CShort(BTRCALL(CShort(CShort(Lock_Bias) + 23), pvPB, pchB, iBLen, pchK, pbKBL, CInt(Key_nr)))
     If fnc = 0 Then
       DBtoStruct(pchB, iBLen)
     End If
+    Marshal.FreeHGlobal(pchK)
     Marshal.FreeHGlobal(pchB)
     btrGetDirectRecord = fnc
 
@@ -2306,13 +2312,16 @@ Partial Public Class ArticlePriceTable
     Dim fnc As Int16
 
     pchB = Marshal.AllocHGlobal(iBLen)
+    Dim pchK As IntPtr
+    pchK = Marshal.AllocHGlobal(pbKBL)
     ' Percentage goes in the first 2 bytes of the data buffer, in hundredths of a percent: 0 is
     ' the start, 5000 the middle and 10000 the end. Keys are not updated by this read.
     Cmmn_WriteInt16(pchB, 0, Percentage)
-    fnc = CShort(BTRCALLID(CShort(CShort(Lock_Bias) + 44), pvPB, pchB, iBLen, IntPtr.Zero, 0, CInt(Key_nr), ClientId))
+    fnc = CShort(BTRCALLID(CShort(CShort(Lock_Bias) + 44), pvPB, pchB, iBLen, pchK, pbKBL, CInt(Key_nr), ClientId))
     If fnc = 0 Then
       DBtoStruct(pchB, iBLen)
     End If
+    Marshal.FreeHGlobal(pchK)
     Marshal.FreeHGlobal(pchB)
     btrGetByPercentage = fnc
 
@@ -2325,11 +2334,14 @@ Partial Public Class ArticlePriceTable
     Dim fnc As Int16
 
     pchB = Marshal.AllocHGlobal(iBLen)
+    Dim pchK As IntPtr
+    pchK = Marshal.AllocHGlobal(pbKBL)
     Cmmn_WriteInt16(pchB, 0, Percentage)
-    fnc = CShort(BTRCALL(CShort(CShort(Lock_Bias) + 44), pvPB, pchB, iBLen, IntPtr.Zero, 0, CInt(Key_nr)))
+    fnc = CShort(BTRCALL(CShort(CShort(Lock_Bias) + 44), pvPB, pchB, iBLen, pchK, pbKBL, CInt(Key_nr)))
     If fnc = 0 Then
       DBtoStruct(pchB, iBLen)
     End If
+    Marshal.FreeHGlobal(pchK)
     Marshal.FreeHGlobal(pchB)
     btrGetByPercentage = fnc
 
