@@ -203,16 +203,18 @@ Partial Public Class ArticleTable
         Dim dataBuffer As IntPtr
         Dim dataLength As Short = 900
         dataBuffer = Marshal.AllocHGlobal(dataLength)
+        Dim KeyBuffer As IntPtr = Marshal.AllocHGlobal(_keyBufferLength)
         ' Get Direct takes the record position in the first 4 bytes of the data buffer, and the
         ' fetched record then overwrites them. Position must point at 4 readable bytes, such as
         ' those filled by btrGetPosition.
         lybtrcom.Translate.Cmmn_WriteInt32(dataBuffer, 0, lybtrcom.Translate.Cmmn_ReadInt32(Position, 0))
-        ' No key buffer is passed, so unlike btrGetFirst the key variables keep their earlier
-        ' values and only the record fields are refreshed.
-        Dim status As Short = lybtrcom.Func.BTRCALLID(CShort(Lock_Bias) + 23S, _pageBuffer, dataBuffer, dataLength, IntPtr.Zero, 0S, CShort(Key_nr), ClientId)
+        ' The key buffer receives the key, but unlike btrGetFirst the key variables keep their
+        ' earlier values and only the record fields are refreshed.
+        Dim status As Short = lybtrcom.Func.BTRCALLID(CShort(Lock_Bias) + 23S, _pageBuffer, dataBuffer, dataLength, KeyBuffer, _keyBufferLength, CShort(Key_nr), ClientId)
         If status = 0 Then
             DBtoStruct(dataBuffer, dataLength)
         End If
+        Marshal.FreeHGlobal(KeyBuffer)
         Marshal.FreeHGlobal(dataBuffer)
         Return status
     End Function
@@ -221,11 +223,13 @@ Partial Public Class ArticleTable
         Dim dataBuffer As IntPtr
         Dim dataLength As Short = 900
         dataBuffer = Marshal.AllocHGlobal(dataLength)
+        Dim KeyBuffer As IntPtr = Marshal.AllocHGlobal(_keyBufferLength)
         lybtrcom.Translate.Cmmn_WriteInt32(dataBuffer, 0, lybtrcom.Translate.Cmmn_ReadInt32(Position, 0))
-        Dim status As Short = lybtrcom.Func.BTRCALL(CShort(Lock_Bias) + 23S, _pageBuffer, dataBuffer, dataLength, IntPtr.Zero, 0S, CShort(Key_nr))
+        Dim status As Short = lybtrcom.Func.BTRCALL(CShort(Lock_Bias) + 23S, _pageBuffer, dataBuffer, dataLength, KeyBuffer, _keyBufferLength, CShort(Key_nr))
         If status = 0 Then
             DBtoStruct(dataBuffer, dataLength)
         End If
+        Marshal.FreeHGlobal(KeyBuffer)
         Marshal.FreeHGlobal(dataBuffer)
         Return status
     End Function
@@ -461,13 +465,15 @@ Partial Public Class ArticleTable
         Dim dataBuffer As IntPtr
         Dim dataLength As Short = 900
         dataBuffer = Marshal.AllocHGlobal(dataLength)
+        Dim KeyBuffer As IntPtr = Marshal.AllocHGlobal(_keyBufferLength)
         ' The percentage goes in the first two bytes of the data buffer, which the fetched record
         ' then overwrites.
         lybtrcom.Translate.Cmmn_WriteInt16(dataBuffer, 0, Percentage)
-        Dim status As Short = lybtrcom.Func.BTRCALLID(CShort(Lock_Bias) + 44S, _pageBuffer, dataBuffer, dataLength, IntPtr.Zero, 0S, CShort(Key_nr), ClientId)
+        Dim status As Short = lybtrcom.Func.BTRCALLID(CShort(Lock_Bias) + 44S, _pageBuffer, dataBuffer, dataLength, KeyBuffer, _keyBufferLength, CShort(Key_nr), ClientId)
         If status = 0 Then
             DBtoStruct(dataBuffer, dataLength)
         End If
+        Marshal.FreeHGlobal(KeyBuffer)
         Marshal.FreeHGlobal(dataBuffer)
         Return status
     End Function
@@ -476,11 +482,13 @@ Partial Public Class ArticleTable
         Dim dataBuffer As IntPtr
         Dim dataLength As Short = 900
         dataBuffer = Marshal.AllocHGlobal(dataLength)
+        Dim KeyBuffer As IntPtr = Marshal.AllocHGlobal(_keyBufferLength)
         lybtrcom.Translate.Cmmn_WriteInt16(dataBuffer, 0, Percentage)
-        Dim status As Short = lybtrcom.Func.BTRCALL(CShort(Lock_Bias) + 44S, _pageBuffer, dataBuffer, dataLength, IntPtr.Zero, 0S, CShort(Key_nr))
+        Dim status As Short = lybtrcom.Func.BTRCALL(CShort(Lock_Bias) + 44S, _pageBuffer, dataBuffer, dataLength, KeyBuffer, _keyBufferLength, CShort(Key_nr))
         If status = 0 Then
             DBtoStruct(dataBuffer, dataLength)
         End If
+        Marshal.FreeHGlobal(KeyBuffer)
         Marshal.FreeHGlobal(dataBuffer)
         Return status
     End Function
