@@ -2612,15 +2612,17 @@ Partial Public Class BtrieveCurrencyTable
     Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks, ByVal ClientId As Byte()) As Short
 
         Dim lBtrvDataLen As Short, lBtrRet As Short
-        Dim lDataPtr As IntPtr
+        Dim lDataPtr, lKeyPtr As IntPtr
 
         lBtrvDataLen = 285
         lDataPtr = Marshal.AllocHGlobal(lBtrvDataLen)
+        lKeyPtr = Marshal.AllocHGlobal(pbKBL)
 
         Cmmn_WriteInt32(lDataPtr, 0, Cmmn_ReadInt32(Position, 0))
 
-        lBtrRet = BTRCALLID(Lock_Bias + 23, pvPB, lDataPtr, lBtrvDataLen, IntPtr.Zero, Nothing, Key_nr, ClientId)
+        lBtrRet = BTRCALLID(Lock_Bias + 23, pvPB, lDataPtr, lBtrvDataLen, lKeyPtr, pbKBL, Key_nr, ClientId)
         If lBtrRet = 0 Then DBtoStruct(lDataPtr, lBtrvDataLen)
+        Marshal.FreeHGlobal(lKeyPtr)
         Marshal.FreeHGlobal(lDataPtr)
 
         btrGetDirectRecord = lBtrRet
@@ -2630,15 +2632,17 @@ Partial Public Class BtrieveCurrencyTable
     Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks) As Short
 
         Dim lBtrvDataLen As Short, lBtrRet As Short
-        Dim lDataPtr As IntPtr
+        Dim lDataPtr, lKeyPtr As IntPtr
 
         lBtrvDataLen = 285
         lDataPtr = Marshal.AllocHGlobal(lBtrvDataLen)
+        lKeyPtr = Marshal.AllocHGlobal(pbKBL)
 
         Cmmn_WriteInt32(lDataPtr, 0, Cmmn_ReadInt32(Position, 0))
 
-        lBtrRet = BTRCALL(Lock_Bias + 23, pvPB, lDataPtr, lBtrvDataLen, IntPtr.Zero, Nothing, Key_nr)
+        lBtrRet = BTRCALL(Lock_Bias + 23, pvPB, lDataPtr, lBtrvDataLen, lKeyPtr, pbKBL, Key_nr)
         If lBtrRet = 0 Then DBtoStruct(lDataPtr, lBtrvDataLen)
+        Marshal.FreeHGlobal(lKeyPtr)
         Marshal.FreeHGlobal(lDataPtr)
 
         btrGetDirectRecord = lBtrRet
@@ -2959,15 +2963,17 @@ Partial Public Class BtrieveCurrencyTable
     Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Short, ByVal Lock_Bias As RecordLocks, ByVal ClientId As Byte()) As Short
 
         Dim lBtrvDataLen As Short, lBtrRet As Short
-        Dim lDataPtr As IntPtr
+        Dim lDataPtr, lKeyPtr As IntPtr
 
         lBtrvDataLen = 285
         lDataPtr = Marshal.AllocHGlobal(lBtrvDataLen)
+        lKeyPtr = Marshal.AllocHGlobal(pbKBL)
 
         Cmmn_WriteInt16(lDataPtr, 0, Percentage)
 
-        lBtrRet = BTRCALLID(Lock_Bias + 44, pvPB, lDataPtr, lBtrvDataLen, IntPtr.Zero, Nothing, Key_nr, ClientId)
+        lBtrRet = BTRCALLID(Lock_Bias + 44, pvPB, lDataPtr, lBtrvDataLen, lKeyPtr, pbKBL, Key_nr, ClientId)
         If lBtrRet = 0 Then DBtoStruct(lDataPtr, lBtrvDataLen)
+        Marshal.FreeHGlobal(lKeyPtr)
         Marshal.FreeHGlobal(lDataPtr)
 
         btrGetByPercentage = lBtrRet
@@ -2977,15 +2983,17 @@ Partial Public Class BtrieveCurrencyTable
     Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Short, ByVal Lock_Bias As RecordLocks) As Short
 
         Dim lBtrvDataLen As Short, lBtrRet As Short
-        Dim lDataPtr As IntPtr
+        Dim lDataPtr, lKeyPtr As IntPtr
 
         lBtrvDataLen = 285
         lDataPtr = Marshal.AllocHGlobal(lBtrvDataLen)
+        lKeyPtr = Marshal.AllocHGlobal(pbKBL)
 
         Cmmn_WriteInt16(lDataPtr, 0, Percentage)
 
-        lBtrRet = BTRCALL(Lock_Bias + 44, pvPB, lDataPtr, lBtrvDataLen, IntPtr.Zero, Nothing, Key_nr)
+        lBtrRet = BTRCALL(Lock_Bias + 44, pvPB, lDataPtr, lBtrvDataLen, lKeyPtr, pbKBL, Key_nr)
         If lBtrRet = 0 Then DBtoStruct(lDataPtr, lBtrvDataLen)
+        Marshal.FreeHGlobal(lKeyPtr)
         Marshal.FreeHGlobal(lDataPtr)
 
         btrGetByPercentage = lBtrRet
