@@ -1745,23 +1745,27 @@ Partial Public Class BtrieveFaxTable
     Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks, ByVal ClientId As Byte()) As Short
         Dim irecl As Short = 150
         Dim pvPtrFC As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(irecl)
+        Dim pvPtr3 As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         ' The position is copied out of Position's memory, so the caller may reuse that memory
         ' once this line has run.
         Cmmn_WriteInt32(pvPtrFC, 0, Cmmn_ReadInt32(Position, 0))
-        btrGetDirectRecord = Func.BTRCALLID(Lock_Bias + 23, pvPB, pvPtrFC, irecl, IntPtr.Zero, 0, Key_nr, ClientId)
+        btrGetDirectRecord = Func.BTRCALLID(Lock_Bias + 23, pvPB, pvPtrFC, irecl, pvPtr3, pbKBL, Key_nr, ClientId)
         If btrGetDirectRecord = 0 Then
             DBtoStruct(pvPtrFC, irecl)
         End If
+        Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr3)
         Runtime.InteropServices.Marshal.FreeHGlobal(pvPtrFC)
     End Function
     Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks) As Short
         Dim irecl As Short = 150
         Dim pvPtrFC As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(irecl)
+        Dim pvPtr3 As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt32(pvPtrFC, 0, Cmmn_ReadInt32(Position, 0))
-        Dim i04 = Func.BTRCALL(Lock_Bias + 23, pvPB, pvPtrFC, irecl, IntPtr.Zero, 0, Key_nr)
+        Dim i04 = Func.BTRCALL(Lock_Bias + 23, pvPB, pvPtrFC, irecl, pvPtr3, pbKBL, Key_nr)
         If i04 = 0 Then
             DBtoStruct(pvPtrFC, irecl)
         End If
+        Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr3)
         Runtime.InteropServices.Marshal.FreeHGlobal(pvPtrFC)
         btrGetDirectRecord = i04
     End Function
@@ -1959,21 +1963,25 @@ Partial Public Class BtrieveFaxTable
     Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Short, ByVal Lock_Bias As RecordLocks, ByVal ClientId As Byte()) As Short
         Dim irecl As Short = 150
         Dim pvPtrFC As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CInt(irecl))
+        Dim pvPtr3 As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt16(pvPtrFC, 0, Percentage)
-        btrGetByPercentage = Func.BTRCALLID(Lock_Bias + 44, pvPB, pvPtrFC, irecl, IntPtr.Zero, 0, Key_nr, ClientId)
+        btrGetByPercentage = Func.BTRCALLID(Lock_Bias + 44, pvPB, pvPtrFC, irecl, pvPtr3, pbKBL, Key_nr, ClientId)
         If btrGetByPercentage = 0 Then
             DBtoStruct(pvPtrFC, irecl)
         End If
+        Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr3)
         Runtime.InteropServices.Marshal.FreeHGlobal(pvPtrFC)
     End Function
     Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Short, ByVal Lock_Bias As RecordLocks) As Short
         Dim irecl As Short = 150
         Dim pvPtrFC As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CInt(irecl))
+        Dim pvPtr3 As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt16(pvPtrFC, 0, Percentage)
-        btrGetByPercentage = Func.BTRCALL(Lock_Bias + 44, pvPB, pvPtrFC, irecl, IntPtr.Zero, 0, Key_nr)
+        btrGetByPercentage = Func.BTRCALL(Lock_Bias + 44, pvPB, pvPtrFC, irecl, pvPtr3, pbKBL, Key_nr)
         If btrGetByPercentage = 0 Then
             DBtoStruct(pvPtrFC, irecl)
         End If
+        Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr3)
         Runtime.InteropServices.Marshal.FreeHGlobal(pvPtrFC)
     End Function
     ''' <summary>
