@@ -1500,11 +1500,14 @@ Partial Public Class BtrieveFile
         Dim _pvPtr2 As IntPtr
         _pdl = (142)
         _pvPtr2 = AllocHGlobal(_pdl)
+        Dim _pvPtr3 As IntPtr
+        _pvPtr3 = AllocHGlobal(pbKBL)
         ' Get Direct takes the 4-byte position at the start of the data buffer, and the same
         ' buffer then receives the record.
         Cmmn_WriteInt32(_pvPtr2, 0, Cmmn_ReadInt32(Position, 0))
-        btrGetDirectRecord = BTRCALLID(Lock_Bias + 23, pvPB, _pvPtr2, _pdl, IntPtr.Zero, 0, Key_nr, ClientId)
+        btrGetDirectRecord = BTRCALLID(Lock_Bias + 23, pvPB, _pvPtr2, _pdl, _pvPtr3, pbKBL, Key_nr, ClientId)
         If btrGetDirectRecord = 0 Then DBtoStruct(_pvPtr2, _pdl)
+        FreeHGlobal(_pvPtr3)
         FreeHGlobal(_pvPtr2)
     End Function
     Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As System.IntPtr, ByVal Lock_Bias As RecordLocks) As Int16
@@ -1512,9 +1515,12 @@ Partial Public Class BtrieveFile
         Dim _pvPtr2 As IntPtr
         _pdl = (142)
         _pvPtr2 = AllocHGlobal(_pdl)
+        Dim _pvPtr3 As IntPtr
+        _pvPtr3 = AllocHGlobal(pbKBL)
         Cmmn_WriteInt32(_pvPtr2, 0, Cmmn_ReadInt32(Position, 0))
-        btrGetDirectRecord = BTRCALL(Lock_Bias + 23, pvPB, _pvPtr2, _pdl, IntPtr.Zero, 0, Key_nr)
+        btrGetDirectRecord = BTRCALL(Lock_Bias + 23, pvPB, _pvPtr2, _pdl, _pvPtr3, pbKBL, Key_nr)
         If btrGetDirectRecord = 0 Then DBtoStruct(_pvPtr2, _pdl)
+        FreeHGlobal(_pvPtr3)
         FreeHGlobal(_pvPtr2)
     End Function
     Public Overridable Function btrStepNext(ByVal ClientId() As Byte) As Int16
@@ -1684,11 +1690,14 @@ Partial Public Class BtrieveFile
         Dim _pvPtr2 As IntPtr
         _pdl = (142)
         _pvPtr2 = AllocHGlobal(_pdl)
+        Dim _pvPtr3 As IntPtr
+        _pvPtr3 = AllocHGlobal(pbKBL)
         ' The percentage goes into the first two bytes of the data buffer, which then receives the
         ' record.
         Cmmn_WriteInt16(_pvPtr2, 0, Percentage)
-        btrGetByPercentage = BTRCALLID(Lock_Bias + 44, pvPB, _pvPtr2, _pdl, IntPtr.Zero, 0, Key_nr, ClientId)
+        btrGetByPercentage = BTRCALLID(Lock_Bias + 44, pvPB, _pvPtr2, _pdl, _pvPtr3, pbKBL, Key_nr, ClientId)
         If btrGetByPercentage = 0 Then DBtoStruct(_pvPtr2, _pdl)
+        FreeHGlobal(_pvPtr3)
         FreeHGlobal(_pvPtr2)
     End Function
     Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Int16, ByVal Lock_Bias As RecordLocks) As Int16
@@ -1696,9 +1705,12 @@ Partial Public Class BtrieveFile
         Dim _pvPtr2 As IntPtr
         _pdl = (142)
         _pvPtr2 = AllocHGlobal(_pdl)
+        Dim _pvPtr3 As IntPtr
+        _pvPtr3 = AllocHGlobal(pbKBL)
         Cmmn_WriteInt16(_pvPtr2, 0, Percentage)
-        btrGetByPercentage = BTRCALL(Lock_Bias + 44, pvPB, _pvPtr2, _pdl, IntPtr.Zero, 0, Key_nr)
+        btrGetByPercentage = BTRCALL(Lock_Bias + 44, pvPB, _pvPtr2, _pdl, _pvPtr3, pbKBL, Key_nr)
         If btrGetByPercentage = 0 Then DBtoStruct(_pvPtr2, _pdl)
+        FreeHGlobal(_pvPtr3)
         FreeHGlobal(_pvPtr2)
     End Function
     Public Overridable Function btrFindPercentage(ByVal Key_nr As KeyName, ByRef Percentage As Int16, ByVal ClientId() As Byte) As Int16
