@@ -1016,16 +1016,18 @@ Partial Public Class BtrieveFile2
                                                    ByVal Lock_Bias As RecordLocks, ByVal ClientId As Byte()) As Short
         Dim pDBL As Short = CType(800, Short)
         Dim pPtr1 As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CType(800S, Integer))
+        Dim pKBP As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CType(Me.pbKBL, Integer))
         ' Get Direct Record takes the position from the start of the data buffer and
         ' overwrites it with the record. The 4 bytes are therefore copied from Position into
         ' the 800-byte buffer first, and Position itself is never written.
         Cmmn_WriteInt32(pPtr1, 0, Cmmn_ReadInt32(Position, 0))
-        ' No key buffer is passed, so Keys is not refreshed even though Key_nr picks the key
+        ' The key buffer receives the key, but Keys is not refreshed, though Key_nr picks the key
         ' path that becomes current for later Next and Previous calls.
-        Dim pstat As Short = BTRCALLID(CType(23S + CType(Lock_Bias, Short), Short), pvPB, pPtr1, pDBL, IntPtr.Zero, 0, CType(Key_nr, Short), ClientId)
+        Dim pstat As Short = BTRCALLID(CType(23S + CType(Lock_Bias, Short), Short), pvPB, pPtr1, pDBL, pKBP, pbKBL, CType(Key_nr, Short), ClientId)
         If pstat = 0S Then
             Me.DBtoStruct(pPtr1, pDBL)
         End If
+        Runtime.InteropServices.Marshal.FreeHGlobal(pKBP)
         Runtime.InteropServices.Marshal.FreeHGlobal(pPtr1)
         Return pstat
     End Function
@@ -1033,11 +1035,13 @@ Partial Public Class BtrieveFile2
                                                    ByVal Lock_Bias As RecordLocks) As Short
         Dim pDBL As Short = CType(800, Short)
         Dim pPtr1 As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CType(800S, Integer))
+        Dim pKBP As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CType(Me.pbKBL, Integer))
         Cmmn_WriteInt32(pPtr1, 0, Cmmn_ReadInt32(Position, 0))
-        Dim pstat As Short = BTRCALL(CType(23S + CType(Lock_Bias, Short), Short), pvPB, pPtr1, pDBL, IntPtr.Zero, 0, CType(Key_nr, Short))
+        Dim pstat As Short = BTRCALL(CType(23S + CType(Lock_Bias, Short), Short), pvPB, pPtr1, pDBL, pKBP, pbKBL, CType(Key_nr, Short))
         If pstat = 0S Then
             Me.DBtoStruct(pPtr1, pDBL)
         End If
+        Runtime.InteropServices.Marshal.FreeHGlobal(pKBP)
         Runtime.InteropServices.Marshal.FreeHGlobal(pPtr1)
         Return pstat
     End Function
@@ -1231,14 +1235,16 @@ Partial Public Class BtrieveFile2
     Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Short, ByVal Lock_Bias As RecordLocks, ByVal ClientId As Byte()) As Short
         Dim pDBL As Short = CType(800, Short)
         Dim pPtr1 As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CType(800S, Integer))
+        Dim pKBP As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CType(Me.pbKBL, Integer))
         ' The percentage is written as a 2-byte value at the start of the data buffer, which
         ' the engine then overwrites with the record. Btrieve counts in hundredths of a
         ' percent, 0 to 10000, so 2550 means 25.50%.
         Cmmn_WriteInt16(pPtr1, 0, Percentage)
-        Dim pstat As Short = BTRCALLID(CType(44S + CType(Lock_Bias, Short), Short), pvPB, pPtr1, pDBL, IntPtr.Zero, 0, CType(Key_nr, Short), ClientId)
+        Dim pstat As Short = BTRCALLID(CType(44S + CType(Lock_Bias, Short), Short), pvPB, pPtr1, pDBL, pKBP, pbKBL, CType(Key_nr, Short), ClientId)
         If pstat = 0S Then
             Me.DBtoStruct(pPtr1, pDBL)
         End If
+        Runtime.InteropServices.Marshal.FreeHGlobal(pKBP)
         Runtime.InteropServices.Marshal.FreeHGlobal(pPtr1)
         Return pstat
     End Function
@@ -1246,11 +1252,13 @@ Partial Public Class BtrieveFile2
                                                    ByVal Lock_Bias As RecordLocks) As Short
         Dim pDBL As Short = CType(800, Short)
         Dim pPtr1 As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CType(800S, Integer))
+        Dim pKBP As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CType(Me.pbKBL, Integer))
         Cmmn_WriteInt16(pPtr1, 0, Percentage)
-        Dim pstat As Short = BTRCALL(CType(44S + CType(Lock_Bias, Short), Short), pvPB, pPtr1, pDBL, IntPtr.Zero, 0, CType(Key_nr, Short))
+        Dim pstat As Short = BTRCALL(CType(44S + CType(Lock_Bias, Short), Short), pvPB, pPtr1, pDBL, pKBP, pbKBL, CType(Key_nr, Short))
         If pstat = 0S Then
             Me.DBtoStruct(pPtr1, pDBL)
         End If
+        Runtime.InteropServices.Marshal.FreeHGlobal(pKBP)
         Runtime.InteropServices.Marshal.FreeHGlobal(pPtr1)
         Return pstat
     End Function
