@@ -215,7 +215,8 @@ Partial Public Class BtrieveFile3
         btrGetDirectRecord = btrGetDirectRecord(Key_nr, Position, RecordLocks.NoRecordLock)
     End Function
     ''' <summary>
-    ''' Reads the record at the four-byte position that Position points to. No key buffer is sent.
+    ''' Reads the record at the four-byte position that Position points to. The key buffer receives
+    ''' the key, but Keys is left as it was.
     ''' </summary>
     Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName,
                                                    ByVal Position As IntPtr,
@@ -223,16 +224,18 @@ Partial Public Class BtrieveFile3
                                                    ByVal ClientId As Byte()) As Int16
         Dim Blk_Size As Int16 = 1200
         Dim DB As IntPtr = Marshal.AllocHGlobal(Blk_Size)
+        Dim KB As IntPtr = Marshal.AllocHGlobal(_keyBufferLength)
 
         ' The four-byte position is copied into the start of the data buffer, which the same call
         ' then fills with the record. Position itself is only read here, never written.
         lybtrcom.Translate.Cmmn_WriteInt32(DB, 0, lybtrcom.Translate.Cmmn_ReadInt32(Position, 0))
 
         btrGetDirectRecord = lybtrcom.Func.BTRCALLID(Lock_Bias + 23, _positionBlock,
-                                                     DB, Blk_Size, IntPtr.Zero, 0, Key_nr, ClientId)
+                                                     DB, Blk_Size, KB, _keyBufferLength, Key_nr, ClientId)
 
         If btrGetDirectRecord = 0 Then DBtoStruct(DB, Blk_Size)
 
+        Marshal.FreeHGlobal(KB)
         Marshal.FreeHGlobal(DB)
     End Function
     Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName,
@@ -240,14 +243,16 @@ Partial Public Class BtrieveFile3
                                                    ByVal Lock_Bias As RecordLocks) As Int16
         Dim Blk_Size As Int16 = 1200
         Dim DB As IntPtr = Marshal.AllocHGlobal(Blk_Size)
+        Dim KB As IntPtr = Marshal.AllocHGlobal(_keyBufferLength)
 
         lybtrcom.Translate.Cmmn_WriteInt32(DB, 0, lybtrcom.Translate.Cmmn_ReadInt32(Position, 0))
 
         btrGetDirectRecord = lybtrcom.Func.BTRCALL(Lock_Bias + 23, _positionBlock,
-                                                   DB, Blk_Size, IntPtr.Zero, 0, Key_nr)
+                                                   DB, Blk_Size, KB, _keyBufferLength, Key_nr)
 
         If btrGetDirectRecord = 0 Then DBtoStruct(DB, Blk_Size)
 
+        Marshal.FreeHGlobal(KB)
         Marshal.FreeHGlobal(DB)
     End Function
     ''' <summary>
@@ -468,16 +473,18 @@ Partial Public Class BtrieveFile3
                                                    ByVal ClientId As Byte()) As Int16
         Dim Blk_Size As Int16 = 1200
         Dim DB As IntPtr = Marshal.AllocHGlobal(Blk_Size)
+        Dim KB As IntPtr = Marshal.AllocHGlobal(_keyBufferLength)
 
         ' The percentage occupies the first two bytes of the same data buffer that the call then
         ' fills with the record.
         lybtrcom.Translate.Cmmn_WriteInt16(DB, 0, Percentage)
 
-        btrGetByPercentage = lybtrcom.Func.BTRCALLID(Lock_Bias + 44, _positionBlock, DB, Blk_Size, IntPtr.Zero, 0,
+        btrGetByPercentage = lybtrcom.Func.BTRCALLID(Lock_Bias + 44, _positionBlock, DB, Blk_Size, KB, _keyBufferLength,
                                                      Key_nr, ClientId)
 
         If btrGetByPercentage = 0 Then DBtoStruct(DB, Blk_Size)
 
+        Marshal.FreeHGlobal(KB)
         Marshal.FreeHGlobal(DB)
     End Function
     Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName,
@@ -485,13 +492,15 @@ Partial Public Class BtrieveFile3
                                                    ByVal Lock_Bias As RecordLocks) As Int16
         Dim Blk_Size As Int16 = 1200
         Dim DB As IntPtr = Marshal.AllocHGlobal(Blk_Size)
+        Dim KB As IntPtr = Marshal.AllocHGlobal(_keyBufferLength)
 
         lybtrcom.Translate.Cmmn_WriteInt16(DB, 0, Percentage)
 
-        btrGetByPercentage = lybtrcom.Func.BTRCALL(Lock_Bias + 44, _positionBlock, DB, Blk_Size, IntPtr.Zero, 0, Key_nr)
+        btrGetByPercentage = lybtrcom.Func.BTRCALL(Lock_Bias + 44, _positionBlock, DB, Blk_Size, KB, _keyBufferLength, Key_nr)
 
         If btrGetByPercentage = 0 Then DBtoStruct(DB, Blk_Size)
 
+        Marshal.FreeHGlobal(KB)
         Marshal.FreeHGlobal(DB)
     End Function
 
