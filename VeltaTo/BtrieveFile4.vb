@@ -1408,17 +1408,21 @@ Partial Public Class BtrieveFile4
 	Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks, ByVal ClientId As Byte()) As Int16
 		Dim plDta As Int16 = 100
 		Dim ptrDta As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(plDta)
+		Dim ptrKbf As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(Me.pbKBL)
 		Cmmn_WriteInt32(ptrDta, 0, Cmmn_ReadInt32(Position, 0))
-		btrGetDirectRecord = BTRCALLID(CShort(Lock_Bias + 23), pvPB, ptrDta, plDta, Nothing, 0, CShort(Key_nr), ClientId)
+		btrGetDirectRecord = BTRCALLID(CShort(Lock_Bias + 23), pvPB, ptrDta, plDta, ptrKbf, pbKBL, CShort(Key_nr), ClientId)
 		If btrGetDirectRecord = 0 Then DBtoStruct(ptrDta, plDta)
+		System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrKbf)
 		System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrDta)
 	End Function
 	Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks) As Int16
 		Dim plDta As Int16 = 100
 		Dim ptrDta As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(plDta)
+		Dim ptrKbf As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(Me.pbKBL)
 		Cmmn_WriteInt32(ptrDta, 0, Cmmn_ReadInt32(Position, 0))
-		btrGetDirectRecord = BTRCALL(CShort(Lock_Bias + 23), pvPB, ptrDta, plDta, Nothing, 0, CShort(Key_nr))
+		btrGetDirectRecord = BTRCALL(CShort(Lock_Bias + 23), pvPB, ptrDta, plDta, ptrKbf, pbKBL, CShort(Key_nr))
 		If btrGetDirectRecord = 0 Then DBtoStruct(ptrDta, plDta)
+		System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrKbf)
 		System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrDta)
 	End Function
 	Public Overridable Function btrStepNext(ByVal ClientId As Byte()) As Int16
@@ -1565,17 +1569,21 @@ Partial Public Class BtrieveFile4
 	Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Int16, ByVal Lock_Bias As RecordLocks, ByVal ClientId As Byte()) As Int16
 		Dim plDta As Int16 = 100
 		Dim ptrDta As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(plDta)
+		Dim ptrKbf As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(Me.pbKBL)
 		Cmmn_WriteInt16(ptrDta, 0, Percentage)
-		btrGetByPercentage = BTRCALLID(CShort(Lock_Bias + 44), pvPB, ptrDta, plDta, Nothing, 0, CShort(Key_nr), ClientId)
+		btrGetByPercentage = BTRCALLID(CShort(Lock_Bias + 44), pvPB, ptrDta, plDta, ptrKbf, pbKBL, CShort(Key_nr), ClientId)
 		If btrGetByPercentage = 0 Then DBtoStruct(ptrDta, plDta)
+		System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrKbf)
 		System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrDta)
 	End Function
 	Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Int16, ByVal Lock_Bias As RecordLocks) As Int16
 		Dim plDta As Int16 = 100
 		Dim ptrDta As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(plDta)
+		Dim ptrKbf As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(Me.pbKBL)
 		Cmmn_WriteInt16(ptrDta, 0, Percentage)
-		btrGetByPercentage = BTRCALL(CShort(Lock_Bias + 44), pvPB, ptrDta, plDta, Nothing, 0, CShort(Key_nr))
+		btrGetByPercentage = BTRCALL(CShort(Lock_Bias + 44), pvPB, ptrDta, plDta, ptrKbf, pbKBL, CShort(Key_nr))
 		If btrGetByPercentage = 0 Then DBtoStruct(ptrDta, plDta)
+		System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrKbf)
 		System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrDta)
 	End Function
 	''' <summary>
