@@ -1400,16 +1400,18 @@ Partial Public Class BtrieveTable
 
 	''' <summary>
 	''' The 4-byte position is copied into the start of the data buffer, and on success the same
-	''' buffer is overwritten with the record. No key buffer is passed, so Keys is not updated.
+	''' buffer is overwritten with the record. The key buffer receives the key, but Keys is not updated.
 	''' </summary>
 	Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks, ByVal ClientId() As Byte) As Short
 		Dim dataLen As Short = 33
 		Dim dataPtr As IntPtr = Marshal.AllocHGlobal(dataLen)
+		Dim keyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
 		Cmmn_WriteInt32(dataPtr, 0, Cmmn_ReadInt32(Position, 0))
-		Dim status As Short = lybtrcom.Func.BTRCALLID(CShort(Lock_Bias + 23), pvPB, dataPtr, dataLen, IntPtr.Zero, 0, CShort(Key_nr), ClientId)
+		Dim status As Short = lybtrcom.Func.BTRCALLID(CShort(Lock_Bias + 23), pvPB, dataPtr, dataLen, keyPtr, pbKBL, CShort(Key_nr), ClientId)
 		If status = 0 Then
 			DBtoStruct(dataPtr, dataLen)
 		End If
+		Marshal.FreeHGlobal(keyPtr)
 		Marshal.FreeHGlobal(dataPtr)
 		Return status
 	End Function
@@ -1417,11 +1419,13 @@ Partial Public Class BtrieveTable
 	Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks) As Short
 		Dim dataLen As Short = 33
 		Dim dataPtr As IntPtr = Marshal.AllocHGlobal(dataLen)
+		Dim keyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
 		Cmmn_WriteInt32(dataPtr, 0, Cmmn_ReadInt32(Position, 0))
-		Dim status As Short = lybtrcom.Func.BTRCALL(CShort(Lock_Bias + 23), pvPB, dataPtr, dataLen, IntPtr.Zero, 0, CShort(Key_nr))
+		Dim status As Short = lybtrcom.Func.BTRCALL(CShort(Lock_Bias + 23), pvPB, dataPtr, dataLen, keyPtr, pbKBL, CShort(Key_nr))
 		If status = 0 Then
 			DBtoStruct(dataPtr, dataLen)
 		End If
+		Marshal.FreeHGlobal(keyPtr)
 		Marshal.FreeHGlobal(dataPtr)
 		Return status
 	End Function
@@ -1635,11 +1639,13 @@ Partial Public Class BtrieveTable
 	Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Short, ByVal Lock_Bias As RecordLocks, ByVal ClientId() As Byte) As Short
 		Dim dataLen As Short = 33
 		Dim dataPtr As IntPtr = Marshal.AllocHGlobal(dataLen)
+		Dim keyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
 		Cmmn_WriteInt16(dataPtr, 0, Percentage)
-		Dim status As Short = lybtrcom.Func.BTRCALLID(CShort(Lock_Bias + 44), pvPB, dataPtr, dataLen, IntPtr.Zero, 0, CShort(Key_nr), ClientId)
+		Dim status As Short = lybtrcom.Func.BTRCALLID(CShort(Lock_Bias + 44), pvPB, dataPtr, dataLen, keyPtr, pbKBL, CShort(Key_nr), ClientId)
 		If status = 0 Then
 			DBtoStruct(dataPtr, dataLen)
 		End If
+		Marshal.FreeHGlobal(keyPtr)
 		Marshal.FreeHGlobal(dataPtr)
 		Return status
 	End Function
@@ -1647,11 +1653,13 @@ Partial Public Class BtrieveTable
 	Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Short, ByVal Lock_Bias As RecordLocks) As Short
 		Dim dataLen As Short = 33
 		Dim dataPtr As IntPtr = Marshal.AllocHGlobal(dataLen)
+		Dim keyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
 		Cmmn_WriteInt16(dataPtr, 0, Percentage)
-		Dim status As Short = lybtrcom.Func.BTRCALL(CShort(Lock_Bias + 44), pvPB, dataPtr, dataLen, IntPtr.Zero, 0, CShort(Key_nr))
+		Dim status As Short = lybtrcom.Func.BTRCALL(CShort(Lock_Bias + 44), pvPB, dataPtr, dataLen, keyPtr, pbKBL, CShort(Key_nr))
 		If status = 0 Then
 			DBtoStruct(dataPtr, dataLen)
 		End If
+		Marshal.FreeHGlobal(keyPtr)
 		Marshal.FreeHGlobal(dataPtr)
 		Return status
 	End Function
