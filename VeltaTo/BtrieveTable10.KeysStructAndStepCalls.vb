@@ -227,12 +227,15 @@ Partial Public Class BtrieveTable10
         Dim loc_Buff_Size As Short = 750
         Dim loc_Buff_h As IntPtr
         loc_Buff_h = Runtime.InteropServices.Marshal.AllocHGlobal(loc_Buff_Size)
+        Dim locKeyBuffer As IntPtr
+        locKeyBuffer = Runtime.InteropServices.Marshal.AllocHGlobal(_keyBufferLength)
         ' Must come before the call, because the data buffer is both input and output.
         Call Translate.Cmmn_WriteInt32(loc_Buff_h, 0, Translate.Cmmn_ReadInt32(Position, 0))
-        Stat = Func.BTRCALLID(23 + Lock_Bias, PositionBlock, loc_Buff_h, loc_Buff_Size, IntPtr.Zero, 0, Key_nr, ClientId)
+        Stat = Func.BTRCALLID(23 + Lock_Bias, PositionBlock, loc_Buff_h, loc_Buff_Size, locKeyBuffer, _keyBufferLength, Key_nr, ClientId)
         If Stat = 0 Then
             Call DBtoStruct(loc_Buff_h, loc_Buff_Size)
         End If
+        Runtime.InteropServices.Marshal.FreeHGlobal(locKeyBuffer)
         Runtime.InteropServices.Marshal.FreeHGlobal(loc_Buff_h)
         btrGetDirectRecord = Stat
     End Function
@@ -242,11 +245,14 @@ Partial Public Class BtrieveTable10
         Dim loc_Buff_Size As Short = 750
         Dim loc_Buff_h As IntPtr
         loc_Buff_h = Runtime.InteropServices.Marshal.AllocHGlobal(loc_Buff_Size)
+        Dim locKeyBuffer As IntPtr
+        locKeyBuffer = Runtime.InteropServices.Marshal.AllocHGlobal(_keyBufferLength)
         Call Translate.Cmmn_WriteInt32(loc_Buff_h, 0, Translate.Cmmn_ReadInt32(Position, 0))
-        Stat = Func.BTRCALL(23 + Lock_Bias, PositionBlock, loc_Buff_h, loc_Buff_Size, IntPtr.Zero, 0, Key_nr)
+        Stat = Func.BTRCALL(23 + Lock_Bias, PositionBlock, loc_Buff_h, loc_Buff_Size, locKeyBuffer, _keyBufferLength, Key_nr)
         If Stat = 0 Then
             Call DBtoStruct(loc_Buff_h, loc_Buff_Size)
         End If
+        Runtime.InteropServices.Marshal.FreeHGlobal(locKeyBuffer)
         Runtime.InteropServices.Marshal.FreeHGlobal(loc_Buff_h)
         btrGetDirectRecord = Stat
     End Function
@@ -501,12 +507,15 @@ Partial Public Class BtrieveTable10
         Dim loc_Buff_Size As Short = 750
         Dim loc_Buff_h As IntPtr
         loc_Buff_h = Runtime.InteropServices.Marshal.AllocHGlobal(loc_Buff_Size)
+        Dim locKeyBuffer As IntPtr
+        locKeyBuffer = Runtime.InteropServices.Marshal.AllocHGlobal(_keyBufferLength)
         ' Must be written before the call because the same buffer carries the answer back.
         Call Translate.Cmmn_WriteInt16(loc_Buff_h, 0, Percentage)
-        Stat = Func.BTRCALLID(44 + Lock_Bias, PositionBlock, loc_Buff_h, loc_Buff_Size, IntPtr.Zero, 0, Key_nr, ClientId)
+        Stat = Func.BTRCALLID(44 + Lock_Bias, PositionBlock, loc_Buff_h, loc_Buff_Size, locKeyBuffer, _keyBufferLength, Key_nr, ClientId)
         If Stat = 0 Then
             Call DBtoStruct(loc_Buff_h, loc_Buff_Size)
         End If
+        Runtime.InteropServices.Marshal.FreeHGlobal(locKeyBuffer)
         Runtime.InteropServices.Marshal.FreeHGlobal(loc_Buff_h)
         btrGetByPercentage = Stat
     End Function
@@ -516,11 +525,14 @@ Partial Public Class BtrieveTable10
         Dim loc_Buff_Size As Short = 750
         Dim loc_Buff_h As IntPtr
         loc_Buff_h = Runtime.InteropServices.Marshal.AllocHGlobal(loc_Buff_Size)
+        Dim locKeyBuffer As IntPtr
+        locKeyBuffer = Runtime.InteropServices.Marshal.AllocHGlobal(_keyBufferLength)
         Call Translate.Cmmn_WriteInt16(loc_Buff_h, 0, Percentage)
-        Stat = Func.BTRCALL(44 + Lock_Bias, PositionBlock, loc_Buff_h, loc_Buff_Size, IntPtr.Zero, 0, Key_nr)
+        Stat = Func.BTRCALL(44 + Lock_Bias, PositionBlock, loc_Buff_h, loc_Buff_Size, locKeyBuffer, _keyBufferLength, Key_nr)
         If Stat = 0 Then
             Call DBtoStruct(loc_Buff_h, loc_Buff_Size)
         End If
+        Runtime.InteropServices.Marshal.FreeHGlobal(locKeyBuffer)
         Runtime.InteropServices.Marshal.FreeHGlobal(loc_Buff_h)
         btrGetByPercentage = Stat
     End Function
