@@ -1496,9 +1496,9 @@ Partial Public Class BtrieveTable11
 
     ''' <summary>
     ''' The 4-byte position is read from the memory Position points to and placed at the start of
-    ''' the data buffer, and the same buffer then receives the record. No key buffer is sent; Key_nr
-    ''' picks the index whose position is set for later Get Next or Get Previous calls. Keys is not
-    ''' updated.
+    ''' the data buffer, and the same buffer then receives the record. The key buffer receives the
+    ''' key; Key_nr picks the index whose position is set for later Get Next or Get Previous calls.
+    ''' Keys is not updated.
     ''' </summary>
     Public Overridable Function btrGetDirectRecord(
                                             ByVal Key_nr As KeyName,
@@ -1511,11 +1511,14 @@ Partial Public Class BtrieveTable11
         Dim pvOpCode As Int16
 
         pvDBPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pvDBL)
+        Dim pvKBPtr As IntPtr
+        pvKBPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         lybtrcom.Translate.Cmmn_WriteInt32(pvDBPtr, 0, lybtrcom.Translate.Cmmn_ReadInt32(Position, 0))
-        pvOpCode = lybtrcom.Func.BTRCALLID(CInt(Lock_Bias) + 23, pvPB, pvDBPtr, pvDBL, System.IntPtr.Zero, 0, CInt(Key_nr), ClientId)
+        pvOpCode = lybtrcom.Func.BTRCALLID(CInt(Lock_Bias) + 23, pvPB, pvDBPtr, pvDBL, pvKBPtr, pbKBL, CInt(Key_nr), ClientId)
         If pvOpCode = 0 Then
             Call DBtoStruct(pvDBPtr, pvDBL)
         End If
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(pvKBPtr)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pvDBPtr)
         btrGetDirectRecord = pvOpCode
     End Function
@@ -1530,11 +1533,14 @@ Partial Public Class BtrieveTable11
         Dim pvOpCode As Int16
 
         pvDBPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pvDBL)
+        Dim pvKBPtr As IntPtr
+        pvKBPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         lybtrcom.Translate.Cmmn_WriteInt32(pvDBPtr, 0, lybtrcom.Translate.Cmmn_ReadInt32(Position, 0))
-        pvOpCode = lybtrcom.Func.BTRCALL(CInt(Lock_Bias) + 23, pvPB, pvDBPtr, pvDBL, System.IntPtr.Zero, 0, CInt(Key_nr))
+        pvOpCode = lybtrcom.Func.BTRCALL(CInt(Lock_Bias) + 23, pvPB, pvDBPtr, pvDBL, pvKBPtr, pbKBL, CInt(Key_nr))
         If pvOpCode = 0 Then
             Call DBtoStruct(pvDBPtr, pvDBL)
         End If
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(pvKBPtr)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pvDBPtr)
         btrGetDirectRecord = pvOpCode
     End Function
@@ -1825,11 +1831,14 @@ Partial Public Class BtrieveTable11
         Dim pvOpCode As Int16
 
         pvDBPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pvDBL)
+        Dim pvKBPtr As IntPtr
+        pvKBPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         lybtrcom.Translate.Cmmn_WriteInt16(pvDBPtr, 0, Percentage)
-        pvOpCode = lybtrcom.Func.BTRCALLID(CInt(Lock_Bias) + 44, pvPB, pvDBPtr, pvDBL, System.IntPtr.Zero, 0, CInt(Key_nr), ClientId)
+        pvOpCode = lybtrcom.Func.BTRCALLID(CInt(Lock_Bias) + 44, pvPB, pvDBPtr, pvDBL, pvKBPtr, pbKBL, CInt(Key_nr), ClientId)
         If pvOpCode = 0 Then
             Call DBtoStruct(pvDBPtr, pvDBL)
         End If
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(pvKBPtr)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pvDBPtr)
         btrGetByPercentage = pvOpCode
     End Function
@@ -1840,11 +1849,14 @@ Partial Public Class BtrieveTable11
         Dim pvOpCode As Int16
 
         pvDBPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pvDBL)
+        Dim pvKBPtr As IntPtr
+        pvKBPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         lybtrcom.Translate.Cmmn_WriteInt16(pvDBPtr, 0, Percentage)
-        pvOpCode = lybtrcom.Func.BTRCALL(CInt(Lock_Bias) + 44, pvPB, pvDBPtr, pvDBL, System.IntPtr.Zero, 0, CInt(Key_nr))
+        pvOpCode = lybtrcom.Func.BTRCALL(CInt(Lock_Bias) + 44, pvPB, pvDBPtr, pvDBL, pvKBPtr, pbKBL, CInt(Key_nr))
         If pvOpCode = 0 Then
             Call DBtoStruct(pvDBPtr, pvDBL)
         End If
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(pvKBPtr)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pvDBPtr)
         btrGetByPercentage = pvOpCode
     End Function
