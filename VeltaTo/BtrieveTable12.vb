@@ -1875,12 +1875,14 @@ Partial Public Class BtrieveTable12
 
         Dim dbl As Short = 120
         Dim pBufDb As IntPtr = Marshal.AllocHGlobal(dbl)
+        Dim pBuf As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Translate.Cmmn_WriteInt32(pBufDb, 0, Translate.Cmmn_ReadInt32(Position, 0))
-        Dim stat As Short = Func.BTRCALLID(CShort(Lock_Bias + 23S), pvPB, pBufDb, dbl, IntPtr.Zero, 0S, CShort(Key_nr), ClientId)
+        Dim stat As Short = Func.BTRCALLID(CShort(Lock_Bias + 23S), pvPB, pBufDb, dbl, pBuf, pbKBL, CShort(Key_nr), ClientId)
         If stat = 0 Then
             DBtoStruct(pBufDb, dbl)
         End If
 
+        Marshal.FreeHGlobal(pBuf)
         Marshal.FreeHGlobal(pBufDb)
         Return stat
 
@@ -1890,12 +1892,14 @@ Partial Public Class BtrieveTable12
 
         Dim dbl As Short = 120
         Dim pBufDb As IntPtr = Marshal.AllocHGlobal(dbl)
+        Dim pBuf As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Translate.Cmmn_WriteInt32(pBufDb, 0, Translate.Cmmn_ReadInt32(Position, 0))
-        Dim stat As Short = Func.BTRCALL(CShort(Lock_Bias + 23S), pvPB, pBufDb, dbl, IntPtr.Zero, 0S, CShort(Key_nr))
+        Dim stat As Short = Func.BTRCALL(CShort(Lock_Bias + 23S), pvPB, pBufDb, dbl, pBuf, pbKBL, CShort(Key_nr))
         If stat = 0 Then
             DBtoStruct(pBufDb, dbl)
         End If
 
+        Marshal.FreeHGlobal(pBuf)
         Marshal.FreeHGlobal(pBufDb)
         Return stat
 
@@ -2174,12 +2178,14 @@ Partial Public Class BtrieveTable12
 
         Dim dbl As Short = 120
         Dim pBufDb As IntPtr = Marshal.AllocHGlobal(dbl)
+        Dim pBuf As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Translate.Cmmn_WriteInt16(pBufDb, 0, Percentage)
-        Dim stat As Short = Func.BTRCALLID(CShort(Lock_Bias + 44S), pvPB, pBufDb, dbl, IntPtr.Zero, 0S, CShort(Key_nr), ClientId)
+        Dim stat As Short = Func.BTRCALLID(CShort(Lock_Bias + 44S), pvPB, pBufDb, dbl, pBuf, pbKBL, CShort(Key_nr), ClientId)
         If stat = 0 Then
             DBtoStruct(pBufDb, dbl)
         End If
 
+        Marshal.FreeHGlobal(pBuf)
         Marshal.FreeHGlobal(pBufDb)
         Return stat
 
@@ -2189,12 +2195,14 @@ Partial Public Class BtrieveTable12
 
         Dim dbl As Short = 120
         Dim pBufDb As IntPtr = Marshal.AllocHGlobal(dbl)
+        Dim pBuf As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Translate.Cmmn_WriteInt16(pBufDb, 0, Percentage)
-        Dim stat As Short = Func.BTRCALL(CShort(Lock_Bias + 44S), pvPB, pBufDb, dbl, IntPtr.Zero, 0S, CShort(Key_nr))
+        Dim stat As Short = Func.BTRCALL(CShort(Lock_Bias + 44S), pvPB, pBufDb, dbl, pBuf, pbKBL, CShort(Key_nr))
         If stat = 0 Then
             DBtoStruct(pBufDb, dbl)
         End If
 
+        Marshal.FreeHGlobal(pBuf)
         Marshal.FreeHGlobal(pBufDb)
         Return stat
 
