@@ -1533,9 +1533,11 @@ Partial Public Class BtrieveTable13
         Dim tpvData As IntPtr
         Dim iDataLen As Int16 = 34
         tpvData = Marshal.AllocHGlobal(iDataLen)
+        Dim tpvKey As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt32(tpvData, 0, Cmmn_ReadInt32(Position, 0))
-        Dim iStat As Int16 = BTRCALLID(CShort(Lock_Bias) + 23S, pvPB, tpvData, iDataLen, IntPtr.Zero, 0, CShort(Key_nr), ClientId)
+        Dim iStat As Int16 = BTRCALLID(CShort(Lock_Bias) + 23S, pvPB, tpvData, iDataLen, tpvKey, pbKBL, CShort(Key_nr), ClientId)
         If iStat = 0 Then DBtoStruct(tpvData, iDataLen)
+        Marshal.FreeHGlobal(tpvKey)
         Marshal.FreeHGlobal(tpvData)
         btrGetDirectRecord = iStat
         Return btrGetDirectRecord
@@ -1544,9 +1546,11 @@ Partial Public Class BtrieveTable13
         Dim tpvData As IntPtr
         Dim iDataLen As Int16 = 34
         tpvData = Marshal.AllocHGlobal(iDataLen)
+        Dim tpvKey As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt32(tpvData, 0, Cmmn_ReadInt32(Position, 0))
-        Dim iStat As Int16 = BTRCALL(CShort(Lock_Bias) + 23S, pvPB, tpvData, iDataLen, IntPtr.Zero, 0, CShort(Key_nr))
+        Dim iStat As Int16 = BTRCALL(CShort(Lock_Bias) + 23S, pvPB, tpvData, iDataLen, tpvKey, pbKBL, CShort(Key_nr))
         If iStat = 0 Then DBtoStruct(tpvData, iDataLen)
+        Marshal.FreeHGlobal(tpvKey)
         Marshal.FreeHGlobal(tpvData)
         btrGetDirectRecord = iStat
         Return btrGetDirectRecord
@@ -1744,9 +1748,11 @@ Partial Public Class BtrieveTable13
         Dim tpvData As IntPtr
         Dim iDataLen As Int16 = 34
         tpvData = Marshal.AllocHGlobal(iDataLen)
+        Dim tpvKey As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt16(tpvData, 0, Percentage)
-        Dim iStat As Int16 = BTRCALLID(CShort(Lock_Bias) + 44S, pvPB, tpvData, iDataLen, IntPtr.Zero, 0, CShort(Key_nr), ClientId)
+        Dim iStat As Int16 = BTRCALLID(CShort(Lock_Bias) + 44S, pvPB, tpvData, iDataLen, tpvKey, pbKBL, CShort(Key_nr), ClientId)
         If iStat = 0 Then DBtoStruct(tpvData, iDataLen)
+        Marshal.FreeHGlobal(tpvKey)
         Marshal.FreeHGlobal(tpvData)
         btrGetByPercentage = iStat
         Return btrGetByPercentage
@@ -1755,9 +1761,11 @@ Partial Public Class BtrieveTable13
         Dim tpvData As IntPtr
         Dim iDataLen As Int16 = 34
         tpvData = Marshal.AllocHGlobal(iDataLen)
+        Dim tpvKey As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt16(tpvData, 0, Percentage)
-        Dim iStat As Int16 = BTRCALL(CShort(Lock_Bias) + 44S, pvPB, tpvData, iDataLen, IntPtr.Zero, 0, CShort(Key_nr))
+        Dim iStat As Int16 = BTRCALL(CShort(Lock_Bias) + 44S, pvPB, tpvData, iDataLen, tpvKey, pbKBL, CShort(Key_nr))
         If iStat = 0 Then DBtoStruct(tpvData, iDataLen)
+        Marshal.FreeHGlobal(tpvKey)
         Marshal.FreeHGlobal(tpvData)
         btrGetByPercentage = iStat
         Return btrGetByPercentage
