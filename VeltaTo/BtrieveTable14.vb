@@ -1979,15 +1979,17 @@ Partial Public Class BtrieveTable14
 
         Dim pvRBL As Short = 100
         Dim pvRecBuf As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CInt(pvRBL))
+        Dim pKeyBuffer As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CInt(pbKBL))
         ' The 4-byte position is copied to the start of the record buffer, and on success the
         ' record overwrites it. Position must point to at least 4 readable bytes, such as the
-        ' block filled by btrGetPosition. No key buffer is passed, so Keys is not read.
+        ' block filled by btrGetPosition. The key buffer receives the key, but Keys is not read.
         Cmmn_WriteInt32(pvRecBuf, 0, Cmmn_ReadInt32(Position, 0))
 
-        btrGetDirectRecord = BTRCALLID(CShort(23 + Lock_Bias), pvPB, pvRecBuf, pvRBL, IntPtr.Zero, 0, CShort(Key_nr), ClientId)
+        btrGetDirectRecord = BTRCALLID(CShort(23 + Lock_Bias), pvPB, pvRecBuf, pvRBL, pKeyBuffer, pbKBL, CShort(Key_nr), ClientId)
         If btrGetDirectRecord = 0 Then
             DBtoStruct(pvRecBuf, pvRBL)
         End If
+        Runtime.InteropServices.Marshal.FreeHGlobal(pKeyBuffer)
         Runtime.InteropServices.Marshal.FreeHGlobal(pvRecBuf)
 
     End Function
@@ -2001,13 +2003,15 @@ Partial Public Class BtrieveTable14
 
         Dim pvRBL As Short = 100
         Dim pvRecBuf As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CInt(pvRBL))
+        Dim pKeyBuffer As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CInt(pbKBL))
         ' Same position handling as the ClientId overload.
         Cmmn_WriteInt32(pvRecBuf, 0, Cmmn_ReadInt32(Position, 0))
 
-        btrGetDirectRecord = BTRCALL(CShort(23 + Lock_Bias), pvPB, pvRecBuf, pvRBL, IntPtr.Zero, 0, CShort(Key_nr))
+        btrGetDirectRecord = BTRCALL(CShort(23 + Lock_Bias), pvPB, pvRecBuf, pvRBL, pKeyBuffer, pbKBL, CShort(Key_nr))
         If btrGetDirectRecord = 0 Then
             DBtoStruct(pvRecBuf, pvRBL)
         End If
+        Runtime.InteropServices.Marshal.FreeHGlobal(pKeyBuffer)
         Runtime.InteropServices.Marshal.FreeHGlobal(pvRecBuf)
 
     End Function
@@ -2361,14 +2365,16 @@ Partial Public Class BtrieveTable14
 
         Dim pvRBL As Short = 100
         Dim pvRecBuf As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CInt(pvRBL))
+        Dim pKeyBuffer As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CInt(pbKBL))
         ' The percentage goes into the first 2 bytes of the record buffer, and a record read on
-        ' success overwrites it. No key buffer is passed.
+        ' success overwrites it. The key buffer receives the key.
         Cmmn_WriteInt16(pvRecBuf, 0, Percentage)
 
-        btrGetByPercentage = BTRCALLID(CShort(44 + Lock_Bias), pvPB, pvRecBuf, pvRBL, IntPtr.Zero, 0, CShort(Key_nr), ClientId)
+        btrGetByPercentage = BTRCALLID(CShort(44 + Lock_Bias), pvPB, pvRecBuf, pvRBL, pKeyBuffer, pbKBL, CShort(Key_nr), ClientId)
         If btrGetByPercentage = 0 Then
             DBtoStruct(pvRecBuf, pvRBL)
         End If
+        Runtime.InteropServices.Marshal.FreeHGlobal(pKeyBuffer)
         Runtime.InteropServices.Marshal.FreeHGlobal(pvRecBuf)
 
     End Function
@@ -2382,12 +2388,14 @@ Partial Public Class BtrieveTable14
 
         Dim pvRBL As Short = 100
         Dim pvRecBuf As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CInt(pvRBL))
+        Dim pKeyBuffer As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CInt(pbKBL))
         Cmmn_WriteInt16(pvRecBuf, 0, Percentage)
 
-        btrGetByPercentage = BTRCALL(CShort(44 + Lock_Bias), pvPB, pvRecBuf, pvRBL, IntPtr.Zero, 0, CShort(Key_nr))
+        btrGetByPercentage = BTRCALL(CShort(44 + Lock_Bias), pvPB, pvRecBuf, pvRBL, pKeyBuffer, pbKBL, CShort(Key_nr))
         If btrGetByPercentage = 0 Then
             DBtoStruct(pvRecBuf, pvRBL)
         End If
+        Runtime.InteropServices.Marshal.FreeHGlobal(pKeyBuffer)
         Runtime.InteropServices.Marshal.FreeHGlobal(pvRecBuf)
 
     End Function
