@@ -2044,23 +2044,25 @@ Partial Public Class BtrieveTable15
 
         Dim pDBPtr As IntPtr
         Dim pDBLen As Short = 100
-        Dim pVal1 As Short
         Dim pGetDirRet As Short
 
         pDBPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pDBLen)
+        Dim pKBPtr As IntPtr
+        pKBPtr = Runtime.InteropServices.Marshal.AllocHGlobal(Me.pbKBL)
         ' Get Direct reads the position from the first 4 bytes of the data buffer and then
         ' overwrites that buffer with the record. The position is therefore copied in rather than
         ' passed as its own argument.
         Cmmn_WriteInt32(pDBPtr, 0, Cmmn_ReadInt32(Position, 0))
 
         pGetDirRet = BTRCALLID(Lock_Bias + 23, _
-                               pvPB, pDBPtr, pDBLen, IntPtr.Zero, pVal1, _
+                               pvPB, pDBPtr, pDBLen, pKBPtr, pbKBL, _
                                Key_nr, ClientId)
 
         If pGetDirRet = 0 Then
             DBtoStruct(pDBPtr, pDBLen)
         End If
 
+        Runtime.InteropServices.Marshal.FreeHGlobal(pKBPtr)
         Runtime.InteropServices.Marshal.FreeHGlobal(pDBPtr)
 
         Return pGetDirRet
@@ -2073,20 +2075,22 @@ Partial Public Class BtrieveTable15
 
         Dim pDBPtr As IntPtr
         Dim pDBLen As Short = 100
-        Dim pVal1 As Short
         Dim pGetDirRet As Short
 
         pDBPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pDBLen)
+        Dim pKBPtr As IntPtr
+        pKBPtr = Runtime.InteropServices.Marshal.AllocHGlobal(Me.pbKBL)
         Cmmn_WriteInt32(pDBPtr, 0, Cmmn_ReadInt32(Position, 0))
 
         pGetDirRet = BTRCALL(Lock_Bias + 23, _
-                               pvPB, pDBPtr, pDBLen, IntPtr.Zero, pVal1, _
+                               pvPB, pDBPtr, pDBLen, pKBPtr, pbKBL, _
                                Key_nr)
 
         If pGetDirRet = 0 Then
             DBtoStruct(pDBPtr, pDBLen)
         End If
 
+        Runtime.InteropServices.Marshal.FreeHGlobal(pKBPtr)
         Runtime.InteropServices.Marshal.FreeHGlobal(pDBPtr)
 
         Return pGetDirRet
@@ -2493,19 +2497,21 @@ Partial Public Class BtrieveTable15
         Dim pContPtr As IntPtr
         Dim pContLen As Short = 100
         Dim pGtPcntRet As Short
-        Dim pVal1 As Short
 
         pContPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pContLen)
+        Dim pKBPtr As IntPtr
+        pKBPtr = Runtime.InteropServices.Marshal.AllocHGlobal(Me.pbKBL)
         Cmmn_WriteInt16(pContPtr, 0, Percentage)
 
         pGtPcntRet = BTRCALLID(Lock_Bias + 44, _
-                                pvPB, pContPtr, pContLen, IntPtr.Zero, _
-                                pVal1, Key_nr, ClientId)
+                                pvPB, pContPtr, pContLen, pKBPtr, _
+                                pbKBL, Key_nr, ClientId)
 
         If pGtPcntRet = 0 Then
             Me.DBtoStruct(pContPtr, pContLen)
         End If
 
+        Runtime.InteropServices.Marshal.FreeHGlobal(pKBPtr)
         Runtime.InteropServices.Marshal.FreeHGlobal(pContPtr)
 
         Return pGtPcntRet
@@ -2519,19 +2525,21 @@ Partial Public Class BtrieveTable15
         Dim pContPtr As IntPtr
         Dim pContLen As Short = 100
         Dim pGtPcntRet As Short
-        Dim pVal1 As Short
 
         pContPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pContLen)
+        Dim pKBPtr As IntPtr
+        pKBPtr = Runtime.InteropServices.Marshal.AllocHGlobal(Me.pbKBL)
         Cmmn_WriteInt16(pContPtr, 0, Percentage)
 
         pGtPcntRet = BTRCALL(Lock_Bias + 44, _
-                                pvPB, pContPtr, pContLen, IntPtr.Zero, _
-                                pVal1, Key_nr)
+                                pvPB, pContPtr, pContLen, pKBPtr, _
+                                pbKBL, Key_nr)
 
         If pGtPcntRet = 0 Then
             Me.DBtoStruct(pContPtr, pContLen)
         End If
 
+        Runtime.InteropServices.Marshal.FreeHGlobal(pKBPtr)
         Runtime.InteropServices.Marshal.FreeHGlobal(pContPtr)
 
         Return pGtPcntRet
