@@ -197,16 +197,19 @@ Partial Public Class BtrieveTable16
 		Dim dataBuffer As IntPtr
 		Dim dataLength As Short = 350
 		dataBuffer = Marshal.AllocHGlobal(dataLength)
+		Dim pKeyBuffer As IntPtr
+		pKeyBuffer = Marshal.AllocHGlobal(KeyBufferLength)
 		' Get Direct takes the 4-byte position from the start of the data buffer and overwrites it
 		' with the record. Position must point to 4 readable bytes, such as those filled by
 		' btrGetPosition.
 		lybtrcom.Translate.Cmmn_WriteInt32(dataBuffer, 0, lybtrcom.Translate.Cmmn_ReadInt32(Position, 0))
-		' No key buffer is passed, so only the record is unpacked. Key_nr sets the index whose
+		' The key buffer receives the key, but only the record is unpacked. Key_nr sets the index whose
 		' order later key-based reads follow.
-		Dim status As Short = lybtrcom.Func.BTRCALLID(CShort(Lock_Bias) + 23S, PositionBlock, dataBuffer, dataLength, IntPtr.Zero, 0, CShort(Key_nr), ClientId)
+		Dim status As Short = lybtrcom.Func.BTRCALLID(CShort(Lock_Bias) + 23S, PositionBlock, dataBuffer, dataLength, pKeyBuffer, KeyBufferLength, CShort(Key_nr), ClientId)
 		If status = 0 Then
 			DBtoStruct(dataBuffer, dataLength)
 		End If
+		Marshal.FreeHGlobal(pKeyBuffer)
 		Marshal.FreeHGlobal(dataBuffer)
 		Return status
 	End Function
@@ -215,11 +218,14 @@ Partial Public Class BtrieveTable16
 		Dim dataBuffer As IntPtr
 		Dim dataLength As Short = 350
 		dataBuffer = Marshal.AllocHGlobal(dataLength)
+		Dim pKeyBuffer As IntPtr
+		pKeyBuffer = Marshal.AllocHGlobal(KeyBufferLength)
 		lybtrcom.Translate.Cmmn_WriteInt32(dataBuffer, 0, lybtrcom.Translate.Cmmn_ReadInt32(Position, 0))
-		Dim status As Short = lybtrcom.Func.BTRCALL(CShort(Lock_Bias) + 23S, PositionBlock, dataBuffer, dataLength, IntPtr.Zero, 0, CShort(Key_nr))
+		Dim status As Short = lybtrcom.Func.BTRCALL(CShort(Lock_Bias) + 23S, PositionBlock, dataBuffer, dataLength, pKeyBuffer, KeyBufferLength, CShort(Key_nr))
 		If status = 0 Then
 			DBtoStruct(dataBuffer, dataLength)
 		End If
+		Marshal.FreeHGlobal(pKeyBuffer)
 		Marshal.FreeHGlobal(dataBuffer)
 		Return status
 	End Function
@@ -462,13 +468,16 @@ Partial Public Class BtrieveTable16
 		Dim dataBuffer As IntPtr
 		Dim dataLength As Short = 350
 		dataBuffer = Marshal.AllocHGlobal(dataLength)
+		Dim pKeyBuffer As IntPtr
+		pKeyBuffer = Marshal.AllocHGlobal(KeyBufferLength)
 		' Percentage is in hundredths of a percent, from 0 to 10000. For example, 5000 lands near
 		' the middle of the key order.
 		lybtrcom.Translate.Cmmn_WriteInt16(dataBuffer, 0, Percentage)
-		Dim status As Short = lybtrcom.Func.BTRCALLID(CShort(Lock_Bias) + 44S, PositionBlock, dataBuffer, dataLength, IntPtr.Zero, 0, CShort(Key_nr), ClientId)
+		Dim status As Short = lybtrcom.Func.BTRCALLID(CShort(Lock_Bias) + 44S, PositionBlock, dataBuffer, dataLength, pKeyBuffer, KeyBufferLength, CShort(Key_nr), ClientId)
 		If status = 0 Then
 			DBtoStruct(dataBuffer, dataLength)
 		End If
+		Marshal.FreeHGlobal(pKeyBuffer)
 		Marshal.FreeHGlobal(dataBuffer)
 		Return status
 	End Function
@@ -477,11 +486,14 @@ Partial Public Class BtrieveTable16
 		Dim dataBuffer As IntPtr
 		Dim dataLength As Short = 350
 		dataBuffer = Marshal.AllocHGlobal(dataLength)
+		Dim pKeyBuffer As IntPtr
+		pKeyBuffer = Marshal.AllocHGlobal(KeyBufferLength)
 		lybtrcom.Translate.Cmmn_WriteInt16(dataBuffer, 0, Percentage)
-		Dim status As Short = lybtrcom.Func.BTRCALL(CShort(Lock_Bias) + 44S, PositionBlock, dataBuffer, dataLength, IntPtr.Zero, 0, CShort(Key_nr))
+		Dim status As Short = lybtrcom.Func.BTRCALL(CShort(Lock_Bias) + 44S, PositionBlock, dataBuffer, dataLength, pKeyBuffer, KeyBufferLength, CShort(Key_nr))
 		If status = 0 Then
 			DBtoStruct(dataBuffer, dataLength)
 		End If
+		Marshal.FreeHGlobal(pKeyBuffer)
 		Marshal.FreeHGlobal(dataBuffer)
 		Return status
 	End Function
