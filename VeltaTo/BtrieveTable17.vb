@@ -1252,26 +1252,30 @@ Partial Public Class BtrieveTable17
     End Function
     ''' <summary>
     ''' The data buffer works both ways: its first 4 bytes carry the position copied from Position,
-    ''' and the engine then overwrites them with the record. No key buffer is passed.
+    ''' and the engine then overwrites them with the record. The key buffer receives the key.
     ''' </summary>
     Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks, ByVal ClientId As Byte()) As Int16
         Dim v_pb_dbl As Int16 = 67
         Dim pDatenBuffer As IntPtr = Marshal.AllocHGlobal(CType(v_pb_dbl, Integer))
+        Dim pKeyBuffer As IntPtr = Marshal.AllocHGlobal(CType(pbKBL, Integer))
         Cmmn_WriteInt32(pDatenBuffer, 0, Cmmn_ReadInt32(Position, 0))
-        btrGetDirectRecord = BTRCALLID(CShort(Lock_Bias) + 23, pvPB, pDatenBuffer, v_pb_dbl, IntPtr.Zero, 0, CShort(Key_nr), ClientId)
+        btrGetDirectRecord = BTRCALLID(CShort(Lock_Bias) + 23, pvPB, pDatenBuffer, v_pb_dbl, pKeyBuffer, pbKBL, CShort(Key_nr), ClientId)
         If btrGetDirectRecord = 0 Then
             DBtoStruct(pDatenBuffer, v_pb_dbl)
         End If
+        Marshal.FreeHGlobal(pKeyBuffer)
         Marshal.FreeHGlobal(pDatenBuffer)
     End Function
     Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks) As Int16
         Dim v_pb_dbl As Int16 = 67
         Dim pDatenBuffer As IntPtr = Marshal.AllocHGlobal(CType(v_pb_dbl, Integer))
+        Dim pKeyBuffer As IntPtr = Marshal.AllocHGlobal(CType(pbKBL, Integer))
         Cmmn_WriteInt32(pDatenBuffer, 0, Cmmn_ReadInt32(Position, 0))
-        btrGetDirectRecord = BTRCALL(CShort(Lock_Bias) + 23, pvPB, pDatenBuffer, v_pb_dbl, IntPtr.Zero, 0, CShort(Key_nr))
+        btrGetDirectRecord = BTRCALL(CShort(Lock_Bias) + 23, pvPB, pDatenBuffer, v_pb_dbl, pKeyBuffer, pbKBL, CShort(Key_nr))
         If btrGetDirectRecord = 0 Then
             DBtoStruct(pDatenBuffer, v_pb_dbl)
         End If
+        Marshal.FreeHGlobal(pKeyBuffer)
         Marshal.FreeHGlobal(pDatenBuffer)
     End Function
     Public Overridable Function btrStepNext(ByVal ClientId As Byte()) As Int16
@@ -1448,21 +1452,25 @@ Partial Public Class BtrieveTable17
     Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Int16, ByVal Lock_Bias As RecordLocks, ByVal ClientId As Byte()) As Int16
         Dim v_pb_dbl As Int16 = 67
         Dim pDatenBuffer As IntPtr = Marshal.AllocHGlobal(CType(v_pb_dbl, Integer))
+        Dim pKeyBuffer As IntPtr = Marshal.AllocHGlobal(CType(pbKBL, Integer))
         Cmmn_WriteInt16(pDatenBuffer, 0, Percentage)
-        btrGetByPercentage = BTRCALLID(CShort(Lock_Bias) + 44, pvPB, pDatenBuffer, v_pb_dbl, IntPtr.Zero, 0, CShort(Key_nr), ClientId)
+        btrGetByPercentage = BTRCALLID(CShort(Lock_Bias) + 44, pvPB, pDatenBuffer, v_pb_dbl, pKeyBuffer, pbKBL, CShort(Key_nr), ClientId)
         If btrGetByPercentage = 0 Then
             DBtoStruct(pDatenBuffer, v_pb_dbl)
         End If
+        Marshal.FreeHGlobal(pKeyBuffer)
         Marshal.FreeHGlobal(pDatenBuffer)
     End Function
     Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Int16, ByVal Lock_Bias As RecordLocks) As Int16
         Dim v_pb_dbl As Int16 = 67
         Dim pDatenBuffer As IntPtr = Marshal.AllocHGlobal(CType(v_pb_dbl, Integer))
+        Dim pKeyBuffer As IntPtr = Marshal.AllocHGlobal(CType(pbKBL, Integer))
         Cmmn_WriteInt16(pDatenBuffer, 0, Percentage)
-        btrGetByPercentage = BTRCALL(CShort(Lock_Bias) + 44, pvPB, pDatenBuffer, v_pb_dbl, IntPtr.Zero, 0, CShort(Key_nr))
+        btrGetByPercentage = BTRCALL(CShort(Lock_Bias) + 44, pvPB, pDatenBuffer, v_pb_dbl, pKeyBuffer, pbKBL, CShort(Key_nr))
         If btrGetByPercentage = 0 Then
             DBtoStruct(pDatenBuffer, v_pb_dbl)
         End If
+        Marshal.FreeHGlobal(pKeyBuffer)
         Marshal.FreeHGlobal(pDatenBuffer)
     End Function
 
