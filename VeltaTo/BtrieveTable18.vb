@@ -1883,15 +1883,17 @@ End Property	'StatInformation
 
 	Dim pLenDB As Short = 109
 	Dim pPtr1 As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pLenDB)
+	Dim pKB As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
 	' The 4-byte position goes into the start of the data buffer, which the call then overwrites
 	' with the record.
 	Translate.Cmmn_WriteInt32(pPtr1, 0, Translate.Cmmn_ReadInt32(Position, 0))
 
 	Dim pRet As Short = lybtrcom.Func.BTRCALLID _
-			(Lock_Bias + 23, pvPB, pPtr1, pLenDB, System.IntPtr.Zero, 0, Key_nr, ClientId)
+			(Lock_Bias + 23, pvPB, pPtr1, pLenDB, pKB, pbKBL, Key_nr, ClientId)
 	' Only Fields is decoded; Keys keeps its previous values.
 	If pRet = 0 Then DBtoStruct(pPtr1, pLenDB)
+	Runtime.InteropServices.Marshal.FreeHGlobal(pKB)
 	Runtime.InteropServices.Marshal.FreeHGlobal(pPtr1)
 
 	Return pRet
@@ -1905,12 +1907,14 @@ End Property	'StatInformation
 
 	Dim pLenDB As Short = 109
 	Dim pPtr1 As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pLenDB)
+	Dim pKB As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
 	Translate.Cmmn_WriteInt32(pPtr1, 0, Translate.Cmmn_ReadInt32(Position, 0))
 
 	Dim pRet As Short = lybtrcom.Func.BTRCALL _
-			(Lock_Bias + 23, pvPB, pPtr1, pLenDB, System.IntPtr.Zero, 0, Key_nr)
+			(Lock_Bias + 23, pvPB, pPtr1, pLenDB, pKB, pbKBL, Key_nr)
 	If pRet = 0 Then DBtoStruct(pPtr1, pLenDB)
+	Runtime.InteropServices.Marshal.FreeHGlobal(pKB)
 	Runtime.InteropServices.Marshal.FreeHGlobal(pPtr1)
 
 	Return pRet
@@ -2253,11 +2257,13 @@ End Property	'StatInformation
 
 	Dim pLenDB As Short = 109
 	Dim pPtr1 As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pLenDB)
+	Dim pKB As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
 	Translate.Cmmn_WriteInt16(pPtr1, 0, Percentage)
 	Dim pRet As Short = lybtrcom.Func.BTRCALLID _
-			(Lock_Bias + 44, pvPB, pPtr1, pLenDB, System.IntPtr.Zero, 0, Key_nr, ClientId)
+			(Lock_Bias + 44, pvPB, pPtr1, pLenDB, pKB, pbKBL, Key_nr, ClientId)
 	If pRet = 0 Then DBtoStruct(pPtr1, pLenDB)
+	Runtime.InteropServices.Marshal.FreeHGlobal(pKB)
 	Runtime.InteropServices.Marshal.FreeHGlobal(pPtr1)
 
 	Return pRet
@@ -2271,11 +2277,13 @@ End Property	'StatInformation
 
 	Dim pLenDB As Short = 109
 	Dim pPtr1 As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pLenDB)
+	Dim pKB As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
 	Translate.Cmmn_WriteInt16(pPtr1, 0, Percentage)
 	Dim pRet As Short = lybtrcom.Func.BTRCALL _
-			(Lock_Bias + 44, pvPB, pPtr1, pLenDB, System.IntPtr.Zero, 0, Key_nr)
+			(Lock_Bias + 44, pvPB, pPtr1, pLenDB, pKB, pbKBL, Key_nr)
 	If pRet = 0 Then DBtoStruct(pPtr1, pLenDB)
+	Runtime.InteropServices.Marshal.FreeHGlobal(pKB)
 	Runtime.InteropServices.Marshal.FreeHGlobal(pPtr1)
 
 	Return pRet
