@@ -2246,6 +2246,7 @@ Public Overridable Function btrGetDirectRecord (ByVal Key_nr As KeyName, ByVal P
 	Dim pPtr1 As IntPtr = Nothing
 	Dim pBufferLen As Int16 = cInt((212))
 	pPtr1 = Marshal.AllocHGlobal(cInt((pBufferLen)))
+	Dim pKeyBuffer As IntPtr = Marshal.AllocHGlobal(cInt((pbKBL)))
 
 	' Get direct reads the position from the start of the data buffer, so it is copied in first.
 	' On success the same buffer is overwritten by the record.
@@ -2253,10 +2254,11 @@ Public Overridable Function btrGetDirectRecord (ByVal Key_nr As KeyName, ByVal P
 	Dim pStatus As Int16
 	' Operation 23 plus the lock bias. The key number chooses the key along which later get next
 	' and get previous calls continue.
-	pStatus = Func.BTRCALLID(cInt((cInt((cInt((Lock_Bias))) + 23))), pvPB, pPtr1, pBufferLen, IntPtr.Zero, cInt((0)), cInt((cInt((Key_nr)))), ClientId)
+	pStatus = Func.BTRCALLID(cInt((cInt((cInt((Lock_Bias))) + 23))), pvPB, pPtr1, pBufferLen, pKeyBuffer, cInt((pbKBL)), cInt((cInt((Key_nr)))), ClientId)
 	If pStatus = cInt((0)) Then
 	DBtoStruct(pPtr1,pBufferLen)
 	End If
+	Marshal.FreeHGlobal(pKeyBuffer)
 	Marshal.FreeHGlobal(pPtr1)
 
 	Return pStatus
@@ -2267,13 +2269,15 @@ Public Overridable Function btrGetDirectRecord (ByVal Key_nr As KeyName, ByVal P
 	Dim pPtr1 As IntPtr = Nothing
 	Dim pBufferLen As Int16 = cInt((212))
 	pPtr1 = Marshal.AllocHGlobal(cInt((pBufferLen)))
+	Dim pKeyBuffer As IntPtr = Marshal.AllocHGlobal(cInt((pbKBL)))
 
 	Translate.Cmmn_WriteInt32(pPtr1,0,Translate.Cmmn_ReadInt32(Position,0))
 	Dim pStatus As Int16
-	pStatus = Func.BTRCALL(cInt((cInt((cInt((Lock_Bias))) + 23))), pvPB, pPtr1, pBufferLen, IntPtr.Zero, cInt((0)), cInt((cInt((Key_nr)))))
+	pStatus = Func.BTRCALL(cInt((cInt((cInt((Lock_Bias))) + 23))), pvPB, pPtr1, pBufferLen, pKeyBuffer, cInt((pbKBL)), cInt((cInt((Key_nr)))))
 	If pStatus = cInt((0)) Then
 	DBtoStruct(pPtr1,pBufferLen)
 	End If
+	Marshal.FreeHGlobal(pKeyBuffer)
 	Marshal.FreeHGlobal(pPtr1)
 
 	Return pStatus
@@ -2538,14 +2542,16 @@ Dim pBuffer as IntPtr
 Dim pStatus as Int16
 pBufferLen = 212
 pBuffer = Marshal.AllocHGlobal(pBufferLen)
+Dim pKeyBuffer As IntPtr = Marshal.AllocHGlobal(cInt((pbKBL)))
 ' The percentage goes into the first two bytes of the data buffer. The engine replaces them with
 ' the record on success.
 Translate.Cmmn_WriteInt16(pBuffer,0,Percentage)
-' Operation 44 plus the lock bias. No key buffer is needed, and Keys stay as they were.
-pStatus = Func.BTRCALLID(44 + cInt(Lock_Bias),pvPB,pBuffer,pBufferLen,IntPtr.Zero,0,Key_nr,ClientId)
+' Operation 44 plus the lock bias. The key buffer receives the key, but Keys stay as they were.
+pStatus = Func.BTRCALLID(44 + cInt(Lock_Bias),pvPB,pBuffer,pBufferLen,pKeyBuffer,cInt((pbKBL)),Key_nr,ClientId)
 If pStatus = 0 Then
 	DBtoStruct(pBuffer,pBufferLen)
 End If
+Marshal.FreeHGlobal(pKeyBuffer)
 Marshal.FreeHGlobal(pBuffer)
 Return pStatus
 End Function
@@ -2556,11 +2562,13 @@ Dim pBuffer as IntPtr
 Dim pStatus as Int16
 pBufferLen = 212
 pBuffer = Marshal.AllocHGlobal(pBufferLen)
+Dim pKeyBuffer As IntPtr = Marshal.AllocHGlobal(cInt((pbKBL)))
 Translate.Cmmn_WriteInt16(pBuffer,0,Percentage)
-pStatus = Func.BTRCALL(44 + cInt(Lock_Bias),pvPB,pBuffer,pBufferLen,IntPtr.Zero,0,Key_nr)
+pStatus = Func.BTRCALL(44 + cInt(Lock_Bias),pvPB,pBuffer,pBufferLen,pKeyBuffer,cInt((pbKBL)),Key_nr)
 If pStatus = 0 Then
 	DBtoStruct(pBuffer,pBufferLen)
 End If
+Marshal.FreeHGlobal(pKeyBuffer)
 Marshal.FreeHGlobal(pBuffer)
 Return pStatus
 End Function
