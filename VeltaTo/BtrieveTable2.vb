@@ -2456,11 +2456,14 @@ Partial Public Class BtrieveTable2
         Dim lPtr1 As IntPtr
         Dim BufferLength As Short = 200S
         lPtr1 = Marshal.AllocHGlobal(BufferLength)
+        Dim lPtr5 As IntPtr
+        lPtr5 = Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt32(lPtr1, 0, Cmmn_ReadInt32(Position, 0))
         Dim iResult As Short
-        iResult = BTRCALLID(CShort(CShort(Lock_Bias) + 23S), pvPB, lPtr1, BufferLength, IntPtr.Zero, CShort(0), CShort(Key_nr), ClientId)
+        iResult = BTRCALLID(CShort(CShort(Lock_Bias) + 23S), pvPB, lPtr1, BufferLength, lPtr5, pbKBL, CShort(Key_nr), ClientId)
         If iResult = 0 Then DBtoStruct(lPtr1, BufferLength)
 
+        Marshal.FreeHGlobal(lPtr5)
         Marshal.FreeHGlobal(lPtr1)
         Return iResult
     End Function
@@ -2469,11 +2472,14 @@ Partial Public Class BtrieveTable2
         Dim lPtr1 As IntPtr
         Dim BufferLength As Short = 200S
         lPtr1 = Marshal.AllocHGlobal(BufferLength)
+        Dim lPtr5 As IntPtr
+        lPtr5 = Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt32(lPtr1, 0, Cmmn_ReadInt32(Position, 0))
         Dim iResult As Short
-        iResult = BTRCALL(CShort(CShort(Lock_Bias) + 23S), pvPB, lPtr1, BufferLength, IntPtr.Zero, CShort(0), CShort(Key_nr))
+        iResult = BTRCALL(CShort(CShort(Lock_Bias) + 23S), pvPB, lPtr1, BufferLength, lPtr5, pbKBL, CShort(Key_nr))
         If iResult = 0 Then DBtoStruct(lPtr1, BufferLength)
 
+        Marshal.FreeHGlobal(lPtr5)
         Marshal.FreeHGlobal(lPtr1)
         Return iResult
     End Function
@@ -2722,11 +2728,14 @@ Partial Public Class BtrieveTable2
         Dim lPtr1 As IntPtr
         Dim BufferLength As Short = 200S
         lPtr1 = Marshal.AllocHGlobal(BufferLength)
+        Dim lPtr5 As IntPtr
+        lPtr5 = Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt16(lPtr1, 0, Percentage)
         Dim iResult As Short
-        iResult = BTRCALLID(CShort(CShort(Lock_Bias) + 44S), pvPB, lPtr1, BufferLength, IntPtr.Zero, CShort(0), CShort(Key_nr), ClientId)
+        iResult = BTRCALLID(CShort(CShort(Lock_Bias) + 44S), pvPB, lPtr1, BufferLength, lPtr5, pbKBL, CShort(Key_nr), ClientId)
         If iResult = 0 Then DBtoStruct(lPtr1, BufferLength)
 
+        Marshal.FreeHGlobal(lPtr5)
         Marshal.FreeHGlobal(lPtr1)
         Return iResult
     End Function
@@ -2735,11 +2744,14 @@ Partial Public Class BtrieveTable2
         Dim lPtr1 As IntPtr
         Dim BufferLength As Short = 200S
         lPtr1 = Marshal.AllocHGlobal(BufferLength)
+        Dim lPtr5 As IntPtr
+        lPtr5 = Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt16(lPtr1, 0, Percentage)
         Dim iResult As Short
-        iResult = BTRCALL(CShort(CShort(Lock_Bias) + 44S), pvPB, lPtr1, BufferLength, IntPtr.Zero, CShort(0), CShort(Key_nr))
+        iResult = BTRCALL(CShort(CShort(Lock_Bias) + 44S), pvPB, lPtr1, BufferLength, lPtr5, pbKBL, CShort(Key_nr))
         If iResult = 0 Then DBtoStruct(lPtr1, BufferLength)
 
+        Marshal.FreeHGlobal(lPtr5)
         Marshal.FreeHGlobal(lPtr1)
         Return iResult
     End Function
