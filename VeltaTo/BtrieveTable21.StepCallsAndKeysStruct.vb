@@ -274,12 +274,15 @@ Partial Public Class BtrieveTable21
         Dim pBuf As IntPtr
         Dim pbufLen As Int16 = 1118
         pBuf = Marshal.AllocHGlobal(pbufLen)
+        Dim lpKeyBufferPtr As System.IntPtr
+        lpKeyBufferPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(_keyBufferLength)
         ' Get Direct expects the 4-byte position at the start of the data buffer. Position must
         ' point to at least 4 readable bytes, as filled by btrGetPosition. The record then
         ' overwrites that buffer on success.
         Cmmn_WriteInt32(pBuf, 0, Cmmn_ReadInt32(Position, 0))
-        btrGetDirectRecord = BTRCALLID(Lock_Bias + 23, _pageBuffer, pBuf, pbufLen, IntPtr.Zero, 0, Key_nr, ClientId)
+        btrGetDirectRecord = BTRCALLID(Lock_Bias + 23, _pageBuffer, pBuf, pbufLen, lpKeyBufferPtr, _keyBufferLength, Key_nr, ClientId)
         If btrGetDirectRecord = 0 Then DBtoStruct(pBuf, pbufLen)
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(lpKeyBufferPtr)
         Marshal.FreeHGlobal(pBuf)
     End Function
     ''' <summary>
@@ -294,11 +297,14 @@ Partial Public Class BtrieveTable21
         Dim pBuf As IntPtr
         Dim pbufLen As Int16 = 1118
         pBuf = Marshal.AllocHGlobal(pbufLen)
+        Dim lpKeyBufferPtr As System.IntPtr
+        lpKeyBufferPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(_keyBufferLength)
         ' The 4-byte position is copied to offset 0 of the data buffer, where the engine reads it.
         ' Position must point to 4 readable bytes.
         Cmmn_WriteInt32(pBuf, 0, Cmmn_ReadInt32(Position, 0))
-        btrGetDirectRecord = BTRCALL(Lock_Bias + 23, _pageBuffer, pBuf, pbufLen, IntPtr.Zero, 0, Key_nr)
+        btrGetDirectRecord = BTRCALL(Lock_Bias + 23, _pageBuffer, pBuf, pbufLen, lpKeyBufferPtr, _keyBufferLength, Key_nr)
         If btrGetDirectRecord = 0 Then DBtoStruct(pBuf, pbufLen)
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(lpKeyBufferPtr)
         Marshal.FreeHGlobal(pBuf)
     End Function
 
@@ -665,14 +671,17 @@ Partial Public Class BtrieveTable21
         Dim pBuf As IntPtr
         Dim pbufLen As Int16 = 1118
         pBuf = Marshal.AllocHGlobal(pbufLen)
+        Dim lpKeyBufferPtr As System.IntPtr
+        lpKeyBufferPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(_keyBufferLength)
         ' The percentage goes in the first two bytes of the data buffer, and the record overwrites
         ' that buffer on success. The range 0 to 10000 is in hundredths of a percent: 5000 is the
         ' middle of the file.
         Cmmn_WriteInt16(pBuf, 0, Percentage)
-        ' The key number selects the path the percentage applies to. No key buffer is sent or
-        ' read.
-        btrGetByPercentage = BTRCALLID(Lock_Bias + 44, _pageBuffer, pBuf, pbufLen, IntPtr.Zero, 0, Key_nr, ClientId)
+        ' The key number selects the path the percentage applies to. The key buffer receives the
+        ' key, which is not read.
+        btrGetByPercentage = BTRCALLID(Lock_Bias + 44, _pageBuffer, pBuf, pbufLen, lpKeyBufferPtr, _keyBufferLength, Key_nr, ClientId)
         If btrGetByPercentage = 0 Then DBtoStruct(pBuf, pbufLen)
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(lpKeyBufferPtr)
         Marshal.FreeHGlobal(pBuf)
     End Function
     ''' <summary>
@@ -687,11 +696,14 @@ Partial Public Class BtrieveTable21
         Dim pBuf As IntPtr
         Dim pbufLen As Int16 = 1118
         pBuf = Marshal.AllocHGlobal(pbufLen)
+        Dim lpKeyBufferPtr As System.IntPtr
+        lpKeyBufferPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(_keyBufferLength)
         ' The percentage is written at offset 0 before the call. A successful read replaces it
         ' with the record.
         Cmmn_WriteInt16(pBuf, 0, Percentage)
-        btrGetByPercentage = BTRCALL(Lock_Bias + 44, _pageBuffer, pBuf, pbufLen, IntPtr.Zero, 0, Key_nr)
+        btrGetByPercentage = BTRCALL(Lock_Bias + 44, _pageBuffer, pBuf, pbufLen, lpKeyBufferPtr, _keyBufferLength, Key_nr)
         If btrGetByPercentage = 0 Then DBtoStruct(pBuf, pbufLen)
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(lpKeyBufferPtr)
         Marshal.FreeHGlobal(pBuf)
     End Function
 
