@@ -2153,14 +2153,16 @@ Partial Public Class BtrieveTable22
         Dim vBtrRes As Int16
         Dim vPtr1L As Int16 = 263
         Dim vPtr1 As IntPtr = Marshal.AllocHGlobal(vPtr1L)
+        Dim vPtrKey As IntPtr = Marshal.AllocHGlobal(pbKBL)
 
         Cmmn_WriteInt32(vPtr1, 0, Cmmn_ReadInt32(Position, 0)) 'pos in item to put to DB /or read to var
-        vBtrRes = BTRCALLID(Operation.GetDirectRecord + Lock_Bias, pvPB, vPtr1, vPtr1L, New IntPtr, 0, Key_nr, ClientId)
+        vBtrRes = BTRCALLID(Operation.GetDirectRecord + Lock_Bias, pvPB, vPtr1, vPtr1L, vPtrKey, pbKBL, Key_nr, ClientId)
 
         If vBtrRes = 0 Then
             DBtoStruct(vPtr1, vPtr1L)
         End If
 
+        Marshal.FreeHGlobal(vPtrKey)
         Marshal.FreeHGlobal(vPtr1)
         Return vBtrRes
     End Function
@@ -2168,14 +2170,16 @@ Partial Public Class BtrieveTable22
         Dim vBtrRes As Int16
         Dim vPtr1L As Int16 = 263
         Dim vPtr1 As IntPtr = Marshal.AllocHGlobal(vPtr1L)
+        Dim vPtrKey As IntPtr = Marshal.AllocHGlobal(pbKBL)
 
         Cmmn_WriteInt32(vPtr1, 0, Cmmn_ReadInt32(Position, 0)) 'pos in item to put to DB /or read to var
-        vBtrRes = BTRCALL(Operation.GetDirectRecord + Lock_Bias, pvPB, vPtr1, vPtr1L, New IntPtr, 0, Key_nr)
+        vBtrRes = BTRCALL(Operation.GetDirectRecord + Lock_Bias, pvPB, vPtr1, vPtr1L, vPtrKey, pbKBL, Key_nr)
 
         If vBtrRes = 0 Then
             DBtoStruct(vPtr1, vPtr1L)
         End If
 
+        Marshal.FreeHGlobal(vPtrKey)
         Marshal.FreeHGlobal(vPtr1)
         Return vBtrRes
     End Function
@@ -2416,20 +2420,22 @@ Partial Public Class BtrieveTable22
 
     ''' <summary>
     ''' Percentage goes in the first 2 bytes of the data buffer, which then receives the record
-    ''' found at that point of the key path. No key buffer is passed, and pvKeys is not updated.
+    ''' found at that point of the key path. The key buffer receives the key, but pvKeys is not updated.
     ''' </summary>
     Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Int16, ByVal Lock_Bias As RecordLocks, ByVal ClientId() As Byte) As Int16
         Dim vBtrRes As Int16
         Dim vPtr2L As Int16 = 263
         Dim vPtr2 As IntPtr = Marshal.AllocHGlobal(vPtr2L) 'Par2
+        Dim vPtrKey As IntPtr = Marshal.AllocHGlobal(pbKBL)
 
         Cmmn_WriteInt16(vPtr2, 0, Percentage) '<-- percentage
-        vBtrRes = BTRCALLID(Operation.Percent + Lock_Bias, pvPB, vPtr2, vPtr2L, New IntPtr, 0, Key_nr, ClientId)
+        vBtrRes = BTRCALLID(Operation.Percent + Lock_Bias, pvPB, vPtr2, vPtr2L, vPtrKey, pbKBL, Key_nr, ClientId)
 
         If vBtrRes = 0 Then
             DBtoStruct(vPtr2, vPtr2L)
         End If
 
+        Marshal.FreeHGlobal(vPtrKey)
         Marshal.FreeHGlobal(vPtr2)
         Return vBtrRes
     End Function
@@ -2437,14 +2443,16 @@ Partial Public Class BtrieveTable22
         Dim vBtrRes As Int16
         Dim vPtrL As Int16 = 263
         Dim vPtr As IntPtr = Marshal.AllocHGlobal(vPtrL) 'Par2
+        Dim vPtrKey As IntPtr = Marshal.AllocHGlobal(pbKBL)
 
         Cmmn_WriteInt16(vPtr, 0, Percentage) '<-- percentage
-        vBtrRes = BTRCALL(Operation.Percent + Lock_Bias, pvPB, vPtr, vPtrL, New IntPtr, 0, Key_nr)
+        vBtrRes = BTRCALL(Operation.Percent + Lock_Bias, pvPB, vPtr, vPtrL, vPtrKey, pbKBL, Key_nr)
 
         If vBtrRes = 0 Then
             DBtoStruct(vPtr, vPtrL)
         End If
 
+        Marshal.FreeHGlobal(vPtrKey)
         Marshal.FreeHGlobal(vPtr)
         Return vBtrRes
     End Function
