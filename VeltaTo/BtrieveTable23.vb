@@ -1254,13 +1254,16 @@ Partial Public Class BtrieveTable23
         Dim pDB As IntPtr
         Dim lDB As Short = 100
         pDB = Runtime.InteropServices.Marshal.AllocHGlobal(lDB)
+        Dim pKB As IntPtr
+        pKB = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         ' The position goes in the first 4 bytes of the data buffer, which the engine then
-        ' overwrites with the record. No key buffer is sent, so Keys is not updated.
+        ' overwrites with the record. The key buffer receives the key, but Keys is not updated.
         lybtrcom.Translate.Cmmn_WriteInt32(pDB, 0, lybtrcom.Translate.Cmmn_ReadInt32(Position, 0))
-        st = lybtrcom.Func.BTRCALLID(CType(CType(Lock_Bias, Short) + 23, Short), pvPB, pDB, lDB, IntPtr.Zero, 0, CType(Key_nr, Short), ClientId)
+        st = lybtrcom.Func.BTRCALLID(CType(CType(Lock_Bias, Short) + 23, Short), pvPB, pDB, lDB, pKB, pbKBL, CType(Key_nr, Short), ClientId)
         If st = 0 Then
             Call DBtoStruct(pDB, lDB)
         End If
+        Call Runtime.InteropServices.Marshal.FreeHGlobal(pKB)
         Call Runtime.InteropServices.Marshal.FreeHGlobal(pDB)
         btrGetDirectRecord = st
     End Function
@@ -1270,11 +1273,14 @@ Partial Public Class BtrieveTable23
         Dim pDB As IntPtr
         Dim lDB As Short = 100
         pDB = Runtime.InteropServices.Marshal.AllocHGlobal(lDB)
+        Dim pKB As IntPtr
+        pKB = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         lybtrcom.Translate.Cmmn_WriteInt32(pDB, 0, lybtrcom.Translate.Cmmn_ReadInt32(Position, 0))
-        st = lybtrcom.Func.BTRCALL(CType(CType(Lock_Bias, Short) + 23, Short), pvPB, pDB, lDB, IntPtr.Zero, 0, CType(Key_nr, Short))
+        st = lybtrcom.Func.BTRCALL(CType(CType(Lock_Bias, Short) + 23, Short), pvPB, pDB, lDB, pKB, pbKBL, CType(Key_nr, Short))
         If st = 0 Then
             Call DBtoStruct(pDB, lDB)
         End If
+        Call Runtime.InteropServices.Marshal.FreeHGlobal(pKB)
         Call Runtime.InteropServices.Marshal.FreeHGlobal(pDB)
         btrGetDirectRecord = st
     End Function
@@ -1507,18 +1513,22 @@ Partial Public Class BtrieveTable23
     End Function
     ''' <summary>
     ''' The percentage goes in the first 2 bytes of the data buffer, in hundredths of a percent, so
-    ''' 5000 asks for the record halfway through. No key buffer is sent, so Keys is not updated.
+    ''' 5000 asks for the record halfway through. The key buffer receives the key, but Keys is not
+    ''' updated.
     ''' </summary>
     Public Overridable Function btrGetByPercentage(Key_nr As KeyName, Percentage As Short, Lock_Bias As RecordLocks, ClientId() As Byte) As Short
         Dim st As Short
         Dim pDB As IntPtr
         Dim lDB As Short = 100
         pDB = Runtime.InteropServices.Marshal.AllocHGlobal(lDB)
+        Dim pKB As IntPtr
+        pKB = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         lybtrcom.Translate.Cmmn_WriteInt16(pDB, 0, Percentage)
-        st = lybtrcom.Func.BTRCALLID(CType(CType(Lock_Bias, Short) + 44, Short), pvPB, pDB, lDB, IntPtr.Zero, 0, CType(Key_nr, Short), ClientId)
+        st = lybtrcom.Func.BTRCALLID(CType(CType(Lock_Bias, Short) + 44, Short), pvPB, pDB, lDB, pKB, pbKBL, CType(Key_nr, Short), ClientId)
         If st = 0 Then
             Call DBtoStruct(pDB, lDB)
         End If
+        Call Runtime.InteropServices.Marshal.FreeHGlobal(pKB)
         Call Runtime.InteropServices.Marshal.FreeHGlobal(pDB)
         btrGetByPercentage = st
     End Function
@@ -1527,11 +1537,14 @@ Partial Public Class BtrieveTable23
         Dim pDB As IntPtr
         Dim lDB As Short = 100
         pDB = Runtime.InteropServices.Marshal.AllocHGlobal(lDB)
+        Dim pKB As IntPtr
+        pKB = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         lybtrcom.Translate.Cmmn_WriteInt16(pDB, 0, Percentage)
-        st = lybtrcom.Func.BTRCALL(CType(CType(Lock_Bias, Short) + 44, Short), pvPB, pDB, lDB, IntPtr.Zero, 0, CType(Key_nr, Short))
+        st = lybtrcom.Func.BTRCALL(CType(CType(Lock_Bias, Short) + 44, Short), pvPB, pDB, lDB, pKB, pbKBL, CType(Key_nr, Short))
         If st = 0 Then
             Call DBtoStruct(pDB, lDB)
         End If
+        Call Runtime.InteropServices.Marshal.FreeHGlobal(pKB)
         Call Runtime.InteropServices.Marshal.FreeHGlobal(pDB)
         btrGetByPercentage = st
     End Function
