@@ -925,15 +925,18 @@ Partial Public Class BtrieveTable24
     Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks, ByVal ClientId() As Byte) As Short
         Dim mDBL As Short = 50
         Dim DBL_AdrsHandle As System.IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(mDBL)
+        Dim KBL_AdrsHandle As System.IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         ' The 4-byte value at offset 0 of the memory Position points to is copied to the start of
         ' the data buffer. Position must therefore point to at least 4 readable bytes. On success
         ' the engine replaces those bytes with the record.
         lybtrcom.Translate.Cmmn_WriteInt32(DBL_AdrsHandle, 0, lybtrcom.Translate.Cmmn_ReadInt32(Position, 0))
-        ' Key_nr chooses the index that becomes current from this record. No key buffer is passed.
-        Dim mReturnCode As Short = lybtrcom.Func.BTRCALLID(CShort(CInt(Lock_Bias) + 23), pvPB, DBL_AdrsHandle, mDBL, Nothing, 0, CShort(CInt(Key_nr)), ClientId)
+        ' Key_nr chooses the index that becomes current from this record. The key buffer receives
+        ' its key.
+        Dim mReturnCode As Short = lybtrcom.Func.BTRCALLID(CShort(CInt(Lock_Bias) + 23), pvPB, DBL_AdrsHandle, mDBL, KBL_AdrsHandle, pbKBL, CShort(CInt(Key_nr)), ClientId)
         If mReturnCode = 0 Then
             DBtoStruct(DBL_AdrsHandle, mDBL)
         End If
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(KBL_AdrsHandle)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(DBL_AdrsHandle)
         btrGetDirectRecord = mReturnCode
     End Function
@@ -941,11 +944,13 @@ Partial Public Class BtrieveTable24
     Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks) As Short
         Dim mDBL As Short = 50
         Dim DBL_AdrsHandle As System.IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(mDBL)
+        Dim KBL_AdrsHandle As System.IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         lybtrcom.Translate.Cmmn_WriteInt32(DBL_AdrsHandle, 0, lybtrcom.Translate.Cmmn_ReadInt32(Position, 0))
-        Dim mReturnCode As Short = lybtrcom.Func.BTRCALL(CShort(CInt(Lock_Bias) + 23), pvPB, DBL_AdrsHandle, mDBL, Nothing, 0, CShort(CInt(Key_nr)))
+        Dim mReturnCode As Short = lybtrcom.Func.BTRCALL(CShort(CInt(Lock_Bias) + 23), pvPB, DBL_AdrsHandle, mDBL, KBL_AdrsHandle, pbKBL, CShort(CInt(Key_nr)))
         If mReturnCode = 0 Then
             DBtoStruct(DBL_AdrsHandle, mDBL)
         End If
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(KBL_AdrsHandle)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(DBL_AdrsHandle)
         btrGetDirectRecord = mReturnCode
     End Function
@@ -1153,13 +1158,15 @@ Partial Public Class BtrieveTable24
     Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Short, ByVal Lock_Bias As RecordLocks, ByVal ClientId() As Byte) As Short
         Dim mDBL As Short = 50
         Dim DBL_AdrsHandle As System.IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(mDBL)
+        Dim KBL_AdrsHandle As System.IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         ' The percentage is written as a 2-byte value at offset 0. On success the engine
         ' overwrites it with the record.
         lybtrcom.Translate.Cmmn_WriteInt16(DBL_AdrsHandle, 0, Percentage)
-        Dim mReturnCode As Short = lybtrcom.Func.BTRCALLID(CShort(CInt(Lock_Bias) + 44), pvPB, DBL_AdrsHandle, mDBL, Nothing, 0, CShort(Key_nr), ClientId)
+        Dim mReturnCode As Short = lybtrcom.Func.BTRCALLID(CShort(CInt(Lock_Bias) + 44), pvPB, DBL_AdrsHandle, mDBL, KBL_AdrsHandle, pbKBL, CShort(Key_nr), ClientId)
         If mReturnCode = 0 Then
             DBtoStruct(DBL_AdrsHandle, mDBL)
         End If
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(KBL_AdrsHandle)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(DBL_AdrsHandle)
         btrGetByPercentage = mReturnCode
     End Function
@@ -1167,11 +1174,13 @@ Partial Public Class BtrieveTable24
     Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Short, ByVal Lock_Bias As RecordLocks) As Short
         Dim mDBL As Short = 50
         Dim DBL_AdrsHandle As System.IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(mDBL)
+        Dim KBL_AdrsHandle As System.IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         lybtrcom.Translate.Cmmn_WriteInt16(DBL_AdrsHandle, 0, Percentage)
-        Dim mReturnCode As Short = lybtrcom.Func.BTRCALL(CShort(CInt(Lock_Bias) + 44), pvPB, DBL_AdrsHandle, mDBL, Nothing, 0, CShort(Key_nr))
+        Dim mReturnCode As Short = lybtrcom.Func.BTRCALL(CShort(CInt(Lock_Bias) + 44), pvPB, DBL_AdrsHandle, mDBL, KBL_AdrsHandle, pbKBL, CShort(Key_nr))
         If mReturnCode = 0 Then
             DBtoStruct(DBL_AdrsHandle, mDBL)
         End If
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(KBL_AdrsHandle)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(DBL_AdrsHandle)
         btrGetByPercentage = mReturnCode
     End Function
