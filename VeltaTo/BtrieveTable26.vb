@@ -2153,28 +2153,34 @@ Partial Public Class BtrieveTable26
     ''' <summary>
     ''' Fetches the record at a position obtained from btrGetPosition. The 4 bytes at Position are
     ''' copied to offset 0 of the data buffer, where Btrieve expects them, and the same buffer then
-    ''' receives the record. No key buffer is passed, so Keys is not touched.
+    ''' receives the record. The key buffer receives the key, but Keys is not touched.
     ''' </summary>
     Public Overridable Function btrGetDirectRecord(Key_nr As KeyName, Position As IntPtr, Lock_Bias As RecordLocks, ClientId() As Byte) As Short
         Dim sBuff As IntPtr
         Dim sBLen As Short = 107
         sBuff = Marshal.AllocHGlobal(sBLen)
+        Dim kBuff As IntPtr
+        kBuff = Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt32(sBuff, Nothing, Cmmn_ReadInt32(Position, Nothing))
-        btrGetDirectRecord = BTRCALLID(Lock_Bias + 23, pvPB, sBuff, sBLen, Nothing, Nothing, Key_nr, ClientId)
+        btrGetDirectRecord = BTRCALLID(Lock_Bias + 23, pvPB, sBuff, sBLen, kBuff, pbKBL, Key_nr, ClientId)
         If btrGetDirectRecord = 0 Then
             DBtoStruct(sBuff, sBLen)
         End If
+        Marshal.FreeHGlobal(kBuff)
         Marshal.FreeHGlobal(sBuff)
     End Function
     Public Overridable Function btrGetDirectRecord(Key_nr As KeyName, Position As IntPtr, Lock_Bias As RecordLocks) As Short
         Dim sBuff As IntPtr
         Dim sBLen As Short = 107
         sBuff = Marshal.AllocHGlobal(sBLen)
+        Dim kBuff As IntPtr
+        kBuff = Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt32(sBuff, Nothing, Cmmn_ReadInt32(Position, Nothing))
-        btrGetDirectRecord = BTRCALL(Lock_Bias + 23, pvPB, sBuff, sBLen, Nothing, Nothing, Key_nr)
+        btrGetDirectRecord = BTRCALL(Lock_Bias + 23, pvPB, sBuff, sBLen, kBuff, pbKBL, Key_nr)
         If btrGetDirectRecord = 0 Then
             DBtoStruct(sBuff, sBLen)
         End If
+        Marshal.FreeHGlobal(kBuff)
         Marshal.FreeHGlobal(sBuff)
     End Function
     Public Overridable Function btrStepNext(ClientId() As Byte) As Short
@@ -2389,11 +2395,14 @@ Partial Public Class BtrieveTable26
         Dim sBuff As IntPtr
         Dim sBLen As Short = 107
         sBuff = Marshal.AllocHGlobal(sBLen)
+        Dim kBuff As IntPtr
+        kBuff = Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt16(sBuff, Nothing, Percentage)
-        btrGetByPercentage = BTRCALLID(Lock_Bias + 44, pvPB, sBuff, sBLen, Nothing, Nothing, Key_nr, ClientId)
+        btrGetByPercentage = BTRCALLID(Lock_Bias + 44, pvPB, sBuff, sBLen, kBuff, pbKBL, Key_nr, ClientId)
         If btrGetByPercentage = 0 Then
             DBtoStruct(sBuff, sBLen)
         End If
+        Marshal.FreeHGlobal(kBuff)
         Marshal.FreeHGlobal(sBuff)
     End Function
     Public Overridable Function btrGetByPercentage(Key_nr As KeyName, Percentage As Short, _
@@ -2401,11 +2410,14 @@ Partial Public Class BtrieveTable26
         Dim sBuff As IntPtr
         Dim sBLen As Short = 107
         sBuff = Marshal.AllocHGlobal(sBLen)
+        Dim kBuff As IntPtr
+        kBuff = Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt16(sBuff, Nothing, Percentage)
-        btrGetByPercentage = BTRCALL(Lock_Bias + 44, pvPB, sBuff, sBLen, Nothing, Nothing, Key_nr)
+        btrGetByPercentage = BTRCALL(Lock_Bias + 44, pvPB, sBuff, sBLen, kBuff, pbKBL, Key_nr)
         If btrGetByPercentage = 0 Then
             DBtoStruct(sBuff, sBLen)
         End If
+        Marshal.FreeHGlobal(kBuff)
         Marshal.FreeHGlobal(sBuff)
     End Function
     ''' <summary>
