@@ -2418,25 +2418,31 @@ Partial Public Class BtrieveTable27
     Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks, ByVal ClientId() As Byte) As Short
         Dim lkAdr As IntPtr, lkBLen As Short, lLen As Short = 107
         lkAdr = Marshal.AllocHGlobal(lLen)
+        Dim lPtr As IntPtr
+        lPtr = Marshal.AllocHGlobal(pbKBL)
         ' The position goes into the first four bytes of the data buffer. The engine then
         ' overwrites the buffer with the record found at that position.
         Cmmn_WriteInt32(lkAdr, 0, Cmmn_ReadInt32(Position, 0))
-        btrGetDirectRecord = BTRCALLID(CType(Lock_Bias, Short) + 23, pvPB, lkAdr, lLen, IntPtr.Zero, 0, Key_nr, ClientId)
+        btrGetDirectRecord = BTRCALLID(CType(Lock_Bias, Short) + 23, pvPB, lkAdr, lLen, lPtr, pbKBL, Key_nr, ClientId)
         If (btrGetDirectRecord = 0) Then
             DBtoStruct(lkAdr, lLen)
         End If
 
+        Marshal.FreeHGlobal(lPtr)
         Marshal.FreeHGlobal(lkAdr)
     End Function
     Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks) As Short
         Dim lkAdr As IntPtr, lkBLen As Short, lLen As Short = 107
         lkAdr = Marshal.AllocHGlobal(lLen)
+        Dim lPtr As IntPtr
+        lPtr = Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt32(lkAdr, 0, Cmmn_ReadInt32(Position, 0))
-        btrGetDirectRecord = BTRCALL(CType(Lock_Bias, Short) + 23, pvPB, lkAdr, lLen, IntPtr.Zero, 0, Key_nr)
+        btrGetDirectRecord = BTRCALL(CType(Lock_Bias, Short) + 23, pvPB, lkAdr, lLen, lPtr, pbKBL, Key_nr)
         If (btrGetDirectRecord = 0) Then
             DBtoStruct(lkAdr, lLen)
         End If
 
+        Marshal.FreeHGlobal(lPtr)
         Marshal.FreeHGlobal(lkAdr)
     End Function
     Public Overridable Function btrStepNext(ByVal ClientId() As Byte) As Short
@@ -2649,29 +2655,35 @@ Partial Public Class BtrieveTable27
     Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Short, ByVal Lock_Bias As RecordLocks, ByVal ClientId() As Byte) As Short
         Dim lkAdr As IntPtr, lkBLen As Short, lLen As Short = 107
         lkAdr = Marshal.AllocHGlobal(lLen)
+        Dim lPtr As IntPtr
+        lPtr = Marshal.AllocHGlobal(pbKBL)
 
         ' The percentage goes in the first two bytes of the data buffer, in hundredths of a
         ' percent: 0 is the start, 5000 the middle, 10000 the end.
         Cmmn_WriteInt16(lkAdr, 0, Percentage)
 
-        btrGetByPercentage = BTRCALLID(CType(Lock_Bias, Short) + 44, pvPB, lkAdr, lLen, IntPtr.Zero, 0, Key_nr, ClientId)
+        btrGetByPercentage = BTRCALLID(CType(Lock_Bias, Short) + 44, pvPB, lkAdr, lLen, lPtr, pbKBL, Key_nr, ClientId)
 
         If (btrGetByPercentage = 0) Then
             DBtoStruct(lkAdr, lLen)
         End If
+        Marshal.FreeHGlobal(lPtr)
         Marshal.FreeHGlobal(lkAdr)
     End Function
     Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Short, ByVal Lock_Bias As RecordLocks) As Short
         Dim lkAdr As IntPtr, lkBLen As Short, lLen As Short = 107
         lkAdr = Marshal.AllocHGlobal(lLen)
+        Dim lPtr As IntPtr
+        lPtr = Marshal.AllocHGlobal(pbKBL)
 
         Cmmn_WriteInt16(lkAdr, 0, Percentage)
 
-        btrGetByPercentage = BTRCALL(CType(Lock_Bias, Short) + 44, pvPB, lkAdr, lLen, IntPtr.Zero, 0, Key_nr)
+        btrGetByPercentage = BTRCALL(CType(Lock_Bias, Short) + 44, pvPB, lkAdr, lLen, lPtr, pbKBL, Key_nr)
 
         If (btrGetByPercentage = 0) Then
             DBtoStruct(lkAdr, lLen)
         End If
+        Marshal.FreeHGlobal(lPtr)
         Marshal.FreeHGlobal(lkAdr)
     End Function
     Public Overridable Function btrFindPercentage(ByVal Key_nr As KeyName, ByRef Percentage As Short, ByVal ClientId() As Byte) As Short
