@@ -2779,12 +2779,15 @@ Partial Public Class BtrieveTable28
         Dim pPtr1 As IntPtr
 
         pPtr1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pData)
+        Dim pPtr2 As IntPtr
+        pPtr2 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         ' The position is copied into the first four bytes of the data buffer, where operation 23
         ' expects it. The engine then overwrites the buffer with the record. Position must point
         ' at a 4-byte value like the one btrGetPosition fills.
         lybtrcom.Translate.Cmmn_WriteInt32(pPtr1, 0I, lybtrcom.Translate.Cmmn_ReadInt32(Position, 0I))
-        btrGetDirectRecord = lybtrcom.Func.BTRCALLID(CShort(Lock_Bias + 23I), pvPB, pPtr1, pData, IntPtr.Zero, 0I, CShort(Key_nr), ClientId)
+        btrGetDirectRecord = lybtrcom.Func.BTRCALLID(CShort(Lock_Bias + 23I), pvPB, pPtr1, pData, pPtr2, pbKBL, CShort(Key_nr), ClientId)
         If btrGetDirectRecord = 0I Then DBtoStruct(pPtr1, pData)
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr2)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr1)
 
     End Function
@@ -2795,9 +2798,12 @@ Partial Public Class BtrieveTable28
         Dim pPtr1 As IntPtr
 
         pPtr1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pData)
+        Dim pPtr2 As IntPtr
+        pPtr2 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         lybtrcom.Translate.Cmmn_WriteInt32(pPtr1, 0I, lybtrcom.Translate.Cmmn_ReadInt32(Position, 0I))
-        btrGetDirectRecord = lybtrcom.Func.BTRCALL(CShort(Lock_Bias + 23I), pvPB, pPtr1, pData, IntPtr.Zero, 0I, CShort(Key_nr))
+        btrGetDirectRecord = lybtrcom.Func.BTRCALL(CShort(Lock_Bias + 23I), pvPB, pPtr1, pData, pPtr2, pbKBL, CShort(Key_nr))
         If btrGetDirectRecord = 0I Then DBtoStruct(pPtr1, pData)
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr2)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr1)
 
     End Function
@@ -3019,11 +3025,14 @@ Partial Public Class BtrieveTable28
         Dim pPtr1 As IntPtr
 
         pPtr1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pData)
+        Dim pPtr2 As IntPtr
+        pPtr2 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         ' The percentage goes into the first two bytes of the data buffer, which operation 44 then
         ' overwrites with the record found.
         lybtrcom.Translate.Cmmn_WriteInt16(pPtr1, 0I, Percentage)
-        btrGetByPercentage = lybtrcom.Func.BTRCALLID(CShort(Lock_Bias + 44I), pvPB, pPtr1, pData, IntPtr.Zero, 0I, CShort(Key_nr), ClientId)
+        btrGetByPercentage = lybtrcom.Func.BTRCALLID(CShort(Lock_Bias + 44I), pvPB, pPtr1, pData, pPtr2, pbKBL, CShort(Key_nr), ClientId)
         If btrGetByPercentage = 0I Then DBtoStruct(pPtr1, pData)
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr2)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr1)
 
     End Function
@@ -3034,9 +3043,12 @@ Partial Public Class BtrieveTable28
         Dim pPtr1 As IntPtr
 
         pPtr1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pData)
+        Dim pPtr2 As IntPtr
+        pPtr2 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         lybtrcom.Translate.Cmmn_WriteInt16(pPtr1, 0I, Percentage)
-        btrGetByPercentage = lybtrcom.Func.BTRCALL(CShort(Lock_Bias + 44I), pvPB, pPtr1, pData, IntPtr.Zero, 0I, CShort(Key_nr))
+        btrGetByPercentage = lybtrcom.Func.BTRCALL(CShort(Lock_Bias + 44I), pvPB, pPtr1, pData, pPtr2, pbKBL, CShort(Key_nr))
         If btrGetByPercentage = 0I Then DBtoStruct(pPtr1, pData)
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr2)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr1)
 
     End Function
