@@ -2835,29 +2835,33 @@ Partial Public Class BtrieveTable29
     ''' </summary>
     Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks, ByVal ClientId() As Byte) As Short
         Dim KBLns, bErg As Short
-        Dim pData1 As IntPtr
+        Dim pData1, pKeyBuf As IntPtr
         KBLns = 180 : pData1 = Marshal.AllocHGlobal(KBLns)
+        pKeyBuf = Marshal.AllocHGlobal(pbKBL)
         ' The 4-byte position is placed at the start of the data buffer, where the engine reads it
         ' before overwriting the buffer with the record.
         Cmmn_WriteInt32(pData1, 0, Cmmn_ReadInt32(Position, 0))
 
-        bErg = BTRCALLID(CType(CType(23, Short) + CType(Lock_Bias, Short), Short), pvPB, pData1, KBLns, IntPtr.Zero, CType(0, Short), CType(Key_nr, Short), ClientId)
+        bErg = BTRCALLID(CType(CType(23, Short) + CType(Lock_Bias, Short), Short), pvPB, pData1, KBLns, pKeyBuf, pbKBL, CType(Key_nr, Short), ClientId)
 
         If bErg = 0 Then Call DBtoStruct(pData1, KBLns)
 
+        Marshal.FreeHGlobal(pKeyBuf)
         Marshal.FreeHGlobal(pData1)
         Return bErg
     End Function
     Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks) As Short
         Dim KBLns, bErg As Short
-        Dim pData1 As IntPtr
+        Dim pData1, pKeyBuf As IntPtr
         KBLns = 180 : pData1 = Marshal.AllocHGlobal(KBLns)
+        pKeyBuf = Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt32(pData1, 0, Cmmn_ReadInt32(Position, 0))
 
-        bErg = BTRCALL(CType(CType(23, Short) + CType(Lock_Bias, Short), Short), pvPB, pData1, KBLns, IntPtr.Zero, CType(0, Short), CType(Key_nr, Short))
+        bErg = BTRCALL(CType(CType(23, Short) + CType(Lock_Bias, Short), Short), pvPB, pData1, KBLns, pKeyBuf, pbKBL, CType(Key_nr, Short))
 
         If bErg = 0 Then Call DBtoStruct(pData1, KBLns)
 
+        Marshal.FreeHGlobal(pKeyBuf)
         Marshal.FreeHGlobal(pData1)
         Return bErg
     End Function
@@ -3141,29 +3145,33 @@ Partial Public Class BtrieveTable29
     ''' </summary>
     Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Short, ByVal Lock_Bias As RecordLocks, ByVal ClientId() As Byte) As Short
         Dim KBLns, bErg As Short
-        Dim pData1 As IntPtr
+        Dim pData1, pKeyBuf As IntPtr
 
         KBLns = 180 : pData1 = Marshal.AllocHGlobal(KBLns)
+        pKeyBuf = Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt16(pData1, 0, Percentage)
 
-        bErg = BTRCALLID(CType(CType(44, Short) + CType(Lock_Bias, Short), Short), pvPB, pData1, KBLns, IntPtr.Zero, CType(0, Short), CType(Key_nr, Short), ClientId)
+        bErg = BTRCALLID(CType(CType(44, Short) + CType(Lock_Bias, Short), Short), pvPB, pData1, KBLns, pKeyBuf, pbKBL, CType(Key_nr, Short), ClientId)
 
         If bErg = 0 Then Call DBtoStruct(pData1, KBLns)
 
+        Marshal.FreeHGlobal(pKeyBuf)
         Marshal.FreeHGlobal(pData1)
         Return bErg
     End Function
     Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Short, ByVal Lock_Bias As RecordLocks) As Short
         Dim KBLns, bErg As Short
-        Dim pData1 As IntPtr
+        Dim pData1, pKeyBuf As IntPtr
 
         KBLns = 180 : pData1 = Marshal.AllocHGlobal(KBLns)
+        pKeyBuf = Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt16(pData1, 0, Percentage)
 
-        bErg = BTRCALL(CType(CType(44, Short) + CType(Lock_Bias, Short), Short), pvPB, pData1, KBLns, IntPtr.Zero, CType(0, Short), CType(Key_nr, Short))
+        bErg = BTRCALL(CType(CType(44, Short) + CType(Lock_Bias, Short), Short), pvPB, pData1, KBLns, pKeyBuf, pbKBL, CType(Key_nr, Short))
 
         If bErg = 0 Then Call DBtoStruct(pData1, KBLns)
 
+        Marshal.FreeHGlobal(pKeyBuf)
         Marshal.FreeHGlobal(pData1)
         Return bErg
     End Function
