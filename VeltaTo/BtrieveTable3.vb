@@ -1820,20 +1820,23 @@ Partial Public Class BtrieveTable3
         Dim gHdat As IntPtr
         Dim iDataLen As Short = 74S
         gHdat = Marshal.AllocHGlobal(iDataLen)
+        Dim gHkey As IntPtr
+        gHkey = Marshal.AllocHGlobal(Me.pbKBL)
         Cmmn_WriteInt32(gHdat, 0, Cmmn_ReadInt32(Position, 0))
 
         Dim iRet As Short = BTRCALLID(CType(Lock_Bias, Short) + 23S _
                                , Me.pvPB _
                                , gHdat _
                                , iDataLen _
-                               , IntPtr.Zero _
-                               , 0S _
+                               , gHkey _
+                               , Me.pbKBL _
                                , CType(Key_nr, Short) _
                                , ClientId)
         If iRet = 0S Then
             DBtoStruct(gHdat, iDataLen)
         End If
 
+        Marshal.FreeHGlobal(gHkey)
         Marshal.FreeHGlobal(gHdat)
 
         Return iRet
@@ -1847,6 +1850,8 @@ Partial Public Class BtrieveTable3
         Dim gHdat As IntPtr
         Dim iDataLen As Short = 74S
         gHdat = Marshal.AllocHGlobal(iDataLen)
+        Dim gHkey As IntPtr
+        gHkey = Marshal.AllocHGlobal(Me.pbKBL)
         ' The record comes back in this same buffer, replacing the position copied in here.
         Cmmn_WriteInt32(gHdat, 0, Cmmn_ReadInt32(Position, 0))
 
@@ -1854,13 +1859,14 @@ Partial Public Class BtrieveTable3
                                , Me.pvPB _
                                , gHdat _
                                , iDataLen _
-                               , IntPtr.Zero _
-                               , 0S _
+                               , gHkey _
+                               , Me.pbKBL _
                                , CType(Key_nr, Short))
         If iRet = 0S Then
             DBtoStruct(gHdat, iDataLen)
         End If
 
+        Marshal.FreeHGlobal(gHkey)
         Marshal.FreeHGlobal(gHdat)
 
         Return iRet
@@ -2252,20 +2258,23 @@ Partial Public Class BtrieveTable3
         Dim iDataLen As Short = 74S
 
         gHData = Marshal.AllocHGlobal(iDataLen)
+        Dim gHkey As IntPtr
+        gHkey = Marshal.AllocHGlobal(Me.pbKBL)
         Cmmn_WriteInt16(gHData, 0, Percentage)
 
         Dim iret As Short = CType(BTRCALLID(CType(Lock_Bias, Short) + 44S _
                                , pvPB _
                                , gHData _
                                , iDataLen _
-                               , IntPtr.Zero _
-                               , 0S _
+                               , gHkey _
+                               , Me.pbKBL _
                                , CType(Key_nr, Short) _
                                , ClientId), Short)
         If iret = 0S Then
             DBtoStruct(gHData, iDataLen)
         End If
 
+        Marshal.FreeHGlobal(gHkey)
         Marshal.FreeHGlobal(gHData)
 
         Return iret
@@ -2279,19 +2288,22 @@ Partial Public Class BtrieveTable3
         Dim iDataLen As Short = 74S
 
         gHData = Marshal.AllocHGlobal(iDataLen)
+        Dim gHkey As IntPtr
+        gHkey = Marshal.AllocHGlobal(Me.pbKBL)
         Cmmn_WriteInt16(gHData, 0, Percentage)
 
         Dim iret As Short = CType(BTRCALL(CType(Lock_Bias, Short) + 44S _
                                , pvPB _
                                , gHData _
                                , iDataLen _
-                               , IntPtr.Zero _
-                               , 0S _
+                               , gHkey _
+                               , Me.pbKBL _
                                , CType(Key_nr, Short)), Short)
         If iret = 0S Then
             DBtoStruct(gHData, iDataLen)
         End If
 
+        Marshal.FreeHGlobal(gHkey)
         Marshal.FreeHGlobal(gHData)
 
         Return iret
