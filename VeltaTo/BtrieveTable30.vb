@@ -2509,26 +2509,30 @@ Partial Public Class BtrieveTable30
   Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks, ByVal ClientId() As Byte) As Short
     Dim pvDLn As Short = 120
     Dim pvDPk As IntPtr = Marshal.AllocHGlobal(pvDLn)
+    Dim pvKPt As IntPtr = Marshal.AllocHGlobal(pbKBL)
     ' The position goes into the first 4 bytes of the data buffer, where the engine reads it. The
     ' returned record then overwrites those bytes.
     lybtrcom.Translate.Cmmn_WriteInt32(pvDPk, 0, lybtrcom.Translate.Cmmn_ReadInt32(Position, 0))
     Dim pvRet As Short
-    pvRet = lybtrcom.Func.BTRCALLID(CType(CShort(Lock_Bias) + 23, Short), pvPB, pvDPk, pvDLn, Nothing, CShort(0), CShort(Key_nr), ClientId)
+    pvRet = lybtrcom.Func.BTRCALLID(CType(CShort(Lock_Bias) + 23, Short), pvPB, pvDPk, pvDLn, pvKPt, pbKBL, CShort(Key_nr), ClientId)
     If pvRet = 0 Then
       DBtoStruct(pvDPk, pvDLn)
     End If
+    Marshal.FreeHGlobal(pvKPt)
     Marshal.FreeHGlobal(pvDPk)
     Return pvRet
   End Function
   Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks) As Short
     Dim pvDLn As Short = 120
     Dim pvDPk As IntPtr = Marshal.AllocHGlobal(pvDLn)
+    Dim pvKPt As IntPtr = Marshal.AllocHGlobal(pbKBL)
     lybtrcom.Translate.Cmmn_WriteInt32(pvDPk, 0, lybtrcom.Translate.Cmmn_ReadInt32(Position, 0))
     Dim pvRet As Short
-    pvRet = lybtrcom.Func.BTRCALL(CType(CShort(Lock_Bias) + 23, Short), pvPB, pvDPk, pvDLn, Nothing, CShort(0), CShort(Key_nr))
+    pvRet = lybtrcom.Func.BTRCALL(CType(CShort(Lock_Bias) + 23, Short), pvPB, pvDPk, pvDLn, pvKPt, pbKBL, CShort(Key_nr))
     If pvRet = 0 Then
       DBtoStruct(pvDPk, pvDLn)
     End If
+    Marshal.FreeHGlobal(pvKPt)
     Marshal.FreeHGlobal(pvDPk)
     Return pvRet
   End Function
@@ -2741,24 +2745,28 @@ Partial Public Class BtrieveTable30
   Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Short, ByVal Lock_Bias As RecordLocks, ByVal ClientId() As Byte) As Short
     Dim pvDLn As Short = 120
     Dim pvDPk As IntPtr = Marshal.AllocHGlobal(pvDLn)
+    Dim pvKPt As IntPtr = Marshal.AllocHGlobal(pbKBL)
     Dim pvRet As Short
     lybtrcom.Translate.Cmmn_WriteInt16(pvDPk, 0, Percentage)
-    pvRet = lybtrcom.Func.BTRCALLID(CType(CShort(Lock_Bias) + 44, Short), pvPB, pvDPk, pvDLn, Nothing, CType(0, Short), CShort(Key_nr), ClientId)
+    pvRet = lybtrcom.Func.BTRCALLID(CType(CShort(Lock_Bias) + 44, Short), pvPB, pvDPk, pvDLn, pvKPt, pbKBL, CShort(Key_nr), ClientId)
     If pvRet = 0 Then
       DBtoStruct(pvDPk, pvDLn)
     End If
+    Marshal.FreeHGlobal(pvKPt)
     Marshal.FreeHGlobal(pvDPk)
     Return pvRet
   End Function
   Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Short, ByVal Lock_Bias As RecordLocks) As Short
     Dim pvDLn As Short = 120
     Dim pvDPk As IntPtr = Marshal.AllocHGlobal(pvDLn)
+    Dim pvKPt As IntPtr = Marshal.AllocHGlobal(pbKBL)
     Dim pvRet As Short
     lybtrcom.Translate.Cmmn_WriteInt16(pvDPk, 0, Percentage)
-    pvRet = lybtrcom.Func.BTRCALL(CType(CShort(Lock_Bias) + 44, Short), pvPB, pvDPk, pvDLn, Nothing, CType(0, Short), CShort(Key_nr))
+    pvRet = lybtrcom.Func.BTRCALL(CType(CShort(Lock_Bias) + 44, Short), pvPB, pvDPk, pvDLn, pvKPt, pbKBL, CShort(Key_nr))
     If pvRet = 0 Then
       DBtoStruct(pvDPk, pvDLn)
     End If
+    Marshal.FreeHGlobal(pvKPt)
     Marshal.FreeHGlobal(pvDPk)
     Return pvRet
   End Function
