@@ -1523,6 +1523,7 @@ Partial Public Class BtrieveTable32
                    ) As Byte) As Int16
         Dim hDBL As Int16 = 60
         Dim hDB As IntPtr = Marshal.AllocHGlobal(hDBL)
+        Dim hKBV As IntPtr = Marshal.AllocHGlobal(pbKBL)
         ' The 4-byte position goes into the start of the data buffer, which the engine then
         ' overwrites with the record. Position must point to at least 4 readable bytes, such as
         ' those filled by btrGetPosition.
@@ -1532,13 +1533,14 @@ Partial Public Class BtrieveTable32
                                pvPB, _
                                hDB, _
                                hDBL, _
-                               IntPtr.Zero, _
-                               0, _
+                               hKBV, _
+                               pbKBL, _
                                CInt(Key_nr), _
                                ClientId)
         If btrGetDirectRecord = 0 Then
             DBtoStruct(hDB, hDBL)
         End If
+        Marshal.FreeHGlobal(hKBV)
         Marshal.FreeHGlobal(hDB)
 
     End Function
@@ -1547,18 +1549,20 @@ Partial Public Class BtrieveTable32
                    Lock_Bias As RecordLocks) As Int16
         Dim hDBL As Int16 = 60
         Dim hDB As IntPtr = Marshal.AllocHGlobal(hDBL)
+        Dim hKBV As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Translate.Cmmn_WriteInt32(hDB, 0, Translate.Cmmn_ReadInt32(Position, 0))
 
         btrGetDirectRecord = Func.BTRCALL(Lock_Bias + 23, _
                                pvPB, _
                                hDB, _
                                hDBL, _
-                               IntPtr.Zero, _
-                               0, _
+                               hKBV, _
+                               pbKBL, _
                                CInt(Key_nr))
         If btrGetDirectRecord = 0 Then
             DBtoStruct(hDB, hDBL)
         End If
+        Marshal.FreeHGlobal(hKBV)
         Marshal.FreeHGlobal(hDB)
 
     End Function
@@ -1900,19 +1904,21 @@ Partial Public Class BtrieveTable32
         ByVal ClientId() As Byte) As Int16
         Dim hDBL As Int16 = 60
         Dim hDB As IntPtr = Marshal.AllocHGlobal(hDBL)
+        Dim hKBV As IntPtr = Marshal.AllocHGlobal(pbKBL)
 
         Translate.Cmmn_WriteInt16(hDB, 0, Percentage)
         btrGetByPercentage = Func.BTRCALLID(Lock_Bias + 44, _
                                pvPB, _
                                hDB, _
                                hDBL, _
-                               IntPtr.Zero, _
-                               0, _
+                               hKBV, _
+                               pbKBL, _
                                CInt(Key_nr), _
                                ClientId)
         If btrGetByPercentage = 0 Then
             DBtoStruct(hDB, hDBL)
         End If
+        Marshal.FreeHGlobal(hKBV)
         Marshal.FreeHGlobal(hDB)
 
     End Function
@@ -1923,18 +1929,20 @@ Partial Public Class BtrieveTable32
 
         Dim hDBL As Int16 = 60
         Dim hDB As IntPtr = Marshal.AllocHGlobal(hDBL)
+        Dim hKBV As IntPtr = Marshal.AllocHGlobal(pbKBL)
 
         Translate.Cmmn_WriteInt16(hDB, 0, Percentage)
         btrGetByPercentage = Func.BTRCALL(Lock_Bias + 44, _
                                pvPB, _
                                hDB, _
                                hDBL, _
-                               IntPtr.Zero, _
-                               0, _
+                               hKBV, _
+                               pbKBL, _
                                CInt(Key_nr))
         If btrGetByPercentage = 0 Then
             DBtoStruct(hDB, hDBL)
         End If
+        Marshal.FreeHGlobal(hKBV)
         Marshal.FreeHGlobal(hDB)
 
     End Function
