@@ -2170,13 +2170,15 @@ Partial Public Class BtrieveTable4
         Dim pvstPos As IntPtr
         DBBufferLen = 104
         pvstPos = Marshal.AllocHGlobal ( DBBufferLen )
+        Dim pvKey As IntPtr = Marshal.AllocHGlobal ( pbKBL )
         ' Only the first 4 bytes of the 104-byte buffer are set. A successful read overwrites them
         ' with the record.
         Cmmn_WriteInt32 ( pvstPos, 0, Cmmn_ReadInt32( Position, 0 ) )
-        btrGetDirectRecord = Func.BTRCALLID( CType( Lock_Bias, Int16 ) + 23, pvPB, pvstPos, DBBufferLen, IntPtr.Zero, 0,  CType( Key_nr, Int16 ), ClientId )
+        btrGetDirectRecord = Func.BTRCALLID( CType( Lock_Bias, Int16 ) + 23, pvPB, pvstPos, DBBufferLen, pvKey, pbKBL,  CType( Key_nr, Int16 ), ClientId )
         If btrGetDirectRecord = 0 Then
             DBtoStruct ( pvstPos, DBBufferLen )
         End If
+        Marshal.FreeHGlobal( pvKey )
         Marshal.FreeHGlobal ( pvstPos )
     End Function
     Public Overridable Function btrGetDirectRecord ( ByVal Key_nr As KeyName, _
@@ -2186,11 +2188,13 @@ Partial Public Class BtrieveTable4
         Dim pvstPos As IntPtr
         DBBufferLen = 104
         pvstPos = Marshal.AllocHGlobal ( DBBufferLen )
+        Dim pvKey As IntPtr = Marshal.AllocHGlobal ( pbKBL )
         Cmmn_WriteInt32 ( pvstPos, 0, Cmmn_ReadInt32( Position, 0 ) )
-        btrGetDirectRecord = Func.BTRCALL( CType( Lock_Bias, Int16 ) + 23, pvPB, pvstPos, DBBufferLen, IntPtr.Zero, 0, CType( Key_nr, Int16 ) )
+        btrGetDirectRecord = Func.BTRCALL( CType( Lock_Bias, Int16 ) + 23, pvPB, pvstPos, DBBufferLen, pvKey, pbKBL, CType( Key_nr, Int16 ) )
         If btrGetDirectRecord = 0 Then
             DBtoStruct ( pvstPos, DBBufferLen )
         End If
+        Marshal.FreeHGlobal( pvKey )
         Marshal.FreeHGlobal ( pvstPos )
     End Function
     Public Overridable Function btrStepNext ( ByVal ClientId() As Byte ) As Int16
@@ -2429,11 +2433,13 @@ Partial Public Class BtrieveTable4
         Dim pvstPos As IntPtr
         pvDBBufferLen = 104
         pvstPos = Marshal.AllocHGlobal ( pvDBBufferLen )
+        Dim pvKey As IntPtr = Marshal.AllocHGlobal ( pbKBL )
         Cmmn_WriteInt16( pvstPos, 0, Percentage )
-        btrGetByPercentage = Func.BTRCALLID( CType( Lock_Bias, Int16 ) + 44, pvPB, pvstPos, pvDBBufferLen, IntPtr.Zero, 0, CType( Key_nr, Int16 ),ClientId )
+        btrGetByPercentage = Func.BTRCALLID( CType( Lock_Bias, Int16 ) + 44, pvPB, pvstPos, pvDBBufferLen, pvKey, pbKBL, CType( Key_nr, Int16 ),ClientId )
         If btrGetByPercentage = 0 Then
             DBtoStruct ( pvstPos, pvDBBufferLen )
         End If
+        Marshal.FreeHGlobal( pvKey )
         Marshal.FreeHGlobal ( pvstPos )
     End Function
     Public Overridable Function btrGetByPercentage ( ByVal Key_nr As KeyName, _
@@ -2443,11 +2449,13 @@ Partial Public Class BtrieveTable4
         Dim pvstPos As IntPtr
         pvDBBufferLen = 104
         pvstPos = Marshal.AllocHGlobal ( pvDBBufferLen )
+        Dim pvKey As IntPtr = Marshal.AllocHGlobal ( pbKBL )
         Cmmn_WriteInt16( pvstPos, 0, Percentage )
-        btrGetByPercentage = Func.BTRCALL( CType( Lock_Bias, Int16 ) + 44, pvPB, pvstPos, pvDBBufferLen, IntPtr.Zero, 0, CType( Key_nr, Int16 ) )
+        btrGetByPercentage = Func.BTRCALL( CType( Lock_Bias, Int16 ) + 44, pvPB, pvstPos, pvDBBufferLen, pvKey, pbKBL, CType( Key_nr, Int16 ) )
         If btrGetByPercentage = 0 Then
             DBtoStruct ( pvstPos, pvDBBufferLen )
         End If
+        Marshal.FreeHGlobal( pvKey )
         Marshal.FreeHGlobal ( pvstPos )
     End Function
     ''' <summary>
