@@ -1270,10 +1270,12 @@ Partial Public Class BtrieveTable5
         Dim pPtr2 As IntPtr
         Dim pDBL_int As Short = 102  'Store Data Buffer Length
         pPtr2 = Marshal.AllocHGlobal(CType(pDBL_int, Integer))
+        Dim pPtr1 As IntPtr = Marshal.AllocHGlobal(CType(pbKBL, Integer)) ' Alloc Key Buffer
         Cmmn_WriteInt32(pPtr2, 0, Cmmn_ReadInt32(Position, 0))
 
-        z_Rtrn = BTRCALLID(CInt(Lock_Bias) + 23, pvPB, pPtr2, pDBL_int, IntPtr.Zero, 0, CType(Key_nr, Short), ClientId)
+        z_Rtrn = BTRCALLID(CInt(Lock_Bias) + 23, pvPB, pPtr2, pDBL_int, pPtr1, pbKBL, CType(Key_nr, Short), ClientId)
         If z_Rtrn = 0 Then Call DBtoStruct(pPtr2, pDBL_int)
+        Marshal.FreeHGlobal(pPtr1) 'release pointer
         Marshal.FreeHGlobal(pPtr2)
         btrGetDirectRecord = z_Rtrn
     End Function
@@ -1283,9 +1285,11 @@ Partial Public Class BtrieveTable5
         Dim pPtr2 As IntPtr
         Dim pDBL_int As Short = 102  'Store Data Buffer Length
         pPtr2 = Marshal.AllocHGlobal(CType(pDBL_int, Integer))
+        Dim pPtr1 As IntPtr = Marshal.AllocHGlobal(CType(pbKBL, Integer)) ' Alloc Key Buffer
         Cmmn_WriteInt32(pPtr2, 0, Cmmn_ReadInt32(Position, 0))
-        z_Rtrn = BTRCALL(CInt(Lock_Bias) + 23, pvPB, pPtr2, pDBL_int, IntPtr.Zero, 0, CType(Key_nr, Short))
+        z_Rtrn = BTRCALL(CInt(Lock_Bias) + 23, pvPB, pPtr2, pDBL_int, pPtr1, pbKBL, CType(Key_nr, Short))
         If z_Rtrn = 0 Then Call DBtoStruct(pPtr2, pDBL_int)
+        Marshal.FreeHGlobal(pPtr1) 'release pointer
         Marshal.FreeHGlobal(pPtr2)
         btrGetDirectRecord = z_Rtrn
     End Function
@@ -1532,9 +1536,11 @@ Partial Public Class BtrieveTable5
         Dim pPtr2 As IntPtr
         Dim pDBL_int As Short = 102  'Store Data Buffer Length
         pPtr2 = Marshal.AllocHGlobal(CType(pDBL_int, Integer))
+        Dim pPtr1 As IntPtr = Marshal.AllocHGlobal(CType(pbKBL, Integer)) ' Alloc Key Buffer
         Call Cmmn_WriteInt16(pPtr2, 0, Percentage)
-        z_Rtrn = BTRCALLID(CInt(Lock_Bias) + 44, pvPB, pPtr2, pDBL_int, IntPtr.Zero, 0, CType(Key_nr, Short), ClientId)
+        z_Rtrn = BTRCALLID(CInt(Lock_Bias) + 44, pvPB, pPtr2, pDBL_int, pPtr1, pbKBL, CType(Key_nr, Short), ClientId)
         If z_Rtrn = 0 Then Call DBtoStruct(pPtr2, pDBL_int)
+        Marshal.FreeHGlobal(pPtr1) 'release pointer
         Marshal.FreeHGlobal(pPtr2)
         btrGetByPercentage = z_Rtrn
     End Function
@@ -1544,9 +1550,11 @@ Partial Public Class BtrieveTable5
         Dim pPtr2 As IntPtr
         Dim pDBL_int As Short = 102  'Store Data Buffer Length
         pPtr2 = Marshal.AllocHGlobal(CType(pDBL_int, Integer))
+        Dim pPtr1 As IntPtr = Marshal.AllocHGlobal(CType(pbKBL, Integer)) ' Alloc Key Buffer
         Call Cmmn_WriteInt16(pPtr2, 0, Percentage)
-        z_Rtrn = BTRCALL(CInt(Lock_Bias) + 44, pvPB, pPtr2, pDBL_int, IntPtr.Zero, 0, CType(Key_nr, Short))
+        z_Rtrn = BTRCALL(CInt(Lock_Bias) + 44, pvPB, pPtr2, pDBL_int, pPtr1, pbKBL, CType(Key_nr, Short))
         If z_Rtrn = 0 Then Call DBtoStruct(pPtr2, pDBL_int)
+        Marshal.FreeHGlobal(pPtr1) 'release pointer
         Marshal.FreeHGlobal(pPtr2)
         btrGetByPercentage = z_Rtrn
     End Function
