@@ -205,14 +205,17 @@ Partial Public Class BtrieveTable6
         Dim DB_Ptr As IntPtr        'Pointer to address data are written to
         DB_Length = 2045            'Set the length of data
         DB_Ptr = Marshal.AllocHGlobal(DB_Length) 'Allocate space for string
+        Dim KeyBuf As IntPtr
+        KeyBuf = Marshal.AllocHGlobal(KeyBufferLength)
 
         'Write position number to address
         Cmmn_WriteInt32(DB_Ptr, 0, Cmmn_ReadInt32(Position, 0))
 
-        ' The position is read from the data buffer, so no key buffer is passed.
-        btrGetDirectRecord = BTRCALLID(CShort(Lock_Bias + 23), PositionBlock, DB_Ptr, DB_Length, System.IntPtr.Zero, 0, CShort(Key_nr), ClientId) 'Call Btrieve
+        ' The position is read from the data buffer; the key buffer receives the key.
+        btrGetDirectRecord = BTRCALLID(CShort(Lock_Bias + 23), PositionBlock, DB_Ptr, DB_Length, KeyBuf, KeyBufferLength, CShort(Key_nr), ClientId) 'Call Btrieve
 
         If btrGetDirectRecord = 0 Then DBtoStruct(DB_Ptr, DB_Length)
+        Marshal.FreeHGlobal(KeyBuf)
         Marshal.FreeHGlobal(DB_Ptr)
 
     End Function
@@ -223,12 +226,15 @@ Partial Public Class BtrieveTable6
         Dim DB_Ptr As IntPtr        'Pointer to address data are written to
         DB_Length = 2045            'Set the length of data
         DB_Ptr = Marshal.AllocHGlobal(DB_Length) 'Allocate space for string
+        Dim KeyBuf As IntPtr
+        KeyBuf = Marshal.AllocHGlobal(KeyBufferLength)
 
         'Write position number to address
         Cmmn_WriteInt32(DB_Ptr, 0, Cmmn_ReadInt32(Position, 0))
 
-        btrGetDirectRecord = BTRCALL(CShort(Lock_Bias + 23), PositionBlock, DB_Ptr, DB_Length, System.IntPtr.Zero, 0, CShort(Key_nr)) 'Call Btrieve
+        btrGetDirectRecord = BTRCALL(CShort(Lock_Bias + 23), PositionBlock, DB_Ptr, DB_Length, KeyBuf, KeyBufferLength, CShort(Key_nr)) 'Call Btrieve
         If btrGetDirectRecord = 0 Then DBtoStruct(DB_Ptr, DB_Length)
+        Marshal.FreeHGlobal(KeyBuf)
         Marshal.FreeHGlobal(DB_Ptr)
 
     End Function
@@ -486,12 +492,15 @@ Partial Public Class BtrieveTable6
         Dim DB_Ptr As IntPtr            'Pointer to address data are written to
         DB_Length = 2045                'Set the length of data
         DB_Ptr = Marshal.AllocHGlobal(DB_Length) 'Allocate space for string
+        Dim KeyBuf As IntPtr
+        KeyBuf = Marshal.AllocHGlobal(KeyBufferLength)
         ' The percentage is written into the first two bytes of the data buffer before the call;
         ' on success the same buffer is overwritten by the record.
         Cmmn_WriteInt16(DB_Ptr, 0, Percentage)   'Set the argument in the Datablock
 
-        btrGetByPercentage = BTRCALLID(CShort(Lock_Bias + 44), PositionBlock, DB_Ptr, DB_Length, System.IntPtr.Zero, 0, CShort(Key_nr), ClientId) 'Call Btrieve
+        btrGetByPercentage = BTRCALLID(CShort(Lock_Bias + 44), PositionBlock, DB_Ptr, DB_Length, KeyBuf, KeyBufferLength, CShort(Key_nr), ClientId) 'Call Btrieve
         If btrGetByPercentage = 0 Then DBtoStruct(DB_Ptr, DB_Length)
+        Marshal.FreeHGlobal(KeyBuf)
         Marshal.FreeHGlobal(DB_Ptr)
 
     End Function
@@ -502,12 +511,15 @@ Partial Public Class BtrieveTable6
         Dim DB_Ptr As IntPtr            'Pointer to address data are written to
         DB_Length = 2045                'Set the length of data
         DB_Ptr = Marshal.AllocHGlobal(DB_Length) 'Allocate space for string
+        Dim KeyBuf As IntPtr
+        KeyBuf = Marshal.AllocHGlobal(KeyBufferLength)
         ' The percentage goes into the first two bytes of the data buffer; the record replaces it
         ' on success.
         Cmmn_WriteInt16(DB_Ptr, 0, Percentage)   'Set the argument in the Datablock
 
-        btrGetByPercentage = BTRCALL(CShort(Lock_Bias + 44), PositionBlock, DB_Ptr, DB_Length, System.IntPtr.Zero, 0, CShort(Key_nr)) 'Call Btrieve
+        btrGetByPercentage = BTRCALL(CShort(Lock_Bias + 44), PositionBlock, DB_Ptr, DB_Length, KeyBuf, KeyBufferLength, CShort(Key_nr)) 'Call Btrieve
         If btrGetByPercentage = 0 Then DBtoStruct(DB_Ptr, DB_Length)
+        Marshal.FreeHGlobal(KeyBuf)
         Marshal.FreeHGlobal(DB_Ptr)
 
     End Function
