@@ -1387,11 +1387,13 @@ Partial Public Class BtrieveTable7
         ' that following Get Next or Get Previous calls use.
         Dim DataBufLen As Short = 121
         Dim DBufPtr As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(DataBufLen)
+        Dim KBufPtr As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt32(DBufPtr, 0, Cmmn_ReadInt32(Position, 0))
-        btrGetDirectRecord = Func.BTRCALLID(CType(Lock_Bias + 23, Short), pvPB, DBufPtr, DataBufLen, IntPtr.Zero, 0, Key_nr, ClientId)
+        btrGetDirectRecord = Func.BTRCALLID(CType(Lock_Bias + 23, Short), pvPB, DBufPtr, DataBufLen, KBufPtr, pbKBL, Key_nr, ClientId)
         If btrGetDirectRecord = 0 Then
             DBtoStruct(DBufPtr, DataBufLen)
         End If
+        Runtime.InteropServices.Marshal.FreeHGlobal(KBufPtr)
         Runtime.InteropServices.Marshal.FreeHGlobal(DBufPtr)
     End Function
     Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName,
@@ -1399,11 +1401,13 @@ Partial Public Class BtrieveTable7
                                                    ByVal Lock_Bias As RecordLocks) As Short
         Dim DataBufLen As Short = 121
         Dim DBufPtr As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(DataBufLen)
+        Dim KBufPtr As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt32(DBufPtr, 0, Cmmn_ReadInt32(Position, 0))
-        btrGetDirectRecord = Func.BTRCALL(CType(Lock_Bias + 23, Short), pvPB, DBufPtr, DataBufLen, IntPtr.Zero, 0, Key_nr)
+        btrGetDirectRecord = Func.BTRCALL(CType(Lock_Bias + 23, Short), pvPB, DBufPtr, DataBufLen, KBufPtr, pbKBL, Key_nr)
         If btrGetDirectRecord = 0 Then
             DBtoStruct(DBufPtr, DataBufLen)
         End If
+        Runtime.InteropServices.Marshal.FreeHGlobal(KBufPtr)
         Runtime.InteropServices.Marshal.FreeHGlobal(DBufPtr)
     End Function
     Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName,
@@ -1598,14 +1602,16 @@ Partial Public Class BtrieveTable7
                                                    ByVal ClientId() As Byte) As Short
         Dim DataBufLen As Short = 121
         Dim DBufPtr As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(DataBufLen)
+        Dim KBufPtr As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         ' The percentage goes in the first two bytes of the data buffer, in hundredths of a
         ' percent from 0 to 10000, so 5000 is the middle. The engine overwrites the buffer with
         ' the record found, and Keys is not updated.
         Cmmn_WriteInt16(DBufPtr, 0, Percentage)
-        btrGetByPercentage = Func.BTRCALLID(CType(Lock_Bias + 44, Short), pvPB, DBufPtr, DataBufLen, IntPtr.Zero, 0, Key_nr, ClientId)
+        btrGetByPercentage = Func.BTRCALLID(CType(Lock_Bias + 44, Short), pvPB, DBufPtr, DataBufLen, KBufPtr, pbKBL, Key_nr, ClientId)
         If btrGetByPercentage = 0 Then
             DBtoStruct(DBufPtr, DataBufLen)
         End If
+        Runtime.InteropServices.Marshal.FreeHGlobal(KBufPtr)
         Runtime.InteropServices.Marshal.FreeHGlobal(DBufPtr)
     End Function
     Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName,
@@ -1613,11 +1619,13 @@ Partial Public Class BtrieveTable7
                                                    ByVal Lock_Bias As RecordLocks) As Short
         Dim DataBufLen As Short = 121
         Dim DBufPtr As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(DataBufLen)
+        Dim KBufPtr As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt16(DBufPtr, 0, Percentage)
-        btrGetByPercentage = Func.BTRCALL(CType(Lock_Bias + 44, Short), pvPB, DBufPtr, DataBufLen, IntPtr.Zero, 0, Key_nr)
+        btrGetByPercentage = Func.BTRCALL(CType(Lock_Bias + 44, Short), pvPB, DBufPtr, DataBufLen, KBufPtr, pbKBL, Key_nr)
         If btrGetByPercentage = 0 Then
             DBtoStruct(DBufPtr, DataBufLen)
         End If
+        Runtime.InteropServices.Marshal.FreeHGlobal(KBufPtr)
         Runtime.InteropServices.Marshal.FreeHGlobal(DBufPtr)
     End Function
     Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName,
