@@ -1537,46 +1537,50 @@ Partial Public Class BtrieveTable8
 	''' <summary>
 	''' The 4-byte position is copied to the start of the data buffer, which the engine then
 	''' overwrites with the record. Key_nr picks the index that later Get Next and Get Previous
-	''' follow. Keys is not refreshed, since no key buffer is passed.
+	''' follow. Keys is not refreshed from the key buffer.
 	''' </summary>
 	Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks, ByVal ClientId() As Byte) As Short
-		Dim pPtr1 As IntPtr
+		Dim pPtr1, pPtr2 As IntPtr
 		Dim pDBL As Short = 60
 
 		' Buffer aanmaken
 		pPtr1 = Marshal.AllocHGlobal(pDBL)
+		pPtr2 = Marshal.AllocHGlobal(pbKBL)
 
 		' Gegevenselementen in de buffer zetten
 		Cmmn_WriteInt32(pPtr1, 0, Cmmn_ReadInt32(Position, 0))
 
 		' De bestandshandler aanroepen
-		btrGetDirectRecord = BTRCALLID(Lock_Bias + 23, Me.pvPB, pPtr1, pDBL, IntPtr.Zero, 0, Key_nr, ClientId)
+		btrGetDirectRecord = BTRCALLID(Lock_Bias + 23, Me.pvPB, pPtr1, pDBL, pPtr2, Me.pbKBL, Key_nr, ClientId)
 
 		' Gegevenselementen uit de buffer verkrijgen
 		If btrGetDirectRecord = 0 Then DBtoStruct(pPtr1, pDBL)
 
 		' Buffer vrijgeven
+		Marshal.FreeHGlobal(pPtr2)
 		Marshal.FreeHGlobal(pPtr1)
 
 	End Function
 
 	Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks) As Short
-		Dim pPtr1 As IntPtr
+		Dim pPtr1, pPtr2 As IntPtr
 		Dim pDBL As Short = 60
 
 		' Buffer aanmaken
 		pPtr1 = Marshal.AllocHGlobal(pDBL)
+		pPtr2 = Marshal.AllocHGlobal(pbKBL)
 
 		' Gegevenselementen in de buffer zetten
 		Cmmn_WriteInt32(pPtr1, 0, Cmmn_ReadInt32(Position, 0))
 
 		' De bestandshandler aanroepen
-		btrGetDirectRecord = BTRCALL(Lock_Bias + 23, Me.pvPB, pPtr1, pDBL, IntPtr.Zero, 0, Key_nr)
+		btrGetDirectRecord = BTRCALL(Lock_Bias + 23, Me.pvPB, pPtr1, pDBL, pPtr2, Me.pbKBL, Key_nr)
 
 		' Gegevenselementen uit de buffer verkrijgen
 		If btrGetDirectRecord = 0 Then DBtoStruct(pPtr1, pDBL)
 
 		' Buffer vrijgeven
+		Marshal.FreeHGlobal(pPtr2)
 		Marshal.FreeHGlobal(pPtr1)
 
 	End Function
@@ -1902,25 +1906,29 @@ Partial Public Class BtrieveTable8
 	''' of the data buffer, which then receives the record. Keys is not refreshed.
 	''' </summary>
 	Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Short, ByVal Lock_Bias As RecordLocks, ByVal ClientId() As Byte) As Short
-		Dim pPtr1 As IntPtr
+		Dim pPtr1, pPtr2 As IntPtr
 		Dim pDBL As Short = 60
 
 		pPtr1 = Marshal.AllocHGlobal(pDBL)
+		pPtr2 = Marshal.AllocHGlobal(pbKBL)
 		Cmmn_WriteInt16(pPtr1, 0, Percentage)
-		btrGetByPercentage = BTRCALLID(Lock_Bias + 44, Me.pvPB, pPtr1, pDBL, IntPtr.Zero, 0, Key_nr, ClientId)
+		btrGetByPercentage = BTRCALLID(Lock_Bias + 44, Me.pvPB, pPtr1, pDBL, pPtr2, Me.pbKBL, Key_nr, ClientId)
 		If btrGetByPercentage = 0 Then DBtoStruct(pPtr1, pDBL)
+		Marshal.FreeHGlobal(pPtr2)
 		Marshal.FreeHGlobal(pPtr1)
 
 	End Function
 
 	Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Short, ByVal Lock_Bias As RecordLocks) As Short
-		Dim pPtr1 As IntPtr
+		Dim pPtr1, pPtr2 As IntPtr
 		Dim pDBL As Short = 60
 
 		pPtr1 = Marshal.AllocHGlobal(pDBL)
+		pPtr2 = Marshal.AllocHGlobal(pbKBL)
 		Cmmn_WriteInt16(pPtr1, 0, Percentage)
-		btrGetByPercentage = BTRCALL(Lock_Bias + 44, Me.pvPB, pPtr1, pDBL, IntPtr.Zero, 0, Key_nr)
+		btrGetByPercentage = BTRCALL(Lock_Bias + 44, Me.pvPB, pPtr1, pDBL, pPtr2, Me.pbKBL, Key_nr)
 		If btrGetByPercentage = 0 Then DBtoStruct(pPtr1, pDBL)
+		Marshal.FreeHGlobal(pPtr2)
 		Marshal.FreeHGlobal(pPtr1)
 
 	End Function
