@@ -2379,11 +2379,13 @@ Partial Public Class BtrieveTable9
         Dim dataPtr As IntPtr
         Dim dataLen As Short = 1200
         dataPtr = Marshal.AllocHGlobal(dataLen)
+        Dim keyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
         lybtrcom.Translate.Cmmn_WriteInt32(dataPtr, 0, lybtrcom.Translate.Cmmn_ReadInt32(Position, 0))
-        Dim status As Short = lybtrcom.Func.BTRCALLID(CShort(CShort(Lock_Bias) + 23), pvPB, dataPtr, dataLen, IntPtr.Zero, 0, CShort(Key_nr), ClientId)
+        Dim status As Short = lybtrcom.Func.BTRCALLID(CShort(CShort(Lock_Bias) + 23), pvPB, dataPtr, dataLen, keyPtr, pbKBL, CShort(Key_nr), ClientId)
         If status = 0 Then
             DBtoStruct(dataPtr, dataLen)
         End If
+        Marshal.FreeHGlobal(keyPtr)
         Marshal.FreeHGlobal(dataPtr)
         btrGetDirectRecord = status
     End Function
@@ -2392,11 +2394,13 @@ Partial Public Class BtrieveTable9
         Dim dataPtr As IntPtr
         Dim dataLen As Short = 1200
         dataPtr = Marshal.AllocHGlobal(dataLen)
+        Dim keyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
         lybtrcom.Translate.Cmmn_WriteInt32(dataPtr, 0, lybtrcom.Translate.Cmmn_ReadInt32(Position, 0))
-        Dim status As Short = lybtrcom.Func.BTRCALL(CShort(CShort(Lock_Bias) + 23), pvPB, dataPtr, dataLen, IntPtr.Zero, 0, CShort(Key_nr))
+        Dim status As Short = lybtrcom.Func.BTRCALL(CShort(CShort(Lock_Bias) + 23), pvPB, dataPtr, dataLen, keyPtr, pbKBL, CShort(Key_nr))
         If status = 0 Then
             DBtoStruct(dataPtr, dataLen)
         End If
+        Marshal.FreeHGlobal(keyPtr)
         Marshal.FreeHGlobal(dataPtr)
         btrGetDirectRecord = status
     End Function
@@ -2635,11 +2639,13 @@ Partial Public Class BtrieveTable9
         Dim dataPtr As IntPtr
         Dim dataLen As Short = 1200
         dataPtr = Marshal.AllocHGlobal(dataLen)
+        Dim keyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
         lybtrcom.Translate.Cmmn_WriteInt16(dataPtr, 0, Percentage)
-        Dim status As Short = lybtrcom.Func.BTRCALLID(CShort(CShort(Lock_Bias) + 44), pvPB, dataPtr, dataLen, IntPtr.Zero, 0, CShort(Key_nr), ClientId)
+        Dim status As Short = lybtrcom.Func.BTRCALLID(CShort(CShort(Lock_Bias) + 44), pvPB, dataPtr, dataLen, keyPtr, pbKBL, CShort(Key_nr), ClientId)
         If status = 0 Then
             DBtoStruct(dataPtr, dataLen)
         End If
+        Marshal.FreeHGlobal(keyPtr)
         Marshal.FreeHGlobal(dataPtr)
         btrGetByPercentage = status
     End Function
@@ -2648,11 +2654,13 @@ Partial Public Class BtrieveTable9
         Dim dataPtr As IntPtr
         Dim dataLen As Short = 1200
         dataPtr = Marshal.AllocHGlobal(dataLen)
+        Dim keyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
         lybtrcom.Translate.Cmmn_WriteInt16(dataPtr, 0, Percentage)
-        Dim status As Short = lybtrcom.Func.BTRCALL(CShort(CShort(Lock_Bias) + 44), pvPB, dataPtr, dataLen, IntPtr.Zero, 0, CShort(Key_nr))
+        Dim status As Short = lybtrcom.Func.BTRCALL(CShort(CShort(Lock_Bias) + 44), pvPB, dataPtr, dataLen, keyPtr, pbKBL, CShort(Key_nr))
         If status = 0 Then
             DBtoStruct(dataPtr, dataLen)
         End If
+        Marshal.FreeHGlobal(keyPtr)
         Marshal.FreeHGlobal(dataPtr)
         btrGetByPercentage = status
     End Function
