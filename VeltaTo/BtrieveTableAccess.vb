@@ -1572,22 +1572,25 @@ Partial Public Class BtrieveTableAccess
 
     ''' <summary>
     ''' The 4-byte position is copied into the start of the record buffer before the call, and the
-    ''' same buffer then receives the record. No key buffer is passed, so Keys is not updated.
+    ''' same buffer then receives the record. The key buffer receives the key, but Keys is not updated.
     ''' </summary>
     Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks, ByVal ClientId() As Byte) As Short
 
         Dim pvBufferL As Short = 102 'Total Length of Buffer 
         Dim pvBuffer As IntPtr
         pvBuffer = Runtime.InteropServices.Marshal.AllocHGlobal(pvBufferL)
+        Dim pvKBuffer As IntPtr
+        pvKBuffer = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
         Cmmn_WriteInt32(pvBuffer, 0, Cmmn_ReadInt32(Position, 0))
 
-        btrGetDirectRecord = BTRCALLID(CShort(Lock_Bias + 23), pvPB, pvBuffer, pvBufferL, Nothing, CShort(0), CShort(Key_nr), ClientId)
+        btrGetDirectRecord = BTRCALLID(CShort(Lock_Bias + 23), pvPB, pvBuffer, pvBufferL, pvKBuffer, pbKBL, CShort(Key_nr), ClientId)
 
         If btrGetDirectRecord = 0 Then
             DBtoStruct(pvBuffer, pvBufferL)
         End If
 
+        Runtime.InteropServices.Marshal.FreeHGlobal(pvKBuffer)
         Runtime.InteropServices.Marshal.FreeHGlobal(pvBuffer)
 
     End Function
@@ -1596,15 +1599,18 @@ Partial Public Class BtrieveTableAccess
         Dim pvBufferL As Short = 102 'Total Length of Buffer 
         Dim pvBuffer As IntPtr
         pvBuffer = Runtime.InteropServices.Marshal.AllocHGlobal(pvBufferL)
+        Dim pvKBuffer As IntPtr
+        pvKBuffer = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
         Cmmn_WriteInt32(pvBuffer, 0, Cmmn_ReadInt32(Position, 0))
 
-        btrGetDirectRecord = BTRCALL(CShort(Lock_Bias + 23), pvPB, pvBuffer, pvBufferL, Nothing, CShort(0), CShort(Key_nr))
+        btrGetDirectRecord = BTRCALL(CShort(Lock_Bias + 23), pvPB, pvBuffer, pvBufferL, pvKBuffer, pbKBL, CShort(Key_nr))
 
         If btrGetDirectRecord = 0 Then
             DBtoStruct(pvBuffer, pvBufferL)
         End If
 
+        Runtime.InteropServices.Marshal.FreeHGlobal(pvKBuffer)
         Runtime.InteropServices.Marshal.FreeHGlobal(pvBuffer)
 
     End Function
@@ -1846,14 +1852,17 @@ Partial Public Class BtrieveTableAccess
         Dim pvBufferL As Short = 102 'Total Length of Buffer 
         Dim pvBuffer As IntPtr
         pvBuffer = Runtime.InteropServices.Marshal.AllocHGlobal(pvBufferL)
+        Dim pvKBuffer As IntPtr
+        pvKBuffer = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
         Cmmn_WriteInt16(pvBuffer, 0, Percentage)
-        btrGetByPercentage = BTRCALLID(CShort(Lock_Bias + 44), pvPB, pvBuffer, pvBufferL, Nothing, CShort(0), CShort(Key_nr), ClientId)
+        btrGetByPercentage = BTRCALLID(CShort(Lock_Bias + 44), pvPB, pvBuffer, pvBufferL, pvKBuffer, pbKBL, CShort(Key_nr), ClientId)
 
         If btrGetByPercentage = 0 Then
             DBtoStruct(pvBuffer, pvBufferL)
         End If
 
+        Runtime.InteropServices.Marshal.FreeHGlobal(pvKBuffer)
         Runtime.InteropServices.Marshal.FreeHGlobal(pvBuffer)
 
     End Function
@@ -1862,14 +1871,17 @@ Partial Public Class BtrieveTableAccess
         Dim pvBufferL As Short = 102 'Total Length of Buffer 
         Dim pvBuffer As IntPtr
         pvBuffer = Runtime.InteropServices.Marshal.AllocHGlobal(pvBufferL)
+        Dim pvKBuffer As IntPtr
+        pvKBuffer = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
         Cmmn_WriteInt16(pvBuffer, 0, Percentage)
-        btrGetByPercentage = BTRCALL(CShort(Lock_Bias + 44), pvPB, pvBuffer, pvBufferL, Nothing, CShort(0), CShort(Key_nr))
+        btrGetByPercentage = BTRCALL(CShort(Lock_Bias + 44), pvPB, pvBuffer, pvBufferL, pvKBuffer, pbKBL, CShort(Key_nr))
 
         If btrGetByPercentage = 0 Then
             DBtoStruct(pvBuffer, pvBufferL)
         End If
 
+        Runtime.InteropServices.Marshal.FreeHGlobal(pvKBuffer)
         Runtime.InteropServices.Marshal.FreeHGlobal(pvBuffer)
 
     End Function
