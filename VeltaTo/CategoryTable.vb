@@ -1266,22 +1266,25 @@ Partial Public Class CategoryTable
     End Function
     ''' <summary>
     ''' Get Direct reads the 4-byte position from the start of the data buffer, and the record then
-    ''' overwrites it. No key buffer is passed, so Keys is not updated.
+    ''' overwrites it. The key buffer receives the key, but Keys is not updated.
     ''' </summary>
     Overridable Function btrGetDirectRecord(Key_nr As KeyName, Position As IntPtr, Lock_Bias As RecordLocks, ClientId() As Byte) As Short
 
         Dim pDatLen As Short = 60s
         Dim pDatPtr As IntPtr
         pDatPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pDatLen)
+        Dim pKeyPtr As IntPtr
+        pKeyPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         Dim nBtrv32 As Short
         lybtrcom.Translate.Cmmn_WriteInt32(pDatPtr, 0I, lybtrcom.Translate.Cmmn_ReadInt32(Position, 0I))
 
-        nBtrv32 = lybtrcom.Func.BTRCALLID(&H17I + Lock_Bias, pvPB, pDatPtr, pDatLen, System.IntPtr.Zero, 0s, Key_nr, ClientId)
+        nBtrv32 = lybtrcom.Func.BTRCALLID(&H17I + Lock_Bias, pvPB, pDatPtr, pDatLen, pKeyPtr, pbKBL, Key_nr, ClientId)
 
         If nBtrv32 = 0s Then
             DBtoStruct(pDatPtr, pDatLen)
 
         End If
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(pKeyPtr)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pDatPtr)
 
         btrGetDirectRecord = nBtrv32
@@ -1291,15 +1294,18 @@ Partial Public Class CategoryTable
         Dim pDatLen As Short = 60s
         Dim pDatPtr As IntPtr
         pDatPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pDatLen)
+        Dim pKeyPtr As IntPtr
+        pKeyPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         Dim nBtrv32 As Short
         lybtrcom.Translate.Cmmn_WriteInt32(pDatPtr, 0I, lybtrcom.Translate.Cmmn_ReadInt32(Position, 0I))
 
-        nBtrv32 = lybtrcom.Func.BTRCALL(&H17I + Lock_Bias, pvPB, pDatPtr, pDatLen, System.IntPtr.Zero, 0s, Key_nr)
+        nBtrv32 = lybtrcom.Func.BTRCALL(&H17I + Lock_Bias, pvPB, pDatPtr, pDatLen, pKeyPtr, pbKBL, Key_nr)
 
         If nBtrv32 = 0s Then
             DBtoStruct(pDatPtr, pDatLen)
 
         End If
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(pKeyPtr)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pDatPtr)
 
         btrGetDirectRecord = nBtrv32
@@ -1574,15 +1580,18 @@ Partial Public Class CategoryTable
         Dim pDatLen As Short = 60s
         Dim pDatPtr As IntPtr
         pDatPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pDatLen)
+        Dim pKeyPtr As IntPtr
+        pKeyPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         Dim nBtrv32 As Short
         lybtrcom.Translate.Cmmn_WriteInt16(pDatPtr, 0I, Percentage)
 
-        nBtrv32 = lybtrcom.Func.BTRCALLID(&H2CI + Lock_Bias, pvPB, pDatPtr, pDatLen, System.IntPtr.Zero, 0s, Key_nr, ClientId)
+        nBtrv32 = lybtrcom.Func.BTRCALLID(&H2CI + Lock_Bias, pvPB, pDatPtr, pDatLen, pKeyPtr, pbKBL, Key_nr, ClientId)
 
         If nBtrv32 = 0s Then
             DBtoStruct(pDatPtr, pDatLen)
 
         End If
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(pKeyPtr)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pDatPtr)
 
         btrGetByPercentage = nBtrv32
@@ -1592,15 +1601,18 @@ Partial Public Class CategoryTable
         Dim pDatLen As Short = 60s
         Dim pDatPtr As IntPtr
         pDatPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pDatLen)
+        Dim pKeyPtr As IntPtr
+        pKeyPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         Dim nBtrv32 As Short
         lybtrcom.Translate.Cmmn_WriteInt16(pDatPtr, 0I, Percentage)
 
-        nBtrv32 = lybtrcom.Func.BTRCALL(&H2CI + Lock_Bias, pvPB, pDatPtr, pDatLen, System.IntPtr.Zero, 0s, Key_nr)
+        nBtrv32 = lybtrcom.Func.BTRCALL(&H2CI + Lock_Bias, pvPB, pDatPtr, pDatLen, pKeyPtr, pbKBL, Key_nr)
 
         If nBtrv32 = 0s Then
             DBtoStruct(pDatPtr, pDatLen)
 
         End If
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(pKeyPtr)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pDatPtr)
 
         btrGetByPercentage = nBtrv32
