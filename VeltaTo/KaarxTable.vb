@@ -2724,22 +2724,26 @@ Partial Public Class KaarxTable
     Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks, ByVal ClientId As Byte()) As Int16
         Dim dataLen As Int16 = 1000
         Dim dataPtr As IntPtr = Marshal.AllocHGlobal(dataLen)
+        Dim keyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
         lybtrcom.Translate.Cmmn_WriteInt32(dataPtr, 0, lybtrcom.Translate.Cmmn_ReadInt32(Position, 0))
-        Dim status As Int16 = lybtrcom.Func.BTRCALLID(CShort(Lock_Bias + 23), pvPB, dataPtr, dataLen, IntPtr.Zero, 0, CShort(Key_nr), ClientId)
+        Dim status As Int16 = lybtrcom.Func.BTRCALLID(CShort(Lock_Bias + 23), pvPB, dataPtr, dataLen, keyPtr, pbKBL, CShort(Key_nr), ClientId)
         If status = 0 Then
             DBtoStruct(dataPtr, dataLen)
         End If
+        Marshal.FreeHGlobal(keyPtr)
         Marshal.FreeHGlobal(dataPtr)
         Return status
     End Function
     Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks) As Int16
         Dim dataLen As Int16 = 1000
         Dim dataPtr As IntPtr = Marshal.AllocHGlobal(dataLen)
+        Dim keyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
         lybtrcom.Translate.Cmmn_WriteInt32(dataPtr, 0, lybtrcom.Translate.Cmmn_ReadInt32(Position, 0))
-        Dim status As Int16 = lybtrcom.Func.BTRCALL(CShort(Lock_Bias + 23), pvPB, dataPtr, dataLen, IntPtr.Zero, 0, CShort(Key_nr))
+        Dim status As Int16 = lybtrcom.Func.BTRCALL(CShort(Lock_Bias + 23), pvPB, dataPtr, dataLen, keyPtr, pbKBL, CShort(Key_nr))
         If status = 0 Then
             DBtoStruct(dataPtr, dataLen)
         End If
+        Marshal.FreeHGlobal(keyPtr)
         Marshal.FreeHGlobal(dataPtr)
         Return status
     End Function
@@ -2944,22 +2948,26 @@ Partial Public Class KaarxTable
     Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Int16, ByVal Lock_Bias As RecordLocks, ByVal ClientId As Byte()) As Int16
         Dim dataLen As Int16 = 1000
         Dim dataPtr As IntPtr = Marshal.AllocHGlobal(dataLen)
+        Dim keyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
         lybtrcom.Translate.Cmmn_WriteInt16(dataPtr, 0, Percentage)
-        Dim status As Int16 = lybtrcom.Func.BTRCALLID(CShort(Lock_Bias + 44), pvPB, dataPtr, dataLen, IntPtr.Zero, 0, CShort(Key_nr), ClientId)
+        Dim status As Int16 = lybtrcom.Func.BTRCALLID(CShort(Lock_Bias + 44), pvPB, dataPtr, dataLen, keyPtr, pbKBL, CShort(Key_nr), ClientId)
         If status = 0 Then
             DBtoStruct(dataPtr, dataLen)
         End If
+        Marshal.FreeHGlobal(keyPtr)
         Marshal.FreeHGlobal(dataPtr)
         Return status
     End Function
     Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Int16, ByVal Lock_Bias As RecordLocks) As Int16
         Dim dataLen As Int16 = 1000
         Dim dataPtr As IntPtr = Marshal.AllocHGlobal(dataLen)
+        Dim keyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
         lybtrcom.Translate.Cmmn_WriteInt16(dataPtr, 0, Percentage)
-        Dim status As Int16 = lybtrcom.Func.BTRCALL(CShort(Lock_Bias + 44), pvPB, dataPtr, dataLen, IntPtr.Zero, 0, CShort(Key_nr))
+        Dim status As Int16 = lybtrcom.Func.BTRCALL(CShort(Lock_Bias + 44), pvPB, dataPtr, dataLen, keyPtr, pbKBL, CShort(Key_nr))
         If status = 0 Then
             DBtoStruct(dataPtr, dataLen)
         End If
+        Marshal.FreeHGlobal(keyPtr)
         Marshal.FreeHGlobal(dataPtr)
         Return status
     End Function
