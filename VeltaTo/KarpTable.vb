@@ -3392,12 +3392,14 @@ Partial Public Class KarpTable
         Dim iDBL As Short = 366               'Defined in btrieve-function (maximum estimate)
 
         pvPtr2 = Marshal.AllocHGlobal(iDBL)
+        Dim pvPtr4 As IntPtr = Marshal.AllocHGlobal(pbKBL)     'Key Buffer
         ' Position must point to at least 4 readable bytes.
         Cmmn_WriteInt32(pvPtr2, 0, Cmmn_ReadInt32(Position, 0))
-        pResult = BTRCALLID(CShort(CShort(Lock_Bias) + 23), pvPB, pvPtr2, iDBL, IntPtr.Zero, 0, CShort(Key_nr), ClientId)
+        pResult = BTRCALLID(CShort(CShort(Lock_Bias) + 23), pvPB, pvPtr2, iDBL, pvPtr4, pbKBL, CShort(Key_nr), ClientId)
         If pResult = 0 Then
             DBtoStruct(pvPtr2, iDBL)
         End If
+        Marshal.FreeHGlobal(pvPtr4)
         Marshal.FreeHGlobal(pvPtr2)
 
         btrGetDirectRecord = pResult
@@ -3412,11 +3414,13 @@ Partial Public Class KarpTable
         Dim iDBL As Short = 366               'Defined in btrieve-function (maximum estimate)
 
         pvPtr2 = Marshal.AllocHGlobal(iDBL)
+        Dim pvPtr4 As IntPtr = Marshal.AllocHGlobal(pbKBL)     'Key Buffer
         Cmmn_WriteInt32(pvPtr2, 0, Cmmn_ReadInt32(Position, 0))
-        pResult = BTRCALL(CShort(CShort(Lock_Bias) + 23), pvPB, pvPtr2, iDBL, IntPtr.Zero, 0, CShort(Key_nr))
+        pResult = BTRCALL(CShort(CShort(Lock_Bias) + 23), pvPB, pvPtr2, iDBL, pvPtr4, pbKBL, CShort(Key_nr))
         If pResult = 0 Then
             DBtoStruct(pvPtr2, iDBL)
         End If
+        Marshal.FreeHGlobal(pvPtr4)
         Marshal.FreeHGlobal(pvPtr2)
 
         btrGetDirectRecord = pResult
@@ -3731,14 +3735,16 @@ Partial Public Class KarpTable
         Dim iDBL As Short = 366                'Adjust this value if Layout of structure changed!
 
         pvPtr2 = Marshal.AllocHGlobal(iDBL)
+        Dim pvPtr4 As IntPtr = Marshal.AllocHGlobal(pbKBL)     'Key Buffer
 
         Cmmn_WriteInt16(pvPtr2, 0, Percentage)
 
-        pResult = BTRCALLID(CShort(CShort(Lock_Bias) + 44), pvPB, pvPtr2, iDBL, IntPtr.Zero, 0, CShort(Key_nr), ClientId)
+        pResult = BTRCALLID(CShort(CShort(Lock_Bias) + 44), pvPB, pvPtr2, iDBL, pvPtr4, pbKBL, CShort(Key_nr), ClientId)
         If pResult = 0 Then
             DBtoStruct(pvPtr2, iDBL)
         End If
 
+        Marshal.FreeHGlobal(pvPtr4)
         Marshal.FreeHGlobal(pvPtr2)
 
         btrGetByPercentage = pResult
@@ -3753,14 +3759,16 @@ Partial Public Class KarpTable
         Dim iDBL As Short = 366                'Adjust this value if Layout of structure changed!
 
         pvPtr2 = Marshal.AllocHGlobal(iDBL)
+        Dim pvPtr4 As IntPtr = Marshal.AllocHGlobal(pbKBL)     'Key Buffer
 
         Cmmn_WriteInt16(pvPtr2, 0, Percentage)
 
-        pResult = BTRCALL(CShort(CShort(Lock_Bias) + 44), pvPB, pvPtr2, iDBL, IntPtr.Zero, 0, CShort(Key_nr))
+        pResult = BTRCALL(CShort(CShort(Lock_Bias) + 44), pvPB, pvPtr2, iDBL, pvPtr4, pbKBL, CShort(Key_nr))
         If pResult = 0 Then
             DBtoStruct(pvPtr2, iDBL)
         End If
 
+        Marshal.FreeHGlobal(pvPtr4)
         Marshal.FreeHGlobal(pvPtr2)
 
         btrGetByPercentage = pResult
