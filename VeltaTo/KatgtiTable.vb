@@ -1370,13 +1370,16 @@ Dim x As Int32
 Dim pDataBuff As IntPtr
 Dim pDataBufferLen As Int16 = 50
 pDataBuff = Marshal.AllocHGlobal(pDataBufferLen)
+Dim pKeyBuff As IntPtr
+pKeyBuff = Marshal.AllocHGlobal(pbKBL)
 ' The data buffer carries the 4-byte position in and the record out, so the position is copied
 ' into its first bytes before the call.
 Translate.Cmmn_WriteInt32(pDataBuff, 0, Translate.Cmmn_ReadInt32(Position, 0))
-x = Func.BTRCALLID(CType(Lock_Bias + 23, Int16), pvPB, pDataBuff, pDataBufferLen, IntPtr.Zero, 0, CType(Key_nr, Int16), ClientId)
+x = Func.BTRCALLID(CType(Lock_Bias + 23, Int16), pvPB, pDataBuff, pDataBufferLen, pKeyBuff, pbKBL, CType(Key_nr, Int16), ClientId)
 If x = 0 Then
 DBtoStruct(pDataBuff, pDataBufferLen)
 End If
+Marshal.FreeHGlobal(pKeyBuff)
 Marshal.FreeHGlobal(pDataBuff)
 Return CType(x, Short)
 End Function
@@ -1385,11 +1388,14 @@ Dim x As Int32
 Dim pDataBuff As IntPtr
 Dim pDataBufferLen As Int16 = 50
 pDataBuff = Marshal.AllocHGlobal(pDataBufferLen)
+Dim pKeyBuff As IntPtr
+pKeyBuff = Marshal.AllocHGlobal(pbKBL)
 Translate.Cmmn_WriteInt32(pDataBuff, 0, Translate.Cmmn_ReadInt32(Position, 0))
-x = Func.BTRCALL(CType(Lock_Bias + 23, Int16), pvPB, pDataBuff, pDataBufferLen, IntPtr.Zero, 0, CType(Key_nr, Int16))
+x = Func.BTRCALL(CType(Lock_Bias + 23, Int16), pvPB, pDataBuff, pDataBufferLen, pKeyBuff, pbKBL, CType(Key_nr, Int16))
 If x = 0 Then
 DBtoStruct(pDataBuff, pDataBufferLen)
 End If
+Marshal.FreeHGlobal(pKeyBuff)
 Marshal.FreeHGlobal(pDataBuff)
 Return CType(x, Short)
 End Function
@@ -1608,13 +1614,16 @@ Dim x As Int32
 Dim pDataBuff As IntPtr
 Dim pDataBufferLen As Int16 = 50
 pDataBuff = Marshal.AllocHGlobal(pDataBufferLen)
+Dim pKeyBuff As IntPtr
+pKeyBuff = Marshal.AllocHGlobal(pbKBL)
 ' The percentage travels in the first two bytes of the data buffer, which the call then overwrites
 ' with the record.
 Translate.Cmmn_WriteInt16(pDataBuff, 0, Percentage)
-x = Func.BTRCALLID(CType(Lock_Bias + 44, Int16), pvPB, pDataBuff, pDataBufferLen, IntPtr.Zero, 0, CType(Key_nr, Int16), ClientId)
+x = Func.BTRCALLID(CType(Lock_Bias + 44, Int16), pvPB, pDataBuff, pDataBufferLen, pKeyBuff, pbKBL, CType(Key_nr, Int16), ClientId)
 If x = 0 Then
 DBtoStruct(pDataBuff, pDataBufferLen)
 End If
+Marshal.FreeHGlobal(pKeyBuff)
 Marshal.FreeHGlobal(pDataBuff)
 Return CType(x, Short)
 End Function
@@ -1623,11 +1632,14 @@ Dim x As Int32
 Dim pDataBuff As IntPtr
 Dim pDataBufferLen As Int16 = 50
 pDataBuff = Marshal.AllocHGlobal(pDataBufferLen)
+Dim pKeyBuff As IntPtr
+pKeyBuff = Marshal.AllocHGlobal(pbKBL)
 Translate.Cmmn_WriteInt16(pDataBuff, 0, Percentage)
-x = Func.BTRCALL(CType(Lock_Bias + 44, Int16), pvPB, pDataBuff, pDataBufferLen, IntPtr.Zero, 0, CType(Key_nr, Int16))
+x = Func.BTRCALL(CType(Lock_Bias + 44, Int16), pvPB, pDataBuff, pDataBufferLen, pKeyBuff, pbKBL, CType(Key_nr, Int16))
 If x = 0 Then
 DBtoStruct(pDataBuff, pDataBufferLen)
 End If
+Marshal.FreeHGlobal(pKeyBuff)
 Marshal.FreeHGlobal(pDataBuff)
 Return CType(x, Short)
 End Function
