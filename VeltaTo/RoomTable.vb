@@ -1228,28 +1228,32 @@ Partial Public Class RoomTable
 
     Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks, ByVal ClientId() As Byte) As Short
         Dim pDTAL As Short = 85
-        Dim pDTAPTR As IntPtr
+        Dim pDTAPTR, pKEYPTR As IntPtr
         pDTAPTR = Marshal.AllocHGlobal(pDTAL)
+        pKEYPTR = Marshal.AllocHGlobal(pbKBL)
         ' The 4-byte position is placed at the start of the data buffer, and on success the record
         ' overwrites it. Position must point to at least 4 readable bytes, such as those filled by
         ' btrGetPosition.
         Call Cmmn_WriteInt32(pDTAPTR, 0, Cmmn_ReadInt32(Position, 0))
-        btrGetDirectRecord = Func.BTRCALLID(23 + Lock_Bias, pvPB, pDTAPTR, pDTAL, Nothing, 0, Key_nr, ClientId)
+        btrGetDirectRecord = Func.BTRCALLID(23 + Lock_Bias, pvPB, pDTAPTR, pDTAL, pKEYPTR, pbKBL, Key_nr, ClientId)
         If (btrGetDirectRecord = 0) Then
             DBtoStruct(pDTAPTR, pDTAL)
         End If
+        Marshal.FreeHGlobal(pKEYPTR)
         Marshal.FreeHGlobal(pDTAPTR)
     End Function
 
     Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks) As Short
         Dim pDTAL As Short = 85
-        Dim pDTAPTR As IntPtr
+        Dim pDTAPTR, pKEYPTR As IntPtr
         pDTAPTR = Marshal.AllocHGlobal(pDTAL)
+        pKEYPTR = Marshal.AllocHGlobal(pbKBL)
         Call Cmmn_WriteInt32(pDTAPTR, 0, Cmmn_ReadInt32(Position, 0))
-        btrGetDirectRecord = Func.BTRCALL(23 + Lock_Bias, pvPB, pDTAPTR, pDTAL, Nothing, 0, Key_nr)
+        btrGetDirectRecord = Func.BTRCALL(23 + Lock_Bias, pvPB, pDTAPTR, pDTAL, pKEYPTR, pbKBL, Key_nr)
         If (btrGetDirectRecord = 0) Then
             DBtoStruct(pDTAPTR, pDTAL)
         End If
+        Marshal.FreeHGlobal(pKEYPTR)
         Marshal.FreeHGlobal(pDTAPTR)
     End Function
 
@@ -1456,27 +1460,31 @@ Partial Public Class RoomTable
 
     Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Short, ByVal Lock_Bias As RecordLocks, ByVal ClientId() As Byte) As Short
         Dim pDTAL As Short = 85
-        Dim pDTAPTR As IntPtr
+        Dim pDTAPTR, pKEYPTR As IntPtr
         pDTAPTR = Marshal.AllocHGlobal(pDTAL)
+        pKEYPTR = Marshal.AllocHGlobal(pbKBL)
         ' The percentage is written into the first two bytes of the data buffer. On success, the
         ' record found overwrites the whole buffer.
         Call Cmmn_WriteInt16(pDTAPTR, 0, Percentage)
-        btrGetByPercentage = Func.BTRCALLID(44 + Lock_Bias, pvPB, pDTAPTR, pDTAL, Nothing, 0, Key_nr, ClientId)
+        btrGetByPercentage = Func.BTRCALLID(44 + Lock_Bias, pvPB, pDTAPTR, pDTAL, pKEYPTR, pbKBL, Key_nr, ClientId)
         If (btrGetByPercentage = 0) Then
             DBtoStruct(pDTAPTR, pDTAL)
         End If
+        Marshal.FreeHGlobal(pKEYPTR)
         Marshal.FreeHGlobal(pDTAPTR)
     End Function
 
     Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Short, ByVal Lock_Bias As RecordLocks) As Short
         Dim pDTAL As Short = 85
-        Dim pDTAPTR As IntPtr
+        Dim pDTAPTR, pKEYPTR As IntPtr
         pDTAPTR = Marshal.AllocHGlobal(pDTAL)
+        pKEYPTR = Marshal.AllocHGlobal(pbKBL)
         Call Cmmn_WriteInt16(pDTAPTR, 0, Percentage)
-        btrGetByPercentage = Func.BTRCALL(44 + Lock_Bias, pvPB, pDTAPTR, pDTAL, Nothing, 0, Key_nr)
+        btrGetByPercentage = Func.BTRCALL(44 + Lock_Bias, pvPB, pDTAPTR, pDTAL, pKEYPTR, pbKBL, Key_nr)
         If (btrGetByPercentage = 0) Then
             DBtoStruct(pDTAPTR, pDTAL)
         End If
+        Marshal.FreeHGlobal(pKEYPTR)
         Marshal.FreeHGlobal(pDTAPTR)
     End Function
 
