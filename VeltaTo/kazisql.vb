@@ -1366,14 +1366,17 @@ Partial Public Class BtrieveTable31
 		Dim vDBL As Int16 = 498
 		Dim vPtrDB As IntPtr
 		vPtrDB = Marshal.AllocHGlobal(vDBL)
+		Dim vPtrKB As IntPtr
+		vPtrKB = Marshal.AllocHGlobal(pbKBL)
 		' The position comes from the caller's 4 bytes into the start of the data buffer, which
 		' the engine then overwrites with the record. Position must point to 4 readable bytes,
 		' such as those btrGetPosition filled.
 		Translate.Cmmn_WriteInt32(vPtrDB, 0, Translate.Cmmn_ReadInt32(Position, 0))
-		Dim rVal As Int16 = Func.BTRCALLID(Lock_Bias + 23, pvPB, vPtrDB, vDBL, IntPtr.Zero, 0, Key_nr, ClientId)
+		Dim rVal As Int16 = Func.BTRCALLID(Lock_Bias + 23, pvPB, vPtrDB, vDBL, vPtrKB, pbKBL, Key_nr, ClientId)
 		If rVal = 0 Then
 			DBtoStruct(vPtrDB, vDBL)
 		End If
+		Marshal.FreeHGlobal(vPtrKB)
 		Marshal.FreeHGlobal(vPtrDB)
 		btrGetDirectRecord = rVal
 
@@ -1383,11 +1386,14 @@ Partial Public Class BtrieveTable31
 		Dim vDBL As Int16 = 498
 		Dim vPtrDB As IntPtr
 		vPtrDB = Marshal.AllocHGlobal(vDBL)
+		Dim vPtrKB As IntPtr
+		vPtrKB = Marshal.AllocHGlobal(pbKBL)
 		Translate.Cmmn_WriteInt32(vPtrDB, 0, Translate.Cmmn_ReadInt32(Position, 0))
-		Dim rVal As Int16 = Func.BTRCALL(Lock_Bias + 23, pvPB, vPtrDB, vDBL, IntPtr.Zero, 0, Key_nr)
+		Dim rVal As Int16 = Func.BTRCALL(Lock_Bias + 23, pvPB, vPtrDB, vDBL, vPtrKB, pbKBL, Key_nr)
 		If rVal = 0 Then
 			DBtoStruct(vPtrDB, vDBL)
 		End If
+		Marshal.FreeHGlobal(vPtrKB)
 		Marshal.FreeHGlobal(vPtrDB)
 		btrGetDirectRecord = rVal
 
@@ -1618,13 +1624,16 @@ Partial Public Class BtrieveTable31
 		Dim vDBL As Int16 = 498
 		Dim vPtrDB As IntPtr
 		vPtrDB = Marshal.AllocHGlobal(vDBL)
+		Dim vPtrKB As IntPtr
+		vPtrKB = Marshal.AllocHGlobal(pbKBL)
 		' The percentage goes at the start of the data buffer, in hundredths of a percent: 5000 is
 		' halfway. The engine then overwrites the buffer with the record.
 		Translate.Cmmn_WriteInt16(vPtrDB, 0, Percentage)
-		Dim rVal As Int16 = Func.BTRCALLID(Lock_Bias + 44, pvPB, vPtrDB, vDBL, IntPtr.Zero, 0, Key_nr, ClientId)
+		Dim rVal As Int16 = Func.BTRCALLID(Lock_Bias + 44, pvPB, vPtrDB, vDBL, vPtrKB, pbKBL, Key_nr, ClientId)
 		If rVal = 0 Then
 			DBtoStruct(vPtrDB, vDBL)
 		End If
+		Marshal.FreeHGlobal(vPtrKB)
 		Marshal.FreeHGlobal(vPtrDB)
 		btrGetByPercentage = rVal
 
@@ -1634,11 +1643,14 @@ Partial Public Class BtrieveTable31
 		Dim vDBL As Int16 = 498
 		Dim vPtrDB As IntPtr
 		vPtrDB = Marshal.AllocHGlobal(vDBL)
+		Dim vPtrKB As IntPtr
+		vPtrKB = Marshal.AllocHGlobal(pbKBL)
 		Translate.Cmmn_WriteInt16(vPtrDB, 0, Percentage)
-		Dim rVal As Int16 = Func.BTRCALL(Lock_Bias + 44, pvPB, vPtrDB, vDBL, IntPtr.Zero, 0, Key_nr)
+		Dim rVal As Int16 = Func.BTRCALL(Lock_Bias + 44, pvPB, vPtrDB, vDBL, vPtrKB, pbKBL, Key_nr)
 		If rVal = 0 Then
 			DBtoStruct(vPtrDB, vDBL)
 		End If
+		Marshal.FreeHGlobal(vPtrKB)
 		Marshal.FreeHGlobal(vPtrDB)
 		btrGetByPercentage = rVal
 
