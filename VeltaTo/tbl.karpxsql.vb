@@ -1352,20 +1352,24 @@ Partial Public Class BtrieveTable20
     Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks, ByVal ClientId() As Byte) As Short
         Dim BufferLength As Short = 67 'size of record
         Dim DataBuffer As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(BufferLength)
+        Dim negative As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CType(Me.pbKBL, Integer))
         ' Position must point to at least 4 readable bytes, such as those filled by
         ' btrGetPosition.
         lybtrcom.Translate.Cmmn_WriteInt32(DataBuffer, 0, lybtrcom.Translate.Cmmn_ReadInt32(Position, 0))
-        Dim btrstat As Short = lybtrcom.Func.BTRCALLID(CType(Lock_Bias, Short) + 23S, Me.pvPB, DataBuffer, BufferLength, IntPtr.Zero, 0, CType(Key_nr, Short), ClientId)
+        Dim btrstat As Short = lybtrcom.Func.BTRCALLID(CType(Lock_Bias, Short) + 23S, Me.pvPB, DataBuffer, BufferLength, negative, Me.pbKBL, CType(Key_nr, Short), ClientId)
         If btrstat = 0 Then Me.DBtoStruct(DataBuffer, BufferLength)
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(negative)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(DataBuffer)
         Return btrstat
     End Function 'btrGetDirectRecord
     Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks) As Short
         Dim BufferLength As Short = 67 'size of record
         Dim DataBuffer As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CType(BufferLength, Integer))
+        Dim negative As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CType(Me.pbKBL, Integer))
         lybtrcom.Translate.Cmmn_WriteInt32(DataBuffer, 0, lybtrcom.Translate.Cmmn_ReadInt32(Position, 0))
-        Dim btrstat As Short = lybtrcom.Func.BTRCALL(CType(Lock_Bias, Short) + 23S, Me.pvPB, DataBuffer, BufferLength, IntPtr.Zero, 0, CType(Key_nr, Short))
+        Dim btrstat As Short = lybtrcom.Func.BTRCALL(CType(Lock_Bias, Short) + 23S, Me.pvPB, DataBuffer, BufferLength, negative, Me.pbKBL, CType(Key_nr, Short))
         If btrstat = 0 Then Me.DBtoStruct(DataBuffer, BufferLength)
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(negative)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(DataBuffer)
         Return btrstat
     End Function 'btrGetDirectRecord
@@ -1551,18 +1555,22 @@ Partial Public Class BtrieveTable20
     Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Short, ByVal Lock_Bias As RecordLocks, ByVal ClientId() As Byte) As Short
         Dim BufferLength As Short = 67S 'size of record
         Dim DataBuffer As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CType(BufferLength, Integer))
+        Dim negative As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CType(Me.pbKBL, Integer))
         lybtrcom.Translate.Cmmn_WriteInt16(DataBuffer, 0, Percentage)
-        Dim btrstat As Short = lybtrcom.Func.BTRCALLID(CType(Lock_Bias, Short) + 44S, Me.pvPB, DataBuffer, BufferLength, IntPtr.Zero, 0, CType(Key_nr, Short), ClientId)
+        Dim btrstat As Short = lybtrcom.Func.BTRCALLID(CType(Lock_Bias, Short) + 44S, Me.pvPB, DataBuffer, BufferLength, negative, Me.pbKBL, CType(Key_nr, Short), ClientId)
         If btrstat = 0 Then Me.DBtoStruct(DataBuffer, BufferLength)
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(negative)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(DataBuffer)
         Return btrstat
     End Function 'btrGetByPercentage
     Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Short, ByVal Lock_Bias As RecordLocks) As Short
         Dim BufferLength As Short = 67S 'size of record
         Dim DataBuffer As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CType(BufferLength, Integer))
+        Dim negative As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CType(Me.pbKBL, Integer))
         lybtrcom.Translate.Cmmn_WriteInt16(DataBuffer, 0, Percentage)
-        Dim btrstat As Short = lybtrcom.Func.BTRCALL(CType(Lock_Bias, Short) + 44S, Me.pvPB, DataBuffer, BufferLength, IntPtr.Zero, 0, CType(Key_nr, Short))
+        Dim btrstat As Short = lybtrcom.Func.BTRCALL(CType(Lock_Bias, Short) + 44S, Me.pvPB, DataBuffer, BufferLength, negative, Me.pbKBL, CType(Key_nr, Short))
         If btrstat = 0 Then Me.DBtoStruct(DataBuffer, BufferLength)
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(negative)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(DataBuffer)
         Return btrstat
     End Function 'btrGetByPercentage
