@@ -2755,13 +2755,15 @@ Partial Public Class tblkagasql
         Dim lLen1 As Short
         lLen1 = 4000S
         lPtr1 = Runtime.InteropServices.Marshal.AllocHGlobal(lLen1)
+        Dim lPtr2 As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
         Cmmn_WriteInt32(lPtr1, 0, Cmmn_ReadInt32(Position, 0))
 
-        Dim lStat As Short = BTRCALLID(CShort(Lock_Bias + 23), pvPB, lPtr1, lLen1, IntPtr.Zero, 0, CShort(Key_nr), ClientId)
+        Dim lStat As Short = BTRCALLID(CShort(Lock_Bias + 23), pvPB, lPtr1, lLen1, lPtr2, pbKBL, CShort(Key_nr), ClientId)
         If lStat = 0 Then
             DBtoStruct(lPtr1, lLen1)
         End If
+        Runtime.InteropServices.Marshal.FreeHGlobal(lPtr2)
         Runtime.InteropServices.Marshal.FreeHGlobal(lPtr1)
 
         Return lStat
@@ -2775,13 +2777,15 @@ Partial Public Class tblkagasql
         Dim lLen1 As Short
         lLen1 = 4000S
         lPtr1 = Runtime.InteropServices.Marshal.AllocHGlobal(lLen1)
+        Dim lPtr2 As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
         Cmmn_WriteInt32(lPtr1, 0, Cmmn_ReadInt32(Position, 0))
 
-        Dim lStat As Short = BTRCALL(CShort(Lock_Bias + 23), pvPB, lPtr1, lLen1, IntPtr.Zero, 0, CShort(Key_nr))
+        Dim lStat As Short = BTRCALL(CShort(Lock_Bias + 23), pvPB, lPtr1, lLen1, lPtr2, pbKBL, CShort(Key_nr))
         If lStat = 0 Then
             DBtoStruct(lPtr1, lLen1)
         End If
+        Runtime.InteropServices.Marshal.FreeHGlobal(lPtr2)
         Runtime.InteropServices.Marshal.FreeHGlobal(lPtr1)
 
         Return lStat
@@ -3112,12 +3116,14 @@ Partial Public Class tblkagasql
         Dim lLen1 As Short
         lLen1 = 4000S
         lPtr1 = Runtime.InteropServices.Marshal.AllocHGlobal(lLen1)
+        Dim lPtr2 As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
         Cmmn_WriteInt16(lPtr1, 0, Percentage)
-        Dim lStat As Short = BTRCALLID(CShort(Lock_Bias + 44), pvPB, lPtr1, lLen1, IntPtr.Zero, 0, CShort(Key_nr), ClientId)
+        Dim lStat As Short = BTRCALLID(CShort(Lock_Bias + 44), pvPB, lPtr1, lLen1, lPtr2, pbKBL, CShort(Key_nr), ClientId)
         If lStat = 0 Then
             DBtoStruct(lPtr1, lLen1)
         End If
+        Runtime.InteropServices.Marshal.FreeHGlobal(lPtr2)
         Runtime.InteropServices.Marshal.FreeHGlobal(lPtr1)
 
         Return lStat
@@ -3131,12 +3137,14 @@ Partial Public Class tblkagasql
         Dim lLen1 As Short
         lLen1 = 4000S
         lPtr1 = Runtime.InteropServices.Marshal.AllocHGlobal(lLen1)
+        Dim lPtr2 As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
         Cmmn_WriteInt16(lPtr1, 0, Percentage)
-        Dim lStat As Short = BTRCALL(CShort(Lock_Bias + 44), pvPB, lPtr1, lLen1, IntPtr.Zero, 0, CShort(Key_nr))
+        Dim lStat As Short = BTRCALL(CShort(Lock_Bias + 44), pvPB, lPtr1, lLen1, lPtr2, pbKBL, CShort(Key_nr))
         If lStat = 0 Then
             DBtoStruct(lPtr1, lLen1)
         End If
+        Runtime.InteropServices.Marshal.FreeHGlobal(lPtr2)
         Runtime.InteropServices.Marshal.FreeHGlobal(lPtr1)
 
         Return lStat
