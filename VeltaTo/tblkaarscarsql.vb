@@ -1844,20 +1844,22 @@ Partial Public Class tblkaarscarsql
     Public Overridable Function btrGetDirectRecord _
     (ByVal Key_nr As KeyName, ByVal Position As IntPtr, _
     ByVal Lock_Bias As RecordLocks, ByVal ClientId() As Byte) As Short
-        Dim lAnzNrToPtr As IntPtr
+        Dim lAnzNrToPtr, lKeyBufPtr As IntPtr
         Dim lAnzNr As Short
 
         lAnzNr = 230
         lAnzNrToPtr = AllocHGlobal(lAnzNr)
+        lKeyBufPtr = AllocHGlobal(pbKBL)
 
         ' The engine reads the position from the start of the data buffer, then overwrites the
         ' buffer with the record.
         Cmmn_WriteInt32(lAnzNrToPtr, 0, Cmmn_ReadInt32(Position, 0))
         btrGetDirectRecord = _
         BTRCALLID((Lock_Bias + 23), _
-        pvPB, lAnzNrToPtr, lAnzNr, IntPtr.Zero, _
-        0S, Key_nr, ClientId)
+        pvPB, lAnzNrToPtr, lAnzNr, lKeyBufPtr, _
+        pbKBL, Key_nr, ClientId)
         If btrGetDirectRecord = 0 Then DBtoStruct(lAnzNrToPtr, lAnzNr)
+        FreeHGlobal(lKeyBufPtr)
         FreeHGlobal(lAnzNrToPtr)
 
     End Function
@@ -1865,18 +1867,20 @@ Partial Public Class tblkaarscarsql
     Public Overridable Function btrGetDirectRecord _
     (ByVal Key_nr As KeyName, ByVal Position As IntPtr, _
     ByVal Lock_Bias As RecordLocks) As Short
-        Dim lAnzNrToPtr As IntPtr
+        Dim lAnzNrToPtr, lKeyBufPtr As IntPtr
         Dim lAnzNr As Short
 
         lAnzNr = 230
         lAnzNrToPtr = AllocHGlobal(lAnzNr)
+        lKeyBufPtr = AllocHGlobal(pbKBL)
 
         Cmmn_WriteInt32(lAnzNrToPtr, 0, Cmmn_ReadInt32(Position, 0))
         btrGetDirectRecord = _
         BTRCALL((Lock_Bias + 23), _
-        pvPB, lAnzNrToPtr, lAnzNr, IntPtr.Zero, 0S, Key_nr)
+        pvPB, lAnzNrToPtr, lAnzNr, lKeyBufPtr, pbKBL, Key_nr)
         If btrGetDirectRecord = 0 Then DBtoStruct(lAnzNrToPtr, lAnzNr)
 
+        FreeHGlobal(lKeyBufPtr)
         FreeHGlobal(lAnzNrToPtr)
 
     End Function
@@ -2223,20 +2227,22 @@ Partial Public Class tblkaarscarsql
                                                     ByVal ClientId() As Byte) _
                                                     As Short
 
-        Dim lAnzNrToPtr As IntPtr
+        Dim lAnzNrToPtr, lKeyBufPtr As IntPtr
         Dim lAnzNr As Short
         lAnzNr = 230
         lAnzNrToPtr = AllocHGlobal(lAnzNr)
+        lKeyBufPtr = AllocHGlobal(pbKBL)
 
         ' The percentage occupies the first 2 bytes of the data buffer, which the record then
         ' overwrites.
         Cmmn_WriteInt16(lAnzNrToPtr, 0, Percentage)
         btrGetByPercentage = _
         BTRCALLID((Lock_Bias + 44), _
-        pvPB, lAnzNrToPtr, lAnzNr, IntPtr.Zero, _
-        0S, Key_nr, ClientId)
+        pvPB, lAnzNrToPtr, lAnzNr, lKeyBufPtr, _
+        pbKBL, Key_nr, ClientId)
         If btrGetByPercentage = 0 Then DBtoStruct(lAnzNrToPtr, lAnzNr)
 
+        FreeHGlobal(lKeyBufPtr)
         FreeHGlobal(lAnzNrToPtr)
     End Function
 
@@ -2244,18 +2250,20 @@ Partial Public Class tblkaarscarsql
                                                 ByVal Lock_Bias As RecordLocks) _
                                                 As Short
 
-        Dim lAnzNrToPtr As IntPtr
+        Dim lAnzNrToPtr, lKeyBufPtr As IntPtr
         Dim lAnzNr As Short
         lAnzNr = 230
         lAnzNrToPtr = AllocHGlobal(lAnzNr)
+        lKeyBufPtr = AllocHGlobal(pbKBL)
 
         Cmmn_WriteInt16(lAnzNrToPtr, 0, Percentage)
         btrGetByPercentage = _
         BTRCALL((Lock_Bias + 44), _
-        pvPB, lAnzNrToPtr, lAnzNr, IntPtr.Zero, _
-        0S, Key_nr)
+        pvPB, lAnzNrToPtr, lAnzNr, lKeyBufPtr, _
+        pbKBL, Key_nr)
         If btrGetByPercentage = 0 Then DBtoStruct(lAnzNrToPtr, lAnzNr)
 
+        FreeHGlobal(lKeyBufPtr)
         FreeHGlobal(lAnzNrToPtr)
     End Function
 
