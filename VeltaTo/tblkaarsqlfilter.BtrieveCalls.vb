@@ -244,13 +244,15 @@ Partial Public Class tblkaarsqlfilter
     Dim lPtr As IntPtr
     Dim lLen As Short = 1387
     lPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CInt(lLen))
+    Dim dPtr As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
     ' The position goes in the first 4 bytes of the data buffer, and the engine overwrites the
     ' buffer with the record.
     Translate.Cmmn_WriteInt32(lPtr, 0, Translate.Cmmn_ReadInt32(Position, 0))
     ' Lock_Bias is added to the code: 23 + 100 = 123 reads the record with a single wait lock.
-    Dim retval As Short = Func.BTRCALLID(23 + Lock_Bias, pvPB, lPtr, lLen, IntPtr.Zero, 0, Key_nr, ClientId)
+    Dim retval As Short = Func.BTRCALLID(23 + Lock_Bias, pvPB, lPtr, lLen, dPtr, pbKBL, Key_nr, ClientId)
     ' pvFields changes only on success. On any other status it keeps the previously loaded record.
     If retval = 0 Then DBtoStruct(lPtr, lLen)
+    System.Runtime.InteropServices.Marshal.FreeHGlobal(dPtr)
     System.Runtime.InteropServices.Marshal.FreeHGlobal(lPtr)
     Return retval
   End Function
@@ -260,9 +262,11 @@ Partial Public Class tblkaarsqlfilter
     Dim lPtr As IntPtr
     Dim lLen As Short = 1387
     lPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CInt(lLen))
+    Dim dPtr As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
     Translate.Cmmn_WriteInt32(lPtr, 0, Translate.Cmmn_ReadInt32(Position, 0))
-    Dim retval As Short = Func.BTRCALL(23 + Lock_Bias, pvPB, lPtr, lLen, IntPtr.Zero, 0, Key_nr)
+    Dim retval As Short = Func.BTRCALL(23 + Lock_Bias, pvPB, lPtr, lLen, dPtr, pbKBL, Key_nr)
     If retval = 0 Then DBtoStruct(lPtr, lLen)
+    System.Runtime.InteropServices.Marshal.FreeHGlobal(dPtr)
     System.Runtime.InteropServices.Marshal.FreeHGlobal(lPtr)
     Return retval
   End Function
@@ -455,9 +459,11 @@ Partial Public Class tblkaarsqlfilter
     Dim lPtr As IntPtr
     Dim lLen As Short = 1387
     lPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CInt(lLen))
+    Dim dPtr As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
     Translate.Cmmn_WriteInt16(lPtr, 0, Percentage)
-    Dim retval As Short = Func.BTRCALLID(44 + Lock_Bias, pvPB, lPtr, lLen, IntPtr.Zero, 0, Key_nr, ClientId)
+    Dim retval As Short = Func.BTRCALLID(44 + Lock_Bias, pvPB, lPtr, lLen, dPtr, pbKBL, Key_nr, ClientId)
     If retval = 0 Then DBtoStruct(lPtr, lLen)
+    System.Runtime.InteropServices.Marshal.FreeHGlobal(dPtr)
     System.Runtime.InteropServices.Marshal.FreeHGlobal(lPtr)
     Return retval
   End Function
@@ -467,9 +473,11 @@ Partial Public Class tblkaarsqlfilter
     Dim lPtr As IntPtr
     Dim lLen As Short = 1387
     lPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CInt(lLen))
+    Dim dPtr As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
     Translate.Cmmn_WriteInt16(lPtr, 0, Percentage)
-    Dim retval As Short = Func.BTRCALL(44 + Lock_Bias, pvPB, lPtr, lLen, IntPtr.Zero, 0, Key_nr)
+    Dim retval As Short = Func.BTRCALL(44 + Lock_Bias, pvPB, lPtr, lLen, dPtr, pbKBL, Key_nr)
     If retval = 0 Then DBtoStruct(lPtr, lLen)
+    System.Runtime.InteropServices.Marshal.FreeHGlobal(dPtr)
     System.Runtime.InteropServices.Marshal.FreeHGlobal(lPtr)
     Return retval
   End Function
