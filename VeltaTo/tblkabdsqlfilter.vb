@@ -794,13 +794,15 @@ Partial Public Class tblkabdsqlfilter
 	Public Overridable Shadows Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks, ByVal ClientId() As Byte) As Short
 		Dim lg As Short = 1129
 		Dim pvPtr As IntPtr = Marshal.AllocHGlobal(lg)
+		Dim pvPtr1 As IntPtr = Marshal.AllocHGlobal(pbKBL)
 		' Position must point to memory holding the 4-byte position, as filled by btrGetPosition.
 		' The pointer itself is not the position.
 		Translate.Cmmn_WriteInt32(pvPtr, 0, Translate.Cmmn_ReadInt32(Position, 0))
 		' Operation 23 is Get Direct. Before the call, the first four bytes of the data buffer
 		' hold the record position. The engine then overwrites the buffer with the record.
-		btrGetDirectRecord = Func.BTRCALLID(CShort(CInt(Lock_Bias) + 23), pvPB, pvPtr, lg, Nothing, 0, CShort(Key_nr), ClientId)
+		btrGetDirectRecord = Func.BTRCALLID(CShort(CInt(Lock_Bias) + 23), pvPB, pvPtr, lg, pvPtr1, pbKBL, CShort(Key_nr), ClientId)
 		If btrGetDirectRecord = 0 Then DBtoStruct(pvPtr, lg)
+		Marshal.FreeHGlobal(pvPtr1)
 		Marshal.FreeHGlobal(pvPtr)
 	End Function
 	''' <summary>
@@ -815,9 +817,11 @@ Partial Public Class tblkabdsqlfilter
 	Public Overridable Shadows Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks) As Short
 		Dim lg As Short = 1129
 		Dim pvPtr As IntPtr = Marshal.AllocHGlobal(lg)
+		Dim pvPtr1 As IntPtr = Marshal.AllocHGlobal(pbKBL)
 		Translate.Cmmn_WriteInt32(pvPtr, 0, Translate.Cmmn_ReadInt32(Position, 0))
-		btrGetDirectRecord = Func.BTRCALL(CShort(CInt(Lock_Bias) + 23), pvPB, pvPtr, lg, Nothing, 0, CShort(Key_nr))
+		btrGetDirectRecord = Func.BTRCALL(CShort(CInt(Lock_Bias) + 23), pvPB, pvPtr, lg, pvPtr1, pbKBL, CShort(Key_nr))
 		If btrGetDirectRecord = 0 Then DBtoStruct(pvPtr, lg)
+		Marshal.FreeHGlobal(pvPtr1)
 		Marshal.FreeHGlobal(pvPtr)
 	End Function
 	''' <summary>
@@ -1129,12 +1133,14 @@ Partial Public Class tblkabdsqlfilter
 	Public Overridable Shadows Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Short, ByVal Lock_Bias As RecordLocks, ByVal ClientId() As Byte) As Short
 		Dim lg As Short = 1129
 		Dim pvPtr As IntPtr = Marshal.AllocHGlobal(lg)
+		Dim pvPtr1 As IntPtr = Marshal.AllocHGlobal(pbKBL)
 		' The percentage is passed in the first two bytes of the data buffer. The engine then
 		' overwrites the buffer with the record found.
 		Translate.Cmmn_WriteInt16(pvPtr, 0, Percentage)
 		' Operation 44 is Get By Percentage, and Key_nr selects the index path.
-		btrGetByPercentage = Func.BTRCALLID(CShort(CInt(Lock_Bias) + 44), pvPB, pvPtr, lg, Nothing, 0, CShort(Key_nr), ClientId)
+		btrGetByPercentage = Func.BTRCALLID(CShort(CInt(Lock_Bias) + 44), pvPB, pvPtr, lg, pvPtr1, pbKBL, CShort(Key_nr), ClientId)
 		If btrGetByPercentage = 0 Then DBtoStruct(pvPtr, lg)
+		Marshal.FreeHGlobal(pvPtr1)
 		Marshal.FreeHGlobal(pvPtr)
 	End Function
 	''' <summary>
@@ -1156,9 +1162,11 @@ Partial Public Class tblkabdsqlfilter
 	Public Overridable Shadows Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Short, ByVal Lock_Bias As RecordLocks) As Short
 		Dim lg As Short = 1129
 		Dim pvPtr As IntPtr = Marshal.AllocHGlobal(lg)
+		Dim pvPtr1 As IntPtr = Marshal.AllocHGlobal(pbKBL)
 		Translate.Cmmn_WriteInt16(pvPtr, 0, Percentage)
-		btrGetByPercentage = Func.BTRCALL(CShort(CInt(Lock_Bias) + 44), pvPB, pvPtr, lg, Nothing, 0, CShort(Key_nr))
+		btrGetByPercentage = Func.BTRCALL(CShort(CInt(Lock_Bias) + 44), pvPB, pvPtr, lg, pvPtr1, pbKBL, CShort(Key_nr))
 		If btrGetByPercentage = 0 Then DBtoStruct(pvPtr, lg)
+		Marshal.FreeHGlobal(pvPtr1)
 		Marshal.FreeHGlobal(pvPtr)
 	End Function
 	''' <summary>
