@@ -1509,14 +1509,17 @@ Partial Public Class tblkabesql
         Dim ptrFields2 As IntPtr
         Dim i2 As Short = 498
         ptrFields2 = System.Runtime.InteropServices.Marshal.AllocHGlobal(i2)
+        Dim ptrKB1 As IntPtr
+        ptrKB1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         Lybtrcom.Translate.Cmmn_WriteInt32(ptrFields2, 0, Lybtrcom.Translate.Cmmn_ReadInt32(Position, 0))
 
-        btrGetDirectRecord = Lybtrcom.Func.BTRCALLID(Lock_Bias + 23, pvPB, ptrFields2, i2, IntPtr.Zero, 0, Key_nr, ClientId)
+        btrGetDirectRecord = Lybtrcom.Func.BTRCALLID(Lock_Bias + 23, pvPB, ptrFields2, i2, ptrKB1, pbKBL, Key_nr, ClientId)
 
         If btrGetDirectRecord = 0 Then
             DBtoStruct(ptrFields2, i2)
         End If
 
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrKB1)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrFields2)
     End Function
     Public Overloads Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, _
@@ -1526,14 +1529,17 @@ Partial Public Class tblkabesql
         Dim ptrFields2 As IntPtr
         Dim i2 As Short = 498
         ptrFields2 = System.Runtime.InteropServices.Marshal.AllocHGlobal(i2)
+        Dim ptrKB1 As IntPtr
+        ptrKB1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         Lybtrcom.Translate.Cmmn_WriteInt32(ptrFields2, 0, Lybtrcom.Translate.Cmmn_ReadInt32(Position, 0))
 
-        btrGetDirectRecord = Lybtrcom.Func.BTRCALL(Lock_Bias + 23, pvPB, ptrFields2, i2, IntPtr.Zero, 0, Key_nr)
+        btrGetDirectRecord = Lybtrcom.Func.BTRCALL(Lock_Bias + 23, pvPB, ptrFields2, i2, ptrKB1, pbKBL, Key_nr)
 
         If btrGetDirectRecord = 0 Then
             DBtoStruct(ptrFields2, i2)
         End If
 
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrKB1)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrFields2)
     End Function
 
@@ -1834,14 +1840,17 @@ Partial Public Class tblkabesql
         Dim ptrFields2 As IntPtr
         Dim i2 As Short = 498
         ptrFields2 = System.Runtime.InteropServices.Marshal.AllocHGlobal(i2)
+        Dim ptrKB1 As IntPtr
+        ptrKB1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
         Lybtrcom.Translate.Cmmn_WriteInt16(ptrFields2, 0, Percentage)
 
-        btrGetByPercentage = Lybtrcom.Func.BTRCALLID(Lock_Bias + 44, pvPB, ptrFields2, i2, IntPtr.Zero, 0, Key_nr, ClientId)
+        btrGetByPercentage = Lybtrcom.Func.BTRCALLID(Lock_Bias + 44, pvPB, ptrFields2, i2, ptrKB1, pbKBL, Key_nr, ClientId)
         If btrGetByPercentage = 0 Then
             DBtoStruct(ptrFields2, i2)
         End If
 
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrKB1)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrFields2)
     End Function
     Public Overloads Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, _
@@ -1851,14 +1860,17 @@ Partial Public Class tblkabesql
         Dim ptrFields2 As IntPtr
         Dim i2 As Short = 498
         ptrFields2 = System.Runtime.InteropServices.Marshal.AllocHGlobal(i2)
+        Dim ptrKB1 As IntPtr
+        ptrKB1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
         Lybtrcom.Translate.Cmmn_WriteInt16(ptrFields2, 0, Percentage)
 
-        btrGetByPercentage = Lybtrcom.Func.BTRCALL(Lock_Bias + 44, pvPB, ptrFields2, i2, IntPtr.Zero, 0, Key_nr)
+        btrGetByPercentage = Lybtrcom.Func.BTRCALL(Lock_Bias + 44, pvPB, ptrFields2, i2, ptrKB1, pbKBL, Key_nr)
         If btrGetByPercentage = 0 Then
             DBtoStruct(ptrFields2, i2)
         End If
 
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrKB1)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(ptrFields2)
     End Function
 
