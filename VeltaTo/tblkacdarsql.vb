@@ -1425,12 +1425,14 @@ Partial Public Class tblkacdarsql
     Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks, ByVal ClientId() As Byte) As Short
         Dim pvDBL As Int16 = 48
         Dim pvPtr2 As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CType(pvDBL, Int32))
+        Dim pvPtr4 As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CType(pbKBL, Int32))
         Call Translate.Cmmn_WriteInt32(pvPtr2, 0, Translate.Cmmn_ReadInt32(Position, 0))
         Dim pvReturnCode As Short = _
-             Func.BTRCALLID(CType((CType(Lock_Bias, Int16) + 23), Int16), pvPB, pvPtr2, pvDBL, IntPtr.Zero, CType(0, Int16), CType(Key_nr, Int16), ClientId)
+             Func.BTRCALLID(CType((CType(Lock_Bias, Int16) + 23), Int16), pvPB, pvPtr2, pvDBL, pvPtr4, pbKBL, CType(Key_nr, Int16), ClientId)
         If (pvReturnCode = 0) Then
             Call DBtoStruct(pvPtr2, pvDBL)
         End If
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr4)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr2)
         Return pvReturnCode
     End Function
@@ -1438,12 +1440,14 @@ Partial Public Class tblkacdarsql
     Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks) As Short
         Dim pvDBL As Int16 = 48
         Dim pvPtr2 As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CType(pvDBL, Int32))
+        Dim pvPtr4 As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CType(pbKBL, Int32))
         Call Translate.Cmmn_WriteInt32(pvPtr2, 0, Translate.Cmmn_ReadInt32(Position, 0))
         Dim pvReturnCode As Short = _
-             Func.BTRCALL(CType((CType(Lock_Bias, Int16) + 23), Int16), pvPB, pvPtr2, pvDBL, IntPtr.Zero, CType(0, Int16), CType(Key_nr, Int16))
+             Func.BTRCALL(CType((CType(Lock_Bias, Int16) + 23), Int16), pvPB, pvPtr2, pvDBL, pvPtr4, pbKBL, CType(Key_nr, Int16))
         If (pvReturnCode = 0) Then
             Call DBtoStruct(pvPtr2, pvDBL)
         End If
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr4)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr2)
         Return pvReturnCode
     End Function
@@ -1671,12 +1675,14 @@ Partial Public Class tblkacdarsql
     Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Int16, ByVal Lock_Bias As RecordLocks, ByVal ClientId() As Byte) As Short
         Dim pvDBL As Int16 = 48
         Dim pvPtr2 As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CType(pvDBL, Int32))
+        Dim pvPtr4 As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CType(pbKBL, Int32))
         Call Translate.Cmmn_WriteInt16(pvPtr2, 0, Percentage)
         Dim pvReturnCode As Short = _
-             Func.BTRCALLID(CType((CType(Lock_Bias, Int16) + 44), Int16), pvPB, pvPtr2, pvDBL, IntPtr.Zero, CType(0, Int16), CType(Key_nr, Int16), ClientId)
+             Func.BTRCALLID(CType((CType(Lock_Bias, Int16) + 44), Int16), pvPB, pvPtr2, pvDBL, pvPtr4, pbKBL, CType(Key_nr, Int16), ClientId)
         If (pvReturnCode = 0) Then
             Call DBtoStruct(pvPtr2, pvDBL)
         End If
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr4)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr2)
         Return pvReturnCode
     End Function
@@ -1684,12 +1690,14 @@ Partial Public Class tblkacdarsql
     Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Int16, ByVal Lock_Bias As RecordLocks) As Short
         Dim pvDBL As Int16 = 48
         Dim pvPtr2 As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CType(pvDBL, Int32))
+        Dim pvPtr4 As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(CType(pbKBL, Int32))
         Call Translate.Cmmn_WriteInt16(pvPtr2, 0, Percentage)
         Dim pvReturnCode As Short = _
-             Func.BTRCALL(CType((CType(Lock_Bias, Int16) + 44), Int16), pvPB, pvPtr2, pvDBL, IntPtr.Zero, CType(0, Int16), CType(Key_nr, Int16))
+             Func.BTRCALL(CType((CType(Lock_Bias, Int16) + 44), Int16), pvPB, pvPtr2, pvDBL, pvPtr4, pbKBL, CType(Key_nr, Int16))
         If (pvReturnCode = 0) Then
             Call DBtoStruct(pvPtr2, pvDBL)
         End If
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr4)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr2)
         Return pvReturnCode
     End Function
