@@ -609,6 +609,7 @@ End Function
 Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks, ByVal ClientId() As Byte) As Int16
     Dim l_lDta As Int16 = 1129
         Dim lDta As IntPtr = Marshal.AllocHGlobal(l_lDta)
+        Dim lKey As IntPtr = Marshal.AllocHGlobal(pbKBL)
     ' The record position is placed in the first 4 bytes of the data buffer, and the record read
     ' then overwrites it. Position must point at 4 readable bytes, such as those filled by
     ' btrGetPosition.
@@ -616,20 +617,23 @@ Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Po
 
     ' The lock bias is added to the operation code. For example, Single_No_Wait_Record_Lock (200)
     ' turns 23 into 223.
-    btrGetDirectRecord = BTRCALLID(CShort(23 + CShort(Lock_Bias)), pvPB, lDta, l_lDta, System.IntPtr.Zero, 0, CShort(Key_nr), ClientId)
+    btrGetDirectRecord = BTRCALLID(CShort(23 + CShort(Lock_Bias)), pvPB, lDta, l_lDta, lKey, pbKBL, CShort(Key_nr), ClientId)
     ' Fields change only on status 0. Any other status leaves the previous record in place.
     If btrGetDirectRecord = 0 Then Call DBtoStruct(lDta, l_lDta)
 
+    Marshal.FreeHGlobal(lKey)
     Marshal.FreeHGlobal(lDta)
 End Function
 Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks) As Int16
     Dim l_lDta As Int16 = 1129
         Dim lDta As IntPtr = Marshal.AllocHGlobal(l_lDta)
+        Dim lKey As IntPtr = Marshal.AllocHGlobal(pbKBL)
     Cmmn_WriteInt32(lDta, 0, Cmmn_ReadInt32(Position, 0))
 
-    btrGetDirectRecord = BTRCALL(CShort(23 + CShort(Lock_Bias)), pvPB, lDta, l_lDta, System.IntPtr.Zero, 0, CShort(Key_nr))
+    btrGetDirectRecord = BTRCALL(CShort(23 + CShort(Lock_Bias)), pvPB, lDta, l_lDta, lKey, pbKBL, CShort(Key_nr))
     If btrGetDirectRecord = 0 Then Call DBtoStruct(lDta, l_lDta)
 
+    Marshal.FreeHGlobal(lKey)
     Marshal.FreeHGlobal(lDta)
 End Function
 Public Overridable Function btrStepNext(ByVal ClientId() As Byte) As Int16
@@ -798,23 +802,27 @@ End Function
 Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Int16, ByVal Lock_Bias As RecordLocks, ByVal ClientId() As Byte) As Int16
     Dim l_lDta As Int16 = 1129
         Dim lDta As IntPtr = Marshal.AllocHGlobal(l_lDta)
+        Dim lKey As IntPtr = Marshal.AllocHGlobal(pbKBL)
     ' The percentage goes in the first two bytes of the data buffer, and a found record overwrites
     ' it.
     Cmmn_WriteInt16(lDta, 0, Percentage)
 
-    btrGetByPercentage = BTRCALLID(CShort(44 + CShort(Lock_Bias)), pvPB, lDta, l_lDta, System.IntPtr.Zero, 0, CShort(Key_nr), ClientId)
+    btrGetByPercentage = BTRCALLID(CShort(44 + CShort(Lock_Bias)), pvPB, lDta, l_lDta, lKey, pbKBL, CShort(Key_nr), ClientId)
     If btrGetByPercentage = 0 Then Call DBtoStruct(lDta, l_lDta)
 
+    Marshal.FreeHGlobal(lKey)
     Marshal.FreeHGlobal(lDta)
 End Function
 Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Int16, ByVal Lock_Bias As RecordLocks) As Int16
     Dim l_lDta As Int16 = 1129
         Dim lDta As IntPtr = Marshal.AllocHGlobal(l_lDta)
+        Dim lKey As IntPtr = Marshal.AllocHGlobal(pbKBL)
     Cmmn_WriteInt16(lDta, 0, Percentage)
 
-    btrGetByPercentage = BTRCALL(CShort(44 + CShort(Lock_Bias)), pvPB, lDta, l_lDta, System.IntPtr.Zero, 0, CShort(Key_nr))
+    btrGetByPercentage = BTRCALL(CShort(44 + CShort(Lock_Bias)), pvPB, lDta, l_lDta, lKey, pbKBL, CShort(Key_nr))
     If btrGetByPercentage = 0 Then Call DBtoStruct(lDta, l_lDta)
 
+    Marshal.FreeHGlobal(lKey)
     Marshal.FreeHGlobal(lDta)
 End Function
 Public Overridable Function btrFindPercentage(ByVal Key_nr As KeyName, ByRef Percentage As Int16, ByVal ClientId() As Byte) As Int16
