@@ -1753,13 +1753,15 @@ Partial Public Class tblkafapprsql
 
     Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks, ByVal ClientId() As Byte) As Short
         ' Operation 23: the 4-byte position is copied to the start of the data buffer, which the
-        ' engine then overwrites with the record. No key buffer is passed, so Keys keeps its old
+        ' engine then overwrites with the record. The key buffer receives the key, but Keys keeps its old
         ' value.
         Dim pDBL As Short = 60 'DatensatzLaenge
         Dim pDBD As IntPtr = Marshal.AllocHGlobal(pDBL) 'DatensatzPointer
+        Dim pKBP As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Call Cmmn_WriteInt32(pDBD, 0, Cmmn_ReadInt32(Position, 0))
-        Dim pStatus = BTRCALLID(Lock_Bias + 23, pvPB, pDBD, pDBL, IntPtr.Zero, 0, Key_nr, ClientId)
+        Dim pStatus = BTRCALLID(Lock_Bias + 23, pvPB, pDBD, pDBL, pKBP, pbKBL, Key_nr, ClientId)
         If pStatus = 0 Then DBtoStruct(pDBD, pDBL)
+        Marshal.FreeHGlobal(pKBP)
         Marshal.FreeHGlobal(pDBD)
         Return pStatus
     End Function
@@ -1767,9 +1769,11 @@ Partial Public Class tblkafapprsql
     Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks) As Short
         Dim pDBL As Short = 60 'DatensatzLaenge
         Dim pDBD As IntPtr = Marshal.AllocHGlobal(pDBL) 'DatensatzPointer
+        Dim pKBP As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Call Cmmn_WriteInt32(pDBD, 0, Cmmn_ReadInt32(Position, 0))
-        Dim pStatus = BTRCALL(Lock_Bias + 23, pvPB, pDBD, pDBL, IntPtr.Zero, 0, Key_nr)
+        Dim pStatus = BTRCALL(Lock_Bias + 23, pvPB, pDBD, pDBL, pKBP, pbKBL, Key_nr)
         If pStatus = 0 Then DBtoStruct(pDBD, pDBL)
+        Marshal.FreeHGlobal(pKBP)
         Marshal.FreeHGlobal(pDBD)
         Return pStatus
     End Function
@@ -1986,9 +1990,11 @@ Partial Public Class tblkafapprsql
         ' engine overwrites with the record on success. Keys is not updated.
         Dim pDBL As Short = 60 'DatensatzLaenge
         Dim pDBD As IntPtr = Marshal.AllocHGlobal(pDBL) 'DatensatzPointer
+        Dim pKBP As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Call Cmmn_WriteInt16(pDBD, 0, Percentage)
-        Dim pStatus = BTRCALLID(Lock_Bias + 44, pvPB, pDBD, pDBL, IntPtr.Zero, 0, Key_nr, ClientId)
+        Dim pStatus = BTRCALLID(Lock_Bias + 44, pvPB, pDBD, pDBL, pKBP, pbKBL, Key_nr, ClientId)
         If pStatus = 0 Then DBtoStruct(pDBD, pDBL)
+        Marshal.FreeHGlobal(pKBP)
         Marshal.FreeHGlobal(pDBD)
         Return pStatus
     End Function
@@ -1996,9 +2002,11 @@ Partial Public Class tblkafapprsql
     Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Short, ByVal Lock_Bias As RecordLocks) As Short
         Dim pDBL As Short = 60 'DatensatzLaenge
         Dim pDBD As IntPtr = Marshal.AllocHGlobal(pDBL) 'DatensatzPointer
+        Dim pKBP As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Call Cmmn_WriteInt16(pDBD, 0, Percentage)
-        Dim pStatus = BTRCALL(Lock_Bias + 44, pvPB, pDBD, pDBL, IntPtr.Zero, 0, Key_nr)
+        Dim pStatus = BTRCALL(Lock_Bias + 44, pvPB, pDBD, pDBL, pKBP, pbKBL, Key_nr)
         If pStatus = 0 Then DBtoStruct(pDBD, pDBL)
+        Marshal.FreeHGlobal(pKBP)
         Marshal.FreeHGlobal(pDBD)
         Return pStatus
     End Function
