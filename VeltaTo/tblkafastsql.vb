@@ -1664,19 +1664,23 @@ Partial Public Class tblkafastsql
         Dim myPPtr As IntPtr
         Dim myPLen As Int16 = 80
         myPPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(myPLen)
+        Dim myKeyB As System.IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         Translate.Cmmn_WriteInt32(myPPtr, 0, Translate.Cmmn_ReadInt32(Position, 0))
-        btrGetDirectRecord = Func.BTRCALLID(CType(Lock_Bias + 23S, Int16), pvPB, myPPtr, myPLen, IntPtr.Zero, 0S, Key_nr, ClientId)
+        btrGetDirectRecord = Func.BTRCALLID(CType(Lock_Bias + 23S, Int16), pvPB, myPPtr, myPLen, myKeyB, pbKBL, Key_nr, ClientId)
         If btrGetDirectRecord = 0 Then DBtoStruct(myPPtr, myPLen)
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(myKeyB)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(myPPtr)
     End Function
     Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks) As Int16
         Dim myPPtr As IntPtr
         Dim myPLen As Int16 = 80
         myPPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(myPLen)
+        Dim myKeyB As System.IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         ' Same copy as above: the position must be in the data buffer before the call.
         Translate.Cmmn_WriteInt32(myPPtr, 0, Translate.Cmmn_ReadInt32(Position, 0))
-        btrGetDirectRecord = Func.BTRCALL(CType(Lock_Bias + 23S, Int16), pvPB, myPPtr, myPLen, IntPtr.Zero, 0S, Key_nr)
+        btrGetDirectRecord = Func.BTRCALL(CType(Lock_Bias + 23S, Int16), pvPB, myPPtr, myPLen, myKeyB, pbKBL, Key_nr)
         If btrGetDirectRecord = 0 Then DBtoStruct(myPPtr, myPLen)
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(myKeyB)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(myPPtr)
     End Function
     Public Overridable Function btrStepNext(ByVal ClientId As Byte()) As Int16
@@ -1873,18 +1877,22 @@ Partial Public Class tblkafastsql
         Dim myPPtr As IntPtr
         Dim myPLen As Int16 = 80
         myPPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(myPLen)
+        Dim myKeyB As System.IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         Translate.Cmmn_WriteInt16(myPPtr, 0, Percentage)
-        btrGetByPercentage = Func.BTRCALLID(CType(Lock_Bias + 44S, Int16), pvPB, myPPtr, myPLen, IntPtr.Zero, 0S, Key_nr, ClientId)
+        btrGetByPercentage = Func.BTRCALLID(CType(Lock_Bias + 44S, Int16), pvPB, myPPtr, myPLen, myKeyB, pbKBL, Key_nr, ClientId)
         If btrGetByPercentage = 0 Then DBtoStruct(myPPtr, myPLen)
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(myKeyB)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(myPPtr)
     End Function
     Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Int16, ByVal Lock_Bias As RecordLocks) As Int16
         Dim myPPtr As IntPtr
         Dim myPLen As Int16 = 80
         myPPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(myPLen)
+        Dim myKeyB As System.IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         Translate.Cmmn_WriteInt16(myPPtr, 0, Percentage)
-        btrGetByPercentage = Func.BTRCALL(CType(Lock_Bias + 44S, Int16), pvPB, myPPtr, myPLen, IntPtr.Zero, 0S, Key_nr)
+        btrGetByPercentage = Func.BTRCALL(CType(Lock_Bias + 44S, Int16), pvPB, myPPtr, myPLen, myKeyB, pbKBL, Key_nr)
         If btrGetByPercentage = 0 Then DBtoStruct(myPPtr, myPLen)
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(myKeyB)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(myPPtr)
     End Function
     ''' <summary>
