@@ -870,23 +870,27 @@ Partial Public Class tblkagabemsql
     Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks, ByVal ClientId As Byte()) As Int16
         Dim pDBL As Int16 = 3010
         Dim pDBA As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pDBL)
+        Dim pKBA As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         Dim pStat As Int16
         ' The target position goes into the first 4 bytes of the data buffer, because Get Direct
-        ' reads it from there and then overwrites the buffer with the record. No key buffer is
-        ' passed, so Keys is not refreshed.
+        ' reads it from there and then overwrites the buffer with the record. The key buffer
+        ' receives the key, but Keys is not refreshed.
         Cmmn_WriteInt32(pDBA, 0, Cmmn_ReadInt32(Position, 0))
-        pStat = BTRCALLID(23 + Lock_Bias, pvPB, pDBA, pDBL, Nothing, Nothing, Key_nr, ClientId)
+        pStat = BTRCALLID(23 + Lock_Bias, pvPB, pDBA, pDBL, pKBA, pbKBL, Key_nr, ClientId)
         If pStat = 0 Then DBtoStruct(pDBA, pDBL)
+        Runtime.InteropServices.Marshal.FreeHGlobal(pKBA)
         Runtime.InteropServices.Marshal.FreeHGlobal(pDBA)
         Return pStat
     End Function
     Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks) As Int16
         Dim pDBL As Int16 = 3010
         Dim pDBA As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pDBL)
+        Dim pKBA As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         Dim pStat As Int16
         Cmmn_WriteInt32(pDBA, 0, Cmmn_ReadInt32(Position, 0))
-        pStat = BTRCALL(23 + Lock_Bias, pvPB, pDBA, pDBL, Nothing, Nothing, Key_nr)
+        pStat = BTRCALL(23 + Lock_Bias, pvPB, pDBA, pDBL, pKBA, pbKBL, Key_nr)
         If pStat = 0 Then DBtoStruct(pDBA, pDBL)
+        Runtime.InteropServices.Marshal.FreeHGlobal(pKBA)
         Runtime.InteropServices.Marshal.FreeHGlobal(pDBA)
         Return pStat
     End Function
@@ -1058,22 +1062,26 @@ Partial Public Class tblkagabemsql
     Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Int16, ByVal Lock_Bias As RecordLocks, ByVal ClientId As Byte()) As Int16
         Dim pDBL As Int16 = 3010
         Dim pDBA As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pDBL)
+        Dim pKBA As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         Dim pStat As Int16
         ' The percentage is written as an Int16 at offset 0 of the data buffer, which the call
         ' then overwrites with the record found.
         Cmmn_WriteInt16(pDBA, 0, Percentage)
-        pStat = BTRCALLID(44 + Lock_Bias, pvPB, pDBA, pDBL, Nothing, Nothing, Key_nr, ClientId)
+        pStat = BTRCALLID(44 + Lock_Bias, pvPB, pDBA, pDBL, pKBA, pbKBL, Key_nr, ClientId)
         If pStat = 0 Then DBtoStruct(pDBA, pDBL)
+        Runtime.InteropServices.Marshal.FreeHGlobal(pKBA)
         Runtime.InteropServices.Marshal.FreeHGlobal(pDBA)
         Return pStat
     End Function
     Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Int16, ByVal Lock_Bias As RecordLocks) As Int16
         Dim pDBL As Int16 = 3010
         Dim pDBA As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pDBL)
+        Dim pKBA As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         Dim pStat As Int16
         Cmmn_WriteInt16(pDBA, 0, Percentage)
-        pStat = BTRCALL(44 + Lock_Bias, pvPB, pDBA, pDBL, Nothing, Nothing, Key_nr)
+        pStat = BTRCALL(44 + Lock_Bias, pvPB, pDBA, pDBL, pKBA, pbKBL, Key_nr)
         If pStat = 0 Then DBtoStruct(pDBA, pDBL)
+        Runtime.InteropServices.Marshal.FreeHGlobal(pKBA)
         Runtime.InteropServices.Marshal.FreeHGlobal(pDBA)
         Return pStat
     End Function
