@@ -1576,16 +1576,18 @@ Partial Public Class tblkagamosql
 
         pvDtaL = 102
         pvDtaPtr = Marshal.AllocHGlobal(pvDtaL)
+        Dim pvKbPtr As IntPtr = Marshal.AllocHGlobal(CType(pbKBL, Int32))
         ' The data buffer carries the 4-byte position in on the call and the record out. Position
         ' must point to memory holding a value from btrGetPosition.
         Cmmn_WriteInt32(pvDtaPtr, 0, Cmmn_ReadInt32(Position, 0))
 
         ' Operation 23 plus the lock bias. Key_nr selects the key path along which later get next
         ' or get previous calls continue.
-        btrGetDirectRecord = BTRCALLID(CType(Lock_Bias + 23S, Int16), Me.pvPB, pvDtaPtr, pvDtaL, Nothing, 0, CType(Key_nr, Int16), ClientId)
+        btrGetDirectRecord = BTRCALLID(CType(Lock_Bias + 23S, Int16), Me.pvPB, pvDtaPtr, pvDtaL, pvKbPtr, pbKBL, CType(Key_nr, Int16), ClientId)
         ' Fields changes only on status 0. Keys is never updated by a direct read.
         If btrGetDirectRecord = 0 Then DBtoStruct(pvDtaPtr, pvDtaL)
 
+        Marshal.FreeHGlobal(pvKbPtr)
         Marshal.FreeHGlobal(pvDtaPtr)
     End Function
     Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks) As Int16
@@ -1594,11 +1596,13 @@ Partial Public Class tblkagamosql
 
         pvDtaL = 102
         pvDtaPtr = Marshal.AllocHGlobal(pvDtaL)
+        Dim pvKbPtr As IntPtr = Marshal.AllocHGlobal(CType(pbKBL, Int32))
         Cmmn_WriteInt32(pvDtaPtr, 0, Cmmn_ReadInt32(Position, 0))
 
-        btrGetDirectRecord = BTRCALL(CType(Lock_Bias + 23S, Int16), Me.pvPB, pvDtaPtr, pvDtaL, Nothing, 0, CType(Key_nr, Int16))
+        btrGetDirectRecord = BTRCALL(CType(Lock_Bias + 23S, Int16), Me.pvPB, pvDtaPtr, pvDtaL, pvKbPtr, pbKBL, CType(Key_nr, Int16))
         If btrGetDirectRecord = 0 Then DBtoStruct(pvDtaPtr, pvDtaL)
 
+        Marshal.FreeHGlobal(pvKbPtr)
         Marshal.FreeHGlobal(pvDtaPtr)
     End Function
 #End Region
@@ -1938,16 +1942,18 @@ Partial Public Class tblkagamosql
 
         pvDtaL = 102
         pvDtaPtr = Marshal.AllocHGlobal(pvDtaL)
+        Dim pvKbPtr As IntPtr = Marshal.AllocHGlobal(CType(pbKBL, Int32))
         ' Percentage goes into the first 2 bytes of the data buffer, which the engine then
         ' replaces with the record found. The engine counts in hundredths of a percent, 0 to
         ' 10000, so 5000 is the middle of the key range.
         Cmmn_WriteInt16(pvDtaPtr, 0, Percentage)
 
-        ' Operation 44 plus the lock bias; no key buffer is passed.
-        btrGetByPercentage = BTRCALLID(CType(Lock_Bias + 44S, Int16), Me.pvPB, pvDtaPtr, pvDtaL, Nothing, 0, CType(Key_nr, Int16), ClientId)
+        ' Operation 44 plus the lock bias; the key buffer receives the key.
+        btrGetByPercentage = BTRCALLID(CType(Lock_Bias + 44S, Int16), Me.pvPB, pvDtaPtr, pvDtaL, pvKbPtr, pbKBL, CType(Key_nr, Int16), ClientId)
         ' Fields changes only on status 0, and Keys is not updated here.
         If btrGetByPercentage = 0 Then DBtoStruct(pvDtaPtr, pvDtaL)
 
+        Marshal.FreeHGlobal(pvKbPtr)
         Marshal.FreeHGlobal(pvDtaPtr)
     End Function
     Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Int16, ByVal Lock_Bias As RecordLocks _
@@ -1957,11 +1963,13 @@ Partial Public Class tblkagamosql
 
         pvDtaL = 102
         pvDtaPtr = Marshal.AllocHGlobal(pvDtaL)
+        Dim pvKbPtr As IntPtr = Marshal.AllocHGlobal(CType(pbKBL, Int32))
         Cmmn_WriteInt16(pvDtaPtr, 0, Percentage)
 
-        btrGetByPercentage = BTRCALL(CType(Lock_Bias + 44S, Int16), Me.pvPB, pvDtaPtr, pvDtaL, Nothing, 0, CType(Key_nr, Int16))
+        btrGetByPercentage = BTRCALL(CType(Lock_Bias + 44S, Int16), Me.pvPB, pvDtaPtr, pvDtaL, pvKbPtr, pbKBL, CType(Key_nr, Int16))
         If btrGetByPercentage = 0 Then DBtoStruct(pvDtaPtr, pvDtaL)
 
+        Marshal.FreeHGlobal(pvKbPtr)
         Marshal.FreeHGlobal(pvDtaPtr)
     End Function
     ''' <summary> Find Percentage Function
