@@ -1746,6 +1746,7 @@ Partial Public Class tblkagarasql
 
         Dim pvDBLen As Short = 102
         Dim pvDBPtr As IntPtr = Marshal.AllocHGlobal(pvDBLen)
+        Dim pvKBPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Dim pvResult As Short
 
         ' Get Direct (23) reads the 4-byte position from the start of the data buffer and
@@ -1754,12 +1755,13 @@ Partial Public Class tblkagarasql
         Lybtrcom.Translate.Cmmn_WriteInt32(pvDBPtr, 0, Lybtrcom.Translate.Cmmn_ReadInt32(Position, 0))
 
         pvResult = Lybtrcom.Func.BTRCALLID(Lock_Bias + 23,
-                            pvPB, pvDBPtr, pvDBLen, IntPtr.Zero, 0, Key_nr, ClientId)
+                            pvPB, pvDBPtr, pvDBLen, pvKBPtr, pbKBL, Key_nr, ClientId)
 
         If pvResult = 0 Then
             DBtoStruct(pvDBPtr, pvDBLen)
         End If
 
+        Marshal.FreeHGlobal(pvKBPtr)
         Marshal.FreeHGlobal(pvDBPtr)
 
         Return pvResult
@@ -1769,17 +1771,19 @@ Partial Public Class tblkagarasql
 
         Dim pvDBLen As Short = 102
         Dim pvDBPtr As IntPtr = Marshal.AllocHGlobal(pvDBLen)
+        Dim pvKBPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Dim pvResult As Short
 
         Lybtrcom.Translate.Cmmn_WriteInt32(pvDBPtr, 0, Lybtrcom.Translate.Cmmn_ReadInt32(Position, 0))
 
         pvResult = Lybtrcom.Func.BTRCALL(Lock_Bias + 23,
-                            pvPB, pvDBPtr, pvDBLen, IntPtr.Zero, 0, Key_nr)
+                            pvPB, pvDBPtr, pvDBLen, pvKBPtr, pbKBL, Key_nr)
 
         If pvResult = 0 Then
             DBtoStruct(pvDBPtr, pvDBLen)
         End If
 
+        Marshal.FreeHGlobal(pvKBPtr)
         Marshal.FreeHGlobal(pvDBPtr)
 
         Return pvResult
@@ -2115,6 +2119,7 @@ Partial Public Class tblkagarasql
 
         Dim pvDBLen As Short = 102
         Dim pvDBPtr As IntPtr = Marshal.AllocHGlobal(pvDBLen)
+        Dim pvKBPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Dim pvResult As Short
 
         ' The percentage is written as a 2-byte value at the start of the data buffer, in
@@ -2123,12 +2128,13 @@ Partial Public Class tblkagarasql
         Lybtrcom.Translate.Cmmn_WriteInt16(pvDBPtr, 0, Percentage)
 
         pvResult = Lybtrcom.Func.BTRCALLID(Lock_Bias + 44,
-                                           pvPB, pvDBPtr, pvDBLen, IntPtr.Zero, 0, Key_nr, ClientId)
+                                           pvPB, pvDBPtr, pvDBLen, pvKBPtr, pbKBL, Key_nr, ClientId)
 
         If pvResult = 0 Then
             DBtoStruct(pvDBPtr, pvDBLen)
         End If
 
+        Marshal.FreeHGlobal(pvKBPtr)
         Marshal.FreeHGlobal(pvDBPtr)
 
         Return pvResult
@@ -2138,17 +2144,19 @@ Partial Public Class tblkagarasql
 
         Dim pvDBLen As Short = 102
         Dim pvDBPtr As IntPtr = Marshal.AllocHGlobal(pvDBLen)
+        Dim pvKBPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Dim pvResult As Short
 
         Lybtrcom.Translate.Cmmn_WriteInt16(pvDBPtr, 0, Percentage)
 
         pvResult = Lybtrcom.Func.BTRCALL(Lock_Bias + 44,
-                         pvPB, pvDBPtr, pvDBLen, IntPtr.Zero, 0, Key_nr)
+                         pvPB, pvDBPtr, pvDBLen, pvKBPtr, pbKBL, Key_nr)
 
         If pvResult = 0 Then
             DBtoStruct(pvDBPtr, pvDBLen)
         End If
 
+        Marshal.FreeHGlobal(pvKBPtr)
         Marshal.FreeHGlobal(pvDBPtr)
 
         Return pvResult
