@@ -1619,16 +1619,18 @@ Partial Public Class tblkagasqlanreden
 		' the position and then writes the record over it.
 		Dim pDBL As Int16 = 255
 		Dim pPtr1 As IntPtr = Marshal.AllocHGlobal(pDBL)
+		Dim pKBuffer As IntPtr = Marshal.AllocHGlobal(pbKBL)
 
 		''the Position is given, not copied !
 		Translate.Cmmn_WriteInt32(pPtr1, 0, Translate.Cmmn_ReadInt32(Position, 0))
 
 		''Call Database Function
-		Dim RC As Int16 = BTRCALLID(23 + Lock_Bias, pvPB, pPtr1, pDBL, IntPtr.Zero, 0, Key_nr, ClientId)
+		Dim RC As Int16 = BTRCALLID(23 + Lock_Bias, pvPB, pPtr1, pDBL, pKBuffer, pbKBL, Key_nr, ClientId)
 		''move answer data to structure
 		If RC = 0 Then DBtoStruct(pPtr1, pDBL)
-		' No key buffer is sent, so KBtoVar is not called and the key values stay as they were.
+		' The key buffer receives the key, but KBtoVar is not called and the key values stay as they were.
 		' Key_nr only selects the index used by the next keyed step.
+		Marshal.FreeHGlobal(pKBuffer)
 		Marshal.FreeHGlobal(pPtr1)
 
 		''return the result
@@ -1644,14 +1646,16 @@ Partial Public Class tblkagasqlanreden
 		' replaces them on success.
 		Dim pDBL As Int16 = 255
 		Dim pPtr1 As IntPtr = Marshal.AllocHGlobal(pDBL)
+		Dim pKBuffer As IntPtr = Marshal.AllocHGlobal(pbKBL)
 
 		''the Position is given, not copied !
 		Translate.Cmmn_WriteInt32(pPtr1, 0, Translate.Cmmn_ReadInt32(Position, 0))
 
 		''Call Database Function
-		Dim RC As Int16 = BTRCALL(23 + Lock_Bias, pvPB, pPtr1, pDBL, IntPtr.Zero, 0, Key_nr)
+		Dim RC As Int16 = BTRCALL(23 + Lock_Bias, pvPB, pPtr1, pDBL, pKBuffer, pbKBL, Key_nr)
 		''move answer data to structure
 		If RC = 0 Then DBtoStruct(pPtr1, pDBL)
+		Marshal.FreeHGlobal(pKBuffer)
 		Marshal.FreeHGlobal(pPtr1)
 
 		''return the result
@@ -2043,15 +2047,17 @@ Partial Public Class tblkagasqlanreden
 		' engine has replaced it with the record, which DBtoStruct then reads.
 		Dim pDBL As Int16 = 255
 		Dim pPtr1 As IntPtr = Marshal.AllocHGlobal(pDBL)
+		Dim pKBuffer As IntPtr = Marshal.AllocHGlobal(pbKBL)
 
 		''values to data Buffer
 		Translate.Cmmn_WriteInt16(pPtr1, 0, Percentage)
 
 		''call Database Function
-		Dim RC As Int16 = BTRCALLID(44 + Lock_Bias, pvPB, pPtr1, pDBL, IntPtr.Zero, 0, Key_nr, ClientId)
+		Dim RC As Int16 = BTRCALLID(44 + Lock_Bias, pvPB, pPtr1, pDBL, pKBuffer, pbKBL, Key_nr, ClientId)
 		''move answer data to structure
 		If RC = 0 Then DBtoStruct(pPtr1, pDBL)
 
+		Marshal.FreeHGlobal(pKBuffer)
 		Marshal.FreeHGlobal(pPtr1)
 		''return the result
 		Return RC
@@ -2074,14 +2080,16 @@ Partial Public Class tblkagasqlanreden
 		' The percentage goes in the first two bytes; the record comes back in the same buffer.
 		Dim pDBL As Int16 = 255
 		Dim pPtr1 As IntPtr = Marshal.AllocHGlobal(pDBL)
+		Dim pKBuffer As IntPtr = Marshal.AllocHGlobal(pbKBL)
 
 		''values to data Buffer
 		Translate.Cmmn_WriteInt16(pPtr1, 0, Percentage)
 
 		''call Database Function
-		Dim RC As Int16 = BTRCALL(44 + Lock_Bias, pvPB, pPtr1, pDBL, IntPtr.Zero, 0, Key_nr)
+		Dim RC As Int16 = BTRCALL(44 + Lock_Bias, pvPB, pPtr1, pDBL, pKBuffer, pbKBL, Key_nr)
 		''move answer data to structure
 		If RC = 0 Then DBtoStruct(pPtr1, pDBL)
+		Marshal.FreeHGlobal(pKBuffer)
 		Marshal.FreeHGlobal(pPtr1)
 
 		''return the result
