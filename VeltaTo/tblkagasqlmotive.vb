@@ -1249,11 +1249,14 @@ Partial Public Class tblkagasqlmotive
         Dim pDtaBufLen1 As Int16 = 255
         Dim pDtaBufPtr1 As IntPtr
         pDtaBufPtr1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pDtaBufLen1)
+        Dim pKeybufPtr1 As IntPtr
+        pKeybufPtr1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         lybtrcom.Translate.Cmmn_WriteInt32(pDtaBufPtr1, 0, lybtrcom.Translate.Cmmn_ReadInt32(Position, 0))
-        Dim pOut As Int16 = lybtrcom.Func.BTRCALLID(Lock_Bias + 23, pvPB, pDtaBufPtr1, pDtaBufLen1, Nothing, Nothing, Key_nr, ClientId)
+        Dim pOut As Int16 = lybtrcom.Func.BTRCALLID(Lock_Bias + 23, pvPB, pDtaBufPtr1, pDtaBufLen1, pKeybufPtr1, pbKBL, Key_nr, ClientId)
         If (pOut = 0) Then
             DBtoStruct(pDtaBufPtr1, pDtaBufLen1)
         End If
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(pKeybufPtr1)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pDtaBufPtr1)
         Return pOut
     End Function
@@ -1262,11 +1265,14 @@ Partial Public Class tblkagasqlmotive
         Dim pDtaBufLen1 As Int16 = 255
         Dim pDtaBufPtr1 As IntPtr
         pDtaBufPtr1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pDtaBufLen1)
+        Dim pKeybufPtr1 As IntPtr
+        pKeybufPtr1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         lybtrcom.Translate.Cmmn_WriteInt32(pDtaBufPtr1, 0, lybtrcom.Translate.Cmmn_ReadInt32(Position, 0))
-        Dim pOut As Int16 = lybtrcom.Func.BTRCALL(Lock_Bias + 23, pvPB, pDtaBufPtr1, pDtaBufLen1, Nothing, Nothing, Key_nr)
+        Dim pOut As Int16 = lybtrcom.Func.BTRCALL(Lock_Bias + 23, pvPB, pDtaBufPtr1, pDtaBufLen1, pKeybufPtr1, pbKBL, Key_nr)
         If (pOut = 0) Then
             DBtoStruct(pDtaBufPtr1, pDtaBufLen1)
         End If
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(pKeybufPtr1)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pDtaBufPtr1)
         Return pOut
     End Function
@@ -1514,11 +1520,14 @@ Partial Public Class tblkagasqlmotive
         Dim pDtaBufLen1 As Int16 = 255
         Dim pDtaBufPtr1 As IntPtr
         pDtaBufPtr1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pDtaBufLen1)
+        Dim pKeybufPtr1 As IntPtr
+        pKeybufPtr1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         lybtrcom.Translate.Cmmn_WriteInt16(pDtaBufPtr1, 0, Percentage)
-        Dim pOut As Int16 = lybtrcom.Func.BTRCALLID((Lock_Bias + 44), pvPB, pDtaBufPtr1, pDtaBufLen1, Nothing, Nothing, Key_nr, ClientId)
+        Dim pOut As Int16 = lybtrcom.Func.BTRCALLID((Lock_Bias + 44), pvPB, pDtaBufPtr1, pDtaBufLen1, pKeybufPtr1, pbKBL, Key_nr, ClientId)
         If (pOut = 0) Then
             DBtoStruct(pDtaBufPtr1, pDtaBufLen1)
         End If
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(pKeybufPtr1)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pDtaBufPtr1)
         Return pOut
     End Function
@@ -1527,11 +1536,14 @@ Partial Public Class tblkagasqlmotive
         Dim pDtaBufLen1 As Int16 = 255
         Dim pDtaBufPtr1 As IntPtr
         pDtaBufPtr1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pDtaBufLen1)
+        Dim pKeybufPtr1 As IntPtr
+        pKeybufPtr1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         lybtrcom.Translate.Cmmn_WriteInt16(pDtaBufPtr1, 0, Percentage)
-        Dim pOut As Int16 = lybtrcom.Func.BTRCALL((Lock_Bias + 44), pvPB, pDtaBufPtr1, pDtaBufLen1, Nothing, Nothing, Key_nr)
+        Dim pOut As Int16 = lybtrcom.Func.BTRCALL((Lock_Bias + 44), pvPB, pDtaBufPtr1, pDtaBufLen1, pKeybufPtr1, pbKBL, Key_nr)
         If (pOut = 0) Then
             DBtoStruct(pDtaBufPtr1, pDtaBufLen1)
         End If
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(pKeybufPtr1)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pDtaBufPtr1)
         Return pOut
     End Function
