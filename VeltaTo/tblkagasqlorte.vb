@@ -1124,15 +1124,18 @@ Partial Public Class tblkagasqlorte
         Dim lDataLen As Short = 47
         Dim lPtr2 As IntPtr
         lPtr2 = Marshal.AllocHGlobal(lDataLen)
+        Dim lPtr11 As IntPtr
+        lPtr11 = Marshal.AllocHGlobal(pbKBL)
         ' The engine takes the 4-byte record position at the start of the data buffer and then
         ' overwrites that buffer with the record. The position therefore has to be copied in
         ' before the call. The caller's Position memory is only read.
         Cmmn_WriteInt32(lPtr2, 0, Cmmn_ReadInt32(Position, 0))
 
-        btrGetDirectRecord = BTRCALLID(CType(((CType(Lock_Bias, Short)) + CType(23, Short)), Short), pvPB, lPtr2, lDataLen, Nothing, 0, CType(Key_nr, Short), ClientId)
+        btrGetDirectRecord = BTRCALLID(CType(((CType(Lock_Bias, Short)) + CType(23, Short)), Short), pvPB, lPtr2, lDataLen, lPtr11, pbKBL, CType(Key_nr, Short), ClientId)
         If btrGetDirectRecord = 0 Then
             DBtoStruct(lPtr2, lDataLen)
         End If
+        Marshal.FreeHGlobal(lPtr11)
         Marshal.FreeHGlobal(lPtr2)
     End Function
 
@@ -1140,12 +1143,15 @@ Partial Public Class tblkagasqlorte
         Dim lDataLen As Short = 47
         Dim lPtr2 As IntPtr
         lPtr2 = Marshal.AllocHGlobal(lDataLen)
+        Dim lPtr11 As IntPtr
+        lPtr11 = Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt32(lPtr2, 0, Cmmn_ReadInt32(Position, 0))
 
-        btrGetDirectRecord = BTRCALL(CType(((CType(Lock_Bias, Short)) + CType(23, Short)), Short), pvPB, lPtr2, lDataLen, Nothing, 0, CType(Key_nr, Short))
+        btrGetDirectRecord = BTRCALL(CType(((CType(Lock_Bias, Short)) + CType(23, Short)), Short), pvPB, lPtr2, lDataLen, lPtr11, pbKBL, CType(Key_nr, Short))
         If btrGetDirectRecord = 0 Then
             DBtoStruct(lPtr2, lDataLen)
         End If
+        Marshal.FreeHGlobal(lPtr11)
         Marshal.FreeHGlobal(lPtr2)
     End Function
 
@@ -1371,15 +1377,18 @@ Partial Public Class tblkagasqlorte
         Dim lDataLen As Short = 47
         Dim lPtr2 As IntPtr
         lPtr2 = Marshal.AllocHGlobal(lDataLen)
+        Dim lPtr11 As IntPtr
+        lPtr11 = Marshal.AllocHGlobal(pbKBL)
 
         ' The percentage goes into the first 2 bytes of the data buffer. The engine reads it in
         ' hundredths of a percent, so 5000 means 50.00% and the range is 0 to 10000. The record
         ' then replaces the percentage in the same buffer.
         Cmmn_WriteInt16(lPtr2, 0, Percentage)
-        btrGetByPercentage = BTRCALLID(CType(((CType(Lock_Bias, Short)) + CType(44, Short)), Short), pvPB, lPtr2, lDataLen, Nothing, 0, CType(Key_nr, Short), ClientId)
+        btrGetByPercentage = BTRCALLID(CType(((CType(Lock_Bias, Short)) + CType(44, Short)), Short), pvPB, lPtr2, lDataLen, lPtr11, pbKBL, CType(Key_nr, Short), ClientId)
         If btrGetByPercentage = 0 Then
             DBtoStruct(lPtr2, lDataLen)
         End If
+        Marshal.FreeHGlobal(lPtr11)
         Marshal.FreeHGlobal(lPtr2)
     End Function
 
@@ -1387,12 +1396,15 @@ Partial Public Class tblkagasqlorte
         Dim lDataLen As Short = 47
         Dim lPtr2 As IntPtr
         lPtr2 = Marshal.AllocHGlobal(lDataLen)
+        Dim lPtr11 As IntPtr
+        lPtr11 = Marshal.AllocHGlobal(pbKBL)
 
         Cmmn_WriteInt16(lPtr2, 0, Percentage)
-        btrGetByPercentage = BTRCALL(CType(((CType(Lock_Bias, Short)) + CType(44, Short)), Short), pvPB, lPtr2, lDataLen, Nothing, 0, CType(Key_nr, Short))
+        btrGetByPercentage = BTRCALL(CType(((CType(Lock_Bias, Short)) + CType(44, Short)), Short), pvPB, lPtr2, lDataLen, lPtr11, pbKBL, CType(Key_nr, Short))
         If btrGetByPercentage = 0 Then
             DBtoStruct(lPtr2, lDataLen)
         End If
+        Marshal.FreeHGlobal(lPtr11)
         Marshal.FreeHGlobal(lPtr2)
     End Function
 
