@@ -1648,6 +1648,8 @@ Partial Public Class tblkagasqlstaaten
 		Dim pvPtr1 As IntPtr
 		Dim pvPtr1L As Int16 = 255
 		pvPtr1 = Runtime.InteropServices.Marshal.AllocHGlobal(pvPtr1L)
+		Dim pvKyPtr1 As IntPtr
+		pvKyPtr1 = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 		' The 4-byte position goes at the start of the data buffer because the engine reads it
 		' from there. On success the same buffer is overwritten with the record. Position must
 		' point to at least 4 readable bytes, for example one filled by btrGetPosition.
@@ -1657,14 +1659,15 @@ Partial Public Class tblkagasqlstaaten
 			pvPB, _
 			pvPtr1, _
 			pvPtr1L, _
-			IntPtr.Zero, _
-			0, _
+			pvKyPtr1, _
+			pbKBL, _
 			CType(Key_nr, Int16), _
 			ClientId _
 		)
 		If pvSt = 0 Then
 			DBtoStruct(pvPtr1, pvPtr1L)
 		End If
+		Runtime.InteropServices.Marshal.FreeHGlobal(pvKyPtr1)
 		Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr1)
 		Return pvSt
 	End Function
@@ -1677,19 +1680,22 @@ Partial Public Class tblkagasqlstaaten
 		Dim pvPtr1 As IntPtr
 		Dim pvPtr1L As Int16 = 255
 		pvPtr1 = Runtime.InteropServices.Marshal.AllocHGlobal(pvPtr1L)
+		Dim pvKyPtr1 As IntPtr
+		pvKyPtr1 = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 		Translate.Cmmn_WriteInt32(pvPtr1, 0, Translate.Cmmn_ReadInt32(Position, 0))
 		Dim pvSt As Int16 = Func.BTRCALL(
 			CType(Lock_Bias, Short) + 23S,
 			pvPB,
 			pvPtr1,
 			pvPtr1L,
-			IntPtr.Zero,
-			0,
+			pvKyPtr1,
+			pbKBL,
 			CType(Key_nr, Int16)
 		)
 		If pvSt = 0 Then
 			DBtoStruct(pvPtr1, pvPtr1L)
 		End If
+		Runtime.InteropServices.Marshal.FreeHGlobal(pvKyPtr1)
 		Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr1)
 		Return pvSt
 	End Function
@@ -2095,6 +2101,8 @@ Partial Public Class tblkagasqlstaaten
 		Dim pvPtr1 As IntPtr
 		Dim pvPtr1L As Int16 = 255
 		pvPtr1 = Runtime.InteropServices.Marshal.AllocHGlobal(pvPtr1L)
+		Dim pvKyPtr1 As IntPtr
+		pvKyPtr1 = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 		' The percentage is written as Int16 at offset 0 of the data buffer. On success the engine
 		' replaces it with the record found.
 		Translate.Cmmn_WriteInt16(pvPtr1, 0, Percentage)
@@ -2103,14 +2111,15 @@ Partial Public Class tblkagasqlstaaten
 			pvPB, _
 			pvPtr1, _
 			pvPtr1L, _
-			IntPtr.Zero, _
-			0, _
+			pvKyPtr1, _
+			pbKBL, _
 			CType(Key_nr, Int16), _
 			ClientId _
 		)
 		If pvSt = 0 Then
 			DBtoStruct(pvPtr1, pvPtr1L)
 		End If
+		Runtime.InteropServices.Marshal.FreeHGlobal(pvKyPtr1)
 		Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr1)
 		Return pvSt
 	End Function
@@ -2123,19 +2132,22 @@ Partial Public Class tblkagasqlstaaten
 		Dim pvPtr1 As IntPtr
 		Dim pvPtr1L As Int16 = 255
 		pvPtr1 = Runtime.InteropServices.Marshal.AllocHGlobal(pvPtr1L)
+		Dim pvKyPtr1 As IntPtr
+		pvKyPtr1 = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 		Translate.Cmmn_WriteInt16(pvPtr1, 0, Percentage)
 		Dim pvSt As Int16 = Func.BTRCALL(
 			CType(Lock_Bias, Short) + 44S,
 			pvPB,
 			pvPtr1,
 			pvPtr1L,
-			IntPtr.Zero,
-			0,
+			pvKyPtr1,
+			pbKBL,
 			CType(Key_nr, Int16)
 		)
 		If pvSt = 0 Then
 			DBtoStruct(pvPtr1, pvPtr1L)
 		End If
+		Runtime.InteropServices.Marshal.FreeHGlobal(pvKyPtr1)
 		Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr1)
 		Return pvSt
 	End Function
