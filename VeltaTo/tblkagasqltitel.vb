@@ -863,25 +863,29 @@ Partial Public Class tblkagasqltitel
 	Public Overridable Function btrGetDirectRecord(Key_nr As KeyName, Position As IntPtr, Lock_Bias As RecordLocks, ClientId() As Byte) As Short
 		Dim lDL As Short = 255
 		Dim lDPtr1 As IntPtr = Marshal.AllocHGlobal(lDL)
+		Dim lDPtr2 As IntPtr = Marshal.AllocHGlobal(pbKBL)
 		' The 4-byte position goes into the first bytes of the data buffer, where the engine
 		' expects it. On success the engine overwrites the buffer with the record. Position must
 		' point to at least 4 readable bytes.
 		Cmmn_WriteInt32(lDPtr1, 0, Cmmn_ReadInt32(Position, 0))
-		Dim lStatus As Short = CShort(BTRCALLID(CShort(23 + Lock_Bias), pvPB, lDPtr1, lDL, IntPtr.Zero, 0, Key_nr, ClientId))
+		Dim lStatus As Short = CShort(BTRCALLID(CShort(23 + Lock_Bias), pvPB, lDPtr1, lDL, lDPtr2, pbKBL, Key_nr, ClientId))
 		If lStatus = 0
 			DBtoStruct(lDPtr1, lDL)
 		End If
+		Marshal.FreeHGlobal(lDPtr2)
 		Marshal.FreeHGlobal(lDPtr1)
 		Return lStatus
 	End Function
 	Public Overridable Function btrGetDirectRecord(Key_nr As KeyName, Position As IntPtr, Lock_Bias As RecordLocks) As Short
 		Dim lDL As Short = 255
 		Dim lDPtr1 As IntPtr = Marshal.AllocHGlobal(lDL)
+		Dim lDPtr2 As IntPtr = Marshal.AllocHGlobal(pbKBL)
 		Cmmn_WriteInt32(lDPtr1, 0, Cmmn_ReadInt32(Position, 0))
-		Dim lStatus As Short = CShort(BTRCALL(CShort(23 + Lock_Bias), pvPB, lDPtr1, lDL, IntPtr.Zero, 0, Key_nr))
+		Dim lStatus As Short = CShort(BTRCALL(CShort(23 + Lock_Bias), pvPB, lDPtr1, lDL, lDPtr2, pbKBL, Key_nr))
 		If lStatus = 0
 			DBtoStruct(lDPtr1, lDL)
 		End If
+		Marshal.FreeHGlobal(lDPtr2)
 		Marshal.FreeHGlobal(lDPtr1)
 		Return lStatus
 	End Function
@@ -1069,24 +1073,28 @@ Partial Public Class tblkagasqltitel
 	Public Overridable Function btrGetByPercentage(Key_nr As KeyName, Percentage As Short, Lock_Bias As RecordLocks, ClientId() As Byte) As Short
 		Dim lDL As Short = 255
 		Dim lDPtr1 As IntPtr = Marshal.AllocHGlobal(lDL)
+		Dim lDPtr2 As IntPtr = Marshal.AllocHGlobal(pbKBL)
 		' The percentage goes into the first two bytes of the data buffer. On success the engine
 		' replaces them with the record found.
 		Cmmn_WriteInt16(lDPtr1, 0, Percentage)
-		Dim lStatus As Short = CShort(BTRCALLID(CShort(44 + Lock_Bias), pvPB, lDPtr1, lDL, Nothing, 0, Key_nr, ClientId))
+		Dim lStatus As Short = CShort(BTRCALLID(CShort(44 + Lock_Bias), pvPB, lDPtr1, lDL, lDPtr2, pbKBL, Key_nr, ClientId))
 		If lStatus = 0
 			DBtoStruct(lDPtr1, lDL)
 		End If
+		Marshal.FreeHGlobal(lDPtr2)
 		Marshal.FreeHGlobal(lDPtr1)
 		Return lStatus
 	End Function
 	Public Overridable Function btrGetByPercentage(Key_nr As KeyName, Percentage As Short, Lock_Bias As RecordLocks) As Short
 		Dim lDL As Short = 255
 		Dim lDPtr1 As IntPtr = Marshal.AllocHGlobal(lDL)
+		Dim lDPtr2 As IntPtr = Marshal.AllocHGlobal(pbKBL)
 		Cmmn_WriteInt16(lDPtr1, 0, Percentage)
-		Dim lStatus As Short = CShort(BTRCALL(CShort(44 + Lock_Bias), pvPB, lDPtr1, lDL, Nothing, 0, Key_nr))
+		Dim lStatus As Short = CShort(BTRCALL(CShort(44 + Lock_Bias), pvPB, lDPtr1, lDL, lDPtr2, pbKBL, Key_nr))
 		If lStatus = 0
 			DBtoStruct(lDPtr1, lDL)
 		End If
+		Marshal.FreeHGlobal(lDPtr2)
 		Marshal.FreeHGlobal(lDPtr1)
 		Return lStatus
 	End Function
