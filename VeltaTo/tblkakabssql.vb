@@ -1592,12 +1592,14 @@ Partial Public Class tblkakabssql
         Dim lPtr As IntPtr
         Dim pDBL As Short = 50S
         lPtr = Marshal.AllocHGlobal(CInt(pDBL))
+        Dim KeyBuffer As IntPtr = Marshal.AllocHGlobal(CInt(pbKBL))
         Cmmn_WriteInt32(lPtr, 0, Cmmn_ReadInt32(Position, 0))
-        Dim tmpret As Short = BTRCALLID(CShort(Lock_Bias) + 23S, pvPB, lPtr, pDBL, IntPtr.Zero, _
-                                        0S, CShort(Key_nr), ClientId)
+        Dim tmpret As Short = BTRCALLID(CShort(Lock_Bias) + 23S, pvPB, lPtr, pDBL, KeyBuffer, _
+                                        pbKBL, CShort(Key_nr), ClientId)
         If tmpret = 0S Then
             DBtoStruct(lPtr, pDBL)
         End If
+        Marshal.FreeHGlobal(KeyBuffer)
         Marshal.FreeHGlobal(lPtr)
         btrGetDirectRecord = tmpret
 
@@ -1608,12 +1610,14 @@ Partial Public Class tblkakabssql
         Dim lPtr As IntPtr
         Dim pDBL As Short = 50S
         lPtr = Marshal.AllocHGlobal(CInt(pDBL))
+        Dim KeyBuffer As IntPtr = Marshal.AllocHGlobal(CInt(pbKBL))
         Cmmn_WriteInt32(lPtr, 0, Cmmn_ReadInt32(Position, 0))
-        Dim tmpret As Short = BTRCALL(CShort(Lock_Bias) + 23S, pvPB, lPtr, pDBL, IntPtr.Zero, _
-                                        0S, CShort(Key_nr))
+        Dim tmpret As Short = BTRCALL(CShort(Lock_Bias) + 23S, pvPB, lPtr, pDBL, KeyBuffer, _
+                                        pbKBL, CShort(Key_nr))
         If tmpret = 0S Then
             DBtoStruct(lPtr, pDBL)
         End If
+        Marshal.FreeHGlobal(KeyBuffer)
         Marshal.FreeHGlobal(lPtr)
         btrGetDirectRecord = tmpret
 
@@ -1898,13 +1902,15 @@ Partial Public Class tblkakabssql
         Dim lPtr As IntPtr
         Dim pDBL As Short = 50S
         lPtr = Marshal.AllocHGlobal(CInt(pDBL))
+        Dim KeyBuffer As IntPtr = Marshal.AllocHGlobal(CInt(pbKBL))
         Cmmn_WriteInt16(lPtr, 0, Percentage)
 
-        Dim tmpret As Short = BTRCALLID(CShort(Lock_Bias) + 44S, pvPB, lPtr, pDBL, IntPtr.Zero, 0S, _
+        Dim tmpret As Short = BTRCALLID(CShort(Lock_Bias) + 44S, pvPB, lPtr, pDBL, KeyBuffer, pbKBL, _
                         CShort(Key_nr), ClientId)
         If tmpret = 0S Then
             DBtoStruct(lPtr, pDBL)
         End If
+        Marshal.FreeHGlobal(KeyBuffer)
         Marshal.FreeHGlobal(lPtr)
 
         btrGetByPercentage = tmpret
@@ -1916,13 +1922,15 @@ Partial Public Class tblkakabssql
         Dim lPtr As IntPtr
         Dim pDBL As Short = 50S
         lPtr = Marshal.AllocHGlobal(CInt(pDBL))
+        Dim KeyBuffer As IntPtr = Marshal.AllocHGlobal(CInt(pbKBL))
         Cmmn_WriteInt16(lPtr, 0, Percentage)
 
-        Dim tmpret As Short = BTRCALL(CShort(Lock_Bias) + 44S, pvPB, lPtr, pDBL, IntPtr.Zero, 0S, _
+        Dim tmpret As Short = BTRCALL(CShort(Lock_Bias) + 44S, pvPB, lPtr, pDBL, KeyBuffer, pbKBL, _
                         CShort(Key_nr))
         If tmpret = 0S Then
             DBtoStruct(lPtr, pDBL)
         End If
+        Marshal.FreeHGlobal(KeyBuffer)
         Marshal.FreeHGlobal(lPtr)
 
         btrGetByPercentage = tmpret
