@@ -2956,11 +2956,13 @@ Partial Public Class tblkakasqlfarben
         Dim DataPtr As IntPtr
         Dim DataLen As Short = 118
         DataPtr = Marshal.AllocHGlobal(DataLen)
+        Dim KeyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
         ' The four position bytes go in at the start of the data buffer, and the engine overwrites
         ' the buffer with the record.
         Cmmn_WriteInt32(DataPtr, 0, Cmmn_ReadInt32(Position, 0))
-        Dim Status As Short = BTRCALLID(CShort(Lock_Bias) + 23, pvPB, DataPtr, DataLen, IntPtr.Zero, 0, CShort(Key_nr), ClientId)
+        Dim Status As Short = BTRCALLID(CShort(Lock_Bias) + 23, pvPB, DataPtr, DataLen, KeyPtr, pbKBL, CShort(Key_nr), ClientId)
         If Status = 0 Then DBtoStruct(DataPtr, DataLen)
+        Marshal.FreeHGlobal(KeyPtr)
         Marshal.FreeHGlobal(DataPtr)
         Return Status
     End Function
@@ -2969,9 +2971,11 @@ Partial Public Class tblkakasqlfarben
         Dim DataPtr As IntPtr
         Dim DataLen As Short = 118
         DataPtr = Marshal.AllocHGlobal(DataLen)
+        Dim KeyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt32(DataPtr, 0, Cmmn_ReadInt32(Position, 0))
-        Dim Status As Short = BTRCALL(CShort(Lock_Bias) + 23, pvPB, DataPtr, DataLen, IntPtr.Zero, 0, CShort(Key_nr))
+        Dim Status As Short = BTRCALL(CShort(Lock_Bias) + 23, pvPB, DataPtr, DataLen, KeyPtr, pbKBL, CShort(Key_nr))
         If Status = 0 Then DBtoStruct(DataPtr, DataLen)
+        Marshal.FreeHGlobal(KeyPtr)
         Marshal.FreeHGlobal(DataPtr)
         Return Status
     End Function
@@ -3197,9 +3201,11 @@ Partial Public Class tblkakasqlfarben
         Dim DataPtr As IntPtr
         Dim DataLen As Short = 118
         DataPtr = Marshal.AllocHGlobal(DataLen)
+        Dim KeyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt16(DataPtr, 0, Percentage)
-        Dim Status As Short = BTRCALLID(CShort(Lock_Bias) + 44, pvPB, DataPtr, DataLen, IntPtr.Zero, 0, CShort(Key_nr), ClientId)
+        Dim Status As Short = BTRCALLID(CShort(Lock_Bias) + 44, pvPB, DataPtr, DataLen, KeyPtr, pbKBL, CShort(Key_nr), ClientId)
         If Status = 0 Then DBtoStruct(DataPtr, DataLen)
+        Marshal.FreeHGlobal(KeyPtr)
         Marshal.FreeHGlobal(DataPtr)
         Return Status
     End Function
@@ -3208,9 +3214,11 @@ Partial Public Class tblkakasqlfarben
         Dim DataPtr As IntPtr
         Dim DataLen As Short = 118
         DataPtr = Marshal.AllocHGlobal(DataLen)
+        Dim KeyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt16(DataPtr, 0, Percentage)
-        Dim Status As Short = BTRCALL(CShort(Lock_Bias) + 44, pvPB, DataPtr, DataLen, IntPtr.Zero, 0, CShort(Key_nr))
+        Dim Status As Short = BTRCALL(CShort(Lock_Bias) + 44, pvPB, DataPtr, DataLen, KeyPtr, pbKBL, CShort(Key_nr))
         If Status = 0 Then DBtoStruct(DataPtr, DataLen)
+        Marshal.FreeHGlobal(KeyPtr)
         Marshal.FreeHGlobal(DataPtr)
         Return Status
     End Function
