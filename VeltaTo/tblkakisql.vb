@@ -1120,13 +1120,15 @@ Partial Public Class tblkakisql
         Dim DataBuffer As IntPtr
         Dim DataLen As Short = 70
         DataBuffer = Marshal.AllocHGlobal(DataLen)
+        Dim KeyBuffer As IntPtr = Marshal.AllocHGlobal(CType(pbKBL, Integer))
         ' The engine takes the address from the start of the data buffer and overwrites it with
         ' the record, so the address is copied in first. Position itself is only read.
         lybtrcom.Translate.Cmmn_WriteInt32(DataBuffer, 0, lybtrcom.Translate.Cmmn_ReadInt32(Position, 0))
-        Dim Retval As Short = lybtrcom.Func.BTRCALLID(CType(Lock_Bias + 23, Short), pvPB, DataBuffer, DataLen, IntPtr.Zero, 0, CType(Key_nr, Short), ClientId)
+        Dim Retval As Short = lybtrcom.Func.BTRCALLID(CType(Lock_Bias + 23, Short), pvPB, DataBuffer, DataLen, KeyBuffer, pbKBL, CType(Key_nr, Short), ClientId)
         If Retval = 0 Then
             DBtoStruct(DataBuffer, DataLen)
         End If
+        Marshal.FreeHGlobal(KeyBuffer)
         Marshal.FreeHGlobal(DataBuffer)
         Return Retval
     End Function
@@ -1134,11 +1136,13 @@ Partial Public Class tblkakisql
         Dim DataBuffer As IntPtr
         Dim DataLen As Short = 70
         DataBuffer = Marshal.AllocHGlobal(DataLen)
+        Dim KeyBuffer As IntPtr = Marshal.AllocHGlobal(CType(pbKBL, Integer))
         lybtrcom.Translate.Cmmn_WriteInt32(DataBuffer, 0, lybtrcom.Translate.Cmmn_ReadInt32(Position, 0))
-        Dim Retval As Short = lybtrcom.Func.BTRCALL(CType(Lock_Bias + 23, Short), pvPB, DataBuffer, DataLen, IntPtr.Zero, 0, CType(Key_nr, Short))
+        Dim Retval As Short = lybtrcom.Func.BTRCALL(CType(Lock_Bias + 23, Short), pvPB, DataBuffer, DataLen, KeyBuffer, pbKBL, CType(Key_nr, Short))
         If Retval = 0 Then
             DBtoStruct(DataBuffer, DataLen)
         End If
+        Marshal.FreeHGlobal(KeyBuffer)
         Marshal.FreeHGlobal(DataBuffer)
         Return Retval
     End Function
@@ -1386,13 +1390,15 @@ Partial Public Class tblkakisql
         Dim DataBuffer As IntPtr
         Dim DataLen As Short = 70
         DataBuffer = Marshal.AllocHGlobal(DataLen)
+        Dim KeyBuffer As IntPtr = Marshal.AllocHGlobal(CType(pbKBL, Integer))
         ' The engine reads the percentage from the start of the data buffer and overwrites it with
         ' the record.
         lybtrcom.Translate.Cmmn_WriteInt16(DataBuffer, 0, Percentage)
-        Dim Retval As Short = lybtrcom.Func.BTRCALLID(CType(Lock_Bias + 44, Short), pvPB, DataBuffer, DataLen, IntPtr.Zero, 0, CType(Key_nr, Short), ClientId)
+        Dim Retval As Short = lybtrcom.Func.BTRCALLID(CType(Lock_Bias + 44, Short), pvPB, DataBuffer, DataLen, KeyBuffer, pbKBL, CType(Key_nr, Short), ClientId)
         If Retval = 0 Then
             DBtoStruct(DataBuffer, DataLen)
         End If
+        Marshal.FreeHGlobal(KeyBuffer)
         Marshal.FreeHGlobal(DataBuffer)
         Return Retval
     End Function
@@ -1400,11 +1406,13 @@ Partial Public Class tblkakisql
         Dim DataBuffer As IntPtr
         Dim DataLen As Short = 70
         DataBuffer = Marshal.AllocHGlobal(DataLen)
+        Dim KeyBuffer As IntPtr = Marshal.AllocHGlobal(CType(pbKBL, Integer))
         lybtrcom.Translate.Cmmn_WriteInt16(DataBuffer, 0, Percentage)
-        Dim Retval As Short = lybtrcom.Func.BTRCALL(CType(Lock_Bias + 44, Short), pvPB, DataBuffer, DataLen, IntPtr.Zero, 0, CType(Key_nr, Short))
+        Dim Retval As Short = lybtrcom.Func.BTRCALL(CType(Lock_Bias + 44, Short), pvPB, DataBuffer, DataLen, KeyBuffer, pbKBL, CType(Key_nr, Short))
         If Retval = 0 Then
             DBtoStruct(DataBuffer, DataLen)
         End If
+        Marshal.FreeHGlobal(KeyBuffer)
         Marshal.FreeHGlobal(DataBuffer)
         Return Retval
     End Function
