@@ -1335,30 +1335,34 @@ Partial Public Class tblkalasql
     ''' touched; Key_nr selects the index that later next and previous calls follow.
     ''' </summary>
     Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks, ByVal ClientId() As Byte) As Int16
-        Dim pPtr2 As IntPtr
+        Dim pPtr2, pPtr3 As IntPtr
         Dim lDBL As Int16 = 498
         Dim retCode As Int16
 
         pPtr2 = System.Runtime.InteropServices.Marshal.AllocHGlobal(lDBL)
+        pPtr3 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt32(pPtr2, 0, Cmmn_ReadInt32(Position, 0))
-        retCode = BTRCALLID(Lock_Bias + 23, pvPB, pPtr2, lDBL, IntPtr.Zero, 0, Key_nr, ClientId)
+        retCode = BTRCALLID(Lock_Bias + 23, pvPB, pPtr2, lDBL, pPtr3, pbKBL, Key_nr, ClientId)
         If retCode = 0 Then
             DBtoStruct(pPtr2, lDBL)
         End If
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr3)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr2)
         btrGetDirectRecord = retCode
     End Function
     Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks) As Int16
-        Dim pPtr2 As IntPtr
+        Dim pPtr2, pPtr3 As IntPtr
         Dim lDBL As Int16 = 498
         Dim retCode As Int16
 
         pPtr2 = System.Runtime.InteropServices.Marshal.AllocHGlobal(lDBL)
+        pPtr3 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt32(pPtr2, 0, Cmmn_ReadInt32(Position, 0))
-        retCode = BTRCALL(Lock_Bias + 23, pvPB, pPtr2, lDBL, IntPtr.Zero, 0, Key_nr)
+        retCode = BTRCALL(Lock_Bias + 23, pvPB, pPtr2, lDBL, pPtr3, pbKBL, Key_nr)
         If retCode = 0 Then
             DBtoStruct(pPtr2, lDBL)
         End If
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr3)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr2)
         btrGetDirectRecord = retCode
     End Function
@@ -1608,28 +1612,32 @@ Partial Public Class tblkalasql
     ''' is not updated.
     ''' </summary>
     Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Int16, ByVal Lock_Bias As RecordLocks, ByVal ClientId() As Byte) As Int16
-        Dim pPtr2 As IntPtr
+        Dim pPtr2, pPtr3 As IntPtr
         Dim lDBL As Int16 = 498
         Dim retCode As Int16
         pPtr2 = System.Runtime.InteropServices.Marshal.AllocHGlobal(lDBL)
+        pPtr3 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt16(pPtr2, 0, Percentage)
-        retCode = BTRCALLID(Lock_Bias + 44, pvPB, pPtr2, lDBL, IntPtr.Zero, 0, Key_nr, ClientId)
+        retCode = BTRCALLID(Lock_Bias + 44, pvPB, pPtr2, lDBL, pPtr3, pbKBL, Key_nr, ClientId)
         If retCode = 0 Then
             DBtoStruct(pPtr2, lDBL)
         End If
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr3)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr2)
         btrGetByPercentage = retCode
     End Function
     Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Int16, ByVal Lock_Bias As RecordLocks) As Int16
-        Dim pPtr2 As IntPtr
+        Dim pPtr2, pPtr3 As IntPtr
         Dim lDBL As Int16 = 498
         Dim retCode As Int16
         pPtr2 = System.Runtime.InteropServices.Marshal.AllocHGlobal(lDBL)
+        pPtr3 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt16(pPtr2, 0, Percentage)
-        retCode = BTRCALL(Lock_Bias + 44, pvPB, pPtr2, lDBL, IntPtr.Zero, 0, Key_nr)
+        retCode = BTRCALL(Lock_Bias + 44, pvPB, pPtr2, lDBL, pPtr3, pbKBL, Key_nr)
         If retCode = 0 Then
             DBtoStruct(pPtr2, lDBL)
         End If
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr3)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pPtr2)
         btrGetByPercentage = retCode
     End Function
