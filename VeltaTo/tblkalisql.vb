@@ -2032,10 +2032,13 @@ Partial Public Class tblkalisql
         Dim pvPtrD As IntPtr
         Dim pvLenD As Short = 498S
         pvPtrD = Runtime.InteropServices.Marshal.AllocHGlobal(pvLenD)
+        Dim pvPtrK As IntPtr
+        pvPtrK = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         Translate.Cmmn_WriteInt32(pvPtrD, 0, Translate.Cmmn_ReadInt32(Position, 0))
-        btrGetDirectRecord = Func.BTRCALLID(Lock_Bias + 23S, pvPB, pvPtrD, pvLenD, System.IntPtr.Zero, 0S, Key_nr, ClientId)
+        btrGetDirectRecord = Func.BTRCALLID(Lock_Bias + 23S, pvPB, pvPtrD, pvLenD, pvPtrK, pbKBL, Key_nr, ClientId)
         If (btrGetDirectRecord = 0) Then _
                 DBtoStruct(pvPtrD, pvLenD)
+        Runtime.InteropServices.Marshal.FreeHGlobal(pvPtrK)
         Runtime.InteropServices.Marshal.FreeHGlobal(pvPtrD)
     End Function
 
@@ -2043,10 +2046,13 @@ Partial Public Class tblkalisql
         Dim pvPtrD As IntPtr
         Dim pvLenD As Short = 498S
         pvPtrD = Runtime.InteropServices.Marshal.AllocHGlobal(pvLenD)
+        Dim pvPtrK As IntPtr
+        pvPtrK = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         Translate.Cmmn_WriteInt32(pvPtrD, 0, Translate.Cmmn_ReadInt32(Position, 0))
-        btrGetDirectRecord = Func.BTRCALL(Lock_Bias + 23S, pvPB, pvPtrD, pvLenD, System.IntPtr.Zero, 0S, Key_nr)
+        btrGetDirectRecord = Func.BTRCALL(Lock_Bias + 23S, pvPB, pvPtrD, pvLenD, pvPtrK, pbKBL, Key_nr)
         If (btrGetDirectRecord = 0) Then _
                 DBtoStruct(pvPtrD, pvLenD)
+        Runtime.InteropServices.Marshal.FreeHGlobal(pvPtrK)
         Runtime.InteropServices.Marshal.FreeHGlobal(pvPtrD)
     End Function
 
@@ -2294,10 +2300,13 @@ Partial Public Class tblkalisql
         Dim pvPtrD As IntPtr
         Dim pvLenD As Short = 498S
         pvPtrD = Runtime.InteropServices.Marshal.AllocHGlobal(pvLenD)
+        Dim pvPtrK As IntPtr
+        pvPtrK = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         Translate.Cmmn_WriteInt16(pvPtrD, 0, Percentage)
-        btrGetByPercentage = Func.BTRCALLID(Lock_Bias + 44S, pvPB, pvPtrD, pvLenD, System.IntPtr.Zero, 0S, Key_nr, ClientId)
+        btrGetByPercentage = Func.BTRCALLID(Lock_Bias + 44S, pvPB, pvPtrD, pvLenD, pvPtrK, pbKBL, Key_nr, ClientId)
         If (btrGetByPercentage = 0) Then _
                 DBtoStruct(pvPtrD, pvLenD)
+        Runtime.InteropServices.Marshal.FreeHGlobal(pvPtrK)
         Runtime.InteropServices.Marshal.FreeHGlobal(pvPtrD)
     End Function
 
@@ -2307,10 +2316,13 @@ Partial Public Class tblkalisql
         Dim pvPtrD As IntPtr
         Dim pvLenD As Short = 498S
         pvPtrD = Runtime.InteropServices.Marshal.AllocHGlobal(pvLenD)
+        Dim pvPtrK As IntPtr
+        pvPtrK = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         Translate.Cmmn_WriteInt16(pvPtrD, 0, Percentage)
-        btrGetByPercentage = Func.BTRCALL(Lock_Bias + 44S, pvPB, pvPtrD, pvLenD, System.IntPtr.Zero, 0S, Key_nr)
+        btrGetByPercentage = Func.BTRCALL(Lock_Bias + 44S, pvPB, pvPtrD, pvLenD, pvPtrK, pbKBL, Key_nr)
         If (btrGetByPercentage = 0) Then _
                 DBtoStruct(pvPtrD, pvLenD)
+        Runtime.InteropServices.Marshal.FreeHGlobal(pvPtrK)
         Runtime.InteropServices.Marshal.FreeHGlobal(pvPtrD)
     End Function
 
