@@ -497,27 +497,31 @@ Partial Public Class tblkalisqlfilter
   Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks, ByVal ClientId() As Byte) As Short
     Dim lRecLen As Short = 1129
     Dim lScptr = Runtime.InteropServices.Marshal.AllocHGlobal(lRecLen)
+    Dim lKeyBuf = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
     ' The 4-byte position is written into the start of the data buffer, which the engine
     ' overwrites with the record on success. Position must point to at least 4 readable bytes.
     lybtrcom.Translate.Cmmn_WriteInt32(lScptr, 0, lybtrcom.Translate.Cmmn_ReadInt32(Position, 0))
     ' Lock bias values 100 to 400 are added to the operation code, so a get direct with a single
     ' no-wait lock becomes 23 + 200 = 223.
     btrGetDirectRecord = CShort(lybtrcom.Func.BTRCALLID(CShort(CShort(Lock_Bias) + 23), pvPB, _
-    lScptr, lRecLen, IntPtr.Zero, 0, CType(Key_nr, Short), ClientId))
+    lScptr, lRecLen, lKeyBuf, pbKBL, CType(Key_nr, Short), ClientId))
     If btrGetDirectRecord = 0 Then
       Call DBtoStruct(lScptr, lRecLen)
     End If
+    Runtime.InteropServices.Marshal.FreeHGlobal(lKeyBuf)
     Runtime.InteropServices.Marshal.FreeHGlobal(lScptr)
   End Function
   Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks) As Short
     Dim lRecLen As Short = 1129
     Dim lScptr = Runtime.InteropServices.Marshal.AllocHGlobal(lRecLen)
+    Dim lKeyBuf = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
     lybtrcom.Translate.Cmmn_WriteInt32(lScptr, 0, lybtrcom.Translate.Cmmn_ReadInt32(Position, 0))
     btrGetDirectRecord = CShort(lybtrcom.Func.BTRCALL(CShort(CShort(Lock_Bias) + 23), pvPB, _
-    lScptr, lRecLen, IntPtr.Zero, 0, CType(Key_nr, Short)))
+    lScptr, lRecLen, lKeyBuf, pbKBL, CType(Key_nr, Short)))
     If btrGetDirectRecord = 0 Then
       Call DBtoStruct(lScptr, lRecLen)
     End If
+    Runtime.InteropServices.Marshal.FreeHGlobal(lKeyBuf)
     Runtime.InteropServices.Marshal.FreeHGlobal(lScptr)
   End Function
   Public Overridable Function btrStepNext(ByVal ClientId() As Byte) As Short
@@ -697,25 +701,29 @@ Partial Public Class tblkalisqlfilter
   Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Short, ByVal Lock_Bias As RecordLocks, ByVal ClientId() As Byte) As Short
     Dim lRecLen As Short = 1129
     Dim lScptr = Runtime.InteropServices.Marshal.AllocHGlobal(lRecLen)
+    Dim lKeyBuf = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
     ' The percentage goes as a 16-bit value into the first two bytes of the data buffer. On
     ' success the engine overwrites that buffer with the found record.
     lybtrcom.Translate.Cmmn_WriteInt16(lScptr, 0, Percentage)
     btrGetByPercentage = CShort(lybtrcom.Func.BTRCALLID(CShort(CShort(Lock_Bias) + 44), pvPB, _
-    lScptr, lRecLen, IntPtr.Zero, 0, CType(Key_nr, Short), ClientId))
+    lScptr, lRecLen, lKeyBuf, pbKBL, CType(Key_nr, Short), ClientId))
     If btrGetByPercentage = 0 Then
       Call DBtoStruct(lScptr, lRecLen)
     End If
+    Runtime.InteropServices.Marshal.FreeHGlobal(lKeyBuf)
     Runtime.InteropServices.Marshal.FreeHGlobal(lScptr)
   End Function
   Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Short, ByVal Lock_Bias As RecordLocks) As Short
     Dim lRecLen As Short = 1129
     Dim lScptr = Runtime.InteropServices.Marshal.AllocHGlobal(lRecLen)
+    Dim lKeyBuf = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
     lybtrcom.Translate.Cmmn_WriteInt16(lScptr, 0, Percentage)
     btrGetByPercentage = CShort(lybtrcom.Func.BTRCALL(CShort(CShort(Lock_Bias) + 44), pvPB, _
-    lScptr, lRecLen, IntPtr.Zero, 0, CType(Key_nr, Short)))
+    lScptr, lRecLen, lKeyBuf, pbKBL, CType(Key_nr, Short)))
     If btrGetByPercentage = 0 Then
       Call DBtoStruct(lScptr, lRecLen)
     End If
+    Runtime.InteropServices.Marshal.FreeHGlobal(lKeyBuf)
     Runtime.InteropServices.Marshal.FreeHGlobal(lScptr)
   End Function
   Public Overridable Function btrFindPercentage(ByVal Key_nr As KeyName, ByRef Percentage As Short, ByVal ClientId() As Byte) As Short
