@@ -1460,13 +1460,15 @@ Partial Public Class tblkalocksql
 		Dim pvDataPtr As IntPtr
 		Dim pvStatus As Int16
 		pvDataPtr = Marshal.AllocHGlobal(pvDataLen)
+		Dim pvKeyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
 		' GetDirect takes the 4-byte position in the first bytes of the data buffer, and the
 		' record read overwrites it. Keys is not updated.
 		Cmmn_WriteInt32(pvDataPtr, 0, Cmmn_ReadInt32(Position, 0))
-		pvStatus = BTRCALLID(23 + Lock_Bias, pvPB, pvDataPtr, pvDataLen, IntPtr.Zero, 0, Key_nr, ClientId)
+		pvStatus = BTRCALLID(23 + Lock_Bias, pvPB, pvDataPtr, pvDataLen, pvKeyPtr, pbKBL, Key_nr, ClientId)
 		If pvStatus = 0 Then
 			DBtoStruct(pvDataPtr, pvDataLen)
 		End If
+		Marshal.FreeHGlobal(pvKeyPtr)
 		Marshal.FreeHGlobal(pvDataPtr)
 		Return pvStatus
 	End Function
@@ -1484,11 +1486,13 @@ Partial Public Class tblkalocksql
 		Dim pvDataPtr As IntPtr
 		Dim pvStatus As Int16
 		pvDataPtr = Marshal.AllocHGlobal(pvDataLen)
+		Dim pvKeyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
 		Cmmn_WriteInt32(pvDataPtr, 0, Cmmn_ReadInt32(Position, 0))
-		pvStatus = BTRCALL(23 + Lock_Bias, pvPB, pvDataPtr, pvDataLen, IntPtr.Zero, 0, Key_nr)
+		pvStatus = BTRCALL(23 + Lock_Bias, pvPB, pvDataPtr, pvDataLen, pvKeyPtr, pbKBL, Key_nr)
 		If pvStatus = 0 Then
 			DBtoStruct(pvDataPtr, pvDataLen)
 		End If
+		Marshal.FreeHGlobal(pvKeyPtr)
 		Marshal.FreeHGlobal(pvDataPtr)
 		Return pvStatus
 	End Function
@@ -1837,13 +1841,15 @@ Partial Public Class tblkalocksql
 		Dim pvDataPtr As IntPtr
 		Dim pvStatus As Int16
 		pvDataPtr = Marshal.AllocHGlobal(pvDataLen)
+		Dim pvKeyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
 		' The percentage goes in the first 2 bytes of the data buffer, and the record found
 		' overwrites it. Fields changes only on success.
 		Cmmn_WriteInt16(pvDataPtr, 0, Percentage)
-		pvStatus = BTRCALLID(44 + Lock_Bias, pvPB, pvDataPtr, pvDataLen, IntPtr.Zero, 0, Key_nr, ClientId)
+		pvStatus = BTRCALLID(44 + Lock_Bias, pvPB, pvDataPtr, pvDataLen, pvKeyPtr, pbKBL, Key_nr, ClientId)
 		If pvStatus = 0 Then
 			DBtoStruct(pvDataPtr, pvDataLen)
 		End If
+		Marshal.FreeHGlobal(pvKeyPtr)
 		Marshal.FreeHGlobal(pvDataPtr)
 		Return pvStatus
 	End Function
@@ -1858,11 +1864,13 @@ Partial Public Class tblkalocksql
 		Dim pvDataPtr As IntPtr
 		Dim pvStatus As Int16
 		pvDataPtr = Marshal.AllocHGlobal(pvDataLen)
+		Dim pvKeyPtr As IntPtr = Marshal.AllocHGlobal(pbKBL)
 		Cmmn_WriteInt16(pvDataPtr, 0, Percentage)
-		pvStatus = BTRCALL(44 + Lock_Bias, pvPB, pvDataPtr, pvDataLen, IntPtr.Zero, 0, Key_nr)
+		pvStatus = BTRCALL(44 + Lock_Bias, pvPB, pvDataPtr, pvDataLen, pvKeyPtr, pbKBL, Key_nr)
 		If pvStatus = 0 Then
 			DBtoStruct(pvDataPtr, pvDataLen)
 		End If
+		Marshal.FreeHGlobal(pvKeyPtr)
 		Marshal.FreeHGlobal(pvDataPtr)
 		Return pvStatus
 	End Function
