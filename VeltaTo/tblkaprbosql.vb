@@ -3102,13 +3102,15 @@ Partial Public Class tblkaprbosql
         Dim DataLen As Int16 = 268
         Dim intPtr1 As IntPtr
         intPtr1 = Runtime.InteropServices.Marshal.AllocHGlobal(DataLen)
+        Dim apKeyBuffer As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         ' Get Direct expects the position in the first 4 bytes of the data buffer. The record
         ' read then overwrites those bytes.
         Translate.Cmmn_WriteInt32(intPtr1, 0, Translate.Cmmn_ReadInt32(Position, 0))
-        lErg = Func.BTRCALLID(CType(Lock_Bias + 23, Int16), pvPB, intPtr1, DataLen, IntPtr.Zero, 0, CType(Key_nr, Int16), ClientId)
+        lErg = Func.BTRCALLID(CType(Lock_Bias + 23, Int16), pvPB, intPtr1, DataLen, apKeyBuffer, pbKBL, CType(Key_nr, Int16), ClientId)
         If lErg = 0 Then
             DBtoStruct(intPtr1, DataLen)
         End If
+        Runtime.InteropServices.Marshal.FreeHGlobal(apKeyBuffer)
         Runtime.InteropServices.Marshal.FreeHGlobal(intPtr1)
         btrGetDirectRecord = lErg
     End Function
@@ -3117,11 +3119,13 @@ Partial Public Class tblkaprbosql
         Dim DataLen As Int16 = 268
         Dim intPtr1 As IntPtr
         intPtr1 = Runtime.InteropServices.Marshal.AllocHGlobal(DataLen)
+        Dim apKeyBuffer As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         Translate.Cmmn_WriteInt32(intPtr1, 0, Translate.Cmmn_ReadInt32(Position, 0))
-        lErg = Func.BTRCALL(CType(Lock_Bias + 23, Int16), pvPB, intPtr1, DataLen, IntPtr.Zero, 0, CType(Key_nr, Int16))
+        lErg = Func.BTRCALL(CType(Lock_Bias + 23, Int16), pvPB, intPtr1, DataLen, apKeyBuffer, pbKBL, CType(Key_nr, Int16))
         If lErg = 0 Then
             DBtoStruct(intPtr1, DataLen)
         End If
+        Runtime.InteropServices.Marshal.FreeHGlobal(apKeyBuffer)
         Runtime.InteropServices.Marshal.FreeHGlobal(intPtr1)
         btrGetDirectRecord = lErg
     End Function
@@ -3373,11 +3377,13 @@ Partial Public Class tblkaprbosql
         Dim DataLen As Int16 = 268
         Dim intPtr1 As IntPtr
         intPtr1 = Runtime.InteropServices.Marshal.AllocHGlobal(DataLen)
+        Dim apKeyBuffer As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         Translate.Cmmn_WriteInt16(intPtr1, 0, Percentage)
-        lErg = Func.BTRCALLID(CType(Lock_Bias + 44, Int16), pvPB, intPtr1, DataLen, IntPtr.Zero, 0, CType(Key_nr, Int16), ClientId)
+        lErg = Func.BTRCALLID(CType(Lock_Bias + 44, Int16), pvPB, intPtr1, DataLen, apKeyBuffer, pbKBL, CType(Key_nr, Int16), ClientId)
         If lErg = 0 Then
             DBtoStruct(intPtr1, DataLen)
         End If
+        Runtime.InteropServices.Marshal.FreeHGlobal(apKeyBuffer)
         Runtime.InteropServices.Marshal.FreeHGlobal(intPtr1)
         btrGetByPercentage = lErg
     End Function
@@ -3386,11 +3392,13 @@ Partial Public Class tblkaprbosql
         Dim DataLen As Int16 = 268
         Dim intPtr1 As IntPtr
         intPtr1 = Runtime.InteropServices.Marshal.AllocHGlobal(DataLen)
+        Dim apKeyBuffer As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         Translate.Cmmn_WriteInt16(intPtr1, 0, Percentage)
-        lErg = Func.BTRCALL(CType(Lock_Bias + 44, Int16), pvPB, intPtr1, DataLen, IntPtr.Zero, 0, CType(Key_nr, Int16))
+        lErg = Func.BTRCALL(CType(Lock_Bias + 44, Int16), pvPB, intPtr1, DataLen, apKeyBuffer, pbKBL, CType(Key_nr, Int16))
         If lErg = 0 Then
             DBtoStruct(intPtr1, DataLen)
         End If
+        Runtime.InteropServices.Marshal.FreeHGlobal(apKeyBuffer)
         Runtime.InteropServices.Marshal.FreeHGlobal(intPtr1)
         btrGetByPercentage = lErg
     End Function
