@@ -3848,30 +3848,34 @@ Partial Public Class tblkatisql
     ''' <summary>
     ''' Operation 23 plus the lock bias. The 4-byte position read from Position is placed at the
     ''' start of the data buffer, and the engine then overwrites that buffer with the record.
-    ''' Position must point at a value obtained from btrGetPosition. No key buffer is passed, so
-    ''' Keys stays as it is.
+    ''' Position must point at a value obtained from btrGetPosition. The key buffer receives the
+    ''' key, but Keys stays as it is.
     ''' </summary>
     Public Overridable Overloads Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks, ByVal ClientId As Byte()) As Short
         Dim datalen As Short = 251
         Dim dataBuffer As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(datalen)
+        Dim pKeyBuffer As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(Me.pbKBL)
         Cmmn_WriteInt32(dataBuffer, 0, Cmmn_ReadInt32(Position, 0))
-        Dim FuncRet As Short = BTRCALLID(CType(Lock_Bias + 23, Short), Me.pvPB, dataBuffer, datalen, IntPtr.Zero, _
-                                         CType(0, Short), CType(Key_nr, Short), ClientId)
+        Dim FuncRet As Short = BTRCALLID(CType(Lock_Bias + 23, Short), Me.pvPB, dataBuffer, datalen, pKeyBuffer, _
+                                         Me.pbKBL, CType(Key_nr, Short), ClientId)
         If FuncRet = 0 Then
             DBtoStruct(dataBuffer, datalen)
         End If
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(pKeyBuffer)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(dataBuffer)
         Return FuncRet
     End Function
     Public Overridable Overloads Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks) As Short
         Dim datalen As Short = 251
         Dim dataBuffer As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(datalen)
+        Dim pKeyBuffer As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(Me.pbKBL)
         Cmmn_WriteInt32(dataBuffer, 0, Cmmn_ReadInt32(Position, 0))
-        Dim FuncRet As Short = BTRCALL(CType(Lock_Bias + 23, Short), Me.pvPB, dataBuffer, datalen, IntPtr.Zero, _
-                                       CType(0, Short), CType(Key_nr, Short))
+        Dim FuncRet As Short = BTRCALL(CType(Lock_Bias + 23, Short), Me.pvPB, dataBuffer, datalen, pKeyBuffer, _
+                                       Me.pbKBL, CType(Key_nr, Short))
         If FuncRet = 0 Then
             DBtoStruct(dataBuffer, datalen)
         End If
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(pKeyBuffer)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(dataBuffer)
         Return FuncRet
     End Function
@@ -4100,26 +4104,30 @@ Partial Public Class tblkatisql
     Public Overridable Overloads Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Short, ByVal Lock_Bias As RecordLocks, ByVal ClientId As Byte()) As Short
         Dim BufferLen As Short = 251
         Dim pBuffer As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(BufferLen)
+        Dim pKeyBuffer As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(Me.pbKBL)
         Cmmn_WriteInt16(pBuffer, 0, Percentage)
         Dim FuncRet As Short = BTRCALLID(CType(Lock_Bias + 44, Short), Me.pvPB, pBuffer, BufferLen, _
-                                         IntPtr.Zero, CType(0, Short), CType(Key_nr, Short), ClientId)
+                                         pKeyBuffer, Me.pbKBL, CType(Key_nr, Short), ClientId)
 
         If FuncRet = 0 Then
             DBtoStruct(pBuffer, BufferLen)
         End If
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(pKeyBuffer)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pBuffer)
         Return FuncRet
     End Function
     Public Overridable Overloads Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Short, ByVal Lock_Bias As RecordLocks) As Short
         Dim BufferLen As Short = 251
         Dim pBuffer As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(BufferLen)
+        Dim pKeyBuffer As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(Me.pbKBL)
         Cmmn_WriteInt16(pBuffer, 0, Percentage)
-        Dim FuncRet As Short = BTRCALL(CType(Lock_Bias + 44, Short), Me.pvPB, pBuffer, BufferLen, IntPtr.Zero, CType(0, Short), _
+        Dim FuncRet As Short = BTRCALL(CType(Lock_Bias + 44, Short), Me.pvPB, pBuffer, BufferLen, pKeyBuffer, Me.pbKBL, _
                                        CType(Key_nr, Short))
 
         If FuncRet = 0 Then
             DBtoStruct(pBuffer, BufferLen)
         End If
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(pKeyBuffer)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pBuffer)
         Return FuncRet
     End Function
