@@ -1566,12 +1566,15 @@ Partial Public Class tblkatixsql
         Dim pData2 As IntPtr
         pDBL = 31
         pData2 = Marshal.AllocHGlobal(pDBL)
+        Dim pKeyBuf As IntPtr
+        pKeyBuf = Marshal.AllocHGlobal(CType(pbKBL, Int32))
         ' Get Direct reads the four-byte position from the start of the data buffer, so it is
         ' copied in before the call. The engine then overwrites the buffer with the record. Keys
         ' is not updated.
         Cmmn_WriteInt32(pData2, 0, Cmmn_ReadInt32(Position, 0))
-        btrGetDirectRecord = BTRCALLID(CType(CType(Lock_Bias, Int16) + 23, Int16), pvPB, pData2, pDBL, IntPtr.Zero, 0, CType(Key_nr, Int16), ClientId)
+        btrGetDirectRecord = BTRCALLID(CType(CType(Lock_Bias, Int16) + 23, Int16), pvPB, pData2, pDBL, pKeyBuf, pbKBL, CType(Key_nr, Int16), ClientId)
         If btrGetDirectRecord = 0 Then DBtoStruct(pData2, pDBL)
+        Marshal.FreeHGlobal(pKeyBuf)
         Marshal.FreeHGlobal(pData2)
     End Function
 
@@ -1580,9 +1583,12 @@ Partial Public Class tblkatixsql
         Dim pData2 As IntPtr
         pDBL = 31
         pData2 = Marshal.AllocHGlobal(pDBL)
+        Dim pKeyBuf As IntPtr
+        pKeyBuf = Marshal.AllocHGlobal(CType(pbKBL, Int32))
         Cmmn_WriteInt32(pData2, 0, Cmmn_ReadInt32(Position, 0))
-        btrGetDirectRecord = BTRCALL(CType(CType(Lock_Bias, Int16) + 23, Int16), pvPB, pData2, pDBL, IntPtr.Zero, 0, CType(Key_nr, Int16))
+        btrGetDirectRecord = BTRCALL(CType(CType(Lock_Bias, Int16) + 23, Int16), pvPB, pData2, pDBL, pKeyBuf, pbKBL, CType(Key_nr, Int16))
         If btrGetDirectRecord = 0 Then DBtoStruct(pData2, pDBL)
+        Marshal.FreeHGlobal(pKeyBuf)
         Marshal.FreeHGlobal(pData2)
     End Function
 
@@ -1784,11 +1790,14 @@ Partial Public Class tblkatixsql
         Dim pData2 As IntPtr
         pDBL = 31
         pData2 = Marshal.AllocHGlobal(pDBL)
+        Dim pKeyBuf As IntPtr
+        pKeyBuf = Marshal.AllocHGlobal(CType(pbKBL, Int32))
         ' Btrieve expects the percentage in hundredths, from 0 to 10000, so 5000 positions halfway
         ' through the chosen index.
         Cmmn_WriteInt16(pData2, 0, Percentage)
-        btrGetByPercentage = BTRCALLID(CType(CType(Lock_Bias, Int16) + 44, Int16), pvPB, pData2, pDBL, IntPtr.Zero, 0, CType(Key_nr, Int16), ClientId)
+        btrGetByPercentage = BTRCALLID(CType(CType(Lock_Bias, Int16) + 44, Int16), pvPB, pData2, pDBL, pKeyBuf, pbKBL, CType(Key_nr, Int16), ClientId)
         If btrGetByPercentage = 0 Then DBtoStruct(pData2, pDBL)
+        Marshal.FreeHGlobal(pKeyBuf)
         Marshal.FreeHGlobal(pData2)
     End Function
 
@@ -1797,9 +1806,12 @@ Partial Public Class tblkatixsql
         Dim pData2 As IntPtr
         pDBL = 31
         pData2 = Marshal.AllocHGlobal(pDBL)
+        Dim pKeyBuf As IntPtr
+        pKeyBuf = Marshal.AllocHGlobal(CType(pbKBL, Int32))
         Cmmn_WriteInt16(pData2, 0, Percentage)
-        btrGetByPercentage = BTRCALL(CType(CType(Lock_Bias, Int16) + 44, Int16), pvPB, pData2, pDBL, IntPtr.Zero, 0, CType(Key_nr, Int16))
+        btrGetByPercentage = BTRCALL(CType(CType(Lock_Bias, Int16) + 44, Int16), pvPB, pData2, pDBL, pKeyBuf, pbKBL, CType(Key_nr, Int16))
         If btrGetByPercentage = 0 Then DBtoStruct(pData2, pDBL)
+        Marshal.FreeHGlobal(pKeyBuf)
         Marshal.FreeHGlobal(pData2)
     End Function
     ''' <summary>
