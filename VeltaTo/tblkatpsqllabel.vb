@@ -1067,23 +1067,27 @@ Partial Public Class tblkatpsqllabel
     Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks, ByVal ClientId() As Byte) As Short
         Dim DB_Lng As Short = 77
         Dim pvPtr As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(DB_Lng)
+        Dim pvPtr2 As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         ' Only the value is copied, so the caller's 4 bytes are never overwritten by the record.
         lybtrcom.Translate.Cmmn_WriteInt32(pvPtr, 0, lybtrcom.Translate.Cmmn_ReadInt32(Position, 0))
-        btrGetDirectRecord = lybtrcom.Func.BTRCALLID(23 + Lock_Bias, Me.pvPB, pvPtr, DB_Lng, System.IntPtr.Zero, 0, Key_nr, ClientId)
+        btrGetDirectRecord = lybtrcom.Func.BTRCALLID(23 + Lock_Bias, Me.pvPB, pvPtr, DB_Lng, pvPtr2, pbKBL, Key_nr, ClientId)
         If btrGetDirectRecord = 0 Then
             Me.DBtoStruct(pvPtr, DB_Lng)
         End If
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr2)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr)
     End Function
 
     Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks) As Short
         Dim DB_Lng As Short = 77
         Dim pvPtr As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(DB_Lng)
+        Dim pvPtr2 As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         lybtrcom.Translate.Cmmn_WriteInt32(pvPtr, 0, lybtrcom.Translate.Cmmn_ReadInt32(Position, 0))
-        btrGetDirectRecord = lybtrcom.Func.BTRCALL(23 + Lock_Bias, Me.pvPB, pvPtr, DB_Lng, System.IntPtr.Zero, 0, Key_nr)
+        btrGetDirectRecord = lybtrcom.Func.BTRCALL(23 + Lock_Bias, Me.pvPB, pvPtr, DB_Lng, pvPtr2, pbKBL, Key_nr)
         If btrGetDirectRecord = 0 Then
             Me.DBtoStruct(pvPtr, DB_Lng)
         End If
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr2)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr)
     End Function
 
@@ -1302,22 +1306,26 @@ Partial Public Class tblkatpsqllabel
     Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Short, ByVal Lock_Bias As RecordLocks, ByVal ClientId() As Byte) As Short
         Dim DB_Lng As Short = 77
         Dim pvPtr As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(DB_Lng)
+        Dim pvPtr2 As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         lybtrcom.Translate.Cmmn_WriteInt16(pvPtr, 0, Percentage)
-        btrGetByPercentage = lybtrcom.Func.BTRCALLID(44 + Lock_Bias, Me.pvPB, pvPtr, DB_Lng, System.IntPtr.Zero, 0, Key_nr, ClientId)
+        btrGetByPercentage = lybtrcom.Func.BTRCALLID(44 + Lock_Bias, Me.pvPB, pvPtr, DB_Lng, pvPtr2, pbKBL, Key_nr, ClientId)
         If btrGetByPercentage = 0 Then
             Me.DBtoStruct(pvPtr, DB_Lng)
         End If
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr2)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr)
     End Function
 
     Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Short, ByVal Lock_Bias As RecordLocks) As Short
         Dim DB_Lng As Short = 77
         Dim pvPtr As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(DB_Lng)
+        Dim pvPtr2 As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         lybtrcom.Translate.Cmmn_WriteInt16(pvPtr, 0, Percentage)
-        btrGetByPercentage = lybtrcom.Func.BTRCALL(44 + Lock_Bias, Me.pvPB, pvPtr, DB_Lng, System.IntPtr.Zero, 0, Key_nr)
+        btrGetByPercentage = lybtrcom.Func.BTRCALL(44 + Lock_Bias, Me.pvPB, pvPtr, DB_Lng, pvPtr2, pbKBL, Key_nr)
         If btrGetByPercentage = 0 Then
             Me.DBtoStruct(pvPtr, DB_Lng)
         End If
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr2)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pvPtr)
     End Function
 
