@@ -1413,7 +1413,7 @@ Partial Public Class tblkatpsqltipl
     ''' <summary>
     ''' Operation 23 expects the position in the first 4 bytes of the data buffer and returns the
     ''' record over it. That is why the position is copied in before the call. Key_nr selects the
-    ''' key path the engine positions on. No key buffer is sent, so Keys is not updated.
+    ''' key path the engine positions on. The key buffer receives the key, but Keys is not updated.
     ''' </summary>
     Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks, ByVal ClientId As Byte()) As Short
 
@@ -1421,14 +1421,17 @@ Partial Public Class tblkatpsqltipl
         Dim pPTM As Short = 150
 
         pPtr1 = Marshal.AllocHGlobal(150)
+        Dim pPtr2 As IntPtr
+        pPtr2 = Marshal.AllocHGlobal(pbKBL)
 
         ' This reads the 4 bytes the caller's pointer refers to. Position must therefore point to
         ' a value from btrGetPosition, not hold the position itself.
         lybtrcom.Translate.Cmmn_WriteInt32(pPtr1, 0, lybtrcom.Translate.Cmmn_ReadInt32(Position, 0))
-        btrGetDirectRecord = lybtrcom.Func.BTRCALLID(CShort(Lock_Bias + 23), pvPB, pPtr1, pPTM, Nothing, 0, CShort(Key_nr), ClientId)
+        btrGetDirectRecord = lybtrcom.Func.BTRCALLID(CShort(Lock_Bias + 23), pvPB, pPtr1, pPTM, pPtr2, pbKBL, CShort(Key_nr), ClientId)
 
         If Not btrGetDirectRecord <> 0 Then DBtoStruct(pPtr1, pPTM)
 
+        Marshal.FreeHGlobal(pPtr2)
         Marshal.FreeHGlobal(pPtr1)
 
     End Function
@@ -1439,12 +1442,15 @@ Partial Public Class tblkatpsqltipl
         Dim pPTM As Short = 150
 
         pPtr1 = Marshal.AllocHGlobal(150)
+        Dim pPtr2 As IntPtr
+        pPtr2 = Marshal.AllocHGlobal(pbKBL)
 
         lybtrcom.Translate.Cmmn_WriteInt32(pPtr1, 0, lybtrcom.Translate.Cmmn_ReadInt32(Position, 0))
-        btrGetDirectRecord = lybtrcom.Func.BTRCALL(CShort(Lock_Bias + 23), pvPB, pPtr1, pPTM, Nothing, 0, CShort(Key_nr))
+        btrGetDirectRecord = lybtrcom.Func.BTRCALL(CShort(Lock_Bias + 23), pvPB, pPtr1, pPTM, pPtr2, pbKBL, CShort(Key_nr))
 
         If Not btrGetDirectRecord <> 0 Then DBtoStruct(pPtr1, pPTM)
 
+        Marshal.FreeHGlobal(pPtr2)
         Marshal.FreeHGlobal(pPtr1)
 
     End Function
@@ -1750,13 +1756,16 @@ Partial Public Class tblkatpsqltipl
         Dim pPTM As Short = 150
 
         pPtr1 = Marshal.AllocHGlobal(150)
+        Dim pPtr2 As IntPtr
+        pPtr2 = Marshal.AllocHGlobal(pbKBL)
 
         lybtrcom.Translate.Cmmn_WriteInt16(pPtr1, 0, Percentage)
 
-        btrGetByPercentage = lybtrcom.Func.BTRCALLID(CShort(Lock_Bias + 44), pvPB, pPtr1, pPTM, Nothing, 0, CShort(Key_nr), ClientId)
+        btrGetByPercentage = lybtrcom.Func.BTRCALLID(CShort(Lock_Bias + 44), pvPB, pPtr1, pPTM, pPtr2, pbKBL, CShort(Key_nr), ClientId)
 
         If Not btrGetByPercentage <> 0 Then DBtoStruct(pPtr1, pPTM)
 
+        Marshal.FreeHGlobal(pPtr2)
         Marshal.FreeHGlobal(pPtr1)
 
     End Function
@@ -1767,13 +1776,16 @@ Partial Public Class tblkatpsqltipl
         Dim pPTM As Short = 150
 
         pPtr1 = Marshal.AllocHGlobal(150)
+        Dim pPtr2 As IntPtr
+        pPtr2 = Marshal.AllocHGlobal(pbKBL)
 
         lybtrcom.Translate.Cmmn_WriteInt16(pPtr1, 0, Percentage)
 
-        btrGetByPercentage = lybtrcom.Func.BTRCALL(CShort(Lock_Bias + 44), pvPB, pPtr1, pPTM, Nothing, 0, CShort(Key_nr))
+        btrGetByPercentage = lybtrcom.Func.BTRCALL(CShort(Lock_Bias + 44), pvPB, pPtr1, pPTM, pPtr2, pbKBL, CShort(Key_nr))
 
         If Not btrGetByPercentage <> 0 Then DBtoStruct(pPtr1, pPTM)
 
+        Marshal.FreeHGlobal(pPtr2)
         Marshal.FreeHGlobal(pPtr1)
 
     End Function
