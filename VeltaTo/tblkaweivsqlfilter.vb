@@ -2277,6 +2277,7 @@ Partial Public Class tblkaweivsqlfilter
                                                    ByVal ClientId() As Byte) As Int16
         Dim lDL As Int16 = 667
         Dim lDB As IntPtr = Marshal.AllocHGlobal(lDL)
+        Dim lKB As IntPtr = Marshal.AllocHGlobal(pbKBL)
         ' Get Direct expects the 4-byte address in the first bytes of the data buffer. The engine
         ' then overwrites the buffer with the record.
         Cmmn_WriteInt32(lDB,
@@ -2289,12 +2290,13 @@ Partial Public Class tblkaweivsqlfilter
                                        pvPB,
                                        lDB,
                                        lDL,
-                                       IntPtr.Zero,
-                                       0,
+                                       lKB,
+                                       pbKBL,
                                        Key_nr,
                                        ClientId)
         If btrGetDirectRecord = 0 Then DBtoStruct(lDB,
                                                   lDL)
+        Marshal.FreeHGlobal(lKB)
         Marshal.FreeHGlobal(lDB)
     End Function
 
@@ -2307,6 +2309,7 @@ Partial Public Class tblkaweivsqlfilter
                                                    ByVal Lock_Bias As RecordLocks) As Int16
         Dim lDL As Int16 = 667
         Dim lDB As IntPtr = Marshal.AllocHGlobal(lDL)
+        Dim lKB As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt32(lDB,
                         0,
                         Cmmn_ReadInt32(Position,
@@ -2315,11 +2318,12 @@ Partial Public Class tblkaweivsqlfilter
                                      pvPB,
                                      lDB,
                                      lDL,
-                                     IntPtr.Zero,
-                                     0,
+                                     lKB,
+                                     pbKBL,
                                      Key_nr)
         If btrGetDirectRecord = 0 Then DBtoStruct(lDB,
                                                   lDL)
+        Marshal.FreeHGlobal(lKB)
         Marshal.FreeHGlobal(lDB)
     End Function
 
@@ -2729,6 +2733,7 @@ Partial Public Class tblkaweivsqlfilter
                                                    ByVal ClientId() As Byte) As Int16
         Dim lDL As Int16 = 667
         Dim lDB As IntPtr = Marshal.AllocHGlobal(lDL)
+        Dim lKB As IntPtr = Marshal.AllocHGlobal(pbKBL)
         ' The percentage goes in the first two bytes. The engine counts in hundredths of a
         ' percent, so 5000 asks for the record halfway along Key_nr, and the valid range is 0 to
         ' 10000.
@@ -2740,12 +2745,13 @@ Partial Public Class tblkaweivsqlfilter
                                        pvPB,
                                        lDB,
                                        lDL,
-                                       IntPtr.Zero,
-                                       0,
+                                       lKB,
+                                       pbKBL,
                                        Key_nr,
                                        ClientId)
         If btrGetByPercentage = 0 Then DBtoStruct(lDB,
                                                   lDL)
+        Marshal.FreeHGlobal(lKB)
         Marshal.FreeHGlobal(lDB)
     End Function
 
@@ -2758,6 +2764,7 @@ Partial Public Class tblkaweivsqlfilter
                                                    ByVal Lock_Bias As RecordLocks) As Int16
         Dim lDL As Int16 = 667
         Dim lDB As IntPtr = Marshal.AllocHGlobal(lDL)
+        Dim lKB As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt16(lDB,
                         0,
                         Percentage)
@@ -2765,11 +2772,12 @@ Partial Public Class tblkaweivsqlfilter
                                      pvPB,
                                      lDB,
                                      lDL,
-                                     IntPtr.Zero,
-                                     0,
+                                     lKB,
+                                     pbKBL,
                                      Key_nr)
         If btrGetByPercentage = 0 Then DBtoStruct(lDB,
                                                   lDL)
+        Marshal.FreeHGlobal(lKB)
         Marshal.FreeHGlobal(lDB)
     End Function
 
