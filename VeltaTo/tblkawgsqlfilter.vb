@@ -579,6 +579,7 @@ Partial Public Class tblkawgsqlfilter
 
         Dim pDataLen As Int16 = 1129
         Dim pData As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pDataLen)
+        Dim pKey As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         ' Get Direct expects the 4-byte physical position from btrGetPosition in the first 4 bytes
         ' of the data buffer, and the engine then overwrites the buffer with the record. Position
         ' must point to at least 4 readable bytes.
@@ -592,7 +593,7 @@ Partial Public Class tblkawgsqlfilter
                 pvPB, _
                 pData, _
                 pDataLen, _
-                IntPtr.Zero, 0, CInt(Key_nr), _
+                pKey, pbKBL, CInt(Key_nr), _
                 ClientId _
                 ) _
             )
@@ -601,6 +602,7 @@ Partial Public Class tblkawgsqlfilter
             DBtoStruct(pData, pDataLen)
         End If
 
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(pKey)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pData)
     End Function
 
@@ -610,6 +612,7 @@ Partial Public Class tblkawgsqlfilter
 
         Dim pDataLen As Int16 = 1129
         Dim pData As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pDataLen)
+        Dim pKey As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         ' Same position rule as above: the first 4 bytes carry the position in, and the record
         ' comes back in the same buffer.
         Cmmn_WriteInt32(pData, 0, Cmmn_ReadInt32(Position, 0))
@@ -620,7 +623,7 @@ Partial Public Class tblkawgsqlfilter
                 pvPB, _
                 pData, _
                 pDataLen, _
-                IntPtr.Zero, 0, CInt(Key_nr) _
+                pKey, pbKBL, CInt(Key_nr) _
                 ) _
             )
 
@@ -628,6 +631,7 @@ Partial Public Class tblkawgsqlfilter
             DBtoStruct(pData, pDataLen)
         End If
 
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(pKey)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pData)
     End Function
 
@@ -981,6 +985,7 @@ Partial Public Class tblkawgsqlfilter
     Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As [Int16], ByVal Lock_Bias As RecordLocks, ByVal ClientId() As Byte) As Short
         Dim pDataLen As Short = 1129
         Dim pData As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pDataLen)
+        Dim pKey As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
         ' The percentage goes in the first two bytes of the data buffer; on success the engine
         ' replaces the buffer with the record found.
@@ -992,7 +997,7 @@ Partial Public Class tblkawgsqlfilter
                 pvPB, _
                 pData, _
                 pDataLen, _
-                IntPtr.Zero, 0, CInt(Key_nr), _
+                pKey, pbKBL, CInt(Key_nr), _
                 ClientId _
                 ) _
             )
@@ -1001,12 +1006,14 @@ Partial Public Class tblkawgsqlfilter
             DBtoStruct(pData, pDataLen)
         End If
 
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(pKey)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pData)
     End Function
 
     Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As [Int16], ByVal Lock_Bias As RecordLocks) As Short
         Dim pDataLen As Short = 1129
         Dim pData As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pDataLen)
+        Dim pKey As IntPtr = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
 
         Cmmn_WriteInt16(pData, 0, Percentage)
 
@@ -1016,7 +1023,7 @@ Partial Public Class tblkawgsqlfilter
                 pvPB, _
                 pData, _
                 pDataLen, _
-                IntPtr.Zero, 0, CInt(Key_nr) _
+                pKey, pbKBL, CInt(Key_nr) _
                 ) _
             )
 
@@ -1024,6 +1031,7 @@ Partial Public Class tblkawgsqlfilter
             DBtoStruct(pData, pDataLen)
         End If
 
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(pKey)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(pData)
     End Function
 
