@@ -612,13 +612,16 @@ Partial Public Class tblkazasqlfilter
 		Dim pvDBL As Int16 = 1129
 
 		pvPosBtrScp = Marshal.AllocHGlobal(pvDBL)
+		Dim pvKeyPtr As IntPtr
+		pvKeyPtr = Marshal.AllocHGlobal(pbKBL)
 		' The 4-byte position goes at the front of the data buffer, and the engine replaces it
 		' with the record. Position must point at 4 readable bytes.
 		Cmmn_WriteInt32(pvPosBtrScp, 0, Cmmn_ReadInt32(Position, 0))
-		btrGetDirectRecord = BTRCALLID(Lock_Bias + 23, pvPB, pvPosBtrScp, pvDBL, IntPtr.Zero, 0, Key_nr, ClientId) 'Get Direct 23
+		btrGetDirectRecord = BTRCALLID(Lock_Bias + 23, pvPB, pvPosBtrScp, pvDBL, pvKeyPtr, pbKBL, Key_nr, ClientId) 'Get Direct 23
 		If btrGetDirectRecord = 0 Then
 			DBtoStruct(pvPosBtrScp, pvDBL)
 		End If
+		Marshal.FreeHGlobal(pvKeyPtr)
 		Marshal.FreeHGlobal(pvPosBtrScp)
 	End Function
 	Public Overridable Function btrGetDirectRecord(ByVal Key_nr As KeyName, ByVal Position As IntPtr, ByVal Lock_Bias As RecordLocks) as Short
@@ -626,11 +629,14 @@ Partial Public Class tblkazasqlfilter
 		Dim pvDBL As Int16 = 1129
 
 		pvPosBtrScp = Marshal.AllocHGlobal(pvDBL)
+		Dim pvKeyPtr As IntPtr
+		pvKeyPtr = Marshal.AllocHGlobal(pbKBL)
 		Cmmn_WriteInt32(pvPosBtrScp, 0, Cmmn_ReadInt32(Position, 0))
-		btrGetDirectRecord = BTRCALL(Lock_Bias + 23, pvPB, pvPosBtrScp, pvDBL, IntPtr.Zero, 0, Key_nr) 'Get Direct 23
+		btrGetDirectRecord = BTRCALL(Lock_Bias + 23, pvPB, pvPosBtrScp, pvDBL, pvKeyPtr, pbKBL, Key_nr) 'Get Direct 23
 		If btrGetDirectRecord = 0 Then
 			DBtoStruct(pvPosBtrScp, pvDBL)
 		End If
+		Marshal.FreeHGlobal(pvKeyPtr)
 		Marshal.FreeHGlobal(pvPosBtrScp)
 	End Function
 	Public Overridable Function btrStepNext(ByVal ClientId() As Byte) As Short
@@ -817,13 +823,16 @@ Partial Public Class tblkazasqlfilter
 		Dim pvDBL As Int16 = 1129
 
 		pvPBShrt = Marshal.AllocHGlobal(pvDBL)
+		Dim pvKeyPtr As IntPtr
+		pvKeyPtr = Marshal.AllocHGlobal(pbKBL)
 		' Percentage goes in the first two bytes in hundredths of a percent, from 0 to 10000, with
 		' 5000 as the middle. The engine overwrites the buffer with the record found.
 		Cmmn_WriteInt16(pvPBShrt, 0, Percentage)
-		btrGetByPercentage = BTRCALLID(Lock_Bias + 44, pvPB, pvPBShrt, pvDBL, IntPtr.Zero, 0, Key_nr, ClientId) 'Get Percent 44
+		btrGetByPercentage = BTRCALLID(Lock_Bias + 44, pvPB, pvPBShrt, pvDBL, pvKeyPtr, pbKBL, Key_nr, ClientId) 'Get Percent 44
 		If btrGetByPercentage = 0 Then
 			DBtoStruct(pvPBShrt, pvDBL)
 		End If
+		Marshal.FreeHGlobal(pvKeyPtr)
 		Marshal.FreeHGlobal(pvPBShrt)
 	End Function
 	Public Overridable Function btrGetByPercentage(ByVal Key_nr As KeyName, ByVal Percentage As Short, ByVal Lock_Bias As RecordLocks) as Short
@@ -831,11 +840,14 @@ Partial Public Class tblkazasqlfilter
 		Dim pvDBL As Int16 = 1129
 
 		pvPBShrt = Marshal.AllocHGlobal(pvDBL)
+		Dim pvKeyPtr As IntPtr
+		pvKeyPtr = Marshal.AllocHGlobal(pbKBL)
 		Cmmn_WriteInt16(pvPBShrt, 0, Percentage)
-		btrGetByPercentage = BTRCALL(Lock_Bias + 44, pvPB, pvPBShrt, pvDBL, IntPtr.Zero, 0, Key_nr) 'Get Percent 44
+		btrGetByPercentage = BTRCALL(Lock_Bias + 44, pvPB, pvPBShrt, pvDBL, pvKeyPtr, pbKBL, Key_nr) 'Get Percent 44
 		If btrGetByPercentage = 0 Then
 			DBtoStruct(pvPBShrt, pvDBL)
 		End If
+		Marshal.FreeHGlobal(pvKeyPtr)
 		Marshal.FreeHGlobal(pvPBShrt)
 	End Function
 	Public Overridable Function btrFindPercentage(ByVal Key_nr As KeyName, ByRef Percentage As Short, ByVal ClientId() As Byte) As Short
