@@ -1389,14 +1389,17 @@ Partial Public Class tblkazatisql
         Dim lDtaBfrLen As Short = 60
         Dim lDtaBfr As IntPtr
         lDtaBfr = System.Runtime.InteropServices.Marshal.AllocHGlobal(lDtaBfrLen)
+        Dim lKeyBfr As IntPtr
+        lKeyBfr = System.Runtime.InteropServices.Marshal.AllocHGlobal(Me.pbKBL)
         ' Get Direct expects the 4-byte position from btrGetPosition at the start of the data
         ' buffer. On success the same buffer then holds the record.
         lybtrcom.Translate.Cmmn_WriteInt32(lDtaBfr, 0, lybtrcom.Translate.Cmmn_ReadInt32(Position, 0))
         Dim lRtrnCd As Short
         ' Operation 23 plus the lock bias. Key_nr chooses the key path that later Get Next and Get
         ' Previous calls follow.
-        lRtrnCd = lybtrcom.Func.BTRCALLID(CType((CType(Lock_Bias, Short) + 23), Short), Me.pvPB, lDtaBfr, lDtaBfrLen, Nothing, 0, CType(Key_nr, Short), ClientId)
+        lRtrnCd = lybtrcom.Func.BTRCALLID(CType((CType(Lock_Bias, Short) + 23), Short), Me.pvPB, lDtaBfr, lDtaBfrLen, lKeyBfr, Me.pbKBL, CType(Key_nr, Short), ClientId)
         If lRtrnCd = 0 Then Me.DBtoStruct(lDtaBfr, lDtaBfrLen)
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(lKeyBfr)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(lDtaBfr)
         Return lRtrnCd
     End Function
@@ -1405,10 +1408,13 @@ Partial Public Class tblkazatisql
         Dim lDtaBfrLen As Short = 60
         Dim lDtaBfr As IntPtr
         lDtaBfr = System.Runtime.InteropServices.Marshal.AllocHGlobal(lDtaBfrLen)
+        Dim lKeyBfr As IntPtr
+        lKeyBfr = System.Runtime.InteropServices.Marshal.AllocHGlobal(Me.pbKBL)
         lybtrcom.Translate.Cmmn_WriteInt32(lDtaBfr, 0, lybtrcom.Translate.Cmmn_ReadInt32(Position, 0))
         Dim lRtrnCd As Short
-        lRtrnCd = lybtrcom.Func.BTRCALL(CType((CType(Lock_Bias, Short) + 23), Short), Me.pvPB, lDtaBfr, lDtaBfrLen, Nothing, 0, CType(Key_nr, Short))
+        lRtrnCd = lybtrcom.Func.BTRCALL(CType((CType(Lock_Bias, Short) + 23), Short), Me.pvPB, lDtaBfr, lDtaBfrLen, lKeyBfr, Me.pbKBL, CType(Key_nr, Short))
         If lRtrnCd = 0 Then Me.DBtoStruct(lDtaBfr, lDtaBfrLen)
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(lKeyBfr)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(lDtaBfr)
         Return lRtrnCd
     End Function
@@ -1627,13 +1633,16 @@ Partial Public Class tblkazatisql
         Dim lDtaBfrLen As Short = 60
         Dim lDtaBfr As IntPtr
         lDtaBfr = System.Runtime.InteropServices.Marshal.AllocHGlobal(lDtaBfrLen)
+        Dim lKeyBfr As IntPtr
+        lKeyBfr = System.Runtime.InteropServices.Marshal.AllocHGlobal(Me.pbKBL)
         ' Operation 44 plus the lock bias. The percentage goes in the first 2 bytes of the data
         ' buffer, in hundredths of a percent from 0 to 10000, so 5000 is the middle. On success
         ' the same buffer then holds the record found.
         lybtrcom.Translate.Cmmn_WriteInt16(lDtaBfr, 0, Percentage)
         Dim lRtrnCd As Short
-        lRtrnCd = lybtrcom.Func.BTRCALLID(CType((CType(Lock_Bias, Short) + 44), Short), Me.pvPB, lDtaBfr, lDtaBfrLen, Nothing, 0, CType(Key_nr, Short), ClientId)
+        lRtrnCd = lybtrcom.Func.BTRCALLID(CType((CType(Lock_Bias, Short) + 44), Short), Me.pvPB, lDtaBfr, lDtaBfrLen, lKeyBfr, Me.pbKBL, CType(Key_nr, Short), ClientId)
         If lRtrnCd = 0 Then Me.DBtoStruct(lDtaBfr, lDtaBfrLen)
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(lKeyBfr)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(lDtaBfr)
         Return lRtrnCd
     End Function
@@ -1642,10 +1651,13 @@ Partial Public Class tblkazatisql
         Dim lDtaBfrLen As Short = 60
         Dim lDtaBfr As IntPtr
         lDtaBfr = System.Runtime.InteropServices.Marshal.AllocHGlobal(lDtaBfrLen)
+        Dim lKeyBfr As IntPtr
+        lKeyBfr = System.Runtime.InteropServices.Marshal.AllocHGlobal(Me.pbKBL)
         lybtrcom.Translate.Cmmn_WriteInt16(lDtaBfr, 0, Percentage)
         Dim lRtrnCd As Short
-        lRtrnCd = lybtrcom.Func.BTRCALL(CType((CType(Lock_Bias, Short) + 44), Short), Me.pvPB, lDtaBfr, lDtaBfrLen, Nothing, 0, CType(Key_nr, Short))
+        lRtrnCd = lybtrcom.Func.BTRCALL(CType((CType(Lock_Bias, Short) + 44), Short), Me.pvPB, lDtaBfr, lDtaBfrLen, lKeyBfr, Me.pbKBL, CType(Key_nr, Short))
         If lRtrnCd = 0 Then Me.DBtoStruct(lDtaBfr, lDtaBfrLen)
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(lKeyBfr)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(lDtaBfr)
         Return lRtrnCd
     End Function
