@@ -1301,9 +1301,11 @@ Partial Public Class tblkazesql
         Dim i1Ak As IntPtr
         Dim i2Ak As Short = 100
         i1Ak = Marshal.AllocHGlobal(i2Ak)
+        Dim pp4 As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt32(i1Ak, 0, Cmmn_ReadInt32(Position, 0))
-        pct = BTRCALLID(Lock_Bias + 23, pvPB, i1Ak, i2Ak, Nothing, 0, Key_nr, ClientId)
+        pct = BTRCALLID(Lock_Bias + 23, pvPB, i1Ak, i2Ak, pp4, pbKBL, Key_nr, ClientId)
         If pct = 0 Then DBtoStruct(i1Ak, i2Ak)
+        Marshal.FreeHGlobal(pp4)
         Marshal.FreeHGlobal(i1Ak)
         btrGetDirectRecord = pct
     End Function
@@ -1312,9 +1314,11 @@ Partial Public Class tblkazesql
         Dim i1Ak As IntPtr
         Dim i2Ak As Short = 100
         i1Ak = Marshal.AllocHGlobal(i2Ak)
+        Dim pp4 As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt32(i1Ak, 0, Cmmn_ReadInt32(Position, 0))
-        pct = lybtrcom.Func.BTRCALL(Lock_Bias + 23, pvPB, i1Ak, i2Ak, Nothing, 0, Key_nr)
+        pct = lybtrcom.Func.BTRCALL(Lock_Bias + 23, pvPB, i1Ak, i2Ak, pp4, pbKBL, Key_nr)
         If pct = 0 Then DBtoStruct(i1Ak, i2Ak)
+        Marshal.FreeHGlobal(pp4)
         Marshal.FreeHGlobal(i1Ak)
         btrGetDirectRecord = pct
     End Function
@@ -1520,9 +1524,11 @@ Partial Public Class tblkazesql
         Dim i1Ak As IntPtr
         Dim i2Ak As Short = 100
         i1Ak = Marshal.AllocHGlobal(i2Ak)
+        Dim pp4 As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt16(i1Ak, 0, Percentage)
-        pct = BTRCALLID(Lock_Bias + 44, pvPB, i1Ak, i2Ak, Nothing, 0, Key_nr, ClientId)
+        pct = BTRCALLID(Lock_Bias + 44, pvPB, i1Ak, i2Ak, pp4, pbKBL, Key_nr, ClientId)
         If pct = 0 Then DBtoStruct(i1Ak, i2Ak)
+        Marshal.FreeHGlobal(pp4)
         Marshal.FreeHGlobal(i1Ak)
         btrGetByPercentage = pct
     End Function
@@ -1531,9 +1537,11 @@ Partial Public Class tblkazesql
         Dim i1Ak As IntPtr
         Dim i2Ak As Short = 100
         i1Ak = Marshal.AllocHGlobal(i2Ak)
+        Dim pp4 As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Cmmn_WriteInt16(i1Ak, 0, Percentage)
-        pct = lybtrcom.Func.BTRCALL(Lock_Bias + 44, pvPB, i1Ak, i2Ak, Nothing, 0, Key_nr)
+        pct = lybtrcom.Func.BTRCALL(Lock_Bias + 44, pvPB, i1Ak, i2Ak, pp4, pbKBL, Key_nr)
         If pct = 0 Then DBtoStruct(i1Ak, i2Ak)
+        Marshal.FreeHGlobal(pp4)
         Marshal.FreeHGlobal(i1Ak)
         btrGetByPercentage = pct
     End Function
