@@ -3252,19 +3252,21 @@ Partial Public Class tblzenlavio
     ByVal ClientId() As Byte) As Short
 
         Dim l_s1, l_s2 As Short
-        Dim l_bf1 As IntPtr
+        Dim l_bf1, l_bf2 As IntPtr
 
         l_s1 = 195
         l_bf1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(l_s1)
+        l_bf2 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         ' The engine takes the position from the first 4 bytes of the data buffer. On success the
         ' same buffer holds the record.
         Translate.Cmmn_WriteInt32(l_bf1, 0, Translate.Cmmn_ReadInt32(Position, 0))
 
-        l_s2 = lybtrcom.Func.BTRCALLID(CType(Lock_Bias + 23, Short), pvPB, l_bf1, l_s1, IntPtr.Zero, 0, CType(Key_nr, Short), ClientId)
+        l_s2 = lybtrcom.Func.BTRCALLID(CType(Lock_Bias + 23, Short), pvPB, l_bf1, l_s1, l_bf2, pbKBL, CType(Key_nr, Short), ClientId)
 
         ' Only pvFields is refreshed; Keys is left as it was.
         If l_s2 = 0 Then DBtoStruct(l_bf1, l_s1)
 
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(l_bf2)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(l_bf1)
 
         btrGetDirectRecord = l_s2
@@ -3276,15 +3278,17 @@ Partial Public Class tblzenlavio
     ByVal Lock_Bias As RecordLocks) As Short
 
         Dim l_s1, l_s2 As Short
-        Dim l_bf1 As IntPtr
+        Dim l_bf1, l_bf2 As IntPtr
 
         l_s1 = 195
         l_bf1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(l_s1)
+        l_bf2 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         Translate.Cmmn_WriteInt32(l_bf1, 0, Translate.Cmmn_ReadInt32(Position, 0))
 
-        l_s2 = lybtrcom.Func.BTRCALL(CType(Lock_Bias + 23, Short), pvPB, l_bf1, l_s1, IntPtr.Zero, 0, CType(Key_nr, Short))
+        l_s2 = lybtrcom.Func.BTRCALL(CType(Lock_Bias + 23, Short), pvPB, l_bf1, l_s1, l_bf2, pbKBL, CType(Key_nr, Short))
         If l_s2 = 0 Then DBtoStruct(l_bf1, l_s1)
 
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(l_bf2)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(l_bf1)
 
         btrGetDirectRecord = l_s2
@@ -3657,18 +3661,20 @@ Partial Public Class tblzenlavio
     ByVal ClientId() As Byte) As Short
 
         Dim l_s1, l_s2 As Short
-        Dim l_bf1 As IntPtr
+        Dim l_bf1, l_bf2 As IntPtr
 
         l_s1 = 195
         l_bf1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(l_s1)
+        l_bf2 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         ' The percentage goes into the first 2 bytes of the data buffer. On success the same
         ' buffer then holds the record.
         Translate.Cmmn_WriteInt16(l_bf1, 0, Percentage)
 
-        l_s2 = lybtrcom.Func.BTRCALLID(CType(Lock_Bias + 44, Short), pvPB, l_bf1, l_s1, IntPtr.Zero, 0, CType(Key_nr, Short), ClientId)
+        l_s2 = lybtrcom.Func.BTRCALLID(CType(Lock_Bias + 44, Short), pvPB, l_bf1, l_s1, l_bf2, pbKBL, CType(Key_nr, Short), ClientId)
 
         If l_s2 = 0 Then DBtoStruct(l_bf1, l_s1)
 
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(l_bf2)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(l_bf1)
         btrGetByPercentage = l_s2
 
@@ -3680,16 +3686,18 @@ Partial Public Class tblzenlavio
     ByVal Lock_Bias As RecordLocks) As Short
 
         Dim l_s1, l_s2 As Short
-        Dim l_bf1 As IntPtr
+        Dim l_bf1, l_bf2 As IntPtr
 
         l_s1 = 195
         l_bf1 = System.Runtime.InteropServices.Marshal.AllocHGlobal(l_s1)
+        l_bf2 = System.Runtime.InteropServices.Marshal.AllocHGlobal(pbKBL)
         Translate.Cmmn_WriteInt16(l_bf1, 0, Percentage)
 
-        l_s2 = lybtrcom.Func.BTRCALL(CType(Lock_Bias + 44, Short), pvPB, l_bf1, l_s1, IntPtr.Zero, 0, CType(Key_nr, Short))
+        l_s2 = lybtrcom.Func.BTRCALL(CType(Lock_Bias + 44, Short), pvPB, l_bf1, l_s1, l_bf2, pbKBL, CType(Key_nr, Short))
 
         If l_s2 = 0 Then DBtoStruct(l_bf1, l_s1)
 
+        System.Runtime.InteropServices.Marshal.FreeHGlobal(l_bf2)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(l_bf1)
         btrGetByPercentage = l_s2
 
