@@ -3379,6 +3379,7 @@ Partial Public Class tblzenlaviofilter
 #Enable Warning BC42105
         Dim vStructLgt As Short = 1556
         Dim vDtaPtr As IntPtr = Marshal.AllocHGlobal(vStructLgt)
+        Dim vKeyBuff As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Dim vRet As Short
         ' Direct record access takes the 4-byte physical position in the first bytes of the data
         ' buffer. The engine then overwrites the buffer with the record. Position must point at at
@@ -3386,12 +3387,13 @@ Partial Public Class tblzenlaviofilter
         Cmmn_WriteInt32(vDtaPtr, 0, Cmmn_ReadInt32(Position, 0))
         ' Key_nr selects which key path becomes current, so that Get Next and Get Previous can
         ' continue from this record afterwards.
-        vRet = BTRCALLID(CShort(23 + Lock_Bias), pvPB, vDtaPtr, vStructLgt, IntPtr.Zero, 0, Key_nr, ClientId)
+        vRet = BTRCALLID(CShort(23 + Lock_Bias), pvPB, vDtaPtr, vStructLgt, vKeyBuff, pbKBL, Key_nr, ClientId)
 
         If vRet = 0 Then
             DBtoStruct(vDtaPtr, vStructLgt)
         End If
 
+        Marshal.FreeHGlobal(vKeyBuff)
         Marshal.FreeHGlobal(vDtaPtr)
         Return vRet
     End Function
@@ -3400,16 +3402,18 @@ Partial Public Class tblzenlaviofilter
 #Enable Warning BC42105
         Dim vStructLgt As Short = 1556
         Dim vDtaPtr As IntPtr = Marshal.AllocHGlobal(vStructLgt)
+        Dim vKeyBuff As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Dim vRet As Short
         ' The 4-byte position is copied from Position into the start of the data buffer before the
         ' call.
         Cmmn_WriteInt32(vDtaPtr, 0, Cmmn_ReadInt32(Position, 0))
-        vRet = BTRCALL(CShort(23 + Lock_Bias), pvPB, vDtaPtr, vStructLgt, IntPtr.Zero, 0, Key_nr)
+        vRet = BTRCALL(CShort(23 + Lock_Bias), pvPB, vDtaPtr, vStructLgt, vKeyBuff, pbKBL, Key_nr)
 
         If vRet = 0 Then
             DBtoStruct(vDtaPtr, vStructLgt)
         End If
 
+        Marshal.FreeHGlobal(vKeyBuff)
         Marshal.FreeHGlobal(vDtaPtr)
         Return vRet
     End Function
@@ -3695,18 +3699,20 @@ Partial Public Class tblzenlaviofilter
 #Enable Warning BC42105
         Dim vStructLgt As Short = 1556
         Dim vDtaPtr As IntPtr = Marshal.AllocHGlobal(vStructLgt)
+        Dim vKeyBuff As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Dim vRet As Short
         ' The percentage goes into the first two bytes of the data buffer, in hundredths of a
         ' percent from 0 to 10000. For example, 5000 asks for the record near the middle of the
         ' key path. The engine overwrites the buffer with the record it finds.
         Cmmn_WriteInt16(vDtaPtr, 0, Percentage)
         ' The lock bias is added to operation 44. For example, Single_Wait_Record_Lock gives 144.
-        vRet = BTRCALLID(Lock_Bias + 44, pvPB, vDtaPtr, vStructLgt, IntPtr.Zero, 0, Key_nr, ClientId)
+        vRet = BTRCALLID(Lock_Bias + 44, pvPB, vDtaPtr, vStructLgt, vKeyBuff, pbKBL, Key_nr, ClientId)
 
         If vRet = 0 Then
             DBtoStruct(vDtaPtr, vStructLgt)
         End If
 
+        Marshal.FreeHGlobal(vKeyBuff)
         Marshal.FreeHGlobal(vDtaPtr)
         Return vRet
     End Function
@@ -3715,14 +3721,16 @@ Partial Public Class tblzenlaviofilter
 #Enable Warning BC42105
         Dim vStructLgt As Short = 1556
         Dim vDtaPtr As IntPtr = Marshal.AllocHGlobal(vStructLgt)
+        Dim vKeyBuff As IntPtr = Marshal.AllocHGlobal(pbKBL)
         Dim vRet As Short
         Cmmn_WriteInt16(vDtaPtr, 0, Percentage)
-        vRet = BTRCALL(Lock_Bias + 44, pvPB, vDtaPtr, vStructLgt, IntPtr.Zero, 0, Key_nr)
+        vRet = BTRCALL(Lock_Bias + 44, pvPB, vDtaPtr, vStructLgt, vKeyBuff, pbKBL, Key_nr)
 
         If vRet = 0 Then
             DBtoStruct(vDtaPtr, vStructLgt)
         End If
 
+        Marshal.FreeHGlobal(vKeyBuff)
         Marshal.FreeHGlobal(vDtaPtr)
         Return vRet
     End Function
