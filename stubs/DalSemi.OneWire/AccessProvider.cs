@@ -1,5 +1,5 @@
 // Stand-in fuer DalSemi.OneWire.AccessProvider der 1-Wire-Bibliothek von Dallas/Maxim: liefert
-// den Adapter DS9097U an einer Schnittstelle. Nur was 032 GALVONIA.WaiterKey aufruft.
+// den Adapter DS9097U an einer Schnittstelle. Nur was GALVONIA.WaiterKey aufruft.
 using System;
 using DalSemi.OneWire.Adapter;
 

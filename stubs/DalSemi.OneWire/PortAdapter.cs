@@ -2,7 +2,7 @@
 // Dallas/Maxim. Statt eines Busses an der seriellen Schnittstelle steht je Schnittstelle ein
 // Leser mit hoechstens einem Schluessel (iButton, 8 ROM-Bytes). Ein Test oder Werkzeug legt ihn
 // mit PutKey(port, rom) auf und nimmt ihn mit RemoveKey(port) ab; die Suche findet ihn dann.
-// Nur die Mitglieder, die 032 GALVONIA.WaiterKey aufruft.
+// Nur die Mitglieder, die GALVONIA.WaiterKey aufruft.
 using System;
 using System.Collections.Generic;
 using System.Threading;

@@ -1,6 +1,6 @@
 #!/usr/bin/env bash
-# Stand-in für das serielle Kellnerschloss, das die Schlosstreiber von 024 (KassePelrivexBoniersystem,
-# InterfaceSchloss) lesen. socat legt ein Pseudo-Terminal-Paar an: PORT ist die Seite für das Programm,
+# Stand-in für das serielle Kellnerschloss, das die Schlosstreiber von KassePelrivexBoniersystem
+# (InterfaceSchloss) lesen. socat legt ein Pseudo-Terminal-Paar an: PORT ist die Seite für das Programm,
 # PORT.geraet die Seite des Schlosses. Im Schloss steckt der Schlüssel SCHLUESSEL ("0": kein Schlüssel);
 # das Schloss sendet ihn im Rahmen seines TYPs:
 #   addimat    auf die Abfrage "1" oder "9": STX, 6 Bytes (je Ziffer ihr Wert, vorn mit 0x00 aufgefüllt),

@@ -1,5 +1,5 @@
 // Stand-in für KeyboardClassLibrary.Keyboardcontrol, die Bildschirmtastatur der Tischnamen-Eingabe
-// (frmName von 005 ObraNix): eine Taste je Zeichen; ein Druck meldet über UserKeyPressed den Text,
+// (frmName von ObraNix): eine Taste je Zeichen; ein Druck meldet über UserKeyPressed den Text,
 // den SendKeys an das Eingabefeld schickt ("{BACKSPACE}", "{ENTER}" für die Sondertasten).
 using System;
 using System.Drawing;

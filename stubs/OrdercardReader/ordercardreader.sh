@@ -1,9 +1,9 @@
 #!/usr/bin/env bash
-# Stand-in für den seriellen NFC-Ordercard-Leser, mit dem 031 (OrdercardDriverNFC2) spricht.
+# Stand-in für den seriellen NFC-Ordercard-Leser, mit dem OrdercardDriverNFC2 (GALVONIA.OrdercardLibrary) spricht.
 # socat legt ein Pseudo-Terminal-Paar an: PORT ist die Seite für das Programm, PORT.geraet die
 # Seite des Lesers. Der Leser quittiert CMD_OC_ON und CMD_ISO_ON mit ACK_..., und SEKUNDEN nach
 # jedem CMD_OC_ON liegt die Karte auf: er sendet EVT_OC_READ_<KARTE>_<Prüfsumme>. Die Prüfsumme
-# ist wie in 031 die Bytesumme mod 256, zweistellig hex, mit vertauschten Halbbytes.
+# ist wie in OrdercardDriverNFC2 die Bytesumme mod 256, zweistellig hex, mit vertauschten Halbbytes.
 # Was der Leser empfängt und sendet, steht in ordercardreader.log im Arbeitsverzeichnis.
 #
 # Aufruf: ordercardreader.sh PORT KARTE [SEKUNDEN]   z.B.  ordercardreader.sh COM5 04A1B2C3D4E5F6 2

@@ -1,4 +1,4 @@
-// Stand-in für System.IO.Ports.SerialPort, soweit 031 (OrdercardDriverNFC2) ihn benutzt.
+// Stand-in für System.IO.Ports.SerialPort, soweit OrdercardDriverNFC2 (GALVONIA.OrdercardLibrary) ihn benutzt.
 // Unter Mono (Debian mono 6.8) öffnet SerialPort kein Pseudo-Terminal (TIOCMGET liefert dort
 // ENOTTY und Open bricht ab) und löst DataReceived nie aus. Die Klasse steht im Namensraum des
 // Treibers, damit dessen "SerialPort" ohne geänderte Zeile auf sie zeigt. Unter .NET Framework
@@ -155,7 +155,7 @@ namespace GALVONIA.OrdercardLibrary
         [DllImport("libc", SetLastError = true)]
         private static extern int tcflush(int fd, int queue);
 
-        // Für die Schlosstreiber von 024 (KassePelrivexBoniersystem.SerialPort, SerialPort.KassePelrivexBoniersystem.cs):
+        // Für die Schlosstreiber von KassePelrivexBoniersystem (KassePelrivexBoniersystem.SerialPort, SerialPort.KassePelrivexBoniersystem.cs):
         public new int BytesToRead
         {
             get

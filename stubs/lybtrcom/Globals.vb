@@ -1,5 +1,5 @@
 ' Stand-in fuer lybtrcom.Globals: die Btrieve-Operationscodes, die die Tabellenklassen von
-' 026 (VeltaTo) als Konstanten nennen, und die Strukturen der Statusabfragen (Stat, Insert Extended).
+' VeltaTo als Konstanten nennen, und die Strukturen der Statusabfragen (Stat, Insert Extended).
 
 Public Module Globals
 

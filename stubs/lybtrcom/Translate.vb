@@ -1,6 +1,6 @@
 ' Stand-in fuer lybtrcom.Translate: Umwandlungen zwischen Werten und Bytes im nicht verwalteten
 ' Speicher der Btrieve-Puffer, und zwischen Ziffern und Zeichen. Nur die Mitglieder, die die
-' Tabellenklassen von 026 (VeltaTo) aufrufen.
+' Tabellenklassen von VeltaTo aufrufen.
 
 Imports System.Runtime.InteropServices
 

@@ -1,6 +1,6 @@
 // Stand-in für Infragistics (Excel- und Dokument-Export des UltraGrid): beide schreiben die sichtbaren Zeilen und
 // Spalten des Rasters als lesbaren Text in die angegebene Datei (Excel: durch Tabulatoren getrennt, PDF/XPS:
-// in Spalten ausgerichtet). Die Formatangabe kommt aus 004 (GridExportFileFormat).
+// in Spalten ausgerichtet). Die Formatangabe kommt aus Infragistics.Win.UltraWinGrid.DocumentExport (GridExportFileFormat).
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
