@@ -247,7 +247,7 @@ namespace BtLib
             {
                 c.CommandText = "SELECT rowid FROM \"" + _tabelle + "\" WHERE (" + Liste(k) + ", rowid) " + op + " (SELECT " + Liste(k) + ", rowid FROM \"" + _tabelle + "\" WHERE rowid = " + _rowid.Value + ") ORDER BY " + ord + " LIMIT 1";
                 object o = c.ExecuteScalar();
-                return o == null || o is DBNull ? (long?)null : Convert.ToInt64(o);
+                return o == null || o is DBNull ? null : Convert.ToInt64(o);
             }
         }
 

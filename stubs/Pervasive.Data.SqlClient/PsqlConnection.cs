@@ -165,8 +165,8 @@ namespace Pervasive.Data.SqlClient
                     dt.Columns.Add("COLUMN_DEFAULT");
                     foreach (string t in tabellen)
                         foreach (PsqlSpalte s in PsqlSpalte.Lesen(Sqlite, "main", t))
-                            dt.Rows.Add(_datenbank, t, s.Name, s.Position + 1, s.Typname, s.Praezision.HasValue ? (object)s.Praezision.Value : DBNull.Value,
-                                s.Decl.Contains(",") ? (object)s.Skala : DBNull.Value, !s.NotNull, s.Vorgabe != null, s.Vorgabe);
+                            dt.Rows.Add(_datenbank, t, s.Name, s.Position + 1, s.Typname, s.Praezision.HasValue ? s.Praezision.Value : DBNull.Value,
+                                s.Decl.Contains(",") ? s.Skala : DBNull.Value, !s.NotNull, s.Vorgabe != null, s.Vorgabe);
                     return dt;
                 case "indexes":
                     dt.Columns.Add("TABLE_CATALOG"); dt.Columns.Add("TABLE_NAME"); dt.Columns.Add("INDEX_NAME");

@@ -79,7 +79,7 @@ namespace Pervasive.Data.SqlClient
         int? Skala(int i)
         {
             PsqlSpalte sp = new PsqlSpalte { Decl = _decl[i] };
-            return _typen[i] == typeof(decimal) && sp.Praezision != null ? (int?)sp.Skala : null;
+            return _typen[i] == typeof(decimal) && sp.Praezision != null ? sp.Skala : null;
         }
 
         object Wert(int i)
@@ -188,7 +188,7 @@ namespace Pervasive.Data.SqlClient
             t.Columns.Add("BaseColumnName", typeof(string));
             t.Columns.Add("DataTypeName", typeof(string));
             for (int i = 0; i < _namen.Length; i++)
-                t.Rows.Add(_namen[i], i, -1, DBNull.Value, Skala(i) != null ? (object)(short)Skala(i).Value : DBNull.Value, _typen[i], 0, false, true, false, false, false, false, false,
+                t.Rows.Add(_namen[i], i, -1, DBNull.Value, Skala(i) != null ? (short)Skala(i).Value : DBNull.Value, _typen[i], 0, false, true, false, false, false, false, false,
                     DBNull.Value, DBNull.Value, DBNull.Value, _namen[i], _decl[i]);
             return t;
         }

@@ -21,7 +21,7 @@ namespace Pervasive.Data.SqlClient
             get { int i = Decl.IndexOf('('); return (i < 0 ? Decl : Decl.Substring(0, i)).Trim().ToUpperInvariant(); }
         }
 
-        internal int? Praezision { get { string[] t = Klammer(); return t.Length > 0 ? (int?)int.Parse(t[0]) : null; } }
+        internal int? Praezision { get { string[] t = Klammer(); return t.Length > 0 ? int.Parse(t[0]) : null; } }
         internal int Skala { get { string[] t = Klammer(); return t.Length > 1 ? int.Parse(t[1]) : 0; } }
 
         string[] Klammer()

@@ -163,10 +163,10 @@ namespace Pervasive.Data.SqlClient
             {
                 if (ziel == typeof(string)) return Convert.ToString(v, System.Globalization.CultureInfo.InvariantCulture);
                 if (ziel == typeof(int) || ziel == typeof(long) || ziel == typeof(short) || ziel == typeof(byte))
-                    return v is string ? (object)long.Parse(((string)v).Trim()) : Convert.ToInt64(v);
+                    return v is string ? long.Parse(((string)v).Trim()) : Convert.ToInt64(v);
                 if (ziel == typeof(double) || ziel == typeof(decimal))
-                    return v is string ? (object)double.Parse(((string)v).Trim().Replace(',', '.'), System.Globalization.CultureInfo.InvariantCulture) : Convert.ToDouble(v);
-                if (ziel == typeof(bool)) return Convert.ToBoolean(v is string ? (object)(((string)v).Trim() == "1" || ((string)v).Trim().ToLower() == "true") : v) ? 1L : 0L;
+                    return v is string ? double.Parse(((string)v).Trim().Replace(',', '.'), System.Globalization.CultureInfo.InvariantCulture) : Convert.ToDouble(v);
+                if (ziel == typeof(bool)) return Convert.ToBoolean(v is string ? (((string)v).Trim() == "1" || ((string)v).Trim().ToLower() == "true") : v) ? 1L : 0L;
             }
             catch (FormatException) { }
             if (v is decimal) return Convert.ToDouble(v);

@@ -22,7 +22,7 @@ namespace Infragistics.Win.UltraWinEditors
         /// <summary>Das Datum als Objekt; null (oder DBNull) leert das Feld.</summary>
         public new object Value
         {
-            get { return _leer ? null : (object)base.Value; }
+            get { return _leer ? null : base.Value; }
             set
             {
                 _setzt = true;

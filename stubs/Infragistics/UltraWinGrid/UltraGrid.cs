@@ -261,7 +261,7 @@ namespace Infragistics.Win.UltraWinGrid
                 Columns.Clear();
                 foreach (UltraGridColumn col in Band0.Columns)
                 {
-                    DataGridViewColumn dgc = col.DataType == typeof(bool) ? (DataGridViewColumn)new DataGridViewCheckBoxColumn() : new DataGridViewTextBoxColumn();
+                    DataGridViewColumn dgc = col.DataType == typeof(bool) ? new DataGridViewCheckBoxColumn() : new DataGridViewTextBoxColumn();
                     dgc.Name = col.Key;
                     dgc.HeaderText = col.Key;
                     dgc.ValueType = col.DataType;
