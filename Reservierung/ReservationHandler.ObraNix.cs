@@ -5,7 +5,7 @@ using Pervasive.Data.SqlClient;
 
 namespace Reservierung
 {
-    // Was der Tischplan ObraNix (005) von der Reservierung aufruft.
+    // Was der Tischplan ObraNix von der Reservierung aufruft.
     public partial class ReservationHandler
     {
         /// <summary>

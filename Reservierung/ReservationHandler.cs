@@ -234,7 +234,7 @@ namespace Reservierung
             _raucher = rd.GetBoolean(21);
             // The status label is read from the database, not rebuilt from the status code.
             _statusBez = rd.GetString(22);
-            // Die Tabelle des Back office (010) hat danach hotelgast und hotelganr
+            // Die Tabelle des Back office (DorraVo.clsSqlHandler) hat danach hotelgast und hotelganr
             if (rd.FieldCount > 23) Hotelgast = rd.GetBoolean(23);
         }
         public ReservationData(DateTime datef,DateTime datet,DateTime timef,DateTime timet,int table,

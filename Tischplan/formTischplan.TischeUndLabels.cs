@@ -429,7 +429,7 @@ namespace Tischplan
                 {
                     // Position and size are stored divided by the scale factors. New tables start
                     // with number 0, round and angle 0, visible 1 and persons 1. The tag names the
-                    // table as the table plan 005 (ObraNix) does, which tells tables apart by it.
+                    // table as the table plan ObraNix does, which tells tables apart by it.
                     sSQL = "INSERT INTO katpsqltipl (id, tischnummer, raum, buttonx, buttony, sizew, sizeh, buttontag, tischfarbe, tischfarbe2, schriftfarbe, schriftgroesse, schriftart, tischrund, winkel, sichtbar, personen, alternatetable, alternatetable2, zusatzelement) VALUES (" +
                                             ID + ", " + 0 + ", " + RaumAktuell.RaumNr + ", " + (int)(location.X / dblWidthFaktor) + ", " + (int)(location.Y / dblHeightFaktor) + ", " + (int)(size.Width / dblWidthFaktor) + ", " + (int)(size.Height / dblHeightFaktor) +
                                             ", '" + (Zusatzelement ? "Zusatzelement " : "Button ") + ID + "', " + bgcolor1.ToArgb() + ", " + bgcolor1.ToArgb() + ", " + fontcolor.ToArgb() + ", " + fontsize + ", 'Microsoft Sans Serif', 0, 0, 1, 1, 0, 0, " + Convert.ToInt16(Zusatzelement) + ")";
@@ -485,7 +485,7 @@ namespace Tischplan
                                             (int)(location.Y / dblHeightFaktor) + ", " + 0 + ", " + 0 + ", " + fontcolor.ToArgb() + ", 0, " + Convert.ToInt16(Fett) + ", ?, " + RaumAktuell.RaumNr + ", 0)";
                     cmd.Parameters.Clear();
                     cmd.Parameters.Add(new PsqlParameter("bezeichnung", Text));
-                    // Das Tag benennt das Label wie der Tischplan 005 (ObraNix), der die Steuerelemente danach benennt
+                    // Das Tag benennt das Label wie der Tischplan ObraNix, der die Steuerelemente danach benennt
                     cmd.Parameters.Add(new PsqlParameter("labeltag", "Text " + ID + "Raum " + RaumAktuell.RaumNr));
                     cmd.CommandText = sSQL;
                     cmd.ExecuteNonQuery();

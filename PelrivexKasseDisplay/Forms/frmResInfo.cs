@@ -3,7 +3,7 @@ using Reservierung;
 namespace Pelrivex.Kasse.Display.Forms
 {
     /// <summary>
-    /// Reservierung des Tisches einer Kachel: das Reservierungsinfo-Fenster der Reservierung (038)
+    /// Reservierung des Tisches einer Kachel: das Reservierungsinfo-Fenster der Reservierung (TiReservationHandler.frmResInfo)
     /// mit dieser einen Reservierung
     /// </summary>
     public class frmResInfo : TiReservationHandler.frmResInfo
