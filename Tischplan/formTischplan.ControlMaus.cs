@@ -371,7 +371,7 @@ namespace Tischplan
                     || TischMenuStatus == enumTischMenuStatus.TischLabelLoeschen)
                 {
                     //Wenn Tisch auf Hauptplan zurückgelegt werden soll
-                    if (sender is clsTischButton && (int)RaumAktuell.Raumart == (int)clsRaum.RaumArt.Raum && ((clsTischButton)sender).Zusammengelegt)
+                    if (sender is clsTischButton && RaumAktuell.Raumart == clsRaum.RaumArt.Raum && ((clsTischButton)sender).Zusammengelegt)
                     {
                         try
                         {

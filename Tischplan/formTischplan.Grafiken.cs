@@ -187,8 +187,8 @@ namespace Tischplan
                         // 1.5 is saved as 200.
                         sSQL = "UPDATE katpsqlbitm " +
                                "SET sizemode = " + comboGrafikSizeMode.SelectedIndex +
-                               ", buttonw = " + (int)((double)ctrlAktuell.Width / dblWidthFaktor) +
-                               ", buttonh = " + (int)((double)ctrlAktuell.Height / dblHeightFaktor) +
+                               ", buttonw = " + (int)(ctrlAktuell.Width / dblWidthFaktor) +
+                               ", buttonh = " + (int)(ctrlAktuell.Height / dblHeightFaktor) +
                                " WHERE id = " + ((clsGrafik)ctrlAktuell).ID;
 
                         cmd.Parameters.Clear();
@@ -304,7 +304,7 @@ namespace Tischplan
                     sSQL = "INSERT INTO katpsqlbitm (id, bezeichnung, buttonx, buttony, buttonw, buttonh, buttontag, raum, sizemode) " +
                            "VALUES (" + ID + ", " +
                            "?, " + 0 + ", " + 0 + ", " +
-                           (int)((double)size.Width / dblWidthFaktor) + ", " + (int)((double)size.Height / dblHeightFaktor) + ", " +
+                           (int)(size.Width / dblWidthFaktor) + ", " + (int)(size.Height / dblHeightFaktor) + ", " +
                            "'', " + RaumAktuell.RaumNr + ", " + comboGrafikSizeMode.SelectedIndex + ")";
                     cmd.Parameters.Clear();
                     cmd.CommandText = sSQL;

@@ -471,7 +471,7 @@ namespace Tischplan
                     this.ListRaeume[i].RaumButton.Height = iButtonHeight;
                     // Two columns filled row by row: i2 0 and 1 are in row 0, 2 and 3 in row 1,
                     // since floor((i2+0.9)/2) is the row index; left edge 5 or 96 by parity.
-                    this.ListRaeume[i].RaumButton.Top = (int)(3 * dblWidthFaktor) + (this.ListRaeume[i].RaumButton.Height + (int)(3 * dblWidthFaktor)) * (int)Math.Floor(((double)i2 + 0.9) / 2);
+                    this.ListRaeume[i].RaumButton.Top = (int)(3 * dblWidthFaktor) + (this.ListRaeume[i].RaumButton.Height + (int)(3 * dblWidthFaktor)) * (int)Math.Floor((i2 + 0.9) / 2);
                     this.ListRaeume[i].RaumButton.Left = (int)((i2 % 2 == 0 ? 5 : 96) * dblWidthFaktor);
 
                     ++i2;
