@@ -416,7 +416,7 @@ namespace Pelrivex.Kasse.Display
                 else _menge2 = 0;
 
 
-                _bon2 = (decimal)int.Parse(row[21].ToString());
+                _bon2 = int.Parse(row[21].ToString());
                 // A DBNull value is not null, so a DBNull in column 22 reaches bool.Parse and
                 // throws.
                 if (row[22] != null)
@@ -878,7 +878,7 @@ namespace Pelrivex.Kasse.Display
         {
             get
             {
-                return string.Format("{0:F2}", Math.Round(((double)_tisch / (double)100),2));
+                return string.Format("{0:F2}", Math.Round(((double)_tisch / 100),2));
             }
         }
 
