@@ -15,11 +15,7 @@ namespace CSharpServer
 		 /// </summary>
 		 public int Compare(string obj1, string obj2)
 		{
-			int iResult;
-
-			iResult = String.Compare(obj1, obj2);
-
-			return iResult;
+			return String.Compare(obj1, obj2);
 		}
 
 
