@@ -2051,7 +2051,6 @@ namespace Pelrivex.Kasse.Display
 
 					foreach (DataRow row in retTable.Rows)
 					{
-						string test = row[2].ToString();
 						// The name is trimmed and lower-cased because dictionary names are stored
 						// space-padded and can differ in case.
 						if (row[2].ToString().Trim().ToLower() == "bdsqlchef")

@@ -481,8 +481,6 @@ namespace Pelrivex.Kasse.Display.ControlsBon
 
 
 
-                String test = String.Empty;
-
                 // Print amounts are kept per item ID outside the item data, so marks survive a
                 // rebuild of the tile. The colours set here are overwritten by the state colours
                 // below and then reapplied, so marks win.
@@ -515,12 +513,12 @@ namespace Pelrivex.Kasse.Display.ControlsBon
                     // A row with quantity 0 is indented by ten spaces and has an empty amount.
                     if (data.Menge == 0)
                     {
-                        lbl.Text = "          " + test + data.ArBez.PadRight(100);
+                        lbl.Text = "          " + data.ArBez.PadRight(100);
                         labelMe.Text = string.Empty;
                     }
                     else
                     {
-                        lbl.Text = test + data.ArBez.PadRight(100);
+                        lbl.Text = data.ArBez.PadRight(100);
                         if (data.PrintMenge > 0)
                         {
                             labelMe.Text = data.PrintMenge.ToString() + "/" + data.Menge.ToString();
@@ -1230,7 +1228,6 @@ namespace Pelrivex.Kasse.Display.ControlsBon
                                         label.Appearance.ForeColor = cFore;
                                         label.Appearance.BackColor = cBack;
 
-                                        String test = String.Empty;
                                         if (data.Menge2 > 0)
                                         {
                                             if (bme) label.Text = data.Menge.ToString();
@@ -1242,13 +1239,13 @@ namespace Pelrivex.Kasse.Display.ControlsBon
                                             if (data.Menge == 0)
                                             {
                                                 if (bme) label.Text = string.Empty;
-                                                else label.Text = "          " + test + data.ArBez.PadRight(100);
+                                                else label.Text = "          " + data.ArBez.PadRight(100);
                                                 
                                             }
                                             else
                                             {
                                                 if (bme)  label.Text = data.Menge.ToString();
-                                                else label.Text = test + data.ArBez.PadRight(100);
+                                                else label.Text = data.ArBez.PadRight(100);
                                                 
                                             }
                                         }
