@@ -350,8 +350,7 @@ namespace KassePelrivexBoniersystem
                 {
                     // Only the first matching row is used; further rows for the same chip number
                     // are ignored.
-                    DataRow dr = dt.Rows[0];
-                    return new clsChipDetails(dr);
+                    return new clsChipDetails(dt.Rows[0]);
                 }
                 else
                 {

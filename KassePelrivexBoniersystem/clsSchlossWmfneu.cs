@@ -101,10 +101,8 @@ namespace KassePelrivexBoniersystem
                     return "KE0";
                 }
 
-                string tmp = mystr;
-
-                if (tmp.Substring(0, 1) == "W")	//Startzeichen
-                        sarea = tmp.Substring(1, 3);
+                if (mystr.Substring(0, 1) == "W")	//Startzeichen
+                        sarea = mystr.Substring(1, 3);
                     else
                     serialPort.DiscardInBuffer();
 
