@@ -483,7 +483,7 @@ namespace KassePelrivexBoniersystem
                 DataRow[] dr =
                  clsVariablen.tabKarten.Select("kkurz LIKE '" + karte + "'");
 
-                string test = "\r\n";
+                string withoutValueButton = "\r\n";
                 foreach (DataRow dr2 in dr)
                 {
 
@@ -502,7 +502,7 @@ namespace KassePelrivexBoniersystem
 
                     // A row with no group key and two empty names (text is only the line break) is
                     // skipped. No slot is consumed, so the grid has no gap.
-                    if (string.IsNullOrEmpty(buttonsp.Tag.ToString()) && buttonsp.Text == test)
+                    if (string.IsNullOrEmpty(buttonsp.Tag.ToString()) && buttonsp.Text == withoutValueButton)
                     {
                         continue;
                     }

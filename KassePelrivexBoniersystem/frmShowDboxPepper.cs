@@ -426,8 +426,8 @@ namespace KassePelrivexBoniersystem
                 {
                     if (clsVariablen.PepperHandler.EftTreiberOK && clsVariablen.PepperHandler.IseftOpen)
                     {
-                        EftStateMachine tmp = clsVariablen.PepperHandler.EftUtilityState();
-                        if (tmp == EftStateMachine.EftWaiting)
+                        EftStateMachine eftZustand = clsVariablen.PepperHandler.EftUtilityState();
+                        if (eftZustand == EftStateMachine.EftWaiting)
                         {
                             if (clsVariablen.PepperHandler.EftTrx(betrag, waehrung, trackpresence, trxRefNbrIn, trxType, cardinformation))
                             {
@@ -446,7 +446,7 @@ namespace KassePelrivexBoniersystem
                         }
                         else
                         {
-                            if (tmp == EftStateMachine.EftAuthorized)
+                            if (eftZustand == EftStateMachine.EftAuthorized)
                             {
                                 // The currency for the zero-amount call comes from the country
                                 // setting, not from the till's currency field.
