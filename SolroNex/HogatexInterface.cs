@@ -358,10 +358,10 @@ namespace SolroNex
                 chargeWriter = fileinfo.AppendText();
                 // Slots left null by merged charges are skipped. AppendText keeps the earlier
                 // content of the hotel charge file, so each run only adds lines.
-                foreach (string test in bill)
+                foreach (string billLine in bill)
                 {
-                    if (test != null)
-                        chargeWriter.WriteLine(test);
+                    if (billLine != null)
+                        chargeWriter.WriteLine(billLine);
                 }
                 chargeWriter.Close();
             }
@@ -571,10 +571,10 @@ namespace SolroNex
 
                 FileInfo fileinfo = new FileInfo(pathFile);
                 chargeWriter = fileinfo.AppendText();
-                foreach (string test in bill)
+                foreach (string billLine in bill)
                 {
-                    if (test != null)
-                        chargeWriter.WriteLine(test);
+                    if (billLine != null)
+                        chargeWriter.WriteLine(billLine);
                 }
                 chargeWriter.Close();
             }
