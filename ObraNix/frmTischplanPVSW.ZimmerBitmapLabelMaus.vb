@@ -626,8 +626,8 @@ Partial Public Class frmTischplanPVSW
         If Picture_verschieben Then
             ' e.X and e.Y are relative to the picture, which moves along with it. Adding the
             ' offset from the grab point keeps that point under the cursor.
-            aktbb.Left = CType(aktbb.Left + (e.X - MoveX), Single)
-            aktbb.Top = CType(aktbb.Top + (e.Y - MoveY), Single)
+            aktbb.Left = aktbb.Left + (e.X - MoveX)
+            aktbb.Top = aktbb.Top + (e.Y - MoveY)
         End If
 
         If pbVeraendern Then
@@ -639,16 +639,16 @@ Partial Public Class frmTischplanPVSW
                 Exit Sub
             Else
                 ''''Höhe ändern
-                If CType(e.Y - MoveY, Single) > buttonMindestHeight - bHeight Then
-                    aktbb.Height = CType(bHeight + (e.Y - MoveY), Single)
+                If e.Y - MoveY > buttonMindestHeight - bHeight Then
+                    aktbb.Height = bHeight + (e.Y - MoveY)
                 Else
                     If aktbb.Height < buttonMindestHeight Then
                         aktbb.Height = buttonMindestHeight
                     End If
                 End If
                 ''''Breite ändern
-                If CType(e.X - MoveX, Single) > buttonMindestWidth - bWidth Then
-                    aktbb.Width = CType(bWidth + (e.X - MoveX), Single)
+                If e.X - MoveX > buttonMindestWidth - bWidth Then
+                    aktbb.Width = bWidth + (e.X - MoveX)
                 Else
                     If aktbb.Width < buttonMindestWidth Then
                         aktbb.Width = buttonMindestWidth
@@ -796,8 +796,8 @@ Partial Public Class frmTischplanPVSW
 
         ' Same grab-point offset as for pictures.
         If Label_verschieben Then
-            aktlbl.Left = CType(aktlbl.Left + (e.X - MoveX), Single)
-            aktlbl.Top = CType(aktlbl.Top + (e.Y - MoveY), Single)
+            aktlbl.Left = aktlbl.Left + (e.X - MoveX)
+            aktlbl.Top = aktlbl.Top + (e.Y - MoveY)
         End If
     End Sub
 
