@@ -1,7 +1,7 @@
 Imports System.Reflection
 Imports ObraNix
 
-''' <summary>Die Aufgaben des Tischplans (005) auf einer frischen Datenbank je Test.</summary>
+''' <summary>Die Aufgaben des Tischplans ObraNix auf einer frischen Datenbank je Test.</summary>
 Public Class TischplanTests
     Implements IDisposable
 
@@ -13,7 +13,7 @@ Public Class TischplanTests
 
     <Fact>
     Public Sub Start_zeigt_Raeume_und_Tische_der_Datenbank()
-        ' ein Tisch, wie der Tischplan des Back office (039) ihn anlegt: Nummer nur in Tischnummer
+        ' ein Tisch, wie der Tischplan des Back office (formTischplan) ihn anlegt: Nummer nur in Tischnummer
         umgebung.Schreiben("INSERT INTO katpsqltipl (id, tischnummer, raum, buttonx, buttony, sizew, sizeh, buttontag, tischfarbe, tischfarbe2, schriftfarbe, schriftgroesse, schriftart, tischrund, winkel, sichtbar, personen, alternatetable, alternatetable2, zusatzelement) VALUES (4, 13, 1, 280, 40, 80, 60, 'Button 4', -32944, -32944, -16777216, 12, 'Microsoft Sans Serif', 0, 0, 1, 1, 0, 0, 0)")
         ' wie My.MyApplication: Server, Datenbank und Datenpfad aus der PARAM.INI des Arbeitsverzeichnisses,
         ' hier des Ordners der Datenbank (wie run/)
