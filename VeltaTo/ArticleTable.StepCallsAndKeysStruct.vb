@@ -13,7 +13,7 @@ Partial Public Class ArticleTable
         ' The lock bias is added to the base operation code, so one number selects both the
         ' operation and its locking. dataLength is handed to DBtoStruct after the call, so
         ' whatever length is there after the call is what gets parsed.
-        Dim status As Short = lybtrcom.Func.BTRCALL(CShort(Lock_Bias) + 12S, _pageBuffer, dataBuffer, dataLength, keyBuffer, _keyBufferLength, CShort(Key_nr))
+        Dim status As Short = lybtrcom.Func.BTRCALL(CShort(Lock_Bias) + lybtrcom.Globals.B_GetFirst, _pageBuffer, dataBuffer, dataLength, keyBuffer, _keyBufferLength, CShort(Key_nr))
         If status = 0 Then
             ' Record and key fields are refreshed only on status 0. On any other status the values
             ' loaded earlier stay in place.

@@ -45,7 +45,7 @@ Partial Public Class BtrieveFile3
 
         ' The lock bias is added to the base operation code, so one call both reads the record and
         ' requests the lock.
-        btrGetFirst = lybtrcom.Func.BTRCALL(Lock_Bias + 12, _positionBlock, DB, Blk_Size, KB, _keyBufferLength, Key_nr)
+        btrGetFirst = lybtrcom.Func.BTRCALL(Lock_Bias + lybtrcom.Globals.B_GetFirst, _positionBlock, DB, Blk_Size, KB, _keyBufferLength, Key_nr)
 
         If btrGetFirst = 0 Then
             ' Decoding must finish before the buffers are freed below. On a non-zero status the

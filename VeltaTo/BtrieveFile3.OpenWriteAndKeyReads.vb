@@ -3,6 +3,7 @@ Option Explicit On
 
 Imports lyTranslat = lybtrcom.Translate
 Imports lyfunc = lybtrcom.Func
+Imports lybtrcom.Globals
 
 Partial Public Class BtrieveFile3
     ''' <summary>
@@ -47,7 +48,7 @@ Partial Public Class BtrieveFile3
 
         'BTRCALL(Operation, POS, Data, dataLen, Key, KeyBufferLen, KeyNumber)
 
-        btrOpen = lyfunc.BTRCALLID(0, _positionBlock, lpOwner, lOwnerLen, lpDB, 255, Mode, ClientId)
+        btrOpen = lyfunc.BTRCALLID(B_OPEN, _positionBlock, lpOwner, lOwnerLen, lpDB, 255, Mode, ClientId)
         ' Only free the owner buffer when one was allocated. With a blank owner, lpOwner is
         ' IntPtr.Zero.
         If lOwnerLen > 0 Then Runtime.InteropServices.Marshal.FreeHGlobal(lpOwner)
@@ -91,7 +92,7 @@ Partial Public Class BtrieveFile3
         lyTranslat.Cmmn_WriteByte(lpDB, lServerLen - 2, CByte(0))
 
         'BTRCALL(Operation, POS, Data, dataLen, Key, KeyBufferLen, KeyNumber)
-        btrOpen = lyfunc.BTRCALL(0, _positionBlock, lpOwner, lOwnerLen, lpDB, 255, Mode)
+        btrOpen = lyfunc.BTRCALL(B_OPEN, _positionBlock, lpOwner, lOwnerLen, lpDB, 255, Mode)
         ' Only free the owner buffer when one was allocated.
         If lOwnerLen > 0 Then Runtime.InteropServices.Marshal.FreeHGlobal(lpOwner)
 
@@ -103,7 +104,7 @@ Partial Public Class BtrieveFile3
     ''' </summary>
     Public Overridable Function btrClose(ByVal ClientId() As Byte) As Short
         'BTRCALL(Operation, POS, Data, dataLen, Key, KeyBufferLen, KeyNumber, ClientID)
-        btrClose = lyfunc.BTRCALLID(1, _positionBlock, Nothing, 0, IntPtr.Zero, 0, 0, ClientId)
+        btrClose = lyfunc.BTRCALLID(B_CLOSE, _positionBlock, Nothing, 0, IntPtr.Zero, 0, 0, ClientId)
     End Function
     ''' <summary>
     ''' closes the file. If succeeded it gives back 0 otherwise
@@ -111,7 +112,7 @@ Partial Public Class BtrieveFile3
     ''' </summary>
     Public Overridable Function btrClose() As Short
         'BTRCALL(Operation, POS, Data, dataLen, Key, KeyBufferLen, KeyNumber)
-        btrClose = lyfunc.BTRCALL(1, _positionBlock, Nothing, 0, IntPtr.Zero, 0, 0)
+        btrClose = lyfunc.BTRCALL(B_CLOSE, _positionBlock, Nothing, 0, IntPtr.Zero, 0, 0)
     End Function
     ''' <summary>
     ''' Inserts the record built by StructtoDB. The key buffer is not filled before the call; its
@@ -137,7 +138,7 @@ Partial Public Class BtrieveFile3
             Dim ret As Short
             ' The ClientId overloads go through BTRCALLID, the others through BTRCALL. The parameters
             ' are otherwise identical.
-            ret = lyfunc.BTRCALLID(2, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr, ClientId)
+            ret = lyfunc.BTRCALLID(B_INSERT, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr, ClientId)
 
             ' The key is read back only on success and for a non-negative key number. This keeps the
             ' key variables at the new record's key, so a following get next or previous rebuilds the
@@ -169,7 +170,7 @@ Partial Public Class BtrieveFile3
 
             'BTRCALL(Operation, POS, Data, dataLen, Key, KeyBufferLen, KeyNumber)
             Dim ret As Short
-            ret = lyfunc.BTRCALL(2, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr)
+            ret = lyfunc.BTRCALL(B_INSERT, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr)
 
             ' The key is read back only on success and for a non-negative key number.
             If Key_nr >= 0 AndAlso ret = 0 Then KBtoVar(lk, Key_nr)
@@ -202,7 +203,7 @@ Partial Public Class BtrieveFile3
 
             'BTRCALL(Operation, POS, Data, dataLen, Key, KeyBufferLen, KeyNumber)
             Dim ret As Short
-            ret = lyfunc.BTRCALLID(3, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr, ClientId)
+            ret = lyfunc.BTRCALLID(B_UPDATE, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr, ClientId)
 
             ' On success with a non-negative key number, the key variables follow the updated record.
             If Key_nr >= 0 AndAlso ret = 0 Then KBtoVar(lk, Key_nr)
@@ -234,7 +235,7 @@ Partial Public Class BtrieveFile3
 
             'BTRCALL(Operation, POS, Data, dataLen, Key, KeyBufferLen, KeyNumber)
             Dim ret As Short
-            ret = lyfunc.BTRCALL(3, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr)
+            ret = lyfunc.BTRCALL(B_UPDATE, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr)
 
             If Key_nr >= 0 AndAlso ret = 0 Then KBtoVar(lk, Key_nr)
 
@@ -252,7 +253,7 @@ Partial Public Class BtrieveFile3
     ''' <returns>Gives back 0 if succeeded otherwise an error number</returns>
     Public Overridable Function btrDelete(ByVal ClientId() As Byte) As Short
         'lyfunc.BTRCALL(Operation, POS, Data, dataLen, Key, KeyBufferLen, KeyNumber)
-        btrDelete = lyfunc.BTRCALLID(4, _positionBlock, Nothing, 0, IntPtr.Zero, 0, 0, ClientId)
+        btrDelete = lyfunc.BTRCALLID(B_DELETE, _positionBlock, Nothing, 0, IntPtr.Zero, 0, 0, ClientId)
     End Function
     ''' <summary>
     ''' Deletes the data record
@@ -260,7 +261,7 @@ Partial Public Class BtrieveFile3
     ''' <returns>Gives back 0 if succeeded otherwise an error number</returns>
     Public Overridable Function btrDelete() As Short
         'lyfunc.BTRCALL(Operation, POS, Data, dataLen, Key, KeyBufferLen, KeyNumber)
-        btrDelete = lyfunc.BTRCALL(4, _positionBlock, Nothing, 0, IntPtr.Zero, 0, 0)
+        btrDelete = lyfunc.BTRCALL(B_DELETE, _positionBlock, Nothing, 0, IntPtr.Zero, 0, 0)
     End Function
     ''' <summary>
     '''Gets equal
@@ -295,7 +296,7 @@ Partial Public Class BtrieveFile3
         Dim ret As Short
         ' Lock_Bias is added to the operation code, so one call both reads and locks. The no-lock
         ' overloads pass RecordLocks.NoRecordLock.
-        ret = lyfunc.BTRCALLID(5 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr, ClientId)
+        ret = lyfunc.BTRCALLID(B_GetEqual + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr, ClientId)
 
         ' On failure, DBtoStruct and KBtoVar are skipped. The record fields keep their previous
         ' values and the key variables keep the search value.
@@ -330,7 +331,7 @@ Partial Public Class BtrieveFile3
         'BTRCALL(Operation, POS, Data, dataLen, Key, KeyBufferLen, KeyNumber)
         Dim ret As Short
         ' Operation 5 plus the lock bias, as in the ClientId overload.
-        ret = lyfunc.BTRCALL(5 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr)
+        ret = lyfunc.BTRCALL(B_GetEqual + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr)
 
         ' On failure, the record fields and key variables are left unchanged.
         If ret = 0 Then
@@ -367,7 +368,7 @@ Partial Public Class BtrieveFile3
         ' Get next continues from the position block. The key buffer is rebuilt from the key
         ' variables, which KBtoVar set to the current record's key after the last successful read.
         ' Changing those variables between calls changes the key sent.
-        ret = lyfunc.BTRCALLID(6 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr, ClientId)
+        ret = lyfunc.BTRCALLID(B_GetNext + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr, ClientId)
 
         ' The key variables move to the new record only on success, so a failed call leaves them
         ' at the previous record.
@@ -400,7 +401,7 @@ Partial Public Class BtrieveFile3
         Dim ret As Short
         ' Operation 6 plus the lock bias. The key buffer comes from the key variables, as in the
         ' ClientId overload.
-        ret = lyfunc.BTRCALL(6 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr)
+        ret = lyfunc.BTRCALL(B_GetNext + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr)
 
         If ret = 0 Then
             DBtoStruct(lData, lDatalen)
@@ -454,7 +455,7 @@ Partial Public Class BtrieveFile3
             ' Fill up key with 'search' value(s)
             VartoKB(KeyBuffer, Key_nr)
 
-            ret = lyfunc.BTRCALLID(6 + Lock_Bias, _positionBlock, lData, lDatalen, KeyBuffer, _keyBufferLength, Key_nr, ClientId)
+            ret = lyfunc.BTRCALLID(B_GetNext + Lock_Bias, _positionBlock, lData, lDatalen, KeyBuffer, _keyBufferLength, Key_nr, ClientId)
 
             ' The key variables are not updated here. The returned key stays only in KeyBuffer.
             If ret = 0 Then
@@ -463,7 +464,7 @@ Partial Public Class BtrieveFile3
 
         Else
             ' An existing buffer is passed as-is, without refilling it from the key variables.
-            ret = lyfunc.BTRCALLID(6 + Lock_Bias, _positionBlock, lData, lDatalen, KeyBuffer, _keyBufferLength, Key_nr, ClientId)
+            ret = lyfunc.BTRCALLID(B_GetNext + Lock_Bias, _positionBlock, lData, lDatalen, KeyBuffer, _keyBufferLength, Key_nr, ClientId)
 
             If ret = 0 Then
                 DBtoStruct(lData, lDatalen)
@@ -496,14 +497,14 @@ Partial Public Class BtrieveFile3
             ' Fill up key with 'search' value(s)
             VartoKB(KeyBuffer, Key_nr)
 
-            ret = lyfunc.BTRCALL(6 + Lock_Bias, _positionBlock, lData, lDatalen, KeyBuffer, _keyBufferLength, Key_nr)
+            ret = lyfunc.BTRCALL(B_GetNext + Lock_Bias, _positionBlock, lData, lDatalen, KeyBuffer, _keyBufferLength, Key_nr)
 
             If ret = 0 Then
                 DBtoStruct(lData, lDatalen)
             End If
 
         Else
-            ret = lyfunc.BTRCALL(6 + Lock_Bias, _positionBlock, lData, lDatalen, KeyBuffer, _keyBufferLength, Key_nr)
+            ret = lyfunc.BTRCALL(B_GetNext + Lock_Bias, _positionBlock, lData, lDatalen, KeyBuffer, _keyBufferLength, Key_nr)
 
             If ret = 0 Then
                 DBtoStruct(lData, lDatalen)
@@ -549,7 +550,7 @@ Partial Public Class BtrieveFile3
         Dim ret As Short
         ' Operation 7 plus the lock bias. The key buffer is rebuilt from the key variables of the
         ' current record.
-        ret = lyfunc.BTRCALLID(7 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr, ClientId)
+        ret = lyfunc.BTRCALLID(B_GetPrevious + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr, ClientId)
 
         ' On failure, the record fields and key variables are left unchanged.
         If ret = 0 Then
@@ -581,7 +582,7 @@ Partial Public Class BtrieveFile3
 
         Dim ret As Short
         ' Operation 7 plus the lock bias, without a client identification.
-        ret = lyfunc.BTRCALL(7 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr)
+        ret = lyfunc.BTRCALL(B_GetPrevious + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr)
 
         If ret = 0 Then
             DBtoStruct(lData, lDatalen)
@@ -633,7 +634,7 @@ Partial Public Class BtrieveFile3
             ' Fill up key with 'search' value(s)
             VartoKB(KeyBuffer, Key_nr)
 
-            ret = lyfunc.BTRCALLID(7 + Lock_Bias, _positionBlock, lData, lDatalen, KeyBuffer, _keyBufferLength, Key_nr, ClientId)
+            ret = lyfunc.BTRCALLID(B_GetPrevious + Lock_Bias, _positionBlock, lData, lDatalen, KeyBuffer, _keyBufferLength, Key_nr, ClientId)
             If ret = 0 Then
                 DBtoStruct(lData, lDatalen)
             End If
@@ -641,7 +642,7 @@ Partial Public Class BtrieveFile3
         Else
             ' An existing buffer is sent unchanged, and the key variables are never updated in
             ' this variant.
-            ret = lyfunc.BTRCALLID(7 + Lock_Bias, _positionBlock, lData, lDatalen, KeyBuffer, _keyBufferLength, Key_nr, ClientId)
+            ret = lyfunc.BTRCALLID(B_GetPrevious + Lock_Bias, _positionBlock, lData, lDatalen, KeyBuffer, _keyBufferLength, Key_nr, ClientId)
             If ret = 0 Then
                 DBtoStruct(lData, lDatalen)
             End If
@@ -670,13 +671,13 @@ Partial Public Class BtrieveFile3
             ' Fill up key with 'search' value(s)
             VartoKB(KeyBuffer, Key_nr)
 
-            ret = lyfunc.BTRCALL(7 + Lock_Bias, _positionBlock, lData, lDatalen, KeyBuffer, _keyBufferLength, Key_nr)
+            ret = lyfunc.BTRCALL(B_GetPrevious + Lock_Bias, _positionBlock, lData, lDatalen, KeyBuffer, _keyBufferLength, Key_nr)
             If ret = 0 Then
                 DBtoStruct(lData, lDatalen)
             End If
 
         Else
-            ret = lyfunc.BTRCALL(7 + Lock_Bias, _positionBlock, lData, lDatalen, KeyBuffer, _keyBufferLength, Key_nr)
+            ret = lyfunc.BTRCALL(B_GetPrevious + Lock_Bias, _positionBlock, lData, lDatalen, KeyBuffer, _keyBufferLength, Key_nr)
             If ret = 0 Then
                 DBtoStruct(lData, lDatalen)
             End If
@@ -733,7 +734,7 @@ Partial Public Class BtrieveFile3
         Dim ret As Short
         ' Operation 8 plus the lock bias. It searches with the value VartoKB put into the key
         ' buffer.
-        ret = lyfunc.BTRCALLID(8 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr, ClientId)
+        ret = lyfunc.BTRCALLID(B_GetGreater + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr, ClientId)
 
         ' On success, the key variables take the found record's key in place of the search value.
         If ret = 0 Then
@@ -768,7 +769,7 @@ Partial Public Class BtrieveFile3
         'BTRCALL(Operation, POS, Data, dataLen, Key, KeyBufferLen, KeyNumber)
         Dim ret As Short
         ' Operation 8 plus the lock bias, without a client identification.
-        ret = lyfunc.BTRCALL(8 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr)
+        ret = lyfunc.BTRCALL(B_GetGreater + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr)
 
         If ret = 0 Then
             DBtoStruct(lData, lDatalen)
@@ -820,7 +821,7 @@ Partial Public Class BtrieveFile3
         'BTRCALL(Operation, POS, Data, dataLen, Key, KeyBufferLen, KeyNumber)
         Dim ret As Short
         ' Operation 9 plus the lock bias.
-        ret = lyfunc.BTRCALLID(9 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr, ClientId)
+        ret = lyfunc.BTRCALLID(B_GetGreaterThanOrEqual + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr, ClientId)
 
         ' On success, the key variables hold the found key, which may differ from the search
         ' value.
@@ -856,7 +857,7 @@ Partial Public Class BtrieveFile3
         'BTRCALL(Operation, POS, Data, dataLen, Key, KeyBufferLen, KeyNumber)
         Dim ret As Short
         ' Operation 9 plus the lock bias, without a client identification.
-        ret = lyfunc.BTRCALL(9 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr)
+        ret = lyfunc.BTRCALL(B_GetGreaterThanOrEqual + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr)
 
         If ret = 0 Then
             DBtoStruct(lData, lDatalen)
@@ -904,7 +905,7 @@ Partial Public Class BtrieveFile3
         'BTRCALL(Operation, POS, Data, dataLen, Key, KeyBufferLen, KeyNumber)
         Dim ret As Short
         ' Operation 10 plus the lock bias.
-        ret = lyfunc.BTRCALLID(10 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr, ClientId)
+        ret = lyfunc.BTRCALLID(B_GetLessThan + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr, ClientId)
 
         If ret = 0 Then
             DBtoStruct(lData, lDatalen)
@@ -939,7 +940,7 @@ Partial Public Class BtrieveFile3
 
         Dim ret As Short
         ' Operation 10 plus the lock bias, without a client identification.
-        ret = lyfunc.BTRCALL(10 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr)
+        ret = lyfunc.BTRCALL(B_GetLessThan + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr)
 
         If ret = 0 Then
             DBtoStruct(lData, lDatalen)
@@ -986,7 +987,7 @@ Partial Public Class BtrieveFile3
         'BTRCALL(Operation, POS, Data, dataLen, Key, KeyBufferLen, KeyNumber)
         Dim ret As Short
         ' Operation 11 plus the lock bias.
-        ret = lyfunc.BTRCALLID(11 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr, ClientId)
+        ret = lyfunc.BTRCALLID(B_GetLessThanOrEqual + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr, ClientId)
 
         If ret = 0 Then
             DBtoStruct(lData, lDatalen)
@@ -1019,7 +1020,7 @@ Partial Public Class BtrieveFile3
         'BTRCALL(Operation, POS, Data, dataLen, Key, KeyBufferLen, KeyNumber)
         Dim ret As Short
         ' Operation 11 plus the lock bias, without a client identification.
-        ret = lyfunc.BTRCALL(11 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr)
+        ret = lyfunc.BTRCALL(B_GetLessThanOrEqual + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr)
 
         If ret = 0 Then
             DBtoStruct(lData, lDatalen)
@@ -1062,7 +1063,7 @@ Partial Public Class BtrieveFile3
         'BTRCALL(Operation, POS, Data, dataLen, Key, KeyBufferLen, KeyNumber)
         Dim ret As Short
         ' Operation 12 plus the lock bias.
-        ret = lyfunc.BTRCALLID(12 + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr, ClientId)
+        ret = lyfunc.BTRCALLID(B_GetFirst + Lock_Bias, _positionBlock, lData, lDatalen, lk, _keyBufferLength, Key_nr, ClientId)
 
         ' On success, the record and its key become the starting point for following get next
         ' calls.
