@@ -10,7 +10,7 @@ using static BackEnd.Tests.DorraVo.Maskenbedienung;
 
 namespace BackEnd.Tests.Arbeitsplatz
 {
-    // 013 Einstellungen Arbeitsplatz (clsSqlHandler.ShowEinstArbPlatz): lädt und speichert die Einstellungen
+    // Einstellungen Arbeitsplatz KAFAEAPSQL (clsSqlHandler.ShowEinstArbPlatz): lädt und speichert die Einstellungen
     // dieses Arbeitsplatzes (kafapsql) mit seinen Zeilen 1 bis 9 (kafapxsql).
     [Collection("BackOfficeDatenbank")]
     public class ArbeitsplatzTests

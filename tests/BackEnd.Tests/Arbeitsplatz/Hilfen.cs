@@ -9,7 +9,7 @@ using static BackEnd.Tests.DorraVo.Maskenbedienung;
 
 namespace BackEnd.Tests.Arbeitsplatz
 {
-    // Gemeinsames der Tests von 013 und 016: ein frischer Speicher mit den Grunddaten des Starts (Firma,
+    // Gemeinsames der Tests von KAFAEAPSQL und KAKASQL: ein frischer Speicher mit den Grunddaten des Starts (Firma,
     // Satz der Arbeitsstation), SQL darauf und die Steuerelemente einer Maske.
     internal static class Hilfen
     {

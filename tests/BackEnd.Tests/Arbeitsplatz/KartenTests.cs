@@ -14,7 +14,7 @@ using static BackEnd.Tests.DorraVo.Maskenbedienung;
 
 namespace BackEnd.Tests.Arbeitsplatz
 {
-    // 016 Karten (clsSqlHandler.ShowKarten): Liste, Bearbeiten mit Sperre, Löschen, Duplizieren und die
+    // Karten KAKASQL (clsSqlHandler.ShowKarten): Liste, Bearbeiten mit Sperre, Löschen, Duplizieren und die
     // Unterdialoge Bonsteuerung und Farben.
     [Collection("BackOfficeDatenbank")]
     public class KartenTests

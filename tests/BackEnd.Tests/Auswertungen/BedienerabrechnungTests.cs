@@ -8,7 +8,7 @@ using Xunit;
 
 namespace BackEnd.Tests.Auswertungen
 {
-    // 019 Bedienerabrechnung (clsSqlHandler.ShowAuswBedienerabrechnung): Umsatz, Zahlungen und
+    // Bedienerabrechnung KAPRBASQL (clsSqlHandler.ShowAuswBedienerabrechnung): Umsatz, Zahlungen und
     // Kassen-Istbestand eines Bedieners im Zeitraum aus dem Protokoll, gedruckt über den Stimulsoft-Stand-in.
     public class BedienerabrechnungTests
     {

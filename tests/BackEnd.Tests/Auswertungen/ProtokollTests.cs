@@ -8,8 +8,8 @@ using ZENLAVIO;
 
 namespace BackEnd.Tests.Auswertungen
 {
-    // 020 Protokollauswertung (clsSqlHandler.ShowAuswProtokoll): die Buchungszeilen des Zeitraums in
-    // zeitlicher Reihenfolge mit Mengen- und Bruttosumme, über den Bericht ProtChron (002).
+    // Protokollauswertung ZENLAVIO (clsSqlHandler.ShowAuswProtokoll): die Buchungszeilen des Zeitraums in
+    // zeitlicher Reihenfolge mit Mengen- und Bruttosumme, über den Bericht Reports.ProtChron.
     public class ProtokollTests
     {
         // Die Artikelzeilen einer Ausgabe (Bezeichnungen), in ihrer Reihenfolge

@@ -11,7 +11,7 @@ using Xunit;
 
 namespace BackEnd.Tests.BtrvPsqlClasses
 {
-    // Die Leser von BtrvPsqlClass (007) über dem clsSqlHandler des Back office: jede Prüfung auf
+    // Die Leser von BtrvPsqlClass über dem clsSqlHandler des Back office: jede Prüfung auf
     // einer frischen Datenbank, die clsSqlHandler.OpenDatabase anlegt wie StartProgramm/ (ein neuer
     // Ordner im aktuellen Verzeichnis mit PARAM.INI, das ihn relativ nennt). Die Werte schreibt der
     // Test wie die Masken des Back office: per SQL über dessen Verbindung.
@@ -59,7 +59,7 @@ namespace BackEnd.Tests.BtrvPsqlClasses
             Schreiben("kafawaesql", "fawaekey, fawaekurz1, fawaebez1, fawaegeldkurs1, fawaekurz2, fawaegeldkurs2", "FAWAE", "EUR", "Euro", 1m, "CHF", 0.95m);
 
             Assert.Equal("Gasthof Linde", BtrvPsqlClass.GetKafa().faname);
-            // das Kassendatum steht hinter den von 010 umbenannten Spalten famodulwawinecta und fawawi
+            // das Kassendatum steht hinter den von clsSqlHandler (DorraVo) umbenannten Spalten famodulwawinecta und fawawi
             Assert.Equal(260105, BtrvPsqlClass.GetKafa().fadatum);
             Assert.Equal("Terrasse", BtrvPsqlClass.GetKafaP(2).fapbez);
             clskafawaesql waehrungen = BtrvPsqlClass.GetKafaWae();

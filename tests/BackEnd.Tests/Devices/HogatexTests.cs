@@ -6,7 +6,7 @@ using Xunit;
 
 namespace BackEnd.Tests.Devices
 {
-    // Hogatex-Hotelschnittstelle (027): Gästedatei -> Kassendateien, Kassenbuchungen -> Belastungszeilen.
+    // Hogatex-Hotelschnittstelle (SolroNex): Gästedatei -> Kassendateien, Kassenbuchungen -> Belastungszeilen.
     [Collection("Geraete-Arbeitsverzeichnis")]
     public class HogatexTests : MitTempOrdner
     {

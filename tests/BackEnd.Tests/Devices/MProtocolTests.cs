@@ -6,7 +6,7 @@ using Xunit;
 
 namespace BackEnd.Tests.Devices
 {
-    // 028 MProtocol: ueber Mpr gegen die Stand-in-Haelfte (Leser ohne Karte).
+    // MProtocol: ueber Mpr gegen die Stand-in-Haelfte (Leser ohne Karte).
     public class MProtocolTests
     {
         [Fact]

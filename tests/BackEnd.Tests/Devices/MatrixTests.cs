@@ -3,7 +3,7 @@ using Xunit;
 
 namespace BackEnd.Tests.Devices
 {
-    // 025 matrix: die Dongle-Jobs ohne Meldungsfenster, mit dem Stand-in stubs/MXAPI (findet keinen Dongle).
+    // matrix: die Dongle-Jobs ohne Meldungsfenster, mit dem Stand-in stubs/MXAPI (findet keinen Dongle).
     public class MatrixTests
     {
         [Fact]

@@ -8,7 +8,7 @@ using Xunit;
 
 namespace BackEnd.Tests.Devices
 {
-    // NFC-Ordercard-Leser (031) und NFC-Dialog (030) über ein Pseudo-Terminal-Paar von socat,
+    // NFC-Ordercard-Leser (GALVONIA.OrdercardLibrary) und NFC-Dialog (NFCReader) über ein Pseudo-Terminal-Paar von socat,
     // am anderen Ende der Stand-in-Leser stubs/OrdercardReader oder der Test selbst.
     [Collection("Geraete-Arbeitsverzeichnis")]
     public class OrdercardLeserTests : MitTempOrdner

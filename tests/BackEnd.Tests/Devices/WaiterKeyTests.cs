@@ -8,7 +8,7 @@ using Xunit;
 
 namespace BackEnd.Tests.Devices
 {
-    // 032 GALVONIA.WaiterKey: der Treiber pollt den Stand-in stubs/DalSemi.OneWire (ein Schluessel, auflegen/abnehmen).
+    // GALVONIA.WaiterKey: der Treiber pollt den Stand-in stubs/DalSemi.OneWire (ein Schluessel, auflegen/abnehmen).
     public class WaiterKeyTests
     {
         private static string SeriellerPort()

@@ -8,7 +8,7 @@ using Xunit;
 
 namespace BackEnd.Tests.Kasse
 {
-    // 024: die Schlosstreiber (InterfaceSchloss) am Pseudo-Terminal-Paar von socat; am anderen Ende
+    // KassePelrivexBoniersystem: die Schlosstreiber (InterfaceSchloss) am Pseudo-Terminal-Paar von socat; am anderen Ende
     // schickt der Test den Rahmen des Schlosses oder der Stand-in stubs/Kellnerschloss.
     [Collection("Geraete-Arbeitsverzeichnis")]
     public class KellnerschlossTests : MitTempOrdner, IDisposable

@@ -13,7 +13,7 @@ using Xunit;
 
 namespace BackEnd.Tests.KuechenDisplay
 {
-    // Küchendisplay (023) auf den Tabellen BONDISPLAY, BONDISPLAYARCHIV und BONDISPLAYEINST, so wie
+    // Küchendisplay (PelrivexKasseDisplay) auf den Tabellen BONDISPLAY, BONDISPLAYARCHIV und BONDISPLAYEINST, so wie
     // clsSqlHandler.OpenDatabase sie anlegt: jede Prüfung mit eigener, frischer Datenbank und
     // eigenem Bondatei-Ordner. Das Display hält seine Verbindung und Einstellungen statisch, daher
     // laufen die Prüfungen nacheinander (eine Klasse).

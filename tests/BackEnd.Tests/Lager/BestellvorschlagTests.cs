@@ -11,7 +11,7 @@ using static BackEnd.Tests.DorraVo.Maskenbedienung;
 
 namespace BackEnd.Tests.Lager
 {
-    // 021 Bestellvorschlag (clsSqlHandler.ShowLagerBestellvorschlag): Einkaufsartikel unter dem
+    // Bestellvorschlag KAWEBVSQL (clsSqlHandler.ShowLagerBestellvorschlag): Einkaufsartikel unter dem
     // Mindestbestand mit der Menge bis zum Sollbestand, gedruckt über Reports\DA4_Bestellvorschlag.mrt.
     public class BestellvorschlagTests
     {

@@ -13,7 +13,7 @@ using static BackEnd.Tests.DorraVo.Maskenbedienung;
 
 namespace BackEnd.Tests.Lager
 {
-    // 022 Wareneingang und Bestellung (clsSqlHandler.ShowLagerBestellungWareneingang): ein Beleg beim Lieferanten
+    // Wareneingang und Bestellung TELDANIA (clsSqlHandler.ShowLagerBestellungWareneingang): ein Beleg beim Lieferanten
     // in kawzsql/kawpsql, der Bestand des Lagers in kaarlasql wächst; eine Bestellung wird nur gedruckt.
     public class WareneingangTests
     {

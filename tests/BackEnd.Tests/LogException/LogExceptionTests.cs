@@ -6,7 +6,7 @@ using Xunit;
 
 namespace BackEnd.Tests.LogException
 {
-    // clsLogException (006) schreibt beim Erzeugen kalog<ws>.log im aktuellen Verzeichnis.
+    // clsLogException schreibt beim Erzeugen kalog<ws>.log im aktuellen Verzeichnis.
     public class LogExceptionTests
     {
         [Fact]

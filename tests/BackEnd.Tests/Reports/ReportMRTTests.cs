@@ -7,7 +7,7 @@ using Xunit;
 
 namespace BackEnd.Tests.Reports
 {
-    /// <summary>034 clsReportMRT: Ausgabe von Bon/Rechnung aus einer .mrt-Vorlage und der CSV-Datei C:\elvorix\MRT&lt;ws&gt;.BEW.</summary>
+    /// <summary>ReportMRT.clsReportMRT: Ausgabe von Bon/Rechnung aus einer .mrt-Vorlage und der CSV-Datei C:\elvorix\MRT&lt;ws&gt;.BEW.</summary>
     [Collection("Arbeitsverzeichnis")]
     public class ReportMRTTests : IDisposable
     {

@@ -6,7 +6,7 @@ using Xunit;
 
 namespace BackEnd.Tests.Reports
 {
-    /// <summary>035 ReportsAktualisieren: lädt die Datenwörterbücher der .mrt-Dateien in den WSnnn-Ordnern neu.</summary>
+    /// <summary>ReportsAktualisieren: lädt die Datenwörterbücher der .mrt-Dateien in den WSnnn-Ordnern neu.</summary>
     [Collection("Arbeitsverzeichnis")]
     public class ReportsAktualisierenTests : IDisposable
     {

@@ -109,7 +109,7 @@ namespace BackEnd.Tests.Reservierung
             }
         }
 
-        // Wie die Kasse sie öffnet (040 StartResDll, modal): keine Zeile gewählt, "Neu" und "Speichern" legen an
+        // Wie die Kasse sie öffnet (X3000StartRes.StartResDll, modal): keine Zeile gewählt, "Neu" und "Speichern" legen an
         [Fact]
         public void Ueber_StartResDll_geoeffnet_legt_Speichern_eine_weitere_Reservierung_an()
         {

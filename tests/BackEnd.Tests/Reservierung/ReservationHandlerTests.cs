@@ -9,7 +9,7 @@ using Record = BtLib.Record;
 
 namespace BackEnd.Tests.Reservierung
 {
-    // Reservierungen (038) in karessql, so wie clsSqlHandler.OpenDatabase sie anlegt: jede Prüfung mit
+    // Reservierungen (ReservationHandler) in karessql, so wie clsSqlHandler.OpenDatabase sie anlegt: jede Prüfung mit
     // eigener, frischer Datenbank.
     [Collection("BackOfficeDatenbank")]
     public class ReservationHandlerTests : IDisposable
@@ -36,7 +36,7 @@ namespace BackEnd.Tests.Reservierung
 
             Assert.True(handler.InsertReservation(rd));
 
-            // zurück über 038
+            // zurück über den ReservationHandler
             Hashtable htRes = handler.GetExistingReservations(dTag);
             ReservationData gelesen = (ReservationData)htRes[7L];
             Assert.Equal("Muster", gelesen.Name);

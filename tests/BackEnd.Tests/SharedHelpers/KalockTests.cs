@@ -10,7 +10,7 @@ using Record = BtLib.Record;
 
 namespace BackEnd.Tests.SharedHelpers
 {
-    // Satzsperren zwischen Arbeitsplätzen (017) über die Sperrtabelle kalocksql, so wie
+    // Satzsperren zwischen Arbeitsplätzen (kalock) über die Sperrtabelle kalocksql, so wie
     // clsSqlHandler.OpenDatabase sie anlegt: Arbeitsplatz 001 und 002 auf derselben Datenbank.
     [Collection("BackOfficeDatenbank")]
     public class KalockTests : IDisposable

@@ -7,7 +7,7 @@ using Xunit;
 
 namespace BackEnd.Tests.SharedHelpers
 {
-    // Logbuch der Arbeitsplätze (018): Zeilen in KALOG<ws>.LOG im Arbeitsverzeichnis und in der
+    // Logbuch der Arbeitsplätze (kalog): Zeilen in KALOG<ws>.LOG im Arbeitsverzeichnis und in der
     // lokalen Kopie c:\mfserver\KALOG<ws>.LOG (mit MONO_IOMAP=all: c:/mfserver im aktuellen Verzeichnis).
     public class KalogTests : IDisposable
     {

@@ -12,7 +12,7 @@ using static BackEnd.Tests.DorraVo.Maskenbedienung;
 
 namespace BackEnd.Tests.Stammdaten
 {
-    // 011 KABDSQL: die Bedienerliste aus clsSqlHandler.ShowBediener mit Details, Kopieren, Löschen
+    // KABDSQL: die Bedienerliste aus clsSqlHandler.ShowBediener mit Details, Kopieren, Löschen
     // und Filtereinstellungen, auf einer frischen Datenbank.
     public class BedienerTests
     {

@@ -10,7 +10,7 @@ using static BackEnd.Tests.DorraVo.Maskenbedienung;
 
 namespace BackEnd.Tests.Stammdaten
 {
-    // 012 KACDSQL: die Chipliste aus clsSqlHandler.ShowChipdetails, Chips über einen Bereich
+    // KACDSQL: die Chipliste aus clsSqlHandler.ShowChipdetails, Chips über einen Bereich
     // kopieren und löschen, auf einer frischen Datenbank.
     public class ChipdetailsTests
     {

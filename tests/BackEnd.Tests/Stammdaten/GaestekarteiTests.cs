@@ -14,7 +14,7 @@ using static BackEnd.Tests.DorraVo.Maskenbedienung;
 
 namespace BackEnd.Tests.Stammdaten
 {
-    // 014 KAGASQL: die Gästekartei aus clsSqlHandler.ShowGaestekartei mit Details, Orten, Umbenennen
+    // KAGASQL: die Gästekartei aus clsSqlHandler.ShowGaestekartei mit Details, Orten, Umbenennen
     // und der Übernahme ins Boniersystem, auf einer frischen Datenbank.
     public class GaestekarteiTests
     {

@@ -14,7 +14,7 @@ using static BackEnd.Tests.DorraVo.Maskenbedienung;
 
 namespace BackEnd.Tests.Tischplan
 {
-    // Der Tischplan (039), wie das Back office ihn öffnet: clsSqlHandler.ShowTischplan auf einer frischen
+    // Der Tischplan (formTischplan), wie das Back office ihn öffnet: clsSqlHandler.ShowTischplan auf einer frischen
     // Datenbank mit den Grunddaten des Starts (Firma mit Kassendatum, Arbeitsstation).
     [Collection("BackOfficeDatenbank")]
     public class TischplanTests
@@ -138,7 +138,7 @@ namespace BackEnd.Tests.Tischplan
             }
         }
 
-        // Ein Label aus dem Tischplan des Back office im Raum: ObraNix (005) auf derselben Datenbank gibt beim Klick
+        // Ein Label aus dem Tischplan des Back office im Raum: ObraNix auf derselben Datenbank gibt beim Klick
         // auf einen Tisch dessen Nummer mal 100
         [Fact]
         public void Mit_Label_aus_dem_Tischplan_gibt_ObraNix_beim_Klick_die_Tischnummer()
