@@ -35,7 +35,7 @@ namespace BackEnd.Tests.Arbeitsplatz
         public static void Klick(Form maske, string name)
         {
             object o = Feld<object>(maske, name);
-            maske.BeginInvoke((Action)(() => { if (o is ToolStripItem) ((ToolStripItem)o).PerformClick(); else ((Button)o).PerformClick(); }));
+            maske.BeginInvoke(() => { if (o is ToolStripItem) ((ToolStripItem)o).PerformClick(); else ((Button)o).PerformClick(); });
         }
 
         // Schritt für eine Maske T, sobald sie im erwarteten Zustand ist (ein Klick per BeginInvoke ist dann ausgeführt)

@@ -167,7 +167,7 @@ namespace BackEnd.Tests.Auswertungen
                 bedienung.Bei<formZENLAVIO>(f =>
                 {
                     Maskenbedienung.Feld<RadioButton>(f, "rb2Minusbons").Checked = true;
-                    f.BeginInvoke((Action)(() => Maskenbedienung.Feld<ToolStripMenuItem>(f, "filtereinstellungenToolStripMenuItem").PerformClick()));
+                    f.BeginInvoke(() => Maskenbedienung.Feld<ToolStripMenuItem>(f, "filtereinstellungenToolStripMenuItem").PerformClick());
                 })
                 .Bei<formZENLAVIOfilter>(f =>
                 {

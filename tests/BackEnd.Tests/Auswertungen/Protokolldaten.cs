@@ -85,7 +85,7 @@ namespace BackEnd.Tests.Auswertungen
         // Knopf erst nach dem Schritt klicken, damit ein Dialog, den er öffnet, bedient werden kann
         public static void Klick(Form f, string knopf)
         {
-            f.BeginInvoke((Action)(() => Feld<Button>(f, knopf).PerformClick()));
+            f.BeginInvoke(() => Feld<Button>(f, knopf).PerformClick());
         }
 
         public void Dispose()

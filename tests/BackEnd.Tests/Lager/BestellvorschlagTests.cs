@@ -65,7 +65,7 @@ namespace BackEnd.Tests.Lager
                     {
                         Feld<RadioButton>(f, "rbAusgabeDrucker").Checked = true;
                         if (meldung == null) Feld<Button>(f, "btnAusgabe").PerformClick();
-                        else f.BeginInvoke((Action)Feld<Button>(f, "btnAusgabe").PerformClick);
+                        else f.BeginInvoke(Feld<Button>(f, "btnAusgabe").PerformClick);
                     });
                     if (meldung != null) bedienung.Meldung(meldung);
                     bedienung.Bei<formKAWEBVSQL>(f => f.Close());

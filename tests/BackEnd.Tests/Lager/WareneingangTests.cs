@@ -80,7 +80,7 @@ namespace BackEnd.Tests.Lager
                 try
                 {
                     using (Maskenbedienung bedienung = new Maskenbedienung()
-                        .Bei<formTELDANIA>(f => f.BeginInvoke((Action)Feld<Button>(f, "btnStatistik").PerformClick))
+                        .Bei<formTELDANIA>(f => f.BeginInvoke(Feld<Button>(f, "btnStatistik").PerformClick))
                         .Bei<formTELDANIAstatistik>(f => { Feld<RadioButton>(f, "rbAusgabeDrucker").Checked = true; Feld<Button>(f, "btnAusgabe").PerformClick(); f.Close(); })
                         .Bei<formTELDANIA>(f => f.Close()))
                     {

@@ -233,7 +233,7 @@ namespace BackEnd.Tests.Masken
         // Ein Knopf, der eine (modale) Meldung öffnen kann, wird erst nach dem Schritt gedrückt
         private static void Spaeter(Form f, string knopf)
         {
-            f.BeginInvoke((Action)(() => ((Button)f.Controls[knopf]).PerformClick()));
+            f.BeginInvoke(() => ((Button)f.Controls[knopf]).PerformClick());
         }
 
         // Die Maske, über der keine Meldung steht (steht eine unerwartet da, greift die Notbremse)

@@ -65,7 +65,7 @@ namespace BackEnd.Tests.Masken
         private static void Klicken(Form f, string knopf)
         {
             Button b = (Button)Privat(f, knopf);
-            f.BeginInvoke((Action)b.PerformClick);
+            f.BeginInvoke(b.PerformClick);
         }
 
         private static void ZeileWaehlen(Form f, int index)

@@ -276,7 +276,7 @@ namespace BackEnd.Tests.Stammdaten
                 Bediener(db, 12, "Berta", "4712");
                 string kurzNachPruefung = null;
                 bedienung.Bei<formKABDSQL>(f => Klick(f, "uBtnNeu"))
-                    .Bei<formKABDSQLdetails>(f => { Eingeben(f, "12", "Carla", "4713"); f.BeginInvoke((Action)(() => { Feld<TextBox>(f, "xtbKurzbez").Focus(); Feld<TextBox>(f, "tbName").Focus(); })); })
+                    .Bei<formKABDSQLdetails>(f => { Eingeben(f, "12", "Carla", "4713"); f.BeginInvoke(() => { Feld<TextBox>(f, "xtbKurzbez").Focus(); Feld<TextBox>(f, "tbName").Focus(); }); })
                     .Meldung("Kurzbezeichnung 12 ist bereits vergeben")
                     .Oben<formKABDSQLdetails>(f => { kurzNachPruefung = Feld<TextBox>(f, "xtbKurzbez").Text; f.Close(); })
                     .Oben<formKABDSQL>(f => { Zeile(f, 0); Klick(f, "btnKopieren"); })

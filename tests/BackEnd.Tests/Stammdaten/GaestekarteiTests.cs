@@ -267,7 +267,7 @@ namespace BackEnd.Tests.Stammdaten
                 string kurzNachPruefung = null;
                 bedienung.Bei<formKAGASQL>(f => Klick(f, "ubtnNeu"))
                     // beim Verlassen des Feldes
-                    .Bei<formKAGASQLdetails>(f => { Eingeben(f, "MEIER", "Maier"); f.BeginInvoke((Action)(() => { Feld<TextBox>(f, "xtbKurzbez").Focus(); Feld<TextBox>(f, "tbNachname").Focus(); })); })
+                    .Bei<formKAGASQLdetails>(f => { Eingeben(f, "MEIER", "Maier"); f.BeginInvoke(() => { Feld<TextBox>(f, "xtbKurzbez").Focus(); Feld<TextBox>(f, "tbNachname").Focus(); }); })
                     .Meldung("Kurzbezeichnung MEIER ist bereits vergeben!")
                     // beim Speichern, ohne das Feld zu verlassen; danach wird unter einer freien gespeichert
                     .Oben<formKAGASQLdetails>(f => { kurzNachPruefung = Feld<TextBox>(f, "xtbKurzbez").Text; Eingeben(f, "MEIER", "Maier"); Klick(f, "uBtnSpeichern"); })

@@ -21,7 +21,7 @@ namespace BackEnd.Tests.Stammdaten
         public static void Klick(Form f, string knopf)
         {
             Button b = Feld<Button>(f, knopf);
-            f.BeginInvoke((Action)(() => Laufen(f, b.PerformClick)));
+            f.BeginInvoke(() => Laufen(f, b.PerformClick));
         }
 
         private static void Laufen(Form f, Action aktion)
@@ -59,7 +59,7 @@ namespace BackEnd.Tests.Stammdaten
         public static void Menue(Form f, string punkt)
         {
             ToolStripMenuItem m = Feld<ToolStripMenuItem>(f, punkt);
-            f.BeginInvoke((Action)(() => Laufen(f, m.PerformClick)));
+            f.BeginInvoke(() => Laufen(f, m.PerformClick));
         }
 
         public static object Wert(PsqlConnection con, string sql, params object[] werte)

@@ -104,7 +104,7 @@ namespace BackEnd.Tests.Tagesabschluss
             Environment.SetEnvironmentVariable("STIMULSOFT_AUSGABE", ordner);
             db.SqlHandler.FormHauptmaske = new Form();
             using (Maskenbedienung bedienung = new Maskenbedienung().Bei<formKAPRTASQL>(f =>
-                   f.BeginInvoke((Action)((Button)f.GetType().GetField("btnTagesabschluss", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(f)).PerformClick)).Meldung(meldung))
+                   f.BeginInvoke(((Button)f.GetType().GetField("btnTagesabschluss", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(f)).PerformClick)).Meldung(meldung))
             {
                 db.SqlHandler.ShowAuswTagesabschluss(false, 9, false, false, false, db.SqlHandler.help.KassendatumYYMMDD, db.SqlHandler.help.KassendatumYYMMDD, true, 1);
                 Environment.SetEnvironmentVariable("STIMULSOFT_AUSGABE", null);
