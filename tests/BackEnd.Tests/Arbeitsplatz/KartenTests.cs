@@ -155,8 +155,7 @@ namespace BackEnd.Tests.Arbeitsplatz
                      Feld<Control>(f, "xtbBonsteuerung").Text = "4";
                      Feld<Button>(f, "ubtnSpeichern").PerformClick();
                      nachSpeichern = Anzahl(db, "SELECT kabsnr FROM kakabssql WHERE kabskurz = 'GET' AND kabswsnr = 2");
-                     UltraGrid grid = Feld<UltraGrid>(f, "ultraGrid1");
-                     grid.Rows[0].Activate();
+                     Feld<UltraGrid>(f, "ultraGrid1").Rows[0].Activate();
                      Feld<Button>(f, "ubtnLoeschen").PerformClick();
                      f.Close();
                  })

@@ -44,8 +44,7 @@ namespace BackEnd.Tests.Devices
         // Startet einen Prozess im Testordner; Beenden mit SIGTERM, damit er aufräumt.
         protected Process Starte(string programm, string argumente)
         {
-            var psi = new ProcessStartInfo(programm, argumente) { WorkingDirectory = Ordner, UseShellExecute = false };
-            return Process.Start(psi);
+            return Process.Start(new ProcessStartInfo(programm, argumente) { WorkingDirectory = Ordner, UseShellExecute = false });
         }
 
         protected static void Beende(Process p)

@@ -1,5 +1,4 @@
 using System;
-using System.Collections;
 using System.Data;
 using BackEnd.Tests.DorraVo;
 using BtLib;
@@ -37,8 +36,7 @@ namespace BackEnd.Tests.Reservierung
             Assert.True(handler.InsertReservation(rd));
 
             // zurück über den ReservationHandler
-            Hashtable htRes = handler.GetExistingReservations(dTag);
-            ReservationData gelesen = (ReservationData)htRes[7L];
+            ReservationData gelesen = (ReservationData)handler.GetExistingReservations(dTag)[7L];
             Assert.Equal("Muster", gelesen.Name);
             Assert.Equal("Anna", gelesen.Vorname);
             Assert.Equal(dTag, gelesen.DateFrom);
