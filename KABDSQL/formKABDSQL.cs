@@ -284,7 +284,7 @@ namespace KABDSQL
             sSpaltennamen[35, 1] = "VorgabeRaumNr";
 
             // bdsqlmitzistarten und bdsqlmitbeltistarten sind in bdtiplanstartmodus aufgegangen
-            // (010 benennt die erste um; 3 = mit belegten Tischen starten)
+            // (DorraVo benennt die erste um; 3 = mit belegten Tischen starten)
             sSpaltennamen[36, 0] = "(CASE bdtiplanstartmodus WHEN 1 THEN 1 ELSE 0 END)";
             sSpaltennamen[36, 1] = "MitZimmerStarten";
 
