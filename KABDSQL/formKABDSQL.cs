@@ -1321,7 +1321,7 @@ namespace KABDSQL
                                 fTitle.Height = 0.5;
                                 fTitle.VertAlignment = Stimulsoft.Base.Drawing.StiVertAlignment.Center;
                                 fTitle.TextBrush = new Stimulsoft.Base.Drawing.StiSolidBrush(Color.DarkBlue);
-                                fTitle.Font = new System.Drawing.Font("Arial", (float)10, System.Drawing.FontStyle.Bold);
+                                fTitle.Font = new System.Drawing.Font("Arial", 10, System.Drawing.FontStyle.Bold);
                                 fHeaderBand1.Components.Add(fTitle);
 
                                 if (dType == typeof(bool))
@@ -1624,7 +1624,7 @@ namespace KABDSQL
                             // Progress is redrawn only in 10 % steps to limit DoEvents calls. With
                             // 250 visible rows, row 25 reaches 10 % and the next update comes at
                             // row 50.
-                            height = Convert.ToInt32(((double)itmp / (double)iRowCount) * 100);
+                            height = Convert.ToInt32(((double)itmp / iRowCount) * 100);
                             if (height >= progress)
                             {
                                 lblAusgabe.Text = sStatusText + height.ToString() + "%";
