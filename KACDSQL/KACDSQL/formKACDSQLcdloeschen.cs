@@ -98,7 +98,7 @@ namespace KACDSQL
                     // Percentage of processed records, including skipped ones. Example: 7 of 20
                     // done gives 35; with Step 5 the bar advances only when that reaches the next
                     // threshold.
-                    iProzentWert = Convert.ToInt32((double)iAnzahl_Fertig / (double)iAnzahl * 100);
+                    iProzentWert = Convert.ToInt32((double)iAnzahl_Fertig / iAnzahl * 100);
                     // Shows at most one step per record, so with fewer than 20 records the bar
                     // lags behind the percentage; setting Value to Maximum after the loop fills it.
                     if (iProzentWert >= iProzent)
