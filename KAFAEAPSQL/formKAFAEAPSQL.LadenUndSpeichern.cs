@@ -321,8 +321,8 @@ namespace KAFAEAPSQL
                 string sFeld = (string)SteuerelementFeld[i + 1];
                 bool bText = rec[sFeld] is string;
                 if (SteuerelementFeld[i] is UltraCheckEditor) rec[sFeld] = ((UltraCheckEditor)SteuerelementFeld[i]).Checked ? 1 : 0;
-                else if (SteuerelementFeld[i] is UltraComboEditor) rec[sFeld] = ((UltraComboEditor)SteuerelementFeld[i]).Value ?? (bText ? (object)string.Empty : 0);
-                else rec[sFeld] = bText ? (object)((Control)SteuerelementFeld[i]).Text : Zahl(((Control)SteuerelementFeld[i]).Text);
+                else if (SteuerelementFeld[i] is UltraComboEditor) rec[sFeld] = ((UltraComboEditor)SteuerelementFeld[i]).Value ?? (bText ? string.Empty : 0);
+                else rec[sFeld] = bText ? ((Control)SteuerelementFeld[i]).Text : Zahl(((Control)SteuerelementFeld[i]).Text);
             }
         }
 
