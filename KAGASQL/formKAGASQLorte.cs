@@ -251,7 +251,7 @@ namespace KAGASQL
 					// four Add calls must stay in the order of the SET list and then the WHERE
 					// clause. The sizes 4, 6 and 30 match the MaxLength of 6 on xtbPLZ and 30 on
 					// tbOrt.
-					cmd.Parameters.Add("staat",  PsqlDbType.Char, 4).Value    = ((Infragistics.Win.ValueListItem)uComboEditorStaat.SelectedItem).ToString();
+					cmd.Parameters.Add("staat",  PsqlDbType.Char, 4).Value    = uComboEditorStaat.SelectedItem.ToString();
 					cmd.Parameters.Add("plz",  PsqlDbType.Char, 6).Value      = xtbPLZ.Text;
 					cmd.Parameters.Add("ortsname",  PsqlDbType.Char, 30).Value = tbOrt.Text;
 
@@ -356,7 +356,7 @@ namespace KAGASQL
 					cmd.CommandText = sSQL;
 					cmd.Parameters.Clear();
 
-					cmd.Parameters.Add("staat", PsqlDbType.Char, 4).Value	 = ((Infragistics.Win.ValueListItem)uComboEditorStaat.SelectedItem).ToString();
+					cmd.Parameters.Add("staat", PsqlDbType.Char, 4).Value	 = uComboEditorStaat.SelectedItem.ToString();
 					cmd.Parameters.Add("plz", PsqlDbType.Char, 6).Value      = xtbPLZ.Text;
 					cmd.Parameters.Add("ortsname", PsqlDbType.Char, 30).Value = tbOrt.Text;
 
