@@ -333,8 +333,8 @@ namespace TELDANIA
       {
         formTELDANIA.help.log.Show_MessageBox_Exception(clsKalog.enumTabellen.besql, ex, MessageBoxButtons.OK);
       }
-      this.uceBetriebVon.Items.Add((object) string.Empty, "Alle Betriebe");
-      this.uceBetriebAuf.Items.Add((object) string.Empty, "Alle Betriebe");
+      this.uceBetriebVon.Items.Add(string.Empty, "Alle Betriebe");
+      this.uceBetriebAuf.Items.Add(string.Empty, "Alle Betriebe");
       this.sSQL = "SELECT besqlnr, RTRIM(besqlbez) FROM kabesql ORDER BY besqlnr";
       try
       {
@@ -343,11 +343,11 @@ namespace TELDANIA
         this._dr = this.cmd.ExecuteReader();
         while (this._dr.Read())
         {
-          this.uceBetriebVon.Items.Add((object) this._dr.GetValue(0).ToString(), this._dr.GetValue(0).ToString() + " - " + this._dr.GetValue(1).ToString());
-          this.uceBetriebAuf.Items.Add((object) this._dr.GetValue(0).ToString(), this._dr.GetValue(0).ToString() + " - " + this._dr.GetValue(1).ToString());
+          this.uceBetriebVon.Items.Add(this._dr.GetValue(0).ToString(), this._dr.GetValue(0).ToString() + " - " + this._dr.GetValue(1).ToString());
+          this.uceBetriebAuf.Items.Add(this._dr.GetValue(0).ToString(), this._dr.GetValue(0).ToString() + " - " + this._dr.GetValue(1).ToString());
         }
-        this.uceBetriebVon.Value = (object) null;
-        this.uceBetriebAuf.Value = (object) null;
+        this.uceBetriebVon.Value = null;
+        this.uceBetriebAuf.Value = null;
       }
       catch (PsqlException ex)
       {
@@ -389,8 +389,8 @@ namespace TELDANIA
       this.ulvLager.Width = this.uDropDownBtnLager.Width;
       // The "Alle / keine" entry has a null key, unlike the store items, whose keys are their
       // numbers as strings.
-      this.ulvLager.Items.Add((string) null, (object) "Alle / keine");
-      this.ulvLager.Items.Add("0", (object) "0 - Hauptlager");
+      this.ulvLager.Items.Add(null, "Alle / keine");
+      this.ulvLager.Items.Add("0", "0 - Hauptlager");
 
       this.ulvLager.Appearance.FontData.SizeInPoints = 10.0f;
       this.ulvLager.Items[0].Appearance.FontData.Bold = DefaultableBoolean.True;
@@ -402,10 +402,10 @@ namespace TELDANIA
       // In the store combos, "Alle Lager" has an empty-string value. Hauptlager is the int 0, and
       // the other stores keep the raw database value. The branch combos, by contrast, store their
       // numbers as strings.
-      this.uceLagerVon.Items.Add((object) string.Empty, "Alle Lager");
-      this.uceLagerVon.Items.Add((object) 0, "0 - Hauptlager");
-      this.uceLagerAuf.Items.Add((object) string.Empty, "Alle Lager");
-      this.uceLagerAuf.Items.Add((object) 0, "0 - Hauptlager");
+      this.uceLagerVon.Items.Add(string.Empty, "Alle Lager");
+      this.uceLagerVon.Items.Add(0, "0 - Hauptlager");
+      this.uceLagerAuf.Items.Add(string.Empty, "Alle Lager");
+      this.uceLagerAuf.Items.Add(0, "0 - Hauptlager");
       this.sSQL = "SELECT lasqlnr, RTRIM(lasqlbez) FROM " + formTELDANIA.help.DB_NameEX_AR + "kalasql ORDER BY lasqlnr";
       try
       {
@@ -414,7 +414,7 @@ namespace TELDANIA
         this._dr = this.cmd.ExecuteReader();
         while (this._dr.Read())
         {
-          this.ulvLager.Items.Add(this._dr.GetValue(0).ToString(), (object) (this._dr.GetValue(0).ToString() + " - " + this._dr.GetValue(1).ToString()));
+          this.ulvLager.Items.Add(this._dr.GetValue(0).ToString(), this._dr.GetValue(0).ToString() + " - " + this._dr.GetValue(1).ToString());
           this.ulvLager.Height += 22;
           this.uceLagerVon.Items.Add(this._dr.GetValue(0), this._dr.GetValue(0).ToString() + " - " + this._dr.GetValue(1).ToString());
           this.uceLagerAuf.Items.Add(this._dr.GetValue(0), this._dr.GetValue(0).ToString() + " - " + this._dr.GetValue(1).ToString());
@@ -426,8 +426,8 @@ namespace TELDANIA
         if (this.ulvLager.Height > 500)
           this.ulvLager.Height = 500;
 
-        this.uceLagerVon.Value = (object) null;
-        this.uceLagerAuf.Value = (object) null;
+        this.uceLagerVon.Value = null;
+        this.uceLagerAuf.Value = null;
       }
       catch (PsqlException ex)
       {
@@ -437,8 +437,8 @@ namespace TELDANIA
       {
         formTELDANIA.help.log.Show_MessageBox_Exception(clsKalog.enumTabellen.lasql, ex, MessageBoxButtons.OK);
       }
-      this.upccLager.PopupControl = (Control) this.ulvLager;
-      this.uDropDownBtnLager.PopupItemProvider = (IPopupItemProvider) this.upccLager;
+      this.upccLager.PopupControl = this.ulvLager;
+      this.uDropDownBtnLager.PopupItemProvider = this.upccLager;
     }
 
     private void ulvLager_ItemActivating(object sender, ItemActivatingEventArgs e)
@@ -507,7 +507,7 @@ namespace TELDANIA
         string str2 = str.Remove(str.Length - 2);
         this.uDropDownBtnLager.Text = "Lager: " + str2;
       }
-      this.tooltipLager.SetToolTip((Control) this.uDropDownBtnLager, this.uDropDownBtnLager.Text);
+      this.tooltipLager.SetToolTip(this.uDropDownBtnLager, this.uDropDownBtnLager.Text);
     }
 
     private void rbUmbuIntern_CheckedChanged(object sender, EventArgs e)
@@ -535,8 +535,8 @@ namespace TELDANIA
       {
         this.tbLief.Enabled = true;
         // A null value leaves the combos with no selection when the mode is left.
-        this.uceLagerVon.Value = (object) null;
-        this.uceLagerAuf.Value = (object) null;
+        this.uceLagerVon.Value = null;
+        this.uceLagerAuf.Value = null;
         this.uDropDownBtnLager.Enabled = true;
         this.ucbLagerGrupp.Enabled = true;
       }
@@ -554,8 +554,8 @@ namespace TELDANIA
       }
       else
       {
-        this.uceBetriebVon.Value = (object) null;
-        this.uceBetriebAuf.Value = (object) null;
+        this.uceBetriebVon.Value = null;
+        this.uceBetriebAuf.Value = null;
       }
     }
 
@@ -567,15 +567,15 @@ namespace TELDANIA
     private void ultraGridLief_Initialize()
     {
       this.ultraGridLief = new UltraGrid();
-      this.Controls.Add((Control) this.ultraGridLief);
+      this.Controls.Add(this.ultraGridLief);
       this.ultraGridLief.InitializeLayout += new InitializeLayoutEventHandler(this.ultraGridLief_InitializeLayout);
       this.ultraGridLief.DoubleClickRow += new DoubleClickRowEventHandler(this.ultraGridLief_DoubleClickRow);
       this.ultraGridLief.ClickCellButton += new CellEventHandler(this.ultraGridLief_ClickCellButton);
       this.ultraGridLief.KeyDown += new KeyEventHandler(this.ultraGridLief_KeyDown);
 
-      this.upccLief.PopupControl = (Control) this.ultraGridLief;
+      this.upccLief.PopupControl = this.ultraGridLief;
       this.upccLief.Opened += new EventHandler(this.upccLief_Opened);
-      this.uDropDownBtnLief.PopupItemProvider = (IPopupItemProvider) this.upccLief;
+      this.uDropDownBtnLief.PopupItemProvider = this.upccLief;
     }
 
     private void ultraGridLief_InitializeLayout(object sender, InitializeLayoutEventArgs e)
@@ -625,13 +625,13 @@ namespace TELDANIA
     private void ultraGridLief_ClickCellButton(object sender, CellEventArgs e)
     {
       // A cell button click takes the same path as a double-click, appending that row's number.
-      this.ultraGridLief_DoubleClickRow((object) this.ultraGridLief, new DoubleClickRowEventArgs(e.Cell.Row, RowArea.PreRowScrollRegion));
+      this.ultraGridLief_DoubleClickRow(this.ultraGridLief, new DoubleClickRowEventArgs(e.Cell.Row, RowArea.PreRowScrollRegion));
     }
 
     private void ultraGridLief_KeyDown(object sender, KeyEventArgs e)
     {
       if (e.KeyValue == (int)Keys.Enter && this.ultraGridLief.ActiveRow != null)
-        this.ultraGridLief_DoubleClickRow((object) new object(), new DoubleClickRowEventArgs(this.ultraGridLief.ActiveRow, RowArea.PreRowScrollRegion));
+        this.ultraGridLief_DoubleClickRow(new object(), new DoubleClickRowEventArgs(this.ultraGridLief.ActiveRow, RowArea.PreRowScrollRegion));
       // Down arrow (40) on a row whose index is -1 moves to the second visible row of the first
       // scroll region. This only happens when more than one row is visible.
       if (e.KeyValue != 40 || this.ultraGridLief.ActiveRow == null || this.ultraGridLief.ActiveRow.Index != -1 || this.ultraGridLief.Rows.VisibleRowCount <= 1)
