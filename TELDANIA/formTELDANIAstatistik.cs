@@ -504,8 +504,7 @@ namespace TELDANIA
       {
         // This branch is reached only when at least one key was appended, so the trailing ", " can
         // be cut. For example, with stores 0 and 3 checked the text becomes "Lager: 0, 3".
-        string str2 = str.Remove(str.Length - 2);
-        this.uDropDownBtnLager.Text = "Lager: " + str2;
+        this.uDropDownBtnLager.Text = "Lager: " + str.Remove(str.Length - 2);
       }
       this.tooltipLager.SetToolTip(this.uDropDownBtnLager, this.uDropDownBtnLager.Text);
     }
@@ -618,8 +617,7 @@ namespace TELDANIA
       // be built: "5" plus row 7 gives "5,7", while "5-" plus row 7 gives "5-7".
       if (this.tbLief.Text != string.Empty && !this.tbLief.Text.Trim().EndsWith(",") && !this.tbLief.Text.Trim().EndsWith("-"))
         this.tbLief.Text += ",";
-      TextBox tbLief = this.tbLief;
-      tbLief.Text = tbLief.Text + e.Row.Cells["Nr"].Value;
+      this.tbLief.Text += e.Row.Cells["Nr"].Value;
     }
 
     private void ultraGridLief_ClickCellButton(object sender, CellEventArgs e)
