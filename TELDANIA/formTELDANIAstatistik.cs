@@ -477,26 +477,26 @@ namespace TELDANIA
     private void uDropDownBtnLager_ClosedUp(object sender, EventArgs e)
     {
       string str = string.Empty;
-      bool flag1 = true;
-      bool flag2 = true;
-      // Starts at 1 to skip "Alle / keine". flag1 stays true only if every store is checked, and
-      // flag2 stays true only if none is. Item 1 ("0 - Hauptlager") is always present, so the loop
+      bool bAlle = true;
+      bool bKeine = true;
+      // Starts at 1 to skip "Alle / keine". bAlle stays true only if every store is checked, and
+      // bKeine stays true only if none is. Item 1 ("0 - Hauptlager") is always present, so the loop
       // runs at least once.
       for (int index = 1; index < this.ulvLager.Items.Count; ++index)
       {
         if (this.ulvLager.Items[index].CheckState == CheckState.Checked)
         {
           str = str + this.ulvLager.Items[index].Key + ", ";
-          flag2 = false;
+          bKeine = false;
         }
         else
-          flag1 = false;
+          bAlle = false;
       }
-      if (flag2)
+      if (bKeine)
       {
         this.uDropDownBtnLager.Text = "Lager: Keine";
       }
-      else if (flag1)
+      else if (bAlle)
       {
         this.uDropDownBtnLager.Text = "Lager: Alle";
       }
