@@ -240,7 +240,7 @@ namespace KACDSQL
         private void textBox_KeyUp(object sender, KeyEventArgs e)
         {
             // Key values 33 and 34 are Page Up and Page Down.
-            if ((e.KeyValue >= 33) && (e.KeyValue <= 34))
+            if ((e.KeyValue >= (int)Keys.PageUp) && (e.KeyValue <= (int)Keys.PageDown))
             {
                 ((TextBox)sender).SelectAll();
             }
