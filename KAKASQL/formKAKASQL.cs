@@ -525,13 +525,13 @@ namespace KAKASQL
             {
                 // Enter (13) acts like a double-click and Delete (46) deletes the card, but only
                 // while not editing. Any exception from these keys is ignored.
-                if (e.KeyValue == 13 && !bBearbeiten &&
+                if (e.KeyValue == (int)Keys.Enter && !bBearbeiten &&
                     ultraGrid1.ActiveRow != null)
                 {
                     this.ultraGrid1_DoubleClickRow(this.ultraGrid1, new  DoubleClickRowEventArgs(this.ultraGrid1.ActiveRow, RowArea.DataArea));
                 }
 
-                if (e.KeyValue == 46 && !bBearbeiten && ultraGrid1.ActiveRow.Index > -1)
+                if (e.KeyValue == (int)Keys.Delete && !bBearbeiten && ultraGrid1.ActiveRow.Index > -1)
                 {
                     this.ubtnKarteLoeschen_Click(this.ubtnKarteLoeschen, new System.EventArgs());
                 }
