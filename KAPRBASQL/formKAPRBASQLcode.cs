@@ -53,7 +53,7 @@ namespace KAPRBASQL
         {
             // Enter on any control acts as the print button; Handled stops the focused button from
             // also clicking itself.
-            if (e.KeyValue == 13) 
+            if (e.KeyValue == (int)Keys.Enter) 
             {
                 e.Handled = true;
                 btnDrucken_Click(sender, new EventArgs());
