@@ -383,7 +383,7 @@ namespace KAWEBVSQL
         }
         private void ultraGridLief_KeyDown(object sender, KeyEventArgs e)
         {
-            if (e.KeyValue == 13 && ultraGridLief.ActiveRow != null)
+            if (e.KeyValue == (int)Keys.Enter && ultraGridLief.ActiveRow != null)
             {
                  ultraGridLief_DoubleClickRow(new object(), new Infragistics.Win.UltraWinGrid.DoubleClickRowEventArgs(ultraGridLief.ActiveRow, Infragistics.Win.UltraWinGrid.RowArea.DataArea));
             }
@@ -391,7 +391,7 @@ namespace KAWEBVSQL
             // KeyValue 40 is the Down arrow. An active row with Index -1 is the filter row that
             // upccLief_Opened activates. VisibleRows[0] is the filter row itself, so [1] is the
             // first data row, and VisibleRowCount > 1 makes sure such a row exists.
-            if (e.KeyValue == 40 && ultraGridLief.ActiveRow != null && ultraGridLief.ActiveRow.Index == -1 && ultraGridLief.Rows.VisibleRowCount > 1)
+            if (e.KeyValue == (int)Keys.Down && ultraGridLief.ActiveRow != null && ultraGridLief.ActiveRow.Index == -1 && ultraGridLief.Rows.VisibleRowCount > 1)
             {
                 ultraGridLief.DisplayLayout.RowScrollRegions[0].VisibleRows[1].Row.Activate();
                 e.Handled = true;
