@@ -239,7 +239,7 @@ namespace TELDANIA
     private void control_KeyDown(object sender, KeyEventArgs e)
     {
       // Enter (key value 13) in any wired control starts the output just like the button.
-      if (e.KeyValue != 13)
+      if (e.KeyValue != (int)Keys.Enter)
         return;
       this.btnAusgabe_Click(sender, new EventArgs());
     }
@@ -632,7 +632,7 @@ namespace TELDANIA
         this.ultraGridLief_DoubleClickRow(new object(), new DoubleClickRowEventArgs(this.ultraGridLief.ActiveRow, RowArea.PreRowScrollRegion));
       // Down arrow (40) on a row whose index is -1 moves to the second visible row of the first
       // scroll region. This only happens when more than one row is visible.
-      if (e.KeyValue != 40 || this.ultraGridLief.ActiveRow == null || this.ultraGridLief.ActiveRow.Index != -1 || this.ultraGridLief.Rows.VisibleRowCount <= 1)
+      if (e.KeyValue != (int)Keys.Down || this.ultraGridLief.ActiveRow == null || this.ultraGridLief.ActiveRow.Index != -1 || this.ultraGridLief.Rows.VisibleRowCount <= 1)
         return;
       this.ultraGridLief.DisplayLayout.RowScrollRegions[0].VisibleRows[1].Row.Activate();
       e.Handled = true;
