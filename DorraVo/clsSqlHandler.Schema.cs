@@ -1613,7 +1613,7 @@ namespace DorraVo
                 { "alternatetable", "BIGINT", "", "", "false" },
                 { "alternatetable2", "BIGINT", "", "", "false" },
                 { "zusatzelement", "BIT", "", "", "false" },
-                // Spalten des Tischplans 005 (ObraNix), der dieselbe Tabelle liest und schreibt;
+                // Spalten des Tischplans ObraNix, der dieselbe Tabelle liest und schreibt;
                 // die Kennzeichen als TINYINT, die beide Tischpläne als 0/1 lesen
                 { "bezeichnung", "VARCHAR", "10", "", "false" },
                 { "tischbutton", "TINYINT", "", "", "false" },
@@ -1664,7 +1664,7 @@ namespace DorraVo
                 { "sizemode", "INTEGER", "", "", "false" }
             };
 
-            // katpsqltizu (zusammengelegte Tische des Tischplans 005)
+            // katpsqltizu (zusammengelegte Tische des Tischplans ObraNix)
             sArrayKatpsqltizu = new string[,]
             {
                 { "id", "INTEGER", "", "", "false" },
@@ -1673,7 +1673,7 @@ namespace DorraVo
                 { "raum", "INTEGER", "", "", "false" }
             };
 
-            // katpsqlzizu (Zimmerzuordnung des Tischplans 005)
+            // katpsqlzizu (Zimmerzuordnung des Tischplans ObraNix)
             sArrayKatpsqlzizu = new string[,]
             {
                 { "tischnummer", "BIGINT", "", "", "false" },

@@ -815,7 +815,7 @@ namespace DorraVo
 
         #region CreateTableKatpsqlObraNix
         /// <summary>
-        /// Erstellt eine Tabelle des Tischplans 005 (ObraNix), katpsqltizu oder katpsqlzizu, wie
+        /// Erstellt eine Tabelle des Tischplans ObraNix, katpsqltizu oder katpsqlzizu, wie
         /// katpsqltipl: Tabelle, ihre Spalten und ihr Primärschlüssel.
         /// </summary>
         private bool CreateTableKatpsqlObraNix(string Tabelle, string[,] Spalten, string Schluessel, int Status, bool Online)

@@ -1181,7 +1181,7 @@ namespace DorraVo
                         if (CreateTableKatpsqlbitm(iReturn, Online) == false) break;
                     }
 
-                    // Tabellen des Tischplans 005 (ObraNix)
+                    // Tabellen des Tischplans ObraNix
                     bVorhanden = false;
                     iReturn = CheckTableAndFileStatus("katpsqltizu", false);
                     if (iReturn == 3)
