@@ -1003,7 +1003,7 @@ namespace BtrvPsqlClasses
                 _famoduletiketten = rec[GetEnName(kafaKeys.famoduletiketten)].ToString();
                 _famodulmobileinv = rec[GetEnName(kafaKeys.famodulmobileinv)].ToString();
                 _famodulimportlief = rec[GetEnName(kafaKeys.famodulimportlief)].ToString();
-                _famodulpck = rec["famodulwawinecta"].ToString(); // 010 benennt famodulpck so um
+                _famodulpck = rec["famodulwawinecta"].ToString(); // clsSqlHandler benennt famodulpck so um
                 _famodulschank = rec[GetEnName(kafaKeys.famodulschank)].ToString();
                 _famodulsc_anschl = rec[GetEnName(kafaKeys.famodulsc_anschl)].ToString();
                 _famodulsc_walla = rec[GetEnName(kafaKeys.famodulsc_walla)].ToString();
@@ -1085,7 +1085,7 @@ namespace BtrvPsqlClasses
                 _famobileinv = rec[GetEnName(kafaKeys.famobileinv)].ToString();
                 _fawelagerauswahl = rec[GetEnName(kafaKeys.fawelagerauswahl)].ToString();
                 _faduplikatfassung = rec[GetEnName(kafaKeys.faduplikatfassung)].ToString();
-                _fapck = rec["fawawi"].ToString(); // 010 benennt fapck so um
+                _fapck = rec["fawawi"].ToString(); // clsSqlHandler benennt fapck so um
                 _fapckimportar = rec[GetEnName(kafaKeys.fapckimportar)].ToString();
                 _fachipsaldeninkartei = rec[GetEnName(kafaKeys.fachipsaldeninkartei)].ToString();
                 _fahotel = rec[GetEnName(kafaKeys.fahotel)].ToString();
