@@ -15,7 +15,7 @@ namespace kahelp
     public partial class clsKahelp
     {
         public enum CheckfileModus { Artikel, ArtikelSchankzuordnungen, ArtikelMixAndMatch, ArtikelRezepturen, ArtikelStornoGruende, Warengruppen, Warenhauptgruppen, Karten, Bediener, Gaestekartei, Lieferanten, ChipGruppen, ChipDetails,
-            Original = Bediener }   // Name in der Bedienermaske (011)
+            Original = Bediener }   // Name in der Bedienermaske formKABDSQL
 
         public enum Table
         {
