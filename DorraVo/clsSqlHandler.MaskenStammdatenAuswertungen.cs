@@ -231,7 +231,7 @@ namespace DorraVo
             if (frmKafaEAg == null)
             {
                 frmKafaEAg = new formKAFAEAGSQL(_conExec, sDataPath, sPRSTART, help, sWSNR, formParent);
-                formAddClosingEvent((Form)frmKafaEAg);
+                formAddClosingEvent(frmKafaEAg);
             }
             else
             {
@@ -260,7 +260,7 @@ namespace DorraVo
             if (frmKafaNr == null)
             {
                 frmKafaNr = new formKAFANRSQL(_conExec, sDataPath, sPRSTART, help, sWSNR, formParent);
-                formAddClosingEvent((Form)frmKafaNr);
+                formAddClosingEvent(frmKafaNr);
             }
             else
             {
@@ -279,7 +279,7 @@ namespace DorraVo
             if (frmKafaUp == null)
             {
                 frmKafaUp = new formKAFAUPSQL(_conExec, sDataPath, sPRSTART, help, sWSNR, formParent);
-                formAddClosingEvent((Form)frmKafaUp);
+                formAddClosingEvent(frmKafaUp);
             }
             else
             {
@@ -298,7 +298,7 @@ namespace DorraVo
             if (frmKafaSt == null)
             {
                 frmKafaSt = new formKAFASTSQL(_conExec, sDataPath, sPRSTART, help, sWSNR, formParent);
-                formAddClosingEvent((Form)frmKafaSt);
+                formAddClosingEvent(frmKafaSt);
             }
             else
             {
@@ -317,7 +317,7 @@ namespace DorraVo
             if (frmKafaWae == null)
             {
                 frmKafaWae = new formKAFAWAESQL(_conExec, sDataPath, sPRSTART, help, sWSNR, formParent);
-                formAddClosingEvent((Form)frmKafaWae);
+                formAddClosingEvent(frmKafaWae);
             }
             else
             {
@@ -340,7 +340,7 @@ namespace DorraVo
             if (frmKafaEAp == null)
             {
                 frmKafaEAp = new formKAFAEAPSQL(_conExec, sDataPath, sPRSTART, help, sWSNR, formParent);
-                formAddClosingEvent((Form)frmKafaEAp);
+                formAddClosingEvent(frmKafaEAp);
             }
             else
             {
@@ -373,7 +373,7 @@ namespace DorraVo
             if (frmKaar == null)
             {
                 frmKaar = new formKAARSQL(_conExec, sDataPath, sPRSTART, help, sWSNR, formParent, true);
-                formAddClosingEvent((Form)frmKaar);
+                formAddClosingEvent(frmKaar);
             }
             else
             {
@@ -398,7 +398,7 @@ namespace DorraVo
             if (frmKawg == null)
             {
                 frmKawg = new formKAWGSQL(_conExec, sDataPath, sPRSTART, help, sWSNR, formParent);
-                formAddClosingEvent((Form)frmKawg);
+                formAddClosingEvent(frmKawg);
             }
             else
             {
@@ -418,7 +418,7 @@ namespace DorraVo
             if (frmKawh == null)
             {
                 frmKawh = new formKAWHSQL(_conExec, sDataPath, sPRSTART, help, sWSNR, formParent);
-                formAddClosingEvent((Form)frmKawh);
+                formAddClosingEvent(frmKawh);
             }
             else
             {
@@ -436,7 +436,7 @@ namespace DorraVo
             if (frmKabd == null)
             {
                 frmKabd = new formKABDSQL(_conExec, sDataPath, sPRSTART, help, sWSNR, formParent);
-                formAddClosingEvent((Form)frmKabd);
+                formAddClosingEvent(frmKabd);
             }
             else
             {
@@ -454,7 +454,7 @@ namespace DorraVo
             if (frmKabe == null)
             {
                 frmKabe = new formKABESQL(_conExec, sDataPath, sPRSTART, help, sWSNR, formParent);
-                formAddClosingEvent((Form)frmKabe);
+                formAddClosingEvent(frmKabe);
             }
             else
             {
@@ -472,7 +472,7 @@ namespace DorraVo
             if (frmKacd == null)
             {
                 frmKacd = new formKACDSQL(_conExec, sDataPath, sPRSTART, help, sWSNR, formParent, true);
-                formAddClosingEvent((Form)frmKacd);
+                formAddClosingEvent(frmKacd);
             }
             else
             {
@@ -492,7 +492,7 @@ namespace DorraVo
             if (frmKacg == null)
             {
                 frmKacg = new formKACGSQL(_conExec, sDataPath, sPRSTART, help, sWSNR, formParent);
-                formAddClosingEvent((Form)frmKacg);
+                formAddClosingEvent(frmKacg);
             }
             else
             {
@@ -513,12 +513,12 @@ namespace DorraVo
             if (frmKacd == null)
             {
                 frmKacd = new formKACDSQL(_conExec, sDataPath, sPRSTART, help, sWSNR, formParent, false);
-                formAddClosingEvent((Form)frmKacd);
+                formAddClosingEvent(frmKacd);
             }
             if (frmKaga == null)
             {
                 frmKaga = new formKAGASQL(_conExec, sDataPath, sPRSTART, help, sWSNR, formParent, frmKacd);
-                formAddClosingEvent((Form)frmKaga);
+                formAddClosingEvent(frmKaga);
             }
             else
             {
@@ -541,7 +541,7 @@ namespace DorraVo
             if (frmKaka == null)
             {
                 frmKaka = new formKAKASQL(_conExec, sDataPath, sPRSTART, help, sWSNR, formParent);
-                formAddClosingEvent((Form)frmKaka);
+                formAddClosingEvent(frmKaka);
             }
             else
             {
@@ -559,7 +559,7 @@ namespace DorraVo
             if (frmKaki == null)
             {
                 frmKaki = new formKAKISQL(_conExec, sDataPath, sPRSTART, help, sWSNR, formParent);
-                formAddClosingEvent((Form)frmKaki);
+                formAddClosingEvent(frmKaki);
             }
             else
             {
@@ -577,7 +577,7 @@ namespace DorraVo
             if (frmKala == null)
             {
                 frmKala = new formKALASQL(_conExec, sDataPath, sPRSTART, help, sWSNR, formParent);
-                formAddClosingEvent((Form)frmKala);
+                formAddClosingEvent(frmKala);
             }
             else
             {
@@ -595,7 +595,7 @@ namespace DorraVo
             if (frmKali == null)
             {
                 frmKali = new formKALISQL(_conExec, sDataPath, sPRSTART, help, sWSNR, formParent);
-                formAddClosingEvent((Form)frmKali);
+                formAddClosingEvent(frmKali);
             }
             else
             {
@@ -613,7 +613,7 @@ namespace DorraVo
             if (frmKatg == null)
             {
                 frmKatg = new formKATGSQL(_conExec, sDataPath, sPRSTART, help, sWSNR, formParent);
-                formAddClosingEvent((Form)frmKatg);
+                formAddClosingEvent(frmKatg);
             }
             else
             {
@@ -631,7 +631,7 @@ namespace DorraVo
             if (frmKaza == null)
             {
                 frmKaza = new formKAZASQL(_conExec, sDataPath, sPRSTART, help, sWSNR, formParent);
-                formAddClosingEvent((Form)frmKaza);
+                formAddClosingEvent(frmKaza);
             }
             else
             {
@@ -651,7 +651,7 @@ namespace DorraVo
             if (frmKapr == null)
             {
                 frmKapr = new formZENLAVIO(_conExec, sDataPath, sPRSTART, help, sWSNR, formParent, ShowGUI);
-                formAddClosingEvent((Form)frmKapr);
+                formAddClosingEvent(frmKapr);
             }
             else
             {
@@ -687,7 +687,7 @@ namespace DorraVo
             if (frmKaprAr == null)
             {
                 frmKaprAr = new formKAPRARSQL(_conExec, sDataPath, sPRSTART, help, sWSNR, formParent);
-                formAddClosingEvent((Form)frmKaprAr);
+                formAddClosingEvent(frmKaprAr);
             }
             else
             {
@@ -708,14 +708,14 @@ namespace DorraVo
             if (frmKapr == null)
             {
                 frmKapr = new formZENLAVIO(_conExec, sDataPath, sPRSTART, help, sWSNR, formParent, false);
-                formAddClosingEvent((Form)frmKapr);
+                formAddClosingEvent(frmKapr);
             }
             // frmKaprWg needs frmKapr in its constructor, so frmKapr is built first, here without
             // GUI.
             if (frmKaprWg == null)
             {
                 frmKaprWg = new formKAPRWGSQL(_conExec, sDataPath, sPRSTART, help, sWSNR, formParent, frmKapr);
-                formAddClosingEvent((Form)frmKaprWg);
+                formAddClosingEvent(frmKaprWg);
             }
             else
             {
@@ -734,7 +734,7 @@ namespace DorraVo
             if (frmKaprTg == null)
             {
                 frmKaprTg = new formKAPRTGSQL(_conExec, sDataPath, sPRSTART, help, sWSNR, formParent);
-                formAddClosingEvent((Form)frmKaprTg);
+                formAddClosingEvent(frmKaprTg);
             }
             else
             {
@@ -755,7 +755,7 @@ namespace DorraVo
             if (frmKaprZa == null)
             {
                 frmKaprZa = new formKAPRZASQL(_conExec, sDataPath, sPRSTART, help, sWSNR, formParent, ShowGUI);
-                formAddClosingEvent((Form)frmKaprZa);
+                formAddClosingEvent(frmKaprZa);
             }
             else
             {
@@ -774,7 +774,7 @@ namespace DorraVo
             if (frmKaprZe == null)
             {
                 frmKaprZe = new formKAPRZESQL(_conExec, sDataPath, sPRSTART, help, sWSNR, formParent);
-                formAddClosingEvent((Form)frmKaprZe);
+                formAddClosingEvent(frmKaprZe);
             }
             else
             {
@@ -793,7 +793,7 @@ namespace DorraVo
             if (frmKaprSt == null)
             {
                 frmKaprSt = new formKAPRSTSQL(_conExec, sDataPath, sPRSTART, help, sWSNR, formParent, ShowGUI);
-                formAddClosingEvent((Form)frmKaprSt);
+                formAddClosingEvent(frmKaprSt);
             }
             else
             {
@@ -815,29 +815,29 @@ namespace DorraVo
             if (frmKapr == null)
             {
                 frmKapr = new formZENLAVIO(_conExec, sDataPath, sPRSTART, help, sWSNR, formParent, false);
-                formAddClosingEvent((Form)frmKapr);
+                formAddClosingEvent(frmKapr);
             }
             if (frmKaweIv == null)
             {
                 frmKaweIv = new formKAWEIVSQL(_conExec, sDataPath, sPRSTART, help, sWSNR, formParent, false);
-                formAddClosingEvent((Form)frmKaweIv);
+                formAddClosingEvent(frmKaweIv);
             }
             if (frmKaprZa == null)
             {
                 frmKaprZa = new formKAPRZASQL(_conExec, sDataPath, sPRSTART, help, sWSNR, formParent, false);
-                formAddClosingEvent((Form)frmKaprZa);
+                formAddClosingEvent(frmKaprZa);
             }
             if (frmKaprSt == null)
             {
                 frmKaprSt = new formKAPRSTSQL(_conExec, sDataPath, sPRSTART, help, sWSNR, formParent, false);
-                formAddClosingEvent((Form)frmKaprSt);
+                formAddClosingEvent(frmKaprSt);
             }
             if (frmKaprBa == null)
             {
                 // frmKaprBa is shared with ShowAuswTagesabschluss, which builds it with false
                 // instead of true. The first caller fixes that argument.
                 frmKaprBa = new formKAPRBASQL(_conExec, sDataPath, sPRSTART, help, sWSNR, formParent, frmKapr, frmKaweIv, frmKaprZa, frmKaprSt, true);
-                formAddClosingEvent((Form)frmKaprBa);
+                formAddClosingEvent(frmKaprBa);
             }
             else
             {
@@ -867,34 +867,34 @@ namespace DorraVo
             if (frmKapr == null)
             {
                 frmKapr = new formZENLAVIO(_conExec, sDataPath, sPRSTART, help, sWSNR, formParent, false);
-                formAddClosingEvent((Form)frmKapr);
+                formAddClosingEvent(frmKapr);
             }
             if (frmKaprZa == null)
             {
                 frmKaprZa = new formKAPRZASQL(_conExec, sDataPath, sPRSTART, help, sWSNR, formParent, false);
-                formAddClosingEvent((Form)frmKaprZa);
+                formAddClosingEvent(frmKaprZa);
             }
             if (frmKaprSt == null)
             {
                 frmKaprSt = new formKAPRSTSQL(_conExec, sDataPath, sPRSTART, help, sWSNR, formParent, false);
-                formAddClosingEvent((Form)frmKaprSt);
+                formAddClosingEvent(frmKaprSt);
             }
             if (frmKaweIv == null)
             {
                 frmKaweIv = new formKAWEIVSQL(_conExec, sDataPath, sPRSTART, help, sWSNR, formParent, false);
-                formAddClosingEvent((Form)frmKaweIv);
+                formAddClosingEvent(frmKaweIv);
             }
             // The order matters: frmKaprBa needs frmKapr, frmKaweIv, frmKaprZa and frmKaprSt, and
             // frmKaprTa then needs frmKaprBa as well.
             if (frmKaprBa == null)
             {
                 frmKaprBa = new formKAPRBASQL(_conExec, sDataPath, sPRSTART, help, sWSNR, formParent, frmKapr, frmKaweIv, frmKaprZa, frmKaprSt, false);
-                formAddClosingEvent((Form)frmKaprBa);
+                formAddClosingEvent(frmKaprBa);
             }
             if (frmKaprTa == null)
             {
                 frmKaprTa = new formKAPRTASQL(_conExec, sDataPath, sPRSTART, help, sWSNR, formParent, frmKapr, frmKaprSt, frmKaprZa, frmKaprBa);
-                formAddClosingEvent((Form)frmKaprTa);
+                formAddClosingEvent(frmKaprTa);
             }
             else
             {
