@@ -385,7 +385,7 @@ namespace kahelp
                     // The buffer is cleared so that, when a line does not exist, the insert below
                     // carries no fields left over from an earlier read.
                     _recKaarX.ClearData();
-                    ((Hashtable)_recKaarX).Clear();
+                    _recKaarX.Clear();
                     ((Hashtable)_recKaarX)["arxnr"] = ArtikelNr;
                     ((Hashtable)_recKaarX)["arxzeilennr"] = i;
                     if (_recKaarX.Read(Operation.GetEqual) == 0) {

@@ -454,7 +454,7 @@ namespace kahelp
             {
                 if(In_KabdBx)
                 {
-                    ((Hashtable)_recKabdBx).Clear();
+                    _recKabdBx.Clear();
                     ((Hashtable)_recKabdBx)["bdbxnr"] = BedNr;
                     ((Hashtable)_recKabdBx)["bdbxbenr"] = BetriebsNr;
                     ((Hashtable)_recKabdBx)["bdbxzeilennr"] = 1;
