@@ -61,7 +61,7 @@ namespace kalog
                 form.Controls.Add(tabelle);
 
                 // Nach Ablauf der Zeit wird die Vorgabe-Schaltfläche als Antwort gesetzt, das schließt den Dialog.
-                timer.Interval = (int)Math.Min(Timeout, (uint)int.MaxValue);
+                timer.Interval = (int)Math.Min(Timeout, int.MaxValue);
                 timer.Tick += (s, e) => { timer.Stop(); form.DialogResult = antworten[iVorgabe]; };
 
                 return form.ShowDialog();
