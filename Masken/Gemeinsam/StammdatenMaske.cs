@@ -485,7 +485,7 @@ namespace Masken.Gemeinsam
             UltraButton knopf = new UltraButton();
             knopf.Appearance = KnopfAppearance();
             knopf.ButtonStyle = Infragistics.Win.UIElementButtonStyle.FlatBorderless;
-            knopf.Font = new Font("Microsoft Sans Serif", 9.75F, FontStyle.Bold, GraphicsUnit.Point, ((byte)(0)));
+            knopf.Font = new Font("Microsoft Sans Serif", 9.75F, FontStyle.Bold, GraphicsUnit.Point, 0);
             knopf.Size = new Size(120, 53);
             knopf.Text = sText;
             knopf.UseOsThemes = Infragistics.Win.DefaultableBoolean.False;
@@ -498,8 +498,8 @@ namespace Masken.Gemeinsam
         internal static Infragistics.Win.Appearance KnopfAppearance()
         {
             Infragistics.Win.Appearance appearance = new Infragistics.Win.Appearance();
-            appearance.BackColor = System.Drawing.Color.FromArgb(((int)(((byte)(89)))), ((int)(((byte)(135)))), ((int)(((byte)(214)))));
-            appearance.BackColor2 = System.Drawing.Color.FromArgb(((int)(((byte)(7)))), ((int)(((byte)(59)))), ((int)(((byte)(150)))));
+            appearance.BackColor = System.Drawing.Color.FromArgb(89, 135, 214);
+            appearance.BackColor2 = System.Drawing.Color.FromArgb(7, 59, 150);
             appearance.BackGradientStyle = Infragistics.Win.GradientStyle.Vertical;
             appearance.BorderColor = System.Drawing.Color.White;
             appearance.ForeColor = System.Drawing.Color.White;
