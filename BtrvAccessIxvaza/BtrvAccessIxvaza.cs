@@ -142,8 +142,8 @@ namespace BtrvAccessIxvaza
         {
             foreach (KeyValuePair<string, DataTable> e in m_Ausgegeben)
             {
-                string[] a = e.Key.Split('\u0001');
-                DataTable neu = Abfragen(a[0], a[1], a[2]);
+                string[] abfrage = e.Key.Split('\u0001');
+                DataTable neu = Abfragen(abfrage[0], abfrage[1], abfrage[2]);
                 e.Value.Rows.Clear();
                 foreach (DataRow r in neu.Rows) e.Value.ImportRow(r);
             }
