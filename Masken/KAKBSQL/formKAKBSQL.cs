@@ -23,7 +23,7 @@ namespace KAKBSQL
             LogTabelle = clsKalog.enumTabellen.Kassabuch;
             SperrTabelle = clsKalock.enumTabellen.Kassabuch;
 
-            UntermaskeHinzufuegen("Konten", false, delegate (Dictionary<string, object> buchung)
+            UntermaskeHinzufuegen("Konten", false, delegate (Dictionary<string, object> kassabuch)
             {
                 StammdatenMaske unter = Untermaske("Kassabuch Konten");
                 unter.sTabelle = "kakbkosql";
