@@ -647,22 +647,22 @@ namespace XTextBox
                         this.Text = String.Empty;
                         return;
                     }
-                    string tmpVal = string.Empty;
+                    string sFormat = string.Empty;
                     if (bShowGroupSep == true)
-                        tmpVal = "{0:#,0";
+                        sFormat = "{0:#,0";
                     else
-                        tmpVal = "{0:0";
+                        sFormat = "{0:0";
 
                     if (iDecimalDigits > 0)
                     {
-                        tmpVal += ".";
+                        sFormat += ".";
                         for (int i = 0; i < iDecimalDigits; i++)
                         {
-                            tmpVal += "0";
+                            sFormat += "0";
                         }
                     }
 
-                    tmpVal += "}";
+                    sFormat += "}";
                     try
                     {
                         // String.Format uses the current culture, so the custom format's "," and
@@ -671,7 +671,7 @@ namespace XTextBox
                         // A parse failure empties the text and recurses once, so the empty-text
                         // branch then writes "0", or returns early when zero values are
                         // suppressed.
-                        this.Text = String.Format(tmpVal, decimal.Parse(this.Text));
+                        this.Text = String.Format(sFormat, decimal.Parse(this.Text));
                     }
                     catch (Exception)
                     {
