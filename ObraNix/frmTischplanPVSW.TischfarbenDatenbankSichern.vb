@@ -658,6 +658,7 @@ Partial Public Class frmTischplanPVSW
 
 
                         sFile.Close()
+                        Save_bat_schreiben = True
                     Catch e As Exception
                         Dim LogEx As New LogException.clsLogException(e, WSNR)
                         Dim FM As New frmMessagebox("Es ist ein Fehler aufgetreten: " & e.Message & "!", "save_tischplan.bat", 2, 1)
@@ -696,6 +697,7 @@ Partial Public Class frmTischplanPVSW
                         sFile.WriteLine("DEL C:\osql.exe")
 
                         sFile.Close()
+                        Save_bat_schreiben = True
                     Catch e As Exception
                         Dim LogEx As New LogException.clsLogException(e, WSNR)
                         Dim FM As New frmMessagebox(clsTrans.TransText(1525) & e.Message & "!", "save_tischplan.bat", 2, 1)

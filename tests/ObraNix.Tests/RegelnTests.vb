@@ -101,4 +101,25 @@ Public Class RegelnTests
 
         Assert.NotNull(Tischplanumgebung.Steuerelement(frm, "Tischbelegt 11"))
     End Sub
+
+    <Fact>
+    Public Sub Geaenderter_Tischplan_wird_gesichert()
+        ' ParamTP.ini, Sicherungsbatch und Skript liegen neben dem Programm
+        Dim ordner As String = Path.GetDirectoryName(GetType(frmTischplanPVSW).Assembly.Location)
+        Dim dateien As String() = {"ParamTP.ini", "save_tischplan.bat", "sscript.SQL"}.Select(Function(d) Path.Combine(ordner, d)).ToArray()
+        File.WriteAllText(dateien(0), "SQLSERVER=localhost" & vbCrLf)
+        Try
+            Dim frm As frmTischplanPVSW = umgebung.Tischplan()
+            frm.Tischplan_geaendert = True
+
+            frm.Datenbank_sichern()
+
+            Assert.True(File.Exists(dateien(1)))
+            Assert.False(frm.Tischplan_geaendert)
+        Finally
+            For Each d As String In dateien
+                File.Delete(d)
+            Next
+        End Try
+    End Sub
 End Class
