@@ -63,22 +63,23 @@ Partial Public Class frmTischplanPVSW
                         Exit Sub
                     End If
                     b = New System.Windows.Forms.Button
-                    zeilenvergleich = j - (Spalte * i) - i + (1 * i)
+                    zeilenvergleich = j - (Spalte * i) - 1
                     If zeilenvergleich = 0 Then
                         b.Width = zButtonWidth
                         b.Height = zButtonHeight
                         b.Left = 0
-                        LeftPositiondavor = 0
+                        LeftPositiondavor = b.Width
                         zz = 1
                         b.Tag = j
                     Else
                         b.Width = zButtonWidth
                         b.Height = zButtonHeight
+                        ' LeftPositiondavor holds the widths placed so far in this row, zz the gaps.
                         b.Left = LeftPositiondavor + (Abstand * zz)
                         If LeftPositiondavor = 0 Then
                             LeftPositiondavor = b.Width
                         Else
-                            LeftPositiondavor = b.Left + b.Width
+                            LeftPositiondavor = LeftPositiondavor + b.Width
                         End If
                         zz = zz + 1
                         b.Tag = j

@@ -122,4 +122,23 @@ Public Class RegelnTests
             Next
         End Try
     End Sub
+
+    <Fact>
+    Public Sub Belegte_Tische_in_mehreren_Zeilen_stehen_unter_der_ersten()
+        Dim frm As frmTischplanPVSW = umgebung.Tischplan()
+        Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        GetType(frmTischplanPVSW).GetField("zButtonWidth", flags).SetValue(frm, 80)
+        GetType(frmTischplanPVSW).GetField("zButtonHeight", flags).SetValue(frm, 60)
+        Dim pnl As New Panel
+
+        ' 10 belegte Tische, 4 je Zeile, 5 Punkte Abstand
+        GetType(frmTischplanPVSW).GetMethod("Belegtetischbuttons_anlegen", flags).Invoke(frm, {10, 5, 3, 4, pnl})
+
+        Assert.Equal(10, pnl.Controls.Count)
+        For Each b As Control In pnl.Controls
+            Dim nr As Integer = CInt(b.Tag)
+            Assert.Equal(((nr - 1) Mod 4) * 85, b.Left)
+            Assert.Equal(((nr - 1) \ 4) * 65, b.Top)
+        Next
+    End Sub
 End Class
