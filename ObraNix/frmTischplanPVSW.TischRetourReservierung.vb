@@ -779,6 +779,13 @@ Partial Public Class frmTischplanPVSW
 
     Private Sub BackgroundWorker1_RunWorkerCompleted(ByVal sender As System.Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
         Dim pDt As DataTable = Nothing
+        ' Nach einem Fehler der Abfrage wirft e.Result; die Liste wird dann wie in
+        ' ShowLastBonsOnListbox ausgeblendet.
+        If e.Error IsNot Nothing Then
+            Dim myErr As New clsLogException(e.Error, WSNR)
+            pnListView.Visible = False
+            Exit Sub
+        End If
         pDt = e.Result
         ShowLastBonsOnListbox(bonDatum, bediener_bons, pDt)
     End Sub

@@ -210,4 +210,20 @@ Public Class TischplanTests
             Assert.True(gedreht.Height > 3 * gedreht.Width, gedreht.Width & " x " & gedreht.Height)
         Next
     End Sub
+
+    <Fact>
+    Public Sub Fehler_der_Abfrage_der_letzten_Bonierungen_blendet_die_Liste_aus()
+        Dim frm As frmTischplanPVSW = umgebung.Tischplan()
+        Dim abfrage As ComponentModel.BackgroundWorker = DirectCast(GetType(frmTischplanPVSW).GetProperty("BackgroundWorker1", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm), ComponentModel.BackgroundWorker)
+        While abfrage.IsBusy
+            Application.DoEvents()
+        End While
+        Dim liste As Control = Tischplanumgebung.Steuerelement(frm, "pnListView")
+        liste.Visible = True
+
+        ' wie der BackgroundWorker es meldet, wenn GetKaprBoLetzte10 wirft (Datenbank nicht erreichbar)
+        GetType(ComponentModel.BackgroundWorker).GetMethod("OnRunWorkerCompleted", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(abfrage, {New ComponentModel.RunWorkerCompletedEventArgs(Nothing, New IOException("Datenbank nicht erreichbar"), False)})
+
+        Assert.False(liste.Visible)
+    End Sub
 End Class
