@@ -249,7 +249,7 @@ namespace kahelp
         public bool TischeAbgerechnetAusserSammelt { get { return Refresh_TischeAbgerechnetAusserSammelt(); } }
         public bool SammelTischeAbgerechnet { get { return Refresh_SammelTischeAbgerechnet(); } }
         public bool HeuteBereitsBoniert { get { return Refresh_HeuteBereitsBoniert(); } }
-        public bool HeuteBereitsRgAbgeschlossen { get { return Refresh_HeuteBereitsBoniert(); } }
+        public bool HeuteBereitsRgAbgeschlossen { get { return Refresh_HeuteBereitsRgAbgeschlossen(); } }
 
         public List<object> TagesabschlussParameter { get { return Refresh_TagesabschlussParameter(); } }
         public List<object> BedAbrechnungParameter { get { return Refresh_BedAbrechnungParameter(); } }

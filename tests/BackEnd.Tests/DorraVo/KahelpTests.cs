@@ -42,6 +42,22 @@ namespace BackEnd.Tests.DorraVo
         }
 
         [Fact]
+        public void Rechnungszaehlung_und_Bonierung_des_Kassentags_werden_getrennt_erkannt()
+        {
+            using (BackOfficeDatenbank db = new BackOfficeDatenbank())
+            {
+                new PsqlCommand("INSERT INTO kafasql (fakey, faname, fadatum) VALUES ('FA', 'Gasthof Linde', 260105)", db.SqlHandler.con).ExecuteNonQuery();
+                new PsqlCommand("INSERT INTO zenlavio (prdatum) VALUES (260105)", db.SqlHandler.con).ExecuteNonQuery();
+
+                Assert.True(db.SqlHandler.help.HeuteBereitsBoniert);
+                Assert.False(db.SqlHandler.help.HeuteBereitsRgAbgeschlossen);
+
+                new PsqlCommand("INSERT INTO karzsql (rzdatum) VALUES (260105)", db.SqlHandler.con).ExecuteNonQuery();
+                Assert.True(db.SqlHandler.help.HeuteBereitsRgAbgeschlossen);
+            }
+        }
+
+        [Fact]
         public void Gleich_wieder_geschlossener_Wartebildschirm_bleibt_nicht_offen()
         {
             using (BackOfficeDatenbank db = new BackOfficeDatenbank())
