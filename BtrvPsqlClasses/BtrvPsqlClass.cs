@@ -25,9 +25,10 @@ namespace BtrvPsqlClasses
 
         public static string GetTblKafa()
         {
+            BtrieveFile3 tbl = null;
             try
             {
-                BtrieveFile3 tbl = new BtrieveFile3(_sqlhandler.DataPath, true);
+                tbl = new BtrieveFile3(_sqlhandler.DataPath, true);
                 // The open mode is passed as a raw cast of -64 rather than a named OpenModes
                 // member, so the cast must stay if the enum defines no matching name.
                 tbl.btrOpen((VeltaTo.BtrieveFile3.OpenModes)(-64));
@@ -47,6 +48,11 @@ namespace BtrvPsqlClasses
             catch (Exception ex)
             {
                 return string.Empty;
+            }
+            finally
+            {
+                // The table is closed after every read, whether it succeeded, failed or threw.
+                if (tbl != null) tbl.btrClose();
             }
         }
 

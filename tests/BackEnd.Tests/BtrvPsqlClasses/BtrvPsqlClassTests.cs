@@ -147,6 +147,28 @@ namespace BackEnd.Tests.BtrvPsqlClasses
             }
         }
 
+        [System.Runtime.InteropServices.DllImport("libc")]
+        private static extern int readlink(string pfad, byte[] ziel, int laenge);
+
+        [Fact]
+        public void Kassendatum_ueber_Btrieve_laesst_die_Tabelle_nicht_offen()
+        {
+            Schreiben("kafasql", "fakey, fadatum", "FA", 260105);
+            // offene Dateien des Prozesses in diesem Datenbankordner
+            Func<int> offen = () => Directory.GetFiles("/proc/self/fd").Count(fd =>
+            {
+                byte[] ziel = new byte[4096];
+                int n = readlink(fd, ziel, ziel.Length);
+                return n > 0 && System.Text.Encoding.UTF8.GetString(ziel, 0, n).StartsWith(sOrdner);
+            });
+            int vorher = offen();
+
+            for (int i = 0; i < 3; i++)
+                Assert.Equal("260105", BtrvPsqlClass.GetTblKafa());
+
+            Assert.Equal(vorher, offen());
+        }
+
         [Fact]
         public void VeltaTo_Tabellen_oeffnen_auch_unter_einem_Datenpfad_mit_Umlauten()
         {
