@@ -684,55 +684,55 @@ namespace BtrvPsqlClasses
            set{ if(value){_famodulimportar="1";}else{_famodulimportar="0";}}} 
        public bool famodulkdisp{get{ return bool.Parse(_famodulkdisp);} 
            set{ if(value){_famodulkdisp="1";}else{_famodulkdisp="0";}}} 
-       public bool falager{get{ return bool.Parse(_falager);} 
+       public bool falager{get{ return _falager == "1";} 
            set{ if(value){_falager="1";}else{_falager="0";}}} 
-       public bool faekvk{get{ return bool.Parse(_faekvk);} 
+       public bool faekvk{get{ return _faekvk == "1";} 
            set{ if(value){_faekvk="1";}else{_faekvk="0";}}} 
-       public bool fainveintragen{get{ return bool.Parse(_fainveintragen);} 
+       public bool fainveintragen{get{ return _fainveintragen == "1";} 
            set{ if(value){_fainveintragen="1";}else{_fainveintragen="0";}}} 
-       public bool fabestklmindpruefen{get{ return bool.Parse(_fabestklmindpruefen);} 
+       public bool fabestklmindpruefen{get{ return _fabestklmindpruefen == "1";} 
            set{ if(value){_fabestklmindpruefen="1";}else{_fabestklmindpruefen="0";}}} 
-       public bool fabestminuspruefen{get{ return bool.Parse(_fabestminuspruefen);} 
+       public bool fabestminuspruefen{get{ return _fabestminuspruefen == "1";} 
            set{ if(value){_fabestminuspruefen="1";}else{_fabestminuspruefen="0";}}} 
-       public bool famobileinv{get{ return bool.Parse(_famobileinv);} 
+       public bool famobileinv{get{ return _famobileinv == "1";} 
            set{ if(value){_famobileinv="1";}else{_famobileinv="0";}}} 
-       public bool fawelagerauswahl{get{ return bool.Parse(_fawelagerauswahl);} 
+       public bool fawelagerauswahl{get{ return _fawelagerauswahl == "1";} 
            set{ if(value){_fawelagerauswahl="1";}else{_fawelagerauswahl="0";}}} 
-       public bool faduplikatfassung{get{ return bool.Parse(_faduplikatfassung);} 
+       public bool faduplikatfassung{get{ return _faduplikatfassung == "1";} 
            set{ if(value){_faduplikatfassung="1";}else{_faduplikatfassung="0";}}} 
-       public bool fapck{get{ return bool.Parse(_fapck);} 
+       public bool fapck{get{ return _fapck == "1";} 
            set{ if(value){_fapck="1";}else{_fapck="0";}}} 
-       public bool fapckimportar{get{ return bool.Parse(_fapckimportar);} 
+       public bool fapckimportar{get{ return _fapckimportar == "1";} 
            set{ if(value){_fapckimportar="1";}else{_fapckimportar="0";}}} 
-       public bool fachipsaldeninkartei{get{ return bool.Parse(_fachipsaldeninkartei);} 
+       public bool fachipsaldeninkartei{get{ return _fachipsaldeninkartei == "1";} 
            set{ if(value){_fachipsaldeninkartei="1";}else{_fachipsaldeninkartei="0";}}} 
        /// <summary>
        /// This is stored and saved as an integer, not as a "1"/"0" flag. The same applies to
        /// fafibu.
        /// </summary>
        public int fahotel{get{ return int.Parse(_fahotel);} set{_fahotel=value.ToString();}} 
-       public bool fafidelioverbuchenrg{get{ return bool.Parse(_fafidelioverbuchenrg);} 
+       public bool fafidelioverbuchenrg{get{ return _fafidelioverbuchenrg == "1";} 
            set{ if(value){_fafidelioverbuchenrg="1";}else{_fafidelioverbuchenrg="0";}}} 
-       public bool faprotelprebenehotel{get{ return bool.Parse(_faprotelprebenehotel);} 
+       public bool faprotelprebenehotel{get{ return _faprotelprebenehotel == "1";} 
            set{ if(value){_faprotelprebenehotel="1";}else{_faprotelprebenehotel="0";}}} 
-       public bool fahotelverbuchenki{get{ return bool.Parse(_fahotelverbuchenki);} 
+       public bool fahotelverbuchenki{get{ return _fahotelverbuchenki == "1";} 
            set{ if(value){_fahotelverbuchenki="1";}else{_fahotelverbuchenki="0";}}} 
-       public bool fahotelverbuart{get{ return bool.Parse(_fahotelverbuart);} 
+       public bool fahotelverbuart{get{ return _fahotelverbuart == "1";} 
            set{ if(value){_fahotelverbuart="1";}else{_fahotelverbuart="0";}}} 
-       public bool fahotelcheckoutpruef{get{ return bool.Parse(_fahotelcheckoutpruef);} 
+       public bool fahotelcheckoutpruef{get{ return _fahotelcheckoutpruef == "1";} 
            set{ if(value){_fahotelcheckoutpruef="1";}else{_fahotelcheckoutpruef="0";}}} 
        public int fafibu{get{ return int.Parse(_fafibu);} set{_fafibu=value.ToString();}} 
-       public bool fasammelrgart{get{ return bool.Parse(_fasammelrgart);} 
+       public bool fasammelrgart{get{ return _fasammelrgart == "1";} 
            set{ if(value){_fasammelrgart="1";}else{_fasammelrgart="0";}}} 
-       public bool fasammelrgvonbisdat{get{ return bool.Parse(_fasammelrgvonbisdat);} 
+       public bool fasammelrgvonbisdat{get{ return _fasammelrgvonbisdat == "1";} 
            set{ if(value){_fasammelrgvonbisdat="1";}else{_fasammelrgvonbisdat="0";}}} 
-       public bool fasammelraufzi{get{ return bool.Parse(_fasammelraufzi);} 
+       public bool fasammelraufzi{get{ return _fasammelraufzi == "1";} 
            set{ if(value){_fasammelraufzi="1";}else{_fasammelraufzi="0";}}} 
-       public bool fabetriebsverwaltung{get{ return bool.Parse(_fabetriebsverwaltung);} 
+       public bool fabetriebsverwaltung{get{ return _fabetriebsverwaltung == "1";} 
            set{ if(value){_fabetriebsverwaltung="1";}else{_fabetriebsverwaltung="0";}}} 
-       public bool fabetriebsart{get{ return bool.Parse(_fabetriebsart);} 
+       public bool fabetriebsart{get{ return _fabetriebsart == "1";} 
            set{ if(value){_fabetriebsart="1";}else{_fabetriebsart="0";}}} 
-       public bool fafilialverwimportla{get{ return bool.Parse(_fafilialverwimportla);} 
+       public bool fafilialverwimportla{get{ return _fafilialverwimportla == "1";} 
            set{ if(value){_fafilialverwimportla="1";}else{_fafilialverwimportla="0";}}} 
        /// <summary>
        /// Password fields are held and written back as plain strings, with the same trim-on-read
@@ -766,11 +766,11 @@ namespace BtrvPsqlClasses
        public int fascprozvonpreis1{get{ return int.Parse(_fascprozvonpreis1);} set{_fascprozvonpreis1=value.ToString();}} 
        public int favwprozvonpreis1{get{ return int.Parse(_favwprozvonpreis1);} set{_favwprozvonpreis1=value.ToString();}} 
        public int fafaprozvonpreis1{get{ return int.Parse(_fafaprozvonpreis1);} set{_fafaprozvonpreis1=value.ToString();}} 
-       public bool fagasort{get{ return bool.Parse(_fagasort);} 
+       public bool fagasort{get{ return _fagasort == "1";} 
            set{ if(value){_fagasort="1";}else{_fagasort="0";}}} 
-       public bool faarsort{get{ return bool.Parse(_faarsort);} 
+       public bool faarsort{get{ return _faarsort == "1";} 
            set{ if(value){_faarsort="1";}else{_faarsort="0";}}} 
-       public bool fajederaufjedentisch{get{ return bool.Parse(_fajederaufjedentisch);} 
+       public bool fajederaufjedentisch{get{ return _fajederaufjedentisch == "1";} 
            set{ if(value){_fajederaufjedentisch="1";}else{_fajederaufjedentisch="0";}}} 
        /// <summary>
        /// This is parsed and saved as long rather than int, so values above int range survive a
@@ -778,28 +778,28 @@ namespace BtrvPsqlClasses
        /// </summary>
        public long fatinrv{get{ return long.Parse(_fatinrv);} set{_fatinrv=value.ToString();}} 
        public long fatinrb{get{ return long.Parse(_fatinrb);} set{_fatinrb=value.ToString();}} 
-       public bool farefreshtischart{get{ return bool.Parse(_farefreshtischart);} 
+       public bool farefreshtischart{get{ return _farefreshtischart == "1";} 
            set{ if(value){_farefreshtischart="1";}else{_farefreshtischart="0";}}} 
-       public bool faposregetr{get{ return bool.Parse(_faposregetr);} 
+       public bool faposregetr{get{ return _faposregetr == "1";} 
            set{ if(value){_faposregetr="1";}else{_faposregetr="0";}}} 
-       public bool faposzwregetr{get{ return bool.Parse(_faposzwregetr);} 
+       public bool faposzwregetr{get{ return _faposzwregetr == "1";} 
            set{ if(value){_faposzwregetr="1";}else{_faposzwregetr="0";}}} 
        /// <summary>
        /// This is a whole-number field. The setter stores the value, and Save writes it back with
        /// int.Parse.
        /// </summary>
        public int faduplikatabbetrag{get{ return int.Parse(_faduplikatabbetrag);} set{_faduplikatabbetrag=value.ToString();}} 
-       public bool fatischueb{get{ return bool.Parse(_fatischueb);} 
+       public bool fatischueb{get{ return _fatischueb == "1";} 
            set{ if(value){_fatischueb="1";}else{_fatischueb="0";}}} 
-       public bool faumsatzueb{get{ return bool.Parse(_faumsatzueb);} 
+       public bool faumsatzueb{get{ return _faumsatzueb == "1";} 
            set{ if(value){_faumsatzueb="1";}else{_faumsatzueb="0";}}} 
        public long faersterstischkartei{get{ return long.Parse(_faersterstischkartei);} set{_faersterstischkartei=value.ToString();}} 
        public long faerstertischname{get{ return long.Parse(_faerstertischname);} set{_faerstertischname=value.ToString();}} 
-       public bool fapreis1verw{get{ return bool.Parse(_fapreis1verw);} 
+       public bool fapreis1verw{get{ return _fapreis1verw == "1";} 
            set{ if(value){_fapreis1verw="1";}else{_fapreis1verw="0";}}} 
-       public bool faswitchmwebene{get{ return bool.Parse(_faswitchmwebene);} 
+       public bool faswitchmwebene{get{ return _faswitchmwebene == "1";} 
            set{ if(value){_faswitchmwebene="1";}else{_faswitchmwebene="0";}}} 
-       public bool fatibarformular{get{ return bool.Parse(_fatibarformular);} 
+       public bool fatibarformular{get{ return _fatibarformular == "1";} 
            set{ if(value){_fatibarformular="1";}else{_fatibarformular="0";}}} 
        public string fakiformular{get{return _fakiformular.Trim();} set{_fakiformular=value;}} 
        public int fazeitstartarnr{get{ return int.Parse(_fazeitstartarnr);} set{_fazeitstartarnr=value.ToString();}} 
@@ -814,7 +814,7 @@ namespace BtrvPsqlClasses
        public int faomletztegaaendtime{get{ return int.Parse(_faomletztegaaendtime);} set{_faomletztegaaendtime=value.ToString();}} 
        public int faomletztebdaenddate{get{ return int.Parse(_faomletztebdaenddate);} set{_faomletztebdaenddate=value.ToString();}} 
        public int faomletztebdaendtime{get{ return int.Parse(_faomletztebdaendtime);} set{_faomletztebdaendtime=value.ToString();}} 
-       public bool fabonierlimit{get{ return bool.Parse(_fabonierlimit);} 
+       public bool fabonierlimit{get{ return _fabonierlimit == "1";} 
            set{ if(value){_fabonierlimit="1";}else{_fabonierlimit="0";}}} 
        /// <summary>
        /// Unlike the int fields, this getter goes through clsHelp.GetDouble with 0 as its second
@@ -834,96 +834,96 @@ namespace BtrvPsqlClasses
        public double fabonlimtinr 
        {get{ return clsHelp.GetDouble(_fabonlimtinr,0);} set{_fabonlimtinr=value.ToString();}} 
        public string fabonlimzakurz{get{return _fabonlimzakurz.Trim();} set{_fabonlimzakurz=value;}} 
-       public bool fabdabrwg{get{ return bool.Parse(_fabdabrwg);} 
+       public bool fabdabrwg{get{ return _fabdabrwg == "1";} 
            set{ if(value){_fabdabrwg="1";}else{_fabdabrwg="0";}}} 
-       public bool fabdabrstornobons{get{ return bool.Parse(_fabdabrstornobons);} 
+       public bool fabdabrstornobons{get{ return _fabdabrstornobons == "1";} 
            set{ if(value){_fabdabrstornobons="1";}else{_fabdabrstornobons="0";}}} 
-       public bool fabdabrbedentgelt{get{ return bool.Parse(_fabdabrbedentgelt);} 
+       public bool fabdabrbedentgelt{get{ return _fabdabrbedentgelt == "1";} 
            set{ if(value){_fabdabrbedentgelt="1";}else{_fabdabrbedentgelt="0";}}} 
-       public bool fabdabrzeiterfassung{get{ return bool.Parse(_fabdabrzeiterfassung);} 
+       public bool fabdabrzeiterfassung{get{ return _fabdabrzeiterfassung == "1";} 
            set{ if(value){_fabdabrzeiterfassung="1";}else{_fabdabrzeiterfassung="0";}}} 
-       public bool fabdabrhausbelege{get{ return bool.Parse(_fabdabrhausbelege);} 
+       public bool fabdabrhausbelege{get{ return _fabdabrhausbelege == "1";} 
            set{ if(value){_fabdabrhausbelege="1";}else{_fabdabrhausbelege="0";}}} 
-       public bool fabdabrzimmersumme{get{ return bool.Parse(_fabdabrzimmersumme);} 
+       public bool fabdabrzimmersumme{get{ return _fabdabrzimmersumme == "1";} 
            set{ if(value){_fabdabrzimmersumme="1";}else{_fabdabrzimmersumme="0";}}} 
-       public bool fabdabrfile{get{ return bool.Parse(_fabdabrfile);} 
+       public bool fabdabrfile{get{ return _fabdabrfile == "1";} 
            set{ if(value){_fabdabrfile="1";}else{_fabdabrfile="0";}}} 
-       public bool fabdabristeingabe{get{ return bool.Parse(_fabdabristeingabe);} 
+       public bool fabdabristeingabe{get{ return _fabdabristeingabe == "1";} 
            set{ if(value){_fabdabristeingabe="1";}else{_fabdabristeingabe="0";}}} 
-       public bool fabdabristeingabe1x{get{ return bool.Parse(_fabdabristeingabe1x);} 
+       public bool fabdabristeingabe1x{get{ return _fabdabristeingabe1x == "1";} 
            set{ if(value){_fabdabristeingabe1x="1";}else{_fabdabristeingabe1x="0";}}} 
-       public bool fabdabrzusammenf{get{ return bool.Parse(_fabdabrzusammenf);} 
+       public bool fabdabrzusammenf{get{ return _fabdabrzusammenf == "1";} 
            set{ if(value){_fabdabrzusammenf="1";}else{_fabdabrzusammenf="0";}}} 
        /// <summary>
        /// This is an integer value, stored and saved with int.Parse like the other numeric
        /// settings.
        /// </summary>
        public int fadatum{get{ return int.Parse(_fadatum);} set{_fadatum=value.ToString();}} 
-       public bool fataart{get{ return bool.Parse(_fataart);} 
+       public bool fataart{get{ return _fataart == "1";} 
            set{ if(value){_fataart="1";}else{_fataart="0";}}} 
        public int fatauhrz{get{ return int.Parse(_fatauhrz);} set{_fatauhrz=value.ToString();}} 
-       public bool fatabdabr{get{ return bool.Parse(_fatabdabr);} 
+       public bool fatabdabr{get{ return _fatabdabr == "1";} 
            set{ if(value){_fatabdabr="1";}else{_fatabdabr="0";}}} 
-       public bool fatabdabrcopies{get{ return bool.Parse(_fatabdabrcopies);} 
+       public bool fatabdabrcopies{get{ return _fatabdabrcopies == "1";} 
            set{ if(value){_fatabdabrcopies="1";}else{_fatabdabrcopies="0";}}} 
-       public bool fatabdabrdetails{get{ return bool.Parse(_fatabdabrdetails);} 
+       public bool fatabdabrdetails{get{ return _fatabdabrdetails == "1";} 
            set{ if(value){_fatabdabrdetails="1";}else{_fatabdabrdetails="0";}}} 
-       public bool fatatagesabdrucken{get{ return bool.Parse(_fatatagesabdrucken);} 
+       public bool fatatagesabdrucken{get{ return _fatatagesabdrucken == "1";} 
            set{ if(value){_fatatagesabdrucken="1";}else{_fatatagesabdrucken="0";}}} 
-       public bool fatatibar{get{ return bool.Parse(_fatatibar);} 
+       public bool fatatibar{get{ return _fatatibar == "1";} 
            set{ if(value){_fatatibar="1";}else{_fatatibar="0";}}} 
-       public bool fatatibardrucken{get{ return bool.Parse(_fatatibardrucken);} 
+       public bool fatatibardrucken{get{ return _fatatibardrucken == "1";} 
            set{ if(value){_fatatibardrucken="1";}else{_fatatibardrucken="0";}}} 
-       public bool fatabon0{get{ return bool.Parse(_fatabon0);} 
+       public bool fatabon0{get{ return _fatabon0 == "1";} 
            set{ if(value){_fatabon0="1";}else{_fatabon0="0";}}} 
        public int fatawsnr{get{ return int.Parse(_fatawsnr);} set{_fatawsnr=value.ToString();}} 
        public string fataderzeitbeiwsnr{get{return _fataderzeitbeiwsnr.Trim();} set{_fataderzeitbeiwsnr=value;}} 
-       public bool fataprogende{get{ return bool.Parse(_fataprogende);} 
+       public bool fataprogende{get{ return _fataprogende == "1";} 
            set{ if(value){_fataprogende="1";}else{_fataprogende="0";}}} 
        public string fataprotokollkette{get{return _fataprotokollkette.Trim();} set{_fataprotokollkette=value;}} 
-       public bool fatasteuerauswertung{get{ return bool.Parse(_fatasteuerauswertung);} 
+       public bool fatasteuerauswertung{get{ return _fatasteuerauswertung == "1";} 
            set{ if(value){_fatasteuerauswertung="1";}else{_fatasteuerauswertung="0";}}} 
-       public bool fatahideneutral{get{ return bool.Parse(_fatahideneutral);} 
+       public bool fatahideneutral{get{ return _fatahideneutral == "1";} 
            set{ if(value){_fatahideneutral="1";}else{_fatahideneutral="0";}}} 
-       public bool fatatioffen{get{ return bool.Parse(_fatatioffen);} 
+       public bool fatatioffen{get{ return _fatatioffen == "1";} 
            set{ if(value){_fatatioffen="1";}else{_fatatioffen="0";}}} 
-       public bool fatalisteoffeneti{get{ return bool.Parse(_fatalisteoffeneti);} 
+       public bool fatalisteoffeneti{get{ return _fatalisteoffeneti == "1";} 
            set{ if(value){_fatalisteoffeneti="1";}else{_fatalisteoffeneti="0";}}} 
-       public bool fatastornobons{get{ return bool.Parse(_fatastornobons);} 
+       public bool fatastornobons{get{ return _fatastornobons == "1";} 
            set{ if(value){_fatastornobons="1";}else{_fatastornobons="0";}}} 
-       public bool fatazi{get{ return bool.Parse(_fatazi);} 
+       public bool fatazi{get{ return _fatazi == "1";} 
            set{ if(value){_fatazi="1";}else{_fatazi="0";}}} 
-       public bool fataziprorg{get{ return bool.Parse(_fataziprorg);} 
+       public bool fataziprorg{get{ return _fataziprorg == "1";} 
            set{ if(value){_fataziprorg="1";}else{_fataziprorg="0";}}} 
-       public bool fatabd{get{ return bool.Parse(_fatabd);} 
+       public bool fatabd{get{ return _fatabd == "1";} 
            set{ if(value){_fatabd="1";}else{_fatabd="0";}}} 
-       public bool fatabdeigeneseite{get{ return bool.Parse(_fatabdeigeneseite);} 
+       public bool fatabdeigeneseite{get{ return _fatabdeigeneseite == "1";} 
            set{ if(value){_fatabdeigeneseite="1";}else{_fatabdeigeneseite="0";}}} 
-       public bool fataausgprobetrstand{get{ return bool.Parse(_fataausgprobetrstand);} 
+       public bool fataausgprobetrstand{get{ return _fataausgprobetrstand == "1";} 
            set{ if(value){_fataausgprobetrstand="1";}else{_fataausgprobetrstand="0";}}} 
-       public bool fataverbuchenhotel{get{ return bool.Parse(_fataverbuchenhotel);} 
+       public bool fataverbuchenhotel{get{ return _fataverbuchenhotel == "1";} 
            set{ if(value){_fataverbuchenhotel="1";}else{_fataverbuchenhotel="0";}}} 
-       public bool fataverbuchenhotelrz{get{ return bool.Parse(_fataverbuchenhotelrz);} 
+       public bool fataverbuchenhotelrz{get{ return _fataverbuchenhotelrz == "1";} 
            set{ if(value){_fataverbuchenhotelrz="1";}else{_fataverbuchenhotelrz="0";}}} 
-       public bool fazeiterfassung{get{ return bool.Parse(_fazeiterfassung);} 
+       public bool fazeiterfassung{get{ return _fazeiterfassung == "1";} 
            set{ if(value){_fazeiterfassung="1";}else{_fazeiterfassung="0";}}} 
        public string fawgprotokollkette{get{return _fawgprotokollkette.Trim();} set{_fawgprotokollkette=value;}} 
-       public bool fazabetrag0anfuehren{get{ return bool.Parse(_fazabetrag0anfuehren);} 
+       public bool fazabetrag0anfuehren{get{ return _fazabetrag0anfuehren == "1";} 
            set{ if(value){_fazabetrag0anfuehren="1";}else{_fazabetrag0anfuehren="0";}}} 
-       public bool fapauschprebene{get{ return bool.Parse(_fapauschprebene);} 
+       public bool fapauschprebene{get{ return _fapauschprebene == "1";} 
            set{ if(value){_fapauschprebene="1";}else{_fapauschprebene="0";}}} 
        public int famodulfilverwanzfil{get{ return int.Parse(_famodulfilverwanzfil);} set{_famodulfilverwanzfil=value.ToString();}} 
        public bool famodulfibu_bmd{get{ return bool.Parse(_famodulfibu_bmd);} 
            set{ if(value){_famodulfibu_bmd="1";}else{_famodulfibu_bmd="0";}}} 
        public int famodulfunkccanschl{get{ return int.Parse(_famodulfunkccanschl);} set{_famodulfunkccanschl=value.ToString();}} 
-       public bool fakdispbonsofortdr{get{ return bool.Parse(_fakdispbonsofortdr);} 
+       public bool fakdispbonsofortdr{get{ return _fakdispbonsofortdr == "1";} 
            set{ if(value){_fakdispbonsofortdr="1";}else{_fakdispbonsofortdr="0";}}} 
        public bool famodulcc_elpay{get{ return bool.Parse(_famodulcc_elpay);} 
            set{ if(value){_famodulcc_elpay="1";}else{_famodulcc_elpay="0";}}} 
        public string fafilenamelogo{get{return _fafilenamelogo.Trim();} set{_fafilenamelogo=value;}} 
        public bool famodulimportga{get{ return bool.Parse(_famodulimportga);} 
            set{ if(value){_famodulimportga="1";}else{_famodulimportga="0";}}} 
-       public bool faimportga{get{ return bool.Parse(_faimportga);} 
+       public bool faimportga{get{ return _faimportga == "1";} 
            set{ if(value){_faimportga="1";}else{_faimportga="0";}}} 
        public bool famodulhot_hs3{get{ return bool.Parse(_famodulhot_hs3);} 
            set{ if(value){_famodulhot_hs3="1";}else{_famodulhot_hs3="0";}}} 
@@ -931,22 +931,22 @@ namespace BtrvPsqlClasses
            set{ if(value){_famodulfunk_spwp="1";}else{_famodulfunk_spwp="0";}}} 
        public bool famodulchip_gantner2{get{ return bool.Parse(_famodulchip_gantner2);} 
            set{ if(value){_famodulchip_gantner2="1";}else{_famodulchip_gantner2="0";}}} 
-       public bool fatibar989formular{get{ return bool.Parse(_fatibar989formular);} 
+       public bool fatibar989formular{get{ return _fatibar989formular == "1";} 
            set{ if(value){_fatibar989formular="1";}else{_fatibar989formular="0";}}} 
        public bool famodulgutschein{get{ return bool.Parse(_famodulgutschein);} 
            set{ if(value){_famodulgutschein="1";}else{_famodulgutschein="0";}}} 
        public bool famodulgutsch_eguma{get{ return bool.Parse(_famodulgutsch_eguma);} 
            set{ if(value){_famodulgutsch_eguma="1";}else{_famodulgutsch_eguma="0";}}} 
-       public bool fafilialverwexportbd{get{ return bool.Parse(_fafilialverwexportbd);} 
+       public bool fafilialverwexportbd{get{ return _fafilialverwexportbd == "1";} 
            set{ if(value){_fafilialverwexportbd="1";}else{_fafilialverwexportbd="0";}}} 
        public bool famodulmarketing{get{ return bool.Parse(_famodulmarketing);} 
            set{ if(value){_famodulmarketing="1";}else{_famodulmarketing="0";}}} 
-       public bool famarketing{get{ return bool.Parse(_famarketing);} 
+       public bool famarketing{get{ return _famarketing == "1";} 
            set{ if(value){_famarketing="1";}else{_famarketing="0";}}} 
        public string fatischplanaenderung{get{return _fatischplanaenderung.Trim();} set{_fatischplanaenderung=value;}} 
-       public bool faprotmengekomma{get{ return bool.Parse(_faprotmengekomma);} 
+       public bool faprotmengekomma{get{ return _faprotmengekomma == "1";} 
            set{ if(value){_faprotmengekomma="1";}else{_faprotmengekomma="0";}}} 
-       public bool faprotbetragkomma{get{ return bool.Parse(_faprotbetragkomma);} 
+       public bool faprotbetragkomma{get{ return _faprotbetragkomma == "1";} 
            set{ if(value){_faprotbetragkomma="1";}else{_faprotbetragkomma="0";}}} 
 
 

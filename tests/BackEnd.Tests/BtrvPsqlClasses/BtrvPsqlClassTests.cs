@@ -70,6 +70,21 @@ namespace BackEnd.Tests.BtrvPsqlClasses
         }
 
         [Fact]
+        public void Schalter_der_Firma_lesen_sich_nach_dem_Laden_und_Setzen()
+        {
+            Schreiben("kafasql", "fakey, fatischueb, faumsatzueb, fatabdabr", "FA", 1, 0, 1);
+
+            clskafasql firma = BtrvPsqlClass.GetKafa();
+            Assert.True(firma.fatischueb);
+            Assert.False(firma.faumsatzueb);
+            Assert.True(firma.fatabdabr);
+            firma.fatischueb = false;
+            firma.faumsatzueb = true;
+            Assert.False(firma.fatischueb);
+            Assert.True(firma.faumsatzueb);
+        }
+
+        [Fact]
         public void Ohne_Zeile_geben_die_Leser_null()
         {
             Assert.Null(BtrvPsqlClass.GetKafa());
