@@ -197,7 +197,7 @@ namespace KassePelrivexBoniersystem
                             ResetMengenEingabe();
                             return;
                         }
-                        if (!decimal.TryParse(sTest[1], out i))
+                        if (!long.TryParse(sTest[1], out _))
                         {
                             if (eingabeMenge)
                             {
@@ -243,9 +243,8 @@ namespace KassePelrivexBoniersystem
                     // Set before the command is written so the other handlers' guards refuse input
                     // while the booking is pending.
                     isBonierungAktiv = true;
-                    // The price part must be a whole number. A part like "3.50" makes long.Parse
-                    // throw, and the catch below logs it and shows the message. D13 pads to 13
-                    // digits, so "350" becomes "0000000000350".
+                    // The price part must be a whole number; a part like "3.50" was discarded
+                    // above. D13 pads to 13 digits, so "350" becomes "0000000000350".
                     string sTmpEinz = string.Format("{0:D13}", long.Parse((sTest[1])));
                         WriteBonierungToCode(sBereich, iMenge, sTmpEinz, string.Empty, 0);
                         ResetMengenEingabe();

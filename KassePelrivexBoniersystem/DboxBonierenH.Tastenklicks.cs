@@ -168,7 +168,7 @@ namespace KassePelrivexBoniersystem {
                             return;
                         }
 
-                        if (!decimal.TryParse(txtSplit[1], out dVal)) {
+                        if (!Int64.TryParse(txtSplit[1], out _)) {
                             if (eingabeMenge) {
                                 ResetMengenEingabe();
                                 return;
@@ -209,9 +209,8 @@ namespace KassePelrivexBoniersystem {
                         // the window locked.
                         isBonierungAktiv = true;
 
-                        // The article number is sent as 13 digits with leading zeros. A
-                        // non-numeric part after "x" makes Int64.Parse throw, and the catch below
-                        // handles it.
+                        // The article number is sent as 13 digits with leading zeros. The part
+                        // after "x" was checked above as a whole number.
                         string Artnummer = string.Format("{0:D13}", Int64.Parse(txtSplit[1]));
                         WriteBonierungToCode(vorzeichen, iMenge, Artnummer, string.Empty, 0);
 
