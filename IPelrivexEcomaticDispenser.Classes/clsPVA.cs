@@ -14,13 +14,12 @@ namespace IPelrivexEcomaticDispenser.Classes
         /// Pour acknowledgement: the 22-character header plus val appended unchanged, with no
         /// length or padding applied.
         /// </summary>
-        public clsPVA(string val)
+        public clsPVA(string auditnumber, string val)
         {
             this._messagename = "PVA";
             this._timestamp = clsHelp.GetTimeStampFormated();
-            // This takes a new sequence number and does not reuse the number of the PVR being
-            // acknowledged.
-            this._auditnumber = clsHelp.GetAuditnumber();
+            // The acknowledgement carries the number of the PVR it acknowledges.
+            this._auditnumber = auditnumber;
             this._pvaversion = "000";
             this._validation = val;
         }

@@ -36,6 +36,16 @@ namespace BackEnd.Tests.Foundation
         }
 
         [Fact]
+        public void PVA_quittiert_mit_der_Nummer_der_PVR()
+        {
+            clsHelp.Auditnumber = 40;
+            var pvr = new clsPVR("PVR" + "20261214120000" + "07" + "000" + "2" + "3" + "+05");
+            string pva = new clsPVA(pvr.Auditnumber, "1").ToString();
+            Assert.StartsWith("PVA", pva);
+            Assert.Equal("07" + "000" + "1", pva.Substring(17));
+        }
+
+        [Fact]
         public void DIM_wird_gelesen_und_Status_als_Text_geliefert()
         {
             string dim = "DIM" + "20261214120000" + "07" + "000" + "042"
