@@ -144,19 +144,22 @@ namespace KABDSQL
 
                 retval = formKABDSQL.help.BtrvRec[clsKahelp.Table.kabdsql].Read(Operation.GetEqual);
                 // Positions on the current short code first, then steps one record back in key
-                // order; a failed read throws and leaves locSatz empty, which is then passed to
-                // the lock call.
+                // order; when no record lies before it, or a read throws, the form stays on the
+                // current record and keeps its lock.
                 retval = formKABDSQL.help.BtrvRec[clsKahelp.Table.kabdsql].Read(Operation.GetPrevious);
+                if (retval != 0) return;
 
                 locSatz = formKABDSQL.help.BtrvRec[clsKahelp.Table.kabdsql]["bdsqlkurz"].ToString();
             }
             catch (BtLib.Exception ex)
             {
                 formKABDSQL.help.log.Show_MessageBox_BtrieveException(kalog.clsKalog.enumTabellen.tabKABDSQL, ex, MessageBoxButtons.OK);
+                return;
             }
             catch (System.Exception Ex)
             {
                 formKABDSQL.help.log.Show_MessageBox_Exception(kalog.clsKalog.enumTabellen.tabKABDSQL, Ex, MessageBoxButtons.OK);
+                return;
             }
 
             // Lock the target record before releasing the current one, so the form never holds no
@@ -187,16 +190,19 @@ namespace KABDSQL
                 // Same pattern as the back button: position on the current short code, then step
                 // to the next record in key order.
                 retval = formKABDSQL.help.BtrvRec[clsKahelp.Table.kabdsql].Read(Operation.GetNext);
+                if (retval != 0) return;
 
                 locSatz = formKABDSQL.help.BtrvRec[clsKahelp.Table.kabdsql]["bdsqlkurz"].ToString();
             }
             catch (BtLib.Exception ex)
             {
                 formKABDSQL.help.log.Show_MessageBox_BtrieveException(kalog.clsKalog.enumTabellen.tabKABDSQL, ex, MessageBoxButtons.OK);
+                return;
             }
             catch (System.Exception Ex)
             {
                 formKABDSQL.help.log.Show_MessageBox_Exception(kalog.clsKalog.enumTabellen.tabKABDSQL, Ex, MessageBoxButtons.OK);
+                return;
             }
 
             // Acquire the new lock before deleting the old one; on failure nothing changes and the

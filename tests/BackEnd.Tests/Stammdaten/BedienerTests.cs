@@ -1,11 +1,14 @@
 using System;
+using System.Data;
 using System.IO;
 using System.Linq;
+using System.Reflection;
 using System.Windows.Forms;
 using BackEnd.Tests.DorraVo;
 using Infragistics.Win.UltraWinEditors;
 using Infragistics.Win.UltraWinGrid;
 using KABDSQL;
+using Pervasive.Data.SqlClient;
 using Xunit;
 using static BackEnd.Tests.Stammdaten.Zugriff;
 using static BackEnd.Tests.DorraVo.Maskenbedienung;
@@ -34,6 +37,17 @@ namespace BackEnd.Tests.Stammdaten
         private static object Wert(BackOfficeDatenbank db, string sql, params object[] werte)
         {
             return Zugriff.Wert(db.SqlHandler.con, sql, werte);
+        }
+
+        // SQL, das der Pervasive-Dialekt nicht kennt, direkt an den SQLite-Speicher hinter der Verbindung
+        private static void Speicher(BackOfficeDatenbank db, string sql)
+        {
+            IDbConnection roh = (IDbConnection)typeof(PsqlConnection).GetField("Sqlite", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(db.SqlHandler.con);
+            using (IDbCommand cmd = roh.CreateCommand())
+            {
+                cmd.CommandText = sql;
+                cmd.ExecuteNonQuery();
+            }
         }
 
         private static void Eingeben(formKABDSQLdetails f, string kurz, string name, string code)
@@ -242,6 +256,42 @@ namespace BackEnd.Tests.Stammdaten
                 Assert.False(bedienung.Notbremse);
                 Assert.Equal("Anna", Wert(db, "SELECT RTRIM(bdsqlname) FROM kabdsql WHERE bdsqlkurz = 12"));
                 Assert.Equal(2, Convert.ToInt32(Wert(db, "SELECT locksqlwsnr FROM kalocksql WHERE locksqlkey = 'BD0012'")));
+            }
+        }
+
+        [Fact]
+        public void Zurueckblaettern_bei_Lesefehler_oder_ohne_vorherigen_Bediener_bleibt_auf_dem_Bediener_und_seiner_Sperre()
+        {
+            using (BackOfficeDatenbank db = Datenbank())
+            using (Maskenbedienung bedienung = new Maskenbedienung())
+            {
+                Bediener(db, 11, "Anna", "4711");
+                Bediener(db, 12, "Berta", "4712");
+                string nachLesefehler = null, nachErstem = null;
+                object sperrenNachLesefehler = null, sperrenNachErstem = null;
+                const string SPERREN = "SELECT GROUP_CONCAT(RTRIM(locksqlkey)) FROM kalocksql";
+                bedienung.Bei<formKABDSQL>(f => { Zeile(f, 1); Klick(f, "ubtnBearbeiten"); })
+                    // die Tabelle ist beim Lesen nicht erreichbar
+                    .Bei<formKABDSQLdetails>(f => { Speicher(db, "ALTER TABLE kabdsql RENAME TO kabdsql_weg"); Klick(f, "ubtnZurueck"); })
+                    .Meldung("no such table")
+                    .Oben<formKABDSQLdetails>(f =>
+                    {
+                        Speicher(db, "ALTER TABLE kabdsql_weg RENAME TO kabdsql");
+                        nachLesefehler = Feld<TextBox>(f, "xtbKurzbez").Text;
+                        sperrenNachLesefehler = Wert(db, SPERREN);
+                        // ein anderer Arbeitsplatz löscht den Bediener davor: 12 ist nun der erste
+                        Ausfuehren(db.SqlHandler.con, "DELETE FROM kabdsql WHERE bdsqlkurz = 11");
+                        Klick(f, "ubtnZurueck");
+                    })
+                    .Oben<formKABDSQLdetails>(f => { nachErstem = Feld<TextBox>(f, "xtbKurzbez").Text; sperrenNachErstem = Wert(db, SPERREN); f.Close(); })
+                    .Oben<formKABDSQL>(f => f.Close());
+                db.SqlHandler.ShowBediener(false, "");
+
+                Assert.False(bedienung.Notbremse);
+                Assert.Equal("12", nachLesefehler);
+                Assert.Equal("BD0012", sperrenNachLesefehler);
+                Assert.Equal("12", nachErstem);
+                Assert.Equal("BD0012", sperrenNachErstem);
             }
         }
 
