@@ -515,14 +515,18 @@ namespace Tischplan
         #endregion
 
         #region Tisch_MouseHover
+        // One tooltip for all tables, made on the first hover and disposed with the form.
+        private ToolTip tisch_tooltip;
+
         private void Tisch_MouseHover(Object sender, EventArgs e)
         {
             if(bTischreservierung == true)
             {
                 if (((clsTischButton)sender).Reservierungen.Count > 0)
                 {
-                    // A new tooltip is created on each hover, with a 20-second display time.
-                    ToolTip tisch_tooltip = new ToolTip();
+                    // One tooltip serves every hover, with a 20-second display time.
+                    if (tisch_tooltip == null)
+                        tisch_tooltip = new ToolTip(components);
                     tisch_tooltip.IsBalloon = true;
                     tisch_tooltip.InitialDelay = 0;
                     tisch_tooltip.ToolTipIcon = ToolTipIcon.Info;

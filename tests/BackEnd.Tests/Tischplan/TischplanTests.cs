@@ -270,6 +270,34 @@ namespace BackEnd.Tests.Tischplan
         }
 
         [Fact]
+        public void Wiederholtes_Verweilen_auf_einem_reservierten_Tisch_nutzt_einen_Tooltip_der_Maske()
+        {
+            using (BackOfficeDatenbank db = Datenbank())
+            using (Maskenbedienung bedienung = new Maskenbedienung())
+            {
+                Raum(db, 1, "Restaurant", 11);
+                Reservierung(db, 11, DateTime.Today, "A");
+                List<ToolTip> tooltips = null;
+                string text = null;
+                bedienung.Bei<formTischplan>(f =>
+                {
+                    Button tisch = Tisch(f, 11);
+                    for (int i = 0; i < 3; i++)
+                        typeof(Control).GetMethod("OnMouseHover", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(tisch, new object[] { EventArgs.Empty });
+                    tooltips = Feld<System.ComponentModel.IContainer>(f, "components").Components.OfType<ToolTip>().ToList();
+                    text = tooltips.Count == 1 ? tooltips[0].GetToolTip(tisch) : null;
+                    f.Close();
+                });
+                db.SqlHandler.ShowTischplan(false, true, false, TISCHPLAN);
+
+                Assert.False(bedienung.Notbremse);
+                // ein Tooltip, den die Maske beim Schließen mit freigibt, statt eines neuen je Verweilen
+                Assert.Single(tooltips);
+                Assert.Contains("Herr Muster", text);
+            }
+        }
+
+        [Fact]
         public void Ohne_Eingabe_meldet_der_Zeitgeber_ab_nur_nicht_mit_Kellnerschloss()
         {
             using (BackOfficeDatenbank db = Datenbank())
