@@ -108,11 +108,12 @@ namespace KassePelrivexBoniersystem
         {
             if (this.lstBediener.SelectedItems.Count > 0)
             {
-                // Staff number 0 counts as no selection: a message is shown and the dialog closes
-                // without writing a result.
+                // Staff number 0 counts as no selection: a message is shown and the dialog stays
+                // open, as it does when nothing is selected.
                 if (this.bedSelection == 0)
                 {
                     MessageBox.Show("Sie haben keinen Bediener ausgewählt");
+                    return;
                 }
                 else
                 {
