@@ -453,14 +453,19 @@ namespace KassePelrivexBoniersystem
                                 string waehrung1 = "EUR";
                                 if (clsVariablen.schweiz)
                                     waehrung1 = "CHF";
-                                // If this call succeeds, neither callback is posted, so trxOK and
-                                // trxNotOK both stay false and OK writes no result.
                                 if (!clsVariablen.PepperHandler.EftTrx("0", waehrung1 , trackpresence, trxRefNbrIn, 0,cardinformation))
                                 {
                                     if (this.InvokeRequired)
                                         this.BeginInvoke(new PepperTrxUnSuccessDelegate(this.TrxUnSuccess));
                                     else
                                         this.TrxUnSuccess();
+                                }
+                                else
+                                {
+                                    if (this.InvokeRequired)
+                                        this.BeginInvoke(new PepperTrxSuccessDelegate(this.TrxSuccess));
+                                    else
+                                        this.TrxSuccess();
                                 }
                             }
                             else
