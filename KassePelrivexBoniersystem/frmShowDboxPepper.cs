@@ -486,6 +486,7 @@ namespace KassePelrivexBoniersystem
                             if (clsVariablen.PepperHandler.EftOpen())
                             {
                                 StartAbbuchung();
+                                return;
                             }
                             else
                             {
