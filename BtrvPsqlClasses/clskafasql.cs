@@ -980,7 +980,7 @@ namespace BtrvPsqlClasses
             _rec = rec;
 
             // If one lookup or ToString throws, the remaining assignments are skipped and the
-            // exception is dropped. Earlier fields then hold the new record's values, and later
+            // exception is passed on. Earlier fields then hold the new record's values, and later
             // ones keep their previous values, or null on first load.
             try
             {
@@ -1223,7 +1223,7 @@ namespace BtrvPsqlClasses
             }
             catch (Exception )
             {
-                
+                throw;
             }
             
         }

@@ -85,6 +85,17 @@ namespace BackEnd.Tests.BtrvPsqlClasses
         }
 
         [Fact]
+        public void Neu_Laden_der_Firma_aus_einem_Satz_ohne_Spalte_meldet_den_Fehler()
+        {
+            Schreiben("kafasql", "fakey, faname", "FA", "Gasthof Linde");
+            clskafasql firma = BtrvPsqlClass.GetKafa();
+            var satz = sqlHandler.help.BtrvRec[kahelp.clsKahelp.Table.kafa];
+            satz.Remove("faort");   // ein Satz, dem eine Spalte fehlt
+
+            Assert.Throws<NullReferenceException>(() => firma.SetRecordValues(satz));
+        }
+
+        [Fact]
         public void Ohne_Zeile_geben_die_Leser_null()
         {
             Assert.Null(BtrvPsqlClass.GetKafa());
