@@ -520,8 +520,6 @@ Partial Public Class frmTischplanPVSW
             saveScript = "save_tischplan.bat"
             dateiname = Kassen_verzeichnis & "\" & saveScript
 
-            ' This must run before Save_bat_schreiben. That function cuts Kassen_verzeichnis down
-            ' while splitting it, and the script path built here still needs the full folder.
             sscript_schreiben()
 
             'Save batch datei erstellen
@@ -581,10 +579,11 @@ Partial Public Class frmTischplanPVSW
             alPfadauslesen.Clear()
 
 
-            ' Kassen_verzeichnis is split at each backslash, and the front part is removed on
-            ' every pass, so the field itself gets shorter. Example: "C:\Kasse\Netz" gives "C:",
-            ' "Kasse" and "Netz" in three passes and leaves "Netz" in the field. A path with more
-            ' than 20 parts leaves weiter False.
+            ' A local copy of Kassen_verzeichnis is split at each backslash, and its front part is
+            ' removed on every pass; the form's field keeps the full folder for the next save.
+            ' Example: "C:\Kasse\Netz" gives "C:", "Kasse" and "Netz" in three passes. A path with
+            ' more than 20 parts leaves weiter False.
+            Dim Kassen_verzeichnis As String = Me.Kassen_verzeichnis
             For i = 1 To 20
 
                 'alPfadauslesen beinhaltet den einzelnen Pfad
