@@ -299,8 +299,8 @@ Partial Public Class frmTischplanPVSW
 
             aktKellner = Trim(alUebungskellner(i))
 
-            ' A match sets the result to the value of Uebungskellner. A non-match sets the
-            ' opposite and ends the loop when that is True.
+            ' A match sets the result to the value of Uebungskellner and ends the loop. A
+            ' non-match sets the opposite, which stands only when no listed waiter matches.
             If Trim(btRow("ketisqlke")) = aktKellner Then
 
                 If Uebungskellner = True Then
@@ -314,10 +314,6 @@ Partial Public Class frmTischplanPVSW
                     CheckTisch_Uebungskellner = False
                 Else
                     CheckTisch_Uebungskellner = True
-                End If
-
-                If CheckTisch_Uebungskellner = True Then
-                    Exit For
                 End If
             End If
 

@@ -148,6 +148,22 @@ Public Class RegelnTests
         End Try
     End Sub
 
+    <Theory>
+    <InlineData("7", False, False)>
+    <InlineData("3", False, True)>
+    <InlineData("7", True, True)>
+    Public Sub Tisch_eines_Uebungskellners_passt_nur_im_Uebungsmodus(kellner As String, uebung As Boolean, erwartet As Boolean)
+        Dim frm As frmTischplanPVSW = umgebung.Tischplan()
+        Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        DirectCast(GetType(frmTischplanPVSW).GetField("alUebungskellner", flags).GetValue(frm), ArrayList).AddRange({"5", "7"})
+        GetType(frmTischplanPVSW).GetField("Uebungskellner", flags).SetValue(frm, uebung)
+        Dim dt As New DataTable
+        dt.Columns.Add("ketisqlke")
+        Dim zeile As DataRow = dt.Rows.Add(kellner)
+
+        Assert.Equal(erwartet, GetType(frmTischplanPVSW).GetMethod("CheckTisch_Uebungskellner", flags).Invoke(frm, {11.0, zeile}))
+    End Sub
+
     <Fact>
     Public Sub Belegte_Tische_in_mehreren_Zeilen_stehen_unter_der_ersten()
         Dim frm As frmTischplanPVSW = umgebung.Tischplan()
