@@ -193,12 +193,18 @@ namespace KAGASQL
 						return;
 					}
 					else
+					{
 						formKAGASQL.help.log.Show_MessageBox_PSQLException(kalog.clsKalog.enumTabellen.Tablekagasql, PSQLe, MessageBoxButtons.OK);
+						trans.Rollback();
+						return;
+					}
 				}
 				catch(Exception exc)
 				{
 					e_ = exc;
 					formKAGASQL.help.log.Show_MessageBox_Exception(kalog.clsKalog.enumTabellen.Tablekagasql, e_, MessageBoxButtons.OK);
+					trans.Rollback();
+					return;
 				}
 
 
@@ -414,7 +420,7 @@ namespace KAGASQL
 				}
 
 				// Commit only runs if no exception reached the outer catch. Errors in the single
-				// statements are shown and processing continues to the commit.
+				// statements after the master row are shown and processing continues to the commit.
 				trans.Commit();
 
 

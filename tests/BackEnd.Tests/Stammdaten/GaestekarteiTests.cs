@@ -85,6 +85,34 @@ namespace BackEnd.Tests.Stammdaten
         }
 
         [Fact]
+        public void Scheitert_der_Gast_Satz_werden_Rabatt_Motiv_und_Bemerkung_nicht_gespeichert()
+        {
+            using (BackOfficeDatenbank db = Datenbank())
+            using (Maskenbedienung bedienung = new Maskenbedienung())
+            {
+                bedienung.Bei<formKAGASQL>(f => Klick(f, "ubtnNeu"))
+                    .Bei<formKAGASQLdetails>(f =>
+                    {
+                        Eingeben(f, "MEIER", "Meier");
+                        Feld<UltraComboEditor>(f, "uComboEditorWG1").Value = 1;
+                        Feld<TextBox>(f, "xtbRab1").Text = "10";
+                        Feld<UltraListView>(f, "ulvMotive").Items[0].CheckState = CheckState.Checked;
+                        Feld<UltraTextEditor>(f, "ultraTextEditor1").Text = "Fensterplatz";
+                        // eine ältere Datenbank ohne die Spalte für das Geburtsdatum
+                        Ausfuehren(db.SqlHandler.con, "ALTER TABLE kagasql DROP gasqlgeburtsdatum");
+                        Klick(f, "uBtnSpeichern");
+                    })
+                    .Meldung("gasqlgeburtsdatum")
+                    .Oben<formKAGASQLdetails>(f => f.Close())
+                    .Oben<formKAGASQL>(f => f.Close());
+                db.SqlHandler.ShowGaestekartei(false, false, 0);
+
+                Assert.Equal(0, Convert.ToInt32(Wert(db, "SELECT (SELECT COUNT(*) FROM kagasql) + (SELECT COUNT(*) FROM kagarasql) + (SELECT COUNT(*) FROM kagamosql) + (SELECT COUNT(*) FROM kagabemsql)")));
+                Assert.False(bedienung.Notbremse);
+            }
+        }
+
+        [Fact]
         public void Auf_einer_neuen_Datenbank_wird_der_erste_Gast_mit_einem_Staat_des_Starts_gespeichert()
         {
             using (BackOfficeDatenbank db = new BackOfficeDatenbank())
