@@ -2072,7 +2072,7 @@ Partial Public Class BtrieveTable32
 #Region " recbuffer "
     ''' <summary>
     ''' The field widths add up to 20 + 3 + 8 + 1 + 28 = 60 bytes. That matches Size:=60 and the
-    ''' 60-byte data buffers passed to every call. With the default ANSI character set each Char
+    ''' 60-byte data buffers passed to every record call. With the default ANSI character set each Char
     ''' takes one byte. Changing any width means changing Size, every hDBL of 60 and the Insert
     ''' Extended stride of 62 together.
     ''' </summary>

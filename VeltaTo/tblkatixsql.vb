@@ -194,7 +194,7 @@ Partial Public Class tblkatixsql
     ''' The record is exactly 31 bytes with no padding. Offsets are 0 for the description, 2 for the
     ''' amount, 11 for the position, 14 for the line number, 17 for the null byte, 18 for the goods
     ''' group, 20 for the null byte, 21 for the percent, 25 for the null byte, 26 for the code, 27
-    ''' for the null byte and 28 for the price. Every data buffer in this class is allocated at 31
+    ''' for the null byte and 28 for the price. Every record buffer in this class is allocated at 31
     ''' bytes to match, so a field size change must be reflected in both places.
     ''' </summary>
     <StructLayout(LayoutKind.Sequential, Pack:=1, Size:=31)>
