@@ -629,7 +629,7 @@ namespace KassePelrivexBoniersystem
         {
             // Compares the table sum with the balance, strictly greater. Chips marked
             // NichtAbbuchen ignore the balance: payment stays enabled and the label is cleared.
-            // Without a record, only the label changes, and the flag and button keep their state.
+            // Without a record, a short balance blocks payment as for a chip that is debited.
             if (tisumme > chipvalue)
             {
                 
@@ -657,6 +657,8 @@ namespace KassePelrivexBoniersystem
                  }
                  else
                  {
+                     this.isChipButtonDisabledValueTooSmall = true;
+                     this.btnZwBon.Enabled = false;
                      lblChip.Text = "Guthaben zu gering";
                  }
             }

@@ -593,7 +593,7 @@ namespace KassePelrivexBoniersystem
         /// <param name="cd">Details des Chipbenutzers</param>
         private void CheckChipValueTooSmall(double tisumme, double chipvalue, int chipRetval, clsChipDetails cd)
         {
-            // A shortage disables the button and sets the low-credit flag only for details without
+            // A shortage disables the button and sets the low-credit flag unless the details carry
             // NichtAbbuchen. NichtAbbuchen enables the button and blanks the label even when the
             // credit is too small.
             if (tisumme > chipvalue)
@@ -621,6 +621,8 @@ namespace KassePelrivexBoniersystem
                 }
                 else
                 {
+                    isChipButtonDisabledValueTooSmall = true;
+                    if (btnZwBon.Enabled) btnZwBon.Enabled = false;
                     lblChip.Text = "Guthaben zu gering";
                 }
             }
