@@ -432,6 +432,11 @@ namespace matrix
             else
                 RetCode = Matrix.Dongle_WriteData(UserCode, ref DataOut[0], 1, DNG_Nummer, DNG_Port);
 
+            if (is64bit)
+                Matrix64.Release_MatrixAPI();
+            else
+                Matrix.Release_MatrixAPI();
+
             // A negative return from the write means failure; zero or above counts as success.
             if (RetCode < 0)
                 return false;
