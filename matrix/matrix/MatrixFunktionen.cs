@@ -222,6 +222,10 @@ namespace matrix
             if (DNG_Mem <= 0)
             {
                 MessageBox.Show("Fehler beim Ermitteln des Dongle-Speichers!");
+                if (is64bit)
+                    RetCode = Matrix64.Release_MatrixAPI();
+                else
+                    RetCode = Matrix.Release_MatrixAPI();
             }
 
             else
