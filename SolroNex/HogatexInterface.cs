@@ -229,7 +229,8 @@ namespace SolroNex
             return returnValues;
         }
         /// <summary>
-        /// This must run after HogaChargeFile, which fills chargelist.
+        /// This must run after HogaChargeFile, which fills chargelist. When the bills could not
+        /// be appended, ErrorMessage holds the text.
         /// </summary>
         public void HogaXCharge1File()
         {
@@ -369,6 +370,7 @@ namespace SolroNex
 
             catch (Exception ex)
             {
+                errorMessageText = ex.Message;
                 WriteLogFile.WriteLog(ex);
                 if (chargeWriter != null) chargeWriter.Close();
             }
@@ -433,7 +435,8 @@ namespace SolroNex
             return returnValues;
         }
         /// <summary>
-        /// This must run after HogaChargeFileZa, which fills chargezalist.
+        /// This must run after HogaChargeFileZa, which fills chargezalist. When the bills could not
+        /// be appended, ErrorMessage holds the text.
         /// </summary>
         public void HogaXCharge1FileZa()
         {
@@ -582,6 +585,7 @@ namespace SolroNex
 
             catch (Exception ex)
             {
+                errorMessageText = ex.Message;
                 WriteLogFile.WriteLog(ex);
                 if (chargeWriter != null) chargeWriter.Close();
             }

@@ -82,6 +82,24 @@ namespace BackEnd.Tests.Devices
         }
 
         [Fact]
+        public void Nicht_schreibbare_Belastungsdatei_wird_dem_Aufrufer_gemeldet()
+        {
+            File.WriteAllLines(kasse + "hole.lim", new[] { Buchung("815", "0400", "+", "1250", "102") });
+            File.WriteAllLines(kasse + "hogaza.lim", new[] { Buchung("817", "0400", "+", "2000", "0") + "050000" });
+            Directory.Delete(hotel);
+            var hoga = new HogatexInterface();
+            var za = new HogatexInterface();
+
+            // Die hole.lim ist schon archiviert und gelöscht: ein Fehler beim Anhängen darf nicht als Erfolg gelten.
+            Assert.True(hoga.HogaChargeFile());
+            hoga.HogaXCharge1File();
+            Assert.NotEqual("", hoga.ErrorMessage);
+            Assert.True(za.HogaChargeFileZa());
+            za.HogaXCharge1FileZa();
+            Assert.NotEqual("", za.ErrorMessage);
+        }
+
+        [Fact]
         public void Zahlungsarten_werden_mit_PM_und_bei_PM3_mit_CC_geschrieben()
         {
             File.WriteAllLines(kasse + "hogaza.lim", new[]
