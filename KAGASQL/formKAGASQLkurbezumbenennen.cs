@@ -267,6 +267,26 @@ namespace KAGASQL
             }
           }
 
+          // The copies under the new code are written between the two transactions, so no rollback
+          // covers them: a rename that failed deletes them again and the guest stays under the old code.
+          if (!this.bRefresh)
+          {
+            try
+            {
+              foreach (String sTabelle in new String[] { "kagasql WHERE gasqlkurz", "kagamosql WHERE gamosqlkurz", "kagarasql WHERE garasqlkurz", "kagabemsql WHERE gabemsqlkurz" })
+              {
+                sSQL = "DELETE " + sTabelle + " = ?";
+                this.cmd.CommandText = sSQL;
+                this.cmd.Parameters.Clear();
+                this.cmd.Parameters.Add("Kurzbez", PsqlDbType.PsqlVarChar).Value = this.sKurzbezNeu;
+                this.cmd.ExecuteNonQuery();
+              }
+            }
+            catch
+            {
+            }
+          }
+
 
         }
       }

@@ -208,6 +208,30 @@ namespace BackEnd.Tests.Stammdaten
         }
 
         [Fact]
+        public void Scheitert_eine_Kopie_beim_Umbenennen_bleibt_unter_der_neuen_Kurzbezeichnung_nichts()
+        {
+            using (BackOfficeDatenbank db = Datenbank())
+            using (Maskenbedienung bedienung = new Maskenbedienung())
+            {
+                Gast(db, "MEIER", "Meier", 500);
+                Ausfuehren(db.SqlHandler.con, "INSERT INTO kagarasql (garasqlkurz, garasqlzeilennr, garasqlrabwg, garasqlrab) VALUES ('MEIER', 1, 1, 10)");
+                Ausfuehren(db.SqlHandler.con, "INSERT INTO kagamosql (gamosqlkurz, gamosqlzeilennr, gamosqlmotiv) VALUES ('MEIER', 1, 'UR')");
+                // eine ältere Datenbank ohne die Füllspalte der Rabatte: deren Kopie scheitert
+                Ausfuehren(db.SqlHandler.con, "ALTER TABLE kagarasql DROP filler");
+                bedienung.Bei<formKAGASQL>(f => { Zeile(f, 0); Klick(f, "ubtnUmbenennen"); })
+                    .Bei<formKAGASQLkurbezumbenennen>(f => { Feld<TextBox>(f, "tbKurbezNeu").Text = "MAIER"; Klick(f, "uBtnOK"); })
+                    .Meldung("Exception")
+                    .Oben<formKAGASQLkurbezumbenennen>(f => f.Close())
+                    .Oben<formKAGASQL>(f => f.Close());
+                db.SqlHandler.ShowGaestekartei(false, false, 0);
+
+                Assert.False(bedienung.Notbremse);
+                Assert.Equal(0, Convert.ToInt32(Wert(db, "SELECT (SELECT COUNT(*) FROM kagasql WHERE gasqlkurz = 'MAIER') + (SELECT COUNT(*) FROM kagarasql WHERE garasqlkurz = 'MAIER') + (SELECT COUNT(*) FROM kagamosql WHERE gamosqlkurz = 'MAIER')")));
+                Assert.Equal("Meier", Wert(db, "SELECT RTRIM(gasqlnachname) FROM kagasql WHERE gasqlkurz = 'MEIER'"));
+            }
+        }
+
+        [Fact]
         public void Orte_anlegen_aendern_loeschen_und_in_den_Details_waehlen()
         {
             using (BackOfficeDatenbank db = Datenbank())
