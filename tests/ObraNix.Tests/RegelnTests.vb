@@ -110,32 +110,17 @@ Public Class RegelnTests
         File.WriteAllText(dateien(0), "SQLSERVER=localhost" & vbCrLf)
         Try
             Dim frm As frmTischplanPVSW = umgebung.Tischplan()
+            ' der Programmordner, wie Windows ihn schreibt
+            GetType(frmTischplanPVSW).GetField("Kassen_verzeichnis", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(frm, ordner.Replace("/", "\"))
             frm.Tischplan_geaendert = True
 
             frm.Datenbank_sichern()
 
             Assert.True(File.Exists(dateien(1)))
             Assert.False(frm.Tischplan_geaendert)
-        Finally
-            For Each d As String In dateien
-                File.Delete(d)
-            Next
-        End Try
-    End Sub
 
-    <Fact>
-    Public Sub Zweite_Sicherung_schreibt_wieder_in_den_Programmordner()
-        Dim ordner As String = Path.GetDirectoryName(GetType(frmTischplanPVSW).Assembly.Location)
-        Dim dateien As String() = {"ParamTP.ini", "save_tischplan.bat", "sscript.SQL"}.Select(Function(d) Path.Combine(ordner, d)).ToArray()
-        File.WriteAllText(dateien(0), "SQLSERVER=localhost" & vbCrLf)
-        Try
-            Dim frm As frmTischplanPVSW = umgebung.Tischplan()
-            ' der Programmordner, wie Windows ihn schreibt
-            GetType(frmTischplanPVSW).GetField("Kassen_verzeichnis", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(frm, ordner.Replace("/", "\"))
-            frm.Tischplan_geaendert = True
-            frm.Datenbank_sichern()
+            ' eine zweite Sicherung schreibt wieder in den Programmordner
             File.Delete(dateien(1))
-
             frm.Tischplan_geaendert = True
             frm.Datenbank_sichern()
 
